@@ -1,0 +1,28 @@
+Imports System.Data.OleDb
+Imports Microsoft.VisualBasic
+Imports AppDbClass.Database
+Imports AppDbClass.RegRow
+Imports DevExpress.XtraEditors.Controls
+Imports AppComponents.VisualControls
+Imports AppWindows
+Imports System.Windows.Forms
+Imports AppObject
+
+Namespace AppBase
+Partial Public Class StruttureRighe
+    Inherits MultiplePageForm
+
+#Region " Componenti Windows "
+    ''' <summary>
+    ''' Handles clauses need WithEvents to attach the window's click handlers to this item.
+    ''' </summary>
+    Public WithEvents ContoOrdine As System.Windows.Forms.MenuItem
+    ''' <summary>
+    ''' Reassigning these WithEvents fields moves their handlers to the new control.
+    ''' </summary>
+    Protected WithEvents SDescrizione As DevExpress.XtraEditors.ButtonEdit
+    Protected WithEvents Descrizione As DevExpress.XtraEditors.ButtonEdit
+#End Region
+
+End Class
+End Namespace

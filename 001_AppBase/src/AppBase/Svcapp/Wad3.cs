@@ -1,0 +1,7 @@
+using System.Data.Entity;
+using System.Collections.Concurrent;
+using APPBASE.Svcapp;
+
+namespace APPBASE.Svcapp
+{
+}
