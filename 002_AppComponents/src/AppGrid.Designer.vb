@@ -15,20 +15,20 @@ Partial Class AppGrid
    Private components As System.ComponentModel.IContainer
 
    Public WithEvents ListDataGrid As DevExpress.XtraGrid.GridControl
-   Public WithEvents PersistentRepository2 As DevExpress.XtraEditors.Repository.PersistentRepository
-   Public WithEvents RepositoryItemTextEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
-   Public WithEvents RepositoryItemCheckEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
-   Public WithEvents TextEditLocked As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
-   Public WithEvents LookUpEdit_Interno As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
+   Public WithEvents PersistentRepository2 As DorleMex.XtraEditors.Repository.PersistentRepository
+   Public WithEvents RepositoryItemTextEdit1 As DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
+   Public WithEvents RepositoryItemCheckEdit1 As DorleMex.XtraEditors.Repository.RepositoryItemCheckEdit
+   Public WithEvents TextEditLocked As DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
+   Public WithEvents LookUpEdit_Interno As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
    Public WithEvents GridView2 As DevExpress.XtraGrid.Views.Grid.GridView
-   Public WithEvents RepositoryItemTextEdit2 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+   Public WithEvents RepositoryItemTextEdit2 As DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
    Friend WithEvents FilterMenu As System.Windows.Forms.ContextMenu
    Friend WithEvents DelAllFilter As System.Windows.Forms.MenuItem
    Friend WithEvents DelColFilter As System.Windows.Forms.MenuItem
    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
    Friend WithEvents ShowSearchBarItem As System.Windows.Forms.MenuItem
    Public WithEvents SearchPanel As System.Windows.Forms.Panel
-   Public WithEvents SearchEdit As DevExpress.XtraEditors.TextEdit
+   Public WithEvents SearchEdit As DorleMex.XtraEditors.TextEdit
    Public WithEvents SearchCol As System.Windows.Forms.Label
 
    'NOTA: la procedura che segue è richiesta da Progettazione Win Form
@@ -37,15 +37,15 @@ Partial Class AppGrid
    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
       Me.SearchPanel = New System.Windows.Forms.Panel
       Me.SearchCol = New System.Windows.Forms.Label
-      Me.SearchEdit = New DevExpress.XtraEditors.TextEdit
+      Me.SearchEdit = New DorleMex.XtraEditors.TextEdit
       Me.ListDataGrid = New DevExpress.XtraGrid.GridControl
-      Me.PersistentRepository2 = New DevExpress.XtraEditors.Repository.PersistentRepository
-      Me.RepositoryItemCheckEdit1 = New DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
-      Me.TextEditLocked = New DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
-      Me.LookUpEdit_Interno = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-      Me.RepositoryItemTextEdit2 = New DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+      Me.PersistentRepository2 = New DorleMex.XtraEditors.Repository.PersistentRepository
+      Me.RepositoryItemCheckEdit1 = New DorleMex.XtraEditors.Repository.RepositoryItemCheckEdit
+      Me.TextEditLocked = New DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
+      Me.LookUpEdit_Interno = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+      Me.RepositoryItemTextEdit2 = New DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
       Me.GridView2 = New DevExpress.XtraGrid.Views.Grid.GridView
-      Me.RepositoryItemTextEdit1 = New DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+      Me.RepositoryItemTextEdit1 = New DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
       Me.FilterMenu = New System.Windows.Forms.ContextMenu
       Me.ShowSearchBarItem = New System.Windows.Forms.MenuItem
       Me.MenuItem1 = New System.Windows.Forms.MenuItem
@@ -99,12 +99,12 @@ Partial Class AppGrid
       Me.ListDataGrid.MainView = Me.GridView2
       Me.ListDataGrid.Name = "ListDataGrid"
       Me.ListDataGrid.Size = New System.Drawing.Size(400, 256)
-      Me.ListDataGrid.Styles.AddReplace("FocusedCell", New DevExpress.Utils.ViewStyle("FocusedCell", "GridView", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(187, DevExpress.Utils.StyleOptions), True, False, False, CType(0, DevExpress.Utils.HorzAlignment), CType(2, DevExpress.Utils.VertAlignment), Nothing, System.Drawing.SystemColors.Highlight, System.Drawing.SystemColors.HighlightText))
+      Me.ListDataGrid.Styles.AddReplace("FocusedCell", New DorleMex.Utils.ViewStyle("FocusedCell", "GridView", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(187, DorleMex.Utils.StyleOptions), True, False, False, CType(0, DorleMex.Utils.HorzAlignment), CType(2, DorleMex.Utils.VertAlignment), Nothing, System.Drawing.SystemColors.Highlight, System.Drawing.SystemColors.HighlightText))
       Me.ListDataGrid.TabIndex = 3
       '
       'PersistentRepository2
       '
-      Me.PersistentRepository2.Items.AddRange(New DevExpress.XtraEditors.Repository.RepositoryItem() {Me.RepositoryItemCheckEdit1, Me.TextEditLocked, Me.LookUpEdit_Interno, Me.RepositoryItemTextEdit2})
+      Me.PersistentRepository2.Items.AddRange(New DorleMex.XtraEditors.Repository.RepositoryItem() {Me.RepositoryItemCheckEdit1, Me.TextEditLocked, Me.LookUpEdit_Interno, Me.RepositoryItemTextEdit2})
       '
       'RepositoryItemCheckEdit1
       '
@@ -112,36 +112,36 @@ Partial Class AppGrid
       Me.RepositoryItemCheckEdit1.Properties.AllowFocused = False
       Me.RepositoryItemCheckEdit1.Properties.AutoHeight = False
       Me.RepositoryItemCheckEdit1.Properties.Border3D = True
-      Me.RepositoryItemCheckEdit1.Properties.BorderStyle = CType(0, DevExpress.XtraEditors.Controls.BorderStyles)
-      Me.RepositoryItemCheckEdit1.Properties.CheckAlign = CType(1, DevExpress.XtraEditors.Controls.CheckAlignStyles)
-      Me.RepositoryItemCheckEdit1.Properties.CheckStyle = CType(0, DevExpress.XtraEditors.Controls.CheckStyles)
+      Me.RepositoryItemCheckEdit1.Properties.BorderStyle = CType(0, DorleMex.XtraEditors.Controls.BorderStyles)
+      Me.RepositoryItemCheckEdit1.Properties.CheckAlign = CType(1, DorleMex.XtraEditors.Controls.CheckAlignStyles)
+      Me.RepositoryItemCheckEdit1.Properties.CheckStyle = CType(0, DorleMex.XtraEditors.Controls.CheckStyles)
       '
       'TextEditLocked
       '
       Me.TextEditLocked.Name = "TextEditLocked"
       Me.TextEditLocked.Properties.AllowFocused = False
       Me.TextEditLocked.Properties.AutoHeight = False
-      Me.TextEditLocked.Properties.BorderStyle = CType(0, DevExpress.XtraEditors.Controls.BorderStyles)
+      Me.TextEditLocked.Properties.BorderStyle = CType(0, DorleMex.XtraEditors.Controls.BorderStyles)
       Me.TextEditLocked.Properties.ReadOnly = True
-      Me.TextEditLocked.Properties.TextEditStyle = CType(1, DevExpress.XtraEditors.Controls.TextEditStyles)
+      Me.TextEditLocked.Properties.TextEditStyle = CType(1, DorleMex.XtraEditors.Controls.TextEditStyles)
       '
       'LookUpEdit_Interno
       '
       Me.LookUpEdit_Interno.Name = "LookUpEdit_Interno"
       Me.LookUpEdit_Interno.Properties.AllowFocused = False
       Me.LookUpEdit_Interno.Properties.AutoHeight = False
-      Me.LookUpEdit_Interno.Properties.BorderStyle = CType(0, DevExpress.XtraEditors.Controls.BorderStyles)
-      Me.LookUpEdit_Interno.Properties.ButtonsBorderStyle = CType(3, DevExpress.XtraEditors.Controls.BorderStyles)
+      Me.LookUpEdit_Interno.Properties.BorderStyle = CType(0, DorleMex.XtraEditors.Controls.BorderStyles)
+      Me.LookUpEdit_Interno.Properties.ButtonsBorderStyle = CType(3, DorleMex.XtraEditors.Controls.BorderStyles)
       Me.LookUpEdit_Interno.Properties.ReadOnly = True
-      Me.LookUpEdit_Interno.Properties.ShowDropDown = CType(0, DevExpress.XtraEditors.Controls.ShowDropDown)
-      Me.LookUpEdit_Interno.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, CType(1, DevExpress.Utils.HorzAlignment), CType(0, DevExpress.Utils.VertAlignment), Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+      Me.LookUpEdit_Interno.Properties.ShowDropDown = CType(0, DorleMex.XtraEditors.Controls.ShowDropDown)
+      Me.LookUpEdit_Interno.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, CType(1, DorleMex.Utils.HorzAlignment), CType(0, DorleMex.Utils.VertAlignment), Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
       '
       'RepositoryItemTextEdit2
       '
       Me.RepositoryItemTextEdit2.Name = "RepositoryItemTextEdit2"
       Me.RepositoryItemTextEdit2.Properties.AllowFocused = False
       Me.RepositoryItemTextEdit2.Properties.AutoHeight = False
-      Me.RepositoryItemTextEdit2.Properties.BorderStyle = CType(0, DevExpress.XtraEditors.Controls.BorderStyles)
+      Me.RepositoryItemTextEdit2.Properties.BorderStyle = CType(0, DorleMex.XtraEditors.Controls.BorderStyles)
       '
       'GridView2
       '
@@ -156,7 +156,7 @@ Partial Class AppGrid
       Me.RepositoryItemTextEdit1.Name = "RepositoryItemTextEdit1"
       Me.RepositoryItemTextEdit1.Properties.AllowFocused = False
       Me.RepositoryItemTextEdit1.Properties.AutoHeight = False
-      Me.RepositoryItemTextEdit1.Properties.BorderStyle = CType(0, DevExpress.XtraEditors.Controls.BorderStyles)
+      Me.RepositoryItemTextEdit1.Properties.BorderStyle = CType(0, DorleMex.XtraEditors.Controls.BorderStyles)
       '
       'FilterMenu
       '

@@ -1,11 +1,11 @@
 Imports System.ComponentModel
-Imports DevExpress.XtraEditors.Repository
-Imports DevExpress.XtraEditors
+Imports DorleMex.XtraEditors.Repository
+Imports DorleMex.XtraEditors
 Imports DevExpress.XtraGrid.Views
 Imports DevExpress.XtraGrid.Views.Grid
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid
-Imports DevExpress.Utils
+Imports DorleMex.Utils
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms.VisualStyles
 Imports System.Security.Policy
@@ -243,7 +243,7 @@ Public Class AppGrid
       End Set
    End Property
 
-   Public ReadOnly Property Styles(ByVal StyleName As String) As DevExpress.Utils.ViewStyle
+   Public ReadOnly Property Styles(ByVal StyleName As String) As DorleMex.Utils.ViewStyle
       Get
          Return Me.ListDataGrid.Styles(StyleName)
       End Get
@@ -690,7 +690,7 @@ Public Class AppGrid
    ''' are "R,G,B" with components 0 to 255.
    ''' </summary>
    Public Sub LoadStyles(ByRef StyleTab As AppDb.AppDbTable)
-      Dim rash As DevExpress.Utils.ViewStyle
+      Dim rash As DorleMex.Utils.ViewStyle
       Dim wFS As FontStyle = System.Drawing.FontStyle.Regular
       Dim wFont As Font
       Dim colorKey() As String
@@ -698,10 +698,10 @@ Public Class AppGrid
 
       StyleTab.MoveToFirst()
       While Not (StyleTab.NoMoreRows)
-         rash = New DevExpress.Utils.ViewStyle
+         rash = New DorleMex.Utils.ViewStyle
          ' Each attribute present ORs its own bit into Options, so only the attributes set in
          ' the table override the grid defaults.
-         rash.Options = CType(1, DevExpress.Utils.StyleOptions)
+         rash.Options = CType(1, DorleMex.Utils.StyleOptions)
 
          wFS = FontStyle.Regular
 
@@ -716,7 +716,7 @@ Public Class AppGrid
             wFont = New Font(StyleTab.Item("NomeFont").ToString(), CType(StyleTab.Item("SizeFont"), Single), wFS, GraphicsUnit.Point)
 
             rash.Font = wFont
-            rash.Options = rash.Options Or CType(16, DevExpress.Utils.StyleOptions)
+            rash.Options = rash.Options Or CType(16, DorleMex.Utils.StyleOptions)
          End If
 
          If Not StyleTab.Item("BackColor") Is DBNull.Value Then
@@ -724,13 +724,13 @@ Public Class AppGrid
             ' Example: "255,0,0" gives red. Fewer than three parts fail on the index, and a
             ' value outside 0 to 255 makes FromArgb throw.
             rash.BackColor = System.Drawing.Color.FromArgb(CInt(colorKey(0)), CInt(colorKey(1)), CInt(colorKey(2)))
-            rash.Options = rash.Options Or CType(2, DevExpress.Utils.StyleOptions)
+            rash.Options = rash.Options Or CType(2, DorleMex.Utils.StyleOptions)
          End If
 
          If Not StyleTab.Item("ForeColor") Is DBNull.Value Then
             colorKey = Split(CType(StyleTab.Item("ForeColor"), String), ",")
             rash.ForeColor = System.Drawing.Color.FromArgb(CInt(colorKey(0)), CInt(colorKey(1)), CInt(colorKey(2)))
-            rash.Options = rash.Options Or CType(32, DevExpress.Utils.StyleOptions)
+            rash.Options = rash.Options Or CType(32, DorleMex.Utils.StyleOptions)
          End If
 
          ' Codice is the key that RowCellStyle and ViewCalcRowHeight look up.

@@ -195,7 +195,7 @@ Public Class SinglePageForm
 
             ' Only these exact editor types get a length limit; subclasses do not. A MaxLength of
             ' 0 or less sets no limit.
-            If (Component.GetType.Equals(GetType(DevExpress.XtraEditors.TextEdit)) Or Component.GetType.Equals(GetType(DevExpress.XtraEditors.ButtonEdit)) Or Component.GetType.Equals(GetType(DevExpress.XtraEditors.SpinEdit)) Or Component.GetType.Equals(GetType(DevExpress.XtraEditors.ComboBox)) Or Component.GetType.Equals(GetType(DevExpress.XtraEditors.MemoEdit))) AndAlso Me.prvDataSource.MaxLength(ColumnName) > 0 Then
+            If (Component.GetType.Equals(GetType(DorleMex.XtraEditors.TextEdit)) Or Component.GetType.Equals(GetType(DorleMex.XtraEditors.ButtonEdit)) Or Component.GetType.Equals(GetType(DorleMex.XtraEditors.SpinEdit)) Or Component.GetType.Equals(GetType(DorleMex.XtraEditors.ComboBox)) Or Component.GetType.Equals(GetType(DorleMex.XtraEditors.MemoEdit))) AndAlso Me.prvDataSource.MaxLength(ColumnName) > 0 Then
                 CObj(Component).Properties.MaxLength = Me.prvDataSource.MaxLength(ColumnName)
             End If
 
@@ -679,17 +679,9 @@ Public Class SinglePageForm
         ' Properties.ReadOnly, and their editor buttons are disabled so a dropdown or spin cannot
         ' change the value.
         If Component.GetType.GetMember("ReadOnly").Length > 0 Then Component.ReadOnly = Value
-        If Component.GetType.Equals(GetType(DevExpress.XtraEditors.TextEdit)) Then
+        If Component.GetType.Equals(GetType(DorleMex.XtraEditors.TextEdit)) Then
             Component.Properties.ReadOnly = Value
-        ElseIf Component.GetType.Equals(GetType(DevExpress.XtraEditors.ButtonEdit)) Then
-            Component.Properties.ReadOnly = Value
-
-            With Component.Properties.Buttons
-                For ndx = 0 To .Count - 1
-                    .Item(ndx).Enabled = Not Value
-                Next
-            End With
-        ElseIf Component.GetType.Equals(GetType(DevExpress.XtraEditors.LookUpEdit)) Then
+        ElseIf Component.GetType.Equals(GetType(DorleMex.XtraEditors.ButtonEdit)) Then
             Component.Properties.ReadOnly = Value
 
             With Component.Properties.Buttons
@@ -697,7 +689,7 @@ Public Class SinglePageForm
                     .Item(ndx).Enabled = Not Value
                 Next
             End With
-        ElseIf Component.GetType.Equals(GetType(DevExpress.XtraEditors.ComboBox)) Then
+        ElseIf Component.GetType.Equals(GetType(DorleMex.XtraEditors.LookUpEdit)) Then
             Component.Properties.ReadOnly = Value
 
             With Component.Properties.Buttons
@@ -705,7 +697,7 @@ Public Class SinglePageForm
                     .Item(ndx).Enabled = Not Value
                 Next
             End With
-        ElseIf Component.GetType.Equals(GetType(DevExpress.XtraEditors.DateEdit)) Then
+        ElseIf Component.GetType.Equals(GetType(DorleMex.XtraEditors.ComboBox)) Then
             Component.Properties.ReadOnly = Value
 
             With Component.Properties.Buttons
@@ -713,7 +705,7 @@ Public Class SinglePageForm
                     .Item(ndx).Enabled = Not Value
                 Next
             End With
-        ElseIf Component.GetType.Equals(GetType(DevExpress.XtraEditors.SpinEdit)) Then
+        ElseIf Component.GetType.Equals(GetType(DorleMex.XtraEditors.DateEdit)) Then
             Component.Properties.ReadOnly = Value
 
             With Component.Properties.Buttons
@@ -721,15 +713,23 @@ Public Class SinglePageForm
                     .Item(ndx).Enabled = Not Value
                 Next
             End With
-        ElseIf Component.GetType.Equals(GetType(DevExpress.XtraEditors.CheckEdit)) Then
+        ElseIf Component.GetType.Equals(GetType(DorleMex.XtraEditors.SpinEdit)) Then
             Component.Properties.ReadOnly = Value
-        ElseIf Component.GetType.Equals(GetType(DevExpress.XtraEditors.MemoEdit)) Then
+
+            With Component.Properties.Buttons
+                For ndx = 0 To .Count - 1
+                    .Item(ndx).Enabled = Not Value
+                Next
+            End With
+        ElseIf Component.GetType.Equals(GetType(DorleMex.XtraEditors.CheckEdit)) Then
+            Component.Properties.ReadOnly = Value
+        ElseIf Component.GetType.Equals(GetType(DorleMex.XtraEditors.MemoEdit)) Then
             Component.Properties.ReadOnly = Value
         End If
     End Sub
 
     Private Sub SetInputComponentBackColor(ByRef Component As Object, ByVal color As Color)
-        If Component.GetType.Equals(GetType(DevExpress.XtraEditors.TextEdit)) OrElse Component.GetType.Equals(GetType(DevExpress.XtraEditors.LookUpEdit)) OrElse Component.GetType.Equals(GetType(DevExpress.XtraEditors.ComboBox)) OrElse Component.GetType.Equals(GetType(DevExpress.XtraEditors.DateEdit)) OrElse Component.GetType.Equals(GetType(DevExpress.XtraEditors.SpinEdit)) OrElse Component.GetType.Equals(GetType(DevExpress.XtraEditors.CheckEdit)) OrElse Component.GetType.Equals(GetType(DevExpress.XtraEditors.ButtonEdit)) Then
+        If Component.GetType.Equals(GetType(DorleMex.XtraEditors.TextEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.LookUpEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.ComboBox)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.DateEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.SpinEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.CheckEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.ButtonEdit)) Then
             Component.Properties.Style.Backcolor = color
         End If
     End Sub

@@ -115,7 +115,7 @@ Public Class AppDbTable
         End Set
     End Property
 
-    Default Public Property FieldsName(ByVal index As Integer) As String
+    Public Property FieldsName(ByVal index As Integer) As String
         ' read the field name at index
         Get
             Return CType(prvFieldsName.Item(index), String)
@@ -531,7 +531,7 @@ Public Class AppDbTable
         End Get
     End Property
 
-    Public Property Item(ByVal FieldName As String)
+    Default Public Property Item(ByVal FieldName As String)
         ' set/get the value of specified FieldName
         Get
             ' Reading with no current row gives Nothing; writing then throws.
@@ -559,7 +559,7 @@ Public Class AppDbTable
         End Set
     End Property
 
-    Public ReadOnly Property Item(ByVal FieldName As String, ByVal Version As DataRowVersion)
+    Default Public ReadOnly Property Item(ByVal FieldName As String, ByVal Version As DataRowVersion)
         ' read the value of specified FieldName in the specified row version
         Get
             Return CurrRow.Item(FieldName, Version)

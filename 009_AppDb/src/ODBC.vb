@@ -6,6 +6,7 @@ Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 
 Public Enum ProviderSupported
+	nothing_selected = 0
 	OLEDB = 1
 	MSSQL = 2
 	MSDE = 3

@@ -33,19 +33,19 @@ Private components As System.ComponentModel.IContainer
 		'
 		'chkPredefinito
 		'
-		Me.chkPredefinito.Properties.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.None
-		Me.chkPredefinito.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+		Me.chkPredefinito.Properties.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.None
+		Me.chkPredefinito.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
 		Me.chkPredefinito.Properties.Caption = " Predefinito"
-		Me.chkPredefinito.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+		Me.chkPredefinito.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
 		Me.chkPredefinito.Properties.FullFocusRect = False
-		Me.chkPredefinito.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.chkPredefinito.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		Me.chkPredefinito.Properties.ValueChecked = CType("T", Object)
 		Me.chkPredefinito.Properties.ValueUnchecked = CType("F", Object)
 		'
 		'LookUpTraduzione
 		'
 		Me.LookUpTraduzione.Properties.PopupWidth = 237
-		Me.LookUpTraduzione.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+		Me.LookUpTraduzione.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
 		'
 		'Label16
 		'
@@ -112,23 +112,23 @@ Private components As System.ComponentModel.IContainer
 		'
 		'chkSommaIntercompany
 		'
-		Me.chkSommaIntercompany.Properties.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.None
-		Me.chkSommaIntercompany.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+		Me.chkSommaIntercompany.Properties.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.None
+		Me.chkSommaIntercompany.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
 		Me.chkSommaIntercompany.Properties.Caption = " Intercompany sommate su conto"
-		Me.chkSommaIntercompany.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+		Me.chkSommaIntercompany.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
 		Me.chkSommaIntercompany.Properties.FullFocusRect = False
-		Me.chkSommaIntercompany.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.chkSommaIntercompany.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		Me.chkSommaIntercompany.Properties.ValueChecked = CType("T", Object)
 		Me.chkSommaIntercompany.Properties.ValueUnchecked = CType("F", Object)
 		'
 		'chkIntercompany
 		'
-		Me.chkIntercompany.Properties.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.None
-		Me.chkIntercompany.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+		Me.chkIntercompany.Properties.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.None
+		Me.chkIntercompany.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
 		Me.chkIntercompany.Properties.Caption = " Intercompany"
-		Me.chkIntercompany.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+		Me.chkIntercompany.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
 		Me.chkIntercompany.Properties.FullFocusRect = False
-		Me.chkIntercompany.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.chkIntercompany.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		Me.chkIntercompany.Properties.ValueChecked = CType("T", Object)
 		Me.chkIntercompany.Properties.ValueUnchecked = CType("F", Object)
 		'
@@ -137,24 +137,24 @@ Private components As System.ComponentModel.IContainer
 		Me.LookUpTipoBilancio.Properties.DisabledBackColor = System.Drawing.SystemColors.Window
 		Me.LookUpTipoBilancio.Properties.DisabledForeColor = System.Drawing.SystemColors.ControlText
 		Me.LookUpTipoBilancio.Properties.PopupWidth = 237
-		Me.LookUpTipoBilancio.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+		Me.LookUpTipoBilancio.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
 		'
 		'chkBloccaBilancio
 		'
-		Me.chkBloccaBilancio.Properties.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.None
-		Me.chkBloccaBilancio.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+		Me.chkBloccaBilancio.Properties.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.None
+		Me.chkBloccaBilancio.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
 		Me.chkBloccaBilancio.Properties.Caption = " Blocco Bilancio"
-		Me.chkBloccaBilancio.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+		Me.chkBloccaBilancio.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
 		Me.chkBloccaBilancio.Properties.FullFocusRect = False
-		Me.chkBloccaBilancio.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.chkBloccaBilancio.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		Me.chkBloccaBilancio.Properties.ValueChecked = CType("T", Object)
 		Me.chkBloccaBilancio.Properties.ValueUnchecked = CType("F", Object)
 		'
 		'LookUpEditHolding
 		'
-		Me.LookUpEditHolding.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(CType(-5, DevExpress.XtraEditors.Controls.ButtonPredefines)))
+		Me.LookUpEditHolding.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(CType(-5, DorleMex.XtraEditors.Controls.ButtonPredefines)))
 		Me.LookUpEditHolding.Properties.PopupWidth = 237
-		Me.LookUpEditHolding.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+		Me.LookUpEditHolding.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
 		'
 		'FormStatusBar
 		'

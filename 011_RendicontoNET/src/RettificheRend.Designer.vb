@@ -38,7 +38,7 @@ Partial Public Class RettificheRend
         'LookUpTipoRettifiche
         '
         Me.LookUpTipoRettifiche.Properties.PopupWidth = 504
-        Me.LookUpTipoRettifiche.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.LookUpTipoRettifiche.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.LookUpTipoRettifiche.Visible = True
         '
         'Label5

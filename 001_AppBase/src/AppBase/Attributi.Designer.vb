@@ -17,9 +17,9 @@ Partial Class Attributi
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents CodInterno As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Descrizione As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Tipo As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents CodInterno As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents Descrizione As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents Tipo As DorleMex.XtraEditors.LookUpEdit
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
@@ -34,9 +34,9 @@ Partial Class Attributi
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
-        Me.CodInterno = New DevExpress.XtraEditors.TextEdit
-        Me.Descrizione = New DevExpress.XtraEditors.TextEdit
-        Me.Tipo = New DevExpress.XtraEditors.LookUpEdit
+        Me.CodInterno = New DorleMex.XtraEditors.TextEdit
+        Me.Descrizione = New DorleMex.XtraEditors.TextEdit
+        Me.Tipo = New DorleMex.XtraEditors.LookUpEdit
         Me.Panel1.SuspendLayout()
         Me.DataEntryPanel.SuspendLayout()
         CType(Me.CodInterno, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -174,7 +174,7 @@ Partial Class Attributi
         '
         Me.Tipo.Location = New System.Drawing.Point(118, 121)
         Me.Tipo.Name = "Tipo"
-        Me.Tipo.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Tipo.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.Tipo.Properties.PopupWidth = 344
         Me.Tipo.Size = New System.Drawing.Size(160, 25)
         Me.Tipo.TabIndex = 21

@@ -19,8 +19,8 @@ Partial Class AttributiValori
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents Descrizione As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Codice As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents Descrizione As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents Codice As DorleMex.XtraEditors.TextEdit
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -31,8 +31,8 @@ Partial Class AttributiValori
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label7 = New System.Windows.Forms.Label()
-        Me.Descrizione = New DevExpress.XtraEditors.TextEdit()
-        Me.Codice = New DevExpress.XtraEditors.TextEdit()
+        Me.Descrizione = New DorleMex.XtraEditors.TextEdit()
+        Me.Codice = New DorleMex.XtraEditors.TextEdit()
         Me.Panel1.SuspendLayout()
         Me.DataEntryPanel.SuspendLayout()
         CType(Me.Descrizione, System.ComponentModel.ISupportInitialize).BeginInit()

@@ -17,27 +17,27 @@ Partial Class Aziende
 
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Public WithEvents Label6 As System.Windows.Forms.Label
-    Public WithEvents txtCapitaleSociale As DevExpress.XtraEditors.TextEdit
-    Public WithEvents txtQuote As DevExpress.XtraEditors.TextEdit
-    Public WithEvents txtValoreNominale As DevExpress.XtraEditors.TextEdit
+    Public WithEvents txtCapitaleSociale As DorleMex.XtraEditors.TextEdit
+    Public WithEvents txtQuote As DorleMex.XtraEditors.TextEdit
+    Public WithEvents txtValoreNominale As DorleMex.XtraEditors.TextEdit
     Public WithEvents Label12 As System.Windows.Forms.Label
     Public WithEvents Label11 As System.Windows.Forms.Label
     Public WithEvents Label10 As System.Windows.Forms.Label
-    Public WithEvents txtRagioneSociale As DevExpress.XtraEditors.TextEdit
+    Public WithEvents txtRagioneSociale As DorleMex.XtraEditors.TextEdit
     Public WithEvents Label8 As System.Windows.Forms.Label
     Public WithEvents Label4 As System.Windows.Forms.Label
-    Public WithEvents txtIndirizzo As DevExpress.XtraEditors.TextEdit
+    Public WithEvents txtIndirizzo As DorleMex.XtraEditors.TextEdit
     Public WithEvents Label5 As System.Windows.Forms.Label
-    Public WithEvents txtCittà As DevExpress.XtraEditors.TextEdit
-    Public WithEvents txtProvincia As DevExpress.XtraEditors.TextEdit
-    Public WithEvents txtCAP As DevExpress.XtraEditors.TextEdit
+    Public WithEvents txtCittà As DorleMex.XtraEditors.TextEdit
+    Public WithEvents txtProvincia As DorleMex.XtraEditors.TextEdit
+    Public WithEvents txtCAP As DorleMex.XtraEditors.TextEdit
     Public WithEvents Label3 As System.Windows.Forms.Label
     Public WithEvents Label9 As System.Windows.Forms.Label
-    Public WithEvents txtCodAzienda As DevExpress.XtraEditors.TextEdit
+    Public WithEvents txtCodAzienda As DorleMex.XtraEditors.TextEdit
     Public WithEvents Label1 As System.Windows.Forms.Label
-    Public WithEvents txtCodEsterno As DevExpress.XtraEditors.TextEdit
-    Public WithEvents txtStato As DevExpress.XtraEditors.TextEdit
-    Public WithEvents txtPartitaIVA As DevExpress.XtraEditors.TextEdit
+    Public WithEvents txtCodEsterno As DorleMex.XtraEditors.TextEdit
+    Public WithEvents txtStato As DorleMex.XtraEditors.TextEdit
+    Public WithEvents txtPartitaIVA As DorleMex.XtraEditors.TextEdit
     Public WithEvents Label2 As System.Windows.Forms.Label
 
     'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
@@ -46,27 +46,27 @@ Partial Class Aziende
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Aziende))
         Me.Label6 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
-        Me.txtCapitaleSociale = New DevExpress.XtraEditors.TextEdit
-        Me.txtQuote = New DevExpress.XtraEditors.TextEdit
-        Me.txtValoreNominale = New DevExpress.XtraEditors.TextEdit
+        Me.txtCapitaleSociale = New DorleMex.XtraEditors.TextEdit
+        Me.txtQuote = New DorleMex.XtraEditors.TextEdit
+        Me.txtValoreNominale = New DorleMex.XtraEditors.TextEdit
         Me.Label12 = New System.Windows.Forms.Label
         Me.Label11 = New System.Windows.Forms.Label
         Me.Label10 = New System.Windows.Forms.Label
-        Me.txtRagioneSociale = New DevExpress.XtraEditors.TextEdit
+        Me.txtRagioneSociale = New DorleMex.XtraEditors.TextEdit
         Me.Label8 = New System.Windows.Forms.Label
         Me.Label4 = New System.Windows.Forms.Label
-        Me.txtIndirizzo = New DevExpress.XtraEditors.TextEdit
-        Me.txtStato = New DevExpress.XtraEditors.TextEdit
+        Me.txtIndirizzo = New DorleMex.XtraEditors.TextEdit
+        Me.txtStato = New DorleMex.XtraEditors.TextEdit
         Me.Label5 = New System.Windows.Forms.Label
-        Me.txtCittà = New DevExpress.XtraEditors.TextEdit
-        Me.txtProvincia = New DevExpress.XtraEditors.TextEdit
-        Me.txtCAP = New DevExpress.XtraEditors.TextEdit
+        Me.txtCittà = New DorleMex.XtraEditors.TextEdit
+        Me.txtProvincia = New DorleMex.XtraEditors.TextEdit
+        Me.txtCAP = New DorleMex.XtraEditors.TextEdit
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label9 = New System.Windows.Forms.Label
-        Me.txtCodAzienda = New DevExpress.XtraEditors.TextEdit
+        Me.txtCodAzienda = New DorleMex.XtraEditors.TextEdit
         Me.Label1 = New System.Windows.Forms.Label
-        Me.txtCodEsterno = New DevExpress.XtraEditors.TextEdit
-        Me.txtPartitaIVA = New DevExpress.XtraEditors.TextEdit
+        Me.txtCodEsterno = New DorleMex.XtraEditors.TextEdit
+        Me.txtPartitaIVA = New DorleMex.XtraEditors.TextEdit
         Me.Label2 = New System.Windows.Forms.Label
         Me.Panel1.SuspendLayout()
         Me.DataEntryPanel.SuspendLayout()
@@ -167,7 +167,7 @@ Partial Class Aziende
         Me.txtCapitaleSociale.Name = "txtCapitaleSociale"
         Me.txtCapitaleSociale.Properties.Format = CType(resources.GetObject("resource.Format"), System.IFormatProvider)
         Me.txtCapitaleSociale.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength2"), Integer)
-        Me.txtCapitaleSociale.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtCapitaleSociale.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'txtQuote
         '
@@ -175,7 +175,7 @@ Partial Class Aziende
         Me.txtQuote.Name = "txtQuote"
         Me.txtQuote.Properties.Format = CType(resources.GetObject("resource.Format1"), System.IFormatProvider)
         Me.txtQuote.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength3"), Integer)
-        Me.txtQuote.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtQuote.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'txtValoreNominale
         '
@@ -183,7 +183,7 @@ Partial Class Aziende
         Me.txtValoreNominale.Name = "txtValoreNominale"
         Me.txtValoreNominale.Properties.Format = CType(resources.GetObject("resource.Format2"), System.IFormatProvider)
         Me.txtValoreNominale.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength4"), Integer)
-        Me.txtValoreNominale.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtValoreNominale.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'Label12
         '
@@ -208,7 +208,7 @@ Partial Class Aziende
         resources.ApplyResources(Me.txtRagioneSociale, "txtRagioneSociale")
         Me.txtRagioneSociale.Name = "txtRagioneSociale"
         Me.txtRagioneSociale.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength5"), Integer)
-        Me.txtRagioneSociale.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtRagioneSociale.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'Label8
         '
@@ -227,14 +227,14 @@ Partial Class Aziende
         resources.ApplyResources(Me.txtIndirizzo, "txtIndirizzo")
         Me.txtIndirizzo.Name = "txtIndirizzo"
         Me.txtIndirizzo.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength6"), Integer)
-        Me.txtIndirizzo.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtIndirizzo.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'txtStato
         '
         resources.ApplyResources(Me.txtStato, "txtStato")
         Me.txtStato.Name = "txtStato"
         Me.txtStato.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength7"), Integer)
-        Me.txtStato.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtStato.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'Label5
         '
@@ -247,21 +247,21 @@ Partial Class Aziende
         resources.ApplyResources(Me.txtCittà, "txtCittà")
         Me.txtCittà.Name = "txtCittà"
         Me.txtCittà.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength8"), Integer)
-        Me.txtCittà.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtCittà.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'txtProvincia
         '
         resources.ApplyResources(Me.txtProvincia, "txtProvincia")
         Me.txtProvincia.Name = "txtProvincia"
         Me.txtProvincia.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength9"), Integer)
-        Me.txtProvincia.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtProvincia.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'txtCAP
         '
         resources.ApplyResources(Me.txtCAP, "txtCAP")
         Me.txtCAP.Name = "txtCAP"
         Me.txtCAP.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength10"), Integer)
-        Me.txtCAP.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtCAP.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'Label3
         '
@@ -280,7 +280,7 @@ Partial Class Aziende
         resources.ApplyResources(Me.txtCodAzienda, "txtCodAzienda")
         Me.txtCodAzienda.Name = "txtCodAzienda"
         Me.txtCodAzienda.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength11"), Integer)
-        Me.txtCodAzienda.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtCodAzienda.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'Label1
         '
@@ -293,14 +293,14 @@ Partial Class Aziende
         resources.ApplyResources(Me.txtCodEsterno, "txtCodEsterno")
         Me.txtCodEsterno.Name = "txtCodEsterno"
         Me.txtCodEsterno.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength1"), Integer)
-        Me.txtCodEsterno.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtCodEsterno.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'txtPartitaIVA
         '
         resources.ApplyResources(Me.txtPartitaIVA, "txtPartitaIVA")
         Me.txtPartitaIVA.Name = "txtPartitaIVA"
         Me.txtPartitaIVA.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength"), Integer)
-        Me.txtPartitaIVA.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.txtPartitaIVA.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         '
         'Label2
         '

@@ -18,10 +18,10 @@ Partial Class BackupDB
 
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents CheckEdit1 As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents CheckEdit1 As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
-    Public WithEvents CheckEdit2 As DevExpress.XtraEditors.CheckEdit
+    Public WithEvents CheckEdit2 As DorleMex.XtraEditors.CheckEdit
     'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
     'Può essere modificata in Progettazione Windows Form.  
     'Non modificarla nell'editor del codice.
@@ -29,8 +29,8 @@ Partial Class BackupDB
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(BackupDB))
         Me.Label2 = New System.Windows.Forms.Label()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
-        Me.CheckEdit2 = New DevExpress.XtraEditors.CheckEdit()
-        Me.CheckEdit1 = New DevExpress.XtraEditors.CheckEdit()
+        Me.CheckEdit2 = New DorleMex.XtraEditors.CheckEdit()
+        Me.CheckEdit1 = New DorleMex.XtraEditors.CheckEdit()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.GroupBox1.SuspendLayout()
@@ -96,22 +96,22 @@ Partial Class BackupDB
         Me.CheckEdit2.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused"), Boolean)
         Me.CheckEdit2.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight"), Boolean)
         Me.CheckEdit2.Properties.Border3D = CType(resources.GetObject("resource.Border3D"), Boolean)
-        Me.CheckEdit2.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.CheckEdit2.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CheckEdit2.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.CheckEdit2.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CheckEdit2.Properties.Caption = " Archivi azienda corrente"
-        Me.CheckEdit2.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.CheckEdit2.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit2.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.CheckEdit2.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit2.Properties.Enabled = CType(resources.GetObject("resource.Enabled"), Boolean)
         Me.CheckEdit2.Properties.FormatString = CType(resources.GetObject("resource.FormatString"), String)
         Me.CheckEdit2.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect"), Boolean)
-        Me.CheckEdit2.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.CheckEdit2.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.CheckEdit2.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex"), Integer)
         Me.CheckEdit2.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly"), Boolean)
-        Me.CheckEdit2.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) Or DevExpress.Utils.StyleOptions.UseFont) Or DevExpress.Utils.StyleOptions.UseForeColor) Or DevExpress.Utils.StyleOptions.UseHorzAlignment) Or DevExpress.Utils.StyleOptions.UseImage) Or DevExpress.Utils.StyleOptions.UseWordWrap) Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit2.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) Or DorleMex.Utils.StyleOptions.UseFont) Or DorleMex.Utils.StyleOptions.UseForeColor) Or DorleMex.Utils.StyleOptions.UseHorzAlignment) Or DorleMex.Utils.StyleOptions.UseImage) Or DorleMex.Utils.StyleOptions.UseWordWrap) Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.CheckEdit2.Properties.ValueChecked = CType(resources.GetObject("resource.ValueChecked"), Boolean)
         Me.CheckEdit2.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed")
         Me.CheckEdit2.Properties.ValueUnchecked = CType(resources.GetObject("resource.ValueUnchecked"), Boolean)
-        Me.CheckEdit2.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DevExpress.Utils.XPThemeSupport)
+        Me.CheckEdit2.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DorleMex.Utils.XPThemeSupport)
         Me.CheckEdit2.RightToLeft = CType(resources.GetObject("CheckEdit2.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.CheckEdit2.Size = CType(resources.GetObject("CheckEdit2.Size"), System.Drawing.Size)
         Me.CheckEdit2.TabIndex = CType(resources.GetObject("CheckEdit2.TabIndex"), Integer)
@@ -131,22 +131,22 @@ Partial Class BackupDB
         Me.CheckEdit1.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused1"), Boolean)
         Me.CheckEdit1.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight1"), Boolean)
         Me.CheckEdit1.Properties.Border3D = CType(resources.GetObject("resource.Border3D1"), Boolean)
-        Me.CheckEdit1.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.CheckEdit1.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CheckEdit1.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.CheckEdit1.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CheckEdit1.Properties.Caption = " Archivi di base"
-        Me.CheckEdit1.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign1"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.CheckEdit1.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit1.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign1"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.CheckEdit1.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit1.Properties.Enabled = CType(resources.GetObject("resource.Enabled1"), Boolean)
         Me.CheckEdit1.Properties.FormatString = CType(resources.GetObject("resource.FormatString1"), String)
         Me.CheckEdit1.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect1"), Boolean)
-        Me.CheckEdit1.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle1"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.CheckEdit1.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle1"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.CheckEdit1.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex1"), Integer)
         Me.CheckEdit1.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly1"), Boolean)
-        Me.CheckEdit1.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) Or DevExpress.Utils.StyleOptions.UseFont) Or DevExpress.Utils.StyleOptions.UseForeColor) Or DevExpress.Utils.StyleOptions.UseHorzAlignment) Or DevExpress.Utils.StyleOptions.UseImage) Or DevExpress.Utils.StyleOptions.UseWordWrap) Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit1.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) Or DorleMex.Utils.StyleOptions.UseFont) Or DorleMex.Utils.StyleOptions.UseForeColor) Or DorleMex.Utils.StyleOptions.UseHorzAlignment) Or DorleMex.Utils.StyleOptions.UseImage) Or DorleMex.Utils.StyleOptions.UseWordWrap) Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.CheckEdit1.Properties.ValueChecked = CType(resources.GetObject("resource.ValueChecked1"), Boolean)
         Me.CheckEdit1.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed1")
         Me.CheckEdit1.Properties.ValueUnchecked = CType(resources.GetObject("resource.ValueUnchecked1"), Boolean)
-        Me.CheckEdit1.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DevExpress.Utils.XPThemeSupport)
+        Me.CheckEdit1.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DorleMex.Utils.XPThemeSupport)
         Me.CheckEdit1.RightToLeft = CType(resources.GetObject("CheckEdit1.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.CheckEdit1.Size = CType(resources.GetObject("CheckEdit1.Size"), System.Drawing.Size)
         Me.CheckEdit1.TabIndex = CType(resources.GetObject("CheckEdit1.TabIndex"), Integer)

@@ -26,19 +26,19 @@ Partial Class CambioStoricoDettaglio
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(CambioStoricoDettaglio))
         Me.DatiCambioStorico = New AppComponents.EnhPanel()
         Me.Label8 = New System.Windows.Forms.Label()
-        Me.txtValore = New DevExpress.XtraEditors.TextEdit()
-        Me.luMese = New DevExpress.XtraEditors.LookUpEdit()
-        Me.luAnno = New DevExpress.XtraEditors.LookUpEdit()
+        Me.txtValore = New DorleMex.XtraEditors.TextEdit()
+        Me.luMese = New DorleMex.XtraEditors.LookUpEdit()
+        Me.luAnno = New DorleMex.XtraEditors.LookUpEdit()
         Me.Label7 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Label3 = New System.Windows.Forms.Label()
-        Me.txtImporto = New DevExpress.XtraEditors.TextEdit()
-        Me.txtImportoSD = New DevExpress.XtraEditors.TextEdit()
-        Me.txtImportoPD = New DevExpress.XtraEditors.TextEdit()
-        Me.luOperatore = New DevExpress.XtraEditors.LookUpEdit()
-        Me.txtCambio = New DevExpress.XtraEditors.TextEdit()
+        Me.txtImporto = New DorleMex.XtraEditors.TextEdit()
+        Me.txtImportoSD = New DorleMex.XtraEditors.TextEdit()
+        Me.txtImportoPD = New DorleMex.XtraEditors.TextEdit()
+        Me.luOperatore = New DorleMex.XtraEditors.LookUpEdit()
+        Me.txtCambio = New DorleMex.XtraEditors.TextEdit()
         Me.LSDescConto = New System.Windows.Forms.Label()
         Me.Label10 = New System.Windows.Forms.Label()
         Me.Label9 = New System.Windows.Forms.Label()
@@ -46,10 +46,10 @@ Partial Class CambioStoricoDettaglio
         Me.Label2 = New System.Windows.Forms.Label()
         Me.DatiSottoconto = New AppComponents.EnhPanel()
         Me.Label12 = New System.Windows.Forms.Label()
-        Me.txtDescrizione = New DevExpress.XtraEditors.TextEdit()
+        Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit()
         Me.Label11 = New System.Windows.Forms.Label()
-        Me.beSottoconto = New DevExpress.XtraEditors.ButtonEdit()
-        Me.beConto = New DevExpress.XtraEditors.ButtonEdit()
+        Me.beSottoconto = New DorleMex.XtraEditors.ButtonEdit()
+        Me.beConto = New DorleMex.XtraEditors.ButtonEdit()
         Me.Label20 = New System.Windows.Forms.Label()
         Me.Label22 = New System.Windows.Forms.Label()
         Me.Label23 = New System.Windows.Forms.Label()
@@ -170,10 +170,10 @@ Partial Class CambioStoricoDettaglio
         Me.luMese.AccessibleDescription = "-"
         Me.luMese.Location = New System.Drawing.Point(141, 94)
         Me.luMese.Name = "luMese"
-        Me.luMese.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(CType(-5, DevExpress.XtraEditors.Controls.ButtonPredefines)))
+        Me.luMese.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(CType(-5, DorleMex.XtraEditors.Controls.ButtonPredefines)))
         Me.luMese.Properties.NullString = ""
         Me.luMese.Properties.PopupWidth = 212
-        Me.luMese.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.luMese.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.luMese.Size = New System.Drawing.Size(159, 25)
         Me.luMese.TabIndex = 2
         '
@@ -182,10 +182,10 @@ Partial Class CambioStoricoDettaglio
         Me.luAnno.AccessibleDescription = "-"
         Me.luAnno.Location = New System.Drawing.Point(306, 94)
         Me.luAnno.Name = "luAnno"
-        Me.luAnno.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(CType(-5, DevExpress.XtraEditors.Controls.ButtonPredefines)))
+        Me.luAnno.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(CType(-5, DorleMex.XtraEditors.Controls.ButtonPredefines)))
         Me.luAnno.Properties.NullString = ""
         Me.luAnno.Properties.PopupWidth = 212
-        Me.luAnno.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.luAnno.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.luAnno.Size = New System.Drawing.Size(159, 25)
         Me.luAnno.TabIndex = 3
         '
@@ -280,10 +280,10 @@ Partial Class CambioStoricoDettaglio
         Me.luOperatore.AccessibleDescription = "-"
         Me.luOperatore.Location = New System.Drawing.Point(141, 159)
         Me.luOperatore.Name = "luOperatore"
-        Me.luOperatore.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(CType(-5, DevExpress.XtraEditors.Controls.ButtonPredefines)))
+        Me.luOperatore.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(CType(-5, DorleMex.XtraEditors.Controls.ButtonPredefines)))
         Me.luOperatore.Properties.NullString = ""
         Me.luOperatore.Properties.PopupWidth = 212
-        Me.luOperatore.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.luOperatore.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.luOperatore.Size = New System.Drawing.Size(159, 25)
         Me.luOperatore.TabIndex = 5
         '
@@ -422,7 +422,7 @@ Partial Class CambioStoricoDettaglio
         '
         Me.beSottoconto.Location = New System.Drawing.Point(129, 87)
         Me.beSottoconto.Name = "beSottoconto"
-        Me.beSottoconto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.beSottoconto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.beSottoconto.Size = New System.Drawing.Size(159, 22)
         Me.beSottoconto.TabIndex = 2
         '
@@ -430,7 +430,7 @@ Partial Class CambioStoricoDettaglio
         '
         Me.beConto.Location = New System.Drawing.Point(129, 53)
         Me.beConto.Name = "beConto"
-        Me.beConto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.beConto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.beConto.Size = New System.Drawing.Size(159, 22)
         Me.beConto.TabIndex = 1
         '
@@ -515,26 +515,26 @@ Partial Class CambioStoricoDettaglio
     Friend WithEvents LSDescConto As System.Windows.Forms.Label
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents txtImporto As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtImportoSD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtImportoPD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents luOperatore As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents txtCambio As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtImporto As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtImportoSD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtImportoPD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents luOperatore As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents txtCambio As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents luMese As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents luAnno As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents luMese As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents luAnno As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents txtValore As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtValore As DorleMex.XtraEditors.TextEdit
     Friend WithEvents DatiSottoconto As AppComponents.EnhPanel
     Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents txtDescrizione As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label11 As System.Windows.Forms.Label
-    Public WithEvents beSottoconto As DevExpress.XtraEditors.ButtonEdit
-    Public WithEvents beConto As DevExpress.XtraEditors.ButtonEdit
+    Public WithEvents beSottoconto As DorleMex.XtraEditors.ButtonEdit
+    Public WithEvents beConto As DorleMex.XtraEditors.ButtonEdit
     Friend WithEvents Label20 As System.Windows.Forms.Label
     Friend WithEvents Label22 As System.Windows.Forms.Label
     Friend WithEvents Label23 As System.Windows.Forms.Label

@@ -12,8 +12,8 @@ Partial Class Capitoli
     End Sub
 
 
-    Friend WithEvents Descrizione As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Capitolo As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents Descrizione As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents Capitolo As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
@@ -25,8 +25,8 @@ Partial Class Capitoli
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.Descrizione = New DevExpress.XtraEditors.TextEdit
-        Me.Capitolo = New DevExpress.XtraEditors.TextEdit
+        Me.Descrizione = New DorleMex.XtraEditors.TextEdit
+        Me.Capitolo = New DorleMex.XtraEditors.TextEdit
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label

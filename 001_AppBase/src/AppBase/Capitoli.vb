@@ -1,4 +1,4 @@
-Imports DevExpress.XtraEditors
+Imports DorleMex.XtraEditors
 Imports DevExpress.XtraGrid.Views.Grid
 Imports System.Data.OleDb
 Imports System.Windows.Forms

@@ -21,16 +21,16 @@ Partial Class Configurazione
         Me.TabControl1 = New System.Windows.Forms.TabControl
         Me.TabPage2 = New System.Windows.Forms.TabPage
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
-        Me.CheckEdit1 = New DevExpress.XtraEditors.CheckEdit
-        Me.CheckEdit2 = New DevExpress.XtraEditors.CheckEdit
-        Me.ComboBox1 = New DevExpress.XtraEditors.ComboBox
+        Me.CheckEdit1 = New DorleMex.XtraEditors.CheckEdit
+        Me.CheckEdit2 = New DorleMex.XtraEditors.CheckEdit
+        Me.ComboBox1 = New DorleMex.XtraEditors.ComboBox
         Me.Label7 = New System.Windows.Forms.Label
         Me.TabPage1 = New System.Windows.Forms.TabPage
-        Me.TextEdit4 = New DevExpress.XtraEditors.TextEdit
-        Me.TextEdit3 = New DevExpress.XtraEditors.TextEdit
-        Me.TextEdit2 = New DevExpress.XtraEditors.TextEdit
-        Me.TextEdit1 = New DevExpress.XtraEditors.TextEdit
-        Me.ComboBox2 = New DevExpress.XtraEditors.ComboBox
+        Me.TextEdit4 = New DorleMex.XtraEditors.TextEdit
+        Me.TextEdit3 = New DorleMex.XtraEditors.TextEdit
+        Me.TextEdit2 = New DorleMex.XtraEditors.TextEdit
+        Me.TextEdit1 = New DorleMex.XtraEditors.TextEdit
+        Me.ComboBox2 = New DorleMex.XtraEditors.ComboBox
         Me.Button3 = New System.Windows.Forms.Button
         Me.Label6 = New System.Windows.Forms.Label
         Me.Label5 = New System.Windows.Forms.Label
@@ -40,15 +40,15 @@ Partial Class Configurazione
         Me.Label1 = New System.Windows.Forms.Label
         Me.TabPage3 = New System.Windows.Forms.TabPage
         Me.GroupBox4 = New System.Windows.Forms.GroupBox
-        Me.TextEdit7 = New DevExpress.XtraEditors.TextEdit
+        Me.TextEdit7 = New DorleMex.XtraEditors.TextEdit
         Me.Label10 = New System.Windows.Forms.Label
         Me.GroupBox3 = New System.Windows.Forms.GroupBox
-        Me.TextEdit6 = New DevExpress.XtraEditors.TextEdit
+        Me.TextEdit6 = New DorleMex.XtraEditors.TextEdit
         Me.Label9 = New System.Windows.Forms.Label
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.Label8 = New System.Windows.Forms.Label
-        Me.TextEdit5 = New DevExpress.XtraEditors.TextEdit
-        Me.CheckEdit3 = New DevExpress.XtraEditors.CheckEdit
+        Me.TextEdit5 = New DorleMex.XtraEditors.TextEdit
+        Me.CheckEdit3 = New DorleMex.XtraEditors.CheckEdit
         Me.Button1 = New System.Windows.Forms.Button
         Me.Button4 = New System.Windows.Forms.Button
         Me.Panel1 = New System.Windows.Forms.Panel
@@ -107,61 +107,61 @@ Partial Class Configurazione
         resources.ApplyResources(Me.CheckEdit1, "CheckEdit1")
         Me.CheckEdit1.Name = "CheckEdit1"
         Me.CheckEdit1.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused"), Boolean)
-        Me.CheckEdit1.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CheckEdit1.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CheckEdit1.Properties.Caption = "Maggiore o uguale a 0,5"
-        Me.CheckEdit1.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit1.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit1.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect"), Boolean)
         Me.CheckEdit1.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex"), Integer)
-        Me.CheckEdit1.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) _
-                    Or DevExpress.Utils.StyleOptions.UseFont) _
-                    Or DevExpress.Utils.StyleOptions.UseForeColor) _
-                    Or DevExpress.Utils.StyleOptions.UseHorzAlignment) _
-                    Or DevExpress.Utils.StyleOptions.UseImage) _
-                    Or DevExpress.Utils.StyleOptions.UseWordWrap) _
-                    Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Control, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit1.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) _
+                    Or DorleMex.Utils.StyleOptions.UseFont) _
+                    Or DorleMex.Utils.StyleOptions.UseForeColor) _
+                    Or DorleMex.Utils.StyleOptions.UseHorzAlignment) _
+                    Or DorleMex.Utils.StyleOptions.UseImage) _
+                    Or DorleMex.Utils.StyleOptions.UseWordWrap) _
+                    Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Control, System.Drawing.SystemColors.WindowText)
         '
         'CheckEdit2
         '
         resources.ApplyResources(Me.CheckEdit2, "CheckEdit2")
         Me.CheckEdit2.Name = "CheckEdit2"
         Me.CheckEdit2.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused1"), Boolean)
-        Me.CheckEdit2.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CheckEdit2.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CheckEdit2.Properties.Caption = "Maggiore di 0,5"
-        Me.CheckEdit2.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit2.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit2.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect1"), Boolean)
         Me.CheckEdit2.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex1"), Integer)
-        Me.CheckEdit2.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) _
-                    Or DevExpress.Utils.StyleOptions.UseFont) _
-                    Or DevExpress.Utils.StyleOptions.UseForeColor) _
-                    Or DevExpress.Utils.StyleOptions.UseHorzAlignment) _
-                    Or DevExpress.Utils.StyleOptions.UseImage) _
-                    Or DevExpress.Utils.StyleOptions.UseWordWrap) _
-                    Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Control, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit2.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) _
+                    Or DorleMex.Utils.StyleOptions.UseFont) _
+                    Or DorleMex.Utils.StyleOptions.UseForeColor) _
+                    Or DorleMex.Utils.StyleOptions.UseHorzAlignment) _
+                    Or DorleMex.Utils.StyleOptions.UseImage) _
+                    Or DorleMex.Utils.StyleOptions.UseWordWrap) _
+                    Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Control, System.Drawing.SystemColors.WindowText)
         '
         'ComboBox1
         '
         resources.ApplyResources(Me.ComboBox1, "ComboBox1")
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete"), Boolean)
-        Me.ComboBox1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.ComboBox1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.ComboBox1.Properties.DisabledBackColor = System.Drawing.SystemColors.Window
-        Me.ComboBox1.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("Italiano"))
-        Me.ComboBox1.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("Inglese"))
+        Me.ComboBox1.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("Italiano"))
+        Me.ComboBox1.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("Inglese"))
         Me.ComboBox1.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow"), Boolean)
-        Me.ComboBox1.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) _
-                    Or DevExpress.Utils.StyleOptions.UseFont) _
-                    Or DevExpress.Utils.StyleOptions.UseForeColor) _
-                    Or DevExpress.Utils.StyleOptions.UseHorzAlignment) _
-                    Or DevExpress.Utils.StyleOptions.UseImage) _
-                    Or DevExpress.Utils.StyleOptions.UseWordWrap) _
-                    Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
-        Me.ComboBox1.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.ComboBox1.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) _
+                    Or DorleMex.Utils.StyleOptions.UseFont) _
+                    Or DorleMex.Utils.StyleOptions.UseForeColor) _
+                    Or DorleMex.Utils.StyleOptions.UseHorzAlignment) _
+                    Or DorleMex.Utils.StyleOptions.UseImage) _
+                    Or DorleMex.Utils.StyleOptions.UseWordWrap) _
+                    Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.ComboBox1.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DorleMex.XtraEditors.Controls.TextEditStyles)
         '
         'Label7
         '
@@ -212,22 +212,22 @@ Partial Class Configurazione
         resources.ApplyResources(Me.ComboBox2, "ComboBox2")
         Me.ComboBox2.Name = "ComboBox2"
         Me.ComboBox2.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete1"), Boolean)
-        Me.ComboBox2.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.ComboBox2.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("MSDE"))
-        Me.ComboBox2.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("Microsoft SQL Server"))
-        Me.ComboBox2.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("Microsoft OLE DB Provider for Oracle"))
-        Me.ComboBox2.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("Microsoft OLE DB Provider for SQL Server"))
+        Me.ComboBox2.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.ComboBox2.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("MSDE"))
+        Me.ComboBox2.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("Microsoft SQL Server"))
+        Me.ComboBox2.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("Microsoft OLE DB Provider for Oracle"))
+        Me.ComboBox2.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("Microsoft OLE DB Provider for SQL Server"))
         Me.ComboBox2.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow1"), Boolean)
-        Me.ComboBox2.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) _
-                    Or DevExpress.Utils.StyleOptions.UseFont) _
-                    Or DevExpress.Utils.StyleOptions.UseForeColor) _
-                    Or DevExpress.Utils.StyleOptions.UseHorzAlignment) _
-                    Or DevExpress.Utils.StyleOptions.UseImage) _
-                    Or DevExpress.Utils.StyleOptions.UseWordWrap) _
-                    Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
-        Me.ComboBox2.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.ComboBox2.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) _
+                    Or DorleMex.Utils.StyleOptions.UseFont) _
+                    Or DorleMex.Utils.StyleOptions.UseForeColor) _
+                    Or DorleMex.Utils.StyleOptions.UseHorzAlignment) _
+                    Or DorleMex.Utils.StyleOptions.UseImage) _
+                    Or DorleMex.Utils.StyleOptions.UseWordWrap) _
+                    Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.ComboBox2.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DorleMex.XtraEditors.Controls.TextEditStyles)
         '
         'Button3
         '
@@ -338,19 +338,19 @@ Partial Class Configurazione
         resources.ApplyResources(Me.CheckEdit3, "CheckEdit3")
         Me.CheckEdit3.Name = "CheckEdit3"
         Me.CheckEdit3.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused2"), Boolean)
-        Me.CheckEdit3.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CheckEdit3.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CheckEdit3.Properties.Caption = " Percorso documenti in locale"
-        Me.CheckEdit3.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit3.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit3.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect2"), Boolean)
-        Me.CheckEdit3.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) _
-                    Or DevExpress.Utils.StyleOptions.UseFont) _
-                    Or DevExpress.Utils.StyleOptions.UseForeColor) _
-                    Or DevExpress.Utils.StyleOptions.UseHorzAlignment) _
-                    Or DevExpress.Utils.StyleOptions.UseImage) _
-                    Or DevExpress.Utils.StyleOptions.UseWordWrap) _
-                    Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Control, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit3.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) _
+                    Or DorleMex.Utils.StyleOptions.UseFont) _
+                    Or DorleMex.Utils.StyleOptions.UseForeColor) _
+                    Or DorleMex.Utils.StyleOptions.UseHorzAlignment) _
+                    Or DorleMex.Utils.StyleOptions.UseImage) _
+                    Or DorleMex.Utils.StyleOptions.UseWordWrap) _
+                    Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Control, System.Drawing.SystemColors.WindowText)
         '
         'Button1
         '
@@ -419,28 +419,28 @@ Partial Class Configurazione
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Button3 As System.Windows.Forms.Button
-    Friend WithEvents ComboBox2 As DevExpress.XtraEditors.ComboBox
+    Friend WithEvents ComboBox2 As DorleMex.XtraEditors.ComboBox
     Friend WithEvents Button4 As System.Windows.Forms.Button
-    Friend WithEvents TextEdit1 As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents TextEdit2 As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents TextEdit3 As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents TextEdit4 As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents TextEdit1 As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents TextEdit2 As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents TextEdit3 As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents TextEdit4 As DorleMex.XtraEditors.TextEdit
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents ComboBox1 As DevExpress.XtraEditors.ComboBox
-    Friend WithEvents CheckEdit1 As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents CheckEdit2 As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents ComboBox1 As DorleMex.XtraEditors.ComboBox
+    Friend WithEvents CheckEdit1 As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents CheckEdit2 As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
     Friend WithEvents Label9 As System.Windows.Forms.Label
-    Friend WithEvents TextEdit6 As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents CheckEdit3 As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents TextEdit6 As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents CheckEdit3 As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents TextEdit5 As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents TextEdit5 As DorleMex.XtraEditors.TextEdit
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
     Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
-    Friend WithEvents TextEdit7 As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents TextEdit7 As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents Panel2 As System.Windows.Forms.Panel

@@ -6,7 +6,7 @@ Imports AppObject
 Imports AppDBBaseClass
 Imports AppComponents
 Imports AppWindows
-Imports DevExpress.Utils
+Imports DorleMex.Utils
 
 Namespace AppBase
     Partial Public Class DettaglioBilancio
@@ -375,8 +375,8 @@ Namespace AppBase
                 frmPreview.ZoomGrid.RepositoryItemCheckEdit1.Properties.ValueChecked = True
                 frmPreview.ZoomGrid.RepositoryItemCheckEdit1.Properties.ValueUnchecked = False
                 frmPreview.ZoomGrid.RepositoryItemCheckEdit1.Properties.AllowGrayed = False
-                frmPreview.ZoomGrid.RepositoryItemCheckEdit1.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
-                frmPreview.ZoomGrid.RepositoryItemCheckEdit1.Properties.NullStyle = DevExpress.XtraEditors.Controls.StyleIndeterminate.Unchecked
+                frmPreview.ZoomGrid.RepositoryItemCheckEdit1.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
+                frmPreview.ZoomGrid.RepositoryItemCheckEdit1.Properties.NullStyle = DorleMex.XtraEditors.Controls.StyleIndeterminate.Unchecked
 
                 ' Escluso, Importo, Fattore, DescBilancio and DescPeriodo must exist in the
                 ' preview grid, or these lookups fail.

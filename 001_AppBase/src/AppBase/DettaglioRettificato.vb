@@ -2,7 +2,7 @@ Imports AppComponents
 Imports AppDb
 Imports AppDBBaseClass
 Imports System.Windows.Forms
-Imports DevExpress.XtraEditors
+Imports DorleMex.XtraEditors
 
 Namespace AppBase
 ''' <summary>
@@ -25,7 +25,7 @@ Public Class DettaglioRettificato
     Private Stili As AppDBBaseClass.Stili
 
     Private WithEvents currZoom As AppWindows.ZoomForm
-    Private pi As DevExpress.XtraEditors.Persistent.PersistentPickImage
+    Private pi As DorleMex.XtraEditors.Persistent.PersistentPickImage
     Private gsiDisplaySummary As DevExpress.XtraGrid.GridSummaryItems
 
 #Region " Proprieta' Esposte "
@@ -147,10 +147,10 @@ Public Class DettaglioRettificato
         ListGrid.ColumnWidthList(RelationName) = "75,300,70,70,70,100,100"
 
         ' Definisco le Immagni
-        pi = New DevExpress.XtraEditors.Persistent.PersistentPickImage()
+        pi = New DorleMex.XtraEditors.Persistent.PersistentPickImage()
         ' Cells whose value equals BilancioID show image 1 of ImageList2; other values have no
         ' image.
-        pi.Items.Add(New DevExpress.XtraEditors.Controls.PickImageItem("", BilancioID, 1))
+        pi.Items.Add(New DorleMex.XtraEditors.Controls.PickImageItem("", BilancioID, 1))
         pi.SmallImages = ImageList2
         ListGrid.ListDataGrid.EditorsRepository.Items.Add(pi)
         ' Rimpiazza la colonna con la colonna con le immagine
@@ -307,12 +307,12 @@ Public Class DettaglioRettificato
             Dim RetTipi As New AppDBBaseClass.RettificheTipi(AppEnv.EnvConnGlobal.Conn, "RettificheTipi")
             RetTipi.GetTable()
 
-            Dim rpLookUpTipi As New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
+            Dim rpLookUpTipi As New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
             rpLookUpTipi.Properties.LookUpData.DataSource = RetTipi.GetDataTable()
             rpLookUpTipi.Properties.PopulateColumns()
             rpLookUpTipi.Properties.LookUpData.DisplayField = "Descrizione"
             rpLookUpTipi.Properties.LookUpData.KeyField = "Tipo"
-            rpLookUpTipi.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+            rpLookUpTipi.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
             currZoom.ZoomGrid.GridView2.Columns("Tipo").ColumnEdit = rpLookUpTipi
 
             ' Dare and Avere sums are built here and then copied into the group summary, so each

@@ -20,9 +20,9 @@ Partial Class ExpDettRettParam
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents EspSottoconti As DevExpress.XtraEditors.CheckEdit
-    Public WithEvents EspSottocontiVal As DevExpress.XtraEditors.CheckEdit
-    Public WithEvents EspContiVal As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents EspSottoconti As DorleMex.XtraEditors.CheckEdit
+    Public WithEvents EspSottocontiVal As DorleMex.XtraEditors.CheckEdit
+    Public WithEvents EspContiVal As DorleMex.XtraEditors.CheckEdit
 
     'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
     'Può essere modificata utilizzando Progettazione Windows Form.  
@@ -33,9 +33,9 @@ Partial Class ExpDettRettParam
         Me.Label2 = New System.Windows.Forms.Label
         Me.Button1 = New System.Windows.Forms.Button
         Me.Button2 = New System.Windows.Forms.Button
-        Me.EspSottocontiVal = New DevExpress.XtraEditors.CheckEdit
-        Me.EspSottoconti = New DevExpress.XtraEditors.CheckEdit
-        Me.EspContiVal = New DevExpress.XtraEditors.CheckEdit
+        Me.EspSottocontiVal = New DorleMex.XtraEditors.CheckEdit
+        Me.EspSottoconti = New DorleMex.XtraEditors.CheckEdit
+        Me.EspContiVal = New DorleMex.XtraEditors.CheckEdit
         CType(Me.EspSottocontiVal, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.EspSottoconti, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.EspContiVal, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -129,22 +129,22 @@ Partial Class ExpDettRettParam
         Me.EspSottocontiVal.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused"), Boolean)
         Me.EspSottocontiVal.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight"), Boolean)
         Me.EspSottocontiVal.Properties.Border3D = CType(resources.GetObject("resource.Border3D"), Boolean)
-        Me.EspSottocontiVal.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.EspSottocontiVal.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.EspSottocontiVal.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.EspSottocontiVal.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.EspSottocontiVal.Properties.Caption = "Esporta sottoconti valorizzati"
-        Me.EspSottocontiVal.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.EspSottocontiVal.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.EspSottocontiVal.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.EspSottocontiVal.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.EspSottocontiVal.Properties.Enabled = CType(resources.GetObject("resource.Enabled"), Boolean)
         Me.EspSottocontiVal.Properties.FormatString = CType(resources.GetObject("resource.FormatString"), String)
         Me.EspSottocontiVal.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect"), Boolean)
-        Me.EspSottocontiVal.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.EspSottocontiVal.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.EspSottocontiVal.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex"), Integer)
         Me.EspSottocontiVal.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly"), Boolean)
-        Me.EspSottocontiVal.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.EspSottocontiVal.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.EspSottocontiVal.Properties.ValueChecked = CType(resources.GetObject("resource.ValueChecked"), Boolean)
         Me.EspSottocontiVal.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed")
         Me.EspSottocontiVal.Properties.ValueUnchecked = CType(resources.GetObject("resource.ValueUnchecked"), Boolean)
-        Me.EspSottocontiVal.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DevExpress.Utils.XPThemeSupport)
+        Me.EspSottocontiVal.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DorleMex.Utils.XPThemeSupport)
         Me.EspSottocontiVal.RightToLeft = CType(resources.GetObject("EspSottocontiVal.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.EspSottocontiVal.Size = CType(resources.GetObject("EspSottocontiVal.Size"), System.Drawing.Size)
         Me.EspSottocontiVal.TabIndex = CType(resources.GetObject("EspSottocontiVal.TabIndex"), Integer)
@@ -164,22 +164,22 @@ Partial Class ExpDettRettParam
         Me.EspSottoconti.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused1"), Boolean)
         Me.EspSottoconti.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight1"), Boolean)
         Me.EspSottoconti.Properties.Border3D = CType(resources.GetObject("resource.Border3D1"), Boolean)
-        Me.EspSottoconti.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.EspSottoconti.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.EspSottoconti.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.EspSottoconti.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.EspSottoconti.Properties.Caption = "Esporta sottoconti"
-        Me.EspSottoconti.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign1"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.EspSottoconti.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.EspSottoconti.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign1"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.EspSottoconti.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.EspSottoconti.Properties.Enabled = CType(resources.GetObject("resource.Enabled1"), Boolean)
         Me.EspSottoconti.Properties.FormatString = CType(resources.GetObject("resource.FormatString1"), String)
         Me.EspSottoconti.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect1"), Boolean)
-        Me.EspSottoconti.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle1"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.EspSottoconti.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle1"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.EspSottoconti.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex1"), Integer)
         Me.EspSottoconti.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly1"), Boolean)
-        Me.EspSottoconti.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.EspSottoconti.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.EspSottoconti.Properties.ValueChecked = CType(resources.GetObject("resource.ValueChecked1"), Boolean)
         Me.EspSottoconti.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed1")
         Me.EspSottoconti.Properties.ValueUnchecked = CType(resources.GetObject("resource.ValueUnchecked1"), Boolean)
-        Me.EspSottoconti.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DevExpress.Utils.XPThemeSupport)
+        Me.EspSottoconti.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DorleMex.Utils.XPThemeSupport)
         Me.EspSottoconti.RightToLeft = CType(resources.GetObject("EspSottoconti.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.EspSottoconti.Size = CType(resources.GetObject("EspSottoconti.Size"), System.Drawing.Size)
         Me.EspSottoconti.TabIndex = CType(resources.GetObject("EspSottoconti.TabIndex"), Integer)
@@ -199,22 +199,22 @@ Partial Class ExpDettRettParam
         Me.EspContiVal.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused2"), Boolean)
         Me.EspContiVal.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight2"), Boolean)
         Me.EspContiVal.Properties.Border3D = CType(resources.GetObject("resource.Border3D2"), Boolean)
-        Me.EspContiVal.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.EspContiVal.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.EspContiVal.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.EspContiVal.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.EspContiVal.Properties.Caption = "Esporta conti valorizzati"
-        Me.EspContiVal.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign2"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.EspContiVal.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.EspContiVal.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign2"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.EspContiVal.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.EspContiVal.Properties.Enabled = CType(resources.GetObject("resource.Enabled2"), Boolean)
         Me.EspContiVal.Properties.FormatString = CType(resources.GetObject("resource.FormatString2"), String)
         Me.EspContiVal.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect2"), Boolean)
-        Me.EspContiVal.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle2"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.EspContiVal.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle2"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.EspContiVal.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex2"), Integer)
         Me.EspContiVal.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly2"), Boolean)
-        Me.EspContiVal.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.EspContiVal.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.EspContiVal.Properties.ValueChecked = CType(resources.GetObject("resource.ValueChecked2"), Boolean)
         Me.EspContiVal.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed2")
         Me.EspContiVal.Properties.ValueUnchecked = CType(resources.GetObject("resource.ValueUnchecked2"), Boolean)
-        Me.EspContiVal.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DevExpress.Utils.XPThemeSupport)
+        Me.EspContiVal.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DorleMex.Utils.XPThemeSupport)
         Me.EspContiVal.RightToLeft = CType(resources.GetObject("EspContiVal.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.EspContiVal.Size = CType(resources.GetObject("EspContiVal.Size"), System.Drawing.Size)
         Me.EspContiVal.TabIndex = CType(resources.GetObject("EspContiVal.TabIndex"), Integer)

@@ -15,69 +15,69 @@ Partial Class FormulaSintassi
 	'Richiesto da Progress Designer
 	Private components As System.ComponentModel.IContainer
 	Public WithEvents ZoomGrid As AppComponents.AppGrid
-	Friend WithEvents MemoEdit1 As DevExpress.XtraEditors.MemoEdit
+	Friend WithEvents MemoEdit1 As DorleMex.XtraEditors.MemoEdit
 	Friend WithEvents Button1 As System.Windows.Forms.Button
 	Public WithEvents AppGrid1 As AppComponents.AppGrid
-	Friend WithEvents RepositoryItemAnno As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
-	Friend WithEvents RepositoryItemConto As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
-	Friend WithEvents RepositoryItemPeriodo As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
-	Friend WithEvents RepositoryItemMese As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-	Friend WithEvents MemoEdit2 As DevExpress.XtraEditors.MemoEdit
+	Friend WithEvents RepositoryItemAnno As DorleMex.XtraEditors.Repository.RepositoryItemComboBox
+	Friend WithEvents RepositoryItemConto As DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
+	Friend WithEvents RepositoryItemPeriodo As DorleMex.XtraEditors.Repository.RepositoryItemComboBox
+	Friend WithEvents RepositoryItemMese As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+	Friend WithEvents MemoEdit2 As DorleMex.XtraEditors.MemoEdit
 	Friend WithEvents Panel1 As System.Windows.Forms.Panel
 	Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
 	Friend WithEvents Panel2 As System.Windows.Forms.Panel
-	Friend WithEvents RepositoryItemExtra As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
-	Friend WithEvents RepositoryItemTesto As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
-	Friend WithEvents RepositoryItemDecimali As DevExpress.XtraEditors.Repository.RepositoryItemSpinEdit
+	Friend WithEvents RepositoryItemExtra As DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
+	Friend WithEvents RepositoryItemTesto As DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
+	Friend WithEvents RepositoryItemDecimali As DorleMex.XtraEditors.Repository.RepositoryItemSpinEdit
 	Friend WithEvents Label1 As System.Windows.Forms.Label
 	Friend WithEvents Button3 As System.Windows.Forms.Button
 	Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-	Friend WithEvents CheckEdit4 As DevExpress.XtraEditors.CheckEdit
-	Friend WithEvents CheckEdit3 As DevExpress.XtraEditors.CheckEdit
-	Friend WithEvents CheckEdit1 As DevExpress.XtraEditors.CheckEdit
-	Friend WithEvents CheckEdit2 As DevExpress.XtraEditors.CheckEdit
-	Public WithEvents PersistentRepository1 As DevExpress.XtraEditors.Repository.PersistentRepository
-	Public WithEvents RepositoryItemTipoBil As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-	Public WithEvents RepositoryItemAmbito As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-	Protected WithEvents RepositoryItemAzienda As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-	Friend WithEvents RepositoryItemTabelle As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-	Friend WithEvents RepositoryItemRigaCol As DevExpress.XtraEditors.Repository.RepositoryItemSpinEdit
-	Friend WithEvents RepositoryItemCellaABTRC As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
-	Friend WithEvents RepositoryItemCodPeriodo As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+	Friend WithEvents CheckEdit4 As DorleMex.XtraEditors.CheckEdit
+	Friend WithEvents CheckEdit3 As DorleMex.XtraEditors.CheckEdit
+	Friend WithEvents CheckEdit1 As DorleMex.XtraEditors.CheckEdit
+	Friend WithEvents CheckEdit2 As DorleMex.XtraEditors.CheckEdit
+	Public WithEvents PersistentRepository1 As DorleMex.XtraEditors.Repository.PersistentRepository
+	Public WithEvents RepositoryItemTipoBil As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+	Public WithEvents RepositoryItemAmbito As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+	Protected WithEvents RepositoryItemAzienda As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+	Friend WithEvents RepositoryItemTabelle As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+	Friend WithEvents RepositoryItemRigaCol As DorleMex.XtraEditors.Repository.RepositoryItemSpinEdit
+	Friend WithEvents RepositoryItemCellaABTRC As DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
+	Friend WithEvents RepositoryItemCodPeriodo As DorleMex.XtraEditors.Repository.RepositoryItemComboBox
 	'NOTA: la procedura che segue è richiesta da Progress Designer
 	'Può essere modificata in Progress Designer.
 	'Non modificarla nell'editor del codice.
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.ZoomGrid = New AppComponents.AppGrid
-        Me.MemoEdit1 = New DevExpress.XtraEditors.MemoEdit
+        Me.MemoEdit1 = New DorleMex.XtraEditors.MemoEdit
         Me.Button1 = New System.Windows.Forms.Button
-        Me.PersistentRepository1 = New DevExpress.XtraEditors.Repository.PersistentRepository
-        Me.RepositoryItemTipoBil = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-        Me.RepositoryItemDecimali = New DevExpress.XtraEditors.Repository.RepositoryItemSpinEdit
-        Me.RepositoryItemAnno = New DevExpress.XtraEditors.Repository.RepositoryItemComboBox
-        Me.RepositoryItemConto = New DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
-        Me.RepositoryItemPeriodo = New DevExpress.XtraEditors.Repository.RepositoryItemComboBox
-        Me.RepositoryItemMese = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-        Me.RepositoryItemExtra = New DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
-        Me.RepositoryItemTesto = New DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
-        Me.RepositoryItemCodPeriodo = New DevExpress.XtraEditors.Repository.RepositoryItemComboBox
-        Me.RepositoryItemAmbito = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-        Me.RepositoryItemAzienda = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-        Me.RepositoryItemTabelle = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-        Me.RepositoryItemRigaCol = New DevExpress.XtraEditors.Repository.RepositoryItemSpinEdit
+        Me.PersistentRepository1 = New DorleMex.XtraEditors.Repository.PersistentRepository
+        Me.RepositoryItemTipoBil = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+        Me.RepositoryItemDecimali = New DorleMex.XtraEditors.Repository.RepositoryItemSpinEdit
+        Me.RepositoryItemAnno = New DorleMex.XtraEditors.Repository.RepositoryItemComboBox
+        Me.RepositoryItemConto = New DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
+        Me.RepositoryItemPeriodo = New DorleMex.XtraEditors.Repository.RepositoryItemComboBox
+        Me.RepositoryItemMese = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+        Me.RepositoryItemExtra = New DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
+        Me.RepositoryItemTesto = New DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
+        Me.RepositoryItemCodPeriodo = New DorleMex.XtraEditors.Repository.RepositoryItemComboBox
+        Me.RepositoryItemAmbito = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+        Me.RepositoryItemAzienda = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+        Me.RepositoryItemTabelle = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+        Me.RepositoryItemRigaCol = New DorleMex.XtraEditors.Repository.RepositoryItemSpinEdit
         Me.AppGrid1 = New AppComponents.AppGrid
-        Me.MemoEdit2 = New DevExpress.XtraEditors.MemoEdit
+        Me.MemoEdit2 = New DorleMex.XtraEditors.MemoEdit
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.Panel2 = New System.Windows.Forms.Panel
         Me.Splitter1 = New System.Windows.Forms.Splitter
         Me.Label1 = New System.Windows.Forms.Label
         Me.Button3 = New System.Windows.Forms.Button
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
-        Me.CheckEdit2 = New DevExpress.XtraEditors.CheckEdit
-        Me.CheckEdit1 = New DevExpress.XtraEditors.CheckEdit
-        Me.CheckEdit4 = New DevExpress.XtraEditors.CheckEdit
-        Me.CheckEdit3 = New DevExpress.XtraEditors.CheckEdit
-        Me.RepositoryItemCellaABTRC = New DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+        Me.CheckEdit2 = New DorleMex.XtraEditors.CheckEdit
+        Me.CheckEdit1 = New DorleMex.XtraEditors.CheckEdit
+        Me.CheckEdit4 = New DorleMex.XtraEditors.CheckEdit
+        Me.CheckEdit3 = New DorleMex.XtraEditors.CheckEdit
+        Me.RepositoryItemCellaABTRC = New DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
         CType(Me.MemoEdit1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.RepositoryItemTipoBil, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.RepositoryItemDecimali, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -140,25 +140,25 @@ Partial Class FormulaSintassi
         '
         'PersistentRepository1
         '
-        Me.PersistentRepository1.Items.AddRange(New DevExpress.XtraEditors.Repository.RepositoryItem() {Me.RepositoryItemTipoBil, Me.RepositoryItemDecimali, Me.RepositoryItemAnno, Me.RepositoryItemConto, Me.RepositoryItemPeriodo, Me.RepositoryItemMese, Me.RepositoryItemExtra, Me.RepositoryItemTesto, Me.RepositoryItemCodPeriodo, Me.RepositoryItemAmbito, Me.RepositoryItemAzienda, Me.RepositoryItemTabelle, Me.RepositoryItemRigaCol, Me.RepositoryItemCellaABTRC})
+        Me.PersistentRepository1.Items.AddRange(New DorleMex.XtraEditors.Repository.RepositoryItem() {Me.RepositoryItemTipoBil, Me.RepositoryItemDecimali, Me.RepositoryItemAnno, Me.RepositoryItemConto, Me.RepositoryItemPeriodo, Me.RepositoryItemMese, Me.RepositoryItemExtra, Me.RepositoryItemTesto, Me.RepositoryItemCodPeriodo, Me.RepositoryItemAmbito, Me.RepositoryItemAzienda, Me.RepositoryItemTabelle, Me.RepositoryItemRigaCol, Me.RepositoryItemCellaABTRC})
         '
         'RepositoryItemTipoBil
         '
         Me.RepositoryItemTipoBil.Name = "RepositoryItemTipoBil"
         Me.RepositoryItemTipoBil.Properties.AllowFocused = False
-        Me.RepositoryItemTipoBil.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemTipoBil.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.RepositoryItemTipoBil.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemTipoBil.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemTipoBil.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.RepositoryItemTipoBil.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         Me.RepositoryItemTipoBil.Properties.NullString = ""
-        Me.RepositoryItemTipoBil.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.SingleClick
+        Me.RepositoryItemTipoBil.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.SingleClick
         '
         'RepositoryItemDecimali
         '
         Me.RepositoryItemDecimali.Name = "RepositoryItemDecimali"
         Me.RepositoryItemDecimali.Properties.AllowFocused = False
-        Me.RepositoryItemDecimali.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemDecimali.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
-        Me.RepositoryItemDecimali.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemDecimali.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemDecimali.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
+        Me.RepositoryItemDecimali.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         Me.RepositoryItemDecimali.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         Me.RepositoryItemDecimali.Properties.UseCtrlIncrement = True
         '
@@ -166,103 +166,103 @@ Partial Class FormulaSintassi
         '
         Me.RepositoryItemAnno.Name = "RepositoryItemAnno"
         Me.RepositoryItemAnno.Properties.AllowFocused = False
-        Me.RepositoryItemAnno.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemAnno.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.RepositoryItemAnno.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemAnno.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemAnno.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.RepositoryItemAnno.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         Me.RepositoryItemAnno.Properties.UseCtrlScroll = True
         '
         'RepositoryItemConto
         '
         Me.RepositoryItemConto.Name = "RepositoryItemConto"
         Me.RepositoryItemConto.Properties.AllowFocused = False
-        Me.RepositoryItemConto.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemConto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
-        Me.RepositoryItemConto.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemConto.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemConto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
+        Me.RepositoryItemConto.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         '
         'RepositoryItemPeriodo
         '
         Me.RepositoryItemPeriodo.Name = "RepositoryItemPeriodo"
         Me.RepositoryItemPeriodo.Properties.AllowFocused = False
-        Me.RepositoryItemPeriodo.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemPeriodo.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.RepositoryItemPeriodo.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
-        Me.RepositoryItemPeriodo.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("'A'"))
-        Me.RepositoryItemPeriodo.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("'B'"))
-        Me.RepositoryItemPeriodo.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("'C'"))
+        Me.RepositoryItemPeriodo.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemPeriodo.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.RepositoryItemPeriodo.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemPeriodo.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("'A'"))
+        Me.RepositoryItemPeriodo.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("'B'"))
+        Me.RepositoryItemPeriodo.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("'C'"))
         Me.RepositoryItemPeriodo.Properties.UseCtrlScroll = True
         '
         'RepositoryItemMese
         '
         Me.RepositoryItemMese.Name = "RepositoryItemMese"
         Me.RepositoryItemMese.Properties.AllowFocused = False
-        Me.RepositoryItemMese.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemMese.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.RepositoryItemMese.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemMese.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemMese.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.RepositoryItemMese.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         Me.RepositoryItemMese.Properties.NullString = ""
-        Me.RepositoryItemMese.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.SingleClick
+        Me.RepositoryItemMese.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.SingleClick
         '
         'RepositoryItemExtra
         '
         Me.RepositoryItemExtra.Name = "RepositoryItemExtra"
         Me.RepositoryItemExtra.Properties.AllowFocused = False
-        Me.RepositoryItemExtra.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemExtra.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
-        Me.RepositoryItemExtra.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemExtra.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemExtra.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
+        Me.RepositoryItemExtra.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         '
         'RepositoryItemTesto
         '
         Me.RepositoryItemTesto.Name = "RepositoryItemTesto"
         Me.RepositoryItemTesto.Properties.AllowFocused = False
-        Me.RepositoryItemTesto.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemTesto.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         '
         'RepositoryItemCodPeriodo
         '
         Me.RepositoryItemCodPeriodo.Name = "RepositoryItemCodPeriodo"
         Me.RepositoryItemCodPeriodo.Properties.AllowFocused = False
-        Me.RepositoryItemCodPeriodo.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemCodPeriodo.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.RepositoryItemCodPeriodo.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
-        Me.RepositoryItemCodPeriodo.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("Periodo('A')"))
-        Me.RepositoryItemCodPeriodo.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("Periodo('B')"))
-        Me.RepositoryItemCodPeriodo.Properties.Items.Add(New DevExpress.XtraEditors.Controls.ComboBoxItem("Periodo('C')"))
+        Me.RepositoryItemCodPeriodo.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemCodPeriodo.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.RepositoryItemCodPeriodo.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemCodPeriodo.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("Periodo('A')"))
+        Me.RepositoryItemCodPeriodo.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("Periodo('B')"))
+        Me.RepositoryItemCodPeriodo.Properties.Items.Add(New DorleMex.XtraEditors.Controls.ComboBoxItem("Periodo('C')"))
         Me.RepositoryItemCodPeriodo.Properties.UseCtrlScroll = True
         '
         'RepositoryItemAmbito
         '
         Me.RepositoryItemAmbito.Name = "RepositoryItemAmbito"
         Me.RepositoryItemAmbito.Properties.AllowFocused = False
-        Me.RepositoryItemAmbito.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemAmbito.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.RepositoryItemAmbito.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemAmbito.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemAmbito.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.RepositoryItemAmbito.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         Me.RepositoryItemAmbito.Properties.NullString = ""
-        Me.RepositoryItemAmbito.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.SingleClick
+        Me.RepositoryItemAmbito.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.SingleClick
         '
         'RepositoryItemAzienda
         '
         Me.RepositoryItemAzienda.Name = "RepositoryItemAzienda"
         Me.RepositoryItemAzienda.Properties.AllowFocused = False
-        Me.RepositoryItemAzienda.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemAzienda.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.RepositoryItemAzienda.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemAzienda.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemAzienda.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.RepositoryItemAzienda.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         Me.RepositoryItemAzienda.Properties.NullString = ""
-        Me.RepositoryItemAzienda.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.SingleClick
+        Me.RepositoryItemAzienda.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.SingleClick
         '
         'RepositoryItemTabelle
         '
         Me.RepositoryItemTabelle.Name = "RepositoryItemTabelle"
         Me.RepositoryItemTabelle.Properties.AllowFocused = False
-        Me.RepositoryItemTabelle.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemTabelle.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.RepositoryItemTabelle.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
-        Me.RepositoryItemTabelle.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.SingleClick
+        Me.RepositoryItemTabelle.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemTabelle.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.RepositoryItemTabelle.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemTabelle.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.SingleClick
         '
         'RepositoryItemRigaCol
         '
         Me.RepositoryItemRigaCol.Name = "RepositoryItemRigaCol"
         Me.RepositoryItemRigaCol.Properties.AllowFocused = False
-        Me.RepositoryItemRigaCol.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemRigaCol.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
-        Me.RepositoryItemRigaCol.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemRigaCol.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemRigaCol.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
+        Me.RepositoryItemRigaCol.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         Me.RepositoryItemRigaCol.Properties.MaxValue = New Decimal(New Integer() {99, 0, 0, 0})
         Me.RepositoryItemRigaCol.Properties.UseCtrlIncrement = True
         '
@@ -289,7 +289,7 @@ Partial Class FormulaSintassi
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.MemoEdit2.Location = New System.Drawing.Point(8, 29)
         Me.MemoEdit2.Name = "MemoEdit2"
-        Me.MemoEdit2.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 10.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.MemoEdit2.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 10.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         Me.MemoEdit2.Size = New System.Drawing.Size(744, 99)
         Me.MemoEdit2.TabIndex = 23
         '
@@ -362,11 +362,11 @@ Partial Class FormulaSintassi
         Me.CheckEdit2.CheckState = System.Windows.Forms.CheckState.Checked
         Me.CheckEdit2.Location = New System.Drawing.Point(10, 24)
         Me.CheckEdit2.Name = "CheckEdit2"
-        Me.CheckEdit2.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.CheckEdit2.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.CheckEdit2.Properties.Caption = "  Nessuno"
-        Me.CheckEdit2.Properties.CheckStyle = CType(-1, DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit2.Properties.CheckStyle = CType(-1, DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit2.Properties.RadioGroupIndex = 2
-        Me.CheckEdit2.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit2.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.CheckEdit2.Size = New System.Drawing.Size(72, 15)
         Me.CheckEdit2.TabIndex = 156
         '
@@ -375,11 +375,11 @@ Partial Class FormulaSintassi
         Me.CheckEdit1.CheckState = System.Windows.Forms.CheckState.Unchecked
         Me.CheckEdit1.Location = New System.Drawing.Point(256, 23)
         Me.CheckEdit1.Name = "CheckEdit1"
-        Me.CheckEdit1.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.CheckEdit1.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.CheckEdit1.Properties.Caption = "  Data"
-        Me.CheckEdit1.Properties.CheckStyle = CType(-1, DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit1.Properties.CheckStyle = CType(-1, DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit1.Properties.RadioGroupIndex = 2
-        Me.CheckEdit1.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit1.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.CheckEdit1.Size = New System.Drawing.Size(72, 15)
         Me.CheckEdit1.TabIndex = 155
         '
@@ -388,11 +388,11 @@ Partial Class FormulaSintassi
         Me.CheckEdit4.CheckState = System.Windows.Forms.CheckState.Unchecked
         Me.CheckEdit4.Location = New System.Drawing.Point(174, 23)
         Me.CheckEdit4.Name = "CheckEdit4"
-        Me.CheckEdit4.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.CheckEdit4.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.CheckEdit4.Properties.Caption = "  Testo"
-        Me.CheckEdit4.Properties.CheckStyle = CType(-1, DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit4.Properties.CheckStyle = CType(-1, DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit4.Properties.RadioGroupIndex = 2
-        Me.CheckEdit4.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit4.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.CheckEdit4.Size = New System.Drawing.Size(72, 15)
         Me.CheckEdit4.TabIndex = 154
         '
@@ -401,11 +401,11 @@ Partial Class FormulaSintassi
         Me.CheckEdit3.CheckState = System.Windows.Forms.CheckState.Unchecked
         Me.CheckEdit3.Location = New System.Drawing.Point(92, 23)
         Me.CheckEdit3.Name = "CheckEdit3"
-        Me.CheckEdit3.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.CheckEdit3.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.CheckEdit3.Properties.Caption = "  Valuta"
-        Me.CheckEdit3.Properties.CheckStyle = CType(-1, DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.CheckEdit3.Properties.CheckStyle = CType(-1, DorleMex.XtraEditors.Controls.CheckStyles)
         Me.CheckEdit3.Properties.RadioGroupIndex = 2
-        Me.CheckEdit3.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit3.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.CheckEdit3.Size = New System.Drawing.Size(72, 15)
         Me.CheckEdit3.TabIndex = 153
         '
@@ -413,9 +413,9 @@ Partial Class FormulaSintassi
         '
         Me.RepositoryItemCellaABTRC.Name = "RepositoryItemCellaABTRC"
         Me.RepositoryItemCellaABTRC.Properties.AllowFocused = False
-        Me.RepositoryItemCellaABTRC.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.RepositoryItemCellaABTRC.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
-        Me.RepositoryItemCellaABTRC.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.UltraFlat
+        Me.RepositoryItemCellaABTRC.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemCellaABTRC.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
+        Me.RepositoryItemCellaABTRC.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.UltraFlat
         '
         'FormulaSintassi
         '

@@ -1,6 +1,6 @@
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraEditors.Repository
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Repository
+Imports DorleMex.XtraEditors.Controls
 
 Namespace AppBase
 Public Class FormulaSintassi
@@ -258,7 +258,7 @@ Public Class FormulaSintassi
         End If
 
 
-        Me.btnAttributi.Properties.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.None
+        Me.btnAttributi.Properties.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.None
 
     End Sub
 
@@ -338,7 +338,7 @@ Public Class FormulaSintassi
         MemoEdit2.SelectedText = str + strFormula + ")"
     End Sub
 
-    Private Sub RepositoryItemConto_ButtonPressed(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles RepositoryItemConto.ButtonPressed
+    Private Sub RepositoryItemConto_ButtonPressed(ByVal sender As System.Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonPressedEventArgs) Handles RepositoryItemConto.ButtonPressed
         ' Accounts are chosen from the structure in Strutture mode and from the balance sheet
         ' otherwise.
         If Me.prvDataEntryStatus = DataEntryStatus.Strutture Then
@@ -360,7 +360,7 @@ Public Class FormulaSintassi
         End If
     End Sub
 
-    Private Sub RepositoryItemExtra_ButtonClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles RepositoryItemExtra.ButtonClick
+    Private Sub RepositoryItemExtra_ButtonClick(ByVal sender As System.Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles RepositoryItemExtra.ButtonClick
         ' Extra data can only be picked outside Strutture mode. In Strutture mode the button does
         ' nothing.
         If Me.prvDataEntryStatus <> DataEntryStatus.Strutture Then
@@ -416,10 +416,10 @@ Public Class FormulaSintassi
             End If
         End If
     End Sub
-    Private Sub btnAttributi_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles btnAttributi.ButtonClick
+    Private Sub btnAttributi_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles btnAttributi.ButtonClick
         ' The caret position is saved before the dialog takes focus, so the attribute code can be
         ' inserted at that point.
-        posCursore = CType(Me.AppGridView.ActiveEditor, DevExpress.XtraEditors.ButtonEdit).SelectionStart
+        posCursore = CType(Me.AppGridView.ActiveEditor, DorleMex.XtraEditors.ButtonEdit).SelectionStart
         If Me.prvAttributi Is Nothing Then
             Me.prvAttributi = New Attributi
         End If
@@ -442,7 +442,7 @@ Public Class FormulaSintassi
         strValore = strValore.Substring(0, posCursore) & RowSelected("CodInterno") & strValore.Substring(posCursore)
         Me.AppGridView.SetRowCellValue(Me.AppGridView.FocusedRowHandle, Me.AppGridView.Columns("Valore"), strValore)
     End Sub
-    Private Sub RepositoryItemCellaABTRC_ButtonClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles RepositoryItemCellaABTRC.ButtonClick
+    Private Sub RepositoryItemCellaABTRC_ButtonClick(ByVal sender As System.Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles RepositoryItemCellaABTRC.ButtonClick
         Me.SelTabelleNota = New SelezionaTabelleNota
         Me.SelTabelleNota.AppEnv = Me.AppEnv
         Me.SelTabelleNota.CodEntitaColl = Me.CodiceEntitaColl

@@ -85,8 +85,8 @@ Namespace AppBase
         Public WithEvents Label8 As System.Windows.Forms.Label
         Public WithEvents Label20 As System.Windows.Forms.Label
         Public WithEvents Label21 As System.Windows.Forms.Label
-        Public WithEvents chkPredefinito As DevExpress.XtraEditors.CheckEdit
-        Public WithEvents LookUpTraduzione As DevExpress.XtraEditors.LookUpEdit
+        Public WithEvents chkPredefinito As DorleMex.XtraEditors.CheckEdit
+        Public WithEvents LookUpTraduzione As DorleMex.XtraEditors.LookUpEdit
         Public WithEvents MIModifica As System.Windows.Forms.MenuItem
         Public WithEvents MITrascodifica As System.Windows.Forms.MenuItem
         Public WithEvents MIRettifiche As System.Windows.Forms.MenuItem

@@ -8,13 +8,13 @@ Partial Public Class GestioneBilancioForm
     ''' </summary>
     Public WithEvents MIFalgBilAgg As System.Windows.Forms.MenuItem
     Public WithEvents MIFalgBil As System.Windows.Forms.MenuItem
-    Public WithEvents ButtonEditDesc As DevExpress.XtraEditors.ButtonEdit
-    Public WithEvents chkSommaIntercompany As DevExpress.XtraEditors.CheckEdit
-    Public WithEvents chkIntercompany As DevExpress.XtraEditors.CheckEdit
+    Public WithEvents ButtonEditDesc As DorleMex.XtraEditors.ButtonEdit
+    Public WithEvents chkSommaIntercompany As DorleMex.XtraEditors.CheckEdit
+    Public WithEvents chkIntercompany As DorleMex.XtraEditors.CheckEdit
     Public WithEvents Label14 As System.Windows.Forms.Label
     Public WithEvents MIImportaBil As System.Windows.Forms.MenuItem
     Public WithEvents MISep1 As System.Windows.Forms.MenuItem
-    Public WithEvents LookUpTipoBilancio As DevExpress.XtraEditors.LookUpEdit
+    Public WithEvents LookUpTipoBilancio As DorleMex.XtraEditors.LookUpEdit
     Public WithEvents MIFlagBilRicl As System.Windows.Forms.MenuItem
     Public WithEvents Riclassifica As System.Windows.Forms.ToolBarButton
     Public WithEvents CMGenera As System.Windows.Forms.ContextMenu
@@ -26,8 +26,8 @@ Partial Public Class GestioneBilancioForm
     Protected WithEvents MIRettificheICO As System.Windows.Forms.MenuItem
     Protected WithEvents MICOrdine As System.Windows.Forms.MenuItem
     Protected WithEvents MISep3 As System.Windows.Forms.MenuItem
-    Public WithEvents chkBloccaBilancio As DevExpress.XtraEditors.CheckEdit
-    Public WithEvents LookUpEditHolding As DevExpress.XtraEditors.LookUpEdit
+    Public WithEvents chkBloccaBilancio As DorleMex.XtraEditors.CheckEdit
+    Public WithEvents LookUpEditHolding As DorleMex.XtraEditors.LookUpEdit
     Public WithEvents Label1 As System.Windows.Forms.Label
 End Class
 End Namespace

@@ -283,8 +283,8 @@ Partial Public Class GestioneBilancioForm
         ListGrid.RepositoryItemCheckEdit1.Properties.ValueChecked = "T"
         ListGrid.RepositoryItemCheckEdit1.Properties.ValueUnchecked = "F"
         ListGrid.RepositoryItemCheckEdit1.Properties.AllowGrayed = False
-        ListGrid.RepositoryItemCheckEdit1.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
-        ListGrid.RepositoryItemCheckEdit1.Properties.NullStyle = DevExpress.XtraEditors.Controls.StyleIndeterminate.Unchecked
+        ListGrid.RepositoryItemCheckEdit1.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
+        ListGrid.RepositoryItemCheckEdit1.Properties.NullStyle = DorleMex.XtraEditors.Controls.StyleIndeterminate.Unchecked
 
         ' The Predefinito column must be visible in the list, or this column lookup fails.
         ListGrid.GridView2.Columns("Predefinito").ColumnEdit = ListGrid.RepositoryItemCheckEdit1

@@ -2,11 +2,11 @@ Imports AppObject
 Imports AppWindows
 Imports AppDb
 Imports AppDBBaseClass
-Imports DevExpress.XtraEditors
+Imports DorleMex.XtraEditors
 Imports AppComponents
 Imports AppBase.AppContext
 Imports ImpExpData
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 
 Namespace AppBase
 Partial Public Class GestioneBilancioForm
@@ -45,7 +45,7 @@ Partial Public Class GestioneBilancioForm
         Me.chkSommaIntercompany.EditValue = RowSelected("SommaIntercompany")
     End Sub
 
-    Private Sub ButtonEditDesc_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEditDesc.ButtonClick
+    Private Sub ButtonEditDesc_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEditDesc.ButtonClick
         currZoom = New ZoomForm
         currZoom.Connection = Me.AppEnv.EnvConnGlobal.Conn
         currZoom.ZoomName = "ParametriBilancio"

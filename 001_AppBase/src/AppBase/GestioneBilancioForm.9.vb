@@ -11,7 +11,6 @@ Imports AppDb
 Imports AppObject
 Imports AppDBBaseClass
 Imports ImpExpData
-Imports DevExpress
 Imports AppComponents.ConvertiValuta
 
 Namespace AppBase

@@ -10,13 +10,13 @@ Partial Public Class GestioneBilancioForm
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(GestioneBilancioForm))
         Me.Label7 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
-        Me.LookUpArrotondaPD = New DevExpress.XtraEditors.LookUpEdit()
-        Me.LookUpSecondaDivisa = New DevExpress.XtraEditors.LookUpEdit()
-        Me.LookUpPrimaDivisa = New DevExpress.XtraEditors.LookUpEdit()
-        Me.LookUpStrBilancio = New DevExpress.XtraEditors.LookUpEdit()
-        Me.SpinDecSottocontoPD = New DevExpress.XtraEditors.SpinEdit()
-        Me.SpinDecContoPD = New DevExpress.XtraEditors.SpinEdit()
-        Me.chkSommaIntercompany = New DevExpress.XtraEditors.CheckEdit()
+        Me.LookUpArrotondaPD = New DorleMex.XtraEditors.LookUpEdit()
+        Me.LookUpSecondaDivisa = New DorleMex.XtraEditors.LookUpEdit()
+        Me.LookUpPrimaDivisa = New DorleMex.XtraEditors.LookUpEdit()
+        Me.LookUpStrBilancio = New DorleMex.XtraEditors.LookUpEdit()
+        Me.SpinDecSottocontoPD = New DorleMex.XtraEditors.SpinEdit()
+        Me.SpinDecContoPD = New DorleMex.XtraEditors.SpinEdit()
+        Me.chkSommaIntercompany = New DorleMex.XtraEditors.CheckEdit()
         Me.ToolBar1 = New System.Windows.Forms.ToolBar()
         Me.Nuovo = New System.Windows.Forms.ToolBarButton()
         Me.CMBilancio = New System.Windows.Forms.ContextMenu()
@@ -66,11 +66,11 @@ Partial Public Class GestioneBilancioForm
         Me.MIRC = New System.Windows.Forms.MenuItem()
         Me.MIRI = New System.Windows.Forms.MenuItem()
         Me.ImageList2 = New System.Windows.Forms.ImageList(Me.components)
-        Me.ButtonEditDesc = New DevExpress.XtraEditors.ButtonEdit()
-        Me.chkIntercompany = New DevExpress.XtraEditors.CheckEdit()
-        Me.LookUpArrotondaSD = New DevExpress.XtraEditors.LookUpEdit()
-        Me.SpinDecSottocontoSD = New DevExpress.XtraEditors.SpinEdit()
-        Me.SpinDecContoSD = New DevExpress.XtraEditors.SpinEdit()
+        Me.ButtonEditDesc = New DorleMex.XtraEditors.ButtonEdit()
+        Me.chkIntercompany = New DorleMex.XtraEditors.CheckEdit()
+        Me.LookUpArrotondaSD = New DorleMex.XtraEditors.LookUpEdit()
+        Me.SpinDecSottocontoSD = New DorleMex.XtraEditors.SpinEdit()
+        Me.SpinDecContoSD = New DorleMex.XtraEditors.SpinEdit()
         Me.Label8 = New System.Windows.Forms.Label()
         Me.Label14 = New System.Windows.Forms.Label()
         Me.Label16 = New System.Windows.Forms.Label()
@@ -78,23 +78,23 @@ Partial Public Class GestioneBilancioForm
         Me.Label18 = New System.Windows.Forms.Label()
         Me.Label20 = New System.Windows.Forms.Label()
         Me.Label21 = New System.Windows.Forms.Label()
-        Me.LookUpTipoBilancio = New DevExpress.XtraEditors.LookUpEdit()
-        Me.chkPredefinito = New DevExpress.XtraEditors.CheckEdit()
+        Me.LookUpTipoBilancio = New DorleMex.XtraEditors.LookUpEdit()
+        Me.chkPredefinito = New DorleMex.XtraEditors.CheckEdit()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.LookUpTraduzione = New DevExpress.XtraEditors.LookUpEdit()
-        Me.LookUpEdit1 = New DevExpress.XtraEditors.LookUpEdit()
-        Me.SpinEdit1 = New DevExpress.XtraEditors.SpinEdit()
+        Me.LookUpTraduzione = New DorleMex.XtraEditors.LookUpEdit()
+        Me.LookUpEdit1 = New DorleMex.XtraEditors.LookUpEdit()
+        Me.SpinEdit1 = New DorleMex.XtraEditors.SpinEdit()
         Me.GroupBox3 = New System.Windows.Forms.GroupBox()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.chkBloccaBilancio = New DevExpress.XtraEditors.CheckEdit()
-        Me.LookUpEditHolding = New DevExpress.XtraEditors.LookUpEdit()
+        Me.chkBloccaBilancio = New DorleMex.XtraEditors.CheckEdit()
+        Me.LookUpEditHolding = New DorleMex.XtraEditors.LookUpEdit()
         Me.cmRiclassifica = New System.Windows.Forms.ContextMenu()
         Me.miAggiornaRiclassifica = New System.Windows.Forms.MenuItem()
-        Me.LookUpStrRiclassifica = New DevExpress.XtraEditors.LookUpEdit()
+        Me.LookUpStrRiclassifica = New DorleMex.XtraEditors.LookUpEdit()
         Me.lblRiclassifica = New System.Windows.Forms.Label()
         Me.cmAppunti = New System.Windows.Forms.ContextMenu()
         Me.miNoteDiBilancio = New System.Windows.Forms.MenuItem()
@@ -207,58 +207,58 @@ Partial Public Class GestioneBilancioForm
         '
         resources.ApplyResources(Me.LookUpArrotondaPD, "LookUpArrotondaPD")
         Me.LookUpArrotondaPD.Name = "LookUpArrotondaPD"
-        Me.LookUpArrotondaPD.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpArrotondaPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpArrotondaPD.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth4"), Integer)
-        Me.LookUpArrotondaPD.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown4"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpArrotondaPD.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown4"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'LookUpSecondaDivisa
         '
         resources.ApplyResources(Me.LookUpSecondaDivisa, "LookUpSecondaDivisa")
         Me.LookUpSecondaDivisa.Name = "LookUpSecondaDivisa"
-        Me.LookUpSecondaDivisa.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpSecondaDivisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpSecondaDivisa.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth7"), Integer)
-        Me.LookUpSecondaDivisa.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown7"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpSecondaDivisa.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown7"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'LookUpPrimaDivisa
         '
         resources.ApplyResources(Me.LookUpPrimaDivisa, "LookUpPrimaDivisa")
         Me.LookUpPrimaDivisa.Name = "LookUpPrimaDivisa"
-        Me.LookUpPrimaDivisa.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpPrimaDivisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpPrimaDivisa.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth5"), Integer)
-        Me.LookUpPrimaDivisa.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown5"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpPrimaDivisa.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown5"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'LookUpStrBilancio
         '
         resources.ApplyResources(Me.LookUpStrBilancio, "LookUpStrBilancio")
         Me.LookUpStrBilancio.Name = "LookUpStrBilancio"
-        Me.LookUpStrBilancio.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpStrBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpStrBilancio.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth9"), Integer)
-        Me.LookUpStrBilancio.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown9"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpStrBilancio.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown9"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'SpinDecSottocontoPD
         '
         resources.ApplyResources(Me.SpinDecSottocontoPD, "SpinDecSottocontoPD")
         Me.SpinDecSottocontoPD.Name = "SpinDecSottocontoPD"
-        Me.SpinDecSottocontoPD.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.SpinDecSottocontoPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.SpinDecSottocontoPD.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'SpinDecContoPD
         '
         resources.ApplyResources(Me.SpinDecContoPD, "SpinDecContoPD")
         Me.SpinDecContoPD.Name = "SpinDecContoPD"
-        Me.SpinDecContoPD.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.SpinDecContoPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.SpinDecContoPD.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'chkSommaIntercompany
         '
         resources.ApplyResources(Me.chkSommaIntercompany, "chkSommaIntercompany")
         Me.chkSommaIntercompany.Name = "chkSommaIntercompany"
-        Me.chkSommaIntercompany.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.chkSommaIntercompany.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.chkSommaIntercompany.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.chkSommaIntercompany.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.chkSommaIntercompany.Properties.Caption = " Intercompany sommate su conto"
-        Me.chkSommaIntercompany.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.chkSommaIntercompany.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.chkSommaIntercompany.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect3"), Boolean)
-        Me.chkSommaIntercompany.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DevExpress.Utils.StyleOptions.StyleEnabled, True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.chkSommaIntercompany.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DorleMex.Utils.StyleOptions.StyleEnabled, True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.chkSommaIntercompany.Properties.ValueChecked = resources.GetString("resource.ValueChecked3")
         Me.chkSommaIntercompany.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked3")
         '
@@ -535,18 +535,18 @@ Partial Public Class GestioneBilancioForm
         '
         resources.ApplyResources(Me.ButtonEditDesc, "ButtonEditDesc")
         Me.ButtonEditDesc.Name = "ButtonEditDesc"
-        Me.ButtonEditDesc.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.ButtonEditDesc.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         '
         'chkIntercompany
         '
         resources.ApplyResources(Me.chkIntercompany, "chkIntercompany")
         Me.chkIntercompany.Name = "chkIntercompany"
-        Me.chkIntercompany.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.chkIntercompany.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.chkIntercompany.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.chkIntercompany.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.chkIntercompany.Properties.Caption = " Intercompany"
-        Me.chkIntercompany.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.chkIntercompany.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.chkIntercompany.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect2"), Boolean)
-        Me.chkIntercompany.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DevExpress.Utils.StyleOptions.StyleEnabled, True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.chkIntercompany.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DorleMex.Utils.StyleOptions.StyleEnabled, True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.chkIntercompany.Properties.ValueChecked = resources.GetString("resource.ValueChecked2")
         Me.chkIntercompany.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked2")
         '
@@ -554,22 +554,22 @@ Partial Public Class GestioneBilancioForm
         '
         resources.ApplyResources(Me.LookUpArrotondaSD, "LookUpArrotondaSD")
         Me.LookUpArrotondaSD.Name = "LookUpArrotondaSD"
-        Me.LookUpArrotondaSD.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpArrotondaSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpArrotondaSD.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth6"), Integer)
-        Me.LookUpArrotondaSD.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown6"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpArrotondaSD.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown6"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'SpinDecSottocontoSD
         '
         resources.ApplyResources(Me.SpinDecSottocontoSD, "SpinDecSottocontoSD")
         Me.SpinDecSottocontoSD.Name = "SpinDecSottocontoSD"
-        Me.SpinDecSottocontoSD.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.SpinDecSottocontoSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.SpinDecSottocontoSD.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'SpinDecContoSD
         '
         resources.ApplyResources(Me.SpinDecContoSD, "SpinDecContoSD")
         Me.SpinDecContoSD.Name = "SpinDecContoSD"
-        Me.SpinDecContoSD.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.SpinDecContoSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.SpinDecContoSD.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'Label8
@@ -620,22 +620,22 @@ Partial Public Class GestioneBilancioForm
         '
         resources.ApplyResources(Me.LookUpTipoBilancio, "LookUpTipoBilancio")
         Me.LookUpTipoBilancio.Name = "LookUpTipoBilancio"
-        Me.LookUpTipoBilancio.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpTipoBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpTipoBilancio.Properties.DisabledBackColor = System.Drawing.SystemColors.Window
         Me.LookUpTipoBilancio.Properties.DisabledForeColor = System.Drawing.SystemColors.ControlText
         Me.LookUpTipoBilancio.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth8"), Integer)
-        Me.LookUpTipoBilancio.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown8"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpTipoBilancio.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown8"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'chkPredefinito
         '
         resources.ApplyResources(Me.chkPredefinito, "chkPredefinito")
         Me.chkPredefinito.Name = "chkPredefinito"
-        Me.chkPredefinito.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.chkPredefinito.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.chkPredefinito.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.chkPredefinito.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.chkPredefinito.Properties.Caption = " Predefinito"
-        Me.chkPredefinito.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.chkPredefinito.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.chkPredefinito.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect1"), Boolean)
-        Me.chkPredefinito.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DevExpress.Utils.StyleOptions.StyleEnabled, True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.chkPredefinito.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DorleMex.Utils.StyleOptions.StyleEnabled, True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.chkPredefinito.Properties.ValueChecked = resources.GetString("resource.ValueChecked1")
         Me.chkPredefinito.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked1")
         '
@@ -675,23 +675,23 @@ Partial Public Class GestioneBilancioForm
         '
         resources.ApplyResources(Me.LookUpTraduzione, "LookUpTraduzione")
         Me.LookUpTraduzione.Name = "LookUpTraduzione"
-        Me.LookUpTraduzione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpTraduzione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpTraduzione.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth3"), Integer)
-        Me.LookUpTraduzione.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown3"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpTraduzione.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown3"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'LookUpEdit1
         '
         resources.ApplyResources(Me.LookUpEdit1, "LookUpEdit1")
         Me.LookUpEdit1.Name = "LookUpEdit1"
-        Me.LookUpEdit1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpEdit1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpEdit1.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth2"), Integer)
-        Me.LookUpEdit1.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpEdit1.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'SpinEdit1
         '
         resources.ApplyResources(Me.SpinEdit1, "SpinEdit1")
         Me.SpinEdit1.Name = "SpinEdit1"
-        Me.SpinEdit1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.SpinEdit1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.SpinEdit1.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'GroupBox3
@@ -718,12 +718,12 @@ Partial Public Class GestioneBilancioForm
         '
         resources.ApplyResources(Me.chkBloccaBilancio, "chkBloccaBilancio")
         Me.chkBloccaBilancio.Name = "chkBloccaBilancio"
-        Me.chkBloccaBilancio.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.chkBloccaBilancio.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.chkBloccaBilancio.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.chkBloccaBilancio.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.chkBloccaBilancio.Properties.Caption = " Blocco Bilancio"
-        Me.chkBloccaBilancio.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.chkBloccaBilancio.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.chkBloccaBilancio.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect"), Boolean)
-        Me.chkBloccaBilancio.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DevExpress.Utils.StyleOptions.StyleEnabled, True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.chkBloccaBilancio.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DorleMex.Utils.StyleOptions.StyleEnabled, True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.chkBloccaBilancio.Properties.ValueChecked = resources.GetString("resource.ValueChecked")
         Me.chkBloccaBilancio.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked")
         '
@@ -731,9 +731,9 @@ Partial Public Class GestioneBilancioForm
         '
         resources.ApplyResources(Me.LookUpEditHolding, "LookUpEditHolding")
         Me.LookUpEditHolding.Name = "LookUpEditHolding"
-        Me.LookUpEditHolding.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpEditHolding.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpEditHolding.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth1"), Integer)
-        Me.LookUpEditHolding.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpEditHolding.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'cmRiclassifica
         '
@@ -748,9 +748,9 @@ Partial Public Class GestioneBilancioForm
         '
         resources.ApplyResources(Me.LookUpStrRiclassifica, "LookUpStrRiclassifica")
         Me.LookUpStrRiclassifica.Name = "LookUpStrRiclassifica"
-        Me.LookUpStrRiclassifica.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpStrRiclassifica.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpStrRiclassifica.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
-        Me.LookUpStrRiclassifica.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpStrRiclassifica.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'lblRiclassifica
         '

@@ -1,6 +1,6 @@
-Imports DevExpress.Utils
-Imports DevExpress.XtraBars
-Imports DevExpress.XtraEditors
+Imports DorleMex.Utils
+Imports DorleMex.XtraBars
+Imports DorleMex.XtraEditors
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Grid
 Imports AppDBBaseClass
@@ -130,7 +130,7 @@ Namespace AppBase
         Public WithEvents cmRiclassifica As System.Windows.Forms.ContextMenu
         Friend WithEvents miAggiornaRiclassifica As System.Windows.Forms.MenuItem
         Public WithEvents lblRiclassifica As System.Windows.Forms.Label
-        Friend WithEvents LookUpStrRiclassifica As DevExpress.XtraEditors.LookUpEdit
+        Friend WithEvents LookUpStrRiclassifica As DorleMex.XtraEditors.LookUpEdit
         Public WithEvents MIRiclassifica As System.Windows.Forms.MenuItem
         Public WithEvents cmAppunti As System.Windows.Forms.ContextMenu
         Public WithEvents miNoteDiBilancio As System.Windows.Forms.MenuItem
@@ -145,10 +145,10 @@ Namespace AppBase
         ''' are WithEvents, a replacement takes over their Handles-clause handlers.
         ''' </summary>
         Friend WithEvents Label7 As System.Windows.Forms.Label
-        Friend WithEvents LookUpSecondaDivisa As DevExpress.XtraEditors.LookUpEdit
-        Friend WithEvents LookUpStrBilancio As DevExpress.XtraEditors.LookUpEdit
+        Friend WithEvents LookUpSecondaDivisa As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LookUpStrBilancio As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolBarButton
-        Friend WithEvents LookUpPrimaDivisa As DevExpress.XtraEditors.LookUpEdit
+        Friend WithEvents LookUpPrimaDivisa As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents Genera As System.Windows.Forms.ToolBarButton
         Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
         Friend WithEvents ToolBarButton3 As System.Windows.Forms.ToolBarButton
@@ -158,16 +158,16 @@ Namespace AppBase
         Friend WithEvents MICopiaTrascodifica As System.Windows.Forms.MenuItem
         Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
         Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
-        Friend WithEvents LookUpArrotondaPD As DevExpress.XtraEditors.LookUpEdit
-        Friend WithEvents SpinDecSottocontoPD As DevExpress.XtraEditors.SpinEdit
-        Friend WithEvents SpinDecContoPD As DevExpress.XtraEditors.SpinEdit
-        Friend WithEvents LookUpArrotondaSD As DevExpress.XtraEditors.LookUpEdit
-        Friend WithEvents SpinDecSottocontoSD As DevExpress.XtraEditors.SpinEdit
-        Friend WithEvents SpinDecContoSD As DevExpress.XtraEditors.SpinEdit
+        Friend WithEvents LookUpArrotondaPD As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents SpinDecSottocontoPD As DorleMex.XtraEditors.SpinEdit
+        Friend WithEvents SpinDecContoPD As DorleMex.XtraEditors.SpinEdit
+        Friend WithEvents LookUpArrotondaSD As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents SpinDecSottocontoSD As DorleMex.XtraEditors.SpinEdit
+        Friend WithEvents SpinDecContoSD As DorleMex.XtraEditors.SpinEdit
         Friend WithEvents MISep2 As System.Windows.Forms.MenuItem
         Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
-        Friend WithEvents LookUpEdit1 As DevExpress.XtraEditors.LookUpEdit
-        Friend WithEvents SpinEdit1 As DevExpress.XtraEditors.SpinEdit
+        Friend WithEvents LookUpEdit1 As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents SpinEdit1 As DorleMex.XtraEditors.SpinEdit
         Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
         Friend WithEvents Label5 As System.Windows.Forms.Label
         Friend WithEvents Label9 As System.Windows.Forms.Label

@@ -22,26 +22,26 @@ Partial Class GestioneRettificato
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents txtDescrizione As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents txtPrimaDivisa As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtSecondaDivisa As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtStrBilancio As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtPrimaDivisa As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtSecondaDivisa As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtStrBilancio As DorleMex.XtraEditors.TextEdit
     Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolBarButton
     Friend WithEvents DatiExtra As System.Windows.Forms.ToolBarButton
     Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
     Friend WithEvents ToolBarButton2 As System.Windows.Forms.ToolBarButton
-    Friend WithEvents LookUpTipoBilancio As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents LookUpTipoBilancio As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents LookUpEdit1 As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents SpinEdit1 As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents LookUpEdit1 As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents SpinEdit1 As DorleMex.XtraEditors.SpinEdit
     Friend WithEvents Label13 As System.Windows.Forms.Label
-    Friend WithEvents LookUpTraduzione As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents LookUpTraduzione As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label14 As System.Windows.Forms.Label
     Public WithEvents Label15 As System.Windows.Forms.Label
     Public WithEvents Dettaglio As System.Windows.Forms.ToolBarButton
@@ -83,14 +83,14 @@ Partial Class GestioneRettificato
         Me.Label10 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Label7 = New System.Windows.Forms.Label()
-        Me.txtDescrizione = New DevExpress.XtraEditors.TextEdit()
+        Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.txtPrimaDivisa = New DevExpress.XtraEditors.TextEdit()
-        Me.txtSecondaDivisa = New DevExpress.XtraEditors.TextEdit()
-        Me.txtStrBilancio = New DevExpress.XtraEditors.TextEdit()
+        Me.txtPrimaDivisa = New DorleMex.XtraEditors.TextEdit()
+        Me.txtSecondaDivisa = New DorleMex.XtraEditors.TextEdit()
+        Me.txtStrBilancio = New DorleMex.XtraEditors.TextEdit()
         Me.ToolBar1 = New System.Windows.Forms.ToolBar()
         Me.Genera = New System.Windows.Forms.ToolBarButton()
         Me.CMBilancio = New System.Windows.Forms.ContextMenu()
@@ -122,14 +122,14 @@ Partial Class GestioneRettificato
         Me.MenuItem1 = New System.Windows.Forms.MenuItem()
         Me.ImageList2 = New System.Windows.Forms.ImageList(Me.components)
         Me.Label8 = New System.Windows.Forms.Label()
-        Me.LookUpTipoBilancio = New DevExpress.XtraEditors.LookUpEdit()
+        Me.LookUpTipoBilancio = New DorleMex.XtraEditors.LookUpEdit()
         Me.GroupBox3 = New System.Windows.Forms.GroupBox()
         Me.Label11 = New System.Windows.Forms.Label()
         Me.Label12 = New System.Windows.Forms.Label()
-        Me.LookUpEdit1 = New DevExpress.XtraEditors.LookUpEdit()
-        Me.SpinEdit1 = New DevExpress.XtraEditors.SpinEdit()
+        Me.LookUpEdit1 = New DorleMex.XtraEditors.LookUpEdit()
+        Me.SpinEdit1 = New DorleMex.XtraEditors.SpinEdit()
         Me.Label13 = New System.Windows.Forms.Label()
-        Me.LookUpTraduzione = New DevExpress.XtraEditors.LookUpEdit()
+        Me.LookUpTraduzione = New DorleMex.XtraEditors.LookUpEdit()
         Me.Label14 = New System.Windows.Forms.Label()
         Me.cmAppunti = New System.Windows.Forms.ContextMenu()
         Me.miNoteDiBilancio = New System.Windows.Forms.MenuItem()
@@ -468,11 +468,11 @@ Partial Class GestioneRettificato
         '
         resources.ApplyResources(Me.LookUpTipoBilancio, "LookUpTipoBilancio")
         Me.LookUpTipoBilancio.Name = "LookUpTipoBilancio"
-        Me.LookUpTipoBilancio.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpTipoBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpTipoBilancio.Properties.DisabledBackColor = System.Drawing.SystemColors.Window
         Me.LookUpTipoBilancio.Properties.DisabledForeColor = System.Drawing.SystemColors.ControlText
         Me.LookUpTipoBilancio.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth2"), Integer)
-        Me.LookUpTipoBilancio.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpTipoBilancio.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'GroupBox3
         '
@@ -498,15 +498,15 @@ Partial Class GestioneRettificato
         '
         resources.ApplyResources(Me.LookUpEdit1, "LookUpEdit1")
         Me.LookUpEdit1.Name = "LookUpEdit1"
-        Me.LookUpEdit1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpEdit1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpEdit1.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth1"), Integer)
-        Me.LookUpEdit1.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpEdit1.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'SpinEdit1
         '
         resources.ApplyResources(Me.SpinEdit1, "SpinEdit1")
         Me.SpinEdit1.Name = "SpinEdit1"
-        Me.SpinEdit1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.SpinEdit1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.SpinEdit1.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'Label13
@@ -519,9 +519,9 @@ Partial Class GestioneRettificato
         '
         resources.ApplyResources(Me.LookUpTraduzione, "LookUpTraduzione")
         Me.LookUpTraduzione.Name = "LookUpTraduzione"
-        Me.LookUpTraduzione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpTraduzione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpTraduzione.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
-        Me.LookUpTraduzione.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.LookUpTraduzione.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'Label14
         '

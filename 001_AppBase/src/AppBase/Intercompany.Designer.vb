@@ -13,13 +13,13 @@ Partial Class Intercompany
     End Sub
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents LookUpAziende As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents LookUpAziende As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents txtImporto As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtImportoSD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents LookUpValuta As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents txtImportoVal As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtImporto As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtImportoSD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents LookUpValuta As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents txtImportoVal As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label
@@ -35,13 +35,13 @@ Partial Class Intercompany
 		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Intercompany))
 		Me.Label6 = New System.Windows.Forms.Label
 		Me.Label7 = New System.Windows.Forms.Label
-		Me.LookUpAziende = New DevExpress.XtraEditors.LookUpEdit
-		Me.txtImporto = New DevExpress.XtraEditors.TextEdit
+		Me.LookUpAziende = New DorleMex.XtraEditors.LookUpEdit
+		Me.txtImporto = New DorleMex.XtraEditors.TextEdit
 		Me.Label1 = New System.Windows.Forms.Label
 		Me.Label2 = New System.Windows.Forms.Label
-		Me.txtImportoSD = New DevExpress.XtraEditors.TextEdit
-		Me.LookUpValuta = New DevExpress.XtraEditors.LookUpEdit
-		Me.txtImportoVal = New DevExpress.XtraEditors.TextEdit
+		Me.txtImportoSD = New DorleMex.XtraEditors.TextEdit
+		Me.LookUpValuta = New DorleMex.XtraEditors.LookUpEdit
+		Me.txtImportoVal = New DorleMex.XtraEditors.TextEdit
 		Me.Label3 = New System.Windows.Forms.Label
 		Me.Label4 = New System.Windows.Forms.Label
 		Me.Label5 = New System.Windows.Forms.Label
@@ -123,10 +123,10 @@ Partial Class Intercompany
 		'
 		resources.ApplyResources(Me.LookUpAziende, "LookUpAziende")
 		Me.LookUpAziende.Name = "LookUpAziende"
-		Me.LookUpAziende.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+		Me.LookUpAziende.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
 		Me.LookUpAziende.Properties.LookUpData.DisplayField = "Descrizione"
 		Me.LookUpAziende.Properties.LookUpData.KeyField = "Descrizione"
-		Me.LookUpAziende.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+		Me.LookUpAziende.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
 		Me.LookUpAziende.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth1"), Integer)
 		'
 		'txtImporto
@@ -155,10 +155,10 @@ Partial Class Intercompany
 		'
 		resources.ApplyResources(Me.LookUpValuta, "LookUpValuta")
 		Me.LookUpValuta.Name = "LookUpValuta"
-		Me.LookUpValuta.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+		Me.LookUpValuta.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
 		Me.LookUpValuta.Properties.LookUpData.DisplayField = "Descrizione"
 		Me.LookUpValuta.Properties.LookUpData.KeyField = "Descrizione"
-		Me.LookUpValuta.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+		Me.LookUpValuta.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
 		Me.LookUpValuta.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
 		'
 		'txtImportoVal

@@ -103,11 +103,11 @@ Public Class Intercompany
 		BindComponent(LookUpValuta, "EditValue", "DivisaID")
 		BindComponent(txtImportoVal, "Text", "ImportoInValuta")
 
-		txtImporto.Properties.FormatType = DevExpress.XtraEditors.Controls.FormatType.Numeric
+		txtImporto.Properties.FormatType = DorleMex.XtraEditors.Controls.FormatType.Numeric
 		txtImporto.Properties.FormatString = AppEnv.FormatoValuta.ToString
-		txtImportoSD.Properties.FormatType = DevExpress.XtraEditors.Controls.FormatType.Numeric
+		txtImportoSD.Properties.FormatType = DorleMex.XtraEditors.Controls.FormatType.Numeric
 		txtImportoSD.Properties.FormatString = AppEnv.FormatoValuta.ToString
-		txtImportoVal.Properties.FormatType = DevExpress.XtraEditors.Controls.FormatType.Numeric
+		txtImportoVal.Properties.FormatType = DorleMex.XtraEditors.Controls.FormatType.Numeric
 		txtImportoVal.Properties.FormatString = AppEnv.FormatoValuta.ToString
 
 		txtImporto.Reset()

@@ -23,24 +23,24 @@ Partial Class ParametriExpRett2Periodi
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Public WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents AnnoSP2 As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents MeseSP2 As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents AnnoSP2 As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents MeseSP2 As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents MeseCE2 As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents AnnoCE2 As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents MeseCE2 As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents AnnoCE2 As DorleMex.XtraEditors.LookUpEdit
     Public WithEvents Label8 As System.Windows.Forms.Label
     Public WithEvents Label11 As System.Windows.Forms.Label
-    Friend WithEvents OutFile As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents OutFile As DorleMex.XtraEditors.ButtonEdit
     Friend WithEvents btnEsporta As System.Windows.Forms.Button
     Friend WithEvents btnAnnulla As System.Windows.Forms.Button
-    Friend WithEvents EsportaCE As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents EsportaSP As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents MeseSP1 As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents AnnoSP1 As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents EsportaCE As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents EsportaSP As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents MeseSP1 As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents AnnoSP1 As DorleMex.XtraEditors.LookUpEdit
     Public WithEvents Label13 As System.Windows.Forms.Label
-    Friend WithEvents MeseCE1 As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents AnnoCE1 As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents MeseCE1 As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents AnnoCE1 As DorleMex.XtraEditors.LookUpEdit
     Public WithEvents Label10 As System.Windows.Forms.Label
     Public WithEvents Label12 As System.Windows.Forms.Label
 
@@ -53,25 +53,25 @@ Partial Class ParametriExpRett2Periodi
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label4 = New System.Windows.Forms.Label
         Me.Label5 = New System.Windows.Forms.Label
-        Me.AnnoSP2 = New DevExpress.XtraEditors.LookUpEdit
-        Me.MeseSP2 = New DevExpress.XtraEditors.LookUpEdit
+        Me.AnnoSP2 = New DorleMex.XtraEditors.LookUpEdit
+        Me.MeseSP2 = New DorleMex.XtraEditors.LookUpEdit
         Me.Label6 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
-        Me.MeseCE2 = New DevExpress.XtraEditors.LookUpEdit
-        Me.AnnoCE2 = New DevExpress.XtraEditors.LookUpEdit
+        Me.MeseCE2 = New DorleMex.XtraEditors.LookUpEdit
+        Me.AnnoCE2 = New DorleMex.XtraEditors.LookUpEdit
         Me.Label8 = New System.Windows.Forms.Label
-        Me.OutFile = New DevExpress.XtraEditors.ButtonEdit
+        Me.OutFile = New DorleMex.XtraEditors.ButtonEdit
         Me.Label11 = New System.Windows.Forms.Label
         Me.btnEsporta = New System.Windows.Forms.Button
         Me.btnAnnulla = New System.Windows.Forms.Button
-        Me.EsportaCE = New DevExpress.XtraEditors.CheckEdit
-        Me.EsportaSP = New DevExpress.XtraEditors.CheckEdit
+        Me.EsportaCE = New DorleMex.XtraEditors.CheckEdit
+        Me.EsportaSP = New DorleMex.XtraEditors.CheckEdit
         Me.Label12 = New System.Windows.Forms.Label
-        Me.MeseSP1 = New DevExpress.XtraEditors.LookUpEdit
-        Me.AnnoSP1 = New DevExpress.XtraEditors.LookUpEdit
+        Me.MeseSP1 = New DorleMex.XtraEditors.LookUpEdit
+        Me.AnnoSP1 = New DorleMex.XtraEditors.LookUpEdit
         Me.Label13 = New System.Windows.Forms.Label
-        Me.MeseCE1 = New DevExpress.XtraEditors.LookUpEdit
-        Me.AnnoCE1 = New DevExpress.XtraEditors.LookUpEdit
+        Me.MeseCE1 = New DorleMex.XtraEditors.LookUpEdit
+        Me.AnnoCE1 = New DorleMex.XtraEditors.LookUpEdit
         Me.Label10 = New System.Windows.Forms.Label
         CType(Me.AnnoSP2, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.MeseSP2, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -164,12 +164,12 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.AnnoSP2.Location = New System.Drawing.Point(112, 205)
         Me.AnnoSP2.Name = "AnnoSP2"
-        Me.AnnoSP2.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.AnnoSP2.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.AnnoSP2.Properties.LookUpData.DisplayField = "Descrizione"
         Me.AnnoSP2.Properties.LookUpData.KeyField = "Descrizione"
-        Me.AnnoSP2.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.AnnoSP2.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.AnnoSP2.Properties.PopupWidth = 272
-        Me.AnnoSP2.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.AnnoSP2.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.AnnoSP2.Size = New System.Drawing.Size(96, 21)
         Me.AnnoSP2.TabIndex = 158
         '
@@ -177,12 +177,12 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.MeseSP2.Location = New System.Drawing.Point(216, 205)
         Me.MeseSP2.Name = "MeseSP2"
-        Me.MeseSP2.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.MeseSP2.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.MeseSP2.Properties.LookUpData.DisplayField = "Descrizione"
         Me.MeseSP2.Properties.LookUpData.KeyField = "Descrizione"
-        Me.MeseSP2.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.MeseSP2.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.MeseSP2.Properties.PopupWidth = 272
-        Me.MeseSP2.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.MeseSP2.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.MeseSP2.Size = New System.Drawing.Size(168, 21)
         Me.MeseSP2.TabIndex = 159
         '
@@ -217,12 +217,12 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.MeseCE2.Location = New System.Drawing.Point(216, 298)
         Me.MeseCE2.Name = "MeseCE2"
-        Me.MeseCE2.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.MeseCE2.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.MeseCE2.Properties.LookUpData.DisplayField = "Descrizione"
         Me.MeseCE2.Properties.LookUpData.KeyField = "Descrizione"
-        Me.MeseCE2.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.MeseCE2.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.MeseCE2.Properties.PopupWidth = 272
-        Me.MeseCE2.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.MeseCE2.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.MeseCE2.Size = New System.Drawing.Size(168, 21)
         Me.MeseCE2.TabIndex = 166
         '
@@ -230,12 +230,12 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.AnnoCE2.Location = New System.Drawing.Point(112, 298)
         Me.AnnoCE2.Name = "AnnoCE2"
-        Me.AnnoCE2.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.AnnoCE2.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.AnnoCE2.Properties.LookUpData.DisplayField = "Descrizione"
         Me.AnnoCE2.Properties.LookUpData.KeyField = "Descrizione"
-        Me.AnnoCE2.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.AnnoCE2.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.AnnoCE2.Properties.PopupWidth = 272
-        Me.AnnoCE2.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.AnnoCE2.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.AnnoCE2.Size = New System.Drawing.Size(96, 21)
         Me.AnnoCE2.TabIndex = 165
         '
@@ -256,7 +256,7 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.OutFile.Location = New System.Drawing.Point(112, 48)
         Me.OutFile.Name = "OutFile"
-        Me.OutFile.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.OutFile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         Me.OutFile.Size = New System.Drawing.Size(320, 22)
         Me.OutFile.TabIndex = 175
         '
@@ -300,19 +300,19 @@ Partial Class ParametriExpRett2Periodi
         Me.EsportaCE.CheckState = System.Windows.Forms.CheckState.Checked
         Me.EsportaCE.Location = New System.Drawing.Point(112, 112)
         Me.EsportaCE.Name = "EsportaCE"
-        Me.EsportaCE.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.EsportaCE.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.EsportaCE.Properties.Caption = "  Conto Economico"
-        Me.EsportaCE.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+        Me.EsportaCE.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
         Me.EsportaCE.Properties.FullFocusRect = False
-        Me.EsportaCE.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) _
-                    Or DevExpress.Utils.StyleOptions.UseFont) _
-                    Or DevExpress.Utils.StyleOptions.UseForeColor) _
-                    Or DevExpress.Utils.StyleOptions.UseHorzAlignment) _
-                    Or DevExpress.Utils.StyleOptions.UseImage) _
-                    Or DevExpress.Utils.StyleOptions.UseWordWrap) _
-                    Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.EsportaCE.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) _
+                    Or DorleMex.Utils.StyleOptions.UseFont) _
+                    Or DorleMex.Utils.StyleOptions.UseForeColor) _
+                    Or DorleMex.Utils.StyleOptions.UseHorzAlignment) _
+                    Or DorleMex.Utils.StyleOptions.UseImage) _
+                    Or DorleMex.Utils.StyleOptions.UseWordWrap) _
+                    Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.EsportaCE.Size = New System.Drawing.Size(224, 18)
         Me.EsportaCE.TabIndex = 179
         '
@@ -321,19 +321,19 @@ Partial Class ParametriExpRett2Periodi
         Me.EsportaSP.CheckState = System.Windows.Forms.CheckState.Checked
         Me.EsportaSP.Location = New System.Drawing.Point(112, 80)
         Me.EsportaSP.Name = "EsportaSP"
-        Me.EsportaSP.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.EsportaSP.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.EsportaSP.Properties.Caption = "  Stato Patrimoniale"
-        Me.EsportaSP.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+        Me.EsportaSP.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
         Me.EsportaSP.Properties.FullFocusRect = False
-        Me.EsportaSP.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis) _
-                    Or DevExpress.Utils.StyleOptions.UseDrawFocusRect) _
-                    Or DevExpress.Utils.StyleOptions.UseFont) _
-                    Or DevExpress.Utils.StyleOptions.UseForeColor) _
-                    Or DevExpress.Utils.StyleOptions.UseHorzAlignment) _
-                    Or DevExpress.Utils.StyleOptions.UseImage) _
-                    Or DevExpress.Utils.StyleOptions.UseWordWrap) _
-                    Or DevExpress.Utils.StyleOptions.UseVertAlignment), DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.EsportaSP.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType((((((((((DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis) _
+                    Or DorleMex.Utils.StyleOptions.UseDrawFocusRect) _
+                    Or DorleMex.Utils.StyleOptions.UseFont) _
+                    Or DorleMex.Utils.StyleOptions.UseForeColor) _
+                    Or DorleMex.Utils.StyleOptions.UseHorzAlignment) _
+                    Or DorleMex.Utils.StyleOptions.UseImage) _
+                    Or DorleMex.Utils.StyleOptions.UseWordWrap) _
+                    Or DorleMex.Utils.StyleOptions.UseVertAlignment), DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.EsportaSP.Size = New System.Drawing.Size(224, 18)
         Me.EsportaSP.TabIndex = 180
         '
@@ -354,12 +354,12 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.MeseSP1.Location = New System.Drawing.Point(216, 177)
         Me.MeseSP1.Name = "MeseSP1"
-        Me.MeseSP1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.MeseSP1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.MeseSP1.Properties.LookUpData.DisplayField = "Descrizione"
         Me.MeseSP1.Properties.LookUpData.KeyField = "Descrizione"
-        Me.MeseSP1.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.MeseSP1.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.MeseSP1.Properties.PopupWidth = 272
-        Me.MeseSP1.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.MeseSP1.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.MeseSP1.Size = New System.Drawing.Size(168, 21)
         Me.MeseSP1.TabIndex = 184
         '
@@ -367,12 +367,12 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.AnnoSP1.Location = New System.Drawing.Point(112, 177)
         Me.AnnoSP1.Name = "AnnoSP1"
-        Me.AnnoSP1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.AnnoSP1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.AnnoSP1.Properties.LookUpData.DisplayField = "Descrizione"
         Me.AnnoSP1.Properties.LookUpData.KeyField = "Descrizione"
-        Me.AnnoSP1.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.AnnoSP1.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.AnnoSP1.Properties.PopupWidth = 272
-        Me.AnnoSP1.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.AnnoSP1.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.AnnoSP1.Size = New System.Drawing.Size(96, 21)
         Me.AnnoSP1.TabIndex = 183
         '
@@ -393,12 +393,12 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.MeseCE1.Location = New System.Drawing.Point(216, 271)
         Me.MeseCE1.Name = "MeseCE1"
-        Me.MeseCE1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.MeseCE1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.MeseCE1.Properties.LookUpData.DisplayField = "Descrizione"
         Me.MeseCE1.Properties.LookUpData.KeyField = "Descrizione"
-        Me.MeseCE1.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.MeseCE1.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.MeseCE1.Properties.PopupWidth = 272
-        Me.MeseCE1.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.MeseCE1.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.MeseCE1.Size = New System.Drawing.Size(168, 21)
         Me.MeseCE1.TabIndex = 187
         '
@@ -406,12 +406,12 @@ Partial Class ParametriExpRett2Periodi
         '
         Me.AnnoCE1.Location = New System.Drawing.Point(112, 271)
         Me.AnnoCE1.Name = "AnnoCE1"
-        Me.AnnoCE1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.AnnoCE1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.AnnoCE1.Properties.LookUpData.DisplayField = "Descrizione"
         Me.AnnoCE1.Properties.LookUpData.KeyField = "Descrizione"
-        Me.AnnoCE1.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.AnnoCE1.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.AnnoCE1.Properties.PopupWidth = 272
-        Me.AnnoCE1.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.AnnoCE1.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.AnnoCE1.Size = New System.Drawing.Size(96, 21)
         Me.AnnoCE1.TabIndex = 186
         '

@@ -104,7 +104,7 @@ Public Class ParametriExpRett2Periodi
 
     End Sub
 
-    Private Sub OutFile_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles OutFile.ButtonClick
+    Private Sub OutFile_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles OutFile.ButtonClick
         Dim OpenFileDialog1 As SaveFileDialog
         Dim PathDocumenti As String
 

@@ -27,21 +27,21 @@ Partial Class ParametriExpRett3Periodi
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Public WithEvents Label8 As System.Windows.Forms.Label
     Public WithEvents Label11 As System.Windows.Forms.Label
-    Friend WithEvents OutFile As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents OutFile As DorleMex.XtraEditors.ButtonEdit
     Friend WithEvents btnEsporta As System.Windows.Forms.Button
     Friend WithEvents btnAnnulla As System.Windows.Forms.Button
-    Friend WithEvents EsportaCE As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents EsportaSP As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents EsportaCE As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents EsportaSP As DorleMex.XtraEditors.CheckEdit
     Public WithEvents Label13 As System.Windows.Forms.Label
     Public WithEvents Label10 As System.Windows.Forms.Label
-    Friend WithEvents ButtonEdit1 As DevExpress.XtraEditors.ButtonEdit
-    Friend WithEvents ButtonEdit2 As DevExpress.XtraEditors.ButtonEdit
-    Friend WithEvents ButtonEdit3 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents ButtonEdit1 As DorleMex.XtraEditors.ButtonEdit
+    Friend WithEvents ButtonEdit2 As DorleMex.XtraEditors.ButtonEdit
+    Friend WithEvents ButtonEdit3 As DorleMex.XtraEditors.ButtonEdit
     Public WithEvents Label14 As System.Windows.Forms.Label
     Public WithEvents Label15 As System.Windows.Forms.Label
-    Friend WithEvents ButtonEdit4 As DevExpress.XtraEditors.ButtonEdit
-    Friend WithEvents ButtonEdit5 As DevExpress.XtraEditors.ButtonEdit
-    Friend WithEvents ButtonEdit6 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents ButtonEdit4 As DorleMex.XtraEditors.ButtonEdit
+    Friend WithEvents ButtonEdit5 As DorleMex.XtraEditors.ButtonEdit
+    Friend WithEvents ButtonEdit6 As DorleMex.XtraEditors.ButtonEdit
     Public WithEvents Label12 As System.Windows.Forms.Label
     'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
     'Può essere modificata in Progettazione Windows Form.  
@@ -57,23 +57,23 @@ Partial Class ParametriExpRett3Periodi
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Label7 = New System.Windows.Forms.Label()
         Me.Label8 = New System.Windows.Forms.Label()
-        Me.OutFile = New DevExpress.XtraEditors.ButtonEdit()
+        Me.OutFile = New DorleMex.XtraEditors.ButtonEdit()
         Me.Label11 = New System.Windows.Forms.Label()
         Me.btnEsporta = New System.Windows.Forms.Button()
         Me.btnAnnulla = New System.Windows.Forms.Button()
-        Me.EsportaCE = New DevExpress.XtraEditors.CheckEdit()
-        Me.EsportaSP = New DevExpress.XtraEditors.CheckEdit()
+        Me.EsportaCE = New DorleMex.XtraEditors.CheckEdit()
+        Me.EsportaSP = New DorleMex.XtraEditors.CheckEdit()
         Me.Label12 = New System.Windows.Forms.Label()
         Me.Label13 = New System.Windows.Forms.Label()
         Me.Label10 = New System.Windows.Forms.Label()
-        Me.ButtonEdit1 = New DevExpress.XtraEditors.ButtonEdit()
-        Me.ButtonEdit2 = New DevExpress.XtraEditors.ButtonEdit()
-        Me.ButtonEdit3 = New DevExpress.XtraEditors.ButtonEdit()
+        Me.ButtonEdit1 = New DorleMex.XtraEditors.ButtonEdit()
+        Me.ButtonEdit2 = New DorleMex.XtraEditors.ButtonEdit()
+        Me.ButtonEdit3 = New DorleMex.XtraEditors.ButtonEdit()
         Me.Label14 = New System.Windows.Forms.Label()
         Me.Label15 = New System.Windows.Forms.Label()
-        Me.ButtonEdit4 = New DevExpress.XtraEditors.ButtonEdit()
-        Me.ButtonEdit5 = New DevExpress.XtraEditors.ButtonEdit()
-        Me.ButtonEdit6 = New DevExpress.XtraEditors.ButtonEdit()
+        Me.ButtonEdit4 = New DorleMex.XtraEditors.ButtonEdit()
+        Me.ButtonEdit5 = New DorleMex.XtraEditors.ButtonEdit()
+        Me.ButtonEdit6 = New DorleMex.XtraEditors.ButtonEdit()
         CType(Me.OutFile, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.EsportaCE, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.EsportaSP, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -206,7 +206,7 @@ Partial Class ParametriExpRett3Periodi
         '
         Me.OutFile.Location = New System.Drawing.Point(112, 48)
         Me.OutFile.Name = "OutFile"
-        Me.OutFile.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.OutFile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.OutFile.Size = New System.Drawing.Size(320, 22)
         Me.OutFile.TabIndex = 175
         '
@@ -250,11 +250,11 @@ Partial Class ParametriExpRett3Periodi
         Me.EsportaCE.CheckState = System.Windows.Forms.CheckState.Checked
         Me.EsportaCE.Location = New System.Drawing.Point(112, 112)
         Me.EsportaCE.Name = "EsportaCE"
-        Me.EsportaCE.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.EsportaCE.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.EsportaCE.Properties.Caption = "  Conto Economico"
-        Me.EsportaCE.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+        Me.EsportaCE.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
         Me.EsportaCE.Properties.FullFocusRect = False
-        Me.EsportaCE.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.EsportaCE.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.EsportaCE.Size = New System.Drawing.Size(224, 18)
         Me.EsportaCE.TabIndex = 179
         '
@@ -263,11 +263,11 @@ Partial Class ParametriExpRett3Periodi
         Me.EsportaSP.CheckState = System.Windows.Forms.CheckState.Checked
         Me.EsportaSP.Location = New System.Drawing.Point(112, 80)
         Me.EsportaSP.Name = "EsportaSP"
-        Me.EsportaSP.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.EsportaSP.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.EsportaSP.Properties.Caption = "  Stato Patrimoniale"
-        Me.EsportaSP.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+        Me.EsportaSP.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
         Me.EsportaSP.Properties.FullFocusRect = False
-        Me.EsportaSP.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.EsportaSP.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.EsportaSP.Size = New System.Drawing.Size(224, 18)
         Me.EsportaSP.TabIndex = 180
         '
@@ -314,7 +314,7 @@ Partial Class ParametriExpRett3Periodi
         '
         Me.ButtonEdit1.Location = New System.Drawing.Point(112, 179)
         Me.ButtonEdit1.Name = "ButtonEdit1"
-        Me.ButtonEdit1.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.ButtonEdit1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.ButtonEdit1.Size = New System.Drawing.Size(320, 22)
         Me.ButtonEdit1.TabIndex = 186
         '
@@ -322,7 +322,7 @@ Partial Class ParametriExpRett3Periodi
         '
         Me.ButtonEdit2.Location = New System.Drawing.Point(112, 207)
         Me.ButtonEdit2.Name = "ButtonEdit2"
-        Me.ButtonEdit2.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.ButtonEdit2.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.ButtonEdit2.Size = New System.Drawing.Size(320, 22)
         Me.ButtonEdit2.TabIndex = 187
         '
@@ -330,7 +330,7 @@ Partial Class ParametriExpRett3Periodi
         '
         Me.ButtonEdit3.Location = New System.Drawing.Point(112, 235)
         Me.ButtonEdit3.Name = "ButtonEdit3"
-        Me.ButtonEdit3.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.ButtonEdit3.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.ButtonEdit3.Size = New System.Drawing.Size(320, 22)
         Me.ButtonEdit3.TabIndex = 188
         '
@@ -364,7 +364,7 @@ Partial Class ParametriExpRett3Periodi
         '
         Me.ButtonEdit4.Location = New System.Drawing.Point(112, 303)
         Me.ButtonEdit4.Name = "ButtonEdit4"
-        Me.ButtonEdit4.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.ButtonEdit4.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.ButtonEdit4.Size = New System.Drawing.Size(320, 22)
         Me.ButtonEdit4.TabIndex = 191
         '
@@ -372,7 +372,7 @@ Partial Class ParametriExpRett3Periodi
         '
         Me.ButtonEdit5.Location = New System.Drawing.Point(112, 331)
         Me.ButtonEdit5.Name = "ButtonEdit5"
-        Me.ButtonEdit5.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.ButtonEdit5.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.ButtonEdit5.Size = New System.Drawing.Size(320, 22)
         Me.ButtonEdit5.TabIndex = 192
         '
@@ -380,7 +380,7 @@ Partial Class ParametriExpRett3Periodi
         '
         Me.ButtonEdit6.Location = New System.Drawing.Point(112, 359)
         Me.ButtonEdit6.Name = "ButtonEdit6"
-        Me.ButtonEdit6.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton())
+        Me.ButtonEdit6.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton())
         Me.ButtonEdit6.Size = New System.Drawing.Size(320, 22)
         Me.ButtonEdit6.TabIndex = 193
         '

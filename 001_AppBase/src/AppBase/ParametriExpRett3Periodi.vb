@@ -26,7 +26,7 @@ Public Class ParametriExpRett3Periodi
         prvPeriodi.GetTable()
     End Sub
 
-    Private Sub OutFile_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles OutFile.ButtonClick
+    Private Sub OutFile_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles OutFile.ButtonClick
         Dim Dialog As New SaveFileDialog
         Dim FullPath As String
 
@@ -136,7 +136,7 @@ Public Class ParametriExpRett3Periodi
         End If
     End Sub
 
-    Private Sub ButtonEdit1_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit1.ButtonClick
+    Private Sub ButtonEdit1_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit1.ButtonClick
         ' Reset before the picker opens. If the user closes it without choosing, the slot goes
         ' back to -1 and the box is blanked instead of keeping the old choice.
         codice = -1
@@ -153,7 +153,7 @@ Public Class ParametriExpRett3Periodi
 
     End Sub
 
-    Private Sub ButtonEdit2_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit2.ButtonClick
+    Private Sub ButtonEdit2_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit2.ButtonClick
         codice = -1
         descrizione = ""
         periodo = ""
@@ -165,7 +165,7 @@ Public Class ParametriExpRett3Periodi
         descrPeriodi(1) = periodo
     End Sub
 
-    Private Sub ButtonEdit3_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit3.ButtonClick
+    Private Sub ButtonEdit3_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit3.ButtonClick
         codice = -1
         descrizione = ""
         periodo = ""
@@ -177,7 +177,7 @@ Public Class ParametriExpRett3Periodi
         descrPeriodi(2) = periodo
     End Sub
 
-    Private Sub ButtonEdit4_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit4.ButtonClick
+    Private Sub ButtonEdit4_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit4.ButtonClick
         codice = -1
         descrizione = ""
         periodo = ""
@@ -189,7 +189,7 @@ Public Class ParametriExpRett3Periodi
         descrPeriodi(3) = periodo
     End Sub
 
-    Private Sub ButtonEdit5_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit5.ButtonClick
+    Private Sub ButtonEdit5_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit5.ButtonClick
         codice = -1
         descrizione = ""
         periodo = ""
@@ -201,7 +201,7 @@ Public Class ParametriExpRett3Periodi
         descrPeriodi(4) = periodo
     End Sub
 
-    Private Sub ButtonEdit6_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit6.ButtonClick
+    Private Sub ButtonEdit6_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles ButtonEdit6.ButtonClick
         codice = -1
         descrizione = ""
         periodo = ""

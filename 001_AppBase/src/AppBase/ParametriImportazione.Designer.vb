@@ -20,8 +20,8 @@ Partial Class ParametriImportazione
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents LookUpTipoBilancio As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents LookUpStrBilancio As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents LookUpTipoBilancio As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents LookUpStrBilancio As DorleMex.XtraEditors.LookUpEdit
     Public WithEvents Label6 As Label
 
     'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
@@ -33,8 +33,8 @@ Partial Class ParametriImportazione
         Me.Label5 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
         Me.Label4 = New System.Windows.Forms.Label
-        Me.LookUpTipoBilancio = New DevExpress.XtraEditors.LookUpEdit
-        Me.LookUpStrBilancio = New DevExpress.XtraEditors.LookUpEdit
+        Me.LookUpTipoBilancio = New DorleMex.XtraEditors.LookUpEdit
+        Me.LookUpStrBilancio = New DorleMex.XtraEditors.LookUpEdit
         Me.Label6 = New System.Windows.Forms.Label
         Me.DataEntryPanel.SuspendLayout()
         Me.Panel1.SuspendLayout()
@@ -118,11 +118,11 @@ Partial Class ParametriImportazione
         '
         Me.LookUpTipoBilancio.Location = New System.Drawing.Point(120, 80)
         Me.LookUpTipoBilancio.Name = "LookUpTipoBilancio"
-        Me.LookUpTipoBilancio.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpTipoBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpTipoBilancio.Properties.DisabledBackColor = System.Drawing.SystemColors.Window
         Me.LookUpTipoBilancio.Properties.DisabledForeColor = System.Drawing.SystemColors.ControlText
         Me.LookUpTipoBilancio.Properties.PopupWidth = 288
-        Me.LookUpTipoBilancio.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.LookUpTipoBilancio.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.LookUpTipoBilancio.Size = New System.Drawing.Size(288, 21)
         Me.LookUpTipoBilancio.TabIndex = 186
         '
@@ -130,9 +130,9 @@ Partial Class ParametriImportazione
         '
         Me.LookUpStrBilancio.Location = New System.Drawing.Point(120, 48)
         Me.LookUpStrBilancio.Name = "LookUpStrBilancio"
-        Me.LookUpStrBilancio.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LookUpStrBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LookUpStrBilancio.Properties.PopupWidth = 288
-        Me.LookUpStrBilancio.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.LookUpStrBilancio.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.LookUpStrBilancio.Size = New System.Drawing.Size(288, 21)
         Me.LookUpStrBilancio.TabIndex = 185
         '

@@ -15,41 +15,41 @@ Partial Class ParametriLayout
 	'Required by the Windows Form Designer
 	Private components As System.ComponentModel.IContainer
 
-	Friend WithEvents CheckEdit1 As DevExpress.XtraEditors.CheckEdit
-	Friend WithEvents CheckEdit2 As DevExpress.XtraEditors.CheckEdit
+	Friend WithEvents CheckEdit1 As DorleMex.XtraEditors.CheckEdit
+	Friend WithEvents CheckEdit2 As DorleMex.XtraEditors.CheckEdit
 	Friend WithEvents Label1 As System.Windows.Forms.Label
 	Friend WithEvents Label2 As System.Windows.Forms.Label
 	Friend WithEvents Label3 As System.Windows.Forms.Label
 	Friend WithEvents Label4 As System.Windows.Forms.Label
-	Friend WithEvents CheckEdit5 As DevExpress.XtraEditors.CheckEdit
-	Friend WithEvents CheckEdit7 As DevExpress.XtraEditors.CheckEdit
-	Friend WithEvents CheckEdit8 As DevExpress.XtraEditors.CheckEdit
+	Friend WithEvents CheckEdit5 As DorleMex.XtraEditors.CheckEdit
+	Friend WithEvents CheckEdit7 As DorleMex.XtraEditors.CheckEdit
+	Friend WithEvents CheckEdit8 As DorleMex.XtraEditors.CheckEdit
 	Friend WithEvents Label6 As System.Windows.Forms.Label
-	Friend WithEvents LookUpDati As DevExpress.XtraEditors.LookUpEdit
+	Friend WithEvents LookUpDati As DorleMex.XtraEditors.LookUpEdit
 	Public WithEvents LTipoConto As System.Windows.Forms.Label
 	Public WithEvents Button1 As System.Windows.Forms.Button
 	Public WithEvents Button2 As System.Windows.Forms.Button
-	Public WithEvents TxtBil As DevExpress.XtraEditors.TextEdit
-	Friend WithEvents CEOrientamento As DevExpress.XtraEditors.CheckEdit
+	Public WithEvents TxtBil As DorleMex.XtraEditors.TextEdit
+	Friend WithEvents CEOrientamento As DorleMex.XtraEditors.CheckEdit
 
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ParametriLayout))
 		Me.Button1 = New System.Windows.Forms.Button
 		Me.Button2 = New System.Windows.Forms.Button
-		Me.CheckEdit1 = New DevExpress.XtraEditors.CheckEdit
-		Me.CheckEdit2 = New DevExpress.XtraEditors.CheckEdit
+		Me.CheckEdit1 = New DorleMex.XtraEditors.CheckEdit
+		Me.CheckEdit2 = New DorleMex.XtraEditors.CheckEdit
 		Me.LTipoConto = New System.Windows.Forms.Label
 		Me.Label1 = New System.Windows.Forms.Label
 		Me.Label2 = New System.Windows.Forms.Label
 		Me.Label3 = New System.Windows.Forms.Label
 		Me.Label4 = New System.Windows.Forms.Label
-		Me.CheckEdit5 = New DevExpress.XtraEditors.CheckEdit
-		Me.CheckEdit7 = New DevExpress.XtraEditors.CheckEdit
-		Me.CheckEdit8 = New DevExpress.XtraEditors.CheckEdit
-		Me.LookUpDati = New DevExpress.XtraEditors.LookUpEdit
+		Me.CheckEdit5 = New DorleMex.XtraEditors.CheckEdit
+		Me.CheckEdit7 = New DorleMex.XtraEditors.CheckEdit
+		Me.CheckEdit8 = New DorleMex.XtraEditors.CheckEdit
+		Me.LookUpDati = New DorleMex.XtraEditors.LookUpEdit
 		Me.Label6 = New System.Windows.Forms.Label
-		Me.TxtBil = New DevExpress.XtraEditors.TextEdit
-		Me.CEOrientamento = New DevExpress.XtraEditors.CheckEdit
+		Me.TxtBil = New DorleMex.XtraEditors.TextEdit
+		Me.CEOrientamento = New DorleMex.XtraEditors.CheckEdit
 		CType(Me.CheckEdit1, System.ComponentModel.ISupportInitialize).BeginInit()
 		CType(Me.CheckEdit2, System.ComponentModel.ISupportInitialize).BeginInit()
 		CType(Me.CheckEdit5, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -80,23 +80,23 @@ Partial Class ParametriLayout
 		'
 		resources.ApplyResources(Me.CheckEdit1, "CheckEdit1")
 		Me.CheckEdit1.Name = "CheckEdit1"
-		Me.CheckEdit1.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+		Me.CheckEdit1.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
 		Me.CheckEdit1.Properties.Caption = " Importo prima divisa"
-		Me.CheckEdit1.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DevExpress.XtraEditors.Controls.CheckStyles)
+		Me.CheckEdit1.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DorleMex.XtraEditors.Controls.CheckStyles)
 		Me.CheckEdit1.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect"), Boolean)
 		Me.CheckEdit1.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex"), Integer)
-		Me.CheckEdit1.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.CheckEdit1.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		'
 		'CheckEdit2
 		'
 		resources.ApplyResources(Me.CheckEdit2, "CheckEdit2")
 		Me.CheckEdit2.Name = "CheckEdit2"
-		Me.CheckEdit2.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+		Me.CheckEdit2.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
 		Me.CheckEdit2.Properties.Caption = " Importo seconda divisa"
-		Me.CheckEdit2.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DevExpress.XtraEditors.Controls.CheckStyles)
+		Me.CheckEdit2.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DorleMex.XtraEditors.Controls.CheckStyles)
 		Me.CheckEdit2.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect1"), Boolean)
 		Me.CheckEdit2.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex1"), Integer)
-		Me.CheckEdit2.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.CheckEdit2.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		'
 		'LTipoConto
 		'
@@ -139,42 +139,42 @@ Partial Class ParametriLayout
 		'
 		resources.ApplyResources(Me.CheckEdit5, "CheckEdit5")
 		Me.CheckEdit5.Name = "CheckEdit5"
-		Me.CheckEdit5.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+		Me.CheckEdit5.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
 		Me.CheckEdit5.Properties.Caption = " Escludi i commenti"
-		Me.CheckEdit5.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DevExpress.XtraEditors.Controls.CheckStyles)
+		Me.CheckEdit5.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DorleMex.XtraEditors.Controls.CheckStyles)
 		Me.CheckEdit5.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect2"), Boolean)
-		Me.CheckEdit5.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.CheckEdit5.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		'
 		'CheckEdit7
 		'
 		resources.ApplyResources(Me.CheckEdit7, "CheckEdit7")
 		Me.CheckEdit7.Name = "CheckEdit7"
-		Me.CheckEdit7.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DevExpress.XtraEditors.Controls.BorderStyles)
+		Me.CheckEdit7.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DorleMex.XtraEditors.Controls.BorderStyles)
 		Me.CheckEdit7.Properties.Caption = " Visualizza generazione"
-		Me.CheckEdit7.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DevExpress.XtraEditors.Controls.CheckStyles)
+		Me.CheckEdit7.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DorleMex.XtraEditors.Controls.CheckStyles)
 		Me.CheckEdit7.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect3"), Boolean)
-		Me.CheckEdit7.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.CheckEdit7.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		'
 		'CheckEdit8
 		'
 		resources.ApplyResources(Me.CheckEdit8, "CheckEdit8")
 		Me.CheckEdit8.Name = "CheckEdit8"
-		Me.CheckEdit8.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle4"), DevExpress.XtraEditors.Controls.BorderStyles)
+		Me.CheckEdit8.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle4"), DorleMex.XtraEditors.Controls.BorderStyles)
 		Me.CheckEdit8.Properties.Caption = " Usa formato tabelle predefinito"
-		Me.CheckEdit8.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle4"), DevExpress.XtraEditors.Controls.CheckStyles)
+		Me.CheckEdit8.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle4"), DorleMex.XtraEditors.Controls.CheckStyles)
 		Me.CheckEdit8.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect4"), Boolean)
-		Me.CheckEdit8.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.CheckEdit8.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		'
 		'LookUpDati
 		'
 		resources.ApplyResources(Me.LookUpDati, "LookUpDati")
 		Me.LookUpDati.Name = "LookUpDati"
-		Me.LookUpDati.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+		Me.LookUpDati.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
 		Me.LookUpDati.Properties.LookUpData.DisplayField = "Descrizione"
 		Me.LookUpDati.Properties.LookUpData.KeyField = "Descrizione"
-		Me.LookUpDati.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+		Me.LookUpDati.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
 		Me.LookUpDati.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
-		Me.LookUpDati.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+		Me.LookUpDati.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
 		'
 		'Label6
 		'
@@ -193,11 +193,11 @@ Partial Class ParametriLayout
 		'
 		resources.ApplyResources(Me.CEOrientamento, "CEOrientamento")
 		Me.CEOrientamento.Name = "CEOrientamento"
-		Me.CEOrientamento.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle5"), DevExpress.XtraEditors.Controls.BorderStyles)
+		Me.CEOrientamento.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle5"), DorleMex.XtraEditors.Controls.BorderStyles)
 		Me.CEOrientamento.Properties.Caption = " Orientamento orizzontale"
-		Me.CEOrientamento.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle5"), DevExpress.XtraEditors.Controls.CheckStyles)
+		Me.CEOrientamento.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle5"), DorleMex.XtraEditors.Controls.CheckStyles)
 		Me.CEOrientamento.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect5"), Boolean)
-		Me.CEOrientamento.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+		Me.CEOrientamento.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", CType(8, Single)), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
 		'
 		'ParametriLayout
 		'

@@ -1,6 +1,6 @@
-Imports DevExpress.Utils
-Imports DevExpress.XtraEditors.Controls
-Imports DevExpress.XtraEditors
+Imports DorleMex.Utils
+Imports DorleMex.XtraEditors.Controls
+Imports DorleMex.XtraEditors
 Imports AppObject
 
 Namespace AppBase

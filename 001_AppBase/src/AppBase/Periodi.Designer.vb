@@ -21,10 +21,10 @@ Namespace AppBase
         Friend WithEvents Label6 As System.Windows.Forms.Label
         Friend WithEvents Label7 As System.Windows.Forms.Label
         Friend WithEvents Label2 As System.Windows.Forms.Label
-        Friend WithEvents LookUpPeriodi As DevExpress.XtraEditors.LookUpEdit
-        Friend WithEvents DataFine As DevExpress.XtraEditors.DateEdit
-        Friend WithEvents Anno As DevExpress.XtraEditors.TextEdit
-        Friend WithEvents Mese As DevExpress.XtraEditors.LookUpEdit
+        Friend WithEvents LookUpPeriodi As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents DataFine As DorleMex.XtraEditors.DateEdit
+        Friend WithEvents Anno As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents Mese As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
 
         'NOTE: The following procedure is required by the Windows Form Designer
@@ -33,16 +33,16 @@ Namespace AppBase
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
             Me.components = New System.ComponentModel.Container
             Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Periodi))
-            Me.LookUpPeriodi = New DevExpress.XtraEditors.LookUpEdit
+            Me.LookUpPeriodi = New DorleMex.XtraEditors.LookUpEdit
             Me.Label1 = New System.Windows.Forms.Label
             Me.Label4 = New System.Windows.Forms.Label
             Me.Label5 = New System.Windows.Forms.Label
             Me.Label6 = New System.Windows.Forms.Label
             Me.Label7 = New System.Windows.Forms.Label
-            Me.DataFine = New DevExpress.XtraEditors.DateEdit
-            Me.Anno = New DevExpress.XtraEditors.TextEdit
+            Me.DataFine = New DorleMex.XtraEditors.DateEdit
+            Me.Anno = New DorleMex.XtraEditors.TextEdit
             Me.Label2 = New System.Windows.Forms.Label
-            Me.Mese = New DevExpress.XtraEditors.LookUpEdit
+            Me.Mese = New DorleMex.XtraEditors.LookUpEdit
             Me.ImageList2 = New System.Windows.Forms.ImageList(Me.components)
             Me.Panel1.SuspendLayout()
             Me.DataEntryPanel.SuspendLayout()
@@ -94,12 +94,12 @@ Namespace AppBase
             '
             Me.LookUpPeriodi.Location = New System.Drawing.Point(104, 56)
             Me.LookUpPeriodi.Name = "LookUpPeriodi"
-            Me.LookUpPeriodi.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.LookUpPeriodi.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.LookUpPeriodi.Properties.LookUpData.DisplayField = "Descrizione"
             Me.LookUpPeriodi.Properties.LookUpData.KeyField = "Descrizione"
-            Me.LookUpPeriodi.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+            Me.LookUpPeriodi.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
             Me.LookUpPeriodi.Properties.PopupWidth = 272
-            Me.LookUpPeriodi.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.None
+            Me.LookUpPeriodi.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.None
             Me.LookUpPeriodi.Size = New System.Drawing.Size(188, 21)
             Me.LookUpPeriodi.TabIndex = 161
             '
@@ -170,7 +170,7 @@ Namespace AppBase
             Me.DataFine.DateTime = New Date(2004, 4, 29, 0, 0, 0, 0)
             Me.DataFine.Location = New System.Drawing.Point(104, 158)
             Me.DataFine.Name = "DataFine"
-            Me.DataFine.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.DataFine.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.DataFine.Size = New System.Drawing.Size(188, 21)
             Me.DataFine.TabIndex = 168
             '
@@ -197,12 +197,12 @@ Namespace AppBase
             '
             Me.Mese.Location = New System.Drawing.Point(104, 124)
             Me.Mese.Name = "Mese"
-            Me.Mese.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.Mese.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.Mese.Properties.LookUpData.DisplayField = "Descrizione"
             Me.Mese.Properties.LookUpData.KeyField = "Descrizione"
-            Me.Mese.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+            Me.Mese.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
             Me.Mese.Properties.PopupWidth = 272
-            Me.Mese.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.None
+            Me.Mese.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.None
             Me.Mese.Size = New System.Drawing.Size(188, 21)
             Me.Mese.TabIndex = 172
             '

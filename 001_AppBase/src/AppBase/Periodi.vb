@@ -133,23 +133,23 @@ Namespace AppBase
                 currZoom.ZoomGrid.MasterView.Columns("Mese").ColumnEdit = currZoom.ZoomGrid.LookUpEdit_Interno
 
                 If currZoom.ZoomGrid.MasterView.Columns("Mese").Style Is Nothing Then
-                    Dim gridStyle As DevExpress.Utils.ViewStyle
+                    Dim gridStyle As DorleMex.Utils.ViewStyle
                     gridStyle = currZoom.ZoomGrid.ListDataGrid.Styles.Add("Mese", "")
                     ' Without UseHorzAlignment, the alignment set below would have no effect.
-                    gridStyle.Options = DevExpress.Utils.StyleOptions.UseHorzAlignment
+                    gridStyle.Options = DorleMex.Utils.StyleOptions.UseHorzAlignment
                     currZoom.ZoomGrid.MasterView.Columns("Mese").StyleName = gridStyle.StyleName
                 End If
 
-                currZoom.ZoomGrid.MasterView.Columns("Mese").Style.HAlignment = DevExpress.Utils.HorzAlignment.Near
+                currZoom.ZoomGrid.MasterView.Columns("Mese").Style.HAlignment = DorleMex.Utils.HorzAlignment.Near
 
                 If currZoom.ZoomGrid.MasterView.Columns("Esercizio").Style Is Nothing Then
-                    Dim gridStyle As DevExpress.Utils.ViewStyle
+                    Dim gridStyle As DorleMex.Utils.ViewStyle
                     gridStyle = currZoom.ZoomGrid.ListDataGrid.Styles.Add("Esercizio", "")
-                    gridStyle.Options = DevExpress.Utils.StyleOptions.UseHorzAlignment
+                    gridStyle.Options = DorleMex.Utils.StyleOptions.UseHorzAlignment
                     currZoom.ZoomGrid.MasterView.Columns("Esercizio").StyleName = gridStyle.StyleName
                 End If
 
-                currZoom.ZoomGrid.MasterView.Columns("Esercizio").Style.HAlignment = DevExpress.Utils.HorzAlignment.Near
+                currZoom.ZoomGrid.MasterView.Columns("Esercizio").Style.HAlignment = DorleMex.Utils.HorzAlignment.Near
 
                 currZoom.ShowDialog()
 

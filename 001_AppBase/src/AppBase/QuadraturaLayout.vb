@@ -3,10 +3,9 @@ Option Explicit On
 Imports AppObject
 Imports AppDB.DbEnginer
 Imports AppBase.Utils
-Imports DevExpress.Xtra
-Imports DevExpress.Utils
-Imports DevExpress.Utils.Drawing
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.Utils
+Imports DorleMex.Utils.Drawing
+Imports DorleMex.XtraEditors.Controls
 Imports System.Globalization
 Imports System.Threading
 Imports System.Resources
@@ -23,22 +22,22 @@ Partial Public Class QuadraturaLayout
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents Label11 As System.Windows.Forms.Label
-    Friend WithEvents txtDifferenzaSPPD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtRedditoNettoPD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtUtilePerditaPD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtDifferenzaCEPD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtRedditoNettoSD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtUtilePerditaSD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtDifferenzaCESD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtDifferenzaSPSD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtCongrCESD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtCongrCEPD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtCongrSPSD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtCongrSPPD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtTotalePassivitàSD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtTotaleAttivitàSD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtTotalePassivitàPD As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtTotaleAttivitàPD As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtDifferenzaSPPD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtRedditoNettoPD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtUtilePerditaPD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtDifferenzaCEPD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtRedditoNettoSD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtUtilePerditaSD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtDifferenzaCESD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtDifferenzaSPSD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtCongrCESD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtCongrCEPD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtCongrSPSD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtCongrSPPD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtTotalePassivitàSD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtTotaleAttivitàSD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtTotalePassivitàPD As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtTotaleAttivitàPD As DorleMex.XtraEditors.TextEdit
     Public WithEvents Label1 As System.Windows.Forms.Label
     Public WithEvents Label4 As System.Windows.Forms.Label
     Public WithEvents Label5 As System.Windows.Forms.Label

@@ -19,9 +19,9 @@ Partial Class Rettifiche
 	Friend WithEvents Intestazione As System.Windows.Forms.Label
 	Friend WithEvents DatiRettifica As AppComponents.EnhPanel
 	Friend WithEvents LNumero As System.Windows.Forms.Label
-	Friend WithEvents txtNumero As DevExpress.XtraEditors.TextEdit
-	Friend WithEvents txtDescrizione As DevExpress.XtraEditors.TextEdit
-	Friend WithEvents Note As DevExpress.XtraEditors.MemoEdit
+	Friend WithEvents txtNumero As DorleMex.XtraEditors.TextEdit
+	Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
+	Friend WithEvents Note As DorleMex.XtraEditors.MemoEdit
 	Friend WithEvents LNote As System.Windows.Forms.Label
 	Friend WithEvents Label1 As System.Windows.Forms.Label
 	Friend WithEvents Label2 As System.Windows.Forms.Label
@@ -35,14 +35,14 @@ Partial Class Rettifiche
 	Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
 	Friend WithEvents ContextMenu2 As System.Windows.Forms.ContextMenu
 	Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
-	Friend WithEvents EffettoSuPNTot As DevExpress.XtraEditors.TextEdit
-	Friend WithEvents EffettoSuUTot As DevExpress.XtraEditors.TextEdit
-	Friend WithEvents EffettoSuPN As DevExpress.XtraEditors.TextEdit
-	Friend WithEvents EffettoSuU As DevExpress.XtraEditors.TextEdit
+	Friend WithEvents EffettoSuPNTot As DorleMex.XtraEditors.TextEdit
+	Friend WithEvents EffettoSuUTot As DorleMex.XtraEditors.TextEdit
+	Friend WithEvents EffettoSuPN As DorleMex.XtraEditors.TextEdit
+	Friend WithEvents EffettoSuU As DorleMex.XtraEditors.TextEdit
 	Public WithEvents LTipoRettifica As System.Windows.Forms.Label
 	Public WithEvents GroupBox2 As System.Windows.Forms.GroupBox
 	Public WithEvents Label5 As System.Windows.Forms.Label
-	Public WithEvents LookUpTipoRettifiche As DevExpress.XtraEditors.LookUpEdit
+	Public WithEvents LookUpTipoRettifiche As DorleMex.XtraEditors.LookUpEdit
 	Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
 	'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
 	'Può essere modificata mediante Progettazione Windows Form.  
@@ -54,24 +54,24 @@ Partial Class Rettifiche
 		Me.LNumero = New System.Windows.Forms.Label
 		Me.Label7 = New System.Windows.Forms.Label
 		Me.Intestazione = New System.Windows.Forms.Label
-		Me.txtNumero = New DevExpress.XtraEditors.TextEdit
+		Me.txtNumero = New DorleMex.XtraEditors.TextEdit
 		Me.DatiRettifica = New AppComponents.EnhPanel
 		Me.GroupBox1 = New System.Windows.Forms.GroupBox
 		Me.Label3 = New System.Windows.Forms.Label
 		Me.Label4 = New System.Windows.Forms.Label
-		Me.EffettoSuPN = New DevExpress.XtraEditors.TextEdit
-		Me.EffettoSuU = New DevExpress.XtraEditors.TextEdit
-		Me.LookUpTipoRettifiche = New DevExpress.XtraEditors.LookUpEdit
+		Me.EffettoSuPN = New DorleMex.XtraEditors.TextEdit
+		Me.EffettoSuU = New DorleMex.XtraEditors.TextEdit
+		Me.LookUpTipoRettifiche = New DorleMex.XtraEditors.LookUpEdit
 		Me.Label5 = New System.Windows.Forms.Label
 		Me.LNote = New System.Windows.Forms.Label
-		Me.Note = New DevExpress.XtraEditors.MemoEdit
-		Me.txtDescrizione = New DevExpress.XtraEditors.TextEdit
+		Me.Note = New DorleMex.XtraEditors.MemoEdit
+		Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit
 		Me.LTipoRettifica = New System.Windows.Forms.Label
 		Me.GroupBox2 = New System.Windows.Forms.GroupBox
 		Me.Label2 = New System.Windows.Forms.Label
 		Me.Label1 = New System.Windows.Forms.Label
-		Me.EffettoSuPNTot = New DevExpress.XtraEditors.TextEdit
-		Me.EffettoSuUTot = New DevExpress.XtraEditors.TextEdit
+		Me.EffettoSuPNTot = New DorleMex.XtraEditors.TextEdit
+		Me.EffettoSuUTot = New DorleMex.XtraEditors.TextEdit
 		Me.ToolBar1 = New System.Windows.Forms.ToolBar
 		Me.ToolBarButton1 = New System.Windows.Forms.ToolBarButton
 		Me.InserisciRiga = New System.Windows.Forms.ToolBarButton
@@ -239,9 +239,9 @@ Partial Class Rettifiche
 		'
 		resources.ApplyResources(Me.LookUpTipoRettifiche, "LookUpTipoRettifiche")
 		Me.LookUpTipoRettifiche.Name = "LookUpTipoRettifiche"
-		Me.LookUpTipoRettifiche.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+		Me.LookUpTipoRettifiche.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
 		Me.LookUpTipoRettifiche.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
-		Me.LookUpTipoRettifiche.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+		Me.LookUpTipoRettifiche.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
 		'
 		'Label5
 		'

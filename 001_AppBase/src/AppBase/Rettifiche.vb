@@ -38,7 +38,7 @@ Public Class Rettifiche
 	Private WithEvents SelBil As SelezionaBilancio
 	Private WithEvents frmSelRettifiche As SelezionaRettifiche
 	Private WithEvents prvGridView As DevExpress.XtraGrid.Views.Grid.GridView
-	Private WithEvents beConto As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+	Private WithEvents beConto As DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
 
 #End Region
 
@@ -214,7 +214,7 @@ Public Class Rettifiche
 					Me.GroupBox1.Visible = IIf(GruppoRettifiche = DERettificheTeste.GruppiRettifiche.Società, False, True)
 			End Select
 
-			ListGrid.ListDataGrid.Styles.AddReplace("FocusedCell", New DevExpress.Utils.ViewStyle("FocusedCell"))
+			ListGrid.ListDataGrid.Styles.AddReplace("FocusedCell", New DorleMex.Utils.ViewStyle("FocusedCell"))
 
 			Me.Stili = New Stili(Me.AppEnv.EnvConnGlobal.Conn, "Stili")
 			Me.Stili.WhereString = "Codice<0"
@@ -231,11 +231,11 @@ Public Class Rettifiche
 				ListGrid.GridView2.FormatConditions.Add(fcStile)
 			Next
 
-			Me.beConto = New DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+			Me.beConto = New DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
 			Me.beConto.Properties.AllowFocused = False
-			Me.beConto.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-			Me.beConto.Properties.ButtonsBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.HotFlat
-			Me.beConto.Properties.TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.DisableTextEditor
+			Me.beConto.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
+			Me.beConto.Properties.ButtonsBorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.HotFlat
+			Me.beConto.Properties.TextEditStyle = DorleMex.XtraEditors.Controls.TextEditStyles.DisableTextEditor
 			' When BloccaBilancio is set, the first three command buttons are disabled and the
 			' statement stays read-only.
 			Me.CmdToolBar.Buttons.Item(0).Enabled = Not Me.BloccaBilancio
@@ -299,7 +299,7 @@ Public Class Rettifiche
 			End If
 			' In intercompany groups the counterpart company is shown as the first column.
 			wGridView.Columns("CodAziendaA").VisibleIndex = 0
-			Dim rilueAziende As New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
+			Dim rilueAziende As New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
 			rilueAziende.Properties.LookUpData.DataSource = Me.ElencoAziende.GetDataTable
 			rilueAziende.Properties.PopulateColumns()
 			rilueAziende.Properties.LookUpData.DisplayField = "CodAzienda"
@@ -310,19 +310,19 @@ Public Class Rettifiche
 			rilueAziende.Properties.LookUpData.ListFields.Item("CodAzienda").Caption = "Codice"
 			rilueAziende.Properties.LookUpData.ListFields.Item("RagioneSociale").Caption = Me.ResourceMgr.GetObject("Caption_L1_Azienda")
 			rilueAziende.Properties.NullString = "(Nessuna)"
-			rilueAziende.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+			rilueAziende.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
 			wGridView.Columns("CodAziendaA").ColumnEdit = rilueAziende
 			' A named style is created only when the column has none. This handler runs on every
 			' detail expansion, and removing the old style first avoids adding a second one with
 			' the same name.
 			If wGridView.Columns("CodAziendaA").Style Is Nothing Then
 				ListGrid.ListDataGrid.Styles.Remove("CodAziendaA")
-				Dim StyleAzienda As DevExpress.Utils.ViewStyle
+				Dim StyleAzienda As DorleMex.Utils.ViewStyle
 				StyleAzienda = ListGrid.ListDataGrid.Styles.Add("CodAziendaA", "")
-				StyleAzienda.Options = DevExpress.Utils.StyleOptions.UseHorzAlignment
+				StyleAzienda.Options = DorleMex.Utils.StyleOptions.UseHorzAlignment
 				wGridView.Columns("CodAziendaA").StyleName = StyleAzienda.StyleName
 			End If
-			wGridView.Columns("CodAziendaA").Style.HAlignment = DevExpress.Utils.HorzAlignment.Near
+			wGridView.Columns("CodAziendaA").Style.HAlignment = DorleMex.Utils.HorzAlignment.Near
 			wGridView.Columns("CodAziendaA").Caption = Me.ResourceMgr.GetObject("Caption_L1_Azienda")
 		End If
 
@@ -818,7 +818,7 @@ Public Class Rettifiche
 
 	End Sub
 
-	Private Sub beConto_ButtonPressed(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles beConto.ButtonPressed
+	Private Sub beConto_ButtonPressed(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonPressedEventArgs) Handles beConto.ButtonPressed
 		Me.SelCon = New SelezionaConto
 		Me.SelCon.AppEnv = Me.AppEnv
 		Me.SelCon.BilancioID = Me.BilancioID

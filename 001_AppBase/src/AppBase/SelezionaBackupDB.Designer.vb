@@ -27,7 +27,7 @@ Partial Class SelezionaBackupDB
         Me.Button3 = New System.Windows.Forms.Button
         Me.AppGrid1 = New AppComponents.AppGrid
         Me.Avanti = New System.Windows.Forms.Button
-        Me.ProgressBar1 = New DevExpress.XtraEditors.ProgressBar
+        Me.ProgressBar1 = New DorleMex.XtraEditors.ProgressBar
         Me.Label2 = New System.Windows.Forms.Label
         CType(Me.ProgressBar1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -131,7 +131,7 @@ Partial Class SelezionaBackupDB
     Protected WithEvents AppGrid1 As AppComponents.AppGrid
 
     Friend WithEvents Avanti As System.Windows.Forms.Button
-    Friend WithEvents ProgressBar1 As DevExpress.XtraEditors.ProgressBar
+    Friend WithEvents ProgressBar1 As DorleMex.XtraEditors.ProgressBar
     Protected WithEvents Label2 As System.Windows.Forms.Label
 End Class
 End Namespace

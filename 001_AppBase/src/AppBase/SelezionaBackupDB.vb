@@ -227,8 +227,8 @@ Public Class SelezionaBackupDB
         AppGrid1.GridView2.BehaviorOptions = _
         AppGrid1.GridView2.BehaviorOptions Or CType(16, DevExpress.XtraGrid.Views.Grid.BehaviorOptionsFlags)
 
-        Dim repositoryItemText As New DevExpress.XtraEditors.Persistent.PersistentTextEdit
-        repositoryItemText.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Dim repositoryItemText As New DorleMex.XtraEditors.Persistent.PersistentTextEdit
+        repositoryItemText.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         repositoryItemText.ReadOnly = True
         AppGrid1.MasterView.Columns.Item("CodAzienda").ColumnEdit = repositoryItemText.CreateRepositoryItem
         AppGrid1.MasterView.Columns.Item("RagioneSociale").ColumnEdit = repositoryItemText.CreateRepositoryItem
@@ -245,8 +245,8 @@ Public Class SelezionaBackupDB
         AppGrid1.RepositoryItemCheckEdit1.Properties.ValueChecked = True
         AppGrid1.RepositoryItemCheckEdit1.Properties.ValueUnchecked = False
         AppGrid1.RepositoryItemCheckEdit1.Properties.AllowGrayed = False
-        AppGrid1.RepositoryItemCheckEdit1.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
-        AppGrid1.RepositoryItemCheckEdit1.Properties.NullStyle = CType(0, DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        AppGrid1.RepositoryItemCheckEdit1.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
+        AppGrid1.RepositoryItemCheckEdit1.Properties.NullStyle = CType(0, DorleMex.XtraEditors.Controls.StyleIndeterminate)
         AppGrid1.GridView2.Columns.Item("Selezione").ColumnEdit = AppGrid1.RepositoryItemCheckEdit1
         AppGrid1.ColumnWidthList = "80,200,40"
     End Sub

@@ -4,7 +4,7 @@ Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views
 Imports DevExpress.XtraGrid.Views.Base
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.Utils
+Imports DorleMex.Utils
 Imports AppDb
 
 Namespace AppBase

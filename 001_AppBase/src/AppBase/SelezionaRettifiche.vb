@@ -3,13 +3,13 @@ Imports AppComponents
 Imports AppObject
 Imports AppDb
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraEditors.Repository
+Imports DorleMex.XtraEditors.Repository
 Imports DevExpress.Data
 Imports DevExpress.XtraGrid.Columns
-Imports DevExpress.XtraEditors
-Imports DevExpress.XtraEditors.Persistent
+Imports DorleMex.XtraEditors
+Imports DorleMex.XtraEditors.Persistent
 Imports DevExpress.XtraGrid.Views.Base
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 
 Namespace AppBase
 Public Class SelezionaRettifiche

@@ -23,14 +23,14 @@ Imports AppDBBaseClass
 Imports AppComponents
 Imports AppWindows
 Imports ImpExpData
-Imports DevExpress.Utils
-Imports DevExpress.XtraBars
-Imports DevExpress.XtraEditors
+Imports DorleMex.Utils
+Imports DorleMex.XtraBars
+Imports DorleMex.XtraEditors
 Imports DevExpress.XtraGrid
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Base
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraEditors.Repository
+Imports DorleMex.XtraEditors.Repository
 
 
 #End Region

@@ -17,12 +17,12 @@ Partial Class StampaWord
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents ProgressBar1 As DevExpress.XtraEditors.ProgressBar
+    Friend WithEvents ProgressBar1 As DorleMex.XtraEditors.ProgressBar
     Friend WithEvents Avanti As System.Windows.Forms.Button
     Friend WithEvents Button3 As System.Windows.Forms.Button
     Friend WithEvents StatusInfo As System.Windows.Forms.Label
     Protected WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents CEOrientamento As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents CEOrientamento As DorleMex.XtraEditors.CheckEdit
     Protected WithEvents AppGrid1 As AppComponents.AppGrid
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -30,12 +30,12 @@ Partial Class StampaWord
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Label2 = New System.Windows.Forms.Label
-        Me.ProgressBar1 = New DevExpress.XtraEditors.ProgressBar
+        Me.ProgressBar1 = New DorleMex.XtraEditors.ProgressBar
         Me.Avanti = New System.Windows.Forms.Button
         Me.AppGrid1 = New AppComponents.AppGrid
         Me.Button3 = New System.Windows.Forms.Button
         Me.StatusInfo = New System.Windows.Forms.Label
-        Me.CEOrientamento = New DevExpress.XtraEditors.CheckEdit
+        Me.CEOrientamento = New DorleMex.XtraEditors.CheckEdit
         CType(Me.ProgressBar1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.CEOrientamento, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -121,11 +121,11 @@ Partial Class StampaWord
         Me.CEOrientamento.CheckState = System.Windows.Forms.CheckState.Unchecked
         Me.CEOrientamento.Location = New System.Drawing.Point(10, 519)
         Me.CEOrientamento.Name = "CEOrientamento"
-        Me.CEOrientamento.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.CEOrientamento.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.CEOrientamento.Properties.Caption = " Orientamento orizzontale"
-        Me.CEOrientamento.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+        Me.CEOrientamento.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
         Me.CEOrientamento.Properties.FullFocusRect = False
-        Me.CEOrientamento.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis Or DevExpress.Utils.StyleOptions.UseDrawFocusRect Or DevExpress.Utils.StyleOptions.UseFont Or DevExpress.Utils.StyleOptions.UseForeColor Or DevExpress.Utils.StyleOptions.UseHorzAlignment Or DevExpress.Utils.StyleOptions.UseImage Or DevExpress.Utils.StyleOptions.UseWordWrap Or DevExpress.Utils.StyleOptions.UseVertAlignment, True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CEOrientamento.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis Or DorleMex.Utils.StyleOptions.UseDrawFocusRect Or DorleMex.Utils.StyleOptions.UseFont Or DorleMex.Utils.StyleOptions.UseForeColor Or DorleMex.Utils.StyleOptions.UseHorzAlignment Or DorleMex.Utils.StyleOptions.UseImage Or DorleMex.Utils.StyleOptions.UseWordWrap Or DorleMex.Utils.StyleOptions.UseVertAlignment, True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.CEOrientamento.Size = New System.Drawing.Size(201, 18)
         Me.CEOrientamento.TabIndex = 160
         '

@@ -6,11 +6,11 @@ Imports AppObject
 Imports AppWindows
 Imports AppComponents
 Imports DevExpress.XtraGrid
-Imports DevExpress.XtraEditors.Repository
+Imports DorleMex.XtraEditors.Repository
 Imports System.Windows.Forms
 Imports DevExpress.XtraGrid.Views
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 Namespace AppBase
 Public Class StampaWord
     Inherits System.Windows.Forms.Form
@@ -20,8 +20,8 @@ Public Class StampaWord
     Private ElencoTipoBilancio As New ArrayList
     Private ElencoStruttureBilancio As New ArrayList
     Private prvParametriImportazione As DEImportazioneTabelle
-    Private WithEvents StrBilancio As New DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
-    Private WithEvents StrNota As New DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Private WithEvents StrBilancio As New DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
+    Private WithEvents StrNota As New DorleMex.XtraEditors.Repository.RepositoryItemButtonEdit
     Private EnvLocalTmp As EnvConn
     Private WithEvents currZoom As ZoomForm
     Private WithEvents currZoomNota As ZoomForm
@@ -69,12 +69,12 @@ Public Class StampaWord
         ' The column has no style until one is added, and setting HAlignment on Nothing would
         ' fail.
         If AppGrid1.MasterView.Columns("Tipo").Style Is Nothing Then
-            Dim NewStyle As DevExpress.Utils.ViewStyle = AppGrid1.ListDataGrid.Styles.Add("Tipo", "")
-            NewStyle.Options = DevExpress.Utils.StyleOptions.UseHorzAlignment
+            Dim NewStyle As DorleMex.Utils.ViewStyle = AppGrid1.ListDataGrid.Styles.Add("Tipo", "")
+            NewStyle.Options = DorleMex.Utils.StyleOptions.UseHorzAlignment
             AppGrid1.MasterView.Columns("Tipo").StyleName = NewStyle.StyleName
         End If
-        AppGrid1.MasterView.Columns("Tipo").Style.HAlignment = DevExpress.Utils.HorzAlignment.Near
-        Dim TextBox1 As New DevExpress.XtraEditors.Persistent.PersistentTextEdit()
+        AppGrid1.MasterView.Columns("Tipo").Style.HAlignment = DorleMex.Utils.HorzAlignment.Near
+        Dim TextBox1 As New DorleMex.XtraEditors.Persistent.PersistentTextEdit()
         TextBox1.BorderStyle = BorderStyles.NoBorder
         TextBox1.ReadOnly = True
         AppGrid1.MasterView.Columns("CodAzienda").ColumnEdit = TextBox1.CreateRepositoryItem
@@ -122,7 +122,7 @@ Public Class StampaWord
   
     End Sub
 
-    Private Sub StrBilancio_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles StrBilancio.ButtonClick
+    Private Sub StrBilancio_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles StrBilancio.ButtonClick
         ' The company database name is "Merger" plus the company code padded to three digits, e.g.
         ' Codice 7 opens "Merger007".
         EnvLocalTmp.EnvConnOpen("Merger" & AppGrid1.GridView2.GetRowCellValue(AppGrid1.GridView2.FocusedRowHandle, AppGrid1.GridView2.Columns("Codice")).ToString.PadLeft(3, "0"))
@@ -143,12 +143,12 @@ Public Class StampaWord
         currZoom.ZoomGrid.LookUpEdit_Interno.Properties.NullString = "(Nessuno)"
         currZoom.ZoomGrid.MasterView.Columns("Tipo").ColumnEdit = currZoom.ZoomGrid.LookUpEdit_Interno
         If currZoom.ZoomGrid.MasterView.Columns("Tipo").Style Is Nothing Then
-            Dim NewStyle As DevExpress.Utils.ViewStyle = currZoom.ZoomGrid.ListDataGrid.Styles.Add("Tipo", "")
-            NewStyle.Options = DevExpress.Utils.StyleOptions.UseHorzAlignment
+            Dim NewStyle As DorleMex.Utils.ViewStyle = currZoom.ZoomGrid.ListDataGrid.Styles.Add("Tipo", "")
+            NewStyle.Options = DorleMex.Utils.StyleOptions.UseHorzAlignment
             currZoom.ZoomGrid.MasterView.Columns("Tipo").StyleName = NewStyle.StyleName
         End If
-        currZoom.ZoomGrid.MasterView.Columns("Tipo").Style.HAlignment = DevExpress.Utils.HorzAlignment.Near
-        Dim RepCheckEdit1 As New DevExpress.XtraEditors.Persistent.PersistentCheckEdit
+        currZoom.ZoomGrid.MasterView.Columns("Tipo").Style.HAlignment = DorleMex.Utils.HorzAlignment.Near
+        Dim RepCheckEdit1 As New DorleMex.XtraEditors.Persistent.PersistentCheckEdit
         RepCheckEdit1.BorderStyle = BorderStyles.NoBorder
         RepCheckEdit1.ReadOnly = True
         RepCheckEdit1.CheckStyle = CheckStyles.Standard
@@ -177,7 +177,7 @@ Public Class StampaWord
             AppGrid1.GridView2.SetRowCellValue(AppGrid1.GridView2.FocusedRowHandle, AppGrid1.GridView2.Columns("NotaDesc"), RowNota("Descrizione"))
         End If
     End Sub
-    Private Sub StrNota_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles StrNota.ButtonClick
+    Private Sub StrNota_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles StrNota.ButtonClick
         EnvLocalTmp.EnvConnOpen("Merger" & AppGrid1.GridView2.GetRowCellValue(AppGrid1.GridView2.FocusedRowHandle, AppGrid1.GridView2.Columns("Codice")).ToString.PadLeft(3, "0"))
         currZoomNota = New ZoomForm
         currZoomNota.Text = "Seleziona Nota"

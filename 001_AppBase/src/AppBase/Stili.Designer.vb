@@ -23,24 +23,24 @@ Partial Class Stili
   Friend WithEvents Label7 As System.Windows.Forms.Label
   Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
   Friend WithEvents LNome As System.Windows.Forms.Label
-  Friend WithEvents Nome As DevExpress.XtraEditors.TextEdit
+  Friend WithEvents Nome As DorleMex.XtraEditors.TextEdit
   Friend WithEvents LFont As System.Windows.Forms.Label
-  Friend WithEvents NomeFont As DevExpress.XtraEditors.ButtonEdit
+  Friend WithEvents NomeFont As DorleMex.XtraEditors.ButtonEdit
   Friend WithEvents LBackColor As System.Windows.Forms.Label
-  Friend WithEvents CEBackColor As DevExpress.XtraEditors.ColorEdit
-  Friend WithEvents CEForeColor As DevExpress.XtraEditors.ColorEdit
+  Friend WithEvents CEBackColor As DorleMex.XtraEditors.ColorEdit
+  Friend WithEvents CEForeColor As DorleMex.XtraEditors.ColorEdit
   <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
     Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Stili))
     Me.Intestazione = New System.Windows.Forms.Label
     Me.Label7 = New System.Windows.Forms.Label
     Me.FontDialog1 = New System.Windows.Forms.FontDialog
     Me.LNome = New System.Windows.Forms.Label
-    Me.Nome = New DevExpress.XtraEditors.TextEdit
+    Me.Nome = New DorleMex.XtraEditors.TextEdit
     Me.LFont = New System.Windows.Forms.Label
-    Me.NomeFont = New DevExpress.XtraEditors.ButtonEdit
+    Me.NomeFont = New DorleMex.XtraEditors.ButtonEdit
     Me.LBackColor = New System.Windows.Forms.Label
-    Me.CEBackColor = New DevExpress.XtraEditors.ColorEdit
-    Me.CEForeColor = New DevExpress.XtraEditors.ColorEdit
+    Me.CEBackColor = New DorleMex.XtraEditors.ColorEdit
+    Me.CEForeColor = New DorleMex.XtraEditors.ColorEdit
     Me.DataEntryPanel.SuspendLayout()
     Me.Panel1.SuspendLayout()
     CType(Me.Nome, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -176,8 +176,8 @@ Partial Class Stili
     Me.Nome.Name = "Nome"
     Me.Nome.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused"), Boolean)
     Me.Nome.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight"), Boolean)
-    Me.Nome.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-    Me.Nome.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+    Me.Nome.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+    Me.Nome.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
     Me.Nome.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing"), System.Windows.Forms.CharacterCasing)
     Me.Nome.Properties.Enabled = CType(resources.GetObject("resource.Enabled"), Boolean)
     Me.Nome.Properties.FormatString = CType(resources.GetObject("resource.FormatString"), String)
@@ -186,12 +186,12 @@ Partial Class Stili
     Me.Nome.Properties.MaskData.Blank = resources.GetString("resource.Blank")
     Me.Nome.Properties.MaskData.EditMask = resources.GetString("resource.EditMask")
     Me.Nome.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank"), Boolean)
-    Me.Nome.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DevExpress.XtraEditors.Controls.MaskType)
+    Me.Nome.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DorleMex.XtraEditors.Controls.MaskType)
     Me.Nome.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral"), Boolean)
     Me.Nome.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength"), Integer)
     Me.Nome.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly"), Boolean)
-    Me.Nome.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DevExpress.XtraEditors.Controls.TextEditStyles)
-    Me.Nome.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DevExpress.Utils.XPThemeSupport)
+    Me.Nome.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DorleMex.XtraEditors.Controls.TextEditStyles)
+    Me.Nome.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DorleMex.Utils.XPThemeSupport)
     Me.Nome.RightToLeft = CType(resources.GetObject("Nome.RightToLeft"), System.Windows.Forms.RightToLeft)
     Me.Nome.Size = CType(resources.GetObject("Nome.Size"), System.Drawing.Size)
     Me.Nome.TabIndex = CType(resources.GetObject("Nome.TabIndex"), Integer)
@@ -236,11 +236,11 @@ Partial Class Stili
     Me.NomeFont.Name = "NomeFont"
     Me.NomeFont.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused1"), Boolean)
     Me.NomeFont.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight1"), Boolean)
-    Me.NomeFont.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-    Me.NomeFont.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
-    Me.NomeFont.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
-    Me.NomeFont.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Glyph))
-    Me.NomeFont.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+    Me.NomeFont.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+    Me.NomeFont.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
+    Me.NomeFont.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+    Me.NomeFont.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Glyph))
+    Me.NomeFont.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
     Me.NomeFont.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing1"), System.Windows.Forms.CharacterCasing)
     Me.NomeFont.Properties.Enabled = CType(resources.GetObject("resource.Enabled1"), Boolean)
     Me.NomeFont.Properties.FormatString = CType(resources.GetObject("resource.FormatString1"), String)
@@ -249,12 +249,12 @@ Partial Class Stili
     Me.NomeFont.Properties.MaskData.Blank = resources.GetString("resource.Blank1")
     Me.NomeFont.Properties.MaskData.EditMask = resources.GetString("resource.EditMask1")
     Me.NomeFont.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank1"), Boolean)
-    Me.NomeFont.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType1"), DevExpress.XtraEditors.Controls.MaskType)
+    Me.NomeFont.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType1"), DorleMex.XtraEditors.Controls.MaskType)
     Me.NomeFont.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral1"), Boolean)
     Me.NomeFont.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength1"), Integer)
     Me.NomeFont.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly1"), Boolean)
-    Me.NomeFont.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DevExpress.XtraEditors.Controls.TextEditStyles)
-    Me.NomeFont.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DevExpress.Utils.XPThemeSupport)
+    Me.NomeFont.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DorleMex.XtraEditors.Controls.TextEditStyles)
+    Me.NomeFont.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DorleMex.Utils.XPThemeSupport)
     Me.NomeFont.RightToLeft = CType(resources.GetObject("NomeFont.RightToLeft"), System.Windows.Forms.RightToLeft)
     Me.NomeFont.Size = CType(resources.GetObject("NomeFont.Size"), System.Drawing.Size)
     Me.NomeFont.TabIndex = CType(resources.GetObject("NomeFont.TabIndex"), Integer)
@@ -301,11 +301,11 @@ Partial Class Stili
     Me.CEBackColor.Properties.ActionButtonIndex = CType(resources.GetObject("resource.ActionButtonIndex"), Integer)
     Me.CEBackColor.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused2"), Boolean)
     Me.CEBackColor.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight2"), Boolean)
-    Me.CEBackColor.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DevExpress.XtraEditors.Controls.BorderSide)
-    Me.CEBackColor.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
-    Me.CEBackColor.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Glyph))
-    Me.CEBackColor.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
-    Me.CEBackColor.Properties.CellViewStyle = CType(resources.GetObject("resource.CellViewStyle"), DevExpress.XtraEditors.Controls.CellViewStyle)
+    Me.CEBackColor.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DorleMex.XtraEditors.Controls.BorderSide)
+    Me.CEBackColor.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
+    Me.CEBackColor.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Glyph))
+    Me.CEBackColor.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
+    Me.CEBackColor.Properties.CellViewStyle = CType(resources.GetObject("resource.CellViewStyle"), DorleMex.XtraEditors.Controls.CellViewStyle)
     Me.CEBackColor.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing2"), System.Windows.Forms.CharacterCasing)
     Me.CEBackColor.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey"), System.Windows.Forms.Keys)
     Me.CEBackColor.Properties.Enabled = CType(resources.GetObject("resource.Enabled2"), Boolean)
@@ -313,15 +313,15 @@ Partial Class Stili
     Me.CEBackColor.Properties.HideSelection = CType(resources.GetObject("resource.HideSelection2"), Boolean)
     Me.CEBackColor.Properties.IsIntValue = CType(resources.GetObject("resource.IsIntValue"), Boolean)
     Me.CEBackColor.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength2"), Integer)
-    Me.CEBackColor.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-    Me.CEBackColor.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+    Me.CEBackColor.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+    Me.CEBackColor.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
     Me.CEBackColor.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly2"), Boolean)
     Me.CEBackColor.Properties.ShowColorBox = CType(resources.GetObject("resource.ShowColorBox"), Boolean)
-    Me.CEBackColor.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+    Me.CEBackColor.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
     Me.CEBackColor.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow"), Boolean)
     Me.CEBackColor.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls"), Boolean)
-    Me.CEBackColor.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle2"), DevExpress.XtraEditors.Controls.TextEditStyles)
-    Me.CEBackColor.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DevExpress.Utils.XPThemeSupport)
+    Me.CEBackColor.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle2"), DorleMex.XtraEditors.Controls.TextEditStyles)
+    Me.CEBackColor.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DorleMex.Utils.XPThemeSupport)
     Me.CEBackColor.RightToLeft = CType(resources.GetObject("CEBackColor.RightToLeft"), System.Windows.Forms.RightToLeft)
     Me.CEBackColor.Size = CType(resources.GetObject("CEBackColor.Size"), System.Drawing.Size)
     Me.CEBackColor.TabIndex = CType(resources.GetObject("CEBackColor.TabIndex"), Integer)
@@ -342,11 +342,11 @@ Partial Class Stili
     Me.CEForeColor.Properties.ActionButtonIndex = CType(resources.GetObject("resource.ActionButtonIndex1"), Integer)
     Me.CEForeColor.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused3"), Boolean)
     Me.CEForeColor.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight3"), Boolean)
-    Me.CEForeColor.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DevExpress.XtraEditors.Controls.BorderSide)
-    Me.CEForeColor.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DevExpress.XtraEditors.Controls.BorderStyles)
-    Me.CEForeColor.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Glyph))
-    Me.CEForeColor.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
-    Me.CEForeColor.Properties.CellViewStyle = CType(resources.GetObject("resource.CellViewStyle1"), DevExpress.XtraEditors.Controls.CellViewStyle)
+    Me.CEForeColor.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DorleMex.XtraEditors.Controls.BorderSide)
+    Me.CEForeColor.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DorleMex.XtraEditors.Controls.BorderStyles)
+    Me.CEForeColor.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Glyph))
+    Me.CEForeColor.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
+    Me.CEForeColor.Properties.CellViewStyle = CType(resources.GetObject("resource.CellViewStyle1"), DorleMex.XtraEditors.Controls.CellViewStyle)
     Me.CEForeColor.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing3"), System.Windows.Forms.CharacterCasing)
     Me.CEForeColor.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey1"), System.Windows.Forms.Keys)
     Me.CEForeColor.Properties.Enabled = CType(resources.GetObject("resource.Enabled3"), Boolean)
@@ -354,15 +354,15 @@ Partial Class Stili
     Me.CEForeColor.Properties.HideSelection = CType(resources.GetObject("resource.HideSelection3"), Boolean)
     Me.CEForeColor.Properties.IsIntValue = CType(resources.GetObject("resource.IsIntValue1"), Boolean)
     Me.CEForeColor.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength3"), Integer)
-    Me.CEForeColor.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle1"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-    Me.CEForeColor.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+    Me.CEForeColor.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle1"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+    Me.CEForeColor.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
     Me.CEForeColor.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly3"), Boolean)
     Me.CEForeColor.Properties.ShowColorBox = CType(resources.GetObject("resource.ShowColorBox1"), Boolean)
-    Me.CEForeColor.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DevExpress.XtraEditors.Controls.ShowDropDown)
+    Me.CEForeColor.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DorleMex.XtraEditors.Controls.ShowDropDown)
     Me.CEForeColor.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow1"), Boolean)
     Me.CEForeColor.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls1"), Boolean)
-    Me.CEForeColor.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle3"), DevExpress.XtraEditors.Controls.TextEditStyles)
-    Me.CEForeColor.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport3"), DevExpress.Utils.XPThemeSupport)
+    Me.CEForeColor.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle3"), DorleMex.XtraEditors.Controls.TextEditStyles)
+    Me.CEForeColor.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport3"), DorleMex.Utils.XPThemeSupport)
     Me.CEForeColor.RightToLeft = CType(resources.GetObject("CEForeColor.RightToLeft"), System.Windows.Forms.RightToLeft)
     Me.CEForeColor.Size = CType(resources.GetObject("CEForeColor.Size"), System.Drawing.Size)
     Me.CEForeColor.TabIndex = CType(resources.GetObject("CEForeColor.TabIndex"), Integer)

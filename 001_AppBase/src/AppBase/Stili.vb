@@ -66,10 +66,10 @@ Public Class Stili
     ListGrid.ColumnCaptionList = ResourceMgr.GetObject("ColumnCaptionList")
   End Sub
 
-  Private Sub Font_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles NomeFont.ButtonClick
+  Private Sub Font_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles NomeFont.ButtonClick
     Dim StileFont As System.Drawing.FontStyle
     Dim FontColor(2) As String
-    If CType(e, DevExpress.XtraEditors.Controls.ButtonPressedEventArgs).Button = 0 Then
+    If CType(e, DorleMex.XtraEditors.Controls.ButtonPressedEventArgs).Button = 0 Then
       If prvStili("Grassetto") = "T" Then
         StileFont = StileFont Or System.Drawing.FontStyle.Bold
       End If
@@ -165,7 +165,7 @@ Public Class Stili
   End Sub
 
 
-  Private Sub ForeColor_CloseUp(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.CloseUpEventArgs) Handles CEForeColor.CloseUp
+  Private Sub ForeColor_CloseUp(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.CloseUpEventArgs) Handles CEForeColor.CloseUp
     prvFCPopUpOpen = False
   End Sub
 
@@ -173,7 +173,7 @@ Public Class Stili
   ''' Button 1 is the glyph button and toggles the text-colour popup. Button 0 opens the font dialog
   ''' in Font_ButtonClick.
   ''' </summary>
-  Private Sub NomeFont_ButtonPressed(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles NomeFont.ButtonPressed
+  Private Sub NomeFont_ButtonPressed(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonPressedEventArgs) Handles NomeFont.ButtonPressed
     If e.Button = 1 Then
       If prvFCPopUpOpen Then
         CEForeColor.DoCloseUp()

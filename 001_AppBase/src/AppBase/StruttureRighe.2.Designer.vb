@@ -1,4 +1,4 @@
-Imports DevExpress.XtraEditors
+Imports DorleMex.XtraEditors
 
 Namespace AppBase
 Partial Class StruttureRighe
@@ -8,7 +8,7 @@ Partial Class StruttureRighe
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents LSSottoConto As System.Windows.Forms.Label
-    Friend WithEvents SCodStile As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents SCodStile As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents LRettifiche As System.Windows.Forms.Label
     Friend WithEvents LSSomma As System.Windows.Forms.Label
     Friend WithEvents LSContoEsterno As System.Windows.Forms.Label
@@ -37,15 +37,15 @@ Partial Class StruttureRighe
         Me.MICopiaParametri = New System.Windows.Forms.MenuItem
         Me.DatiSottoConto = New AppComponents.EnhPanel
         Me.Label11 = New System.Windows.Forms.Label
-        Me.SDecimaliSD = New DevExpress.XtraEditors.SpinEdit
+        Me.SDecimaliSD = New DorleMex.XtraEditors.SpinEdit
         Me.LSDescConto = New System.Windows.Forms.Label
         Me.Label10 = New System.Windows.Forms.Label
         Me.Label9 = New System.Windows.Forms.Label
         Me.LSSottoConto = New System.Windows.Forms.Label
-        Me.SCodStile = New DevExpress.XtraEditors.LookUpEdit
+        Me.SCodStile = New DorleMex.XtraEditors.LookUpEdit
         Me.Label5 = New System.Windows.Forms.Label
-        Me.SVediInConsolid = New DevExpress.XtraEditors.CheckEdit
-        Me.SDescrizione = New DevExpress.XtraEditors.ButtonEdit
+        Me.SVediInConsolid = New DorleMex.XtraEditors.CheckEdit
+        Me.SDescrizione = New DorleMex.XtraEditors.ButtonEdit
         Me.LEscludi = New System.Windows.Forms.Label
         Me.LRettifiche = New System.Windows.Forms.Label
         Me.LSSomma = New System.Windows.Forms.Label
@@ -57,28 +57,28 @@ Partial Class StruttureRighe
         Me.LSDescrizione = New System.Windows.Forms.Label
         Me.LSConto = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
-        Me.SCategoria = New DevExpress.XtraEditors.LookUpEdit
-        Me.Somma = New DevExpress.XtraEditors.LookUpEdit
-        Me.Escludi = New DevExpress.XtraEditors.CheckEdit
-        Me.Rettifiche = New DevExpress.XtraEditors.CheckEdit
-        Me.SColonnaStampa = New DevExpress.XtraEditors.LookUpEdit
-        Me.SDecimali = New DevExpress.XtraEditors.SpinEdit
-        Me.SContoEsterno = New DevExpress.XtraEditors.TextEdit
-        Me.SQuadratura = New DevExpress.XtraEditors.LookUpEdit
-        Me.STipoConto = New DevExpress.XtraEditors.LookUpEdit
-        Me.SSottoConto = New DevExpress.XtraEditors.TextEdit
-        Me.SConto = New DevExpress.XtraEditors.TextEdit
+        Me.SCategoria = New DorleMex.XtraEditors.LookUpEdit
+        Me.Somma = New DorleMex.XtraEditors.LookUpEdit
+        Me.Escludi = New DorleMex.XtraEditors.CheckEdit
+        Me.Rettifiche = New DorleMex.XtraEditors.CheckEdit
+        Me.SColonnaStampa = New DorleMex.XtraEditors.LookUpEdit
+        Me.SDecimali = New DorleMex.XtraEditors.SpinEdit
+        Me.SContoEsterno = New DorleMex.XtraEditors.TextEdit
+        Me.SQuadratura = New DorleMex.XtraEditors.LookUpEdit
+        Me.STipoConto = New DorleMex.XtraEditors.LookUpEdit
+        Me.SSottoConto = New DorleMex.XtraEditors.TextEdit
+        Me.SConto = New DorleMex.XtraEditors.TextEdit
         Me.Label2 = New System.Windows.Forms.Label
         Me.DatiConto = New AppComponents.EnhPanel
-        Me.Decimali = New DevExpress.XtraEditors.SpinEdit
+        Me.Decimali = New DorleMex.XtraEditors.SpinEdit
         Me.LNaturaConto = New System.Windows.Forms.Label
-        Me.NaturaConto = New DevExpress.XtraEditors.LookUpEdit
-        Me.DecimaliSD = New DevExpress.XtraEditors.SpinEdit
-        Me.CodStile = New DevExpress.XtraEditors.LookUpEdit
+        Me.NaturaConto = New DorleMex.XtraEditors.LookUpEdit
+        Me.DecimaliSD = New DorleMex.XtraEditors.SpinEdit
+        Me.CodStile = New DorleMex.XtraEditors.LookUpEdit
         Me.LFormulaPer = New System.Windows.Forms.Label
-        Me.FormulaPer = New DevExpress.XtraEditors.MemoEdit
+        Me.FormulaPer = New DorleMex.XtraEditors.MemoEdit
         Me.Label4 = New System.Windows.Forms.Label
-        Me.VediInConsolid = New DevExpress.XtraEditors.CheckEdit
+        Me.VediInConsolid = New DorleMex.XtraEditors.CheckEdit
         Me.LFormula = New System.Windows.Forms.Label
         Me.LColonnaStampa = New System.Windows.Forms.Label
         Me.LDecimali = New System.Windows.Forms.Label
@@ -88,14 +88,14 @@ Partial Class StruttureRighe
         Me.LDescrizione = New System.Windows.Forms.Label
         Me.LConto = New System.Windows.Forms.Label
         Me.Intestazione = New System.Windows.Forms.Label
-        Me.Categoria = New DevExpress.XtraEditors.LookUpEdit
-        Me.Descrizione = New DevExpress.XtraEditors.ButtonEdit
-        Me.Formula = New DevExpress.XtraEditors.MemoEdit
-        Me.ColonnaStampa = New DevExpress.XtraEditors.LookUpEdit
-        Me.Quadratura = New DevExpress.XtraEditors.LookUpEdit
-        Me.TipoConto = New DevExpress.XtraEditors.LookUpEdit
-        Me.SottoConto = New DevExpress.XtraEditors.TextEdit
-        Me.Conto = New DevExpress.XtraEditors.TextEdit
+        Me.Categoria = New DorleMex.XtraEditors.LookUpEdit
+        Me.Descrizione = New DorleMex.XtraEditors.ButtonEdit
+        Me.Formula = New DorleMex.XtraEditors.MemoEdit
+        Me.ColonnaStampa = New DorleMex.XtraEditors.LookUpEdit
+        Me.Quadratura = New DorleMex.XtraEditors.LookUpEdit
+        Me.TipoConto = New DorleMex.XtraEditors.LookUpEdit
+        Me.SottoConto = New DorleMex.XtraEditors.TextEdit
+        Me.Conto = New DorleMex.XtraEditors.TextEdit
         Me.Label7 = New System.Windows.Forms.Label
         Me.ContextMenu1 = New System.Windows.Forms.ContextMenu
         Me.AttivaFiltroRighe = New System.Windows.Forms.MenuItem
@@ -265,7 +265,7 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.SDecimaliSD, "SDecimaliSD")
         Me.SDecimaliSD.Name = "SDecimaliSD"
-        Me.SDecimaliSD.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.SDecimaliSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         '
         'LSDescConto
         '
@@ -301,7 +301,7 @@ Partial Class StruttureRighe
         resources.ApplyResources(Me.SCodStile, "SCodStile")
         Me.SCodStile.Name = "SCodStile"
         Me.SCodStile.Properties.ActionButtonIndex = CType(resources.GetObject("resource.ActionButtonIndex"), Integer)
-        Me.SCodStile.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.SCodStile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         Me.SCodStile.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
         '
         'Label5
@@ -316,9 +316,9 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.SVediInConsolid, "SVediInConsolid")
         Me.SVediInConsolid.Name = "SVediInConsolid"
-        Me.SVediInConsolid.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.SVediInConsolid.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.SVediInConsolid.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.SVediInConsolid.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.SVediInConsolid.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.SVediInConsolid.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.SVediInConsolid.Properties.ValueChecked = resources.GetString("resource.ValueChecked")
         Me.SVediInConsolid.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked")
         '
@@ -326,8 +326,8 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.SDescrizione, "SDescrizione")
         Me.SDescrizione.Name = "SDescrizione"
-        Me.SDescrizione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
-        Me.SDescrizione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.SDescrizione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+        Me.SDescrizione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         '
         'LEscludi
         '
@@ -420,23 +420,23 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.SCategoria, "SCategoria")
         Me.SCategoria.Name = "SCategoria"
-        Me.SCategoria.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.SCategoria.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.SCategoria.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth1"), Integer)
         '
         'Somma
         '
         resources.ApplyResources(Me.Somma, "Somma")
         Me.Somma.Name = "Somma"
-        Me.Somma.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Somma.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.Somma.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth2"), Integer)
         '
         'Escludi
         '
         resources.ApplyResources(Me.Escludi, "Escludi")
         Me.Escludi.Name = "Escludi"
-        Me.Escludi.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Escludi.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.Escludi.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.Escludi.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Escludi.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.Escludi.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.Escludi.Properties.ValueChecked = resources.GetString("resource.ValueChecked1")
         Me.Escludi.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked1")
         '
@@ -444,10 +444,10 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.Rettifiche, "Rettifiche")
         Me.Rettifiche.Name = "Rettifiche"
-        Me.Rettifiche.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Rettifiche.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.Rettifiche.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Rettifiche.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.Rettifiche.Properties.DisabledBackColor = System.Drawing.Color.WhiteSmoke
-        Me.Rettifiche.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte)), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.Rettifiche.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte)), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.Rettifiche.Properties.ValueChecked = resources.GetString("resource.ValueChecked2")
         Me.Rettifiche.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked2")
         '
@@ -455,14 +455,14 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.SColonnaStampa, "SColonnaStampa")
         Me.SColonnaStampa.Name = "SColonnaStampa"
-        Me.SColonnaStampa.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.SColonnaStampa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.SColonnaStampa.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth3"), Integer)
         '
         'SDecimali
         '
         resources.ApplyResources(Me.SDecimali, "SDecimali")
         Me.SDecimali.Name = "SDecimali"
-        Me.SDecimali.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.SDecimali.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         '
         'SContoEsterno
         '
@@ -473,14 +473,14 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.SQuadratura, "SQuadratura")
         Me.SQuadratura.Name = "SQuadratura"
-        Me.SQuadratura.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.SQuadratura.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.SQuadratura.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth4"), Integer)
         '
         'STipoConto
         '
         resources.ApplyResources(Me.STipoConto, "STipoConto")
         Me.STipoConto.Name = "STipoConto"
-        Me.STipoConto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.STipoConto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.STipoConto.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth5"), Integer)
         '
         'SSottoConto
@@ -541,7 +541,7 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.Decimali, "Decimali")
         Me.Decimali.Name = "Decimali"
-        Me.Decimali.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.Decimali.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         Me.Decimali.Properties.IsFloatValue = CType(resources.GetObject("resource.IsFloatValue"), Boolean)
         Me.Decimali.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         Me.Decimali.Properties.MinValue = New Decimal(New Integer() {1, 0, 0, -2147483648})
@@ -558,15 +558,15 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.NaturaConto, "NaturaConto")
         Me.NaturaConto.Name = "NaturaConto"
-        Me.NaturaConto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.NaturaConto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.NaturaConto.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth6"), Integer)
-        Me.NaturaConto.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.NaturaConto.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'DecimaliSD
         '
         resources.ApplyResources(Me.DecimaliSD, "DecimaliSD")
         Me.DecimaliSD.Name = "DecimaliSD"
-        Me.DecimaliSD.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.DecimaliSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         Me.DecimaliSD.Properties.IsFloatValue = CType(resources.GetObject("resource.IsFloatValue1"), Boolean)
         Me.DecimaliSD.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         Me.DecimaliSD.Properties.MinValue = New Decimal(New Integer() {1, 0, 0, -2147483648})
@@ -576,9 +576,9 @@ Partial Class StruttureRighe
         resources.ApplyResources(Me.CodStile, "CodStile")
         Me.CodStile.Name = "CodStile"
         Me.CodStile.Properties.ActionButtonIndex = CType(resources.GetObject("resource.ActionButtonIndex1"), Integer)
-        Me.CodStile.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.CodStile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         Me.CodStile.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth7"), Integer)
-        Me.CodStile.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.CodStile.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'LFormulaPer
         '
@@ -606,9 +606,9 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.VediInConsolid, "VediInConsolid")
         Me.VediInConsolid.Name = "VediInConsolid"
-        Me.VediInConsolid.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.VediInConsolid.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.VediInConsolid.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.VediInConsolid.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.VediInConsolid.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.VediInConsolid.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.VediInConsolid.Properties.ValueChecked = resources.GetString("resource.ValueChecked3")
         Me.VediInConsolid.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked3")
         '
@@ -687,16 +687,16 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.Categoria, "Categoria")
         Me.Categoria.Name = "Categoria"
-        Me.Categoria.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Categoria.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.Categoria.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth8"), Integer)
-        Me.Categoria.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.Categoria.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'Descrizione
         '
         resources.ApplyResources(Me.Descrizione, "Descrizione")
         Me.Descrizione.Name = "Descrizione"
-        Me.Descrizione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
-        Me.Descrizione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.Descrizione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+        Me.Descrizione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         '
         'Formula
         '
@@ -708,24 +708,24 @@ Partial Class StruttureRighe
         '
         resources.ApplyResources(Me.ColonnaStampa, "ColonnaStampa")
         Me.ColonnaStampa.Name = "ColonnaStampa"
-        Me.ColonnaStampa.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.ColonnaStampa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.ColonnaStampa.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth9"), Integer)
         '
         'Quadratura
         '
         resources.ApplyResources(Me.Quadratura, "Quadratura")
         Me.Quadratura.Name = "Quadratura"
-        Me.Quadratura.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Quadratura.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.Quadratura.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth10"), Integer)
-        Me.Quadratura.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown3"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.Quadratura.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown3"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'TipoConto
         '
         resources.ApplyResources(Me.TipoConto, "TipoConto")
         Me.TipoConto.Name = "TipoConto"
-        Me.TipoConto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.TipoConto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.TipoConto.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth11"), Integer)
-        Me.TipoConto.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown4"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.TipoConto.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown4"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'SottoConto
         '

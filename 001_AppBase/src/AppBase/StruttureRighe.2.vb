@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 Imports Microsoft.VisualBasic
 Imports AppDbClass.Database
 Imports AppDbClass.RegRow
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 Imports AppComponents.VisualControls
 Imports AppWindows
 Imports System.Windows.Forms
@@ -20,8 +20,8 @@ Partial Public Class StruttureRighe
     ''' <summary>
     ''' Reassigning these WithEvents fields moves their handlers to the new control.
     ''' </summary>
-    Protected WithEvents SDescrizione As DevExpress.XtraEditors.ButtonEdit
-    Protected WithEvents Descrizione As DevExpress.XtraEditors.ButtonEdit
+    Protected WithEvents SDescrizione As DorleMex.XtraEditors.ButtonEdit
+    Protected WithEvents Descrizione As DorleMex.XtraEditors.ButtonEdit
 #End Region
 
 End Class

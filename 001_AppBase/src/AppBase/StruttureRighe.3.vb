@@ -1,7 +1,7 @@
 Imports AppComponents.AppGrid
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraEditors
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors
+Imports DorleMex.XtraEditors.Controls
 Imports DevExpress.XtraGrid.Columns
 
 Namespace AppBase

@@ -66,7 +66,7 @@ Partial Public Class StruttureRighe
     ''' The balancing list depends on the category, so it is reloaded as soon as a new category is
     ''' picked.
     ''' </summary>
-    Private Sub SCategoria_CloseUp(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.CloseUpEventArgs) Handles SCategoria.CloseUp
+    Private Sub SCategoria_CloseUp(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.CloseUpEventArgs) Handles SCategoria.CloseUp
         ElencoSQuadratura.Param(0) = SCategoria.EditValue
         ElencoSQuadratura.GetTable()
 
@@ -154,12 +154,12 @@ Partial Public Class StruttureRighe
         End If
     End Sub
 
-    Private Sub Descrizione_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles Descrizione.ButtonClick
+    Private Sub Descrizione_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles Descrizione.ButtonClick
         ' "000" stands for the sub-account of an account-level row.
         AttivaDescrizioni(e.Button, StruttConti.Item("Conto"), "000")
     End Sub
 
-    Private Sub SDescrizione_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles SDescrizione.ButtonClick
+    Private Sub SDescrizione_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles SDescrizione.ButtonClick
         AttivaDescrizioni(e.Button, StruttSottoConti.Item("Conto"), StruttSottoConti.Item("SottoConto"))
     End Sub
 
@@ -243,7 +243,7 @@ Partial Public Class StruttureRighe
         CodStile.EditValue = RowSel.Item("Codice")
     End Sub
 
-    Private Sub CodStile_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles CodStile.ButtonClick
+    Private Sub CodStile_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles CodStile.ButtonClick
         prvWStili = New Stili(True)
         prvWStili.AppEnv = AppEnv
         prvWStili.Show()
@@ -273,7 +273,7 @@ Partial Public Class StruttureRighe
 
     End Sub
 
-    Private Sub SCodStile_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles SCodStile.ButtonClick
+    Private Sub SCodStile_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles SCodStile.ButtonClick
         prvWStiliSC = New Stili(True)
         prvWStiliSC.AppEnv = AppEnv
         prvWStiliSC.Show()
@@ -426,7 +426,7 @@ Partial Public Class StruttureRighe
         ListGrid.RemoveColumnFilter(ListGrid.GridView2, "TipoConto")
     End Sub
 
-    Private Sub Decimali_ValueChanging(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ChangingEventArgs) Handles Decimali.ValueChanging
+    Private Sub Decimali_ValueChanging(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ChangingEventArgs) Handles Decimali.ValueChanging
         ' Negative values always become null; zero becomes null only while IsValidating is set,
         ' which happens when the editor was empty as validation began.
         If (Not IsDBNull(e.NewValue) AndAlso e.NewValue < 0) OrElse (IsValidating AndAlso Not IsDBNull(e.NewValue) AndAlso e.NewValue = 0) Then
@@ -450,7 +450,7 @@ Partial Public Class StruttureRighe
         End If
     End Sub
 
-    Private Sub DecimaliSD_ValueChanging(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ChangingEventArgs) Handles DecimaliSD.ValueChanging
+    Private Sub DecimaliSD_ValueChanging(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ChangingEventArgs) Handles DecimaliSD.ValueChanging
         If (Not IsDBNull(e.NewValue) AndAlso e.NewValue < 0) OrElse (IsValidating AndAlso Not IsDBNull(e.NewValue) AndAlso e.NewValue = 0) Then
             e.NewValue = DBNull.Value
         End If

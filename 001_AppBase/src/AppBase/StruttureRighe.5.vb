@@ -1,12 +1,12 @@
 Imports AppObject
 Imports AppComponents
-Imports DevExpress.XtraEditors.Repository
-Imports DevExpress.XtraEditors
+Imports DorleMex.XtraEditors.Repository
+Imports DorleMex.XtraEditors
 Imports System.ComponentModel
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Base
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 Imports AppDBBaseClass
 
 Namespace AppBase
@@ -139,7 +139,7 @@ Partial Public Class StruttureRighe
 
 
     Private Sub MICopiaParametri_Click(sender As Object, e As EventArgs) Handles MICopiaParametri.Click
-        Dim DR As DevExpress.XtraEditors.XtraForm
+        Dim DR As DorleMex.XtraEditors.XtraForm
         Dim TmpTable As New DEStruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
         TmpTable.GetTable()
         DR = New SelezionaStruttureXBRL

@@ -4,21 +4,21 @@ Partial Class StruttureRighe
 
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents SCategoria As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents Somma As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents Escludi As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents Rettifiche As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents SColonnaStampa As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents SDecimali As DevExpress.XtraEditors.SpinEdit
-    Friend WithEvents SContoEsterno As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents SQuadratura As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents STipoConto As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents SSottoConto As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents SConto As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents SCategoria As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents Somma As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents Escludi As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents Rettifiche As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents SColonnaStampa As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents SDecimali As DorleMex.XtraEditors.SpinEdit
+    Friend WithEvents SContoEsterno As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents SQuadratura As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents STipoConto As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents SSottoConto As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents SConto As DorleMex.XtraEditors.TextEdit
     Friend WithEvents DatiConto As AppComponents.EnhPanel
-    Friend WithEvents CodStile As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents CodStile As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents LFormulaPer As System.Windows.Forms.Label
-    Friend WithEvents FormulaPer As DevExpress.XtraEditors.MemoEdit
+    Friend WithEvents FormulaPer As DorleMex.XtraEditors.MemoEdit
     Friend WithEvents LFormula As System.Windows.Forms.Label
     Friend WithEvents LColonnaStampa As System.Windows.Forms.Label
     Friend WithEvents LDecimali As System.Windows.Forms.Label
@@ -29,25 +29,25 @@ Partial Class StruttureRighe
     Friend WithEvents LConto As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Intestazione As System.Windows.Forms.Label
-    Friend WithEvents Categoria As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents Formula As DevExpress.XtraEditors.MemoEdit
-    Friend WithEvents ColonnaStampa As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents Quadratura As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents TipoConto As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents SottoConto As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Conto As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents SDecimaliSD As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents Categoria As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents Formula As DorleMex.XtraEditors.MemoEdit
+    Friend WithEvents ColonnaStampa As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents Quadratura As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents TipoConto As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents SottoConto As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents Conto As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents SDecimaliSD As DorleMex.XtraEditors.SpinEdit
     Friend WithEvents Label11 As System.Windows.Forms.Label
-    Friend WithEvents DecimaliSD As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents DecimaliSD As DorleMex.XtraEditors.SpinEdit
     Friend WithEvents LEscludi As System.Windows.Forms.Label
     Friend WithEvents LNaturaConto As System.Windows.Forms.Label
-    Friend WithEvents NaturaConto As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents NaturaConto As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
     Friend WithEvents AttivaFiltroRighe As System.Windows.Forms.MenuItem
     Friend WithEvents AnnullaFiltroColona As System.Windows.Forms.MenuItem
     Friend WithEvents AnnullaTuttiIFiltri As System.Windows.Forms.MenuItem
-    Friend WithEvents Decimali As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents Decimali As DorleMex.XtraEditors.SpinEdit
     Friend WithEvents Attivo As System.Windows.Forms.MenuItem
     Friend WithEvents Passivo As System.Windows.Forms.MenuItem
     Friend WithEvents Costo As System.Windows.Forms.MenuItem
@@ -56,9 +56,9 @@ Partial Class StruttureRighe
     Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
     Friend WithEvents ContoEconomico As System.Windows.Forms.MenuItem
     Public WithEvents Label5 As System.Windows.Forms.Label
-    Public WithEvents SVediInConsolid As DevExpress.XtraEditors.CheckEdit
+    Public WithEvents SVediInConsolid As DorleMex.XtraEditors.CheckEdit
     Public WithEvents Label4 As System.Windows.Forms.Label
-    Public WithEvents VediInConsolid As DevExpress.XtraEditors.CheckEdit
+    Public WithEvents VediInConsolid As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
     Friend WithEvents SelezionaTipoConto As System.Windows.Forms.MenuItem
     Public WithEvents CapitaleNetto As System.Windows.Forms.MenuItem

@@ -1,11 +1,11 @@
 Imports AppDBBaseClass
 Imports System.ComponentModel
-Imports DevExpress.XtraBars
-Imports DevExpress.XtraEditors
-Imports DevExpress.XtraEditors.Repository
+Imports DorleMex.XtraBars
+Imports DorleMex.XtraEditors
+Imports DorleMex.XtraEditors.Repository
 Imports AppWindows
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 
 Namespace AppBase
 Partial Public Class StruttureRighe

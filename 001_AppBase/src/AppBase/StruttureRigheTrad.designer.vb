@@ -16,9 +16,9 @@ Partial Class StruttureRigheTrad
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Intestazione As System.Windows.Forms.Label
     Friend WithEvents LDescrizione As System.Windows.Forms.Label
-    Friend WithEvents Descrizione As DevExpress.XtraEditors.MemoEdit
+    Friend WithEvents Descrizione As DorleMex.XtraEditors.MemoEdit
     Friend WithEvents LCodTradDef As System.Windows.Forms.Label
-    Friend WithEvents CodTraduzione As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents CodTraduzione As DorleMex.XtraEditors.LookUpEdit
 
     'Richiesto da Progettazione Windows Form
     Private components As System.ComponentModel.IContainer
@@ -31,9 +31,9 @@ Partial Class StruttureRigheTrad
         Me.Label7 = New System.Windows.Forms.Label
         Me.Intestazione = New System.Windows.Forms.Label
         Me.LDescrizione = New System.Windows.Forms.Label
-        Me.Descrizione = New DevExpress.XtraEditors.MemoEdit
+        Me.Descrizione = New DorleMex.XtraEditors.MemoEdit
         Me.LCodTradDef = New System.Windows.Forms.Label
-        Me.CodTraduzione = New DevExpress.XtraEditors.LookUpEdit
+        Me.CodTraduzione = New DorleMex.XtraEditors.LookUpEdit
         Me.DataEntryPanel.SuspendLayout()
         Me.Panel1.SuspendLayout()
         CType(Me.Descrizione, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -134,9 +134,9 @@ Partial Class StruttureRigheTrad
         '
         Me.CodTraduzione.Location = New System.Drawing.Point(112, 56)
         Me.CodTraduzione.Name = "CodTraduzione"
-        Me.CodTraduzione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.CodTraduzione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.CodTraduzione.Properties.PopupWidth = 360
-        Me.CodTraduzione.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.CodTraduzione.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.CodTraduzione.Size = New System.Drawing.Size(360, 21)
         Me.CodTraduzione.TabIndex = 0
         '

@@ -7,20 +7,20 @@ Partial Public Class TabelleCelle
     ''' Private, unlike most fields here, so a form derived from this class cannot attach Handles
     ''' clauses to this control's events.
     ''' </summary>
-    Private WithEvents TipoContenuto As DevExpress.XtraEditors.LookUpEdit
-    Private WithEvents Contenuto As DevExpress.XtraEditors.ButtonEdit
-    Private WithEvents Stile As DevExpress.XtraEditors.LookUpEdit
-    Private WithEvents Allineamento As DevExpress.XtraEditors.LookUpEdit
-    Private WithEvents NumeroDecimali As DevExpress.XtraEditors.SpinEdit
+    Private WithEvents TipoContenuto As DorleMex.XtraEditors.LookUpEdit
+    Private WithEvents Contenuto As DorleMex.XtraEditors.ButtonEdit
+    Private WithEvents Stile As DorleMex.XtraEditors.LookUpEdit
+    Private WithEvents Allineamento As DorleMex.XtraEditors.LookUpEdit
+    Private WithEvents NumeroDecimali As DorleMex.XtraEditors.SpinEdit
 
 #End Region
     ''' <summary>
     ''' Protected so that forms deriving from this class can read these editors and handle their
     ''' events. Narrowing the access removes them from those forms.
     ''' </summary>
-    Protected WithEvents Formula As DevExpress.XtraEditors.MemoEdit
-    Protected WithEvents FormulaControllo As DevExpress.XtraEditors.MemoEdit
-    Protected WithEvents FormulaCambio As DevExpress.XtraEditors.MemoEdit
+    Protected WithEvents Formula As DorleMex.XtraEditors.MemoEdit
+    Protected WithEvents FormulaControllo As DorleMex.XtraEditors.MemoEdit
+    Protected WithEvents FormulaCambio As DorleMex.XtraEditors.MemoEdit
     Protected WithEvents LocCmdToolBar As System.Windows.Forms.ToolBar
     Protected WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
     Protected WithEvents ImageList2 As System.Windows.Forms.ImageList

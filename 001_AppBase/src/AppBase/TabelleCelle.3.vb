@@ -182,9 +182,9 @@ Namespace AppBase
             VistaTabGrid.GridView2.FocusRectStyle = DevExpress.XtraGrid.Views.Grid.DrawFocusRectStyle.None
             VistaTabGrid.GridView2.HorzScrollVisibility = 1
 
-            Dim pm As New DevExpress.XtraEditors.Persistent.PersistentMemoEdit
+            Dim pm As New DorleMex.XtraEditors.Persistent.PersistentMemoEdit
 
-            pm.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+            pm.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
             pm.WordWrap = True
             pm.Style.WordWrap = True
 

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.ComponentModel
 Imports System.Collections.Generic
 Imports System.Drawing.Drawing2D
-Imports DevExpress.XtraEditors.Repository
+Imports DorleMex.XtraEditors.Repository
 
 Namespace AppBase
 Partial Public Class TabelleCelle
@@ -132,13 +132,13 @@ Partial Public Class TabelleCelle
     End Sub
 
     Private Sub prvVistaTabView_ShownEditor(ByVal sender As Object, ByVal e As System.EventArgs) Handles prvVistaTabView.ShownEditor
-        prvCurrEditor = CType(prvVistaTabView.ActiveEditor, DevExpress.XtraEditors.MemoEdit)
+        prvCurrEditor = CType(prvVistaTabView.ActiveEditor, DorleMex.XtraEditors.MemoEdit)
         ' With AcceptsReturn off, Enter does not add a new line in the memo.
-        CType(prvVistaTabView.ActiveEditor, DevExpress.XtraEditors.MemoEdit).Properties.AcceptsReturn = False
+        CType(prvVistaTabView.ActiveEditor, DorleMex.XtraEditors.MemoEdit).Properties.AcceptsReturn = False
         prvCurrEditor.Width = 200
         prvCurrEditor.Height = 50
         prvCurrEditor.SelectionLength = 0
-        prvCurrEditor.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.Simple
+        prvCurrEditor.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.Simple
         prvCurrEditor.Properties.Style.BackColor = Color.White
         prvCurrEditor.Properties.Style.ForeColor = Color.Black
     End Sub
@@ -175,9 +175,9 @@ Partial Public Class TabelleCelle
             ' Runs after ShowEditor so the active editor exists. Insert starts empty and change
             ' loads the current content.
             If OperationSelected = Operation.insert Then
-                CType(prvVistaTabView.ActiveEditor, DevExpress.XtraEditors.MemoEdit).EditValue = ""
+                CType(prvVistaTabView.ActiveEditor, DorleMex.XtraEditors.MemoEdit).EditValue = ""
             ElseIf OperationSelected = Operation.change Then
-                CType(prvVistaTabView.ActiveEditor, DevExpress.XtraEditors.MemoEdit).EditValue = ReadCellContent()
+                CType(prvVistaTabView.ActiveEditor, DorleMex.XtraEditors.MemoEdit).EditValue = ReadCellContent()
             End If
         End If
         If e.KeyCode = Keys.Escape Then

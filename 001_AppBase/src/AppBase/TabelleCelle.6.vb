@@ -5,7 +5,7 @@ Imports AppDb
 Imports System.Math
 Imports System.ComponentModel
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraEditors
+Imports DorleMex.XtraEditors
 Imports System.Data.SqlClient
 Imports DevExpress.XtraGrid.Views.Base
 
@@ -246,7 +246,7 @@ End_Label:
 
     End Sub
 
-    Private Sub Contenuto_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonClickEventArgs) Handles Contenuto.ButtonClick
+    Private Sub Contenuto_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles Contenuto.ButtonClick
 
         If e.Button.Index = 0 Then
             'Apertura di una nuova videata per la formattazione del tipo di contenuto delle celle

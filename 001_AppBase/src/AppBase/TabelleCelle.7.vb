@@ -6,7 +6,7 @@ Imports AppComponents
 Imports AppWindows
 Imports DevExpress.XtraGrid
 Imports AppObject
-Imports DevExpress.XtraEditors
+Imports DorleMex.XtraEditors
 Imports DevExpress.XtraGrid.Views.Grid
 Imports AppBase.Base.Costanti
 
@@ -365,8 +365,8 @@ Partial Public Class TabelleCelle
         VistaCellInfo = prvVistaTab.LeggiInfoCella()
         ' Rebinding the DataSource drops the column editors, so each visible column gets a
         ' word-wrapping memo editor again.
-        Dim MypersistentMemoEdit As New DevExpress.XtraEditors.Persistent.PersistentMemoEdit()
-        MypersistentMemoEdit.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Dim MypersistentMemoEdit As New DorleMex.XtraEditors.Persistent.PersistentMemoEdit()
+        MypersistentMemoEdit.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         MypersistentMemoEdit.WordWrap = True
         MypersistentMemoEdit.Style.WordWrap = True
 

@@ -2,17 +2,17 @@ Imports System.Data.OleDb
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Grid
 Imports System.ComponentModel
-Imports DevExpress.XtraEditors.Repository
+Imports DorleMex.XtraEditors.Repository
 Imports DevExpress.XtraGrid.Views.Base
 Imports AppDbLocal
 Imports AppObject
 Imports AppDb
 Imports AppDBBaseClass
 Imports AppWindows
-Imports DevExpress.XtraEditors
-Imports DevExpress.XtraEditors.Persistent
+Imports DorleMex.XtraEditors
+Imports DorleMex.XtraEditors.Persistent
 
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 Imports AppComponents
 Imports DocumentManager
 Imports System.Drawing.Text
@@ -109,7 +109,7 @@ Partial Public Class TabelleCelle
         ' columns have moved.
         VistaCellInfo = prvVistaTab.LeggiInfoCella()
 
-        Dim ProgRepControl As New DevExpress.XtraEditors.Persistent.PersistentMemoEdit
+        Dim ProgRepControl As New DorleMex.XtraEditors.Persistent.PersistentMemoEdit
         ProgRepControl.BorderStyle = BorderStyles.NoBorder
         ProgRepControl.WordWrap = True
         ProgRepControl.Style.WordWrap = True

@@ -7,48 +7,48 @@ Partial Class TabelleCelle
         Me.components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(TabelleCelle))
         Me.VistaTabella = New AppComponents.EnhPanel
-        Me.lueEvidenziaCelle = New DevExpress.XtraEditors.LookUpEdit
+        Me.lueEvidenziaCelle = New DorleMex.XtraEditors.LookUpEdit
         Me.lEvidenziaCelle = New System.Windows.Forms.Label
-        Me.chkEvidenziaFormule = New DevExpress.XtraEditors.CheckEdit
-        Me.CalcoloAutomatico = New DevExpress.XtraEditors.CheckEdit
-        Me.SecondaDivisa = New DevExpress.XtraEditors.CheckEdit
-        Me.PrimaDivisa = New DevExpress.XtraEditors.CheckEdit
-        Me.MemoEdit1 = New DevExpress.XtraEditors.MemoEdit
+        Me.chkEvidenziaFormule = New DorleMex.XtraEditors.CheckEdit
+        Me.CalcoloAutomatico = New DorleMex.XtraEditors.CheckEdit
+        Me.SecondaDivisa = New DorleMex.XtraEditors.CheckEdit
+        Me.PrimaDivisa = New DorleMex.XtraEditors.CheckEdit
+        Me.MemoEdit1 = New DorleMex.XtraEditors.MemoEdit
         Me.VistaTabGrid = New AppComponents.AppGrid
         Me.TabellaCelle = New AppComponents.EnhPanel
-        Me.Allineamento = New DevExpress.XtraEditors.LookUpEdit
+        Me.Allineamento = New DorleMex.XtraEditors.LookUpEdit
         Me.LAllineamento = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
-        Me.BordoLatoUp = New DevExpress.XtraEditors.CheckEdit
-        Me.BordoLatoDx = New DevExpress.XtraEditors.CheckEdit
-        Me.BordoLatoDw = New DevExpress.XtraEditors.CheckEdit
-        Me.BordoLatoSx = New DevExpress.XtraEditors.CheckEdit
+        Me.BordoLatoUp = New DorleMex.XtraEditors.CheckEdit
+        Me.BordoLatoDx = New DorleMex.XtraEditors.CheckEdit
+        Me.BordoLatoDw = New DorleMex.XtraEditors.CheckEdit
+        Me.BordoLatoSx = New DorleMex.XtraEditors.CheckEdit
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
-        Me.Stile = New DevExpress.XtraEditors.LookUpEdit
+        Me.Stile = New DorleMex.XtraEditors.LookUpEdit
         Me.LStile = New System.Windows.Forms.Label
-        Me.AppCambioRidDec = New DevExpress.XtraEditors.CheckEdit
-        Me.DescCol = New DevExpress.XtraEditors.TextEdit
+        Me.AppCambioRidDec = New DorleMex.XtraEditors.CheckEdit
+        Me.DescCol = New DorleMex.XtraEditors.TextEdit
         Me.Label1 = New System.Windows.Forms.Label
-        Me.NumeroDecimali = New DevExpress.XtraEditors.SpinEdit
+        Me.NumeroDecimali = New DorleMex.XtraEditors.SpinEdit
         Me.LAppCambioRidDec = New System.Windows.Forms.Label
-        Me.FormulaCambio = New DevExpress.XtraEditors.MemoEdit
+        Me.FormulaCambio = New DorleMex.XtraEditors.MemoEdit
         Me.LFormulaCambio = New System.Windows.Forms.Label
-        Me.FormulaControllo = New DevExpress.XtraEditors.MemoEdit
+        Me.FormulaControllo = New DorleMex.XtraEditors.MemoEdit
         Me.LFormulaControllo = New System.Windows.Forms.Label
-        Me.Formula = New DevExpress.XtraEditors.MemoEdit
+        Me.Formula = New DorleMex.XtraEditors.MemoEdit
         Me.LFormula = New System.Windows.Forms.Label
-        Me.Valore2 = New DevExpress.XtraEditors.TextEdit
-        Me.Valore1 = New DevExpress.XtraEditors.TextEdit
-        Me.Contenuto = New DevExpress.XtraEditors.ButtonEdit
+        Me.Valore2 = New DorleMex.XtraEditors.TextEdit
+        Me.Valore1 = New DorleMex.XtraEditors.TextEdit
+        Me.Contenuto = New DorleMex.XtraEditors.ButtonEdit
         Me.LContenuto = New System.Windows.Forms.Label
-        Me.TipoContenuto = New DevExpress.XtraEditors.LookUpEdit
+        Me.TipoContenuto = New DorleMex.XtraEditors.LookUpEdit
         Me.LTipoContenuto = New System.Windows.Forms.Label
-        Me.PosCol = New DevExpress.XtraEditors.TextEdit
-        Me.PosRiga = New DevExpress.XtraEditors.TextEdit
+        Me.PosCol = New DorleMex.XtraEditors.TextEdit
+        Me.PosRiga = New DorleMex.XtraEditors.TextEdit
         Me.LRigaCol = New System.Windows.Forms.Label
         Me.Intestazione = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
-        Me.Bordo = New DevExpress.XtraEditors.TextEdit
+        Me.Bordo = New DorleMex.XtraEditors.TextEdit
         Me.LocCmdToolBar = New System.Windows.Forms.ToolBar
         Me.ToolBarButton2 = New System.Windows.Forms.ToolBarButton
         Me.PropRighe = New System.Windows.Forms.ToolBarButton
@@ -166,9 +166,9 @@ Partial Class TabelleCelle
         '
         resources.ApplyResources(Me.lueEvidenziaCelle, "lueEvidenziaCelle")
         Me.lueEvidenziaCelle.Name = "lueEvidenziaCelle"
-        Me.lueEvidenziaCelle.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.lueEvidenziaCelle.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.lueEvidenziaCelle.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
-        Me.lueEvidenziaCelle.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.lueEvidenziaCelle.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'lEvidenziaCelle
         '
@@ -181,45 +181,45 @@ Partial Class TabelleCelle
         '
         resources.ApplyResources(Me.chkEvidenziaFormule, "chkEvidenziaFormule")
         Me.chkEvidenziaFormule.Name = "chkEvidenziaFormule"
-        Me.chkEvidenziaFormule.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
+        Me.chkEvidenziaFormule.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
         Me.chkEvidenziaFormule.Properties.Caption = "Evidenzia Formule"
-        Me.chkEvidenziaFormule.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.chkEvidenziaFormule.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.chkEvidenziaFormule.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.chkEvidenziaFormule.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         '
         'CalcoloAutomatico
         '
         resources.ApplyResources(Me.CalcoloAutomatico, "CalcoloAutomatico")
         Me.CalcoloAutomatico.Name = "CalcoloAutomatico"
-        Me.CalcoloAutomatico.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
+        Me.CalcoloAutomatico.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
         Me.CalcoloAutomatico.Properties.Caption = "Ricalcolo automatico"
-        Me.CalcoloAutomatico.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.CalcoloAutomatico.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CalcoloAutomatico.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.CalcoloAutomatico.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         '
         'SecondaDivisa
         '
         resources.ApplyResources(Me.SecondaDivisa, "SecondaDivisa")
         Me.SecondaDivisa.Name = "SecondaDivisa"
-        Me.SecondaDivisa.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DevExpress.XtraEditors.Controls.BorderSide)
+        Me.SecondaDivisa.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DorleMex.XtraEditors.Controls.BorderSide)
         Me.SecondaDivisa.Properties.Caption = "Second currency"
-        Me.SecondaDivisa.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.SecondaDivisa.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.SecondaDivisa.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex"), Integer)
-        Me.SecondaDivisa.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.SecondaDivisa.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         '
         'PrimaDivisa
         '
         resources.ApplyResources(Me.PrimaDivisa, "PrimaDivisa")
         Me.PrimaDivisa.Name = "PrimaDivisa"
-        Me.PrimaDivisa.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DevExpress.XtraEditors.Controls.BorderSide)
+        Me.PrimaDivisa.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DorleMex.XtraEditors.Controls.BorderSide)
         Me.PrimaDivisa.Properties.Caption = "First currency"
-        Me.PrimaDivisa.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.PrimaDivisa.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.PrimaDivisa.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex1"), Integer)
-        Me.PrimaDivisa.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.PrimaDivisa.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         '
         'MemoEdit1
         '
         resources.ApplyResources(Me.MemoEdit1, "MemoEdit1")
         Me.MemoEdit1.Name = "MemoEdit1"
-        Me.MemoEdit1.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.MemoEdit1.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.MemoEdit1.Properties.ScrollBars = CType(resources.GetObject("resource.ScrollBars"), System.Windows.Forms.ScrollBars)
         '
         'VistaTabGrid
@@ -282,9 +282,9 @@ Partial Class TabelleCelle
         '
         resources.ApplyResources(Me.Allineamento, "Allineamento")
         Me.Allineamento.Name = "Allineamento"
-        Me.Allineamento.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Allineamento.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.Allineamento.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth1"), Integer)
-        Me.Allineamento.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.Allineamento.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'LAllineamento
         '
@@ -307,12 +307,12 @@ Partial Class TabelleCelle
         resources.ApplyResources(Me.BordoLatoUp, "BordoLatoUp")
         Me.BordoLatoUp.Name = "BordoLatoUp"
         Me.BordoLatoUp.Properties.AllowGrayed = True
-        Me.BordoLatoUp.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides4"), DevExpress.XtraEditors.Controls.BorderSide)
+        Me.BordoLatoUp.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides4"), DorleMex.XtraEditors.Controls.BorderSide)
         Me.BordoLatoUp.Properties.Caption = "Top"
-        Me.BordoLatoUp.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle4"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.BordoLatoUp.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.BordoLatoUp.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle4"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.BordoLatoUp.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.BordoLatoUp.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly"), Boolean)
-        Me.BordoLatoUp.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.BordoLatoUp.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.BordoLatoUp.Properties.ValueChecked = resources.GetString("resource.ValueChecked")
         Me.BordoLatoUp.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked")
         '
@@ -321,12 +321,12 @@ Partial Class TabelleCelle
         resources.ApplyResources(Me.BordoLatoDx, "BordoLatoDx")
         Me.BordoLatoDx.Name = "BordoLatoDx"
         Me.BordoLatoDx.Properties.AllowGrayed = True
-        Me.BordoLatoDx.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides5"), DevExpress.XtraEditors.Controls.BorderSide)
+        Me.BordoLatoDx.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides5"), DorleMex.XtraEditors.Controls.BorderSide)
         Me.BordoLatoDx.Properties.Caption = "Right"
-        Me.BordoLatoDx.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle5"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.BordoLatoDx.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle1"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.BordoLatoDx.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle5"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.BordoLatoDx.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle1"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.BordoLatoDx.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly1"), Boolean)
-        Me.BordoLatoDx.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.BordoLatoDx.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.BordoLatoDx.Properties.ValueChecked = resources.GetString("resource.ValueChecked1")
         Me.BordoLatoDx.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked1")
         '
@@ -335,12 +335,12 @@ Partial Class TabelleCelle
         resources.ApplyResources(Me.BordoLatoDw, "BordoLatoDw")
         Me.BordoLatoDw.Name = "BordoLatoDw"
         Me.BordoLatoDw.Properties.AllowGrayed = True
-        Me.BordoLatoDw.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides6"), DevExpress.XtraEditors.Controls.BorderSide)
+        Me.BordoLatoDw.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides6"), DorleMex.XtraEditors.Controls.BorderSide)
         Me.BordoLatoDw.Properties.Caption = "Bottom"
-        Me.BordoLatoDw.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle6"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.BordoLatoDw.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle2"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.BordoLatoDw.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle6"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.BordoLatoDw.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle2"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.BordoLatoDw.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly2"), Boolean)
-        Me.BordoLatoDw.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.BordoLatoDw.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.BordoLatoDw.Properties.ValueChecked = resources.GetString("resource.ValueChecked2")
         Me.BordoLatoDw.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked2")
         '
@@ -349,12 +349,12 @@ Partial Class TabelleCelle
         resources.ApplyResources(Me.BordoLatoSx, "BordoLatoSx")
         Me.BordoLatoSx.Name = "BordoLatoSx"
         Me.BordoLatoSx.Properties.AllowGrayed = True
-        Me.BordoLatoSx.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides7"), DevExpress.XtraEditors.Controls.BorderSide)
+        Me.BordoLatoSx.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides7"), DorleMex.XtraEditors.Controls.BorderSide)
         Me.BordoLatoSx.Properties.Caption = "Left"
-        Me.BordoLatoSx.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle7"), DevExpress.XtraEditors.Controls.CheckStyles)
-        Me.BordoLatoSx.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle3"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.BordoLatoSx.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle7"), DorleMex.XtraEditors.Controls.CheckStyles)
+        Me.BordoLatoSx.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle3"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.BordoLatoSx.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly3"), Boolean)
-        Me.BordoLatoSx.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.BordoLatoSx.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.BordoLatoSx.Properties.ValueChecked = resources.GetString("resource.ValueChecked3")
         Me.BordoLatoSx.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked3")
         '
@@ -368,9 +368,9 @@ Partial Class TabelleCelle
         '
         resources.ApplyResources(Me.Stile, "Stile")
         Me.Stile.Name = "Stile"
-        Me.Stile.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Stile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.Stile.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth2"), Integer)
-        Me.Stile.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.Stile.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'LStile
         '
@@ -384,11 +384,11 @@ Partial Class TabelleCelle
         '
         resources.ApplyResources(Me.AppCambioRidDec, "AppCambioRidDec")
         Me.AppCambioRidDec.Name = "AppCambioRidDec"
-        Me.AppCambioRidDec.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides8"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.AppCambioRidDec.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle8"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.AppCambioRidDec.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides8"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.AppCambioRidDec.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle8"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.AppCambioRidDec.Properties.DisabledBackColor = System.Drawing.Color.WhiteSmoke
         Me.AppCambioRidDec.Properties.LayerColor = System.Drawing.Color.WhiteSmoke
-        Me.AppCambioRidDec.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.AppCambioRidDec.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.AppCambioRidDec.Properties.ValueChecked = resources.GetString("resource.ValueChecked4")
         Me.AppCambioRidDec.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked4")
         '
@@ -409,7 +409,7 @@ Partial Class TabelleCelle
         '
         resources.ApplyResources(Me.NumeroDecimali, "NumeroDecimali")
         Me.NumeroDecimali.Name = "NumeroDecimali"
-        Me.NumeroDecimali.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.NumeroDecimali.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         Me.NumeroDecimali.Properties.MaxValue = New Decimal(New Integer() {5, 0, 0, 0})
         Me.NumeroDecimali.Properties.MinValue = New Decimal(New Integer() {1, 0, 0, -2147483648})
         '
@@ -474,7 +474,7 @@ Partial Class TabelleCelle
         '
         resources.ApplyResources(Me.Contenuto, "Contenuto")
         Me.Contenuto.Name = "Contenuto"
-        Me.Contenuto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+        Me.Contenuto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
         '
         'LContenuto
         '
@@ -488,9 +488,9 @@ Partial Class TabelleCelle
         '
         resources.ApplyResources(Me.TipoContenuto, "TipoContenuto")
         Me.TipoContenuto.Name = "TipoContenuto"
-        Me.TipoContenuto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.TipoContenuto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.TipoContenuto.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth3"), Integer)
-        Me.TipoContenuto.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown3"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.TipoContenuto.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown3"), DorleMex.XtraEditors.Controls.ShowDropDown)
         '
         'LTipoContenuto
         '

@@ -45,7 +45,7 @@ Partial Public Class TabelleCelle
     ''' Because this is WithEvents, assigning a different MemoEdit moves the Handles subscriptions
     ''' to the new editor and drops them from the old one. Setting it to Nothing detaches them.
     ''' </summary>
-    Private WithEvents prvCurrEditor As DevExpress.XtraEditors.MemoEdit
+    Private WithEvents prvCurrEditor As DorleMex.XtraEditors.MemoEdit
     Private IsValidating As Boolean
     Private CelleTrad As TabelleCelleTestoTrad
 
@@ -159,13 +159,13 @@ Partial Public Class TabelleCelle
 
 #Region " Costruttore generato da Windows Form Designer "
 
-    Friend WithEvents chkEvidenziaFormule As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents chkEvidenziaFormule As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
-    Private WithEvents lueEvidenziaCelle As DevExpress.XtraEditors.LookUpEdit
+    Private WithEvents lueEvidenziaCelle As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents lEvidenziaCelle As System.Windows.Forms.Label
 
     ''' <summary>
@@ -191,12 +191,12 @@ Partial Public Class TabelleCelle
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Intestazione As System.Windows.Forms.Label
     Friend WithEvents LRigaCol As System.Windows.Forms.Label
-    Friend WithEvents PosRiga As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents PosCol As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents PosRiga As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents PosCol As DorleMex.XtraEditors.TextEdit
     Friend WithEvents LTipoContenuto As System.Windows.Forms.Label
     Friend WithEvents LContenuto As System.Windows.Forms.Label
-    Friend WithEvents Valore1 As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Valore2 As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents Valore1 As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents Valore2 As DorleMex.XtraEditors.TextEdit
     Friend WithEvents LFormula As System.Windows.Forms.Label
     Friend WithEvents LFormulaControllo As System.Windows.Forms.Label
     Friend WithEvents LFormulaCambio As System.Windows.Forms.Label
@@ -205,25 +205,25 @@ Partial Public Class TabelleCelle
     Friend WithEvents PropRighe As System.Windows.Forms.ToolBarButton
     Friend WithEvents PropColonne As System.Windows.Forms.ToolBarButton
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents MemoEdit1 As DevExpress.XtraEditors.MemoEdit
-    Friend WithEvents PrimaDivisa As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents SecondaDivisa As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents MemoEdit1 As DorleMex.XtraEditors.MemoEdit
+    Friend WithEvents PrimaDivisa As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents SecondaDivisa As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents ToolBarButton3 As System.Windows.Forms.ToolBarButton
     Friend WithEvents ValorizzaTabelle As System.Windows.Forms.ToolBarButton
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
-    Friend WithEvents DescCol As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents AppCambioRidDec As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents DescCol As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents AppCambioRidDec As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents LStile As System.Windows.Forms.Label
     Friend WithEvents LAllineamento As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents BordoLatoUp As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents BordoLatoDx As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents BordoLatoDw As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents BordoLatoSx As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents BordoLatoUp As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents BordoLatoDx As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents BordoLatoDw As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents BordoLatoSx As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents ToolBarButton4 As System.Windows.Forms.ToolBarButton
     Friend WithEvents CelleUnione As System.Windows.Forms.ToolBarButton
-    Friend WithEvents Bordo As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents Bordo As DorleMex.XtraEditors.TextEdit
     Friend WithEvents MIInsertRowBelow As System.Windows.Forms.MenuItem
     Friend WithEvents MIInsertRowAbove As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
@@ -232,7 +232,7 @@ Partial Public Class TabelleCelle
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
     Friend WithEvents MIDeleteRow As System.Windows.Forms.MenuItem
     Friend WithEvents MIDeleteColumn As System.Windows.Forms.MenuItem
-    Friend WithEvents CalcoloAutomatico As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents CalcoloAutomatico As DorleMex.XtraEditors.CheckEdit
 #End Region
 End Class
 End Namespace

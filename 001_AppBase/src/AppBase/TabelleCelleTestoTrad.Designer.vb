@@ -1,4 +1,4 @@
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 Namespace AppBase
 Partial Class TabelleCelleTestoTrad
 
@@ -14,9 +14,9 @@ Partial Class TabelleCelleTestoTrad
 
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents CodTraduzione As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents CodTraduzione As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents LCodTradDef As System.Windows.Forms.Label
-    Friend WithEvents Descrizione As DevExpress.XtraEditors.MemoEdit
+    Friend WithEvents Descrizione As DorleMex.XtraEditors.MemoEdit
     Friend WithEvents LDescrizione As System.Windows.Forms.Label
     Friend WithEvents Intestazione As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
@@ -24,9 +24,9 @@ Partial Class TabelleCelleTestoTrad
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(TabelleCelleTestoTrad))
-        Me.CodTraduzione = New DevExpress.XtraEditors.LookUpEdit
+        Me.CodTraduzione = New DorleMex.XtraEditors.LookUpEdit
         Me.LCodTradDef = New System.Windows.Forms.Label
-        Me.Descrizione = New DevExpress.XtraEditors.MemoEdit
+        Me.Descrizione = New DorleMex.XtraEditors.MemoEdit
         Me.LDescrizione = New System.Windows.Forms.Label
         Me.Intestazione = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
@@ -85,10 +85,10 @@ Partial Class TabelleCelleTestoTrad
         Me.CodTraduzione.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete"), Boolean)
         Me.CodTraduzione.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight"), Boolean)
         Me.CodTraduzione.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex"), Integer)
-        Me.CodTraduzione.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.CodTraduzione.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.CodTraduzione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.CodTraduzione.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CodTraduzione.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.CodTraduzione.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.CodTraduzione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.CodTraduzione.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CodTraduzione.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch"), Boolean)
         Me.CodTraduzione.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing"), System.Windows.Forms.CharacterCasing)
         Me.CodTraduzione.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey"), System.Windows.Forms.Keys)
@@ -102,24 +102,24 @@ Partial Class TabelleCelleTestoTrad
         Me.CodTraduzione.Properties.MaskData.Blank = resources.GetString("resource.Blank")
         Me.CodTraduzione.Properties.MaskData.EditMask = resources.GetString("resource.EditMask")
         Me.CodTraduzione.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank"), Boolean)
-        Me.CodTraduzione.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.CodTraduzione.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DorleMex.XtraEditors.Controls.MaskType)
         Me.CodTraduzione.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral"), Boolean)
         Me.CodTraduzione.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength"), Integer)
         Me.CodTraduzione.Properties.NullString = resources.GetString("resource.NullString")
-        Me.CodTraduzione.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.CodTraduzione.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CodTraduzione.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.CodTraduzione.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CodTraduzione.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
         Me.CodTraduzione.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly"), Boolean)
-        Me.CodTraduzione.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.CodTraduzione.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.CodTraduzione.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter"), Boolean)
         Me.CodTraduzione.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader"), Boolean)
         Me.CodTraduzione.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines"), Boolean)
         Me.CodTraduzione.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow"), Boolean)
         Me.CodTraduzione.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable"), Boolean)
         Me.CodTraduzione.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls"), Boolean)
-        Me.CodTraduzione.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.CodTraduzione.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.CodTraduzione.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType"), Boolean)
-        Me.CodTraduzione.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DevExpress.Utils.XPThemeSupport)
+        Me.CodTraduzione.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DorleMex.Utils.XPThemeSupport)
         Me.CodTraduzione.RightToLeft = CType(resources.GetObject("CodTraduzione.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.CodTraduzione.Size = CType(resources.GetObject("CodTraduzione.Size"), System.Drawing.Size)
         Me.CodTraduzione.TabIndex = CType(resources.GetObject("CodTraduzione.TabIndex"), Integer)
@@ -164,8 +164,8 @@ Partial Class TabelleCelleTestoTrad
         Me.Descrizione.Properties.AcceptsReturn = CType(resources.GetObject("resource.AcceptsReturn"), Boolean)
         Me.Descrizione.Properties.AcceptsTab = CType(resources.GetObject("resource.AcceptsTab"), Boolean)
         Me.Descrizione.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused1"), Boolean)
-        Me.Descrizione.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Descrizione.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Descrizione.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Descrizione.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Descrizione.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing1"), System.Windows.Forms.CharacterCasing)
         Me.Descrizione.Properties.Enabled = CType(resources.GetObject("resource.Enabled1"), Boolean)
         Me.Descrizione.Properties.FormatString = CType(resources.GetObject("resource.FormatString1"), String)
@@ -174,9 +174,9 @@ Partial Class TabelleCelleTestoTrad
         Me.Descrizione.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength1"), Integer)
         Me.Descrizione.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly1"), Boolean)
         Me.Descrizione.Properties.ScrollBars = CType(resources.GetObject("resource.ScrollBars"), System.Windows.Forms.ScrollBars)
-        Me.Descrizione.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.Descrizione.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.Descrizione.Properties.WordWrap = CType(resources.GetObject("resource.WordWrap"), Boolean)
-        Me.Descrizione.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DevExpress.Utils.XPThemeSupport)
+        Me.Descrizione.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DorleMex.Utils.XPThemeSupport)
         Me.Descrizione.RightToLeft = CType(resources.GetObject("Descrizione.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Descrizione.Size = CType(resources.GetObject("Descrizione.Size"), System.Drawing.Size)
         Me.Descrizione.TabIndex = CType(resources.GetObject("Descrizione.TabIndex"), Integer)

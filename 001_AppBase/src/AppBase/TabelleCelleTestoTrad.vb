@@ -6,7 +6,7 @@ Imports System.Resources
 Imports System.Globalization
 Imports System.Threading
 Imports System.Data.SqlClient
-Imports DevExpress.XtraEditors.Controls
+Imports DorleMex.XtraEditors.Controls
 Namespace AppBase
 Partial Public Class TabelleCelleTestoTrad
     Inherits AppWindows.SinglePageForm

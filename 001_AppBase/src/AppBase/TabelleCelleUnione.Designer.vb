@@ -21,19 +21,19 @@ Partial Public Class TabelleCelleUnione
     Friend WithEvents LDescrizione As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents PosRiga As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents DescPosCol As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Lunghezza As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Larghezza As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents PosRiga As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents DescPosCol As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents Lunghezza As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents Larghezza As DorleMex.XtraEditors.TextEdit
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(TabelleCelleUnione))
         Me.Intestazione = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
-        Me.PosRiga = New DevExpress.XtraEditors.TextEdit
-        Me.DescPosCol = New DevExpress.XtraEditors.TextEdit
-        Me.Lunghezza = New DevExpress.XtraEditors.TextEdit
-        Me.Larghezza = New DevExpress.XtraEditors.TextEdit
+        Me.PosRiga = New DorleMex.XtraEditors.TextEdit
+        Me.DescPosCol = New DorleMex.XtraEditors.TextEdit
+        Me.Lunghezza = New DorleMex.XtraEditors.TextEdit
+        Me.Larghezza = New DorleMex.XtraEditors.TextEdit
         Me.LDescrizione = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
@@ -140,8 +140,8 @@ Partial Public Class TabelleCelleUnione
         Me.PosRiga.Name = "PosRiga"
         Me.PosRiga.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused"), Boolean)
         Me.PosRiga.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight"), Boolean)
-        Me.PosRiga.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.PosRiga.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.PosRiga.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.PosRiga.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.PosRiga.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing"), System.Windows.Forms.CharacterCasing)
         Me.PosRiga.Properties.Enabled = CType(resources.GetObject("resource.Enabled"), Boolean)
         Me.PosRiga.Properties.FormatString = CType(resources.GetObject("resource.FormatString"), String)
@@ -150,12 +150,12 @@ Partial Public Class TabelleCelleUnione
         Me.PosRiga.Properties.MaskData.Blank = resources.GetString("resource.Blank")
         Me.PosRiga.Properties.MaskData.EditMask = resources.GetString("resource.EditMask")
         Me.PosRiga.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank"), Boolean)
-        Me.PosRiga.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.PosRiga.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DorleMex.XtraEditors.Controls.MaskType)
         Me.PosRiga.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral"), Boolean)
         Me.PosRiga.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength"), Integer)
         Me.PosRiga.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly"), Boolean)
-        Me.PosRiga.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DevExpress.XtraEditors.Controls.TextEditStyles)
-        Me.PosRiga.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DevExpress.Utils.XPThemeSupport)
+        Me.PosRiga.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DorleMex.XtraEditors.Controls.TextEditStyles)
+        Me.PosRiga.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DorleMex.Utils.XPThemeSupport)
         Me.PosRiga.RightToLeft = CType(resources.GetObject("PosRiga.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.PosRiga.Size = CType(resources.GetObject("PosRiga.Size"), System.Drawing.Size)
         Me.PosRiga.TabIndex = CType(resources.GetObject("PosRiga.TabIndex"), Integer)
@@ -175,8 +175,8 @@ Partial Public Class TabelleCelleUnione
         Me.DescPosCol.Name = "DescPosCol"
         Me.DescPosCol.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused1"), Boolean)
         Me.DescPosCol.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight1"), Boolean)
-        Me.DescPosCol.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.DescPosCol.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.DescPosCol.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.DescPosCol.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.DescPosCol.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing1"), System.Windows.Forms.CharacterCasing)
         Me.DescPosCol.Properties.Enabled = CType(resources.GetObject("resource.Enabled1"), Boolean)
         Me.DescPosCol.Properties.FormatString = CType(resources.GetObject("resource.FormatString1"), String)
@@ -185,12 +185,12 @@ Partial Public Class TabelleCelleUnione
         Me.DescPosCol.Properties.MaskData.Blank = resources.GetString("resource.Blank1")
         Me.DescPosCol.Properties.MaskData.EditMask = resources.GetString("resource.EditMask1")
         Me.DescPosCol.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank1"), Boolean)
-        Me.DescPosCol.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType1"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.DescPosCol.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType1"), DorleMex.XtraEditors.Controls.MaskType)
         Me.DescPosCol.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral1"), Boolean)
         Me.DescPosCol.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength1"), Integer)
         Me.DescPosCol.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly1"), Boolean)
-        Me.DescPosCol.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DevExpress.XtraEditors.Controls.TextEditStyles)
-        Me.DescPosCol.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DevExpress.Utils.XPThemeSupport)
+        Me.DescPosCol.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DorleMex.XtraEditors.Controls.TextEditStyles)
+        Me.DescPosCol.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DorleMex.Utils.XPThemeSupport)
         Me.DescPosCol.RightToLeft = CType(resources.GetObject("DescPosCol.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.DescPosCol.Size = CType(resources.GetObject("DescPosCol.Size"), System.Drawing.Size)
         Me.DescPosCol.TabIndex = CType(resources.GetObject("DescPosCol.TabIndex"), Integer)
@@ -210,8 +210,8 @@ Partial Public Class TabelleCelleUnione
         Me.Lunghezza.Name = "Lunghezza"
         Me.Lunghezza.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused2"), Boolean)
         Me.Lunghezza.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight2"), Boolean)
-        Me.Lunghezza.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Lunghezza.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Lunghezza.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Lunghezza.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Lunghezza.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing2"), System.Windows.Forms.CharacterCasing)
         Me.Lunghezza.Properties.Enabled = CType(resources.GetObject("resource.Enabled2"), Boolean)
         Me.Lunghezza.Properties.FormatString = CType(resources.GetObject("resource.FormatString2"), String)
@@ -220,12 +220,12 @@ Partial Public Class TabelleCelleUnione
         Me.Lunghezza.Properties.MaskData.Blank = resources.GetString("resource.Blank2")
         Me.Lunghezza.Properties.MaskData.EditMask = resources.GetString("resource.EditMask2")
         Me.Lunghezza.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank2"), Boolean)
-        Me.Lunghezza.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType2"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.Lunghezza.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType2"), DorleMex.XtraEditors.Controls.MaskType)
         Me.Lunghezza.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral2"), Boolean)
         Me.Lunghezza.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength2"), Integer)
         Me.Lunghezza.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly2"), Boolean)
-        Me.Lunghezza.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle2"), DevExpress.XtraEditors.Controls.TextEditStyles)
-        Me.Lunghezza.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DevExpress.Utils.XPThemeSupport)
+        Me.Lunghezza.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle2"), DorleMex.XtraEditors.Controls.TextEditStyles)
+        Me.Lunghezza.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DorleMex.Utils.XPThemeSupport)
         Me.Lunghezza.RightToLeft = CType(resources.GetObject("Lunghezza.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Lunghezza.Size = CType(resources.GetObject("Lunghezza.Size"), System.Drawing.Size)
         Me.Lunghezza.TabIndex = CType(resources.GetObject("Lunghezza.TabIndex"), Integer)
@@ -245,8 +245,8 @@ Partial Public Class TabelleCelleUnione
         Me.Larghezza.Name = "Larghezza"
         Me.Larghezza.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused3"), Boolean)
         Me.Larghezza.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight3"), Boolean)
-        Me.Larghezza.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Larghezza.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Larghezza.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Larghezza.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Larghezza.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing3"), System.Windows.Forms.CharacterCasing)
         Me.Larghezza.Properties.Enabled = CType(resources.GetObject("resource.Enabled3"), Boolean)
         Me.Larghezza.Properties.FormatString = CType(resources.GetObject("resource.FormatString3"), String)
@@ -255,12 +255,12 @@ Partial Public Class TabelleCelleUnione
         Me.Larghezza.Properties.MaskData.Blank = resources.GetString("resource.Blank3")
         Me.Larghezza.Properties.MaskData.EditMask = resources.GetString("resource.EditMask3")
         Me.Larghezza.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank3"), Boolean)
-        Me.Larghezza.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType3"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.Larghezza.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType3"), DorleMex.XtraEditors.Controls.MaskType)
         Me.Larghezza.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral3"), Boolean)
         Me.Larghezza.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength3"), Integer)
         Me.Larghezza.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly3"), Boolean)
-        Me.Larghezza.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle3"), DevExpress.XtraEditors.Controls.TextEditStyles)
-        Me.Larghezza.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport3"), DevExpress.Utils.XPThemeSupport)
+        Me.Larghezza.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle3"), DorleMex.XtraEditors.Controls.TextEditStyles)
+        Me.Larghezza.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport3"), DorleMex.Utils.XPThemeSupport)
         Me.Larghezza.RightToLeft = CType(resources.GetObject("Larghezza.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Larghezza.Size = CType(resources.GetObject("Larghezza.Size"), System.Drawing.Size)
         Me.Larghezza.TabIndex = CType(resources.GetObject("Larghezza.TabIndex"), Integer)

@@ -15,8 +15,8 @@ Public Class TassonomieDatiAnagraficiAziende
     Dim XBRLDatiAnagrafici As XBRLTassonomieDatiAnagrafici
     Dim prvAziende As Aziende
     Dim prvTassonomieTrad As XBRLTassonomieRigheTrad
-    Dim LookUpAziende As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-    Dim LookUpTassonomieTrad As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
+    Dim LookUpAziende As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
+    Dim LookUpTassonomieTrad As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
     Dim btnSeparator1 As ToolBarButton
     Dim btnAggiorna As ToolBarButton
     Dim WithEvents currZoom As SelezionaAnagraficaXBRL
@@ -136,7 +136,7 @@ Public Class TassonomieDatiAnagraficiAziende
         prvAziende.FieldsNameList = "Codice,CodAzienda,RagioneSociale"
         prvAziende.GetTable()
 
-        LookUpAziende = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit()
+        LookUpAziende = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit()
         LookUpAziende.Properties.LookUpData.DataSource = prvAziende.GetDataTable
         LookUpAziende.Properties.PopulateColumns()
         With LookUpAziende.Properties.LookUpData
@@ -161,7 +161,7 @@ Public Class TassonomieDatiAnagraficiAziende
             .GetTable()
         End With
 
-        LookUpTassonomieTrad = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit()
+        LookUpTassonomieTrad = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit()
         With LookUpTassonomieTrad
             .Properties.LookUpData.DataSource = prvTassonomieTrad.GetDataTable
             .Properties.PopulateColumns()
@@ -173,12 +173,12 @@ Public Class TassonomieDatiAnagraficiAziende
 
             .Properties.NullString = "(Non Definito)"
             .Properties.Buttons.RemoveAt(0)
-            .Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+            .Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         End With
         ListGrid.GridView2.Columns("TassonomiaID").ColumnEdit = LookUpTassonomieTrad
 
 
-        Me.ListGrid.ListDataGrid.Styles.AddReplace("FocusedCell", New DevExpress.Utils.ViewStyle("FocusedCell"))
+        Me.ListGrid.ListDataGrid.Styles.AddReplace("FocusedCell", New DorleMex.Utils.ViewStyle("FocusedCell"))
         Me.ListGrid.GridView2.BestFitColumns()
         btnAggiorna.Enabled = True
 

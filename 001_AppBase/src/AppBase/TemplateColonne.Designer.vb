@@ -6,28 +6,28 @@ Partial Public Class TemplateColonne
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Intestazione As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents BordoLatoUp As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents BordoLatoDx As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents BordoLatoDw As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents BordoLatoSx As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents BordoLatoUp As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents BordoLatoDx As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents BordoLatoDw As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents BordoLatoSx As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents Allineamento As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents Allineamento As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents LAllineamento As System.Windows.Forms.Label
-    Friend WithEvents Stile As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents Stile As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents LStile As System.Windows.Forms.Label
-    Friend WithEvents Formula As DevExpress.XtraEditors.MemoEdit
+    Friend WithEvents Formula As DorleMex.XtraEditors.MemoEdit
     Friend WithEvents LFormula As System.Windows.Forms.Label
-    Friend WithEvents TipoContenuto As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents TipoContenuto As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents LTipoContenuto As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents Posizione As DevExpress.XtraEditors.SpinEdit
-    Friend WithEvents Divisa As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents Posizione As DorleMex.XtraEditors.SpinEdit
+    Friend WithEvents Divisa As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents Periodo As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents Periodo As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents TipoBilancio As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents NoContenuto As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents TipoBilancio As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents NoContenuto As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents LSDescConto As System.Windows.Forms.Label
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents Label9 As System.Windows.Forms.Label
@@ -39,29 +39,29 @@ Partial Public Class TemplateColonne
         Me.Label7 = New System.Windows.Forms.Label
         Me.Intestazione = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
-        Me.BordoLatoUp = New DevExpress.XtraEditors.CheckEdit
-        Me.BordoLatoDx = New DevExpress.XtraEditors.CheckEdit
-        Me.BordoLatoDw = New DevExpress.XtraEditors.CheckEdit
-        Me.BordoLatoSx = New DevExpress.XtraEditors.CheckEdit
+        Me.BordoLatoUp = New DorleMex.XtraEditors.CheckEdit
+        Me.BordoLatoDx = New DorleMex.XtraEditors.CheckEdit
+        Me.BordoLatoDw = New DorleMex.XtraEditors.CheckEdit
+        Me.BordoLatoSx = New DorleMex.XtraEditors.CheckEdit
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
-        Me.Allineamento = New DevExpress.XtraEditors.LookUpEdit
+        Me.Allineamento = New DorleMex.XtraEditors.LookUpEdit
         Me.LAllineamento = New System.Windows.Forms.Label
-        Me.Stile = New DevExpress.XtraEditors.LookUpEdit
+        Me.Stile = New DorleMex.XtraEditors.LookUpEdit
         Me.LStile = New System.Windows.Forms.Label
-        Me.Formula = New DevExpress.XtraEditors.MemoEdit
+        Me.Formula = New DorleMex.XtraEditors.MemoEdit
         Me.LFormula = New System.Windows.Forms.Label
-        Me.TipoContenuto = New DevExpress.XtraEditors.LookUpEdit
+        Me.TipoContenuto = New DorleMex.XtraEditors.LookUpEdit
         Me.LTipoContenuto = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
-        Me.Posizione = New DevExpress.XtraEditors.SpinEdit
-        Me.Divisa = New DevExpress.XtraEditors.LookUpEdit
+        Me.Posizione = New DorleMex.XtraEditors.SpinEdit
+        Me.Divisa = New DorleMex.XtraEditors.LookUpEdit
         Me.Label3 = New System.Windows.Forms.Label
-        Me.Periodo = New DevExpress.XtraEditors.LookUpEdit
+        Me.Periodo = New DorleMex.XtraEditors.LookUpEdit
         Me.Label4 = New System.Windows.Forms.Label
         Me.Label5 = New System.Windows.Forms.Label
-        Me.TipoBilancio = New DevExpress.XtraEditors.LookUpEdit
+        Me.TipoBilancio = New DorleMex.XtraEditors.LookUpEdit
         Me.Label6 = New System.Windows.Forms.Label
-        Me.NoContenuto = New DevExpress.XtraEditors.CheckEdit
+        Me.NoContenuto = New DorleMex.XtraEditors.CheckEdit
         Me.LSDescConto = New System.Windows.Forms.Label
         Me.Label10 = New System.Windows.Forms.Label
         Me.Label9 = New System.Windows.Forms.Label
@@ -216,22 +216,22 @@ Partial Public Class TemplateColonne
         Me.BordoLatoUp.Properties.AllowGrayed = True
         Me.BordoLatoUp.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight"), Boolean)
         Me.BordoLatoUp.Properties.Border3D = CType(resources.GetObject("resource.Border3D"), Boolean)
-        Me.BordoLatoUp.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.BordoLatoUp.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.BordoLatoUp.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.BordoLatoUp.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.BordoLatoUp.Properties.Caption = "Top"
-        Me.BordoLatoUp.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.BordoLatoUp.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.BordoLatoUp.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.BordoLatoUp.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.BordoLatoUp.Properties.Enabled = CType(resources.GetObject("resource.Enabled"), Boolean)
         Me.BordoLatoUp.Properties.FormatString = CType(resources.GetObject("resource.FormatString"), String)
         Me.BordoLatoUp.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect"), Boolean)
-        Me.BordoLatoUp.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.BordoLatoUp.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.BordoLatoUp.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex"), Integer)
         Me.BordoLatoUp.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly"), Boolean)
-        Me.BordoLatoUp.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.BordoLatoUp.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.BordoLatoUp.Properties.ValueChecked = resources.GetString("resource.ValueChecked")
         Me.BordoLatoUp.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed")
         Me.BordoLatoUp.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked")
-        Me.BordoLatoUp.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DevExpress.Utils.XPThemeSupport)
+        Me.BordoLatoUp.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DorleMex.Utils.XPThemeSupport)
         Me.BordoLatoUp.RightToLeft = CType(resources.GetObject("BordoLatoUp.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.BordoLatoUp.Size = CType(resources.GetObject("BordoLatoUp.Size"), System.Drawing.Size)
         Me.BordoLatoUp.TabIndex = CType(resources.GetObject("BordoLatoUp.TabIndex"), Integer)
@@ -252,22 +252,22 @@ Partial Public Class TemplateColonne
         Me.BordoLatoDx.Properties.AllowGrayed = True
         Me.BordoLatoDx.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight1"), Boolean)
         Me.BordoLatoDx.Properties.Border3D = CType(resources.GetObject("resource.Border3D1"), Boolean)
-        Me.BordoLatoDx.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.BordoLatoDx.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.BordoLatoDx.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.BordoLatoDx.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.BordoLatoDx.Properties.Caption = "Right"
-        Me.BordoLatoDx.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign1"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.BordoLatoDx.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.BordoLatoDx.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign1"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.BordoLatoDx.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle1"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.BordoLatoDx.Properties.Enabled = CType(resources.GetObject("resource.Enabled1"), Boolean)
         Me.BordoLatoDx.Properties.FormatString = CType(resources.GetObject("resource.FormatString1"), String)
         Me.BordoLatoDx.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect1"), Boolean)
-        Me.BordoLatoDx.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle1"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.BordoLatoDx.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle1"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.BordoLatoDx.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex1"), Integer)
         Me.BordoLatoDx.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly1"), Boolean)
-        Me.BordoLatoDx.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.BordoLatoDx.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.BordoLatoDx.Properties.ValueChecked = resources.GetString("resource.ValueChecked1")
         Me.BordoLatoDx.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed1")
         Me.BordoLatoDx.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked1")
-        Me.BordoLatoDx.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DevExpress.Utils.XPThemeSupport)
+        Me.BordoLatoDx.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DorleMex.Utils.XPThemeSupport)
         Me.BordoLatoDx.RightToLeft = CType(resources.GetObject("BordoLatoDx.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.BordoLatoDx.Size = CType(resources.GetObject("BordoLatoDx.Size"), System.Drawing.Size)
         Me.BordoLatoDx.TabIndex = CType(resources.GetObject("BordoLatoDx.TabIndex"), Integer)
@@ -288,22 +288,22 @@ Partial Public Class TemplateColonne
         Me.BordoLatoDw.Properties.AllowGrayed = True
         Me.BordoLatoDw.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight2"), Boolean)
         Me.BordoLatoDw.Properties.Border3D = CType(resources.GetObject("resource.Border3D2"), Boolean)
-        Me.BordoLatoDw.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.BordoLatoDw.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.BordoLatoDw.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.BordoLatoDw.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.BordoLatoDw.Properties.Caption = "Bottom"
-        Me.BordoLatoDw.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign2"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.BordoLatoDw.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.BordoLatoDw.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign2"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.BordoLatoDw.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle2"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.BordoLatoDw.Properties.Enabled = CType(resources.GetObject("resource.Enabled2"), Boolean)
         Me.BordoLatoDw.Properties.FormatString = CType(resources.GetObject("resource.FormatString2"), String)
         Me.BordoLatoDw.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect2"), Boolean)
-        Me.BordoLatoDw.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle2"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.BordoLatoDw.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle2"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.BordoLatoDw.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex2"), Integer)
         Me.BordoLatoDw.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly2"), Boolean)
-        Me.BordoLatoDw.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.BordoLatoDw.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.BordoLatoDw.Properties.ValueChecked = resources.GetString("resource.ValueChecked2")
         Me.BordoLatoDw.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed2")
         Me.BordoLatoDw.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked2")
-        Me.BordoLatoDw.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DevExpress.Utils.XPThemeSupport)
+        Me.BordoLatoDw.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DorleMex.Utils.XPThemeSupport)
         Me.BordoLatoDw.RightToLeft = CType(resources.GetObject("BordoLatoDw.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.BordoLatoDw.Size = CType(resources.GetObject("BordoLatoDw.Size"), System.Drawing.Size)
         Me.BordoLatoDw.TabIndex = CType(resources.GetObject("BordoLatoDw.TabIndex"), Integer)
@@ -324,22 +324,22 @@ Partial Public Class TemplateColonne
         Me.BordoLatoSx.Properties.AllowGrayed = True
         Me.BordoLatoSx.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight3"), Boolean)
         Me.BordoLatoSx.Properties.Border3D = CType(resources.GetObject("resource.Border3D3"), Boolean)
-        Me.BordoLatoSx.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.BordoLatoSx.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.BordoLatoSx.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.BordoLatoSx.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.BordoLatoSx.Properties.Caption = "Sinistra"
-        Me.BordoLatoSx.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign3"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.BordoLatoSx.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.BordoLatoSx.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign3"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.BordoLatoSx.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle3"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.BordoLatoSx.Properties.Enabled = CType(resources.GetObject("resource.Enabled3"), Boolean)
         Me.BordoLatoSx.Properties.FormatString = CType(resources.GetObject("resource.FormatString3"), String)
         Me.BordoLatoSx.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect3"), Boolean)
-        Me.BordoLatoSx.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle3"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.BordoLatoSx.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle3"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.BordoLatoSx.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex3"), Integer)
         Me.BordoLatoSx.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly3"), Boolean)
-        Me.BordoLatoSx.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.BordoLatoSx.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.BordoLatoSx.Properties.ValueChecked = resources.GetString("resource.ValueChecked3")
         Me.BordoLatoSx.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed3")
         Me.BordoLatoSx.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked3")
-        Me.BordoLatoSx.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport3"), DevExpress.Utils.XPThemeSupport)
+        Me.BordoLatoSx.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport3"), DorleMex.Utils.XPThemeSupport)
         Me.BordoLatoSx.RightToLeft = CType(resources.GetObject("BordoLatoSx.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.BordoLatoSx.Size = CType(resources.GetObject("BordoLatoSx.Size"), System.Drawing.Size)
         Me.BordoLatoSx.TabIndex = CType(resources.GetObject("BordoLatoSx.TabIndex"), Integer)
@@ -379,10 +379,10 @@ Partial Public Class TemplateColonne
         Me.Allineamento.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete"), Boolean)
         Me.Allineamento.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight4"), Boolean)
         Me.Allineamento.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex"), Integer)
-        Me.Allineamento.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides4"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Allineamento.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle4"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.Allineamento.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.Allineamento.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Allineamento.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides4"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Allineamento.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle4"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.Allineamento.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Allineamento.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Allineamento.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch"), Boolean)
         Me.Allineamento.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing"), System.Windows.Forms.CharacterCasing)
         Me.Allineamento.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey"), System.Windows.Forms.Keys)
@@ -396,24 +396,24 @@ Partial Public Class TemplateColonne
         Me.Allineamento.Properties.MaskData.Blank = resources.GetString("resource.Blank")
         Me.Allineamento.Properties.MaskData.EditMask = resources.GetString("resource.EditMask")
         Me.Allineamento.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank"), Boolean)
-        Me.Allineamento.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.Allineamento.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DorleMex.XtraEditors.Controls.MaskType)
         Me.Allineamento.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral"), Boolean)
         Me.Allineamento.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength"), Integer)
         Me.Allineamento.Properties.NullString = resources.GetString("resource.NullString")
-        Me.Allineamento.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.Allineamento.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Allineamento.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.Allineamento.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Allineamento.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
         Me.Allineamento.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly4"), Boolean)
-        Me.Allineamento.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.Allineamento.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.Allineamento.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter"), Boolean)
         Me.Allineamento.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader"), Boolean)
         Me.Allineamento.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines"), Boolean)
         Me.Allineamento.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow"), Boolean)
         Me.Allineamento.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable"), Boolean)
         Me.Allineamento.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls"), Boolean)
-        Me.Allineamento.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.Allineamento.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.Allineamento.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType"), Boolean)
-        Me.Allineamento.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport4"), DevExpress.Utils.XPThemeSupport)
+        Me.Allineamento.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport4"), DorleMex.Utils.XPThemeSupport)
         Me.Allineamento.RightToLeft = CType(resources.GetObject("Allineamento.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Allineamento.Size = CType(resources.GetObject("Allineamento.Size"), System.Drawing.Size)
         Me.Allineamento.TabIndex = CType(resources.GetObject("Allineamento.TabIndex"), Integer)
@@ -460,10 +460,10 @@ Partial Public Class TemplateColonne
         Me.Stile.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete1"), Boolean)
         Me.Stile.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight5"), Boolean)
         Me.Stile.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex1"), Integer)
-        Me.Stile.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides5"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Stile.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle5"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.Stile.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.Stile.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Stile.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides5"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Stile.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle5"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.Stile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Stile.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Stile.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch1"), Boolean)
         Me.Stile.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing1"), System.Windows.Forms.CharacterCasing)
         Me.Stile.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey1"), System.Windows.Forms.Keys)
@@ -477,24 +477,24 @@ Partial Public Class TemplateColonne
         Me.Stile.Properties.MaskData.Blank = resources.GetString("resource.Blank1")
         Me.Stile.Properties.MaskData.EditMask = resources.GetString("resource.EditMask1")
         Me.Stile.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank1"), Boolean)
-        Me.Stile.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType1"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.Stile.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType1"), DorleMex.XtraEditors.Controls.MaskType)
         Me.Stile.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral1"), Boolean)
         Me.Stile.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength1"), Integer)
         Me.Stile.Properties.NullString = resources.GetString("resource.NullString1")
-        Me.Stile.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle1"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.Stile.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Stile.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle1"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.Stile.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Stile.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth1"), Integer)
         Me.Stile.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly5"), Boolean)
-        Me.Stile.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.Stile.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.Stile.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter1"), Boolean)
         Me.Stile.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader1"), Boolean)
         Me.Stile.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines1"), Boolean)
         Me.Stile.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow1"), Boolean)
         Me.Stile.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable1"), Boolean)
         Me.Stile.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls1"), Boolean)
-        Me.Stile.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.Stile.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.Stile.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType1"), Boolean)
-        Me.Stile.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport5"), DevExpress.Utils.XPThemeSupport)
+        Me.Stile.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport5"), DorleMex.Utils.XPThemeSupport)
         Me.Stile.RightToLeft = CType(resources.GetObject("Stile.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Stile.Size = CType(resources.GetObject("Stile.Size"), System.Drawing.Size)
         Me.Stile.TabIndex = CType(resources.GetObject("Stile.TabIndex"), Integer)
@@ -539,8 +539,8 @@ Partial Public Class TemplateColonne
         Me.Formula.Properties.AcceptsReturn = CType(resources.GetObject("resource.AcceptsReturn"), Boolean)
         Me.Formula.Properties.AcceptsTab = CType(resources.GetObject("resource.AcceptsTab"), Boolean)
         Me.Formula.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused6"), Boolean)
-        Me.Formula.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides6"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Formula.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle6"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Formula.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides6"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Formula.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle6"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Formula.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing2"), System.Windows.Forms.CharacterCasing)
         Me.Formula.Properties.Enabled = CType(resources.GetObject("resource.Enabled6"), Boolean)
         Me.Formula.Properties.FormatString = CType(resources.GetObject("resource.FormatString6"), String)
@@ -549,9 +549,9 @@ Partial Public Class TemplateColonne
         Me.Formula.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength2"), Integer)
         Me.Formula.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly6"), Boolean)
         Me.Formula.Properties.ScrollBars = CType(resources.GetObject("resource.ScrollBars"), System.Windows.Forms.ScrollBars)
-        Me.Formula.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle2"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.Formula.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle2"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.Formula.Properties.WordWrap = CType(resources.GetObject("resource.WordWrap"), Boolean)
-        Me.Formula.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport6"), DevExpress.Utils.XPThemeSupport)
+        Me.Formula.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport6"), DorleMex.Utils.XPThemeSupport)
         Me.Formula.RightToLeft = CType(resources.GetObject("Formula.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Formula.Size = CType(resources.GetObject("Formula.Size"), System.Drawing.Size)
         Me.Formula.TabIndex = CType(resources.GetObject("Formula.TabIndex"), Integer)
@@ -599,10 +599,10 @@ Partial Public Class TemplateColonne
         Me.TipoContenuto.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete2"), Boolean)
         Me.TipoContenuto.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight6"), Boolean)
         Me.TipoContenuto.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex2"), Integer)
-        Me.TipoContenuto.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides7"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.TipoContenuto.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle7"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.TipoContenuto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.TipoContenuto.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.TipoContenuto.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides7"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.TipoContenuto.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle7"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.TipoContenuto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.TipoContenuto.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.TipoContenuto.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch2"), Boolean)
         Me.TipoContenuto.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing3"), System.Windows.Forms.CharacterCasing)
         Me.TipoContenuto.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey2"), System.Windows.Forms.Keys)
@@ -616,24 +616,24 @@ Partial Public Class TemplateColonne
         Me.TipoContenuto.Properties.MaskData.Blank = resources.GetString("resource.Blank2")
         Me.TipoContenuto.Properties.MaskData.EditMask = resources.GetString("resource.EditMask2")
         Me.TipoContenuto.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank2"), Boolean)
-        Me.TipoContenuto.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType2"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.TipoContenuto.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType2"), DorleMex.XtraEditors.Controls.MaskType)
         Me.TipoContenuto.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral2"), Boolean)
         Me.TipoContenuto.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength3"), Integer)
         Me.TipoContenuto.Properties.NullString = resources.GetString("resource.NullString2")
-        Me.TipoContenuto.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle2"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.TipoContenuto.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.TipoContenuto.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle2"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.TipoContenuto.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.TipoContenuto.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth2"), Integer)
         Me.TipoContenuto.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly7"), Boolean)
-        Me.TipoContenuto.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.TipoContenuto.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.TipoContenuto.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter2"), Boolean)
         Me.TipoContenuto.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader2"), Boolean)
         Me.TipoContenuto.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines2"), Boolean)
         Me.TipoContenuto.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow2"), Boolean)
         Me.TipoContenuto.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable2"), Boolean)
         Me.TipoContenuto.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls2"), Boolean)
-        Me.TipoContenuto.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle3"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.TipoContenuto.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle3"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.TipoContenuto.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType2"), Boolean)
-        Me.TipoContenuto.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport7"), DevExpress.Utils.XPThemeSupport)
+        Me.TipoContenuto.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport7"), DorleMex.Utils.XPThemeSupport)
         Me.TipoContenuto.RightToLeft = CType(resources.GetObject("TipoContenuto.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.TipoContenuto.Size = CType(resources.GetObject("TipoContenuto.Size"), System.Drawing.Size)
         Me.TipoContenuto.TabIndex = CType(resources.GetObject("TipoContenuto.TabIndex"), Integer)
@@ -702,10 +702,10 @@ Partial Public Class TemplateColonne
         Me.Posizione.Name = "Posizione"
         Me.Posizione.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused8"), Boolean)
         Me.Posizione.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight7"), Boolean)
-        Me.Posizione.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides8"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Posizione.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle8"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.Posizione.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
-        Me.Posizione.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle3"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Posizione.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides8"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Posizione.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle8"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.Posizione.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+        Me.Posizione.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle3"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Posizione.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing4"), System.Windows.Forms.CharacterCasing)
         Me.Posizione.Properties.Enabled = CType(resources.GetObject("resource.Enabled8"), Boolean)
         Me.Posizione.Properties.FormatString = CType(resources.GetObject("resource.FormatString8"), String)
@@ -714,10 +714,10 @@ Partial Public Class TemplateColonne
         Me.Posizione.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength4"), Integer)
         Me.Posizione.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly8"), Boolean)
         Me.Posizione.Properties.SpinButtonIndex = CType(resources.GetObject("resource.SpinButtonIndex"), Integer)
-        Me.Posizione.Properties.SpinStyle = CType(resources.GetObject("resource.SpinStyle"), DevExpress.XtraEditors.Controls.SpinStyles)
-        Me.Posizione.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle4"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.Posizione.Properties.SpinStyle = CType(resources.GetObject("resource.SpinStyle"), DorleMex.XtraEditors.Controls.SpinStyles)
+        Me.Posizione.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle4"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.Posizione.Properties.UseCtrlIncrement = CType(resources.GetObject("resource.UseCtrlIncrement"), Boolean)
-        Me.Posizione.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport8"), DevExpress.Utils.XPThemeSupport)
+        Me.Posizione.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport8"), DorleMex.Utils.XPThemeSupport)
         Me.Posizione.RightToLeft = CType(resources.GetObject("Posizione.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Posizione.Size = CType(resources.GetObject("Posizione.Size"), System.Drawing.Size)
         Me.Posizione.TabIndex = CType(resources.GetObject("Posizione.TabIndex"), Integer)
@@ -740,10 +740,10 @@ Partial Public Class TemplateColonne
         Me.Divisa.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete3"), Boolean)
         Me.Divisa.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight8"), Boolean)
         Me.Divisa.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex3"), Integer)
-        Me.Divisa.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides9"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Divisa.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle9"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.Divisa.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.Divisa.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle4"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Divisa.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides9"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Divisa.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle9"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.Divisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Divisa.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle4"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Divisa.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch3"), Boolean)
         Me.Divisa.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing5"), System.Windows.Forms.CharacterCasing)
         Me.Divisa.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey3"), System.Windows.Forms.Keys)
@@ -757,24 +757,24 @@ Partial Public Class TemplateColonne
         Me.Divisa.Properties.MaskData.Blank = resources.GetString("resource.Blank3")
         Me.Divisa.Properties.MaskData.EditMask = resources.GetString("resource.EditMask3")
         Me.Divisa.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank3"), Boolean)
-        Me.Divisa.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType3"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.Divisa.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType3"), DorleMex.XtraEditors.Controls.MaskType)
         Me.Divisa.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral3"), Boolean)
         Me.Divisa.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength5"), Integer)
         Me.Divisa.Properties.NullString = resources.GetString("resource.NullString3")
-        Me.Divisa.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle3"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.Divisa.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle3"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Divisa.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle3"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.Divisa.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle3"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Divisa.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth3"), Integer)
         Me.Divisa.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly9"), Boolean)
-        Me.Divisa.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown3"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.Divisa.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown3"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.Divisa.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter3"), Boolean)
         Me.Divisa.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader3"), Boolean)
         Me.Divisa.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines3"), Boolean)
         Me.Divisa.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow3"), Boolean)
         Me.Divisa.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable3"), Boolean)
         Me.Divisa.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls3"), Boolean)
-        Me.Divisa.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle5"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.Divisa.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle5"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.Divisa.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType3"), Boolean)
-        Me.Divisa.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport9"), DevExpress.Utils.XPThemeSupport)
+        Me.Divisa.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport9"), DorleMex.Utils.XPThemeSupport)
         Me.Divisa.RightToLeft = CType(resources.GetObject("Divisa.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Divisa.Size = CType(resources.GetObject("Divisa.Size"), System.Drawing.Size)
         Me.Divisa.TabIndex = CType(resources.GetObject("Divisa.TabIndex"), Integer)
@@ -821,10 +821,10 @@ Partial Public Class TemplateColonne
         Me.Periodo.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete4"), Boolean)
         Me.Periodo.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight9"), Boolean)
         Me.Periodo.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex4"), Integer)
-        Me.Periodo.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides10"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Periodo.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle10"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.Periodo.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.Periodo.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle5"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Periodo.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides10"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Periodo.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle10"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.Periodo.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Periodo.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle5"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Periodo.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch4"), Boolean)
         Me.Periodo.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing6"), System.Windows.Forms.CharacterCasing)
         Me.Periodo.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey4"), System.Windows.Forms.Keys)
@@ -838,24 +838,24 @@ Partial Public Class TemplateColonne
         Me.Periodo.Properties.MaskData.Blank = resources.GetString("resource.Blank4")
         Me.Periodo.Properties.MaskData.EditMask = resources.GetString("resource.EditMask4")
         Me.Periodo.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank4"), Boolean)
-        Me.Periodo.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType4"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.Periodo.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType4"), DorleMex.XtraEditors.Controls.MaskType)
         Me.Periodo.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral4"), Boolean)
         Me.Periodo.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength6"), Integer)
         Me.Periodo.Properties.NullString = resources.GetString("resource.NullString4")
-        Me.Periodo.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle4"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.Periodo.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle4"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Periodo.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle4"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.Periodo.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle4"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Periodo.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth4"), Integer)
         Me.Periodo.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly10"), Boolean)
-        Me.Periodo.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown4"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.Periodo.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown4"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.Periodo.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter4"), Boolean)
         Me.Periodo.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader4"), Boolean)
         Me.Periodo.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines4"), Boolean)
         Me.Periodo.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow4"), Boolean)
         Me.Periodo.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable4"), Boolean)
         Me.Periodo.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls4"), Boolean)
-        Me.Periodo.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle6"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.Periodo.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle6"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.Periodo.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType4"), Boolean)
-        Me.Periodo.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport10"), DevExpress.Utils.XPThemeSupport)
+        Me.Periodo.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport10"), DorleMex.Utils.XPThemeSupport)
         Me.Periodo.RightToLeft = CType(resources.GetObject("Periodo.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Periodo.Size = CType(resources.GetObject("Periodo.Size"), System.Drawing.Size)
         Me.Periodo.TabIndex = CType(resources.GetObject("Periodo.TabIndex"), Integer)
@@ -927,10 +927,10 @@ Partial Public Class TemplateColonne
         Me.TipoBilancio.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete5"), Boolean)
         Me.TipoBilancio.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight10"), Boolean)
         Me.TipoBilancio.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex5"), Integer)
-        Me.TipoBilancio.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides11"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.TipoBilancio.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle11"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.TipoBilancio.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.TipoBilancio.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle6"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.TipoBilancio.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides11"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.TipoBilancio.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle11"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.TipoBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.TipoBilancio.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle6"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.TipoBilancio.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch5"), Boolean)
         Me.TipoBilancio.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing7"), System.Windows.Forms.CharacterCasing)
         Me.TipoBilancio.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey5"), System.Windows.Forms.Keys)
@@ -944,24 +944,24 @@ Partial Public Class TemplateColonne
         Me.TipoBilancio.Properties.MaskData.Blank = resources.GetString("resource.Blank5")
         Me.TipoBilancio.Properties.MaskData.EditMask = resources.GetString("resource.EditMask5")
         Me.TipoBilancio.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank5"), Boolean)
-        Me.TipoBilancio.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType5"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.TipoBilancio.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType5"), DorleMex.XtraEditors.Controls.MaskType)
         Me.TipoBilancio.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral5"), Boolean)
         Me.TipoBilancio.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength7"), Integer)
         Me.TipoBilancio.Properties.NullString = resources.GetString("resource.NullString5")
-        Me.TipoBilancio.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle5"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.TipoBilancio.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle5"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.TipoBilancio.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle5"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.TipoBilancio.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle5"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.TipoBilancio.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth5"), Integer)
         Me.TipoBilancio.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly11"), Boolean)
-        Me.TipoBilancio.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown5"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.TipoBilancio.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown5"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.TipoBilancio.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter5"), Boolean)
         Me.TipoBilancio.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader5"), Boolean)
         Me.TipoBilancio.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines5"), Boolean)
         Me.TipoBilancio.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow5"), Boolean)
         Me.TipoBilancio.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable5"), Boolean)
         Me.TipoBilancio.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls5"), Boolean)
-        Me.TipoBilancio.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle7"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.TipoBilancio.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle7"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.TipoBilancio.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType5"), Boolean)
-        Me.TipoBilancio.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport11"), DevExpress.Utils.XPThemeSupport)
+        Me.TipoBilancio.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport11"), DorleMex.Utils.XPThemeSupport)
         Me.TipoBilancio.RightToLeft = CType(resources.GetObject("TipoBilancio.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.TipoBilancio.Size = CType(resources.GetObject("TipoBilancio.Size"), System.Drawing.Size)
         Me.TipoBilancio.TabIndex = CType(resources.GetObject("TipoBilancio.TabIndex"), Integer)
@@ -1007,22 +1007,22 @@ Partial Public Class TemplateColonne
         Me.NoContenuto.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused12"), Boolean)
         Me.NoContenuto.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight11"), Boolean)
         Me.NoContenuto.Properties.Border3D = CType(resources.GetObject("resource.Border3D4"), Boolean)
-        Me.NoContenuto.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides12"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.NoContenuto.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle12"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.NoContenuto.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides12"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.NoContenuto.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle12"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.NoContenuto.Properties.Caption = "Non valorizzare"
-        Me.NoContenuto.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign4"), DevExpress.XtraEditors.Controls.CheckAlignStyles)
-        Me.NoContenuto.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle4"), DevExpress.XtraEditors.Controls.CheckStyles)
+        Me.NoContenuto.Properties.CheckAlign = CType(resources.GetObject("resource.CheckAlign4"), DorleMex.XtraEditors.Controls.CheckAlignStyles)
+        Me.NoContenuto.Properties.CheckStyle = CType(resources.GetObject("resource.CheckStyle4"), DorleMex.XtraEditors.Controls.CheckStyles)
         Me.NoContenuto.Properties.Enabled = CType(resources.GetObject("resource.Enabled12"), Boolean)
         Me.NoContenuto.Properties.FormatString = CType(resources.GetObject("resource.FormatString12"), String)
         Me.NoContenuto.Properties.FullFocusRect = CType(resources.GetObject("resource.FullFocusRect4"), Boolean)
-        Me.NoContenuto.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle4"), DevExpress.XtraEditors.Controls.StyleIndeterminate)
+        Me.NoContenuto.Properties.NullStyle = CType(resources.GetObject("resource.NullStyle4"), DorleMex.XtraEditors.Controls.StyleIndeterminate)
         Me.NoContenuto.Properties.RadioGroupIndex = CType(resources.GetObject("resource.RadioGroupIndex4"), Integer)
         Me.NoContenuto.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly12"), Boolean)
-        Me.NoContenuto.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DevExpress.Utils.StyleOptions), True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.NoContenuto.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", CType(1023, DorleMex.Utils.StyleOptions), True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.NoContenuto.Properties.ValueChecked = resources.GetString("resource.ValueChecked4")
         Me.NoContenuto.Properties.ValueGrayed = resources.GetObject("resource.ValueGrayed4")
         Me.NoContenuto.Properties.ValueUnchecked = resources.GetString("resource.ValueUnchecked4")
-        Me.NoContenuto.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport12"), DevExpress.Utils.XPThemeSupport)
+        Me.NoContenuto.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport12"), DorleMex.Utils.XPThemeSupport)
         Me.NoContenuto.RightToLeft = CType(resources.GetObject("NoContenuto.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.NoContenuto.Size = CType(resources.GetObject("NoContenuto.Size"), System.Drawing.Size)
         Me.NoContenuto.TabIndex = CType(resources.GetObject("NoContenuto.TabIndex"), Integer)

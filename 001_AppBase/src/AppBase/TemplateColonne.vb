@@ -5,8 +5,8 @@ Imports AppDB
 Imports AppDBBaseClass
 Imports AppComponents
 Imports AppWindows
-Imports DevExpress.Utils
-Imports DevExpress.XtraEditors
+Imports DorleMex.Utils
+Imports DorleMex.XtraEditors
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports System.ComponentModel

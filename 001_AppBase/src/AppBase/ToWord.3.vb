@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices.Marshal
 Imports AppComponents
-Imports DevExpress.XtraEditors
-Imports DevExpress.Utils
+Imports DorleMex.XtraEditors
+Imports DorleMex.Utils
 Imports DocumentManager
 Imports CrystalDecisions.CrystalReports.Engine
 Imports CrystalDecisions.Shared

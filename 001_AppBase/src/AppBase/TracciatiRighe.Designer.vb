@@ -21,10 +21,10 @@ Partial Class TracciatiRighe
     Friend WithEvents Intestazione As System.Windows.Forms.Label
     Friend WithEvents LNomeCampoSorgente As System.Windows.Forms.Label
     Friend WithEvents CampoDaA As System.Windows.Forms.Label
-    Friend WithEvents NomeCampoSorgente As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents NomeCampoSorgente As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents CampoExtDa As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents CampoExtA As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents CampoExtDa As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents CampoExtA As DorleMex.XtraEditors.TextEdit
     Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
     Friend WithEvents ImpPreview As AppComponents.TextFileViewer
     Friend WithEvents ImpPrevCM As System.Windows.Forms.ContextMenu
@@ -33,11 +33,11 @@ Partial Class TracciatiRighe
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
     Friend WithEvents Associa As System.Windows.Forms.MenuItem
     Friend WithEvents LDescrizione As System.Windows.Forms.Label
-    Friend WithEvents Descrizione As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents ValoreDefault As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents Descrizione As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents ValoreDefault As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents LTipo As System.Windows.Forms.Label
-    Friend WithEvents TipoCampoInt As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents DescrizioneCombo As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents TipoCampoInt As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents DescrizioneCombo As DorleMex.XtraEditors.LookUpEdit
 
     'Richiesto da Progettazione Windows Form
     'Non modificare la procedura utilizzando l'editor del codice.
@@ -48,9 +48,9 @@ Partial Class TracciatiRighe
         Me.Intestazione = New System.Windows.Forms.Label
         Me.LNomeCampoSorgente = New System.Windows.Forms.Label
         Me.CampoDaA = New System.Windows.Forms.Label
-        Me.NomeCampoSorgente = New DevExpress.XtraEditors.TextEdit
-        Me.CampoExtDa = New DevExpress.XtraEditors.TextEdit
-        Me.CampoExtA = New DevExpress.XtraEditors.TextEdit
+        Me.NomeCampoSorgente = New DorleMex.XtraEditors.TextEdit
+        Me.CampoExtDa = New DorleMex.XtraEditors.TextEdit
+        Me.CampoExtA = New DorleMex.XtraEditors.TextEdit
         Me.Label1 = New System.Windows.Forms.Label
         Me.ImageList2 = New System.Windows.Forms.ImageList(Me.components)
         Me.ImpPreview = New AppComponents.TextFileViewer
@@ -60,11 +60,11 @@ Partial Class TracciatiRighe
         Me.MenuItem1 = New System.Windows.Forms.MenuItem
         Me.Associa = New System.Windows.Forms.MenuItem
         Me.LDescrizione = New System.Windows.Forms.Label
-        Me.Descrizione = New DevExpress.XtraEditors.TextEdit
-        Me.ValoreDefault = New DevExpress.XtraEditors.LookUpEdit
-        Me.TipoCampoInt = New DevExpress.XtraEditors.LookUpEdit
+        Me.Descrizione = New DorleMex.XtraEditors.TextEdit
+        Me.ValoreDefault = New DorleMex.XtraEditors.LookUpEdit
+        Me.TipoCampoInt = New DorleMex.XtraEditors.LookUpEdit
         Me.LTipo = New System.Windows.Forms.Label
-        Me.DescrizioneCombo = New DevExpress.XtraEditors.LookUpEdit
+        Me.DescrizioneCombo = New DorleMex.XtraEditors.LookUpEdit
         Me.DataEntryPanel.SuspendLayout()
         Me.Panel1.SuspendLayout()
         CType(Me.NomeCampoSorgente, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -222,8 +222,8 @@ Partial Class TracciatiRighe
         Me.NomeCampoSorgente.Name = "NomeCampoSorgente"
         Me.NomeCampoSorgente.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused"), Boolean)
         Me.NomeCampoSorgente.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight"), Boolean)
-        Me.NomeCampoSorgente.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.NomeCampoSorgente.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.NomeCampoSorgente.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.NomeCampoSorgente.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.NomeCampoSorgente.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing"), System.Windows.Forms.CharacterCasing)
         Me.NomeCampoSorgente.Properties.Enabled = CType(resources.GetObject("resource.Enabled"), Boolean)
         Me.NomeCampoSorgente.Properties.FormatString = CType(resources.GetObject("resource.FormatString"), String)
@@ -232,12 +232,12 @@ Partial Class TracciatiRighe
         Me.NomeCampoSorgente.Properties.MaskData.Blank = resources.GetString("resource.Blank")
         Me.NomeCampoSorgente.Properties.MaskData.EditMask = resources.GetString("resource.EditMask")
         Me.NomeCampoSorgente.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank"), Boolean)
-        Me.NomeCampoSorgente.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.NomeCampoSorgente.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType"), DorleMex.XtraEditors.Controls.MaskType)
         Me.NomeCampoSorgente.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral"), Boolean)
         Me.NomeCampoSorgente.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength"), Integer)
         Me.NomeCampoSorgente.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly"), Boolean)
-        Me.NomeCampoSorgente.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DevExpress.XtraEditors.Controls.TextEditStyles)
-        Me.NomeCampoSorgente.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DevExpress.Utils.XPThemeSupport)
+        Me.NomeCampoSorgente.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle"), DorleMex.XtraEditors.Controls.TextEditStyles)
+        Me.NomeCampoSorgente.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport"), DorleMex.Utils.XPThemeSupport)
         Me.NomeCampoSorgente.RightToLeft = CType(resources.GetObject("NomeCampoSorgente.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.NomeCampoSorgente.Size = CType(resources.GetObject("NomeCampoSorgente.Size"), System.Drawing.Size)
         Me.NomeCampoSorgente.TabIndex = CType(resources.GetObject("NomeCampoSorgente.TabIndex"), Integer)
@@ -257,8 +257,8 @@ Partial Class TracciatiRighe
         Me.CampoExtDa.Name = "CampoExtDa"
         Me.CampoExtDa.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused1"), Boolean)
         Me.CampoExtDa.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight1"), Boolean)
-        Me.CampoExtDa.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.CampoExtDa.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CampoExtDa.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides1"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.CampoExtDa.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CampoExtDa.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing1"), System.Windows.Forms.CharacterCasing)
         Me.CampoExtDa.Properties.Enabled = CType(resources.GetObject("resource.Enabled1"), Boolean)
         Me.CampoExtDa.Properties.FormatString = CType(resources.GetObject("resource.FormatString1"), String)
@@ -267,12 +267,12 @@ Partial Class TracciatiRighe
         Me.CampoExtDa.Properties.MaskData.Blank = resources.GetString("resource.Blank1")
         Me.CampoExtDa.Properties.MaskData.EditMask = resources.GetString("resource.EditMask1")
         Me.CampoExtDa.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank1"), Boolean)
-        Me.CampoExtDa.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType1"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.CampoExtDa.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType1"), DorleMex.XtraEditors.Controls.MaskType)
         Me.CampoExtDa.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral1"), Boolean)
         Me.CampoExtDa.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength1"), Integer)
         Me.CampoExtDa.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly1"), Boolean)
-        Me.CampoExtDa.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DevExpress.XtraEditors.Controls.TextEditStyles)
-        Me.CampoExtDa.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DevExpress.Utils.XPThemeSupport)
+        Me.CampoExtDa.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle1"), DorleMex.XtraEditors.Controls.TextEditStyles)
+        Me.CampoExtDa.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport1"), DorleMex.Utils.XPThemeSupport)
         Me.CampoExtDa.RightToLeft = CType(resources.GetObject("CampoExtDa.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.CampoExtDa.Size = CType(resources.GetObject("CampoExtDa.Size"), System.Drawing.Size)
         Me.CampoExtDa.TabIndex = CType(resources.GetObject("CampoExtDa.TabIndex"), Integer)
@@ -292,8 +292,8 @@ Partial Class TracciatiRighe
         Me.CampoExtA.Name = "CampoExtA"
         Me.CampoExtA.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused2"), Boolean)
         Me.CampoExtA.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight2"), Boolean)
-        Me.CampoExtA.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.CampoExtA.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.CampoExtA.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides2"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.CampoExtA.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.CampoExtA.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing2"), System.Windows.Forms.CharacterCasing)
         Me.CampoExtA.Properties.Enabled = CType(resources.GetObject("resource.Enabled2"), Boolean)
         Me.CampoExtA.Properties.FormatString = CType(resources.GetObject("resource.FormatString2"), String)
@@ -302,12 +302,12 @@ Partial Class TracciatiRighe
         Me.CampoExtA.Properties.MaskData.Blank = resources.GetString("resource.Blank2")
         Me.CampoExtA.Properties.MaskData.EditMask = resources.GetString("resource.EditMask2")
         Me.CampoExtA.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank2"), Boolean)
-        Me.CampoExtA.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType2"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.CampoExtA.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType2"), DorleMex.XtraEditors.Controls.MaskType)
         Me.CampoExtA.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral2"), Boolean)
         Me.CampoExtA.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength2"), Integer)
         Me.CampoExtA.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly2"), Boolean)
-        Me.CampoExtA.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle2"), DevExpress.XtraEditors.Controls.TextEditStyles)
-        Me.CampoExtA.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DevExpress.Utils.XPThemeSupport)
+        Me.CampoExtA.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle2"), DorleMex.XtraEditors.Controls.TextEditStyles)
+        Me.CampoExtA.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport2"), DorleMex.Utils.XPThemeSupport)
         Me.CampoExtA.RightToLeft = CType(resources.GetObject("CampoExtA.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.CampoExtA.Size = CType(resources.GetObject("CampoExtA.Size"), System.Drawing.Size)
         Me.CampoExtA.TabIndex = CType(resources.GetObject("CampoExtA.TabIndex"), Integer)
@@ -453,8 +453,8 @@ Partial Class TracciatiRighe
         Me.Descrizione.Name = "Descrizione"
         Me.Descrizione.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused3"), Boolean)
         Me.Descrizione.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight3"), Boolean)
-        Me.Descrizione.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.Descrizione.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.Descrizione.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides3"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.Descrizione.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle3"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.Descrizione.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing3"), System.Windows.Forms.CharacterCasing)
         Me.Descrizione.Properties.Enabled = CType(resources.GetObject("resource.Enabled3"), Boolean)
         Me.Descrizione.Properties.FormatString = CType(resources.GetObject("resource.FormatString3"), String)
@@ -463,12 +463,12 @@ Partial Class TracciatiRighe
         Me.Descrizione.Properties.MaskData.Blank = resources.GetString("resource.Blank3")
         Me.Descrizione.Properties.MaskData.EditMask = resources.GetString("resource.EditMask3")
         Me.Descrizione.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank3"), Boolean)
-        Me.Descrizione.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType3"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.Descrizione.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType3"), DorleMex.XtraEditors.Controls.MaskType)
         Me.Descrizione.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral3"), Boolean)
         Me.Descrizione.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength3"), Integer)
         Me.Descrizione.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly3"), Boolean)
-        Me.Descrizione.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle3"), DevExpress.XtraEditors.Controls.TextEditStyles)
-        Me.Descrizione.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport3"), DevExpress.Utils.XPThemeSupport)
+        Me.Descrizione.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle3"), DorleMex.XtraEditors.Controls.TextEditStyles)
+        Me.Descrizione.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport3"), DorleMex.Utils.XPThemeSupport)
         Me.Descrizione.RightToLeft = CType(resources.GetObject("Descrizione.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.Descrizione.Size = CType(resources.GetObject("Descrizione.Size"), System.Drawing.Size)
         Me.Descrizione.TabIndex = CType(resources.GetObject("Descrizione.TabIndex"), Integer)
@@ -491,10 +491,10 @@ Partial Class TracciatiRighe
         Me.ValoreDefault.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete"), Boolean)
         Me.ValoreDefault.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight4"), Boolean)
         Me.ValoreDefault.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex"), Integer)
-        Me.ValoreDefault.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides4"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.ValoreDefault.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle4"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.ValoreDefault.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.ValoreDefault.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.ValoreDefault.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides4"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.ValoreDefault.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle4"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.ValoreDefault.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.ValoreDefault.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.ValoreDefault.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch"), Boolean)
         Me.ValoreDefault.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing4"), System.Windows.Forms.CharacterCasing)
         Me.ValoreDefault.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey"), System.Windows.Forms.Keys)
@@ -508,24 +508,24 @@ Partial Class TracciatiRighe
         Me.ValoreDefault.Properties.MaskData.Blank = resources.GetString("resource.Blank4")
         Me.ValoreDefault.Properties.MaskData.EditMask = resources.GetString("resource.EditMask4")
         Me.ValoreDefault.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank4"), Boolean)
-        Me.ValoreDefault.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType4"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.ValoreDefault.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType4"), DorleMex.XtraEditors.Controls.MaskType)
         Me.ValoreDefault.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral4"), Boolean)
         Me.ValoreDefault.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength4"), Integer)
         Me.ValoreDefault.Properties.NullString = resources.GetString("resource.NullString")
-        Me.ValoreDefault.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.ValoreDefault.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.ValoreDefault.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.ValoreDefault.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.ValoreDefault.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth"), Integer)
         Me.ValoreDefault.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly4"), Boolean)
-        Me.ValoreDefault.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.ValoreDefault.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.ValoreDefault.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter"), Boolean)
         Me.ValoreDefault.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader"), Boolean)
         Me.ValoreDefault.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines"), Boolean)
         Me.ValoreDefault.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow"), Boolean)
         Me.ValoreDefault.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable"), Boolean)
         Me.ValoreDefault.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls"), Boolean)
-        Me.ValoreDefault.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle4"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.ValoreDefault.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle4"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.ValoreDefault.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType"), Boolean)
-        Me.ValoreDefault.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport4"), DevExpress.Utils.XPThemeSupport)
+        Me.ValoreDefault.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport4"), DorleMex.Utils.XPThemeSupport)
         Me.ValoreDefault.RightToLeft = CType(resources.GetObject("ValoreDefault.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.ValoreDefault.Size = CType(resources.GetObject("ValoreDefault.Size"), System.Drawing.Size)
         Me.ValoreDefault.TabIndex = CType(resources.GetObject("ValoreDefault.TabIndex"), Integer)
@@ -547,10 +547,10 @@ Partial Class TracciatiRighe
         Me.TipoCampoInt.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete1"), Boolean)
         Me.TipoCampoInt.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight5"), Boolean)
         Me.TipoCampoInt.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex1"), Integer)
-        Me.TipoCampoInt.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides5"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.TipoCampoInt.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle5"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.TipoCampoInt.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.TipoCampoInt.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.TipoCampoInt.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides5"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.TipoCampoInt.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle5"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.TipoCampoInt.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.TipoCampoInt.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.TipoCampoInt.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch1"), Boolean)
         Me.TipoCampoInt.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing5"), System.Windows.Forms.CharacterCasing)
         Me.TipoCampoInt.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey1"), System.Windows.Forms.Keys)
@@ -564,24 +564,24 @@ Partial Class TracciatiRighe
         Me.TipoCampoInt.Properties.MaskData.Blank = resources.GetString("resource.Blank5")
         Me.TipoCampoInt.Properties.MaskData.EditMask = resources.GetString("resource.EditMask5")
         Me.TipoCampoInt.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank5"), Boolean)
-        Me.TipoCampoInt.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType5"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.TipoCampoInt.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType5"), DorleMex.XtraEditors.Controls.MaskType)
         Me.TipoCampoInt.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral5"), Boolean)
         Me.TipoCampoInt.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength5"), Integer)
         Me.TipoCampoInt.Properties.NullString = resources.GetString("resource.NullString1")
-        Me.TipoCampoInt.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle1"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.TipoCampoInt.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle1"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.TipoCampoInt.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle1"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.TipoCampoInt.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle1"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.TipoCampoInt.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth1"), Integer)
         Me.TipoCampoInt.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly5"), Boolean)
-        Me.TipoCampoInt.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.TipoCampoInt.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown1"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.TipoCampoInt.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter1"), Boolean)
         Me.TipoCampoInt.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader1"), Boolean)
         Me.TipoCampoInt.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines1"), Boolean)
         Me.TipoCampoInt.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow1"), Boolean)
         Me.TipoCampoInt.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable1"), Boolean)
         Me.TipoCampoInt.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls1"), Boolean)
-        Me.TipoCampoInt.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle5"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.TipoCampoInt.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle5"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.TipoCampoInt.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType1"), Boolean)
-        Me.TipoCampoInt.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport5"), DevExpress.Utils.XPThemeSupport)
+        Me.TipoCampoInt.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport5"), DorleMex.Utils.XPThemeSupport)
         Me.TipoCampoInt.RightToLeft = CType(resources.GetObject("TipoCampoInt.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.TipoCampoInt.Size = CType(resources.GetObject("TipoCampoInt.Size"), System.Drawing.Size)
         Me.TipoCampoInt.TabIndex = CType(resources.GetObject("TipoCampoInt.TabIndex"), Integer)
@@ -628,10 +628,10 @@ Partial Class TracciatiRighe
         Me.DescrizioneCombo.Properties.AutoComplete = CType(resources.GetObject("resource.AutoComplete2"), Boolean)
         Me.DescrizioneCombo.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight6"), Boolean)
         Me.DescrizioneCombo.Properties.AutoSearchColumnIndex = CType(resources.GetObject("resource.AutoSearchColumnIndex2"), Integer)
-        Me.DescrizioneCombo.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides6"), DevExpress.XtraEditors.Controls.BorderSide)
-        Me.DescrizioneCombo.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle6"), DevExpress.XtraEditors.Controls.BorderStyles)
-        Me.DescrizioneCombo.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
-        Me.DescrizioneCombo.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.DescrizioneCombo.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides6"), DorleMex.XtraEditors.Controls.BorderSide)
+        Me.DescrizioneCombo.Properties.BorderStyle = CType(resources.GetObject("resource.BorderStyle6"), DorleMex.XtraEditors.Controls.BorderStyles)
+        Me.DescrizioneCombo.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.DescrizioneCombo.Properties.ButtonsBorderStyle = CType(resources.GetObject("resource.ButtonsBorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.DescrizioneCombo.Properties.CaseSensitiveSearch = CType(resources.GetObject("resource.CaseSensitiveSearch2"), Boolean)
         Me.DescrizioneCombo.Properties.CharacterCasing = CType(resources.GetObject("resource.CharacterCasing6"), System.Windows.Forms.CharacterCasing)
         Me.DescrizioneCombo.Properties.CloseUpKey = CType(resources.GetObject("resource.CloseUpKey2"), System.Windows.Forms.Keys)
@@ -645,24 +645,24 @@ Partial Class TracciatiRighe
         Me.DescrizioneCombo.Properties.MaskData.Blank = resources.GetString("resource.Blank6")
         Me.DescrizioneCombo.Properties.MaskData.EditMask = resources.GetString("resource.EditMask6")
         Me.DescrizioneCombo.Properties.MaskData.IgnoreMaskBlank = CType(resources.GetObject("resource.IgnoreMaskBlank6"), Boolean)
-        Me.DescrizioneCombo.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType6"), DevExpress.XtraEditors.Controls.MaskType)
+        Me.DescrizioneCombo.Properties.MaskData.MaskType = CType(resources.GetObject("resource.MaskType6"), DorleMex.XtraEditors.Controls.MaskType)
         Me.DescrizioneCombo.Properties.MaskData.SaveLiteral = CType(resources.GetObject("resource.SaveLiteral6"), Boolean)
         Me.DescrizioneCombo.Properties.MaxLength = CType(resources.GetObject("resource.MaxLength6"), Integer)
         Me.DescrizioneCombo.Properties.NullString = resources.GetString("resource.NullString2")
-        Me.DescrizioneCombo.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle2"), DevExpress.XtraEditors.Controls.PopupBorderStyles)
-        Me.DescrizioneCombo.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle2"), DevExpress.XtraEditors.Controls.BorderStyles)
+        Me.DescrizioneCombo.Properties.PopupBorderStyle = CType(resources.GetObject("resource.PopupBorderStyle2"), DorleMex.XtraEditors.Controls.PopupBorderStyles)
+        Me.DescrizioneCombo.Properties.PopupControlsBorderStyle = CType(resources.GetObject("resource.PopupControlsBorderStyle2"), DorleMex.XtraEditors.Controls.BorderStyles)
         Me.DescrizioneCombo.Properties.PopupWidth = CType(resources.GetObject("resource.PopupWidth2"), Integer)
         Me.DescrizioneCombo.Properties.ReadOnly = CType(resources.GetObject("resource.ReadOnly6"), Boolean)
-        Me.DescrizioneCombo.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DevExpress.XtraEditors.Controls.ShowDropDown)
+        Me.DescrizioneCombo.Properties.ShowDropDown = CType(resources.GetObject("resource.ShowDropDown2"), DorleMex.XtraEditors.Controls.ShowDropDown)
         Me.DescrizioneCombo.Properties.ShowFooter = CType(resources.GetObject("resource.ShowFooter2"), Boolean)
         Me.DescrizioneCombo.Properties.ShowHeader = CType(resources.GetObject("resource.ShowHeader2"), Boolean)
         Me.DescrizioneCombo.Properties.ShowLines = CType(resources.GetObject("resource.ShowLines2"), Boolean)
         Me.DescrizioneCombo.Properties.ShowPopupShadow = CType(resources.GetObject("resource.ShowPopupShadow2"), Boolean)
         Me.DescrizioneCombo.Properties.Sizeable = CType(resources.GetObject("resource.Sizeable2"), Boolean)
         Me.DescrizioneCombo.Properties.SyncButtonsBorderStyleWithPopupControls = CType(resources.GetObject("resource.SyncButtonsBorderStyleWithPopupControls2"), Boolean)
-        Me.DescrizioneCombo.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle6"), DevExpress.XtraEditors.Controls.TextEditStyles)
+        Me.DescrizioneCombo.Properties.TextEditStyle = CType(resources.GetObject("resource.TextEditStyle6"), DorleMex.XtraEditors.Controls.TextEditStyles)
         Me.DescrizioneCombo.Properties.ThrowExceptionOnInvalidLookUpEditValueType = CType(resources.GetObject("resource.ThrowExceptionOnInvalidLookUpEditValueType2"), Boolean)
-        Me.DescrizioneCombo.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport6"), DevExpress.Utils.XPThemeSupport)
+        Me.DescrizioneCombo.Properties.XPThemeSupport = CType(resources.GetObject("resource.XPThemeSupport6"), DorleMex.Utils.XPThemeSupport)
         Me.DescrizioneCombo.RightToLeft = CType(resources.GetObject("DescrizioneCombo.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.DescrizioneCombo.Size = CType(resources.GetObject("DescrizioneCombo.Size"), System.Drawing.Size)
         Me.DescrizioneCombo.TabIndex = CType(resources.GetObject("DescrizioneCombo.TabIndex"), Integer)

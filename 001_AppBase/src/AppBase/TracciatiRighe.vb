@@ -14,7 +14,7 @@ Public Class TracciatiRighe
     Private prvDef As DefinizioneCampi
     Private Stili As AppDbBaseClass.Stili
     Private Col As DevExpress.XtraGrid.Columns.GridColumn
-    Private pi As DevExpress.XtraEditors.Persistent.PersistentPickImage
+    Private pi As DorleMex.XtraEditors.Persistent.PersistentPickImage
 
 #Region " Codice generato da Progettazione Windows Form "
 
@@ -189,15 +189,15 @@ Public Class TracciatiRighe
         CmdToolBar.Buttons(2).Text = ResourceMgr.GetObject("CmdToolBar_EliminaAssociazione")
         CmdToolBar.ButtonSize = New Size(400, CmdToolBar.ButtonSize.Height)
 
-        pi = New DevExpress.XtraEditors.Persistent.PersistentPickImage
-        pi.TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.Standard
+        pi = New DorleMex.XtraEditors.Persistent.PersistentPickImage
+        pi.TextEditStyle = DorleMex.XtraEditors.Controls.TextEditStyles.Standard
         ' Only the value "T" maps to image 0. Any other Necessario value shows no image.
-        pi.Items.Add(New DevExpress.XtraEditors.Controls.PickImageItem("", "T", 0))
+        pi.Items.Add(New DorleMex.XtraEditors.Controls.PickImageItem("", "T", 0))
         pi.SmallImages = ImageList1
         pi.Buttons.Clear()
         pi.ReadOnly = True
-        pi.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.Style3D
-        pi.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.All
+        pi.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.Style3D
+        pi.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.All
         ListGrid.ListDataGrid.EditorsRepository.Items.Add(pi)
         With ListGrid.GridView2
             .Columns("Necessario").Caption = ""
@@ -401,7 +401,7 @@ Public Class TracciatiRighe
     End Function
 
     ' Inserimento nuovo nella lista per la scelta dei valori di default disponibili
-    Private Sub ValoreDefault_ProcessNewValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs) Handles ValoreDefault.ProcessNewValue
+    Private Sub ValoreDefault_ProcessNewValue(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ProcessNewValueEventArgs) Handles ValoreDefault.ProcessNewValue
         ' The typed text becomes both stored value and caption. It is only added to the list, and
         ' Handled accepts it as the editor value.
         ElencoValoriDef.Add(New ValueDescriptionItem(e.DisplayValue, e.DisplayValue))
@@ -431,7 +431,7 @@ Public Class TracciatiRighe
     End Sub
 
     ' Alla chiusura della lista attributi imposta il tipo del campo
-    Private Sub DescrizioneCombo_CloseUp(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.CloseUpEventArgs) Handles DescrizioneCombo.CloseUp
+    Private Sub DescrizioneCombo_CloseUp(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.CloseUpEventArgs) Handles DescrizioneCombo.CloseUp
         If Not IsDBNull(e.Value) Then
             ' Copies the Tipo of the chosen attribute into the type field, for example 10 for the
             ' global ones.

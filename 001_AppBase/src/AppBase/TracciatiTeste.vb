@@ -81,24 +81,24 @@ Partial Public Class TracciatiTeste
     Friend WithEvents Intestazione As System.Windows.Forms.Label
     Friend WithEvents LDescrizione As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents TipoFileExt As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents TipoFlusso As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents NomeTabella As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents TipoFileExt As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents TipoFlusso As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents NomeTabella As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents Descrizione As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents Descrizione As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents SeparatoreRiga As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents SeparatoreCampo As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents DelimitStringa As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents NomeFilePredef As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents SeparatoreRiga As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents SeparatoreCampo As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents DelimitStringa As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents NomeFilePredef As DorleMex.XtraEditors.ButtonEdit
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
     Friend WithEvents Label6 As System.Windows.Forms.Label
-    Friend WithEvents NonImportareRigaSeErrore As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents SeparatoreMigliaia As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents SeparatoreDecimali As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents NonImportareRigaSeErrore As DorleMex.XtraEditors.CheckEdit
+    Friend WithEvents SeparatoreMigliaia As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents SeparatoreDecimali As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label8 As System.Windows.Forms.Label
 
 End Class

@@ -20,10 +20,10 @@ Partial Class Utenti
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents Gruppo As DevExpress.XtraEditors.LookUpEdit
-    Friend WithEvents txtPwd As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtUtente As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtCodice As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents Gruppo As DorleMex.XtraEditors.LookUpEdit
+    Friend WithEvents txtPwd As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtUtente As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtCodice As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents ToolBar1 As System.Windows.Forms.ToolBar
     Friend WithEvents Associa As System.Windows.Forms.ToolBarButton
@@ -41,10 +41,10 @@ Partial Class Utenti
         Me.Label8 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Label7 = New System.Windows.Forms.Label()
-        Me.Gruppo = New DevExpress.XtraEditors.LookUpEdit()
-        Me.txtPwd = New DevExpress.XtraEditors.TextEdit()
-        Me.txtUtente = New DevExpress.XtraEditors.TextEdit()
-        Me.txtCodice = New DevExpress.XtraEditors.TextEdit()
+        Me.Gruppo = New DorleMex.XtraEditors.LookUpEdit()
+        Me.txtPwd = New DorleMex.XtraEditors.TextEdit()
+        Me.txtUtente = New DorleMex.XtraEditors.TextEdit()
+        Me.txtCodice = New DorleMex.XtraEditors.TextEdit()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.ToolBar1 = New System.Windows.Forms.ToolBar()
         Me.Associa = New System.Windows.Forms.ToolBarButton()
@@ -164,13 +164,13 @@ Partial Class Utenti
         '
         Me.Gruppo.Location = New System.Drawing.Point(104, 144)
         Me.Gruppo.Name = "Gruppo"
-        Me.Gruppo.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.Gruppo.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.Gruppo.Properties.LookUpData.DisplayField = "Descrizione"
         Me.Gruppo.Properties.LookUpData.KeyField = "Descrizione"
-        Me.Gruppo.Properties.LookUpData.ListFields.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
+        Me.Gruppo.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
         Me.Gruppo.Properties.NullString = ""
         Me.Gruppo.Properties.PopupWidth = 272
-        Me.Gruppo.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
+        Me.Gruppo.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
         Me.Gruppo.Size = New System.Drawing.Size(180, 21)
         Me.Gruppo.TabIndex = 4
         '

@@ -16,9 +16,9 @@ Partial Class UtentiStrutture
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents GridControl1 As DevExpress.XtraGrid.GridControl
-    Friend WithEvents PersistentRepository1 As DevExpress.XtraEditors.Repository.PersistentRepository
+    Friend WithEvents PersistentRepository1 As DorleMex.XtraEditors.Repository.PersistentRepository
     Friend WithEvents GridView1 As DevExpress.XtraGrid.Views.Grid.GridView
-    Friend WithEvents RepositoryItemTextEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents RepositoryItemTextEdit1 As DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
     Friend WithEvents GridControl2 As DevExpress.XtraGrid.GridControl
     Friend WithEvents GridView2 As DevExpress.XtraGrid.Views.Grid.GridView
     Friend WithEvents Button3 As System.Windows.Forms.Button
@@ -31,8 +31,8 @@ Partial Class UtentiStrutture
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.GridControl1 = New DevExpress.XtraGrid.GridControl
-        Me.PersistentRepository1 = New DevExpress.XtraEditors.Repository.PersistentRepository
-        Me.RepositoryItemTextEdit1 = New DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+        Me.PersistentRepository1 = New DorleMex.XtraEditors.Repository.PersistentRepository
+        Me.RepositoryItemTextEdit1 = New DorleMex.XtraEditors.Repository.RepositoryItemTextEdit
         Me.GridView1 = New DevExpress.XtraGrid.Views.Grid.GridView
         Me.GridControl2 = New DevExpress.XtraGrid.GridControl
         Me.GridView2 = New DevExpress.XtraGrid.Views.Grid.GridView
@@ -58,14 +58,14 @@ Partial Class UtentiStrutture
         '
         'PersistentRepository1
         '
-        Me.PersistentRepository1.Items.AddRange(New DevExpress.XtraEditors.Repository.RepositoryItem() {Me.RepositoryItemTextEdit1})
+        Me.PersistentRepository1.Items.AddRange(New DorleMex.XtraEditors.Repository.RepositoryItem() {Me.RepositoryItemTextEdit1})
         '
         'RepositoryItemTextEdit1
         '
         Me.RepositoryItemTextEdit1.Name = "RepositoryItemTextEdit1"
         Me.RepositoryItemTextEdit1.Properties.AllowFocused = False
         Me.RepositoryItemTextEdit1.Properties.AutoHeight = False
-        Me.RepositoryItemTextEdit1.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.RepositoryItemTextEdit1.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         '
         'GridView1
         '

@@ -20,14 +20,14 @@ Namespace AppBase
         'Do not modify it using the code editor.
         Friend WithEvents DatiTassonomia As AppComponents.EnhPanel
         Friend WithEvents Label1 As System.Windows.Forms.Label
-        Friend WithEvents LETipoContenuto As DevExpress.XtraEditors.LookUpEdit
+        Friend WithEvents LETipoContenuto As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents Intestazione As System.Windows.Forms.Label
-        Friend WithEvents txtDescrizione As DevExpress.XtraEditors.TextEdit
+        Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
         Friend WithEvents LDescrizione As System.Windows.Forms.Label
         Friend WithEvents LNumero As System.Windows.Forms.Label
         Friend WithEvents Label7 As System.Windows.Forms.Label
-        Friend WithEvents txtTassonomia As DevExpress.XtraEditors.TextEdit
-        Friend WithEvents SEOrdine As DevExpress.XtraEditors.SpinEdit
+        Friend WithEvents txtTassonomia As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents SEOrdine As DorleMex.XtraEditors.SpinEdit
         Friend WithEvents LConto As System.Windows.Forms.Label
         Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
         Private components As System.ComponentModel.IContainer
@@ -36,16 +36,16 @@ Namespace AppBase
             Me.components = New System.ComponentModel.Container
             Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(XBRLTassonomieDatiAnagrafici))
             Me.DatiTassonomia = New AppComponents.EnhPanel
-            Me.SEOrdine = New DevExpress.XtraEditors.SpinEdit
+            Me.SEOrdine = New DorleMex.XtraEditors.SpinEdit
             Me.LConto = New System.Windows.Forms.Label
             Me.Label1 = New System.Windows.Forms.Label
-            Me.LETipoContenuto = New DevExpress.XtraEditors.LookUpEdit
+            Me.LETipoContenuto = New DorleMex.XtraEditors.LookUpEdit
             Me.Intestazione = New System.Windows.Forms.Label
-            Me.txtDescrizione = New DevExpress.XtraEditors.TextEdit
+            Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit
             Me.LDescrizione = New System.Windows.Forms.Label
             Me.LNumero = New System.Windows.Forms.Label
             Me.Label7 = New System.Windows.Forms.Label
-            Me.txtTassonomia = New DevExpress.XtraEditors.TextEdit
+            Me.txtTassonomia = New DorleMex.XtraEditors.TextEdit
             Me.ImageList2 = New System.Windows.Forms.ImageList(Me.components)
             Me.RicercaPanel.SuspendLayout()
             Me.BottonPanel.SuspendLayout()
@@ -127,7 +127,7 @@ Namespace AppBase
             '
             Me.SEOrdine.Location = New System.Drawing.Point(110, 124)
             Me.SEOrdine.Name = "SEOrdine"
-            Me.SEOrdine.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
+            Me.SEOrdine.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.SEOrdine.Size = New System.Drawing.Size(160, 21)
             Me.SEOrdine.TabIndex = 42
             Me.SEOrdine.Text = "0"
@@ -162,7 +162,7 @@ Namespace AppBase
             '
             Me.LETipoContenuto.Location = New System.Drawing.Point(110, 159)
             Me.LETipoContenuto.Name = "LETipoContenuto"
-            Me.LETipoContenuto.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.LETipoContenuto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.LETipoContenuto.Properties.PopupWidth = 160
             Me.LETipoContenuto.Size = New System.Drawing.Size(160, 21)
             Me.LETipoContenuto.TabIndex = 39

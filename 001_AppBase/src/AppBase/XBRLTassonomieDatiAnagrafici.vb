@@ -1,7 +1,7 @@
-Imports DevExpress.XtraEditors.Repository
+Imports DorleMex.XtraEditors.Repository
 Imports DevExpress.XtraGrid.Views
-Imports DevExpress.XtraEditors
-Imports DevExpress.Utils
+Imports DorleMex.XtraEditors
+Imports DorleMex.Utils
 
 Imports AppWindows
 
@@ -113,7 +113,7 @@ Namespace AppBase
             TipoContenuto = New RepositoryItemLookUpEdit
             TipoContenuto.Properties.LookUpData.DataSource = ElencoTipoContenuto
             TipoContenuto.Properties.PopulateColumns()
-            TipoContenuto.Properties.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.None
+            TipoContenuto.Properties.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.None
             TipoContenuto.Properties.LookUpData.DisplayField = "Description"
             TipoContenuto.Properties.LookUpData.KeyField = "StoreValue"
             TipoContenuto.Properties.LookUpData.ListFields("StoreValue").Visible = False

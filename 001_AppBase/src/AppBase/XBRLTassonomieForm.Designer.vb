@@ -27,9 +27,9 @@ Partial Class XBRLTassonomieForm
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
         Me.LNumero = New System.Windows.Forms.Label
-        Me.txtTassonomia = New DevExpress.XtraEditors.TextEdit
+        Me.txtTassonomia = New DorleMex.XtraEditors.TextEdit
         Me.LSTipoConto = New System.Windows.Forms.Label
-        Me.LEPeso = New DevExpress.XtraEditors.LookUpEdit
+        Me.LEPeso = New DorleMex.XtraEditors.LookUpEdit
         Me.Panel1.SuspendLayout()
         Me.DataEntryPanel.SuspendLayout()
         CType(Me.txtTassonomia, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -145,7 +145,7 @@ Partial Class XBRLTassonomieForm
         '
         Me.LEPeso.Location = New System.Drawing.Point(130, 85)
         Me.LEPeso.Name = "LEPeso"
-        Me.LEPeso.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo))
+        Me.LEPeso.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
         Me.LEPeso.Properties.PopupWidth = 160
         Me.LEPeso.Size = New System.Drawing.Size(160, 21)
         Me.LEPeso.TabIndex = 27
@@ -168,8 +168,8 @@ Partial Class XBRLTassonomieForm
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents LNumero As System.Windows.Forms.Label
-    Friend WithEvents txtTassonomia As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtTassonomia As DorleMex.XtraEditors.TextEdit
     Friend WithEvents LSTipoConto As System.Windows.Forms.Label
-    Friend WithEvents LEPeso As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents LEPeso As DorleMex.XtraEditors.LookUpEdit
 End Class
 End Namespace

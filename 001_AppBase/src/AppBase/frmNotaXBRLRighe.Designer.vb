@@ -25,14 +25,14 @@ Partial Class frmNotaXBRLRighe
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmNotaXBRLRighe))
         Me.Label2 = New System.Windows.Forms.Label
-        Me.txtDescrizione = New DevExpress.XtraEditors.TextEdit
-        Me.txtTassonomiaID = New DevExpress.XtraEditors.TextEdit
+        Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit
+        Me.txtTassonomiaID = New DorleMex.XtraEditors.TextEdit
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
-        Me.txtTipo = New DevExpress.XtraEditors.TextEdit
+        Me.txtTipo = New DorleMex.XtraEditors.TextEdit
         Me.Label4 = New System.Windows.Forms.Label
-        Me.meContenuto = New DevExpress.XtraEditors.MemoEdit
+        Me.meContenuto = New DorleMex.XtraEditors.MemoEdit
         Me.ContextMenu1 = New System.Windows.Forms.ContextMenu
         Me.MenuItem1 = New System.Windows.Forms.MenuItem
         Me.MenuItem5 = New System.Windows.Forms.MenuItem
@@ -44,12 +44,12 @@ Partial Class frmNotaXBRLRighe
         Me.MenuItem9 = New System.Windows.Forms.MenuItem
         Me.MenuItem6 = New System.Windows.Forms.MenuItem
         Me.lblTesto = New System.Windows.Forms.Label
-        Me.txtLinkTab = New DevExpress.XtraEditors.TextEdit
+        Me.txtLinkTab = New DorleMex.XtraEditors.TextEdit
         Me.lblLinkTab = New System.Windows.Forms.Label
-        Me.chkValoriManuali = New DevExpress.XtraEditors.CheckEdit
+        Me.chkValoriManuali = New DorleMex.XtraEditors.CheckEdit
         Me.webContenuto = New System.Windows.Forms.WebBrowser
         Me.Panel2 = New System.Windows.Forms.Panel
-        Me.CheckEdit1 = New DevExpress.XtraEditors.CheckEdit
+        Me.CheckEdit1 = New DorleMex.XtraEditors.CheckEdit
         Me.ContextMenu2 = New System.Windows.Forms.ContextMenu
         Me.MenuItem10 = New System.Windows.Forms.MenuItem
         Me.ContextMenu3 = New System.Windows.Forms.ContextMenu
@@ -225,7 +225,7 @@ Partial Class frmNotaXBRLRighe
         Me.meContenuto.Location = New System.Drawing.Point(121, 185)
         Me.meContenuto.Name = "meContenuto"
         Me.meContenuto.Properties.ContextMenu = Me.ContextMenu1
-        Me.meContenuto.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 10.0!), "", DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis Or DevExpress.Utils.StyleOptions.UseDrawFocusRect Or DevExpress.Utils.StyleOptions.UseFont Or DevExpress.Utils.StyleOptions.UseForeColor Or DevExpress.Utils.StyleOptions.UseHorzAlignment Or DevExpress.Utils.StyleOptions.UseImage Or DevExpress.Utils.StyleOptions.UseWordWrap Or DevExpress.Utils.StyleOptions.UseVertAlignment, True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
+        Me.meContenuto.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 10.0!), "", DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis Or DorleMex.Utils.StyleOptions.UseDrawFocusRect Or DorleMex.Utils.StyleOptions.UseFont Or DorleMex.Utils.StyleOptions.UseForeColor Or DorleMex.Utils.StyleOptions.UseHorzAlignment Or DorleMex.Utils.StyleOptions.UseImage Or DorleMex.Utils.StyleOptions.UseWordWrap Or DorleMex.Utils.StyleOptions.UseVertAlignment, True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.WindowText)
         Me.meContenuto.Size = New System.Drawing.Size(714, 275)
         Me.meContenuto.TabIndex = 38
         '
@@ -314,12 +314,12 @@ Partial Class frmNotaXBRLRighe
         Me.chkValoriManuali.CheckState = System.Windows.Forms.CheckState.Unchecked
         Me.chkValoriManuali.Location = New System.Drawing.Point(284, 124)
         Me.chkValoriManuali.Name = "chkValoriManuali"
-        Me.chkValoriManuali.Properties.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.None
-        Me.chkValoriManuali.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.chkValoriManuali.Properties.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.None
+        Me.chkValoriManuali.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.chkValoriManuali.Properties.Caption = " Usa valori manuali"
-        Me.chkValoriManuali.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+        Me.chkValoriManuali.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
         Me.chkValoriManuali.Properties.FullFocusRect = False
-        Me.chkValoriManuali.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis Or DevExpress.Utils.StyleOptions.UseDrawFocusRect Or DevExpress.Utils.StyleOptions.UseFont Or DevExpress.Utils.StyleOptions.UseForeColor Or DevExpress.Utils.StyleOptions.UseHorzAlignment Or DevExpress.Utils.StyleOptions.UseImage Or DevExpress.Utils.StyleOptions.UseWordWrap Or DevExpress.Utils.StyleOptions.UseVertAlignment, True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.chkValoriManuali.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis Or DorleMex.Utils.StyleOptions.UseDrawFocusRect Or DorleMex.Utils.StyleOptions.UseFont Or DorleMex.Utils.StyleOptions.UseForeColor Or DorleMex.Utils.StyleOptions.UseHorzAlignment Or DorleMex.Utils.StyleOptions.UseImage Or DorleMex.Utils.StyleOptions.UseWordWrap Or DorleMex.Utils.StyleOptions.UseVertAlignment, True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.chkValoriManuali.Properties.ValueChecked = CType("T", Object)
         Me.chkValoriManuali.Properties.ValueUnchecked = CType("F", Object)
         Me.chkValoriManuali.Size = New System.Drawing.Size(140, 18)
@@ -353,12 +353,12 @@ Partial Class frmNotaXBRLRighe
         Me.CheckEdit1.CheckState = System.Windows.Forms.CheckState.Unchecked
         Me.CheckEdit1.Location = New System.Drawing.Point(121, 466)
         Me.CheckEdit1.Name = "CheckEdit1"
-        Me.CheckEdit1.Properties.BorderSides = DevExpress.XtraEditors.Controls.BorderSide.None
-        Me.CheckEdit1.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.CheckEdit1.Properties.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.None
+        Me.CheckEdit1.Properties.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.NoBorder
         Me.CheckEdit1.Properties.Caption = " Visualizza HTML"
-        Me.CheckEdit1.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+        Me.CheckEdit1.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
         Me.CheckEdit1.Properties.FullFocusRect = False
-        Me.CheckEdit1.Properties.Style = New DevExpress.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DevExpress.Utils.StyleOptions.StyleEnabled Or DevExpress.Utils.StyleOptions.UseBackColor Or DevExpress.Utils.StyleOptions.UseDrawEndEllipsis Or DevExpress.Utils.StyleOptions.UseDrawFocusRect Or DevExpress.Utils.StyleOptions.UseFont Or DevExpress.Utils.StyleOptions.UseForeColor Or DevExpress.Utils.StyleOptions.UseHorzAlignment Or DevExpress.Utils.StyleOptions.UseImage Or DevExpress.Utils.StyleOptions.UseWordWrap Or DevExpress.Utils.StyleOptions.UseVertAlignment, True, False, False, DevExpress.Utils.HorzAlignment.Default, DevExpress.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
+        Me.CheckEdit1.Properties.Style = New DorleMex.Utils.ViewStyle("ControlStyle", "BaseEdit", New System.Drawing.Font("Microsoft Sans Serif", 8.0!), "", DorleMex.Utils.StyleOptions.StyleEnabled Or DorleMex.Utils.StyleOptions.UseBackColor Or DorleMex.Utils.StyleOptions.UseDrawEndEllipsis Or DorleMex.Utils.StyleOptions.UseDrawFocusRect Or DorleMex.Utils.StyleOptions.UseFont Or DorleMex.Utils.StyleOptions.UseForeColor Or DorleMex.Utils.StyleOptions.UseHorzAlignment Or DorleMex.Utils.StyleOptions.UseImage Or DorleMex.Utils.StyleOptions.UseWordWrap Or DorleMex.Utils.StyleOptions.UseVertAlignment, True, False, False, DorleMex.Utils.HorzAlignment.Default, DorleMex.Utils.VertAlignment.Default, Nothing, System.Drawing.Color.WhiteSmoke, System.Drawing.SystemColors.WindowText)
         Me.CheckEdit1.Properties.ValueChecked = CType("T", Object)
         Me.CheckEdit1.Properties.ValueUnchecked = CType("F", Object)
         Me.CheckEdit1.Size = New System.Drawing.Size(140, 18)
@@ -415,21 +415,21 @@ Partial Class frmNotaXBRLRighe
 
     End Sub
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents txtDescrizione As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtTassonomiaID As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
+    Friend WithEvents txtTassonomiaID As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents txtTipo As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtTipo As DorleMex.XtraEditors.TextEdit
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents meContenuto As DevExpress.XtraEditors.MemoEdit
+    Friend WithEvents meContenuto As DorleMex.XtraEditors.MemoEdit
     Friend WithEvents lblTesto As System.Windows.Forms.Label
-    Friend WithEvents txtLinkTab As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtLinkTab As DorleMex.XtraEditors.TextEdit
     Friend WithEvents lblLinkTab As System.Windows.Forms.Label
-    Public WithEvents chkValoriManuali As DevExpress.XtraEditors.CheckEdit
+    Public WithEvents chkValoriManuali As DorleMex.XtraEditors.CheckEdit
     Friend WithEvents webContenuto As System.Windows.Forms.WebBrowser
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
-    Public WithEvents CheckEdit1 As DevExpress.XtraEditors.CheckEdit
+    Public WithEvents CheckEdit1 As DorleMex.XtraEditors.CheckEdit
     Protected WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem

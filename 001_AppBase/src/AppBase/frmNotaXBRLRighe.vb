@@ -13,7 +13,7 @@ Imports CrystalDecisions.Shared
 Imports System.IO
 Imports HtmlAgilityPack
 
-Imports DevExpress.Utils
+Imports DorleMex.Utils
 
 #End Region
 
@@ -120,9 +120,9 @@ Public Class frmNotaXBRLRighe
         Me.ListGrid.RepositoryItemCheckEdit1.Properties.ValueChecked = "T"
         Me.ListGrid.RepositoryItemCheckEdit1.Properties.ValueUnchecked = "F"
         Me.ListGrid.RepositoryItemCheckEdit1.Properties.AllowGrayed = False
-        Me.ListGrid.RepositoryItemCheckEdit1.Properties.CheckStyle = DevExpress.XtraEditors.Controls.CheckStyles.Standard
+        Me.ListGrid.RepositoryItemCheckEdit1.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
         ' A DBNull flag, such as the one Elimina leaves behind, is shown as unchecked.
-        Me.ListGrid.RepositoryItemCheckEdit1.Properties.NullStyle = DevExpress.XtraEditors.Controls.StyleIndeterminate.Unchecked
+        Me.ListGrid.RepositoryItemCheckEdit1.Properties.NullStyle = DorleMex.XtraEditors.Controls.StyleIndeterminate.Unchecked
 
         Me.ListGrid.GridView2.Columns("UsaValoriManuali").ColumnEdit = Me.ListGrid.RepositoryItemCheckEdit1
         Me.ListGrid.GridView2.Columns("Valorizzato").ColumnEdit = Me.ListGrid.RepositoryItemCheckEdit1
@@ -147,7 +147,7 @@ Public Class frmNotaXBRLRighe
         End While
 
         'Seleziona la descrizione
-        Dim rep As New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
+        Dim rep As New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
         ' The lookup stores Ordine and displays Descrizione, so rows are grouped on the section
         ' number but show the section's description.
         rep.Properties.LookUpData.DataSource = Me.ElencoSezioni

@@ -1,0 +1,5 @@
+Partial Public Class AppDbCommand
+
+	Private prvParameterCollectionObj As AppDbDataParameterCollection
+
+End Class
