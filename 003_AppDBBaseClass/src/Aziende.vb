@@ -50,7 +50,7 @@ Public Class Aziende
 		SelectCmd.Connection = DataAdapterConn
 		SelectCmd.CommandText = CmdText
 
-		SetExternalCommand(AppDBTable.AvaiableOperationType.Select) = SelectCmd
+		SetExternalCommand(AppDBTable.AvaiableOperationType.DB_SELECT) = SelectCmd
    End Sub
 
    Public ReadOnly Property FromString() As String

@@ -213,13 +213,13 @@ Public Class BilanciPerCapogruppoTeste
             Case AppDBBaseClass.BilanciPerCapogruppoTeste.TipiRettificato.Società
                 With New AppDbTable(GetIntDataAdapter.SelectCommand.Connection, _
                                     "CancellaRigheRettificato")
-                    .ParameterType = AppDbTable.ParameterTypeAvaiable.ADO
+                    .ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
                     .UseIndexForUpdate = False
                     .UseWhereForUpdate = True
                     .FromString = "BilanciRigheRettificate"
                     .WhereString = "BilancioID=?"
                     .Param(0) = Item("Codice")
-                    .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteCmd)
+                    .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
                     .Dispose()
                 End With
             Case AppDBBaseClass.BilanciPerCapogruppoTeste.TipiRettificato.Consolidato
@@ -423,17 +423,17 @@ Public Class BilanciRettificatiTeste
     Private Sub DelRowBilRett()
         With New AppDbTable(GetIntDataAdapter.SelectCommand.Connection, _
                             "CancellaRigheRettificato")
-            .ParameterType = AppDbTable.ParameterTypeAvaiable.ADO
+            .ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
             .UseIndexForUpdate = False
             .UseWhereForUpdate = True
             .FromString = "BilanciRigheRettificate"
             .WhereString = "BilancioID=?"
             .Param(0) = Item("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteCmd)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .FromString = "Intercompany"
             .WhereString = "BilancioID=? AND TipoIntercompany = 1"
             .Param(0) = Item("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteCmd)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .Dispose()
         End With
     End Sub
@@ -536,7 +536,7 @@ Public Class BilanciRighe
     ''' </summary>
     Public Function RefreshUpdateCmd()
         GetIntDataAdapter.UpdateCommand.Parameters.Clear()
-        BuildSQlStr(AppDbTable.AvaiableOperationType.UpdateCmd)
+        BuildSQlStr(AppDbTable.AvaiableOperationType.DB_UPDATE)
     End Function
 
 #End Region '/Public

@@ -339,34 +339,34 @@ Public Class BilanciTeste
         With TmpGlobalTb
             .UseIndexForUpdate = False
             .UseWhereForUpdate = True
-            .ParameterType = AppDbTable.ParameterTypeAvaiable.Positional
+            .ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
             .FromString = "BilanciFormule"
             ' The same WHERE clause is reused for every table below, so each of them must have
             ' a BilancioID column. Param(0) is set again before each delete.
             .WhereString = "BilancioID=?"
             .Param(0) = Me("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .FromString = "BilanciTraduzioni"
             .Param(0) = Me("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .FromString = "BilanciRighe"
             .Param(0) = Me("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .FromString = "BilanciRigheRettificate"
             .Param(0) = Me("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .FromString = "RettificheTeste"
             .Param(0) = Me("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .FromString = "RettificheRighe"
             .Param(0) = Me("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .FromString = "Intercompany"
             .Param(0) = Me("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .FromString = "RegoleAggregazione"
             .Param(0) = Me("Codice")
-            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+            .ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             .Dispose()
         End With
     End Sub

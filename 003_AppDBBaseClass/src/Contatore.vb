@@ -59,7 +59,7 @@ Public Class Contatore
         ' the database, not on a value read earlier.
         UpdCmd.CommandText = "UPDATE Contatori SET Valore=Valore+? WHERE ID=?"
 
-        MyBase.SetExternalCommand(AvaiableOperationType.UPDATE) = UpdCmd
+        MyBase.SetExternalCommand(AvaiableOperationType.DB_UPDATE) = UpdCmd
 
     End Sub
 
@@ -90,7 +90,7 @@ Public Class Contatore
         UpdCmd.Parameters.Item("@Inc").Value = IncValue
         UpdCmd.Parameters.Item("@ID").Value = prvCounterID
 
-        ExecDirectCommand(AvaiableOperationType.UPDATE)
+        ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
 
         GetTable()
 

@@ -47,7 +47,7 @@ Public Class DatiEsterniErroriImp
         UseWhereForUpdate = True
         UseIndexForUpdate = False
         Param(0) = CodDef
-        ExecDirectCommand(AvaiableOperationType.DELETE)
+        ExecDirectCommand(AvaiableOperationType.DB_DELETE)
         UseWhereForUpdate = False
         UseIndexForUpdate = True
         'SvuotaDataTable

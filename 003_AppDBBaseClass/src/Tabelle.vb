@@ -192,10 +192,10 @@ Public Class TabelleCelleEtichette
                 Next
             Next
 
-            ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Qmark
+            ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
             InsertFieldsList = "Codice,PosRiga,PosCol,Etichetta"
             GetIntDataAdapter.InsertCommand.Parameters.Clear()
-            Update(GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.Insert)
+            Update(GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
             ' This must follow the Update, so the stored maximum matches labels that have actually
             ' been written. Later label numbering starts after this value.
             Tabelle.UpdateMaxEtichette(CodTabella, MaxEtichetta)
@@ -220,7 +220,7 @@ Public Class TabelleCelleEtichette
             Select Case TipoElemento
                 Case AppDBBaseClass.TabelleRigheCol.Tipo.Riga
                     InsertElement(CodiceTabella, Posizione, I, Etichetta)
-                Case AppDBBaseClass.TabelleRigheCol.Tipo.Col
+                Case AppDBBaseClass.TabelleRigheCol.Tipo.Colonna
                     InsertElement(CodiceTabella, I, Posizione, Etichetta)
             End Select
         Next

@@ -74,7 +74,7 @@ Public Class TabelleRigheCol
     Public Function UpdateDesc(ByRef ExternalDataTable As DataTable, ByVal AcceptChanges As Boolean, ByVal CommandType As AvaiableOperationType)
         ' UpdateCommand must exist before its parameters are read.
         BuildCommands()
-        If (CommandType And AvaiableOperationType.Update) <> 0 Then
+        If (CommandType And AvaiableOperationType.DB_UPDATE) <> 0 Then
             Dim Prm As AppDbDataParameter
             Dim SortedRows() As DataRow
             Dim Row As DataRow

@@ -175,7 +175,7 @@ Public Class Tracciati
             ' The DELETE is built from WhereString, so every head with that Codice goes,
             ' whatever its Sequenza.
             tbTemp.UseWhereForUpdate = True
-            tbTemp.ExecDirectCommand(AppDbTable.AvaiableOperationType.Delete)
+            tbTemp.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             tbTemp.Dispose()
             tbTemp = Nothing
         End If

@@ -37,7 +37,7 @@ Public Class TracciatoRighe : Inherits AppDbLGTable
     End Function
 
     Public Sub DeleteStrutt(ByRef Codice As Integer)
-        MyBase.ParameterType = AppDbTable.ParameterTypeAvaiable.ReferencedParameters
+        MyBase.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
 
 
     End Sub

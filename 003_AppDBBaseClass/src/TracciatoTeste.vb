@@ -91,18 +91,18 @@ Public Class TracciatoTeste : Inherits AppDbLGTable
         Dim tbTemp As AppDbTable = New AppDbTable(cmdTemp.Connection, "Struttura_Gen")
         tbTemp.UseIndexForUpdate = False
         tbTemp.UseWhereForUpdate = True
-        tbTemp.ParameterType = AppDbTable.ParameterTypeAvaiable.ReferencedParameters
+        tbTemp.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
         'Cancello la struttura 
         tbTemp.FromString = "Tracciati_Righe"
         tbTemp.WhereString = "Codice=? And Sequenza=?"
         tbTemp.Param(0) = Codice
         tbTemp.Param(1) = Sequenza
-        tbTemp.ExecDirectCommand(AppDbTable.AvaiableOperationType.Delete)
+        tbTemp.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
         'Cancello i parametri 
         tbTemp.FromString = "Tracciati_Righe_Parametri"
         tbTemp.Param(0) = Codice
         tbTemp.Param(1) = Sequenza
-        tbTemp.ExecDirectCommand(AppDbTable.AvaiableOperationType.Delete)
+        tbTemp.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
         'Distruggo la tabella temporanea 
         tbTemp.Dispose()
 

@@ -53,7 +53,7 @@ Public Class XBRLNotaRighe
     ''' </summary>
     Public Sub RefreshUpdateCmd()
         GetIntDataAdapter.UpdateCommand.Parameters.Clear()
-        Me.BuildSQlStr(AppDbTable.AvaiableOperationType.Update)
+        Me.BuildSQlStr(AppDbTable.AvaiableOperationType.DB_UPDATE)
     End Sub
 
     ''' <summary>

@@ -25,7 +25,7 @@ Public Class XBRLTassonomieRighe
     ''' </summary>
     Public Sub RefreshUpdateCmd()
         GetIntDataAdapter.UpdateCommand.Parameters.Clear()
-        Me.BuildSQlStr(AppDbTable.AvaiableOperationType.Update)
+        Me.BuildSQlStr(AppDbTable.AvaiableOperationType.DB_UPDATE)
     End Sub
 
 End Class
