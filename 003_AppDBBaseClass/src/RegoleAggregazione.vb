@@ -1,0 +1,25 @@
+''' <summary>
+''' Aggregation rules of an aggregated balance: each source company balance that flows into
+''' BilancioID, with its weight (Fattore) and an optional account filter.
+''' </summary>
+Public Class RegoleAggregazione
+    Inherits AppDb.AppDbTable
+
+    Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
+        MyBase.New(DataAdapterConn, Name)
+        MyBase.FromString = "RegoleAggregazione"
+        MyBase.KeyFieldsList = "BilancioID,CodAzienda,CodBilancio"
+        MyBase.FieldsNameList = "BilancioID,CodAzienda,CodBilancio,TipoFiltro,Filtro,Fattore"
+    End Sub
+
+    Public ReadOnly Property FromString() As String
+        Get
+            Return MyBase.FromString
+        End Get
+    End Property
+
+    Public Function GetDataTable() As DataTable
+        Return MyBase.GetIntDataTable()
+    End Function
+
+End Class

@@ -1,0 +1,37 @@
+''' <summary>
+''' Text styles (font, flags and colours) shared by grids, tables and prints. Codice 0 is the
+''' default style, negative codes are system styles and positive codes are the users' own.
+''' </summary>
+Public Class Stili
+    Inherits AppDb.AppDbTable
+
+    Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
+        MyBase.New(DataAdapterConn, Name)
+        MyBase.FromString = "Stili"
+        MyBase.KeyFieldsList = "Codice"
+        MyBase.FieldsNameList = "Codice,Nome,NomeFont,SizeFont,Grassetto,Corsivo,Sottolineato,Barrato,BackColor,ForeColor,TabellaGlobale,EntitaLocale"
+    End Sub
+
+    Public ReadOnly Property FromString() As String
+        Get
+            Return MyBase.FromString
+        End Get
+    End Property
+
+    Public Function GetDataTable() As DataTable
+        Return MyBase.GetIntDataTable()
+    End Function
+
+    ''' <summary>
+    ''' Adds the default style (Codice 0) to the rows already loaded, whatever WhereString
+    ''' selected them; the WhereString is left as it was.
+    ''' </summary>
+    Public Sub LoadDefaultStyle()
+        Dim Filtro As String = MyBase.WhereString
+
+        MyBase.WhereString = "Codice=0"
+        MyBase.GetTable(False)
+        MyBase.WhereString = Filtro
+    End Sub
+
+End Class
