@@ -1,0 +1,37 @@
+''' <summary>
+''' The text each provider receives for a command written with ? markers.
+''' </summary>
+Public Class ProviderTranslationTests
+
+    ''' <summary>
+    ''' Exposes the text handed to the provider's own command.
+    ''' </summary>
+    Private Class SentCommand
+        Inherits AppDbCommand
+
+        Public Sub New(ByVal Provider As ProviderSupported)
+            MyBase.New(Provider)
+        End Sub
+
+        Public ReadOnly Property SentText() As String
+            Get
+                Return getIntObj().CommandText
+            End Get
+        End Property
+    End Class
+
+    <Theory>
+    <InlineData(ProviderSupported.MSSQL, "UPDATE T SET a=@a,b=@b WHERE id=@pk_id")>
+    <InlineData(ProviderSupported.MSDE, "UPDATE T SET a=@a,b=@b WHERE id=@pk_id")>
+    Public Sub MarkersBecomeTheParameterNamesInOrderForSqlServer(ByVal Provider As ProviderSupported, ByVal Sent As String)
+        Dim Cmd As New SentCommand(Provider)
+        Cmd.Parameters.Add(CType(Cmd.CreateParameter("@a"), AppDbDataParameter))
+        Cmd.Parameters.Add(CType(Cmd.CreateParameter("@b"), AppDbDataParameter))
+        Cmd.Parameters.Add(CType(Cmd.CreateParameter("@pk_id"), AppDbDataParameter))
+        Cmd.CommandText = "UPDATE T SET a=?,b=? WHERE id=?"
+        Assert.Equal(Sent, Cmd.SentText)
+        ' CommandText keeps the text as written.
+        Assert.Equal("UPDATE T SET a=?,b=? WHERE id=?", Cmd.CommandText)
+    End Sub
+
+End Class
