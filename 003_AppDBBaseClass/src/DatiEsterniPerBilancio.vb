@@ -13,12 +13,6 @@ Public Class DatiEsterniPerBilancio
         MyBase.KeyFieldsList = "BilancioID,CodDefinizione,CodTabella,PosRiga,Colonna"
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

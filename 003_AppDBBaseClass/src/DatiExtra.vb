@@ -12,12 +12,6 @@ Public Class DatiExtra
         MyBase.FieldsNameList = "CodDefinizione,CodInterno,Codice,Descrizione,Valore,Testo"
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

@@ -32,12 +32,6 @@ Public Class DefinizioneCampi
         prvSequenza = Sequenza
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

@@ -24,12 +24,6 @@ Public Class Intercompany
                                 "DivisaID,ImportoInValuta,PercCompetenza,DescrRettificaImporto,RettificaImporto"
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

@@ -35,12 +35,6 @@ Public Class Nota
         MyBase.Param(1) = CodEntitaColl
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

@@ -39,12 +39,6 @@ Public Class ParametriVociConto
         MyBase.Param(1) = CodTraduzione
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

@@ -12,12 +12,6 @@ Public Class RegoleAggregazione
         MyBase.FieldsNameList = "BilancioID,CodAzienda,CodBilancio,TipoFiltro,Filtro,Fattore"
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

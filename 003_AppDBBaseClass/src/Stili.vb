@@ -12,12 +12,6 @@ Public Class Stili
         MyBase.FieldsNameList = "Codice,Nome,NomeFont,SizeFont,Grassetto,Corsivo,Sottolineato,Barrato,BackColor,ForeColor,TabellaGlobale,EntitaLocale"
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

@@ -19,12 +19,6 @@ Public Class StruttureHolding
         MyBase.FieldsNameList = "CodHolding,CodPeriodo,CodStrutturaBilConsolidamento"
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

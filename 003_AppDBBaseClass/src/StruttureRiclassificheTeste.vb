@@ -12,12 +12,6 @@ Public Class StruttureRiclassificheTeste
         MyBase.FieldsNameList = "Codice,Descrizione,StrutturaSrc,StrutturaDest,UsaSecondaDivisa"
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

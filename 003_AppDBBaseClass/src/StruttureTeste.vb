@@ -17,12 +17,6 @@ Public Class StruttureTeste
         Me.New(DataAdapterConn, "StruttureTeste")
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function

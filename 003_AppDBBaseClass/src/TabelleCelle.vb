@@ -12,12 +12,6 @@ Public Class TabelleCelle
         MyBase.FieldsNameList = "Codice,PosRiga,PosCol,TipoContenuto,CodStile,NumeroDecimali,AppCambioRidDec,Bordo,Allineamento"
     End Sub
 
-    Public ReadOnly Property FromString() As String
-        Get
-            Return MyBase.FromString
-        End Get
-    End Property
-
     Public Function GetDataTable() As DataTable
         Return MyBase.GetIntDataTable()
     End Function
