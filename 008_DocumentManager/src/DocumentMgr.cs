@@ -410,7 +410,7 @@ namespace DocumentManager
             }
 
             // The table is always added at the end of the document.
-            DevExpress.XtraRichEdit.API.Native.Table table = document.Tables.Add(document.Range.End, rowCount, columnCount, fitTableType);
+            DevExpress.XtraRichEdit.API.Native.Table table = document.Tables.Add(document.Range.End, rowCount, columnCount, (AutoFitBehaviorType)fitTableType);
 
             table.Borders.InsideHorizontalBorder.LineColor = System.Drawing.Color.Black;
             table.Borders.InsideVerticalBorder.LineColor = System.Drawing.Color.Black;
@@ -425,7 +425,7 @@ namespace DocumentManager
                 // CellData, CellWidth, CellBordersOff and CellInfo are indexed by the row and cell
                 // of the table as created, before any deletion or merge. Each non-null array must
                 // be at least rowCount by columnCount.
-                SetCellInfo(cell, rowIndex, cellIndex, fitTableType);
+                SetCellInfo(cell, rowIndex, cellIndex, (AutoFitBehaviorType)fitTableType);
                 cell.VerticalAlignment = TableCellVerticalAlignment.Center;
 
             }
@@ -440,7 +440,7 @@ namespace DocumentManager
 
             // The alignment is set after merges and deletions, so it applies to the final shape of
             // the table.
-            table.TableAlignment = tableRowAlignment;
+            table.TableAlignment = (TableRowAlignment)tableRowAlignment;
 
             if (landscape)
             {
@@ -524,7 +524,7 @@ namespace DocumentManager
             document.EndUpdateCharacters(props);
 
             ParagraphProperties parProps = document.BeginUpdateParagraphs(cell.Range);
-            parProps.Alignment = cellProerties.Alignment;
+            parProps.Alignment = (ParagraphAlignment)cellProerties.Alignment;
             document.EndUpdateParagraphs(parProps);
         }
 

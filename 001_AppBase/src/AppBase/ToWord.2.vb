@@ -484,7 +484,7 @@ Partial Public Class ToWord
 
             Else
                 ' CONVERTI RTF to DOC
-                docMgr.SaveDocument(strPathFile & strFileName & ".Doc", DocumentManager.DocuFormat.Word6)
+                docMgr.SaveDocument(strPathFile & strFileName & ".Doc", DocumentManager.DocuFormat.Doc)
 
                 ' Pulisce documento
                 Doc = WW.Documents.Open(DotName, opt, opt, opt)

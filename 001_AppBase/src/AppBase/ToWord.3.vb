@@ -398,7 +398,7 @@ Partial Public Class ToWord
                     ' The library output is first saved to the final path. It is then inserted
                     ' into the template opened from DotName with "x" and saved over the same path.
                     ' The file on disk ends up as template plus body.
-                    docMgr.SaveDocument(p & NomeF & ".Docx", DocuFormat.OXML)
+                    docMgr.SaveDocument(p & NomeF & ".Docx", DocuFormat.OpenXml)
 
 
                     '* Carico il documento contenente le info di solo testo da aggiungere 

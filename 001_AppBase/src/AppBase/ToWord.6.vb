@@ -293,11 +293,11 @@ Partial Public Class ToWord
                         ' alignment. Codes 0 and 1 both mean left.
                         Dim CodAllineamento As Double = (InfoCella And &H60) / 32
                         If CodAllineamento = 2 Then
-                            cp.Alignment = DocumentManager.Alignment.AlignRight
+                            cp.Alignment = DocumentManager.Alignment.Right
                         ElseIf CodAllineamento = 3 Then
-                            cp.Alignment = DocumentManager.Alignment.AlignCenter
+                            cp.Alignment = DocumentManager.Alignment.Center
                         Else
-                            cp.Alignment = DocumentManager.Alignment.AlignLeft
+                            cp.Alignment = DocumentManager.Alignment.Left
                         End If
                         cp.Font = Style.Font
                         cp.ForeColor = Style.ForeColor
@@ -348,11 +348,11 @@ Partial Public Class ToWord
                         ' CellProperties sets it.
                         Select Case VistaTabella.LeggiAllineamentoColonna(j)
                             Case AppDBBaseClass.TabelleRigheCol.Allineamento.Centro
-                                cp.Alignment = DocumentManager.Alignment.AlignCenter
+                                cp.Alignment = DocumentManager.Alignment.Center
                             Case AppDBBaseClass.TabelleRigheCol.Allineamento.Destra
-                                cp.Alignment = DocumentManager.Alignment.AlignRight
+                                cp.Alignment = DocumentManager.Alignment.Right
                             Case AppDBBaseClass.TabelleRigheCol.Allineamento.Sinistra
-                                cp.Alignment = DocumentManager.Alignment.AlignLeft
+                                cp.Alignment = DocumentManager.Alignment.Left
                         End Select
                         cp.Font = New Font("Arial", 10)
                         cp.ForeColor = Color.Black
@@ -449,11 +449,11 @@ Partial Public Class ToWord
             ' \qc, so right alignment wins if both are present. InStr returns 0 on an empty or
             ' Nothing string, which gives left alignment.
             If InStr(CurrentRTF, "\qr") > 0 Then
-                AlignRTF = DocumentManager.TableAlignment.AlignRight
+                AlignRTF = DocumentManager.TableAlignment.Right
             ElseIf InStr(CurrentRTF, "\qc") > 0 Then
-                AlignRTF = DocumentManager.TableAlignment.AlignCenter
+                AlignRTF = DocumentManager.TableAlignment.Center
             Else
-                AlignRTF = DocumentManager.TableAlignment.AlignLeft
+                AlignRTF = DocumentManager.TableAlignment.Left
             End If
             FitTable = DocumentManager.FitTableType.FixedTable
             If AutoFit Then

@@ -294,7 +294,7 @@ Partial Public Class ToWord
                 Dim fitTableType As DocumentManager.FitTableType
                 fitTableType = DocumentManager.FitTableType.WindowDivideEqualy
                 If adjustColumns Then
-                    fitTableType = DocumentManager.FitTableType.AutoCell
+                    fitTableType = DocumentManager.FitTableType.AutoFitContent
                 End If
 
                 'Aggiunta la possibilita di visualizzare anche le tabelle vuote
