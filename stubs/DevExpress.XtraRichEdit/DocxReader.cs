@@ -100,7 +100,9 @@ namespace DevExpress.XtraRichEdit.Internal
         private static Color ColorOf(string hex)
         {
             if (string.IsNullOrEmpty(hex) || hex == "auto" || hex.Length != 6) return Color.Empty;
-            return Color.FromArgb(int.Parse(hex, NumberStyles.HexNumber, CultureInfo.InvariantCulture));
+            int rgb;
+            if (!int.TryParse(hex, NumberStyles.HexNumber, CultureInfo.InvariantCulture, out rgb)) return Color.Empty;
+            return Color.FromArgb(255, (rgb >> 16) & 255, (rgb >> 8) & 255, rgb & 255);
         }
 
         private static bool On(W.OnOffType x)

@@ -127,7 +127,9 @@ namespace DevExpress.XtraRichEdit.Internal
         private void WriteTable(Table t, Section s)
         {
             float[] grid = t.GridWidths(s.TextWidth);
-            sb.Append("<table style=\"");
+            sb.Append("<table");
+            if (t.TableAlignment != TableRowAlignment.Left) sb.Append(" align=\"").Append(t.TableAlignment.ToString().ToLowerInvariant()).Append('"');
+            sb.Append(" cellspacing=\"0\" style=\"");
             sb.Append(t.Fit == AutoFitBehaviorType.AutoFitToWindow ? "width:100%" : "width:" + Pt(grid.Sum()));
             if (t.TableAlignment == TableRowAlignment.Center) sb.Append(";margin-left:auto;margin-right:auto");
             if (t.TableAlignment == TableRowAlignment.Right) sb.Append(";margin-left:auto;margin-right:0");
@@ -154,7 +156,11 @@ namespace DevExpress.XtraRichEdit.Internal
                     }
                     List<string> style = new List<string>();
                     float width = grid.Skip(cell.GridColumn).Take(cell.ColumnSpan).Sum();
-                    if (t.Fit != AutoFitBehaviorType.AutoFitToWindow) style.Add("width:" + Pt(width));
+                    if (t.Fit != AutoFitBehaviorType.AutoFitToWindow)
+                    {
+                        sb.Append(" width=\"").Append(Math.Round(Units.DocumentsToPixelsF(width, 96))).Append('"');
+                        style.Add("width:" + Pt(width));
+                    }
                     style.Add(Border("top", cell.Borders.Top));
                     style.Add(Border("left", cell.Borders.Left));
                     style.Add(Border("bottom", cell.Borders.Bottom));

@@ -105,6 +105,7 @@ namespace DevExpress.XtraRichEdit.Internal
         private int sl;
         private bool slMult;
         private bool inTable;
+        private bool pageBreakBefore;
         private Paragraph current;
 
         private Table table;
@@ -368,7 +369,9 @@ namespace DevExpress.XtraRichEdit.Internal
                     sl = 0;
                     slMult = false;
                     inTable = false;
+                    pageBreakBefore = false;
                     break;
+                case "pagebb": pageBreakBefore = true; break;
                 case "ql": para.Alignment = ParagraphAlignment.Left; break;
                 case "qr": para.Alignment = ParagraphAlignment.Right; break;
                 case "qc": para.Alignment = ParagraphAlignment.Center; break;
@@ -526,6 +529,7 @@ namespace DevExpress.XtraRichEdit.Internal
             Paragraph p = current ?? new Paragraph(para.Clone(), st.Chr.Clone());
             p.Format = para.Clone();
             p.MarkFormat = st.Chr.Clone();
+            if (pageBreakBefore) p.Runs.Insert(0, new Run("\f", p.MarkFormat.Clone()));
             current = null;
             if (inTable)
             {
