@@ -112,7 +112,7 @@ namespace DevExpress.XtraRichEdit.Internal
 
         private static string DecodeText(byte[] data)
         {
-            using (StreamReader r = new StreamReader(new MemoryStream(data), Encoding.Default, true))
+            using (StreamReader r = new StreamReader(new MemoryStream(data), new UTF8Encoding(false), true))
                 return r.ReadToEnd();
         }
 

@@ -208,9 +208,8 @@ namespace DevExpress.XtraRichEdit.API.Native
             if (unknown > 0)
             {
                 float rest = Math.Max(textWidth - w.Sum(), unknown * 150f);
-                if (Fit == AutoFitBehaviorType.AutoFitToWindow) rest = textWidth - w.Sum();
                 for (int g = 0; g < n; g++)
-                    if (!known[g]) w[g] = Math.Max(rest / unknown, 30f);
+                    if (!known[g]) w[g] = rest / unknown;
             }
             return w;
         }
