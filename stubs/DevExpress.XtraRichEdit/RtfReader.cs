@@ -173,8 +173,12 @@ namespace DevExpress.XtraRichEdit.Internal
             CloseTable();
             ApplySection();
             foreach (Section s in doc.SectionList)
-                if (s.Blocks.Count == 0 || (s == section && !(s.Blocks[s.Blocks.Count - 1] is Paragraph)))
-                    s.Blocks.Add(new Paragraph(new ParaFormat(), st.Chr.Clone()));
+            {
+                if (s.Blocks.Count > 0 && (s != section || s.Blocks[s.Blocks.Count - 1] is Paragraph)) continue;
+                // The paragraph that closes a document ending in a table has no mark of its own.
+                s.Blocks.Add(new Paragraph(new ParaFormat(), st.Chr.Clone()));
+                if (s == section) doc.OpenEnd = true;
+            }
             return doc;
         }
 
