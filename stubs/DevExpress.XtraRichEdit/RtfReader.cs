@@ -105,6 +105,7 @@ namespace DevExpress.XtraRichEdit.Internal
         private int sl;
         private bool slMult;
         private bool inTable;
+        private bool pageBreakBefore;
         private Paragraph current;
 
         private Table table;
@@ -172,8 +173,12 @@ namespace DevExpress.XtraRichEdit.Internal
             CloseTable();
             ApplySection();
             foreach (Section s in doc.SectionList)
-                if (s.Blocks.Count == 0 || (s == section && !(s.Blocks[s.Blocks.Count - 1] is Paragraph)))
-                    s.Blocks.Add(new Paragraph(new ParaFormat(), st.Chr.Clone()));
+            {
+                if (s.Blocks.Count > 0 && (s != section || s.Blocks[s.Blocks.Count - 1] is Paragraph)) continue;
+                // The paragraph that closes a document ending in a table has no mark of its own.
+                s.Blocks.Add(new Paragraph(new ParaFormat(), st.Chr.Clone()));
+                if (s == section) doc.OpenEnd = true;
+            }
             return doc;
         }
 
@@ -368,7 +373,9 @@ namespace DevExpress.XtraRichEdit.Internal
                     sl = 0;
                     slMult = false;
                     inTable = false;
+                    pageBreakBefore = false;
                     break;
+                case "pagebb": pageBreakBefore = true; break;
                 case "ql": para.Alignment = ParagraphAlignment.Left; break;
                 case "qr": para.Alignment = ParagraphAlignment.Right; break;
                 case "qc": para.Alignment = ParagraphAlignment.Center; break;
@@ -526,6 +533,7 @@ namespace DevExpress.XtraRichEdit.Internal
             Paragraph p = current ?? new Paragraph(para.Clone(), st.Chr.Clone());
             p.Format = para.Clone();
             p.MarkFormat = st.Chr.Clone();
+            if (pageBreakBefore) p.Runs.Insert(0, new Run("\f", p.MarkFormat.Clone()));
             current = null;
             if (inTable)
             {
