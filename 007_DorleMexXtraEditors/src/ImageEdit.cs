@@ -99,7 +99,7 @@ namespace DorleMex.XtraEditors
 		protected override void OnValueChanged() {
 			if(EditValue is Image)
 				image = this.EditValue as Image;
-			else image = Controls.ImageConverter.FromByteArray(Controls.ImageConverter.ToByteArray(this.EditValue));
+			else image = DorleMex.XtraEditors.Controls.ImageConverter.FromByteArray(DorleMex.XtraEditors.Controls.ImageConverter.ToByteArray(this.EditValue));
 			SyncImageToPopup();
 			base.OnValueChanged ();
 		}
@@ -111,7 +111,7 @@ namespace DorleMex.XtraEditors
 			set {
 				if(image != value) {
 					image = value;
-					this.EditValueCore = Controls.ImageConverter.ToByteArray(image, Properties.ImageFormat);
+					this.EditValueCore = DorleMex.XtraEditors.Controls.ImageConverter.ToByteArray(image, Properties.ImageFormat);
 					SyncImageToPopup();
 					Properties.MessageCenter.RaiseChanged(this, "Image");
 				}

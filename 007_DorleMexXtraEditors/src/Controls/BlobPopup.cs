@@ -106,6 +106,39 @@ namespace DorleMex.XtraEditors.Controls {
 		}
 
 		protected bool layoutChangedInProgress = false;
+		/// <summary>
+		/// The buttons exist before the base sets the first size, since every resize lays them
+		/// out.
+		/// </summary>
+		protected override void InitializeComponent() {
+			if(editor == null) return;
+			InitButtons();
+			base.InitializeComponent();
+		}
+		/// <summary>
+		/// The picture area fills the popup above a strip that holds OK and Cancel at its right
+		/// and, for a sizeable popup, the size grip in its corner.
+		/// </summary>
+		protected virtual void LayoutChanged() {
+			if(layoutChangedInProgress || btnOk == null || btnCancel == null) return;
+			layoutChangedInProgress = true;
+			try {
+				Rectangle client = Rectangle.Inflate(ClientRectangle, -BorderWidth, -BorderWidth);
+				Size bs = btnOk.GetDefaultSize();
+				int stripHeight = bs.Height + 8;
+				minSize = new Size(bs.Width * 2 + 36 + 2 * BorderWidth, stripHeight + 40 + 3 * BorderWidth);
+				imageRect = new Rectangle(client.Left, client.Top, client.Width, Math.Max(0, client.Height - stripHeight - BorderWidth));
+				int top = imageRect.Bottom + BorderWidth + (stripHeight - bs.Height) / 2;
+				int gripSize = SystemInformation.VerticalScrollBarWidth;
+				sizeGripRect = Properties.Sizeable ? new Rectangle(client.Right - gripSize, client.Bottom - gripSize, gripSize, gripSize) : Rectangle.Empty;
+				btnCancel.Bounds = new Rectangle(client.Right - gripSize - 4 - bs.Width, top, bs.Width, bs.Height);
+				btnOk.Bounds = new Rectangle(btnCancel.Left - 6 - bs.Width, top, bs.Width, bs.Height);
+			}
+			finally {
+				layoutChangedInProgress = false;
+			}
+			Invalidate();
+		}
 		protected virtual void OnButtonsQueryXPThemeSupport(object sender, QueryXPThemeSupportEventArgs e) {
 			if(editor != null) e.XPThemeSupport = editor.Properties.RaiseQueryXPThemeSupport();
 		}

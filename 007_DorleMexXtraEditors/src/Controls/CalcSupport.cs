@@ -232,6 +232,50 @@ namespace DorleMex.XtraEditors.Controls {
 			memory = 0.0;
 			operand = "0";
 			Properties.iChanged += new PropertiesChangedEventHandler(PropertiesChanged);
+			MapButtons();
+		}
+
+		bool mapping = false;
+		/// <summary>
+		/// Lays the keys out: the memory indicator and Back, CE and C on the top row, then the
+		/// six columns of four keys in the order of ButtonType. The key size follows the font, and
+		/// the popup takes the size of the keys.
+		/// </summary>
+		void MapButtons() {
+			if(buttons == null || mapping) return;
+			mapping = true;
+			try {
+				const int gap = 4, margin = 6;
+				Size sqrt = TextSizeOf("sqrt");
+				int bw = Math.Max(sqrt.Width + 10, 34);
+				int bh = Math.Max(sqrt.Height + 8, 22);
+				int x0 = BorderWidth + margin, y0 = BorderWidth + margin;
+				btnMem.place = new Rectangle(x0, y0, bw, bh);
+				int rightWidth = 5 * bw + 4 * gap;
+				int topWidth = (rightWidth - 2 * gap) / 3;
+				for(int i = 0; i < 3; i++)
+					buttons[(int)ButtonType.Back + i].place = new Rectangle(x0 + bw + 2 * gap + i * (topWidth + gap), y0, topWidth, bh);
+				for(int i = 0; i < (int)ButtonType.Back; i++) {
+					int col = i / 4, row = i % 4;
+					int x = x0 + col * (bw + gap) + (col > 0 ? gap : 0);
+					buttons[i].place = new Rectangle(x, y0 + (row + 1) * (bh + gap), bw, bh);
+				}
+				Size need = new Size(x0 + 6 * bw + 6 * gap + margin + BorderWidth, y0 + 5 * bh + 4 * gap + margin + BorderWidth);
+				if(ClientSize != need) ClientSize = need;
+			}
+			finally {
+				mapping = false;
+			}
+			Invalidate();
+		}
+		Size TextSizeOf(string s) {
+			Graphics g = CreateGraphics();
+			try {
+				return Properties.Style.CalcTextSize(g, s, 0).ToSize();
+			}
+			finally {
+				g.Dispose();
+			}
 		}
 
 		protected override void Dispose(bool disposing) {

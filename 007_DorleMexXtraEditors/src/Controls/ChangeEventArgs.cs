@@ -17,7 +17,7 @@ namespace DorleMex.XtraEditors.Controls {
 		public bool NameEquals(string name) {
 			return string.Compare(this.name, name, true) == 0;
 		}
-		public bool NameEquals(string[] names) {
+		public bool NameEquals(params string[] names) {
 			foreach(string name in names)
 				if(NameEquals(name)) return true;
 			return false;

@@ -307,6 +307,80 @@ namespace DorleMex.XtraEditors.Controls {
 			Invalidate();
 		}
 		
+		DateTime laidOutValue = DateTime.MinValue;
+		/// <summary>
+		/// Lays the calendar out from the text sizes: the header with the month and year between
+		/// their arrows, the week-day initials, six weeks of days and the Today and Clear buttons;
+		/// the popup takes the size this needs. A new value shows its month and selects its day.
+		/// </summary>
+		protected virtual void InternalLayoutChanged() {
+			if(dateRects == null || editor == null) return;
+			if(dateRects.textSizes.textHeight == 0) {
+				Graphics g = CreateGraphics();
+				dateRects.textSizes.Recalc(g, Properties.Style);
+				g.Dispose();
+			}
+			int th = Math.Max(dateRects.textSizes.textHeight, Properties.Style.Font.Height);
+			MaxDaySize = new Size(Math.Max(dateRects.textSizes.dayWidth + 8, 22), th + 4);
+			int gridWidth = 7 * MaxDaySize.Width;
+			int arrowWidth = 12;
+			int headerHeight = th + 8;
+			int headerWidth = 4 * arrowWidth + monthTitleWidth + yearTitleWidth + 16;
+			Size buttonSize = todayButton.GetDefaultSize();
+			int width = Math.Max(Math.Max(gridWidth, headerWidth), 2 * buttonSize.Width + 12) + 8;
+			int height = headerHeight + MaxDaySize.Height + daysIndent + 6 * MaxDaySize.Height + daysIndent + 8 +
+				((ShowToday || ShowClear) ? buttonSize.Height + 8 : 0);
+			Size need = new Size(width + 2 * BorderWidth, height + 2 * BorderWidth);
+			if(ClientSize != need) ClientSize = need;
+			Rectangle client = Rectangle.Inflate(ClientRectangle, -BorderWidth, -BorderWidth);
+			dateRects.Clear();
+			dateRects.headerRect = new Rectangle(client.Left, client.Top, client.Width, headerHeight);
+			int x = client.Left + (client.Width - headerWidth) / 2 + 2;
+			int y = dateRects.headerRect.Top + 2, h = headerHeight - 4;
+			dateRects.monthRect_left = new Rectangle(x, y, arrowWidth, h); x += arrowWidth;
+			dateRects.monthRect = new Rectangle(x, y, monthTitleWidth, h); x += monthTitleWidth;
+			dateRects.monthRect_right = new Rectangle(x, y, arrowWidth, h); x += arrowWidth + 8;
+			dateRects.yearRect_left = new Rectangle(x, y, arrowWidth, h); x += arrowWidth;
+			dateRects.yearRect = new Rectangle(x, y, yearTitleWidth, h); x += yearTitleWidth;
+			dateRects.yearRect_right = new Rectangle(x, y, arrowWidth, h);
+			dateRects.daysRect = new Rectangle(client.Left + (client.Width - gridWidth) / 2,
+				dateRects.headerRect.Bottom + MaxDaySize.Height + daysIndent, gridWidth, 6 * MaxDaySize.Height);
+			int buttonsTop = dateRects.daysRect.Bottom + daysIndent + 8;
+			int count = (ShowToday ? 1 : 0) + (ShowClear ? 1 : 0);
+			int bx = client.Left + (client.Width - count * buttonSize.Width - (count - 1) * 8) / 2;
+			if(ShowToday) {
+				dateRects.todayRect = new Rectangle(bx, buttonsTop, buttonSize.Width, buttonSize.Height);
+				bx += buttonSize.Width + 8;
+			}
+			if(ShowClear) dateRects.clearRect = new Rectangle(bx, buttonsTop, buttonSize.Width, buttonSize.Height);
+			todayButton.Visible = ShowToday;
+			todayButton.Bounds = dateRects.todayRect;
+			clearButton.Visible = ShowClear;
+			clearButton.Bounds = dateRects.clearRect;
+			leftArrow = CreateArrow(dateRects.monthRect_left.Size, true);
+			rightArrow = CreateArrow(dateRects.monthRect_left.Size, false);
+			if(dateValue != laidOutValue) {
+				laidOutValue = dateValue;
+				firstVisibleDate = CalcFirstVisibleDate(dateValue.AddDays(1 - dateValue.Day));
+				currentDay = GetDaysInterval(firstVisibleDate, dateValue);
+			}
+		}
+		/// <summary>
+		/// A triangle pointing left or right, drawn one pixel inside a bitmap one pixel larger on
+		/// every side than the arrow rectangle.
+		/// </summary>
+		static Image CreateArrow(Size size, bool left) {
+			Bitmap bmp = new Bitmap(Math.Max(1, size.Width + 2), Math.Max(1, size.Height + 2));
+			using(Graphics g = Graphics.FromImage(bmp)) {
+				g.Clear(SystemColors.Control);
+				int cx = 1 + size.Width / 2, cy = 1 + size.Height / 2, d = Math.Min(4, Math.Max(1, size.Height / 3));
+				Point[] pts = left ? new Point[] { new Point(cx - d / 2 - 1, cy), new Point(cx + d / 2 + 1, cy - d), new Point(cx + d / 2 + 1, cy + d) } :
+					new Point[] { new Point(cx + d / 2 + 1, cy), new Point(cx - d / 2 - 1, cy - d), new Point(cx - d / 2 - 1, cy + d) };
+				g.FillPolygon(SystemBrushes.ControlText, pts);
+			}
+			return bmp;
+		}
+
 		protected int GetDaysInterval(DateTime dtBegin, DateTime dtEnd) {
 			return (dtEnd - dtBegin).Days; 
 		}

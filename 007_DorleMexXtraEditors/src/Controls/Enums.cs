@@ -40,7 +40,6 @@ namespace DorleMex.XtraEditors.Controls {
 
 	public enum MaskType { None, Simple, Regular }
 	public delegate void ChangeEventHandler(object sender, ChangeEventArgs e);
-	public delegate void DBNavigatorButtonClickEventHandler(object sender, DBNavigatorButtonClickEventArgs e);
 	public delegate void ButtonClickEventHandler(object sender, ButtonClickEventArgs e);
 	public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
 	public delegate void ProcessNewValueEventHandler(object sender, ProcessNewValueEventArgs e);

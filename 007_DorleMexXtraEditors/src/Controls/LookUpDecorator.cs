@@ -308,6 +308,43 @@ namespace DorleMex.XtraEditors.Controls {
 			}
 			Invalidate();
 		}
+		/// <summary>
+		/// Lays the popup out: column headers on top, the footer panel with the close button and
+		/// the size grip at the bottom, the rows between them, and a scroll bar when not all rows
+		/// fit; the rows are then read again from the top visible one.
+		/// </summary>
+		protected virtual void InternalLayoutChanged(Graphics g) {
+			viewInfo.Clear();
+			Rectangle client = Rectangle.Inflate(ClientRectangle, -BorderWidth, -BorderWidth);
+			int rowHeight = Math.Max(16, CalcTextHeight("Wg", g) + 4);
+			int headerHeight = Properties.ShowHeader ? rowHeight + 4 : 0;
+			int panelHeight = Properties.ShowFooter ? rowHeight + 4 : 0;
+			viewInfo.HeaderRect = new Rectangle(client.Left, client.Top, client.Width, headerHeight);
+			viewInfo.PanelRect = new Rectangle(client.Left, client.Bottom - panelHeight, client.Width, panelHeight);
+			viewInfo.TableRect = Rectangle.FromLTRB(client.Left, viewInfo.HeaderRect.Bottom + 1, client.Right, Math.Max(viewInfo.HeaderRect.Bottom + 1, viewInfo.PanelRect.Top - 1));
+			RecalcTableInfo(rowHeight);
+			bool scroll = IsNeededScrollBar;
+			vScrollBar.Visible = scroll;
+			if(scroll) {
+				int w = vScrollBar.Width;
+				viewInfo.TableRect.Width -= w;
+				viewInfo.HeaderRect.Width -= w;
+				vScrollBar.Bounds = new Rectangle(viewInfo.TableRect.Right, viewInfo.HeaderRect.Top, w, viewInfo.TableRect.Bottom - viewInfo.HeaderRect.Top);
+				vScrollBar.Minimum = 0;
+				vScrollBar.LargeChange = Math.Max(1, Table.VisibleRowCount);
+				vScrollBar.Maximum = Math.Max(0, Properties.RecordCount - 1);
+				if(vScrollBar.Value > vScrollBar.Maximum - vScrollBar.LargeChange + 1)
+					vScrollBar.Value = Math.Max(0, vScrollBar.Maximum - vScrollBar.LargeChange + 1);
+			}
+			else if(vScrollBar.Value != 0) vScrollBar.Value = 0;
+			if(panelHeight > 0) {
+				viewInfo.CloseRect = new Rectangle(viewInfo.PanelRect.Left + 2, viewInfo.PanelRect.Top + 2, panelHeight - 4, panelHeight - 4);
+				if(Properties.Sizeable) viewInfo.SizeGripRect = new Rectangle(viewInfo.PanelRect.Right - panelHeight, viewInfo.PanelRect.Top, panelHeight, panelHeight);
+			}
+			viewInfo.MinSize = new Size(Math.Max(60, 2 * panelHeight + 20), headerHeight + panelHeight + 3 * rowHeight + 2 * BorderWidth + 2);
+			UpdateLeftSides();
+			RecalcVisibleStringsInfo(TopVisibleRow);
+		}
 		void RecalcTableInfo(int rowHeight) {
 			Table.RowHeight = rowHeight;
 			Table.VisibleRowCount = Math.Min(Properties.RecordCount, viewInfo.TableRect.Height/Table.RowHeight);

@@ -66,6 +66,20 @@ namespace DorleMex.XtraEditors.Controls {
             // performs the one-time sizing.
             sizeInfo.FirstTime = true;
         }
+        /// <summary>
+        /// The scroll bar and the timer that scrolls while a row drag is held outside the popup
+        /// are wired up; nothing is under the mouse yet.
+        /// </summary>
+        protected override void InitializeComponent() {
+            base.InitializeComponent();
+            mouseOwner = LookUpHitTest.None;
+            mouseDownInfo = new MouseHitInfo(LookUpHitTest.None);
+            scrollTimer = new System.Windows.Forms.Timer();
+            scrollTimer.Interval = 50;
+            scrollTimer.Tick += new EventHandler(ScrollTimer_Tick);
+            vScrollBar.Scroll += new ScrollEventHandler(OnScroll);
+            vScrollBar.ValueChanged += new EventHandler(OnScrollValueChanged);
+        }
         protected override void Dispose(bool disposing) {
             base.Dispose(disposing);
             if(disposing) {
@@ -575,13 +589,13 @@ namespace DorleMex.XtraEditors.Controls {
             }
             // When not case sensitive both sides are lowercased; the value is only lowered if it
             // fails to match as is.
-            if(!Properties.CaseSensitive) oldSearch = oldSearch.ToLower();
+            if(!Properties.CaseSensitiveSearch) oldSearch = oldSearch.ToLower();
             LookUpColumnInfo info = Table.Columns[Table.SearchInfo.columnIndex];
             for(int i = startPosition; i != endPosition; i += step) {
                 object val = LookUpDataAdapter.GetValueByIndex(Properties, info.FieldName, i);
                 string strVal = LookUpDataAdapter.GetStringByObject(val, info);
                 if(strVal.Length < oldSearch.Length) continue;
-                if(!Properties.CaseSensitive && !strVal.StartsWith(oldSearch)) strVal = strVal.ToLower();
+                if(!Properties.CaseSensitiveSearch && !strVal.StartsWith(oldSearch)) strVal = strVal.ToLower();
                 if(strVal.StartsWith(oldSearch)) {
                     SetBarPosition(i - viewInfo.BarPosition);
                     Table.SearchInfo.searchValue = oldSearch;

@@ -664,9 +664,9 @@ namespace DorleMex.XtraEditors.Controls {
 			this.directives = matchChar.Directives;
 		}
 		public string DirectiveValue(string s) {
-			if ((directives & MaskDirectives.Lower) > 0) {
+			if ((directives & MaskDirectives.LowerCase) > 0) {
 				return s.ToLower();
-			} else if ((directives & MaskDirectives.Upper) > 0) {
+			} else if ((directives & MaskDirectives.UpperCase) > 0) {
 				return s.ToUpper();
 			}
 			return s;

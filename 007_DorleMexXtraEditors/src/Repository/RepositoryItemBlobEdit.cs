@@ -12,7 +12,7 @@ namespace DorleMex.XtraEditors.Repository {
 		public RepositoryItemBlobEdit(PersistentBlobEdit p) : base(p) {
 		}
 		protected override void CreatePropertiesCore() { 
-			this.PropertiesCore = new PersistentLookUpEdit();
+			this.PropertiesCore = new PersistentBlobEdit();
 		}
 		[Browsable(true), TypeConverter(typeof(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content), Category("Appearance")]
 		public new PersistentBlobEdit Properties { get { return base.Properties as PersistentBlobEdit; }}		

@@ -16,7 +16,7 @@ namespace DorleMex.XtraEditors.Repository {
 		[Browsable(true), TypeConverter(typeof(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content), Category("Appearance")]
 		public new PersistentPopup Properties { get { return base.Properties as PersistentPopup; }}		
 		protected override void CreatePropertiesCore() { 
-			this.PropertiesCore = new PersistentPickImage();
+			this.PropertiesCore = new PersistentPopup();
 		}
 		/// <summary>
 		/// Handlers live on the settings object. A CancelEventHandler can set Cancel to ask that
