@@ -59,8 +59,10 @@ namespace DorleMex.XtraEditors {
 			}
 			else PropertiesCore = p;
 			InitializeComponent();
+			CheckAutoHeight();
 			RefreshViewInfo(true);
 		}
+		protected override Size DefaultSize { get { return new Size(100, 20); } }
 		protected virtual void CreateProperties() {
 			PropertiesCore = new PersistentBaseEdit();
 		}

@@ -23,6 +23,20 @@ namespace DorleMex.XtraEditors.Controls {
 		MaskCharsManager maskManager;
 		[DllImport("USER32.DLL")]
 		static extern bool MessageBeep(int type);
+		/// <summary>
+		/// Where USER32 is missing (Mono on Linux) the managed system beep is used.
+		/// </summary>
+		static void Beep() {
+			try {
+				MessageBeep(-1);
+			}
+			catch(DllNotFoundException) {
+				System.Media.SystemSounds.Beep.Play();
+			}
+			catch(EntryPointNotFoundException) {
+				System.Media.SystemSounds.Beep.Play();
+			}
+		}
 		string prevText;
 		[DefaultValue(true), Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public bool ShowValidatingForm {
@@ -173,9 +187,12 @@ namespace DorleMex.XtraEditors.Controls {
 		}
 		public void RaiseInputChar(char charCode) {
 			if(IsEmptyMask) {
+				// Setting Text puts the caret at 0, so the position after the character is taken
+				// first.
+				int pos = SelectionStart + 1;
 				Text = Text.Substring(0, SelectionStart) + charCode + Text.Substring(SelectionStart + SelectionLength,
 					textLength - (SelectionStart + SelectionLength));
-				SelectionStart++;
+				SelectionStart = pos;
 				return;
 			}
 			HandleInputChar(charCode);
@@ -458,7 +475,7 @@ namespace DorleMex.XtraEditors.Controls {
 				}
 				else {
 					if(MaskData.BeepOnError)
-						MessageBeep(-1);
+						Beep();
 				}
 			}
 			return charHandled;

@@ -51,7 +51,7 @@ namespace DorleMex.XtraEditors.Controls {
 		static ButtonState ToButtonState(NativeControlPaintArgs args) {
 			ButtonState res = ButtonState.Normal;
 			if(args.State == ButtonStates.Pressed || args.State == ButtonStates.Checked) res |= ButtonState.Pushed;
-			if(!args.Enabled || args.State == ButtonStates.Disabled) res |= ButtonState.Inactive;
+			if(!args.Enabled) res |= ButtonState.Inactive;
 			return res;
 		}
 		public static Rectangle DrawControl(NativeControlPaintArgs args) {
@@ -86,7 +86,6 @@ namespace DorleMex.XtraEditors.Controls {
 			}
 			switch(args.Kind) {
 				case ButtonPredefines.Combo:
-				case ButtonPredefines.DropDown:
 					ControlPaint.DrawComboButton(g, r, bs);
 					args.KindDrawn = true;
 					return r;

@@ -177,6 +177,49 @@ namespace DorleMex.XtraEditors.ViewInfo {
 			}
 			return ObjectType.Disposed;
 		}
+		/// <summary>
+		/// Lays the buttons out inside the border, the left ones from the left edge and the
+		/// others from the right, each as wide as it asks (or as its fixed Width); the text area
+		/// keeps what is left, one pixel away from the buttons. The buttons are copies of the
+		/// settings' buttons carrying the state under the mouse.
+		/// </summary>
+		public override void Calc(MouseButtons buttons, Point mousePosition, Rectangle bounds) {
+			base.Calc(buttons, mousePosition, bounds);
+			Buttons = null;
+			PressedButtonIndex = -1;
+			ActiveButtonIndex = -1;
+			LeftIndent = RightIndent = Rectangle.Empty;
+			PersistentButtonEdit p = Persistent as PersistentButtonEdit;
+			if(!ShowButtons || p == null || p.Buttons == null || p.Buttons.Count == 0) return;
+			Rectangle client = p.BorderStyleTranslated.ClientRectangle(Bounds);
+			if(client.Width <= 0 || client.Height <= 0) return;
+			Buttons = new EditorButton[GetButtonsNumber()];
+			int left = client.Left, right = client.Right, order = 0;
+			for(int i = 0; i < p.Buttons.Count; i++) {
+				EditorButton b = p.Buttons[i].Clone();
+				b.BeginUpdates();
+				b.UseXPPaint = UseXPPaint;
+				b.State = ButtonStates.Normal;
+				int width = b.Width >= 0 ? b.Width : b.CalcMinSize().Width;
+				width = Math.Max(0, Math.Min(width, right - left));
+				if(b.IsLeft) {
+					b.Bounds = new Rectangle(left, client.Top, width, client.Height);
+					left += width;
+				}
+				else {
+					b.Bounds = new Rectangle(right - width, client.Top, width, client.Height);
+					right -= width;
+				}
+				b.EndUpdates();
+				order = AddButton(b, mousePosition, buttons, i, order);
+			}
+			if(left > client.Left) LeftIndent = new Rectangle(left, client.Top, 1, client.Height);
+			if(right < client.Right) RightIndent = new Rectangle(right - 1, client.Top, 1, client.Height);
+			int editLeft = Math.Max(EditRect.Left, left + (LeftIndent.IsEmpty ? 0 : 1));
+			int editRight = Math.Min(EditRect.Right, right - (RightIndent.IsEmpty ? 0 : 1));
+			EditRect = Rectangle.FromLTRB(editLeft, EditRect.Top, Math.Max(editLeft, editRight), EditRect.Bottom);
+			CalcFocusRect(EditRect);
+		}
 		protected virtual int GetButtonsNumber() {
 			return (Persistent as PersistentButtonEdit).Buttons.Count;
 		}

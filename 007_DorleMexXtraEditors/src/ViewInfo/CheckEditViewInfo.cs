@@ -122,6 +122,36 @@ namespace DorleMex.XtraEditors.ViewInfo {
 			}
 			return res;
 		}
+		/// <summary>
+		/// Places the mark by CheckAlign (left of the caption, right of it, or alone in the
+		/// middle) at the size of the pictures of the style, and the caption beside it.
+		/// </summary>
+		public override void Calc(MouseButtons buttons, Point mousePosition, Rectangle bounds) {
+			base.Calc(buttons, mousePosition, bounds);
+			DorleMex.XtraEditors.Persistent.PersistentCheckEdit p = Persistent as DorleMex.XtraEditors.Persistent.PersistentCheckEdit;
+			Rectangle client = p.BorderStyleTranslated.ClientRectangle(bounds);
+			UseImage = p.CheckStyle != CheckStyles.Standard && p.CheckStyle != CheckStyles.Radio;
+			Size size = UseImage && p.MaxImageWidth > 0 ? new Size(p.MaxImageWidth, p.MaxImageHeight) : new Size(defaultSize, defaultSize);
+			size = new Size(Math.Min(size.Width, client.Width), Math.Min(size.Height, client.Height));
+			int y = client.Top + (client.Height - size.Height) / 2;
+			int x;
+			switch(p.CheckAlign) {
+				case CheckAlignStyles.NoText: x = client.Left + (client.Width - size.Width) / 2; break;
+				case CheckAlignStyles.LeftText: x = client.Right - 2 - size.Width; break;
+				default: x = client.Left + 2; break;
+			}
+			CheckRectNoStretch = new Rectangle(x, y, size.Width, size.Height);
+			CheckRect = UseImage && p.StretchImage ? new Rectangle(x, client.Top, size.Width, client.Height) : CheckRectNoStretch;
+			switch(p.CheckAlign) {
+				case CheckAlignStyles.RightText: TextRect = Rectangle.FromLTRB(CheckRectNoStretch.Right + 4, client.Top, Math.Max(CheckRectNoStretch.Right + 4, client.Right - 1), client.Bottom); break;
+				case CheckAlignStyles.LeftText: TextRect = Rectangle.FromLTRB(client.Left + 1, client.Top, Math.Max(client.Left + 1, CheckRectNoStretch.Left - 4), client.Bottom); break;
+				default: TextRect = Rectangle.Empty; break;
+			}
+			State = base.State;
+			NullState = CalcNullState();
+			if(p.FullFocusRect || TextRect.IsEmpty) CalcFocusRect(client);
+			else CalcFocusRect(Rectangle.Inflate(TextRect, 1, 0));
+		}
 		protected override Size CalcBestFitCore(Graphics g) {
 			Size res = base.CalcBestFitCore(g);
 			int includeHeight = ((Persistent as DorleMex.XtraEditors.Persistent.PersistentCheckEdit).MaxImageHeight);

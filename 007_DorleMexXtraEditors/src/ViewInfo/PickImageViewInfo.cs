@@ -27,6 +27,17 @@ namespace DorleMex.XtraEditors.ViewInfo {
 				else UsedImages = pickImage.SmallImages;
 			} else UsedImages = null;
 		}
+		/// <summary>
+		/// The image of the item takes the left of the text area.
+		/// </summary>
+		public override void Calc(MouseButtons buttons, Point mousePosition, Rectangle bounds) {
+			base.Calc(buttons, mousePosition, bounds);
+			ImageRect = Rectangle.Empty;
+			if(UsedImages == null) return;
+			int w = Math.Min(UsedImages.ImageSize.Width, EditRect.Width);
+			ImageRect = new Rectangle(EditRect.Left, EditRect.Top, w, EditRect.Height);
+			EditRect = Rectangle.FromLTRB(Math.Min(EditRect.Right, ImageRect.Right + 2), EditRect.Top, EditRect.Right, EditRect.Bottom);
+		}
 		protected override Size CalcBestFitCore(Graphics g) {
 			Size res = base.CalcBestFitCore(g);
 			if(UsedImages != null) {

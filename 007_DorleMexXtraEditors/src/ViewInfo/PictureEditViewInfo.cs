@@ -77,6 +77,33 @@ namespace DorleMex.XtraEditors.ViewInfo {
 			}
 		}
 		
+		/// <summary>
+		/// The picture area is the inside of the border. The drawing position follows
+		/// PictureAlignment; Zoom scales the image to fit the area, keeping its proportions.
+		/// </summary>
+		public override void Calc(MouseButtons buttons, Point mousePosition, Rectangle bounds) {
+			base.Calc(buttons, mousePosition, bounds);
+			picRect = Persistent.BorderStyleTranslated.ClientRectangle(bounds);
+			imgRect = picRect;
+			x = picRect.X;
+			y = picRect.Y;
+			if(image == null || image.Width == 0 || image.Height == 0) return;
+			PersistentPictureEdit p = Persistent as PersistentPictureEdit;
+			float c = 1;
+			if(p.SizeMode == PictureSizeMode.Zoom) c = System.Math.Min((float)picRect.Width / image.Width, (float)picRect.Height / image.Height);
+			int mx = 0, my = 0;
+			switch(p.PictureAlignment) {
+				case ContentAlignment.TopCenter: case ContentAlignment.MiddleCenter: case ContentAlignment.BottomCenter: mx = 2; break;
+				case ContentAlignment.TopRight: case ContentAlignment.MiddleRight: case ContentAlignment.BottomRight: mx = 1; break;
+			}
+			switch(p.PictureAlignment) {
+				case ContentAlignment.MiddleLeft: case ContentAlignment.MiddleCenter: case ContentAlignment.MiddleRight: my = 2; break;
+				case ContentAlignment.BottomLeft: case ContentAlignment.BottomCenter: case ContentAlignment.BottomRight: my = 1; break;
+			}
+			if(mx > 0) x += dX(image.Width, c, mx);
+			if(my > 0) y += dY(image.Height, c, my);
+			if(p.SizeMode == PictureSizeMode.Zoom) imgRect = new Rectangle(X, Y, (int)(image.Width * c), (int)(image.Height * c));
+		}
 		public Image Image {
 			get { return image; }
 		}
