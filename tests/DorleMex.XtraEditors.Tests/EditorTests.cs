@@ -39,15 +39,7 @@ namespace DorleMex.XtraEditors.Tests {
 		static void Type(BaseEdit edit, string s) {
 			foreach(char c in s) edit.SendKey(new KeyPressEventArgs(c));
 		}
-		static DataTable Rows() {
-			DataTable t = new DataTable("Periodi");
-			t.Columns.Add("Id", typeof(int));
-			t.Columns.Add("Nome", typeof(string));
-			t.Rows.Add(1, "Uno");
-			t.Rows.Add(2, "Due");
-			t.Rows.Add(3, "Tre");
-			return t;
-		}
+		static DataTable Rows() { return EditorTestsData.Rows(); }
 		static LookUpEdit NewLookUp(LookUpEdit le) {
 			le.Properties.LookUpData.DataSource = Rows();
 			le.Properties.LookUpData.KeyField = "Id";
@@ -184,6 +176,17 @@ namespace DorleMex.XtraEditors.Tests {
 			Assert.Equal(12m, edit.EditValue);
 			edit.ClickAt(Center(down));
 			Assert.Equal(7m, edit.EditValue);
+		}
+	}
+	static class EditorTestsData {
+		internal static DataTable Rows() {
+			DataTable t = new DataTable("Periodi");
+			t.Columns.Add("Id", typeof(int));
+			t.Columns.Add("Nome", typeof(string));
+			t.Rows.Add(1, "Uno");
+			t.Rows.Add(2, "Due");
+			t.Rows.Add(3, "Tre");
+			return t;
 		}
 	}
 }

@@ -324,15 +324,17 @@ namespace DorleMex.XtraEditors.Controls {
 			viewInfo.TableRect = Rectangle.FromLTRB(client.Left, viewInfo.HeaderRect.Bottom + 1, client.Right, Math.Max(viewInfo.HeaderRect.Bottom + 1, viewInfo.PanelRect.Top - 1));
 			RecalcTableInfo(rowHeight);
 			bool scroll = IsNeededScrollBar;
+			// The page of the scroll bar is the visible rows even while it is hidden, since the
+			// keyboard moves the bar by it.
+			vScrollBar.Minimum = 0;
+			vScrollBar.Maximum = Math.Max(0, Properties.RecordCount - 1);
+			vScrollBar.LargeChange = Math.Max(1, Table.VisibleRowCount);
 			vScrollBar.Visible = scroll;
 			if(scroll) {
 				int w = vScrollBar.Width;
 				viewInfo.TableRect.Width -= w;
 				viewInfo.HeaderRect.Width -= w;
 				vScrollBar.Bounds = new Rectangle(viewInfo.TableRect.Right, viewInfo.HeaderRect.Top, w, viewInfo.TableRect.Bottom - viewInfo.HeaderRect.Top);
-				vScrollBar.Minimum = 0;
-				vScrollBar.LargeChange = Math.Max(1, Table.VisibleRowCount);
-				vScrollBar.Maximum = Math.Max(0, Properties.RecordCount - 1);
 				if(vScrollBar.Value > vScrollBar.Maximum - vScrollBar.LargeChange + 1)
 					vScrollBar.Value = Math.Max(0, vScrollBar.Maximum - vScrollBar.LargeChange + 1);
 			}

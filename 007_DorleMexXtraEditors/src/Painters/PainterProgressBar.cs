@@ -38,11 +38,11 @@ namespace DorleMex.XtraEditors.Painters {
 		protected virtual void DrawBrokenProgressBarScale(Graphics g, ProgressBarViewInfo pbvi, Rectangle clientRect) {
 			if(pbvi.BrokenScaleRgn != null) {
                 // The region holds the gaps between squares plus the unreached part. Everything
-                // else in the client area gets the scale brush.
+                // else in the client area keeps the scale brush, so the area is filled with it
+                // first and the region is painted over it (combining two regions is unreliable
+                // in the GDI+ of Mono).
+                XPaint.Graphics.FillRectangle(g, pbvi.ScaleBrush, clientRect);
                 XPaint.Graphics.FillRegion(g, pbvi.Style.BackBrush, pbvi.BrokenScaleRgn);
-				Region r = new Region(clientRect);
-				r.Exclude(pbvi.BrokenScaleRgn);
-                XPaint.Graphics.FillRegion(g, pbvi.ScaleBrush, r);
 			}
 		}
 		#endregion PaintForeground

@@ -80,6 +80,9 @@ namespace DorleMex.Utils.Win {
 			this.owner = owner;
 			BackColor = SystemColors.ControlDark;
 			TopMost = true;
+			// A shadow takes no input; a disabled window is also never activated, so showing it
+			// leaves the focus where it is.
+			Enabled = false;
 			Size = new Size(size, size);
 		}
 		public bool Vertical { get { return vertical; } }
