@@ -67,7 +67,7 @@ namespace APPBASE.Models
                     // Attaching as Modified writes every column, including the audit fields, which
                     // setFIELD_HEADER just refreshed. The RUID must already exist, or no row is
                     // updated and SaveChanges throws.
-                    db.Entry(newData).State = System.Data.EntityState.Modified;
+                    db.Entry(newData).State = System.Data.Entity.EntityState.Modified;
                     db.SaveChanges();
                 }
             }

@@ -1,0 +1,76 @@
+using System;
+using System.Data.Entity;
+using AutoMapper;
+using APPBASE.Helpers;
+
+namespace APPBASE.Models
+{
+    /// <summary>
+    /// Writes Ssp records (SSP01SSP). Each call opens and disposes its own DBMAINContext. After
+    /// Create, RSEQNO and RUID hold the keys of the row just stored.
+    /// </summary>
+    public class SspCRUD
+    {
+        public Nullable<int> RSEQNO { get; set; }
+        public string RUID { get; set; }
+
+        public void Create(Ssp_DetailVM poViewModel)
+        {
+            try
+            {
+                using (DBMAINContext db = new DBMAINContext())
+                {
+                    Mapper.CreateMap<Ssp_DetailVM, Ssp>();
+                    Ssp poData = Mapper.Map<Ssp_DetailVM, Ssp>(poViewModel);
+                    poData.setFIELD_HEADER(hlpFlags_CRUDOption.CREATE);
+                    poData.DTA_STS = poData.setDTA_STS(hlpFlags_CRUDOption.CREATE);
+                    db.Ssps.Add(poData);
+                    db.SaveChanges();
+                    RSEQNO = poData.RSEQNO;
+                    RUID = poData.RUID;
+                }
+            }
+            catch (Exception ex)
+            {
+                string lcXCPT = ex.Message;
+            }
+        }
+
+        public void Update(Ssp_DetailVM poViewModel)
+        {
+            try
+            {
+                using (DBMAINContext db = new DBMAINContext())
+                {
+                    Mapper.CreateMap<Ssp_DetailVM, Ssp>();
+                    Ssp poData = Mapper.Map<Ssp_DetailVM, Ssp>(poViewModel);
+                    poData.setFIELD_HEADER(hlpFlags_CRUDOption.UPDATE);
+                    poData.DTA_STS = poData.setDTA_STS(hlpFlags_CRUDOption.UPDATE);
+                    db.Entry(poData).State = EntityState.Modified;
+                    db.SaveChanges();
+                }
+            }
+            catch (Exception ex)
+            {
+                string lcXCPT = ex.Message;
+            }
+        }
+
+        public void Delete(string id)
+        {
+            try
+            {
+                using (DBMAINContext db = new DBMAINContext())
+                {
+                    var poData = db.Ssps.Find(id);
+                    db.Ssps.Remove(poData);
+                    db.SaveChanges();
+                }
+            }
+            catch (Exception ex)
+            {
+                string lcXCPT = ex.Message;
+            }
+        }
+    }
+}
