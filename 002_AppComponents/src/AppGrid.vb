@@ -142,7 +142,7 @@ Public Class AppGrid
    ''' assignment creates a new detail view for RelationName, and prvChildView keeps only the
    ''' last one.
    ''' </summary>
-   Public Property DetailDataSource(ByVal RelationName As String) As Object
+   Public Property DetailDataSource(ByVal RelationName As String) As Object Implements AppDb.IAppBindingManagerManageable.DetailDataSource
       Get
          Return Nothing
       End Get
@@ -186,7 +186,7 @@ Public Class AppGrid
       End Set
    End Property
 
-   Public ReadOnly Property ChildView() As DevExpress.XtraGrid.Views.Grid.GridView Implements AppDb.IAppBindingManagerManageable.ChildView
+   Public ReadOnly Property ChildView() As DevExpress.XtraGrid.Views.Grid.GridView
       Get
          Return prvChildView
       End Get
@@ -228,7 +228,7 @@ Public Class AppGrid
       EXPANDED
    End Enum
 
-   Public ReadOnly Property RowType() As GridRowType Implements AppDb.IAppBindingManagerManageable.RowType
+   Public ReadOnly Property RowType() As GridRowType
       Get
          Return prvGridRowType
       End Get
@@ -467,11 +467,11 @@ Public Class AppGrid
       Me.ResumeLayout()
    End Sub
 
-   Public Sub SuspendBinding() Implements AppDb.IAppBindingManagerManageable.SuspendBinding
+   Public Sub SuspendBinding()
       Me.ListDataGrid.BindingContext.Item(Me.ListDataGrid.DataSource).SuspendBinding()
    End Sub
 
-   Public Sub ResumeBinding() Implements AppDb.IAppBindingManagerManageable.ResumeBinding
+   Public Sub ResumeBinding()
       Me.ListDataGrid.BindingContext.Item(Me.ListDataGrid.DataSource).ResumeBinding()
    End Sub
 
@@ -524,7 +524,7 @@ Public Class AppGrid
       End Set
    End Property
 
-   Public Sub InvokeRowChanged() Implements AppDb.IAppBindingManagerManageable.InvokeRowChanged
+   Public Sub InvokeRowChanged()
       Dim CurrView As GridView = CType(Me.ListDataGrid.KeyboardFocusView, GridView)
       ' Synthetic focus change with previous handle -1. It refreshes RowType and raises
       ' RowChanged for the focused row of whichever view holds keyboard focus.

@@ -1,0 +1,108 @@
+''' <summary>
+''' RichTextBox for the note documents. Tags are bracketed markers such as "&lt; SegnaLibro &gt;"
+''' or "&lt; Tabella : X &gt;", written in a colour of their own, that the export to Word finds and
+''' replaces.
+''' </summary>
+Public Class EnhRichTextBox
+   Inherits System.Windows.Forms.RichTextBox
+
+   ''' <summary>
+   ''' The marker of a bookmark, as inserted by the note editor.
+   ''' </summary>
+   Private Const BookMarkTag As String = "< SegnaLibro >"
+
+   ''' <summary>
+   ''' Kinds of tag the export recognises in a document.
+   ''' </summary>
+   Public Enum TipoTag
+      PageBreak
+      ColumnBreak
+      ColBreak
+      ElencoTabelle
+      ElencoTabelleBilancio
+      Tabella
+      Table
+      TabeBilancio
+      TableBilancio
+      TabeBilancioTraslato
+      TableMergerSocieta
+      TableMerger
+      TabellaGenerica
+      TabellaDuplicaOpen
+      TabellaDuplicaClose
+      SetPrintStart
+      SetPrintStop
+      Tabella_Html
+      Immagine
+      Capitolo
+      Sezione
+      TitoloForm
+      ElementoNota
+      Formule
+      Tassonomia_Doc
+      Schema
+      DataSource
+   End Enum
+
+   Public Sub New()
+      MyBase.New()
+   End Sub
+
+   ''' <summary>
+   ''' Writes the tag in place of the selection, in the given colour, and leaves the caret after it.
+   ''' Text typed afterwards takes the colour the caret had before.
+   ''' </summary>
+   Public Sub InsertTag(ByVal Tag As String, ByVal TagColor As Color)
+      Dim prevColor As Color = Me.SelectionColor
+      Me.SelectionColor = TagColor
+      Me.SelectedText = Tag
+      Me.SelectionLength = 0
+      Me.SelectionColor = prevColor
+   End Sub
+
+   ''' <summary>
+   ''' Like InsertTag, with the tag on a line of its own: a line feed goes before it when the caret
+   ''' is not at the start of a line, and one always follows it.
+   ''' </summary>
+   Public Sub InsertTagLf(ByVal Tag As String, ByVal TagColor As Color)
+      Dim pos As Integer = Me.SelectionStart
+      If pos > 0 AndAlso Me.Text.Chars(pos - 1) <> ControlChars.Lf Then
+         Me.SelectedText = ControlChars.Lf
+      End If
+      InsertTag(Tag, TagColor)
+      Me.SelectedText = ControlChars.Lf
+   End Sub
+
+   ''' <summary>
+   ''' Deletes the tag that contains the character at Index, from its "&lt;" through its "&gt;", and
+   ''' puts the caret where the tag began. An index outside any tag changes nothing.
+   ''' </summary>
+   Public Sub RemoveTag(ByVal Index As Integer)
+      Dim txt As String = Me.Text
+      If Index < 0 OrElse Index >= txt.Length Then Return
+      ' The tag begins at the last "<" at or before Index, provided no ">" closes it before Index.
+      Dim tagStart As Integer = txt.LastIndexOf("<"c, Index)
+      If tagStart < 0 Then Return
+      Dim closeAt As Integer = txt.IndexOf(">"c, tagStart)
+      If closeAt < 0 OrElse closeAt < Index Then Return
+      Me.SelectionStart = tagStart
+      Me.SelectionLength = closeAt - tagStart + 1
+      Me.SelectedText = ""
+      Me.SelectionStart = tagStart
+      Me.SelectionLength = 0
+   End Sub
+
+   ''' <summary>
+   ''' Deletes every bookmark tag of the document.
+   ''' </summary>
+   Public Sub RemoveBookMark()
+      Dim pos As Integer = Me.Find(BookMarkTag, RichTextBoxFinds.MatchCase)
+      While pos >= 0
+         Me.Select(pos, BookMarkTag.Length)
+         Me.SelectedText = ""
+         pos = Me.Find(BookMarkTag, RichTextBoxFinds.MatchCase)
+      End While
+      Me.SelectionLength = 0
+   End Sub
+
+End Class
