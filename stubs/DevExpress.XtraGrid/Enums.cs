@@ -16,8 +16,8 @@ namespace DevExpress.XtraGrid {
 }
 
 namespace DevExpress.XtraGrid.Columns {
-	/// <summary>How FormatString is applied to a column's values.</summary>
-	public enum FormatTypeEnum { None = 0, Numeric = 1 }
+	/// <summary>How the column's values are read before FormatString formats them: Numeric and eCurrency read text as a number.</summary>
+	public enum FormatTypeEnum { None = 0, Numeric = 1, eCurrency = 2 }
 
 	/// <summary>What the user may do with a column.</summary>
 	[Flags]

@@ -600,6 +600,10 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			string text;
 			if(item != null && EditorBridge.TryGetListText(item, value, out text)) return text;
 			if(ValueCompare.IsNull(value)) return item != null ? EditorBridge.NullText(item) : "";
+			if(column.FormatType != FormatTypeEnum.None && value is string) {
+				decimal d;
+				if(decimal.TryParse((string)value, NumberStyles.Number, CultureInfo.CurrentCulture, out d)) value = d;
+			}
 			if(column.FormatString.Length > 0 && value is IFormattable) {
 				try {
 					if(column.FormatString.IndexOf("{0", StringComparison.Ordinal) >= 0) return string.Format(column.FormatString, value);
