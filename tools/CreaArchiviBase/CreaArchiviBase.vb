@@ -54,7 +54,8 @@ Module CreaArchiviBase
     ''' </summary>
     Private Function ArchiviPresenti(ByVal Stringa As String) As Boolean
         Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
-        Conn.ConnectionString = Stringa
+        ' Without pooling, so a failed open (catalog still absent) is not given back as cached.
+        Conn.ConnectionString = Stringa & ";Pooling=false"
         Try
             Conn.Open()
             Dim Cmd As New AppDbCommand(Conn.ProviderType)

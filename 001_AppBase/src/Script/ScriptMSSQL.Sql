@@ -10,7 +10,8 @@
 --
 -- Format: a statement is a run of non-blank lines ended by a blank line; the last statement of
 -- a section needs a blank line before <END_SECTION>. Lines before the first section tag (these
--- comments) belong to no section and are never run by a section.
+-- comments) belong to no section and are never run by a section. No statement holds a '?'
+-- (AppDbCommand takes each one as a parameter marker): the '?' menu captions are CHAR(63).
 --
 -- First user: admin, password admin (administrator of every program).
 
@@ -1604,7 +1605,7 @@ INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, 
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 47, 40, 1, 'Periodi', 'Periodi', 26, 'T', 'F')
 
-INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 50, -1, 0, 'Menu_Info', '?', 27, 'T', 'F')
+INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 50, -1, 0, 'Menu_Info', CHAR(63), 27, 'T', 'F')
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 51, 50, 1, 'Informazioni', 'Informazioni', 28, 'T', 'F')
 
@@ -1660,7 +1661,7 @@ INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, 
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (11, 47, 40, 1, 'Periodi', 'Periods', 26, 'T', 'F')
 
-INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (11, 50, -1, 0, 'Menu_Info', '?', 27, 'T', 'F')
+INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (11, 50, -1, 0, 'Menu_Info', CHAR(63), 27, 'T', 'F')
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (11, 51, 50, 1, 'Informazioni', 'About', 28, 'T', 'F')
 
@@ -1716,7 +1717,7 @@ INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, 
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 47, 40, 1, 'Periodi', 'Periodi', 26, 'T', 'F')
 
-INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 50, -1, 0, 'Menu_Info', '?', 27, 'T', 'F')
+INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 50, -1, 0, 'Menu_Info', CHAR(63), 27, 'T', 'F')
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 51, 50, 1, 'Informazioni', 'Informazioni', 28, 'T', 'F')
 
@@ -1772,7 +1773,7 @@ INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, 
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (12, 47, 40, 1, 'Periodi', 'Periods', 26, 'T', 'F')
 
-INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (12, 50, -1, 0, 'Menu_Info', '?', 27, 'T', 'F')
+INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (12, 50, -1, 0, 'Menu_Info', CHAR(63), 27, 'T', 'F')
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (12, 51, 50, 1, 'Informazioni', 'About', 28, 'T', 'F')
 
@@ -1824,7 +1825,7 @@ INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemT
 
 INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 37, 20, 1, 'Periodi', 24, 'T', 'F')
 
-INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 21, -1, 0, '?', 25, 'T', 'F')
+INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 21, -1, 0, CHAR(63), 25, 'T', 'F')
 
 INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 22, 21, 1, 'Informazioni', 26, 'T', 'F')
 
@@ -1876,7 +1877,7 @@ INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemT
 
 INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 37, 20, 1, 'Periodi', 24, 'T', 'F')
 
-INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 21, -1, 0, '?', 25, 'T', 'F')
+INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 21, -1, 0, CHAR(63), 25, 'T', 'F')
 
 INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 22, 21, 1, 'Informazioni', 26, 'T', 'F')
 
