@@ -557,6 +557,15 @@ namespace DorleMex.XtraEditors.Controls {
 				button.Kind = ButtonPredefines.DownScroll;
 		}
 		protected override int GetMousePos(int x, int y) { return x; }
+		/// <summary>
+		/// The arrow buttons take the two ends and every part the full height.
+		/// </summary>
+		protected override void RecalcButtonSizes() {
+			int w = Math.Min(SystemInformation.HorizontalScrollBarArrowWidth, Width / 2);
+			decButton.Bounds = new Rectangle(0, 0, w, Height);
+			incButton.Bounds = new Rectangle(Width - w, 0, w, Height);
+			thumbButton.Bounds = new Rectangle(thumbButton.Left, 0, thumbButton.Bounds.Width, Height);
+		}
 		protected override int ThumbSize { 
 			get { return thumbButton.Bounds.Width; } 
 			set { thumbButton.Width = value; }
@@ -630,6 +639,15 @@ namespace DorleMex.XtraEditors.Controls {
 		protected override int IncButtonStart { get { return incButton.Bounds.Top; } }
 		protected override int IncButtonEnd { get { return incButton.Bounds.Bottom; } }
 		protected override int GetMousePos(int x, int y) { return y; }
+		/// <summary>
+		/// The arrow buttons take the two ends and every part the full width.
+		/// </summary>
+		protected override void RecalcButtonSizes() {
+			int h = Math.Min(SystemInformation.VerticalScrollBarArrowHeight, Height / 2);
+			decButton.Bounds = new Rectangle(0, 0, Width, h);
+			incButton.Bounds = new Rectangle(0, Height - h, Width, h);
+			thumbButton.Bounds = new Rectangle(0, thumbButton.Top, Width, thumbButton.Bounds.Height);
+		}
 	}
 
 	[ToolboxItem(false)]
