@@ -254,9 +254,10 @@ namespace DorleMex.XtraEditors {
 		protected void RefreshViewInfo(bool always) {
 			if(viewInfo == null || Properties == null) return;
 			BaseEditViewInfo old = null;
-			if(!always && viewInfo.GetType() == Properties.CreateViewInfo().GetType()) {
+			if(!always) {
 				old = Properties.CreateViewInfo();
-				old.Assign(viewInfo);
+				if(old.GetType() == viewInfo.GetType()) old.Assign(viewInfo);
+				else old = null;
 			}
 			viewInfo.Update(Properties);
 			SyncEditValueToViewInfo();

@@ -81,6 +81,7 @@ namespace DorleMex.XtraEditors.Tests {
 			TextEdit edit = new TextEdit();
 			edit.Properties.MaskData.MaskType = MaskType.Simple;
 			edit.Properties.MaskData.EditMask = "00-00";
+			edit.Properties.MaskData.BeepOnError = true;
 			Type(edit, "1a2");
 			Assert.Equal("12-__", edit.EditValue);
 			Type(edit, "x34");
