@@ -77,7 +77,7 @@ namespace DorleMex.XtraEditors.Tests {
 				Assert.True(lookUp.IsPopupOpen);
 				lookUp.Press(Keys.Down);
 				Pump();
-				using(Bitmap shot = Shot(new Rectangle(0, 0, 480, 480), "editors-window.png")) {
+				using(Bitmap shot = Shot(new Rectangle(0, 0, 480, 480), System.IO.Path.Combine(System.IO.Path.GetTempPath(), "editors-window.png"))) {
 					Point inside = form.PointToScreen(new Point(styled.Left + 8, styled.Top + 3));
 					Assert.Equal(Color.Yellow.ToArgb(), shot.GetPixel(inside.X, inside.Y).ToArgb());
 				}
