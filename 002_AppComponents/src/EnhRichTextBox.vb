@@ -54,9 +54,11 @@ Public Class EnhRichTextBox
    ''' </summary>
    Public Sub InsertTag(ByVal Tag As String, ByVal TagColor As Color)
       Dim prevColor As Color = Me.SelectionColor
-      Me.SelectionColor = TagColor
+      Dim start As Integer = Me.SelectionStart
       Me.SelectedText = Tag
-      Me.SelectionLength = 0
+      Me.Select(start, Tag.Length)
+      Me.SelectionColor = TagColor
+      Me.Select(start + Tag.Length, 0)
       Me.SelectionColor = prevColor
    End Sub
 

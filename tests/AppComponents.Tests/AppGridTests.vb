@@ -36,6 +36,7 @@ Public Class AppGridTests
             Dim Changed As DataRow = Nothing
             AddHandler f.Grid.RowChanged, Sub(s As Object, ByRef r As DataRow) Changed = r
 
+            Bm.SortFieldList = "Codice"
             Bm.Find(New Object() {3})
             Assert.Equal(2, View.FocusedRowHandle)
             Assert.Equal("Capitale", Changed("Descrizione"))
