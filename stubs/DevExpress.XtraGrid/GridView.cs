@@ -808,6 +808,15 @@ namespace DevExpress.XtraGrid.Views.Grid {
 		/// <summary>True when the row has a relation the grid shows details for (no event raised).</summary>
 		internal bool HasDetail(int rowHandle) { return DetailRelation(rowHandle) != null; }
 
+		/// <summary>
+		/// Whether a master row gets its expand button: an expanded row always, another one when it
+		/// has detail rows (as MasterRowEmpty decides).
+		/// </summary>
+		internal bool ShowsExpandButton(int rowHandle) {
+			if(GetMasterRowExpanded(rowHandle)) return true;
+			return HasDetail(rowHandle) && CanExpandMasterRow(rowHandle);
+		}
+
 		internal bool HasDetailLevels {
 			get {
 				DataView dv = list as DataView;

@@ -76,7 +76,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			grid.ColumnWidthChanged += OnColumnWidthChanged;
 			grid.Scroll += OnScroll;
 			grid.Enter += (s, e) => { if(view.GridControl != null) view.GridControl.OnViewEntered(view); };
-			grid.Resize += (s, e) => { if(editor != null) view.CloseEditor(); ArrangeFilterBoxes(); };
+			grid.Resize += (s, e) => { if(editor != null) view.CloseEditor(); RefillColumns(); ArrangeFilterBoxes(); };
 			SyncLayout();
 		}
 
@@ -110,6 +110,13 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			SyncRows();
 		}
 
+		/// <summary>Shares the width out again among the columns of a view whose columns fill it.</summary>
+		void RefillColumns() {
+			if(grid.AutoSizeColumnsMode != DataGridViewAutoSizeColumnsMode.Fill || grid.Width <= 0) return;
+			grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
+			grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+		}
+
 		/// <summary>One DataGridView column for each shown column, in VisibleIndex order; grouped columns are left out.</summary>
 		internal void SyncColumns() {
 			List<GridColumn> wanted = new List<GridColumn>();
@@ -136,9 +143,11 @@ namespace DevExpress.XtraGrid.Views.Grid {
 					GridColumn c = shownColumns[i];
 					DataGridViewColumn dc = grid.Columns[i];
 					dc.HeaderText = c.Caption;
-					if(dc.Width != c.Width) dc.Width = c.Width;
+					// columns that fill the view share its width by their Width; the others take it as it is
+					bool fill = view.HasView(ViewOptionsFlags.ColumnAutoWidth);
+					dc.AutoSizeMode = fill ? DataGridViewAutoSizeColumnMode.Fill : DataGridViewAutoSizeColumnMode.None;
 					dc.FillWeight = Math.Max(1, c.Width);
-					dc.AutoSizeMode = view.HasView(ViewOptionsFlags.ColumnAutoWidth) ? DataGridViewAutoSizeColumnMode.Fill : DataGridViewAutoSizeColumnMode.None;
+					if(!fill && dc.Width != c.Width) dc.Width = c.Width;
 					dc.HeaderCell.SortGlyphDirection = c.SortOrder == ColumnSortOrder.Ascending ? SortOrder.Ascending
 						: c.SortOrder == ColumnSortOrder.Descending ? SortOrder.Descending : SortOrder.None;
 				}
@@ -312,14 +321,14 @@ namespace DevExpress.XtraGrid.Views.Grid {
 				bool isChecked;
 				Image image;
 				if(item != null && EditorBridge.TryGetCheckState(item, value, out isChecked)) {
-					e.PaintBackground(e.CellBounds, selected);
+					FillCell(e, selected);
 					Size box = new Size(13, 13);
 					Rectangle r = new Rectangle(e.CellBounds.X + (e.CellBounds.Width - box.Width) / 2, e.CellBounds.Y + (e.CellBounds.Height - box.Height) / 2, box.Width, box.Height);
 					ControlPaint.DrawCheckBox(e.Graphics, r, (isChecked ? ButtonState.Checked : ButtonState.Normal) | ButtonState.Flat);
 					e.Paint(e.CellBounds, parts & (DataGridViewPaintParts.Border | DataGridViewPaintParts.Focus));
 					e.Handled = true;
 				} else if(item != null && EditorBridge.TryGetImage(item, value, out image)) {
-					e.PaintBackground(e.CellBounds, selected);
+					FillCell(e, selected);
 					if(image != null) e.Graphics.DrawImage(image, e.CellBounds.X + (e.CellBounds.Width - image.Width) / 2, e.CellBounds.Y + (e.CellBounds.Height - image.Height) / 2, image.Width, image.Height);
 					e.Paint(e.CellBounds, parts & (DataGridViewPaintParts.Border | DataGridViewPaintParts.Focus));
 					e.Handled = true;
@@ -328,6 +337,10 @@ namespace DevExpress.XtraGrid.Views.Grid {
 					e.Handled = true;
 				}
 			} catch(Exception) { }
+		}
+
+		static void FillCell(DataGridViewCellPaintingEventArgs e, bool selected) {
+			using(Brush b = new SolidBrush(selected ? e.CellStyle.SelectionBackColor : e.CellStyle.BackColor)) e.Graphics.FillRectangle(b, e.CellBounds);
 		}
 
 		ViewStyle HeaderStyle() {
@@ -350,7 +363,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
 						ViewStyle ps = view.ViewStyles["Preview"];
 						TextRenderer.DrawText(e.Graphics, Convert.ToString(note), ps.Font ?? grid.Font, r, ps.ForeColor, TextFormatFlags.EndEllipsis | TextFormatFlags.Left);
 					}
-					if(grid.RowHeadersVisible && view.HasDetail(vr.Handle)) {
+					if(grid.RowHeadersVisible && view.ShowsExpandButton(vr.Handle)) {
 						Rectangle b = GlyphBounds(e.RowBounds.X + (grid.RowHeadersWidth - 9) / 2, e.RowBounds);
 						DrawGlyph(e.Graphics, b, view.GetMasterRowExpanded(vr.Handle));
 					}
