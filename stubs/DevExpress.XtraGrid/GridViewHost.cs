@@ -27,6 +27,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
 		readonly Dictionary<GridColumn, TextBox> filterBoxes = new Dictionary<GridColumn, TextBox>();
 		bool syncing, inCellChange, refreshPosted, focusPosted;
 		int paintDepth, userInput;
+		bool clickOnFocusedCell;
 		int topRow = -1;
 		BaseEdit editor;
 		string searchText = "";
@@ -454,7 +455,8 @@ namespace DevExpress.XtraGrid.Views.Grid {
 				if(!EditorBridge.IsReadOnly(item)) view.ToggleCheckCell(vr.Handle, col, item);
 				return;
 			}
-			view.ShowEditorCore(true);
+			// a first click focuses the cell, a click on the focused cell opens its editor
+			if(clickOnFocusedCell) view.ShowEditorCore(true);
 		}
 
 		void OnDoubleClick(object sender, EventArgs e) {
@@ -721,6 +723,8 @@ namespace DevExpress.XtraGrid.Views.Grid {
 				try { base.OnKeyDown(e); } finally { host.userInput--; }
 			}
 			protected override void OnMouseDown(MouseEventArgs e) {
+				HitTestInfo hi = HitTest(e.X, e.Y);
+				host.clickOnFocusedCell = CurrentCell != null && hi.Type == DataGridViewHitTestType.Cell && hi.RowIndex == CurrentCell.RowIndex && hi.ColumnIndex == CurrentCell.ColumnIndex;
 				host.userInput++;
 				try { base.OnMouseDown(e); } finally { host.userInput--; }
 			}
