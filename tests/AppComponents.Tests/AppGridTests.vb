@@ -148,4 +148,28 @@ Public Class AppGridTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Shown in a window, the grid draws the binding's row as its current row, and showing it does
+    ''' not move the binding.
+    ''' </summary>
+    <Fact>
+    Public Sub ShownGridKeepsAndShowsTheBindingsRow()
+        Using f As New GridForm
+            Dim Conti As MemoryTable = GridForm.Conti()
+            Dim Bm As New AppBindingManager(f.BindingContext, Conti)
+            Bm.BindToComponent(f.Grid)
+            Bm.SortFieldList = "Codice"
+            Bm.Find(New Object() {3})
+            f.Show()
+            Application.DoEvents()
+            Assert.Equal(3, Conti.Item("Codice"))
+            Dim Shown As DataGridView = (From c As Control In f.Grid.ListDataGrid.Controls, k As Control In c.Controls Where TypeOf k Is DataGridView Select CType(k, DataGridView)).First
+            Assert.Equal(4, Shown.RowCount)
+            Assert.Equal(2, Shown.CurrentCell.RowIndex)
+            Bm.Find(New Object() {1})
+            Application.DoEvents()
+            Assert.Equal(0, Shown.CurrentCell.RowIndex)
+        End Using
+    End Sub
+
 End Class
