@@ -9,7 +9,6 @@ using AppBase.Agent.Signon;
 using AppBase.Model;
 using System.Data;
 using System.Web;
-using System.Reflection;
 using Inter.Common.Configuration;
 using System.Web.Services;
 using System.Web.Script.Serialization;

@@ -39,7 +39,7 @@ namespace AppBase.Config
         private string _workroot = string.Empty;
         private List<string> _account = new List<string>();
 
-        public static readonly string srcfile = AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "config\\siteinfo.config";
+        public static readonly string srcfile = System.IO.Path.Combine(AppDomain.CurrentDomain.SetupInformation.ApplicationBase, "config", "siteinfo.config");
 
         private BaseSetConfig()
         {

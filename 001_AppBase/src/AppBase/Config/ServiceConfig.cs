@@ -14,7 +14,7 @@ namespace AppBase.Config
     [Serializable()]
     public sealed class ServiceConfig
     {
-        private static readonly string resfile = AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "config\\service.config";
+        private static readonly string resfile = System.IO.Path.Combine(AppDomain.CurrentDomain.SetupInformation.ApplicationBase, "config", "service.config");
 
         private static object _syncRoot;
 

@@ -14,7 +14,7 @@ namespace AppBase.Config
         private UrlRewriterConfig()
         { }
 
-        private static readonly string resfile = string.Concat(AppDomain.CurrentDomain.SetupInformation.ApplicationBase, "config\\urlrewriter.config");
+        private static readonly string resfile = System.IO.Path.Combine(AppDomain.CurrentDomain.SetupInformation.ApplicationBase, "config", "urlrewriter.config");
         private static object _syncRoot;
         /// <summary>
         /// 管理线程同步锁的实例
@@ -76,6 +76,17 @@ namespace AppBase.Config
         {
             _instance = null;
         }
+    }
+
+    /// <summary>
+    /// 地址处理方式
+    /// </summary>
+    public enum RewriteType
+    {
+        /// <summary>
+        /// 重写：服务器端转到目标地址
+        /// </summary>
+        Rewrite
     }
 
     public class UrwRule

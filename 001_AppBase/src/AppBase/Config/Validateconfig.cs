@@ -12,8 +12,8 @@ namespace AppBase.Config
     [XmlRoot("configuration")]
     public sealed class ValidateConfig : List<ValidateItem>
     {
-        private static readonly string resfile = string.Concat(AppDomain.CurrentDomain.SetupInformation.ApplicationBase,
-            @"config\validate.config");
+        private static readonly string resfile = System.IO.Path.Combine(AppDomain.CurrentDomain.SetupInformation.ApplicationBase,
+            "config", "validate.config");
 
         private static Object _syncRoot;
         private static ValidateConfig _instance;

@@ -100,9 +100,9 @@ namespace AppBase.Galvanix
                 minfo.Mobile = mobile;
                 minfo.Department = department;
                 minfo.Rolse = roles;
-                minfo.MgmtMenu = mgmtmenu;
                 if (!string.IsNullOrEmpty(mgmtmenu))
                     mgmtmenu = "," + mgmtmenu + ",";
+                minfo.MgmtMenu = mgmtmenu;
                 minfo.LoginPage = dept == null ? "login.htm" : (string.IsNullOrEmpty(dept.LoginPage) ? "login.htm" : dept.LoginPage);
                 ExecuteResult exr = ExecMember.Count().Where(SqlLogic.And, SqlComparison.Equal, "Account", account);
                 exr.Realize();

@@ -75,7 +75,7 @@ namespace AppBase.Agent.Signon
     public class SignonConfig
     {
 
-        public static readonly string srcfile = AppDomain.CurrentDomain.SetupInformation.ApplicationBase + (@"config\signon.config");
+        public static readonly string srcfile = System.IO.Path.Combine(AppDomain.CurrentDomain.SetupInformation.ApplicationBase, "config", "signon.config");
 
         private static object _syncRoot = null;
 
