@@ -79,7 +79,7 @@ Public Class Analizzatore
             _currData = New DataTable
             _cmd = New AppDb.AppDbCommand(Me.GetIntDataAdapter.SelectCommand.Connection.ProviderType)
             _cmd.Connection = DataAdapterConn
-            Me.SetExternalCommand(AppDbTable.AvaiableOperationType.OP_SELECT) = _cmd
+            Me.SetExternalCommand(AppDbTable.AvaiableOperationType.DB_SELECT) = _cmd
         End Sub
         Public Property GroupByFieldsList() As String
             Get
@@ -284,7 +284,7 @@ Public Class Analizzatore
             prvBilanciTeste = New BilanciTeste(MyEnv.EnvConnLocal.Conn, "Analizzatore_BilanciTeste")
             prvBilanciRighe = New BilanciRigheRettificate(MyEnv.EnvConnLocal.Conn, "Analizzatore_BilanciRighe", True)
             prvBilanciTraduzioni = New BilanciTraduzioni(MyEnv.EnvConnLocal.Conn, "Analizzatore_BilanciRigheDescrizioni")
-            prvBilanciRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.SQL_SERVER_PARAMETER
+            prvBilanciRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
             prvBilanciForm = New BilanciFormule(MyEnv.EnvConnLocal.Conn, "Analizzatore_BilanciFormule")
             prvIntercompany = New Intercompany(MyEnv.EnvConnLocal.Conn, "Analizzatore_Intercompany")
             prvDatiExtraPerBilancio = New DatiExtraPerBilancio(MyEnv.EnvConnLocal.Conn, "Analizzatore_DatiExtraPerBilancio")
@@ -884,7 +884,7 @@ Public Class Analizzatore
                             CurrDTRighe = Me.TempDTBilanciRighe(CodHolding)
                         Else
                             Dim NewDTRighe = New BilanciRigheRettificate(Me.prvEnvConnDB.Conn, "Analizzatore_BilanciRighe_Azienda", True)
-                            NewDTRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.SQL_SERVER_PARAMETER
+                            NewDTRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
                             CurrDTRighe = NewDTRighe
                             Me.TempDTBilanciRighe.Add(CodHolding, CurrDTRighe)
                         End If
@@ -1019,7 +1019,7 @@ Public Class Analizzatore
                             CurrDTRighe = Me.TempDTBilanciRighe(CodHolding)
                         Else
                             Dim NewDTRighe = New BilanciRigheRettificate(Me.prvEnvConnDB.Conn, "Analizzatore_BilanciRighe_Azienda", True)
-                            NewDTRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.SQL_SERVER_PARAMETER
+                            NewDTRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
                             CurrDTRighe = NewDTRighe
                             Me.TempDTBilanciRighe.Add(CodHolding, CurrDTRighe)
                         End If
@@ -1614,7 +1614,7 @@ Public Class Analizzatore
                     CurrParamsValue(0) = Me.DefaultParameters("BilanciTeste.Codice")
                     CurrParamsValue(1) = ContoStr
                     CurrParamsValue(2) = "000"
-                    CurrParamsValue(3) = BilanciFormule.TipoFormula.FORMULA_PERCENTUALE
+                    CurrParamsValue(3) = BilanciFormule.TipoFormula.Percentuale
                     If Me.GetAndCacheRows(Me.prvBilanciForm, CurrParamsValue, Split(Me.prvBilanciForm.KeyFieldsList, ",")) = False Then
                         CurrRowParams(0) = Me.DefaultParameters("BilanciTeste.Codice")
                         CurrRowParams(1) = ContoStr

@@ -18,6 +18,14 @@ Public Class AppEnv
 
     Public Const PATH_AZIENDE As String = "\Documenti"
 
+    ''' <summary>
+    ''' Values of EnvConn.EnvDBState: NonInstallato is the -1 set when no catalog is configured or
+    ''' the open failed.
+    ''' </summary>
+    Public Enum DBState
+        NonInstallato = -1
+    End Enum
+
     'Ambiente
     Public EnvConnGlobal As EnvConn
     Public EnvConnLocal As EnvConn
@@ -412,13 +420,13 @@ Public Class AppEnv
 
     Public Function Arrotonda(ByRef CriterioArrotondamento As CriterioArrotondamento, ByVal Dato As Decimal) As Decimal
         Select Case CriterioArrotondamento
-            Case CriterioArrotondamento.Aritmetico
+            Case CriterioArrotondamento.Maggiore05
                 If Abs(Dato - Fix(Dato)) > 0.5 Then
                     Arrotonda = Dato - (Dato - Fix(Dato)) + (1 * Math.Sign(Dato))
                 Else
                     Arrotonda = Dato - (Dato - Fix(Dato))
                 End If
-            Case CriterioArrotondamento.Standard
+            Case CriterioArrotondamento.MaggioreUguale05
                 If Abs(Dato - Fix(Dato)) >= 0.5 Then
                     Arrotonda = Dato - (Dato - Fix(Dato)) + (1 * Math.Sign(Dato))
                 Else

@@ -16,6 +16,9 @@ Public Enum EnvCodApp
 	APP_BILANCIO = 27
 	APP_CONSOLIDATO = 9
 	APP_RENDICONTO = 3
+	' Codes of applications that neither Bilancio.NET nor Rendiconto.NET starts as.
+	ABM35 = 2187
+	CadEditor = 6561
 End Enum
 
 Public Enum CategoriaBilancio

@@ -24,12 +24,17 @@ Public Enum UserGroup
     Administrators = 0
     Users = 1
     Power_Users = 2
+    ' Groups 3 and 4 are not among the groups the base archives create.
+    ViewerUtente = 3
+    Assistenza = 4
 End Enum
 
 Public Enum EnvTypeApp
     APP_CONSOLIDATO = 9
     APP_CONSOLIDATO_BILANCIO = 81
     APP_CONSOLIDATO_SITO = 243
+    ' A type that TipoApplicazione never returns.
+    CadServer = 729
 
 End Enum
 
@@ -41,4 +46,23 @@ Public Enum TipoFormula
     [Null] = 2
     Numero = 3
     Stringa = 4
+End Enum
+
+''' <summary>
+''' Slot indexes of EnvPeriodi: PeriodoA is slot 0 (letter "A") up to PeriodoE, slot 4 ("E").
+''' </summary>
+Public Enum EnvPeriodo
+    PeriodoA = 0
+    PeriodoB = 1
+    PeriodoC = 2
+    PeriodoD = 3
+    PeriodoE = 4
+End Enum
+
+''' <summary>
+''' EnvLogin.LoginState holds the user's ID after a login. AppClose is the -1 it holds when no user
+''' is logged in: before any login and after a failed one.
+''' </summary>
+Public Enum EnvLoginState
+    AppClose = -1
 End Enum

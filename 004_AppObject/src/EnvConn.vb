@@ -125,11 +125,11 @@ Public Class EnvConn
 	Private Function GetProviderSupported(ByVal Provider As Integer) As ProviderSupported
 		Select Case Provider
 			Case 1
-				Return ProviderSupported.MSSQLServer
+				Return ProviderSupported.MSSQL
 			Case 2
-				Return ProviderSupported.MSJet
+				Return ProviderSupported.MSDE
 			Case 3, 4
-				Return ProviderSupported.MSOle
+				Return ProviderSupported.OLEDB
 		End Select
 	End Function
 

@@ -63,6 +63,24 @@ Public Class EnvPeriodi
 		End Get
 	End Property
 
+	''' <summary>
+	''' The period ID of the slot named by its letter, so EnvPeriodi("A") equals PeriodoID("A").
+	''' </summary>
+	Default Public ReadOnly Property Item(ByVal Periodo As String) As Integer
+		Get
+			Return PeriodoID(Periodo)
+		End Get
+	End Property
+
+	''' <summary>
+	''' The period ID held in slot Index (0 to 4).
+	''' </summary>
+	Public ReadOnly Property Periodo(ByVal Index As Integer) As Integer
+		Get
+			Return prvPeriodi(Index, 0)
+		End Get
+	End Property
+
 	Public ReadOnly Property Mese(ByVal Periodo As String) As Integer
 		Get
 			Select Case Periodo.ToUpper
@@ -197,8 +215,8 @@ Public Class EnvPeriodi
 			prvPeriodo.Item("Mese") = Mese
 			prvPeriodo.Item("Esercizio") = Esercizio
 			' LastDayOfMonth takes a zero-based index, hence Mese - 1. For example, Mese = 4 reads
-			' index 3, which is 30, giving 30 April. February gives day 28 in every year.
-			prvPeriodo.Item("DataFine") = New Date(Esercizio, Mese, LastDayOfMonth(Mese - 1))
+			' index 3, which is 30, giving 30 April; February gives 29 in a leap year.
+			prvPeriodo.Item("DataFine") = New Date(Esercizio, Mese, LastDayOfMonth(Mese - 1, Esercizio))
 			prvPeriodo.Insert()
 			prvPeriodo.Update()
 		End If
@@ -227,7 +245,7 @@ Public Class EnvPeriodi
 			prvPeriodo.Item("TipoPeriodo") = 0
 			prvPeriodo.Item("Mese") = prvPeriodi(prvPeriodoCorrente, 2)
 			prvPeriodo.Item("Esercizio") = prvPeriodi(prvPeriodoCorrente, 3)
-			prvPeriodo.Item("DataFine") = New Date(prvPeriodi(prvPeriodoCorrente, 3), prvPeriodi(prvPeriodoCorrente, 2), LastDayOfMonth(prvPeriodi(prvPeriodoCorrente, 2) - 1))
+			prvPeriodo.Item("DataFine") = New Date(prvPeriodi(prvPeriodoCorrente, 3), prvPeriodi(prvPeriodoCorrente, 2), LastDayOfMonth(prvPeriodi(prvPeriodoCorrente, 2) - 1, prvPeriodi(prvPeriodoCorrente, 3)))
 			prvPeriodo.Insert()
 			prvPeriodo.Update()
 		End If
@@ -243,9 +261,10 @@ Public Class EnvPeriodi
 
 	End Sub
 
-	Private Function LastDayOfMonth(ByVal Month As Integer) As Byte
+	Private Function LastDayOfMonth(ByVal Month As Integer, ByVal Year As Integer) As Byte
 		Dim LastDayFM() As Byte = {31, 28, 31, 30, 31, 30, 31, 31, 30, 31, 30, 31}
 		' Month must be 0 to 11. Any other value throws IndexOutOfRangeException.
+		If Month = 1 AndAlso Date.IsLeapYear(Year) Then Return 29
 		Return LastDayFM(Month)
 	End Function
 

@@ -1155,7 +1155,7 @@ Public Class ObjCopy
             IDTabella = CmdConn.ExecuteScalar
             ' The check runs on the local connection. A table inserted earlier in this loop
             ' therefore counts as present on later visits.
-            If AppDBBaseClass.TabelleTeste.CheckTable(AppEnv.EnvConnLocal.Conn, IDTabella.ToString, CodEntitaColl, AppDBBaseClass.TabelleTeste.TipoTabella.Struttura) = True Then
+            If AppDBBaseClass.TabelleTeste.CheckTable(AppEnv.EnvConnLocal.Conn, IDTabella.ToString, CodEntitaColl, AppDBBaseClass.TabelleTeste.TipoTabella.NOTA) = True Then
                 ' Se è presente non la ricopia
                 TassonomieTabellaNI.GetNextRow()
                 ' GetNextRow has to run before Continue While. Without it the cursor stays on the
