@@ -10,7 +10,6 @@ namespace DorleMex.XtraBars.Painters {
     using XB = DorleMex.XtraBars;
     using ArrowDirection = DorleMex.XtraBars.ViewInfo.ArrowDirection;
     using DorleMex.Utils;
-    using DorleMex.XtraBars.Customization.Buttons;
 
     /// <summary>
     /// Paints one item link, on a bar or inside a menu, from the geometry and state in its
