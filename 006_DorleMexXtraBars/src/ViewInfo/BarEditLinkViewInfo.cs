@@ -18,7 +18,6 @@ namespace DorleMex.XtraBars.ViewInfo {
 		int EditHeight { get { return Math.Max(ItemLink.Font.Height + 6, 20); } }
 		public override void Clear() {
 			EditRectangle = Rectangle.Empty;
-			if(EditViewInfo != null) EditViewInfo.ReleaseResources();
 			EditViewInfo = null;
 			base.Clear();
 		}
@@ -46,14 +45,12 @@ namespace DorleMex.XtraBars.ViewInfo {
 		/// Makes the editor's view info again for the item's current value.
 		/// </summary>
 		internal void UpdateEditViewInfo() {
-			if(EditViewInfo != null) EditViewInfo.ReleaseResources();
 			EditViewInfo = null;
 			RepositoryItem edit = EditLink.Item.Edit;
 			if(edit == null || EditRectangle.Width <= 0 || EditRectangle.Height <= 0) return;
 			EditViewInfo = edit.Properties.CreateViewInfo();
 			EditViewInfo.EditValue = EditLink.Item.EditValue;
 			EditViewInfo.Calc(MouseButtons.None, BarManager.zeroPoint, new Rectangle(Point.Empty, EditRectangle.Size));
-			EditViewInfo.CreateResources();
 		}
 	}
 }
