@@ -237,11 +237,8 @@ namespace SqlServerStandIn
         void Rpc(Message m, TdsWriter w)
         {
             var r = new TdsReader(m.Data, SkipHeaders(m.Data));
-            bool first = true;
             while (r.More)
             {
-                if (!first) { }
-                first = false;
                 int nameLen = r.UShort();
                 string proc;
                 int procId = 0;
@@ -268,7 +265,10 @@ namespace SqlServerStandIn
                     string stmt = ps[0].Value as string ?? "";
                     var args = ps.Skip(ps.Count >= 2 && (ps[1].Name == "" || ps[1].Name.Equals("@params", StringComparison.OrdinalIgnoreCase) || ps[1].Value is string s1 && s1.TrimStart().StartsWith("@")) ? 2 : 1).ToList();
                     Trace("rpc: " + stmt + " | " + string.Join(", ", args.Select(a => a.Name + "=" + a.Value)));
-                    error = Run(stmt, args, w, Done.TokDoneInProc, true);
+                    // SET options made inside sp_executesql last until it returns, as in a procedure
+                    bool f = fmtOnly, b = browse, n = noCount;
+                    try { error = Run(stmt, args, w, Done.TokDoneInProc, true); }
+                    finally { fmtOnly = f; browse = b; noCount = n; }
                 }
                 else
                 {
