@@ -54,7 +54,7 @@ Public Class SinglePageForm
     ''' The delete prompt and the type error messages are read from here using the current UI
     ''' culture.
     ''' </summary>
-    Private ResourceMgr As System.Resources.ResourceManager = New System.Resources.ResourceManager("AppWindows._SinglePageForm", System.Reflection.Assembly.GetExecutingAssembly())
+    Private Shared ResourceMgr As System.Resources.ResourceManager = New System.Resources.ResourceManager("AppWindows._SinglePageForm", System.Reflection.Assembly.GetExecutingAssembly())
 
 
     Protected ValidatingError As Boolean = False
@@ -586,7 +586,7 @@ Public Class SinglePageForm
         End With
     End Sub
 
-    Private Sub CheckDataType(ByVal sender As Object, ByVal e As System.Windows.Forms.ConvertEventArgs)
+    Friend Shared Sub CheckDataType(ByVal sender As Object, ByVal e As System.Windows.Forms.ConvertEventArgs)
         If Not e.DesiredType.Equals(e.Value.GetType) Then
             ' An empty string bound to a non-string column becomes DBNull before the conversion
             ' test.
@@ -601,7 +601,7 @@ Public Class SinglePageForm
                 System.Convert.ChangeType(e.Value, e.DesiredType)
             Catch ex As System.OverflowException
                 SetInputComponentBackColor(sender.control, Color.Red)
-                MsgBox(CStr(Me.ResourceMgr.GetObject("CheckDataTypeErrMsg1")) & e.DesiredType.ToString, MsgBoxStyle.Critical)
+                MsgBox(CStr(ResourceMgr.GetObject("CheckDataTypeErrMsg1")) & e.DesiredType.ToString, MsgBoxStyle.Critical)
             Catch ex As System.InvalidCastException
                 'Valuto il caso di OC di una colonna Null-able in un control di tipo stringa trattato da sql server come char
                 If e.Value Is DBNull.Value Then
@@ -613,7 +613,7 @@ Public Class SinglePageForm
                 End If
 
                 SetInputComponentBackColor(sender.control, Color.Red)
-                MsgBox(CStr(Me.ResourceMgr.GetObject("CheckDataTypeErrMsg2")) & e.DesiredType.ToString, MsgBoxStyle.Critical)
+                MsgBox(CStr(ResourceMgr.GetObject("CheckDataTypeErrMsg2")) & e.DesiredType.ToString, MsgBoxStyle.Critical)
             Catch ex As System.FormatException
                 'Valuto il caso di OC di una colonna Null-able in un control stringa trattato da sql server come char
                 If e.Value Is DBNull.Value Then
@@ -623,7 +623,7 @@ Public Class SinglePageForm
                 End If
 
                 SetInputComponentBackColor(sender.control, Color.Red)
-                MsgBox(CStr(Me.ResourceMgr.GetObject("CheckDataTypeErrMsg2")) & e.DesiredType.ToString, MsgBoxStyle.Critical)
+                MsgBox(CStr(ResourceMgr.GetObject("CheckDataTypeErrMsg2")) & e.DesiredType.ToString, MsgBoxStyle.Critical)
             Finally
                 SetInputComponentBackColor(sender.control, Color.White)
             End Try
@@ -673,7 +673,7 @@ Public Class SinglePageForm
 
 #Region " Gestione dei Campi di Input "
 
-    Private Overloads Sub SetInputComponentReadOnly(ByRef Component As Object, ByVal Value As Boolean)
+    Friend Shared Sub SetInputComponentReadOnly(ByRef Component As Object, ByVal Value As Boolean)
         Dim ndx As Integer
         ' Any type with a ReadOnly member gets it set. The editors below also get
         ' Properties.ReadOnly, and their editor buttons are disabled so a dropdown or spin cannot
@@ -728,7 +728,7 @@ Public Class SinglePageForm
         End If
     End Sub
 
-    Private Sub SetInputComponentBackColor(ByRef Component As Object, ByVal color As Color)
+    Friend Shared Sub SetInputComponentBackColor(ByRef Component As Object, ByVal color As Color)
         If Component.GetType.Equals(GetType(DorleMex.XtraEditors.TextEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.LookUpEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.ComboBox)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.DateEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.SpinEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.CheckEdit)) OrElse Component.GetType.Equals(GetType(DorleMex.XtraEditors.ButtonEdit)) Then
             Component.Properties.Style.Backcolor = color
         End If
