@@ -100,7 +100,7 @@ Public Class MultiplePageForm
         CHILD
     End Enum
 
-    Protected Friend Enum Operation
+    Public Enum Operation
         READ_RECORD = -1
         NEW_RECORD = 0
         MODIFY_RECORD = 1

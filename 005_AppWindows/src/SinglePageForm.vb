@@ -88,7 +88,7 @@ Public Class SinglePageForm
         CHILD
     End Enum
 
-    Protected Friend Enum Operation
+    Public Enum Operation
         READ_RECORD = -1
         NEW_RECORD = 0
         MODIFY_RECORD = 1
