@@ -268,7 +268,11 @@ namespace SqlServerStandIn
                     string stmt = ps[0].Value as string ?? "";
                     var args = ps.Skip(ps.Count >= 2 && (ps[1].Name == "" || ps[1].Name.Equals("@params", StringComparison.OrdinalIgnoreCase) || ps[1].Value is string s1 && s1.TrimStart().StartsWith("@")) ? 2 : 1).ToList();
                     Trace("rpc: " + stmt + " | " + string.Join(", ", args.Select(a => a.Name + "=" + a.Value)));
+                    // SET options set inside sp_executesql last until it returns, as in SQL Server:
+                    // the FMTONLY ON of a FillSchema call leaves the next statements alone.
+                    bool wasFmtOnly = fmtOnly, wasBrowse = browse, wasNoCount = noCount;
                     error = Run(stmt, args, w, Done.TokDoneInProc, true);
+                    fmtOnly = wasFmtOnly; browse = wasBrowse; noCount = wasNoCount;
                 }
                 else
                 {
