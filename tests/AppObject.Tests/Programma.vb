@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The program as the tests start it: its folder as the current directory (with the program file
 ''' NotaUE.NET.exe, whose version AppEnv reads), the Connessione settings of Bilancio.NET pointing at
-''' the SQL Server stand-in, a global database with the tables the tests use and a company database
-''' Merger404. The settings found before are put back at the end.
+''' the SQL Server stand-in, and the global database and a company database Merger404 made by the
+''' program's own script. The settings found before are put back at the end.
 ''' </summary>
 Public Class Programma
     Implements IDisposable
@@ -19,16 +19,6 @@ Public Class Programma
     Private ReadOnly Salvate As New Hashtable
     Private ReadOnly CartellaPrecedente As String
     Public ReadOnly Cartella As String
-
-    Private Shared ReadOnly Tabelle() As String = { _
-        "CREATE TABLE Utenti (UserID int NOT NULL, UserName nvarchar(50) NULL, Password nvarchar(50) NULL, EntitaLocale char(1) NULL, CONSTRAINT PK_Utenti PRIMARY KEY (UserID))", _
-        "CREATE TABLE Utenti_ACL (CodApp int NOT NULL, UserId int NOT NULL, GruppoID int NULL, Area char(1) NULL, CONSTRAINT PK_Utenti_ACL PRIMARY KEY (CodApp, UserId))", _
-        "CREATE TABLE GruppiMenu (CodApp int NOT NULL, GruppoID int NOT NULL, MenuID int NULL, CONSTRAINT PK_GruppiMenu PRIMARY KEY (CodApp, GruppoID))", _
-        "CREATE TABLE Menu (MenuID int NOT NULL, MenuItem int NOT NULL, ItemParent int NULL, ItemType int NULL, Name varchar(50) NULL, MenuCaption nvarchar(100) NULL, MenuItemOrder int NULL, Enabled char(1) NULL, BeginGroup char(1) NULL, CONSTRAINT PK_Menu PRIMARY KEY (MenuID, MenuItem))", _
-        "CREATE TABLE Periodi (Codice int NOT NULL, TipoPeriodo int NULL, Mese smallint NULL, Esercizio smallint NULL, DataFine datetime NULL, CONSTRAINT PK_Periodi PRIMARY KEY (Codice))", _
-        "CREATE TABLE Contatori (ID int NOT NULL, Valore int NULL, Descrizione nvarchar(100) NULL, CONSTRAINT PK_Contatori PRIMARY KEY (ID))", _
-        "CREATE TABLE UtentiConfigurazioni (CodApp int NOT NULL, UserID int NOT NULL, HoldingID int NULL, AziendaID int NULL, PeriodoA int NULL, MeseA int NULL, EsercizioA int NULL, PeriodoB int NULL, MeseB int NULL, EsercizioB int NULL, PeriodoC int NULL, MeseC int NULL, EsercizioC int NULL, PeriodoD int NULL, PeriodoE int NULL, CONSTRAINT PK_UtentiConfigurazioni PRIMARY KEY (CodApp, UserID))", _
-        "CREATE TABLE Aziende (Codice int NOT NULL, CodAzienda nvarchar(20) NULL, RagioneSociale nvarchar(100) NULL, CodiceEsterno nvarchar(50) NULL, CapitaleSociale decimal(19,5) NULL, Quote int NULL, ValoreNominale decimal(19,5) NULL, TabellaGlobale char(1) NULL, EntitaLocale char(1) NULL, CONSTRAINT PK_Aziende PRIMARY KEY (Codice))"}
 
     Public Sub New()
         For Each Sezione As String In Sezioni
@@ -47,17 +37,21 @@ Public Class Programma
         SaveSetting(Applicazione, "Connessione", "Initial Catalog", Catalogo)
         SaveSetting(Applicazione, "Settings", "EncryptedPwd", "0")
 
+        ' The databases are made as the program makes them: the global one by the sections that
+        ' "Creazione Archivi Base" runs, the company one by those that a new company runs.
+        Dim Script As String = Path.Combine(Path.GetDirectoryName(GetType(Programma).Assembly.Location), "ScriptMSSQL.Sql")
         Dim Conn As AppDbConnection = Apri("")
+        Dim Esecutore As New ScriptSQL(Cartella)
         For Each Db As String In New String() {Catalogo, Azienda}
-            Try
-                Esegui(Conn, "DROP DATABASE " & Db)
-            Catch
-            End Try
-            Esegui(Conn, "CREATE DATABASE " & Db)
+            Esecutore.ParamSQL(0, 1) = Db
+            For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle"}
+                Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
+            Next
         Next
-        Conn.Close()
-        Conn = Apri(Catalogo)
-        Esegui(Conn, Tabelle)
+        Esecutore.ParamSQL(0, 1) = Catalogo
+        For Each Sezione As String In New String() {"Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}
+            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
+        Next
         Conn.Close()
     End Sub
 
