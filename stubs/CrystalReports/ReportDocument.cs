@@ -2,7 +2,8 @@
 // The real engine and its report format cannot be had, so this stand-in defines its own plain
 // report file, a plain text file: lines starting with '#' are comments, every other line is page
 // layout in which {FIELD} or {FIELD:format} is replaced by that field (column or property) of a
-// record of the data source; the layout is filled in once per record, one page per record.
+// record of the data source, or else by the report parameter of that name; the layout is filled
+// in once per record, one page per record.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -22,6 +23,7 @@ namespace CrystalDecisions.CrystalReports.Engine
         private string[] layout;
         private object dataSource;
         private List<string> pages;
+        private readonly Dictionary<string, object> parameters = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
 
         /// <summary>Reads the report file; lines starting with '#' are comments.</summary>
         public void Load(string filename)
@@ -34,6 +36,13 @@ namespace CrystalDecisions.CrystalReports.Engine
         public void SetDataSource(object dataSource)
         {
             this.dataSource = dataSource;
+            pages = null;
+        }
+
+        /// <summary>Sets a report parameter; a {NAME} that is no field of the data source shows it.</summary>
+        public void SetParameterValue(string name, object val)
+        {
+            parameters[name] = val;
             pages = null;
         }
 
@@ -80,6 +89,7 @@ namespace CrystalDecisions.CrystalReports.Engine
                 {
                     PropertyDescriptor field = fields.Find(m.Groups[1].Value, true);
                     object value = field == null || record == null ? null : field.GetValue(record);
+                    if (field == null) parameters.TryGetValue(m.Groups[1].Value, out value);
                     if (value == null || value == DBNull.Value) return "";
                     return m.Groups[2].Success && value is IFormattable f ? f.ToString(m.Groups[2].Value, null) : value.ToString();
                 }))));

@@ -1,0 +1,27 @@
+Namespace AppBase
+    ''' <summary>
+    ''' Currencies (Divise): code, description, symbol and number of decimals.
+    ''' </summary>
+    Public Class AnagraficaDivise
+
+        Public AppEnv As AppObject.AppEnv
+
+        Private prvTabella As AppDBBaseClass.Divise
+
+        Public Sub New(ByRef Language As String)
+            MyBase.New(Language)
+            InitializeComponent()
+        End Sub
+
+        Private Sub AnagraficaDivise_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+            prvTabella = New AppDBBaseClass.Divise(AppEnv.EnvConnGlobal.Conn, "AnagraficaDivise")
+            prvTabella.GetTable()
+            DataSource = prvTabella
+            Me.BindComponent(txtCodice, "EditValue", "Codice")
+            Me.BindComponent(txtDescrizione, "EditValue", "Descrizione")
+            Me.BindComponent(txtSimbolo, "EditValue", "Simbolo")
+            Me.BindComponent(txtNumeroDecimali, "EditValue", "NumeroDecimali")
+        End Sub
+
+    End Class
+End Namespace
