@@ -1,0 +1,51 @@
+Namespace AppBase
+    Partial Class SelezionaTassonomiaXBRL
+        Inherits AppWindows.ZoomForm
+
+        Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then
+                If Not (components Is Nothing) Then
+                    components.Dispose()
+                End If
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Private components As System.ComponentModel.IContainer
+
+        Friend WithEvents Panel1 As System.Windows.Forms.Panel
+        Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.Panel1 = New System.Windows.Forms.Panel
+            Me.CheckBox1 = New System.Windows.Forms.CheckBox
+            Me.SuspendLayout()
+            '
+            'Panel1
+            '
+            Me.Panel1.Location = New System.Drawing.Point(0, 0)
+            Me.Panel1.Name = "Panel1"
+            Me.Panel1.Size = New System.Drawing.Size(560, 30)
+            '
+            'CheckBox1
+            '
+            Me.CheckBox1.Location = New System.Drawing.Point(8, 6)
+            Me.CheckBox1.Name = "CheckBox1"
+            Me.CheckBox1.Size = New System.Drawing.Size(200, 20)
+            Me.CheckBox1.Text = "Tag di chiusura"
+            '
+            'SelezionaTassonomiaXBRL
+            '
+            Me.Controls.Add(Me.Panel1)
+            Me.Controls.Add(Me.CheckBox1)
+            Me.ClientSize = New System.Drawing.Size(560, 420)
+            Me.Name = "SelezionaTassonomiaXBRL"
+            Me.Text = "Seleziona Tassonomia XBRL"
+            Me.Controls.Remove(Me.CheckBox1)
+            Me.Panel1.Controls.Add(Me.CheckBox1)
+            Me.Panel1.Dock = System.Windows.Forms.DockStyle.Bottom
+            Me.ResumeLayout(False)
+        End Sub
+
+    End Class
+End Namespace

@@ -1,0 +1,149 @@
+Namespace AppBase
+    Partial Class TabelleTesta
+        Inherits AppWindows.SinglePageForm
+
+        Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then
+                If Not (components Is Nothing) Then
+                    components.Dispose()
+                End If
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Private components As System.ComponentModel.IContainer
+
+        Friend WithEvents lblCodice As System.Windows.Forms.Label
+        Friend WithEvents txtCodice As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblCodInterno As System.Windows.Forms.Label
+        Friend WithEvents txtCodInterno As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblDescrizione As System.Windows.Forms.Label
+        Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblNatura As System.Windows.Forms.Label
+        Friend WithEvents txtNatura As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblNumRighe As System.Windows.Forms.Label
+        Friend WithEvents txtNumRighe As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblNumColonne As System.Windows.Forms.Label
+        Friend WithEvents txtNumColonne As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblTipoBilRif As System.Windows.Forms.Label
+        Friend WithEvents txtTipoBilRif As DorleMex.XtraEditors.TextEdit
+
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.lblCodice = New System.Windows.Forms.Label
+            Me.txtCodice = New DorleMex.XtraEditors.TextEdit
+            Me.lblCodInterno = New System.Windows.Forms.Label
+            Me.txtCodInterno = New DorleMex.XtraEditors.TextEdit
+            Me.lblDescrizione = New System.Windows.Forms.Label
+            Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit
+            Me.lblNatura = New System.Windows.Forms.Label
+            Me.txtNatura = New DorleMex.XtraEditors.TextEdit
+            Me.lblNumRighe = New System.Windows.Forms.Label
+            Me.txtNumRighe = New DorleMex.XtraEditors.TextEdit
+            Me.lblNumColonne = New System.Windows.Forms.Label
+            Me.txtNumColonne = New DorleMex.XtraEditors.TextEdit
+            Me.lblTipoBilRif = New System.Windows.Forms.Label
+            Me.txtTipoBilRif = New DorleMex.XtraEditors.TextEdit
+            Me.SuspendLayout()
+            '
+            'lblCodice
+            '
+            Me.lblCodice.Location = New System.Drawing.Point(16, 19)
+            Me.lblCodice.Name = "lblCodice"
+            Me.lblCodice.Size = New System.Drawing.Size(150, 16)
+            Me.lblCodice.Text = "Codice"
+            '
+            'txtCodice
+            '
+            Me.txtCodice.Location = New System.Drawing.Point(174, 16)
+            Me.txtCodice.Name = "txtCodice"
+            Me.txtCodice.Size = New System.Drawing.Size(260, 21)
+            '
+            'lblCodInterno
+            '
+            Me.lblCodInterno.Location = New System.Drawing.Point(16, 49)
+            Me.lblCodInterno.Name = "lblCodInterno"
+            Me.lblCodInterno.Size = New System.Drawing.Size(150, 16)
+            Me.lblCodInterno.Text = "Codice interno"
+            '
+            'txtCodInterno
+            '
+            Me.txtCodInterno.Location = New System.Drawing.Point(174, 46)
+            Me.txtCodInterno.Name = "txtCodInterno"
+            Me.txtCodInterno.Size = New System.Drawing.Size(260, 21)
+            '
+            'lblDescrizione
+            '
+            Me.lblDescrizione.Location = New System.Drawing.Point(16, 79)
+            Me.lblDescrizione.Name = "lblDescrizione"
+            Me.lblDescrizione.Size = New System.Drawing.Size(150, 16)
+            Me.lblDescrizione.Text = "Descrizione"
+            '
+            'txtDescrizione
+            '
+            Me.txtDescrizione.Location = New System.Drawing.Point(174, 76)
+            Me.txtDescrizione.Name = "txtDescrizione"
+            Me.txtDescrizione.Size = New System.Drawing.Size(260, 21)
+            '
+            'lblNatura
+            '
+            Me.lblNatura.Location = New System.Drawing.Point(16, 109)
+            Me.lblNatura.Name = "lblNatura"
+            Me.lblNatura.Size = New System.Drawing.Size(150, 16)
+            Me.lblNatura.Text = "Natura"
+            '
+            'txtNatura
+            '
+            Me.txtNatura.Location = New System.Drawing.Point(174, 106)
+            Me.txtNatura.Name = "txtNatura"
+            Me.txtNatura.Size = New System.Drawing.Size(260, 21)
+            '
+            'lblNumRighe
+            '
+            Me.lblNumRighe.Location = New System.Drawing.Point(16, 139)
+            Me.lblNumRighe.Name = "lblNumRighe"
+            Me.lblNumRighe.Size = New System.Drawing.Size(150, 16)
+            Me.lblNumRighe.Text = "Numero righe"
+            '
+            'txtNumRighe
+            '
+            Me.txtNumRighe.Location = New System.Drawing.Point(174, 136)
+            Me.txtNumRighe.Name = "txtNumRighe"
+            Me.txtNumRighe.Size = New System.Drawing.Size(260, 21)
+            '
+            'lblNumColonne
+            '
+            Me.lblNumColonne.Location = New System.Drawing.Point(16, 169)
+            Me.lblNumColonne.Name = "lblNumColonne"
+            Me.lblNumColonne.Size = New System.Drawing.Size(150, 16)
+            Me.lblNumColonne.Text = "Numero colonne"
+            '
+            'txtNumColonne
+            '
+            Me.txtNumColonne.Location = New System.Drawing.Point(174, 166)
+            Me.txtNumColonne.Name = "txtNumColonne"
+            Me.txtNumColonne.Size = New System.Drawing.Size(260, 21)
+            '
+            'lblTipoBilRif
+            '
+            Me.lblTipoBilRif.Location = New System.Drawing.Point(16, 199)
+            Me.lblTipoBilRif.Name = "lblTipoBilRif"
+            Me.lblTipoBilRif.Size = New System.Drawing.Size(150, 16)
+            Me.lblTipoBilRif.Text = "Bilancio di riferimento"
+            '
+            'txtTipoBilRif
+            '
+            Me.txtTipoBilRif.Location = New System.Drawing.Point(174, 196)
+            Me.txtTipoBilRif.Name = "txtTipoBilRif"
+            Me.txtTipoBilRif.Size = New System.Drawing.Size(260, 21)
+            '
+            'TabelleTesta
+            '
+            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblCodInterno, Me.txtCodInterno, Me.lblDescrizione, Me.txtDescrizione, Me.lblNatura, Me.txtNatura, Me.lblNumRighe, Me.txtNumRighe, Me.lblNumColonne, Me.txtNumColonne, Me.lblTipoBilRif, Me.txtTipoBilRif})
+            Me.ClientSize = New System.Drawing.Size(600, 440)
+            Me.Name = "TabelleTesta"
+            Me.Text = "Tabelle"
+            Me.ResumeLayout(False)
+        End Sub
+
+    End Class
+End Namespace
