@@ -37,7 +37,7 @@ Public Class AnalizzatoreTabelle
             prvBilRigheStr = New BilanciRigheRettificateTrad(MyEnv.EnvConnLocal.Conn, "BilRigheTrad")
             prvBilRigheStr.FieldsNameList = "BR.Conto,BR.Sottoconto"
             prvBilRigheStr.OrderFieldsList = "BR.Conto,BR.Sottoconto"
-            prvRigaDefault = New DETabelleRigheCol(MyEnv.EnvConnLocal.Conn, "RigaDefault", TabelleRigheCol.Tipo.Modello)
+            prvRigaDefault = New DETabelleRigheCol(MyEnv.EnvConnLocal.Conn, "RigaDefault", AppDBBaseClass.TabelleRigheCol.Tipo.Modello)
         End If
         prvAppEnv = MyEnv
     End Sub

@@ -106,7 +106,7 @@ Public Class BilancioRettificato
         Dim Cmd As AppDb.AppDbCommand
         Dim CmdIntercompany As AppDb.AppDbCommand
         Dim FormuleBilancio As BilanciFormule
-        Dim Cambio As Cambi
+        Dim Cambio As AppDBBaseClass.Cambi
         Dim CambioAP, Cambio_N, Cambio_O, Cambio_E As Decimal
         Dim Operatore As Char
 
@@ -645,7 +645,7 @@ Public Class BilancioRettificato
 
             ' Gestione delle valute
 
-            Cambio = New Cambi(AppEnv.EnvConnGlobal.Conn, "Cambi", PeriodoID, CodPrimaDivisa, CodSecondaDivisa)
+            Cambio = New AppDBBaseClass.Cambi(AppEnv.EnvConnGlobal.Conn, "Cambi", PeriodoID, CodPrimaDivisa, CodSecondaDivisa)
             Cambio.GetTable()
 
             If Cambio.NoMoreRows Then

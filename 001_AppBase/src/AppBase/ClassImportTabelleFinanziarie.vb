@@ -198,7 +198,7 @@ Namespace AppBase
     End Class
     Friend Class ImpExpTrascodifica
         Inherits AppDb.AppDbTable
-        Private _Trascodifica As Trascodifica
+        Private _Trascodifica As AppDBBaseClass.Trascodifica
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
             MyBase.New(DataAdapterConn, Name)
             ' With a left join, mappings that have no company keep a null SiglaSocietaPoste.
@@ -206,7 +206,7 @@ Namespace AppBase
                         "Trascodifica T LEFT OUTER JOIN Aziende A ON T.CodSocietaPoste = A.Codice"
             MyBase.FieldsNameList = _
             "CodiceBilancio,ContoDatiBil,Conto,SottoConto,CapoConto,Segno,Regola,AppRegolaSuSottoConto,CodSocietaPoste,A.CodAzienda AS SiglaSocietaPoste"
-            _Trascodifica = New Trascodifica(DataAdapterConn, "Trascodifica")
+            _Trascodifica = New AppDBBaseClass.Trascodifica(DataAdapterConn, "Trascodifica")
             _Trascodifica.FieldsNameList = _
             "CodiceBilancio,ContoDatiBil,Conto,SottoConto,CapoConto,Segno,Regola,AppRegolaSuSottoConto,CodSocietaPoste"
             _Trascodifica.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
@@ -248,7 +248,7 @@ Namespace AppBase
     End Class
     Friend Class ImpExpTabelleRigheCol
         Inherits AppDb.AppDbTable
-        Private _TabelleRigheCol As TabelleRigheCol
+        Private _TabelleRigheCol As AppDBBaseClass.TabelleRigheCol
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
             MyBase.New(DataAdapterConn, Name)
             ' With a left join, row and column definitions that have no style keep a null Nome,
@@ -256,7 +256,7 @@ Namespace AppBase
             MyBase.FromString = "TabelleRigheCol TRC LEFT OUTER JOIN Stili S ON TRC.CodStile=S.Codice"
             MyBase.FieldsNameList = _
             "TRC.Codice AS Codice,Tipo,Posizione,CodStile,Dimensione,NumeroDecimali,Sezione,TipoVisibilita,TipoContenuto,IndiceOrdinamento,AppCambioRidDec,Bordo,Allineamento,Nome"
-            _TabelleRigheCol = New TabelleRigheCol(DataAdapterConn, "TabelleRigheCol", TabelleRigheCol.Tipo.Elementi)
+            _TabelleRigheCol = New AppDBBaseClass.TabelleRigheCol(DataAdapterConn, "TabelleRigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Elementi)
             _TabelleRigheCol.FieldsNameList = _
             "Codice,Tipo,Posizione,CodStile,Dimensione,NumeroDecimali,Sezione,TipoVisibilita,TipoContenuto,IndiceOrdinamento,AppCambioRidDec,Bordo,Allineamento"
             _TabelleRigheCol.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional

@@ -22,7 +22,7 @@ Namespace AppBase
             dcmdLoc.Connection = DataAdapterConn
 
             Dim strSQL As String
-            Dim XBRLTT As XBRLTassonomieTeste = New XBRLTassonomieTeste(ConnGlobal, "XBRLTassonomieTeste")
+            Dim XBRLTT As AppDBBaseClass.XBRLTassonomieTeste = New AppDBBaseClass.XBRLTassonomieTeste(ConnGlobal, "XBRLTassonomieTeste")
             ' The two queries differ only in how row labels are joined. This branch also matches
             ' translations on ID, while the other matches only on Codice and TassonomiaID.
             If XBRLTT.ChkVersione(ConnGlobal, CodTassonomia) Then

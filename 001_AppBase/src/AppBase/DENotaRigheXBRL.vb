@@ -200,7 +200,7 @@ Namespace AppBase
 
         End Sub
         Public Sub ValorizzaNota(ByVal AppEnv As AppEnv, ByVal CodNotaColl As Integer, ByVal NotaID As Integer, ByVal CodTassonomia As Integer)
-            Dim NotaBilancio As Nota
+            Dim NotaBilancio As AppDBBaseClass.Nota
             Dim ToWord As ToWord
             Dim SelezionaSezioni As DESelezionaSezioni
             Dim TestaBilancioColl As DataRow
@@ -210,7 +210,7 @@ Namespace AppBase
             Dim ContenutoTassonomiaHTML As String
             Dim ContenutoTassonomiaRTF As String
 
-            NotaBilancio = New Nota(AppEnv.EnvConnLocal.Conn, "NotaBilancio")
+            NotaBilancio = New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "NotaBilancio")
             NotaBilancio.WhereString = "Codice = " & CodNotaColl.ToString()
             NotaBilancio.GetTable()
 

@@ -12,7 +12,7 @@ Namespace AppBase
 Public Class DEParametriBilancio
     Inherits AppDb.AppDbTable
 
-    Private wParametriBilancio As ParametriBilancio
+    Private wParametriBilancio As AppDBBaseClass.ParametriBilancio
 
     Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
         MyBase.New(DataAdapterConn, Name)
@@ -22,7 +22,7 @@ Public Class DEParametriBilancio
         Me.FieldsNameList = "A.Codice,A.CodAzienda,A.RagioneSociale,PB.Codice AS ParametriBilancioID,PB.AziendaID,PB.Descrizione,PB.StrutturaBilancio,PB.PrimaDivisa,PB.ArrotondaPD,PB.DecimaliContoPD,PB.DecimaliSottocontoPD,PB.SecondaDivisa,PB.ArrotondaSD,PB.DecimaliContoSD,PB.DecimaliSottocontoSD,PB.Intercompany,PB.SommaIntercompany,PB.TabellaGlobale,PB.AziendaID AS ThereIsRecord"
         Me.OrderFieldsList = "RagioneSociale"
 
-        Me.wParametriBilancio = New ParametriBilancio(DataAdapterConn, "ParametriBilancio")
+        Me.wParametriBilancio = New AppDBBaseClass.ParametriBilancio(DataAdapterConn, "ParametriBilancio")
         Me.wParametriBilancio.FieldsNameList = "Codice,AziendaID,Descrizione,StrutturaBilancio,PrimaDivisa,ArrotondaPD,DecimaliContoPD,DecimaliSottocontoPD,SecondaDivisa,ArrotondaSD,DecimaliContoSD,DecimaliSottocontoSD,Intercompany,SommaIntercompany,TabellaGlobale"
 
         ' New rows start with rounding 1, zero decimals, both intercompany flags "F" and

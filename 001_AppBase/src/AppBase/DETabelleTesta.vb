@@ -44,14 +44,14 @@ Public Class DETabelleTesta
     End Sub
     Sub AggiornaTabellaBilancio(ByVal CodiceTabella As Integer, ByVal CodiceInterno As String, ByVal InfoEntitaColl As DataRow)
         Dim CodiceStruttura As Integer
-        Dim StrDest As StruttureTeste
+        Dim StrDest As AppDBBaseClass.StruttureTeste
         Dim StrHolding As New StruttureHolding(myEnv.EnvConnGlobal.Conn, "StrHolding")
         Dim TabellaOrig As TabelleTeste
         ' The reference structure is chosen by the period and holding of the entity, not by the
         ' table.
         CodiceStruttura = StrHolding.CodiceStrutturaBilConsolidamento(InfoEntitaColl("Periodo"), InfoEntitaColl("CodHolding"))
 
-        StrDest = New StruttureTeste(myEnv.EnvConnGlobal.Conn, "StrDest")
+        StrDest = New AppDBBaseClass.StruttureTeste(myEnv.EnvConnGlobal.Conn, "StrDest")
         StrDest.WhereString = "Codice=" & CodiceStruttura
         StrDest.GetTable()
         ' When no structure is found, the local tables are left as they are.

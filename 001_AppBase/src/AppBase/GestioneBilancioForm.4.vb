@@ -119,7 +119,7 @@ Partial Public Class GestioneBilancioForm
         LookUpArrotondaSD.Properties.LookUpData.ListFields("StoreValue").Visible = False
         LookUpArrotondaSD.Properties.LookUpData.ListFields("Description").Caption = ResourceMgr.GetObject("LookUpArrotondaCap")
 
-        prvStrutture = New StruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
+        prvStrutture = New AppDBBaseClass.StruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
         prvStrutture.GetTable()
 
         LookUpStrBilancio.Properties.LookUpData.DataSource = prvStrutture.GetDataTable
@@ -134,7 +134,7 @@ Partial Public Class GestioneBilancioForm
         LookUpStrBilancio.Properties.LookUpData.ListFields("DescStruttura").Caption = ResourceMgr.GetObject("LookUpStrBilancioCap")
 
 
-        prvRiclassifiche = New StruttureRiclassificheTeste(AppEnv.EnvConnGlobal.Conn, "StruttureRiclassificheTeste")
+        prvRiclassifiche = New AppDBBaseClass.StruttureRiclassificheTeste(AppEnv.EnvConnGlobal.Conn, "StruttureRiclassificheTeste")
         prvRiclassifiche.GetTable()
 
         LookUpStrRiclassifica.Properties.LookUpData.DataSource = prvRiclassifiche.GetDataTable
@@ -191,7 +191,7 @@ Partial Public Class GestioneBilancioForm
         ' The counter is read once at load time.
         prvContatore.GetCounter(6)
 
-        prvParametriBilancio = New ParametriBilancio(AppEnv.EnvConnGlobal.Conn, "ParametriBilancio", AppEnv.EnvAziende.AziendaCorrente)
+        prvParametriBilancio = New AppDBBaseClass.ParametriBilancio(AppEnv.EnvConnGlobal.Conn, "ParametriBilancio", AppEnv.EnvAziende.AziendaCorrente)
         ' The added text starts with AND, so it relies on the ParametriBilancio constructor having
         ' already put a condition in WhereString. Only the company's default parameter row is
         ' wanted here.

@@ -54,7 +54,7 @@ Partial Public Class GestioneBilancioForm
 
             Word.AppEnv = AppEnv
 
-            Word.TipoNota = Nota.TipoNota.BilancioCee
+            Word.TipoNota = AppDBBaseClass.Nota.TipoNota.BilancioCee
             Word.TestaBilancioColl = Me.prvTesteBilancio.GetCurrentRow
             Word.TipoBilRif = ParLayout.CategoriaBilancio
             Word.DivisaTabRif = ParLayout.TipoImporto
@@ -96,8 +96,8 @@ Partial Public Class GestioneBilancioForm
     ''' <summary>
     ''' Overridable factory. The base form opens the layout parameters with the Ufficiale category.
     ''' </summary>
-    Protected Overridable Function CreateParametriLayoutForm() As AppWindows.ParametriLayout
-        Return New AppWindows.ParametriLayout(CategoriaBilancio.Ufficiale)
+    Protected Overridable Function CreateParametriLayoutForm() As ParametriLayout
+        Return New ParametriLayout(CategoriaBilancio.Ufficiale)
     End Function
 
     Private Sub MICancellaTrascodifica_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MICancellaTrascodifica.Click
@@ -396,7 +396,7 @@ Partial Public Class GestioneBilancioForm
         ' structure, 4 and 5 parts of the description, and 6 the currency flag.
         Dim CodStruttura As Integer = RowSelected.Item(3)
 
-        Dim StruttureTeste As New StruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
+        Dim StruttureTeste As New AppDBBaseClass.StruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
         StruttureTeste.WhereString = "Codice = " & CodStruttura
         StruttureTeste.GetTable()
 

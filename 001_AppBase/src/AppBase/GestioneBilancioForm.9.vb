@@ -214,7 +214,7 @@ Partial Public Class GestioneBilancioForm
                     If BilRiclassificato Is Nothing Then BilRiclassificato = New BilancioRiclassificato()
 
                     ' Chiediamo se l'aggregato ha la seconda divisa
-                    StrRiclass = New StruttureRiclassificheTeste(AppEnv.EnvConnGlobal.Conn, "StruttureRiclassifiche")
+                    StrRiclass = New AppDBBaseClass.StruttureRiclassificheTeste(AppEnv.EnvConnGlobal.Conn, "StruttureRiclassifiche")
                     StrRiclass.WhereString = "Codice = " & prvTesteBilancio.Item("CodRiclassifica")
                     StrRiclass.GetTable()
 

@@ -53,7 +53,7 @@ Public Class ImportaEsportaNota
     ''' Maps the structure code to its Codice.
     ''' </summary>
     Private Sub LeggiCodiciStrutture()
-        Dim StruttureTeste As New StruttureTeste(MyEnv.EnvConnGlobal.Conn, "StruttureTeste")
+        Dim StruttureTeste As New AppDBBaseClass.StruttureTeste(MyEnv.EnvConnGlobal.Conn, "StruttureTeste")
         StruttureTeste.GetTable()
         Dim Riga As DataRow
         For Each Riga In StruttureTeste.GetDataTable.Rows

@@ -249,7 +249,7 @@ Public Class StampaWord
     ''' Returns the note with the lowest Codice for the statement, or Nothing when it has none.
     ''' </summary>
     Private Function GetInfoNota(ByVal Conn As AppDbConnection, ByVal BilancioID As Integer) As DataRow
-        Dim rownota As Nota = New Nota(Conn, "BilanciTeste", 1, BilancioID)
+        Dim rownota As AppDBBaseClass.Nota = New AppDBBaseClass.Nota(Conn, "BilanciTeste", 1, BilancioID)
         rownota.OrderFieldsList = "Codice"
         rownota.GetTable()
         If Not rownota.NoMoreRows Then
@@ -339,7 +339,7 @@ Public Class StampaWord
                         StatusInfo.Refresh()
                         dest.AppEnv = AppEnv
                         dest.NotaID = CInt(RowNote.Item("Codice"))
-                        dest.TipoNota = Nota.TipoNota.DOC
+                        dest.TipoNota = AppDBBaseClass.Nota.TipoNota.DOC
                         dest.TestaBilancioColl = TestBilanci.GetCurrentRow
                         dest.Sezioni = SezioniSelezionate.IntDataTable.Select()
                         dest.DivisaTabRif = RowNote.Item("DivisaTabRif")

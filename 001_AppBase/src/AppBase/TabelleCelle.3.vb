@@ -82,8 +82,8 @@ Namespace AppBase
             prvTabelleCelleEtichette.CreaEtichette(CodiceTabella) ' Crea le etichette per le colonne sulla tabella temporanea.
 
             prvTesteTab = New TabelleTeste(prvConn, "TesteTab")
-            prvRighe = New TabelleRigheCol(prvConn, "RigheTab", TabelleRigheCol.Tipo.Riga)
-            prvCol = New TabelleRigheCol(prvConn, "ColonneTab", TabelleRigheCol.Tipo.Colonna)
+            prvRighe = New AppDBBaseClass.TabelleRigheCol(prvConn, "RigheTab", AppDBBaseClass.TabelleRigheCol.Tipo.Riga)
+            prvCol = New AppDBBaseClass.TabelleRigheCol(prvConn, "ColonneTab", AppDBBaseClass.TabelleRigheCol.Tipo.Colonna)
             prvTesteTab.WhereString = "Codice=?"
             prvTesteTab.Param(0) = CodiceTabella
             prvTesteTab.GetTable()

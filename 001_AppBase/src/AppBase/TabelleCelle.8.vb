@@ -164,13 +164,13 @@ Partial Public Class TabelleCelle
         For i = 1 To CType(prvTesteTab("NumColonne"), Integer)
             DataRows = prvCol.GetDataTable.Select("Posizione = " & i.ToString)
             If DataRows.Length > 0 Then
-                prvTabelleRigheCol_DataChanged(DataRows(0), TabelleRigheCol.Tipo.Colonne, i)
+                prvTabelleRigheCol_DataChanged(DataRows(0), AppDBBaseClass.TabelleRigheCol.Tipo.Colonne, i)
             End If
         Next
         For i = 1 To CType(prvTesteTab("NumRighe"), Integer)
             DataRows = prvRighe.GetDataTable.Select("Posizione = " & i.ToString)
             If DataRows.Length > 0 Then
-                prvTabelleRigheCol_DataChanged(DataRows(0), TabelleRigheCol.Tipo.Righe, i)
+                prvTabelleRigheCol_DataChanged(DataRows(0), AppDBBaseClass.TabelleRigheCol.Tipo.Righe, i)
             End If
         Next
     End Sub
@@ -224,7 +224,7 @@ Partial Public Class TabelleCelle
     Private Sub ValorizzaTassonomieBilancio()
         Dim DataRowBilancio, DataRowCelle(), DataRowAssocia() As DataRow
         Dim BilanciTeste As New BilanciTeste(AppEnv.EnvConnLocal.Conn, "BilanciTeste")
-        Dim Nota As New Nota(AppEnv.EnvConnLocal.Conn, "Nota")
+        Dim Nota As New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "Nota")
         ' Only balance sheets whose RiclassificaBilSrc equals CodiceEntitaColl count as linked to
         ' this table.
         BilanciTeste.WhereString = "RiclassificaBilSrc = " & CodiceEntitaColl.ToString

@@ -259,9 +259,9 @@ Partial Public Class ToWord
     IntEnd = rtfDocument.TextLength 'deve cominciare dalla lunghezza dell'rtf  perchè elimino elementi dalla fine al fondo.
     ' Any other TipoNota leaves CapNota as Nothing, so GetTable below throws.
     Select Case TipoNota
-      Case Nota.TipoNota.InformativaSuBilancio, Nota.TipoNota.NotaIntegrativaAlBilancio
+      Case AppDBBaseClass.Nota.TipoNota.InformativaSuBilancio, AppDBBaseClass.Nota.TipoNota.NotaIntegrativaAlBilancio
         CapNota = New NotaCapitoli(AppEnv.EnvConnGlobal.Conn, "CapitoliNota", NotaID)
-      Case Nota.TipoNota.NotaIntegrativaAlBilancioCollegato, Nota.TipoNota.InformativaSuBilancioConsolidato
+      Case AppDBBaseClass.Nota.TipoNota.NotaIntegrativaAlBilancioCollegato, AppDBBaseClass.Nota.TipoNota.InformativaSuBilancioConsolidato
         CapNota = New NotaCapitoli(Conn, "CapitoliNota", NotaID)
     End Select
     CapNota.GetTable()

@@ -78,7 +78,7 @@ Partial Public Class ToWord
         parametroAutofit = CodTabParm(2) = "AUTOFIT"
 
         Select Case TipoNota
-            Case Nota.TipoNota.Tabella
+            Case AppDBBaseClass.Nota.TipoNota.Tabella
                 Tabella = New TabelleTeste(Conn, "TesteTab")
                 If TestaBilancioTabColl Is Nothing Then
                     Tabella.WhereString = "CodInterno = '" & Replace(VocePadre, "'", "''") & "' AND Tipo = " & TipoTab.ToString & " AND CodEntitaColl = " & TestaBilancioColl.Item(0)
@@ -86,7 +86,7 @@ Partial Public Class ToWord
                     Tabella.WhereString = "CodInterno = '" & Replace(VocePadre, "'", "''") & "' AND Tipo = " & TipoTab.ToString & " AND CodEntitaColl = " & TestaBilancioTabColl.Item(0)
                 End If
 
-            Case Nota.TipoNota.TabellaBilancio
+            Case AppDBBaseClass.Nota.TipoNota.TabellaBilancio
                 ' For balance tables VocePadre must hold "tableCode;layoutCode", so at least two
                 ' parts are needed.
                 params = Split(VocePadre, ";")
@@ -106,13 +106,13 @@ Partial Public Class ToWord
         End If
 
         Select Case TipoNota
-            Case Nota.TipoNota.Tabella
+            Case AppDBBaseClass.Nota.TipoNota.Tabella
                 If TestaBilancioTabColl Is Nothing Then
                     TabellaCelle = New DETabellaCelle(Conn, "TabelleCelle", TestaBilancioColl.Item("CodTradDef"))
                 Else
                     TabellaCelle = New DETabellaCelle(Conn, "TabelleCelle", TestaBilancioTabColl.Item("CodTradDef"))
                 End If
-            Case Nota.TipoNota.TabellaBilancio
+            Case AppDBBaseClass.Nota.TipoNota.TabellaBilancio
                 TabellaCelle = New DETabellaCelle(AppEnv.EnvConnGlobal.Conn, "TabelleCelle", TestaBilancioColl.Item("CodTradDef"))
                 ' Tipo is overwritten only on the loaded row, before the view is built from it.
                 Tabella.Item("Tipo") = TabelleTeste.TipoTabella.Struttura
@@ -128,7 +128,7 @@ Partial Public Class ToWord
         VM.TipoImporto = DivisaTabRif
         VM.AutoCalc = AutoCalc
         Select Case TipoNota
-            Case Nota.TipoNota.TabellaBilancio
+            Case AppDBBaseClass.Nota.TipoNota.TabellaBilancio
                 VM.TipoBilRif = TipoBilRif
                 VM.EscludiCommenti = EscludiCommenti
                 VM.EscludiSottoconti = EscludiSottoconti
@@ -219,7 +219,7 @@ Partial Public Class ToWord
         ' Hidden columns are counted but their widths are not summed. A width below 0 means the
         ' column has no width of its own.
         For Col = 1 To maxcol
-            If VM.LeggiTipoVisibilita(TabelleRigheCol.Tipo.Colonna, Col) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+            If VM.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, Col) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                 ColNascoste = ColNascoste + 1
             ElseIf VM.LeggiLarghezzaCol(Col) >= 0 Then
                 larghezzadoc = larghezzadoc + CType(VM.LeggiLarghezzaCol(Col), Decimal)
@@ -238,7 +238,7 @@ Partial Public Class ToWord
         ' Indexed 1 to maxcol, so entry 0 is not used.
         ReDim ColWidthArray(maxcol)
         For Col = 1 To maxcol
-            If VM.LeggiTipoVisibilita(TabelleRigheCol.Tipo.Colonna, Col) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+            If VM.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, Col) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                 ColWidthArray(Col) = 0
             ElseIf Told >= Convert.ToDouble(larghezzadoc) Then
                 ColWidthArray(Col) = IIf(VM.LeggiLarghezzaCol(Col) >= 0, VM.LeggiLarghezzaCol(Col), MarginR)
@@ -382,7 +382,7 @@ Partial Public Class ToWord
 
             ' Columns are processed right to left, so deleting a hidden column does not shift the
             ' indices still to be visited.
-            If VM.LeggiTipoVisibilita(TabelleRigheCol.Tipo.Colonna, Col) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+            If VM.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, Col) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                 RighePadre.Columns.Item(Col).Delete()
             Else
 
@@ -411,7 +411,7 @@ Partial Public Class ToWord
             ' and HideColDx shortens the span. Merging right to left keeps the cell indices to the
             ' left valid.
             For Col = maxcol To 1 Step -1
-                If VM.LeggiTipoVisibilita(TabelleRigheCol.Tipo.Colonna, Col) = DETabelleRigheCol.TipoVisibilita.Sempre Then
+                If VM.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, Col) = DETabelleRigheCol.TipoVisibilita.Sempre Then
                     Info = VM.LeggiInfoCella(Row, Col)
                     ' Bit 4 marks the first cell of a joined block. The rectangle's Width and
                     ' Height are its span in columns and rows.
@@ -438,7 +438,7 @@ Partial Public Class ToWord
         For Row = maxrow To 1 Step -1
             ' Rows are deleted bottom-up so earlier row indices stay valid. NascostaSeZero rows
             ' are deleted only when ContenutoRigaZero is true.
-            Select Case VM.LeggiTipoVisibilita(TabelleRigheCol.Tipo.Riga, Row)
+            Select Case VM.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Riga, Row)
                 Case DETabelleRigheCol.TipoVisibilita.NonInStampa
                     RighePadre.cell(Row, 1).select()
                     WordApp.Selection.Rows.Delete()

@@ -21,15 +21,15 @@ Public Class VistaCella
 
     
     Private prvAnaliz As AnalizzatoreTabelle
-    Private wRighe As TabelleRigheCol
-    Private wCol As TabelleRigheCol
+    Private wRighe As AppDBBaseClass.TabelleRigheCol
+    Private wCol As AppDBBaseClass.TabelleRigheCol
     Private prvAppEnv As AppObject.AppEnv
     Private prvTipoImporto As AppObject.Analizzatore.TipiImporto
 
     '******************************************************************
     'Ver: 2.00.01 del 08.11.2007
     '******************************************************************
-    Public Sub New(ByRef AppEnv As AppObject.AppEnv, ByRef Analizzatore As AnalizzatoreTabelle, ByRef prvRighe As TabelleRigheCol, ByRef prvCol As TabelleRigheCol)
+    Public Sub New(ByRef AppEnv As AppObject.AppEnv, ByRef Analizzatore As AnalizzatoreTabelle, ByRef prvRighe As AppDBBaseClass.TabelleRigheCol, ByRef prvCol As AppDBBaseClass.TabelleRigheCol)
         prvAnaliz = Analizzatore
         wRighe = prvRighe
         wCol = prvCol

@@ -31,7 +31,7 @@ Public Class VistaTabella
     End Structure
     Private CacheStili As New Hashtable
 
-    Public prvTabelleCol, prvTabelleRighe As TabelleRigheCol
+    Public prvTabelleCol, prvTabelleRighe As AppDBBaseClass.TabelleRigheCol
     Private prvCelleUnione As TabelleCelleUnione
     Private prvRiduzioneCifre As Integer
     Private prvTempCopyCelle As DataTable
@@ -171,7 +171,7 @@ Public Class VistaTabella
         ' Properties are loaded here only when the caller passed none, ordered by Posizione as the
         ' cursor walks in the bitmap code require.
         If prvTabelleCol Is Nothing Then
-            prvTabelleCol = New TabelleRigheCol(Tabella.GetConnection, "VistaTab_RigheCol", TabelleRigheCol.Tipo.Colonne)
+            prvTabelleCol = New AppDBBaseClass.TabelleRigheCol(Tabella.GetConnection, "VistaTab_RigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Colonne)
             prvTabelleCol.WhereString = "Codice=?"
             prvTabelleCol.OrderFieldsList = "Posizione"
             prvTabelleCol.Param(0) = Tabella("Codice")
@@ -179,7 +179,7 @@ Public Class VistaTabella
         End If
 
         If prvTabelleRighe Is Nothing Then
-            prvTabelleRighe = New TabelleRigheCol(Tabella.GetConnection, "VistaTab_RigheCol", TabelleRigheCol.Tipo.Righe)
+            prvTabelleRighe = New AppDBBaseClass.TabelleRigheCol(Tabella.GetConnection, "VistaTab_RigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Righe)
             prvTabelleRighe.WhereString = "Codice=?"
             prvTabelleRighe.OrderFieldsList = "Posizione"
             prvTabelleRighe.Param(0) = Tabella("Codice")
@@ -1070,10 +1070,10 @@ Public Class VistaTabella
     Function LeggiInfoTabella() As DataRow
         Return prvTestaTab.GetCurrentRow
     End Function
-    Function LeggiTipoVisibilita(ByVal Tipo As TabelleRigheCol.Tipo, ByVal Posizione As Integer) As DETabelleRigheCol.TipoVisibilita
+    Function LeggiTipoVisibilita(ByVal Tipo As AppDBBaseClass.TabelleRigheCol.Tipo, ByVal Posizione As Integer) As DETabelleRigheCol.TipoVisibilita
         Dim Riga() As DataRow
 
-        If Tipo = TabelleRigheCol.Tipo.Colonne Then
+        If Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Colonne Then
             Riga = prvTabelleCol.GetDataTable().Select("Posizione=" & Posizione.ToString)
         Else
             Riga = prvTabelleRighe.GetDataTable().Select("Posizione=" & Posizione.ToString)

@@ -182,7 +182,7 @@ Public Class frmNota
         ' The Locale and XBRL branches reuse item Ids from 66 up. TipoNota has only one value, so
         ' at most one branch runs and no Id is assigned twice. TipoNota and AppEnv must be set
         ' before Load, because this method reads both.
-        If TipoNota = Nota.TipoNota.Locale Then
+        If TipoNota = AppDBBaseClass.Nota.TipoNota.Locale Then
             If AppEnv.CodiceApplicazione = EnvCodApp.AppBilanci Then
                 ElencoTabelleBil = New DorleMex.XtraBars.BarButtonItem
                 barManager1.Items.AddRange(New DorleMex.XtraBars.BarItem() {Me.ElencoTabelleBil})
@@ -266,7 +266,7 @@ Public Class frmNota
                 Segnalibro.Links(0).BeginGroup = False
             End If
         End If
-        If TipoNota = Nota.TipoNota.XBRL Then
+        If TipoNota = AppDBBaseClass.Nota.TipoNota.XBRL Then
 
             Me.TassonomieXBRL = New DorleMex.XtraBars.BarButtonItem
             barManager1.Items.AddRange(New DorleMex.XtraBars.BarItem() {Me.TassonomieXBRL})
@@ -610,22 +610,22 @@ Public Class frmNota
     Private Sub frmNota_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not Me.DesignMode Then
             Select Case TipoNota
-                Case Nota.TipoNota.Layout
+                Case AppDBBaseClass.Nota.TipoNota.Layout
                     Capitoli = New AppDBBaseClass.NotaCapitoli(AppEnv.EnvConnGlobal.Conn, "CapitoliNota", NotaID)
                     GeneraNota.Enabled = False
                     ' Text still holds the title set by the caller here, so it is copied into the
                     ' status bar before being replaced.
                     sDocName.Caption = "Layout di stampa: " + Text
                     Text = "Dettaglio Layout di stampa"
-                Case Nota.TipoNota.Globale
+                Case AppDBBaseClass.Nota.TipoNota.Globale
                     Capitoli = New AppDBBaseClass.NotaCapitoli(AppEnv.EnvConnGlobal.Conn, "CapitoliNota", NotaID)
                     GeneraNota.Enabled = False
                     sDocName.Caption = "Nota standard: " + Text
                     Text = "Dettaglio Nota standard"
-                Case Nota.TipoNota.Locale
+                Case AppDBBaseClass.Nota.TipoNota.Locale
                     Capitoli = New AppDBBaseClass.NotaCapitoli(AppEnv.EnvConnLocal.Conn, "CapitoliNota", NotaID)
                     Text = "Dettaglio Nota"
-                Case Nota.TipoNota.XBRL
+                Case AppDBBaseClass.Nota.TipoNota.XBRL
                     Capitoli = New AppDBBaseClass.NotaCapitoli(AppEnv.EnvConnLocal.Conn, "CapitoliNota", NotaID)
                     Text = "Dettaglio Testo XBRL"
             End Select
@@ -641,18 +641,18 @@ Public Class frmNota
             Me.RepositoryItemLookUpEdit1.Properties.LookUpData.ListFields("Capitolo").Caption = "Sezione"
             Me.RepositoryItemLookUpEdit1.Properties.LookUpData.ListFields("NotaID").Visible = False
             Select Case TipoNota
-                Case Nota.TipoNota.Layout
+                Case AppDBBaseClass.Nota.TipoNota.Layout
                     ' Item indexes follow the designer's Items.AddRange order: 2 is GeneraNota and
                     ' 42 is RimuoviTag, whose only link is in the context menu. Reordering that
                     ' list changes which item is disabled or hidden.
                     Me.barManager1.Items(2).Enabled = False
                     Me.barManager1.Items(42).Links(0).Visible = False
                     TabelleNota.Visibility = DorleMex.XtraBars.BarItemVisibility.Never
-                Case Nota.TipoNota.Globale
+                Case AppDBBaseClass.Nota.TipoNota.Globale
                     Me.barManager1.Items(2).Enabled = False
-                Case Nota.TipoNota.Locale
+                Case AppDBBaseClass.Nota.TipoNota.Locale
                     Me.barManager1.Items(2).Enabled = True
-                Case Nota.TipoNota.XBRL
+                Case AppDBBaseClass.Nota.TipoNota.XBRL
                     Me.barManager1.Items(2).Enabled = True
                     TabelleNota.Visibility = DorleMex.XtraBars.BarItemVisibility.Never
                     Tabella.Visibility = DorleMex.XtraBars.BarItemVisibility.Never
@@ -703,19 +703,19 @@ Public Class frmNota
         currZoom.ZoomName = "TabelleNota"
         currZoom.Text = "Seleziona Tabella"
         Select Case TipoNota
-            Case Nota.TipoNota.Layout
+            Case AppDBBaseClass.Nota.TipoNota.Layout
                 ' Layout and Globale read from the global connection, Locale and XBRL from the
                 ' local one. This matches the connection used for Capitoli in frmNota_Load.
                 currZoom.Connection = AppEnv.EnvConnGlobal.Conn
                 currZoom.WhereString = "StampaTemplateTeste.CodStruttura = " & CodEntitaColl.ToString & " And TabelleTesta.Tipo = " & CInt(TabelleTeste.TipoTabella.NotaCommentoLayout)
                 currZoom.FieldsNameList = "TabelleTesta.Codice, TabelleTesta.CodInterno, TabelleTesta.Descrizione, TabelleTesta.CodEntitaColl, StampaTemplateTeste.CodInterno, StampaTemplateTeste.CodStruttura"
                 currZoom.ViewDef = "TabelleTesta INNER JOIN StampaTemplateTeste ON TabelleTesta.CodEntitaColl = StampaTemplateTeste.Codice"
-            Case Nota.TipoNota.Globale
+            Case AppDBBaseClass.Nota.TipoNota.Globale
                 currZoom.Connection = AppEnv.EnvConnGlobal.Conn
                 currZoom.WhereString = "Tipo = " + CStr(TabelleTeste.TipoTabella.Nota) + " AND CodEntitaColl = " & CStr(CodEntitaColl)
                 currZoom.FieldsNameList = "TabelleTesta.Codice, TabelleTesta.CodInterno, TabelleTesta.Descrizione"
                 currZoom.ViewDef = "TabelleTesta"
-            Case Nota.TipoNota.Locale, Nota.TipoNota.XBRL
+            Case AppDBBaseClass.Nota.TipoNota.Locale, AppDBBaseClass.Nota.TipoNota.XBRL
                 currZoom.Connection = AppEnv.EnvConnLocal.Conn
                 currZoom.WhereString = "Tipo = " + CStr(TabelleTeste.TipoTabella.Bilancio) + " AND CodEntitaColl = " & CStr(CodEntitaColl)
                 currZoom.FieldsNameList = "TabelleTesta.Codice, TabelleTesta.CodInterno, TabelleTesta.Descrizione"
@@ -731,12 +731,12 @@ Public Class frmNota
     End Sub
     Private Sub currZoom_SelectedTab(ByVal RowSelected As System.Data.DataRow, ByVal OrientamentoStampa As Boolean, ByVal AutoFitWindow As Boolean, ByVal html As Boolean) Handles currZoom.SelectedTab
         Select Case TipoNota
-            Case Nota.TipoNota.Layout
+            Case AppDBBaseClass.Nota.TipoNota.Layout
                 ' Layout tags carry two codes. With print orientation set, no autofit and codes
                 ' T01 and S02, the tag reads "< Tabella : OO;T01;S02 >". Only the Layout query
                 ' selects two CodInterno columns, read here as CodInterno and CodInterno1.
                 rtPad.InsertTagLf("< Tabella : " & IIf(OrientamentoStampa, "OO;", "") & IIf(AutoFitWindow, "AUTOFIT;", "") & RowSelected.Item("CodInterno") & ";" & RowSelected.Item("CodInterno1") & " " & ">", Color.DarkViolet)
-            Case Nota.TipoNota.Globale, Nota.TipoNota.Locale, Nota.TipoNota.XBRL
+            Case AppDBBaseClass.Nota.TipoNota.Globale, AppDBBaseClass.Nota.TipoNota.Locale, AppDBBaseClass.Nota.TipoNota.XBRL
                 If html Then
                     rtPad.InsertTagLf("< Tabella_HTML : " & RowSelected.Item("CodInterno") & " " & ">", Color.DarkViolet)
                 ElseIf Insert_TabBilSoc Then
@@ -757,9 +757,9 @@ Public Class frmNota
         '.n0010 chiamare su struttura bilancio....variabile da istanziare a seconda dell'entità collegata
         Dim frmFormula As FormulaSintassi
         Select Case TipoNota
-            Case Nota.TipoNota.Globale, Nota.TipoNota.Layout
+            Case AppDBBaseClass.Nota.TipoNota.Globale, AppDBBaseClass.Nota.TipoNota.Layout
                 frmFormula = New FormulaSintassi(FormulaSintassi.DataEntryStatus.Strutture)
-            Case Nota.TipoNota.Locale, Nota.TipoNota.XBRL
+            Case AppDBBaseClass.Nota.TipoNota.Locale, AppDBBaseClass.Nota.TipoNota.XBRL
                 frmFormula = New FormulaSintassi(FormulaSintassi.DataEntryStatus.Periodo)
                 ' Item(0) and Item(5) are read by position, so the column order of
                 ' TestaBilancioColl must not change. Only Locale and XBRL notes need the linked
@@ -843,7 +843,7 @@ Public Class frmNota
         frmNotaTabella.AppEnv = AppEnv
         frmNotaTabella.CodiceEntitaColl = CodEntitaColl
         ' Only Globale notes manage Nota tables; every other type gets balance-sheet tables.
-        frmNotaTabella.TipoTabelle = IIf(TipoNota = Nota.TipoNota.Globale, TabelleTeste.TipoTabella.Nota, TabelleTeste.TipoTabella.Bilancio)
+        frmNotaTabella.TipoTabelle = IIf(TipoNota = AppDBBaseClass.Nota.TipoNota.Globale, TabelleTeste.TipoTabella.Nota, TabelleTeste.TipoTabella.Bilancio)
         frmNotaTabella.InfoEntitaColl = TestaBilancioColl
         frmNotaTabella.Show()
     End Sub

@@ -41,7 +41,7 @@ Public Class frmNotaXBRLRighe
 
     Protected ElencoSezioni As New ArrayList
 
-    Protected Nota As Nota
+    Protected Nota As AppDBBaseClass.Nota
     Private DENotaRigheXBRL As DENotaRigheXBRL
     Private SezioniXBRL As XBRLTassonomieSezioni
 
