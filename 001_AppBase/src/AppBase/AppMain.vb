@@ -445,6 +445,7 @@ Public Class AppMain
         If frmCreaArchiviBase Is Nothing OrElse frmCreaArchiviBase.IsDisposed Then
             frmCreaArchiviBase = New InitRestore
             frmCreaArchiviBase.MdiParent = Me
+            frmCreaArchiviBase.AppEnv = AppEnv
             frmCreaArchiviBase.Show()
         Else
             frmCreaArchiviBase.Activate()
