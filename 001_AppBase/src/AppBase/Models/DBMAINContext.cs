@@ -59,6 +59,9 @@ namespace APPBASE.Models
         private static void createDatabase()
         {
             SqlConnectionStringBuilder loCS = new SqlConnectionStringBuilder(getConnectionString());
+            // No retry and no pool: a database found absent is created and opened at once.
+            loCS.ConnectRetryCount = 0;
+            loCS.Pooling = false;
             try
             {
                 using (SqlConnection loCN = new SqlConnection(loCS.ConnectionString))

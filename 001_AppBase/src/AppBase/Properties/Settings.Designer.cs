@@ -63,7 +63,7 @@ namespace APPBASE.Properties {
         
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
         [global::System.Configuration.UserScopedSettingAttribute()]
-        [global::System.Configuration.DefaultSettingValueAttribute("YOUR_DB_PASSWORD")]
+        [global::System.Configuration.DefaultSettingValueAttribute("sa")]
         public string DB01PASSWORD {
             get {
                 return ((string)(this["DB01PASSWORD"]));
