@@ -15,6 +15,7 @@ namespace CrystalDecisions.Windows.Forms
         {
             pageView.Multiline = true;
             pageView.ReadOnly = true;
+            pageView.TabStop = false;
             pageView.ScrollBars = ScrollBars.Both;
             pageView.WordWrap = false;
             pageView.Font = new Font(FontFamily.GenericMonospace, 9F);
