@@ -31,7 +31,7 @@ Public Class AnalizzatoreImportazione
 
     myCell = CStr(Cella.Item("Formula"))
     temptok = Me.get_token(myCell)
-    If (temptok.token_type = TokenType.tokCUSTOMFUNCT) AndAlso (UCase(temptok.token_item) = "IMPDATI") Then
+    If (temptok.token_type = TokenType.MATHFUNCTION) AndAlso (UCase(temptok.token_item) = "IMPDATI") Then
       myCell = CStr(Cella.Item("Formula"))
       ' The formula is cleared before CurrCell copies the cell, so CurrCell keeps no formula;
       ' myCell still holds the original text for parsing.
@@ -99,7 +99,7 @@ Public Class AnalizzatoreImportazione
             If (Not Results(0) Is Nothing) AndAlso (Results(0) <> "") AndAlso (IsNumeric(Results(0))) Then
               NumRighe = CInt(Results(0))
             Else
-              prvErrore = ErrorType.errSYNTAX
+              prvErrore = ErrorType.TYPE_MISMATCH
               Exit Function
             End If
             Erase ElencoCampi
@@ -108,13 +108,13 @@ Public Class AnalizzatoreImportazione
             If (Not Results(0) Is Nothing) AndAlso (Results(0) <> "") AndAlso (IsNumeric(Results(0))) Then
               NumRighe = CInt(Results(0))
             Else
-              prvErrore = ErrorType.errSYNTAX
+              prvErrore = ErrorType.TYPE_MISMATCH
               Exit Function
             End If
             If (Not Results(1) Is Nothing) AndAlso (Results(1) <> "") Then
               ElencoCampi = Split(Results(1), ";")
             Else
-              prvErrore = ErrorType.errSYNTAX
+              prvErrore = ErrorType.TYPE_MISMATCH
               Exit Function
             End If
         End Select
@@ -277,8 +277,8 @@ Public Class AnalizzatoreImportazione
     temp = Formula
     If Formula <> "" Then
       TempToken = get_token(temp)
-      Do While TempToken.token_type <> Analizzatore.TokenType.tokEND
-        If TempToken.token_type = TokenType.tokCELLREFERENCE Then
+      Do While TempToken.token_type <> Analizzatore.TokenType.EMPTY
+        If TempToken.token_type = TokenType.SINGLECELL Then
           'qua devo vedere se la riga è da spostare.. quindi se il numero di riga è maggiore di quella
           'della cella che ho Offsettato (cioè è stata spostata).. ma anche minore del posto dove sarebbe dovuto finire
           'perché una formula può riferirsi a un range esterno contenente la sua cella.. questo tuttavia non dovrebbe
@@ -300,10 +300,10 @@ Public Class AnalizzatoreImportazione
           Else
             ReplFormula &= TempToken.token_item
           End If
-        ElseIf TempToken.token_type = TokenType.tokSTRING Then
+        ElseIf TempToken.token_type = TokenType.CHARACTERS Then
           ' The tokenizer returns strings without quotes, so they are quoted again.
           ReplFormula &= "'" & TempToken.token_item & "'"
-        ElseIf TempToken.token_type = TokenType.tokSEPARATORE And TempToken.token_item = "" Then
+        ElseIf TempToken.token_type = TokenType.SEPARATOR And TempToken.token_item = "" Then
           ReplFormula &= ";"
           ' This separator is not consumed by get_token, so one character is dropped here to move
           ' on.

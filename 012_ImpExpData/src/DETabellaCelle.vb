@@ -8,6 +8,17 @@ Public Class DETabellaCelle
     Dim prvTabelleCelle As TabelleCelle, prvTabelleCelleContNum As TabelleCelleContNum, prvTabelleCelleContTesto As TabelleCelleContTesto, prvTabelleCelleForm As TabelleCelleForm
     Dim IsChanging As Boolean
     Dim WithEvents dt As DataTable
+    Dim InsertCmd As AppDbCommand, DeleteCmd As AppDbCommand, tranCmd As AppDbCommand
+
+    ''' <summary>
+    ''' Values of TipoContenuto: 1 text (kept in TabelleCelleContTesto), 2 and 3 numbers (kept in
+    ''' TabelleCelleContNum), 3 being what a value formula gives.
+    ''' </summary>
+    Public Enum TipiContenuto As Integer
+        Testo = 1
+        Numero = 2
+        Formula = 3
+    End Enum
 
 
     Public Sub New(ByRef DataAdapterConn As AppDbConnection, ByVal Name As String, ByVal CodiceTraduzione As Integer)
@@ -54,6 +65,12 @@ Public Class DETabellaCelle
         Me.DefaultValues("Valore2") = 0
 
         dt = GetIntDataTable()
+        InsertCmd = New AppDbCommand(DataAdapterConn.ProviderType)
+        InsertCmd.Connection = DataAdapterConn
+        DeleteCmd = New AppDbCommand(DataAdapterConn.ProviderType)
+        DeleteCmd.Connection = DataAdapterConn
+        tranCmd = New AppDbCommand(DataAdapterConn.ProviderType)
+        tranCmd.Connection = DataAdapterConn
 
     End Sub
 
@@ -78,11 +95,11 @@ Public Class DETabellaCelle
     ''' cells themselves, then new cells before their content rows.
     ''' </summary>
     Public Overrides Function Update() As Object
-        prvTabelleCelle.UpdateDesc(GetIntDataTable, False, AvaiableOperationType.Update)
-        prvTabelleCelleContNum.ParameterType = AppDbTable.ParameterTypeAvaiable.OLEDB
+        prvTabelleCelle.UpdateDesc(GetIntDataTable, False, AvaiableOperationType.DB_UPDATE)
+        prvTabelleCelleContNum.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
 
-        prvTabelleCelleContTesto.ParameterType = AppDbTable.ParameterTypeAvaiable.OLEDB
-        prvTabelleCelleForm.ParameterType = AppDbTable.ParameterTypeAvaiable.OLEDB
+        prvTabelleCelleContTesto.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
+        prvTabelleCelleForm.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
 
         ' Taken before the delete and insert passes, so only rows modified since load or the last
         ' save are handled here.
@@ -118,18 +135,18 @@ Public Class DETabellaCelle
                     ' old one.
                     If dv(i).Item("PrevTipoCont") = 1 Then
                         If IsDBNull(dv(i).Item("ThereIsTrad")) Then
-                            prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.Insert)
+                            prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                             dv(i).Item("ThereIsTrad") = dv(i).Item("Codice")
                         Else
-                            prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.Update)
+                            prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
                         End If
                     Else
                         'inserisco il testo
-                        prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.Insert)
+                        prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                         dv(i).Item("ThereIsTrad") = dv(i).Item("Codice")
 
                         'elimino tutti i valori numerici
-                        prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.Delete)
+                        prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
                         dv(i).Item("ThereIsNum") = DBNull.Value
                         ' Clearing these makes the check and change formula steps below delete
                         ' their rows, since a text cell keeps only its value formula.
@@ -140,17 +157,17 @@ Public Class DETabellaCelle
                 Case 2, 3
                     If dv(i).Item("PrevTipoCont") = 2 Or dv(i).Item("PrevTipoCont") = 3 Then
                         If IsDBNull(dv(i).Item("ThereIsNum")) Then
-                            prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.Insert)
+                            prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                             dv(i).Item("ThereIsNum") = dv(i).Item("Codice")
                         Else
-                            prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.Update)
+                            prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
                         End If
                     Else
-                        prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.Insert)
+                        prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                         dv(i).Item("ThereIsNum") = dv(i).Item("Codice")
 
                         'elimino tutti i valori testuali a tutte le lingue
-                        prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.Delete)
+                        prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
                         dv(i).Item("ThereIsTrad") = DBNull.Value
                     End If
             End Select
@@ -173,16 +190,16 @@ Public Class DETabellaCelle
                 ' A formula made only of spaces counts as empty: no row is inserted, and an
                 ' existing row is deleted.
                 If dv(i).Item("Formula").ToString.Trim(" "c) <> "" Then
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Insert)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     dv(i).Item("ThereIsForm") = dv(i).Item("Codice")
                 End If
                 'se il contenuto non è più formula vanno cancellate le righe in TabelleCelleForm
             Else
                 If dv(i).Item("Formula").ToString.Trim(" "c) = "" Then
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Delete)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
                     dv(i).Item("ThereIsForm") = DBNull.Value
                 Else
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Update)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
                 End If
             End If
 
@@ -192,16 +209,16 @@ Public Class DETabellaCelle
             prvTabelleCelleForm.Param(8) = 2
             If IsDBNull(dv(i).Item("ThereIsFormC")) Then
                 If dv(i).Item("FormulaControllo").ToString.Trim(" "c) <> "" Then
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Insert)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     dv(i).Item("ThereIsFormC") = dv(i).Item("Codice")
                 End If
                 'se il contenuto non è più formula vanno cancellate le righe in TabelleCelleForm
             Else
                 If dv(i).Item("FormulaControllo").ToString.Trim(" "c) = "" Then
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Delete)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
                     dv(i).Item("ThereIsFormC") = DBNull.Value
                 Else
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Update)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
                 End If
             End If
 
@@ -211,16 +228,16 @@ Public Class DETabellaCelle
             prvTabelleCelleForm.Param(8) = 3
             If IsDBNull(dv(i).Item("ThereIsFormCa")) Then
                 If dv(i).Item("FormulaCambio").ToString.Trim(" "c) <> "" Then
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Insert)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     dv(i).Item("ThereIsFormCa") = dv(i).Item("Codice")
                 End If
                 'se il contenuto non è più formula vanno cancellate le righe in TabelleCelleForm
             Else
                 If dv(i).Item("FormulaCambio").ToString.Trim(" "c) = "" Then
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Delete)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
                     dv(i).Item("ThereIsFormCa") = DBNull.Value
                 Else
-                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Update)
+                    prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
                 End If
             End If
 
@@ -243,7 +260,7 @@ Public Class DETabellaCelle
             prvTabelleCelleForm.Param(0) = drcanc(i).Item("Codice", DataRowVersion.Original)
             prvTabelleCelleForm.Param(1) = drcanc(i).Item("PosRiga", DataRowVersion.Original)
             prvTabelleCelleForm.Param(2) = drcanc(i).Item("PosCol", DataRowVersion.Original)
-            prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.Delete)
+            prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             prvTabelleCelleForm.WhereString = ""
             prvTabelleCelleForm.UseWhereForUpdate = False
 
@@ -253,7 +270,7 @@ Public Class DETabellaCelle
             prvTabelleCelleContTesto.Param(0) = drcanc(i).Item("Codice", DataRowVersion.Original)
             prvTabelleCelleContTesto.Param(1) = drcanc(i).Item("PosRiga", DataRowVersion.Original)
             prvTabelleCelleContTesto.Param(2) = drcanc(i).Item("PosCol", DataRowVersion.Original)
-            prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.Delete)
+            prvTabelleCelleContTesto.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             prvTabelleCelleContTesto.WhereString = ""
             prvTabelleCelleContTesto.UseWhereForUpdate = False
 
@@ -262,14 +279,14 @@ Public Class DETabellaCelle
             prvTabelleCelleContNum.Param(0) = drcanc(i).Item("Codice", DataRowVersion.Original)
             prvTabelleCelleContNum.Param(1) = drcanc(i).Item("PosRiga", DataRowVersion.Original)
             prvTabelleCelleContNum.Param(2) = drcanc(i).Item("PosCol", DataRowVersion.Original)
-            prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.Delete)
+            prvTabelleCelleContNum.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
 
             prvTabelleCelleContNum.WhereString = ""
             prvTabelleCelleContNum.UseWhereForUpdate = False
         Next
 
         ' Runs only after the content rows of each deleted cell are gone.
-        prvTabelleCelle.Update(GetIntDataTable, False, AvaiableOperationType.Delete)
+        prvTabelleCelle.Update(GetIntDataTable, False, AvaiableOperationType.DB_DELETE)
 
         'accetto le cancellazioni su TabelleCelle
         For i As Integer = 0 To drcanc.GetUpperBound(0)
@@ -279,7 +296,7 @@ Public Class DETabellaCelle
         Next
 
         ' New cells are written before their content and formula rows.
-        prvTabelleCelle.Update(GetIntDataTable, False, AvaiableOperationType.Insert)
+        prvTabelleCelle.Update(GetIntDataTable, False, AvaiableOperationType.DB_INSERT)
 
         Dim dra() As DataRow = SelectRowChanged(DataRowState.Added)
         For i As Integer = 0 To dra.GetUpperBound(0)
@@ -294,7 +311,7 @@ Public Class DETabellaCelle
                     .Param(2) = dra(i).Item("PosCol")
                     .Param(3) = 1
                     .Param(4) = dra(i).Item("Formula")
-                    .ExecDirectCommand(AvaiableOperationType.Insert)
+                    .ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     dra(i).Item("ThereIsForm") = dra(i).Item("Codice")
                 End With
             End If
@@ -305,7 +322,7 @@ Public Class DETabellaCelle
                     .Param(2) = dra(i).Item("PosCol")
                     .Param(3) = 2
                     .Param(4) = dra(i).Item("FormulaControllo")
-                    .ExecDirectCommand(AvaiableOperationType.Insert)
+                    .ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     dra(i).Item("ThereIsFormC") = dra(i).Item("Codice")
                 End With
             End If
@@ -316,7 +333,7 @@ Public Class DETabellaCelle
                     .Param(2) = dra(i).Item("PosCol")
                     .Param(3) = 3
                     .Param(4) = dra(i).Item("FormulaCambio")
-                    .ExecDirectCommand(AvaiableOperationType.Insert)
+                    .ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     dra(i).Item("ThereIsFormCa") = dra(i).Item("Codice")
                 End With
             End If
@@ -329,7 +346,7 @@ Public Class DETabellaCelle
                     .Param(2) = dra(i).Item("PosCol")
                     .Param(3) = dra(i).Item("CodTraduzione")
                     .Param(4) = dra(i).Item("Contenuto")
-                    .ExecDirectCommand(AvaiableOperationType.Insert)
+                    .ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     dra(i).Item("ThereIsTrad") = dra(i).Item("Codice")
                 End With
             Else
@@ -339,7 +356,7 @@ Public Class DETabellaCelle
                     .Param(2) = dra(i).Item("PosCol")
                     .Param(3) = dra(i).Item("Valore1")
                     .Param(4) = dra(i).Item("Valore2")
-                    .ExecDirectCommand(AvaiableOperationType.Insert)
+                    .ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     dra(i).Item("ThereIsNum") = dra(i).Item("Codice")
                 End With
             End If
@@ -355,7 +372,7 @@ Public Class DETabellaCelle
 
     ''' <summary>
     ''' Fills DescCol and Cella (for example "B3") whenever a row is added, rolled back, or changed
-    ''' in PosCol.
+    ''' in PosCol or PosRiga.
     ''' </summary>
     Private Sub dt_RowChanged(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles dt.RowChanged
         ' Writing DescCol and Cella raises RowChanged again on the same row; the flag stops that
@@ -364,9 +381,8 @@ Public Class DETabellaCelle
 
         If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Change Or e.Action = DataRowAction.Rollback Then
             ' A row without an Original version is new. An existing row is relabelled only when
-            ' PosCol differs from its Original value, so a change of PosRiga alone leaves Cella as
-            ' it was.
-            If e.Row.HasVersion(DataRowVersion.Original) = False OrElse (e.Row.HasVersion(DataRowVersion.Original) = True AndAlso e.Row.Item("PosCol") <> e.Row.Item("PosCol", DataRowVersion.Original)) Then
+            ' PosCol or PosRiga differs from its Original value.
+            If e.Row.HasVersion(DataRowVersion.Original) = False OrElse (e.Row.HasVersion(DataRowVersion.Original) = True AndAlso (e.Row.Item("PosCol") <> e.Row.Item("PosCol", DataRowVersion.Original) OrElse e.Row.Item("PosRiga") <> e.Row.Item("PosRiga", DataRowVersion.Original))) Then
                 IsChanging = True
                 Try
                     e.Row.Item("DescCol") = CalcColLabelFromNumber(e.Row.Item("PosCol"))
@@ -384,7 +400,7 @@ Public Class DETabellaCelle
     ''' Turns a 1-based column number into its spreadsheet letters: 1 gives "A", 26 gives "Z", 27
     ''' gives "AA", 28 gives "AB". The label is built right to left, one letter per base-26 digit.
     ''' </summary>
-    Public Function CalcColLabelFromNumber(ByVal Number As Integer) As String
+    Public Shared Function CalcColLabelFromNumber(ByVal Number As Integer) As String
         Dim ColLabel As String, Mod26 As Integer
         ' Shifting to 0-based makes "A" the zero digit, so each step subtracts 1 again after
         ' dividing. 28 becomes 27 and gives "B" (27 mod 26 = 1). Then Fix(27/26) - 1 = 0 gives
@@ -412,6 +428,212 @@ Public Class DETabellaCelle
 
     Public Shadows Sub SetCurrentRow(ByRef CurrentRow As DataRow)
         MyBase.uncheckedMoveTo(CurrentRow)
+    End Sub
+    ''' <summary>
+    ''' The Integer result is never set, so callers always get 0.
+    ''' </summary>
+    Public Function InsertRows(ByVal CodiceTabella As Integer, ByVal Posizione As Integer, ByVal NumeroDiRighe As Integer) As Integer
+        Dim sInsert As String
+        sInsert = "UPDATE @4 SET PosRiga=PosRiga+@1 WHERE Codice=@2 And PosRiga>=@3"
+
+        ' For Posizione 5 and NumeroDiRighe 2, every row from 5 on moves down by 2, leaving rows 5
+        ' and 6 free. A count of 0 changes nothing.
+        sInsert = sInsert.Replace("@1", NumeroDiRighe.ToString)
+        sInsert = sInsert.Replace("@2", CodiceTabella.ToString)
+        sInsert = sInsert.Replace("@3", Posizione.ToString)
+
+        ' The same shift runs on all six tables keyed by Codice and position, so child rows keep
+        ' matching their cell. These are separate statements: a failure midway leaves the tables
+        ' shifted differently unless the caller wraps them in BeginTrans and CommitTrans. The
+        ' loaded DataTable is not changed here, so its positions no longer match the database.
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelle")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContNum")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContTesto")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleForm")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleUnione")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleEtichette")
+        InsertCmd.ExecuteNonQuery()
+
+    End Function
+    ''' <summary>
+    ''' Same shift as InsertRows, applied to PosCol; the Integer result is always 0.
+    ''' </summary>
+    Public Function InsertColumns(ByVal CodiceTabella As Integer, ByVal Posizione As Integer, ByVal NumeroDiColonne As Integer) As Integer
+        Dim sInsert As String
+        sInsert = "UPDATE @4 SET PosCol=PosCol+@1 WHERE Codice=@2 And PosCol>=@3"
+
+        sInsert = sInsert.Replace("@1", NumeroDiColonne.ToString)
+        sInsert = sInsert.Replace("@2", CodiceTabella.ToString)
+        sInsert = sInsert.Replace("@3", Posizione.ToString)
+
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelle")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContNum")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContTesto")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleForm")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleUnione")
+        InsertCmd.ExecuteNonQuery()
+        InsertCmd.CommandText = sInsert.Replace("@4", "TabelleCelleEtichette")
+        InsertCmd.ExecuteNonQuery()
+
+    End Function
+    Public Function DeleteRows(ByVal CodiceTabella As Integer, ByVal Posizione As Integer, ByVal NumeroDiRighe As Integer) As Integer
+        Dim sInsert As String
+        sInsert = "DELETE FROM @4 WHERE Codice=@2 AND PosRiga>=@5 AND PosRiga<@6"
+
+        sInsert = sInsert.Replace("@2", CodiceTabella.ToString)
+        sInsert = sInsert.Replace("@5", Posizione.ToString)
+        sInsert = sInsert.Replace("@6", (Posizione + NumeroDiRighe).ToString)
+
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelle")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContNum")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContTesto")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleForm")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleUnione")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleEtichette")
+        DeleteCmd.ExecuteNonQuery()
+
+        'aggiornamento
+        sInsert = "UPDATE @4 SET PosRiga=PosRiga-@1 WHERE Codice=@2 And PosRiga>=@3"
+
+        ' The delete must come first. For Posizione 3 and NumeroDiRighe 2, rows 3 and 4 are
+        ' removed, then row 5 becomes 3 and row 6 becomes 4. Shifting first would move rows into
+        ' the range and delete them.
+        sInsert = sInsert.Replace("@1", NumeroDiRighe.ToString)
+        sInsert = sInsert.Replace("@2", CodiceTabella.ToString)
+        sInsert = sInsert.Replace("@3", Posizione.ToString)
+
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelle")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContNum")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContTesto")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleForm")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleUnione")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleEtichette")
+        DeleteCmd.ExecuteNonQuery()
+
+    End Function
+    ''' <summary>
+    ''' For Posizione 2 and NumeroDiColonne 1, column 2 ("B") is removed and column 3 becomes 2. As
+    ''' in DeleteRows, the delete must precede the shift.
+    ''' </summary>
+    Public Function DeleteColumns(ByVal CodiceTabella As Integer, ByVal Posizione As Integer, ByVal NumeroDiColonne As Integer) As Integer
+        Dim sInsert As String
+        sInsert = "DELETE FROM @4 WHERE Codice=@2 AND PosCol>=@5 AND PosCol<@6"
+
+        sInsert = sInsert.Replace("@2", CodiceTabella.ToString)
+        sInsert = sInsert.Replace("@5", Posizione.ToString)
+        sInsert = sInsert.Replace("@6", (Posizione + NumeroDiColonne).ToString)
+
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelle")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContNum")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContTesto")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleForm")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleUnione")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleEtichette")
+        DeleteCmd.ExecuteNonQuery()
+
+        'aggiornamento
+        sInsert = "UPDATE @4 SET PosCol=PosCol-@1 WHERE Codice=@2 And PosCol>=@3"
+
+        sInsert = sInsert.Replace("@1", NumeroDiColonne.ToString)
+        sInsert = sInsert.Replace("@2", CodiceTabella.ToString)
+        sInsert = sInsert.Replace("@3", Posizione.ToString)
+
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelle")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContNum")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleContTesto")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleForm")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleUnione")
+        DeleteCmd.ExecuteNonQuery()
+        DeleteCmd.CommandText = sInsert.Replace("@4", "TabelleCelleEtichette")
+        DeleteCmd.ExecuteNonQuery()
+
+    End Function
+    Public Sub UpdateFormula()
+        prvTabelleCelleForm.ParameterType = ParameterTypeAvaiable.EXTERNAL
+        ' Only rows already holding at least one formula row are picked. Existing TabelleCelleForm
+        ' rows are updated by their original key and never inserted or deleted, so a blank formula
+        ' is stored as blank.
+        Dim d() As DataRow = GetIntDataTable.Select("(NOT ThereIsForm IS NULL) OR (NOT ThereIsFormC IS NULL) OR (NOT ThereIsFormCa IS NULL)", "PosRiga,PosCol", DataViewRowState.ModifiedCurrent)
+        For i As Integer = 0 To d.GetUpperBound(0)
+            'posizionatura dati per delete 
+            prvTabelleCelleForm.Param(0) = d(i)("Codice")
+            prvTabelleCelleForm.Param(1) = d(i)("PosRiga")
+            prvTabelleCelleForm.Param(2) = d(i)("PosCol")
+            prvTabelleCelleForm.Param(3) = 1
+            ' Placeholder, overwritten for each formula type below.
+            prvTabelleCelleForm.Param(4) = ""
+            prvTabelleCelleForm.Param(5) = d(i)("Codice", DataRowVersion.Original)
+            prvTabelleCelleForm.Param(6) = d(i)("PosRiga", DataRowVersion.Original)
+            prvTabelleCelleForm.Param(7) = d(i)("PosCol", DataRowVersion.Original)
+            'formula
+            If Not IsDBNull(d(i)("ThereIsForm")) Then
+                prvTabelleCelleForm.Param(3) = 1
+                prvTabelleCelleForm.Param(4) = d(i)("Formula")
+                prvTabelleCelleForm.Param(8) = 1
+                prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
+            End If
+            'controllo
+            If Not IsDBNull(d(i)("ThereIsFormC")) Then
+                prvTabelleCelleForm.Param(3) = 2
+                prvTabelleCelleForm.Param(4) = d(i)("FormulaControllo")
+                prvTabelleCelleForm.Param(8) = 2
+                prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
+            End If
+            'cambio
+            If Not IsDBNull(d(i)("ThereIsFormCa")) Then
+                prvTabelleCelleForm.Param(3) = 3
+                prvTabelleCelleForm.Param(4) = d(i)("FormulaCambio")
+                prvTabelleCelleForm.Param(8) = 3
+                prvTabelleCelleForm.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
+            End If
+            d(i).AcceptChanges()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Plain SQL on tranCmd's connection, which InsertCmd and DeleteCmd share. Statements sent
+    ''' through it between BeginTrans and CommitTrans or RollbackTrans fall inside the transaction.
+    ''' Each BeginTrans needs exactly one of the two.
+    ''' </summary>
+    Public Sub BeginTrans()
+        tranCmd.CommandText = "BEGIN TRANSACTION"
+        tranCmd.ExecuteNonQuery()
+    End Sub
+    Public Sub CommitTrans()
+        tranCmd.CommandText = "COMMIT TRANSACTION"
+        tranCmd.ExecuteNonQuery()
+    End Sub
+    Public Sub RollbackTrans()
+        tranCmd.CommandText = "ROLLBACK TRANSACTION"
+        tranCmd.ExecuteNonQuery()
     End Sub
 
 End Class

@@ -360,7 +360,7 @@ Public Class DatiEsterniImpEngine
         Dim Risultato As Boolean
 
         Select Case FieldType
-            Case FieldType.VARCHAR, FieldType.FIXCHAR, FieldType.TEXT
+            Case FieldType.VARCHAR, FieldType.FIXCHAR
                 Risultato = True
             ' Any field type not listed here yields False and is rejected as an incorrect type.
             Case FieldType.INT

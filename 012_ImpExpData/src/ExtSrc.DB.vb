@@ -17,6 +17,7 @@ Public Class DETabelleRigheCol
     Enum TipoVisibilita As Integer
         Sempre = 1
         NonInStampa = 2
+        NonInStampaSeZero = 3
     End Enum
 
     Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal Tipo As Tipo)
@@ -37,10 +38,10 @@ Public Class DETabelleRigheCol
 
     Public Overrides Function Update()
         ' Inserts are sent before the pass over all operations.
-        prvTabelleRigheCol.UpdateDesc(GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.ReadOnly)
+        prvTabelleRigheCol.UpdateDesc(GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_SELECT)
         'se avessimo dat BindingSource allora ci basterebbe un solo Update di prvTR che Salverebbe le modifiche
-        prvTabelleRigheCol.Update(GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.Insert)
-        prvTabelleRigheCol.Update(GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+        prvTabelleRigheCol.Update(GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
+        prvTabelleRigheCol.Update(GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
     End Function
 
     Private WithEvents dt As System.Data.DataTable

@@ -354,7 +354,7 @@ Public Class ExtSrcTxt
         End Get
     End Property
 
-    Public Property Field(ByVal Index As Integer) As String
+    Public Property Field(ByVal Index As Integer) As String Implements IExtSrcManager.Field
         Get
             Try
                 ' An index past the end returns "" rather than throwing.

@@ -8,5 +8,6 @@ Interface IExtSrcManager
     ReadOnly Property PercentDone() As Long
     Property FieldCount() As Integer
     Function PutLine() As Integer
+    Property Field(ByVal Index As Integer) As String
 
 End Interface

@@ -1,6 +1,6 @@
 Imports AppDb
 Imports AppDbBaseClass
-Imports ST = ExtSrcTxt
+Imports ST = ImpExpData.ExtSrcTxt
 
 ''' <summary>
 ''' Parsed layout of one import file, built from a layout header and its field rows. It holds the
@@ -199,6 +199,11 @@ End Class
 
 
 Public Class CodiceNonValidoSuFileException : Inherits ImportException
+
+    Public Sub New(ByRef TableName As String, ByRef CurrentRow As DataRow, ByVal Posizione As Integer)
+        MyBase.New(TableName, CurrentRow, Nothing)
+        prvPosizione = Posizione
+    End Sub
 
     Private prvPosizione As Integer
     Public ReadOnly Property Posizione() As String

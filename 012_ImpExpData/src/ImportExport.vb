@@ -95,7 +95,7 @@ Public Class DatiTabellaEsistenti
         ' Reset empties the table first, so loading a second statement does not mix in rows from
         ' the previous one.
         Me.GetIntDataTable.Reset()
-        Me.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.NamedType
+        Me.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.EXTERNAL
         ' The ? placeholder takes its value from Param(0).
         Me.WhereString = "BilancioID=?"
         Me.Param(0) = CodiceBilancio
@@ -119,7 +119,7 @@ Public Class DatiExtraEsistenti
     End Sub
     Public Sub LeggiDatiBilancio(ByVal CodiceBilancio As Integer)
         Me.GetIntDataTable.Reset()
-        Me.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.NamedType
+        Me.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.EXTERNAL
         Me.WhereString = "BilancioID=?"
         Me.Param(0) = CodiceBilancio
         Me.GetTable()

@@ -408,7 +408,7 @@ Public Class TableImpEngine
         CellDataTable.WhereString = "TC.Codice=?"
         CellDataTable.Param(0) = InfoTabella.CodTabella
         CellDataTable.GetTable()
-        RigaDefault = New DETabelleRigheCol(InfoTabella.ConnessioneDBLoc, "TabellaRigaDefault_temp", TabelleRigheCol.Tipo.Predefinito)
+        RigaDefault = New DETabelleRigheCol(InfoTabella.ConnessioneDBLoc, "TabellaRigaDefault_temp", TabelleRigheCol.Tipo.Riga)
         RigaDefault.WhereString = "Codice=?"
         RigaDefault.Param(0) = InfoTabella.CodTabella
         RigaDefault.GetTable()
