@@ -37,11 +37,12 @@ Public Class DETabelleRigheCol
     End Function
 
     Public Overrides Function Update()
-        ' Inserts are sent before the pass over all operations.
-        prvTabelleRigheCol.UpdateDesc(GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_SELECT)
+        ' Moved rows are sent first, highest position first, so that each lands on a key already
+        ' freed; then the new rows; the last pass sends the deletions and accepts every change.
+        prvTabelleRigheCol.UpdateDesc(GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
         'se avessimo dat BindingSource allora ci basterebbe un solo Update di prvTR che Salverebbe le modifiche
         prvTabelleRigheCol.Update(GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
-        prvTabelleRigheCol.Update(GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
+        prvTabelleRigheCol.Update(GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
     End Function
 
     Private WithEvents dt As System.Data.DataTable
