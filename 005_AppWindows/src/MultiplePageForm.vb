@@ -497,6 +497,14 @@ Public Class MultiplePageForm
                 RaiseEvent BeforeUpdate(Cancel)
                 If Cancel Then Return
 
+                ' No level is written while the row of one of them fails its check.
+                For Level = 0 To Me.prvLevelTable.Length - 1
+                    If Not Me.prvLevelTable(Level) Is Nothing AndAlso Not Me.prvLevelTable(Level).Validating() Then
+                        RaiseEvent RowValidatingError(New AppDbValidatingErrorEventArgs(Me.prvLevelTable(Level)))
+                        Return
+                    End If
+                Next
+
                 ' Both levels are written, master first, so detail rows entered while the master
                 ' row is edited are saved with it. An error keeps the form in edit mode.
                 Try
