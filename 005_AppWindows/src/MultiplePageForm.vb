@@ -506,7 +506,9 @@ Public Class MultiplePageForm
                 Next
 
                 ' Both levels are written, master first, so detail rows entered while the master
-                ' row is edited are saved with it. An error keeps the form in edit mode.
+                ' row is edited are saved with it. An error keeps the form in edit mode. Only the
+                ' checks of this save count, as in SinglePageForm.
+                Me.ValidatingError = False
                 Try
                     Cursor = Cursors.WaitCursor
                     For Level = 0 To Me.prvLevelTable.Length - 1

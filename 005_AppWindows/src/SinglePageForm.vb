@@ -492,6 +492,9 @@ Public Class SinglePageForm
                 ' confirm toolbar shown, and AfterExecDataEntryCommand is not raised.
                 If Cancel Then Return
 
+                ' Only the check made by this save counts: a row move while the row was being
+                ' entered (the refresh after GetNewRow is one) can leave the flag set.
+                Me.ValidatingError = False
                 Try
                     Cursor = Cursors.WaitCursor
                     Me.prvBindingManager.Update()

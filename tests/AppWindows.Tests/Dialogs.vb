@@ -43,6 +43,17 @@ Friend Module Dialogs
     ''' main view is the first grid control inside the grid, a detail view the next.
     ''' </summary>
     Public Sub FocusView(ByVal Grid As AppComponents.AppGrid, ByVal Level As Integer)
+        Grid.FindForm.ActiveControl = ViewControl(Grid, Level)
+    End Sub
+
+    ''' <summary>
+    ''' Double-clicks a view of the grid.
+    ''' </summary>
+    Public Sub DoubleClick(ByVal Grid As AppComponents.AppGrid, ByVal Level As Integer)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ViewControl(Grid, Level), {EventArgs.Empty})
+    End Sub
+
+    Private Function ViewControl(ByVal Grid As AppComponents.AppGrid, ByVal Level As Integer) As Control
         Dim Views As New List(Of Control)
         Dim Find As Action(Of Control) = Sub(c As Control)
                                              If TypeOf c Is DataGridView Then Views.Add(c)
@@ -51,6 +62,6 @@ Friend Module Dialogs
                                              Next
                                          End Sub
         Find(Grid)
-        Grid.FindForm.ActiveControl = Views(Level)
-    End Sub
+        Return Views(Level)
+    End Function
 End Module
