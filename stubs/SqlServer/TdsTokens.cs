@@ -123,8 +123,8 @@ namespace SqlServerStandIn
                     case MySqlDbType.UInt16: case MySqlDbType.Int24: case MySqlDbType.UInt24: case MySqlDbType.Int32: c.Kind = ColKind.Int4; break;
                     case MySqlDbType.UInt32: c.Kind = ColKind.Int8; break;
                     case MySqlDbType.Int64:
-                        // an integer literal or expression of a few digits is SQL Server's int
-                        c.Kind = c.Expression && size > 0 && size <= 10 ? ColKind.Int4 : ColKind.Int8; break;
+                        // an integer expression (a literal, COUNT(*), int + int) is SQL Server's int
+                        c.Kind = c.Expression && size > 0 && size <= 21 ? ColKind.Int4 : ColKind.Int8; break;
                     case MySqlDbType.UInt64: c.Kind = ColKind.Decimal; c.Precision = 20; c.Scale = 0; break;
                     case MySqlDbType.Decimal: case MySqlDbType.NewDecimal:
                         c.Kind = ColKind.Decimal;
@@ -257,19 +257,21 @@ namespace SqlServerStandIn
 
         public static void Row(TdsWriter w, MySqlDataReader r, List<ColumnInfo> cols)
         {
-            w.Byte(0xD1);
+            var values = new object[cols.Count];
             for (int i = 0; i < cols.Count; i++)
             {
-                var c = cols[i];
-                bool isNull = r.IsDBNull(i);
-                object v = null;
-                if (!isNull)
+                if (r.IsDBNull(i)) continue;
+                try { values[i] = r.GetValue(i); }
+                catch (InvalidCastException) { continue; }
+                if (cols[i].Kind == ColKind.Int4 && !(values[i] is bool))
                 {
-                    try { v = r.GetValue(i); }
-                    catch (InvalidCastException) { v = null; isNull = true; }
+                    long x = Convert.ToInt64(values[i], CultureInfo.InvariantCulture);
+                    if (x < int.MinValue || x > int.MaxValue)
+                        throw new SqlError(8115, "Arithmetic overflow error converting expression to data type int.");
                 }
-                Value(w, c, isNull ? null : v);
             }
+            w.Byte(0xD1);
+            for (int i = 0; i < cols.Count; i++) Value(w, cols[i], values[i]);
         }
 
         public static void Value(TdsWriter w, ColumnInfo c, object v)

@@ -377,7 +377,7 @@ namespace SqlServerStandIn
             switch (n.Tok.Kind)
             {
                 case Tk.Str: case Tk.Num: case Tk.Var: case Tk.Param: case Tk.Quoted: return true;
-                case Tk.Word: return !Keywords.Contains(n.Tok.Text) || n.Is("CASE");
+                case Tk.Word: return !Keywords.Contains(n.Tok.Text) || n.Is("CASE") || n.Is("LEFT") || n.Is("RIGHT");
                 case Tk.Raw: return n.Tok.Text.EndsWith("(") || n.Tok.Text.Length > 0 && char.IsLetter(n.Tok.Text[0]);
                 default: return false;
             }
@@ -389,7 +389,7 @@ namespace SqlServerStandIn
             if (n.IsGroup)
             {
                 int p = PrevSig(l, end);
-                if (p == end - 1 && p >= 0 && (l[p].IsIdent && !Keywords.Contains(l[p].Tok.Text) || l[p].IsKind(Tk.Raw))) return ChainStart(l, p);
+                if (p >= 0 && (IsFunctionName(l[p]) || (p == end - 1 && l[p].IsKind(Tk.Raw)))) return ChainStart(l, p);
                 return end;
             }
             if (n.Is("END"))
@@ -415,6 +415,13 @@ namespace SqlServerStandIn
             }
             if (n.IsIdent || n.IsOp("*")) return ChainStart(l, end);
             return end;
+        }
+
+        // a name before "(" that calls a function (LEFT and RIGHT are functions there too)
+        static bool IsFunctionName(Node n)
+        {
+            if (n.IsGroup || !n.Tok.IsIdent) return false;
+            return n.Tok.Kind == Tk.Quoted || !Keywords.Contains(n.Tok.Text) || n.Is("LEFT") || n.Is("RIGHT");
         }
 
         static int ChainStart(List<Node> l, int k)
@@ -451,7 +458,8 @@ namespace SqlServerStandIn
             {
                 int k = start;
                 if (n.IsIdent) Chain(l, start, out k);
-                if (k + 1 < l.Count && l[k + 1].IsGroup) return k + 1;   // function call
+                int g = NextSig(l, k);
+                if (g >= 0 && l[g].IsGroup && (n.IsKind(Tk.Raw) ? g == k + 1 : IsFunctionName(l[k]))) return g;   // function call
                 return k;
             }
             return start;
