@@ -18,7 +18,6 @@ namespace SqlServerStandIn
         public string DumpProgram;
         public bool Trace;
         public string ServerName = Environment.MachineName;
-        public string Version;
 
         static string Get(string env, string key, string fallback)
         {
@@ -45,13 +44,12 @@ namespace SqlServerStandIn
         static int Main()
         {
             var settings = Settings.Load();
-            string mariadb = "MariaDB";
             try
             {
-                // the MariaDB server must be there before SqlClient connects
+                // MariaDB must be there before SqlClient connects; any login answer will do
                 using (var c = new MySqlConnection("Server=" + settings.MariaDbHost + ";Port=" + settings.MariaDbPort + ";User ID=nobody;SslMode=None;Pooling=false"))
                 {
-                    try { c.Open(); mariadb += " " + c.ServerVersion; }
+                    try { c.Open(); }
                     catch (MySqlException e) when (e.ErrorCode == MySqlErrorCode.AccessDenied) { }
                 }
             }
@@ -60,10 +58,9 @@ namespace SqlServerStandIn
                 Console.Error.WriteLine("MariaDB is not reachable on " + settings.MariaDbHost + ":" + settings.MariaDbPort + ": " + e.Message);
                 return 1;
             }
-            settings.Version = "SQL Server stand-in 11.0.3000 on " + mariadb;
             var listener = new TcpListener(IPAddress.Loopback, settings.Port);
             listener.Start();
-            Console.WriteLine(settings.Version + ", listening on 127.0.0.1:" + settings.Port);
+            Console.WriteLine("SQL Server stand-in listening on 127.0.0.1:" + settings.Port + ", MariaDB on " + settings.MariaDbHost + ":" + settings.MariaDbPort);
             while (true)
             {
                 var client = listener.AcceptTcpClient();

@@ -18,7 +18,7 @@ namespace SqlServerStandIn
         readonly Settings settings;
         TdsChannel ch;
         MySqlConnection my, meta;
-        string user, password, loginDb, currentDb;
+        string user, password, loginDb, currentDb, version;
         uint tdsVersion = 0x74000004;
         int tranCount;
         long tranId;
@@ -148,6 +148,7 @@ namespace SqlServerStandIn
                 return false;
             }
             currentDb = loginDb;
+            version = "SQL Server stand-in 11.0.3000 on MariaDB " + my.ServerVersion.Replace("5.5.5-", "");
             Tokens.EnvChange(w, 1, loginDb, "master");
             Tokens.EnvChangeBytes(w, 7, Tokens.Collation, new byte[0]);
             Tokens.EnvChange(w, 2, "us_english", "");
@@ -180,7 +181,7 @@ namespace SqlServerStandIn
             };
             var c = new MySqlConnection(b.ConnectionString);
             c.Open();
-            using (var cmd = new MySqlCommand("SET SESSION sql_mode = 'STRICT_TRANS_TABLES,NO_BACKSLASH_ESCAPES,NO_AUTO_VALUE_ON_ZERO,NO_ENGINE_SUBSTITUTION'; " +
+            using (var cmd = new MySqlCommand("SET SESSION sql_mode = 'STRICT_TRANS_TABLES,NO_AUTO_VALUE_ON_ZERO,NO_ENGINE_SUBSTITUTION'; " +
                 "SET SESSION TRANSACTION ISOLATION LEVEL READ COMMITTED", c))
                 cmd.ExecuteNonQuery();
             return c;
@@ -596,7 +597,7 @@ namespace SqlServerStandIn
                 foreach (var p in ps) byName[p.Name] = p;
             }
             var tr = new Translator(this, currentDb, n => byName != null && byName.TryGetValue(n, out var p) ? p.Class : TypeClass.Unknown,
-                settings.Version, tranCount);
+                version, tranCount);
             string sql = tr.Translate(st);
             string w0 = Word(sig[0]);
             bool query = w0 == "SELECT" || w0 == "WITH" || sig[0].Kind == Tk.LPar;

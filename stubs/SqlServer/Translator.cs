@@ -38,7 +38,7 @@ namespace SqlServerStandIn
             if (!IsGroup)
             {
                 if (Tok.Kind == Tk.Quoted) sb.Append('`').Append(Tok.Value.Replace("`", "``")).Append('`');
-                else if (Tok.Kind == Tk.Str) sb.Append('\'').Append(Tok.Value.Replace("'", "''")).Append('\'');
+                else if (Tok.Kind == Tk.Str) sb.Append('\'').Append(Tok.Value.Replace("\\", "\\\\").Replace("'", "''")).Append('\'');   // MariaDB escapes with \
                 else sb.Append(Tok.Text);
                 return;
             }
