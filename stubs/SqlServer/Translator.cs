@@ -821,10 +821,7 @@ namespace SqlServerStandIn
             int t = NextSig(item, nameIdx);
             if (t < 0) return outp;
             if (item[t].Is("AS"))
-            {
-                // computed column: AS (expr) -> AS (expr) VIRTUAL with a type MariaDB can infer
-                throw new SqlError(2714, "Computed columns are not supported by this server.");
-            }
+                throw new SqlError(50000, "Computed columns are not supported by this server.");
             string typeName = item[t].Tok.Value;
             int after = t;
             if (item[t].Is("DOUBLE") && NextSig(item, t) >= 0 && item[NextSig(item, t)].Is("PRECISION")) { typeName = "float"; after = NextSig(item, t); }
