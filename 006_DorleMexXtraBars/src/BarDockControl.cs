@@ -138,6 +138,11 @@ namespace DorleMex.XtraBars {
 			}
 			Invalidate();
 		}
+		/// <summary>
+		/// The form's scaling does not size the strip: its rows do.
+		/// </summary>
+		protected override void ScaleControl(SizeF factor, BoundsSpecified specified) { LayoutChanged(); }
+		protected override void ScaleCore(float dx, float dy) { LayoutChanged(); }
 		protected override void OnResize(EventArgs e) {
 			base.OnResize(e);
 			LayoutChanged();

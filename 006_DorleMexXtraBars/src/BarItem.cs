@@ -335,7 +335,11 @@ namespace DorleMex.XtraBars {
 		internal void SetEditValue(object value) {
 			if(Equals(editValue, value)) return;
 			editValue = value;
-			OnEnabledChanged();
+			foreach(BarItemLink link in Links.ToArray()) {
+				BarEditLinkViewInfo vi = link.LinkViewInfo as BarEditLinkViewInfo;
+				if(vi != null) vi.UpdateEditViewInfo();
+				link.Invalidate();
+			}
 			if(editValueChanged != null) editValueChanged(this, EventArgs.Empty);
 		}
 		CustomBarControl EditingControl {

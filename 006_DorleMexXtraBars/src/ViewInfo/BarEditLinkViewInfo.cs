@@ -49,6 +49,8 @@ namespace DorleMex.XtraBars.ViewInfo {
 			RepositoryItem edit = EditLink.Item.Edit;
 			if(edit == null || EditRectangle.Width <= 0 || EditRectangle.Height <= 0) return;
 			EditViewInfo = edit.Properties.CreateViewInfo();
+			EditViewInfo.Update();
+			EditViewInfo.DetailLevel = DetailLevel.Full;
 			EditViewInfo.EditValue = EditLink.Item.EditValue;
 			EditViewInfo.Calc(MouseButtons.None, BarManager.zeroPoint, new Rectangle(Point.Empty, EditRectangle.Size));
 		}
