@@ -27,6 +27,8 @@ namespace DorleMex.XtraBars {
 		internal bool canCloseMenu;
 		bool isDragging, disposed;
 		CustomBarControl barControl;
+		DockedBarControl dockedControl;
+		FloatFormBarControl floatControl;
 
 		public Bar() : this(null, "") { }
 		public Bar(BarManager manager, string barName)
@@ -199,43 +201,51 @@ namespace DorleMex.XtraBars {
 		}
 		/// <summary>
 		/// Puts the bar where its DockStyle and Visible say: into a row of its dock control or into a
-		/// floating window.
+		/// floating window. The docked control and the floating window are kept for the next switch,
+		/// as the switch may come from one of their own events.
 		/// </summary>
 		internal void UpdateDocking() {
 			if(Manager == null || Manager.IsInitializing || disposed) return;
 			if(Manager.Form == null) return;
-			CustomBarControl old = barControl;
 			if(DockStyle == BarDockStyle.None) {
-				if(!(old is FloatFormBarControl)) {
-					DestroyBarControl();
-					if(!Visible) return;
-					this.barControl = new FloatFormBarControl(Manager, this, this);
+				if(dockedControl != null && dockedControl.DockControl != null) {
+					dockedControl.CloseMenu();
+					dockedControl.DockControl.RemoveBar(this);
 				}
-				((FloatFormBarControl)barControl).DoSetVisible(Visible);
+				if(floatControl == null && Visible) floatControl = new FloatFormBarControl(Manager, this, this);
+				barControl = floatControl;
+				if(floatControl != null) floatControl.DoSetVisible(Visible);
 				return;
+			}
+			if(floatControl != null) {
+				floatControl.CloseMenu();
+				floatControl.DoSetVisible(false);
 			}
 			BarDockControl dc = Manager.DockControls[DockStyle];
 			if(dc == null) return;
-			DockedBarControl docked = old as DockedBarControl;
-			if(docked == null || docked.DockControl != dc) {
-				DestroyBarControl();
-				docked = new DockedBarControl(Manager, this);
-				this.barControl = docked;
-				dc.AddBar(this, docked);
+			if(dockedControl == null) dockedControl = new DockedBarControl(Manager, this);
+			if(dockedControl.DockControl != dc) {
+				if(dockedControl.DockControl != null) dockedControl.DockControl.RemoveBar(this);
+				dc.AddBar(this, dockedControl);
 			}
-			docked.Visible = Visible;
+			barControl = dockedControl;
+			dockedControl.Visible = Visible;
 			dc.LayoutChanged();
 		}
 		internal void DestroyBarControl() {
-			CustomBarControl control = barControl;
-			if(control == null) return;
 			barControl = null;
-			control.CloseMenu();
-			DockedBarControl docked = control as DockedBarControl;
-			if(docked != null && docked.DockControl != null) docked.DockControl.RemoveBar(this);
-			FloatFormBarControl floating = control as FloatFormBarControl;
-			if(floating != null && floating.Form != null) floating.Form.Dispose();
-			control.Dispose();
+			if(dockedControl != null) {
+				dockedControl.CloseMenu();
+				if(dockedControl.DockControl != null) dockedControl.DockControl.RemoveBar(this);
+				dockedControl.Dispose();
+				dockedControl = null;
+			}
+			if(floatControl != null) {
+				floatControl.CloseMenu();
+				if(floatControl.HasForm) floatControl.Form.Dispose();
+				floatControl.Dispose();
+				floatControl = null;
+			}
 		}
 		public void Dispose() {
 			if(disposed) return;

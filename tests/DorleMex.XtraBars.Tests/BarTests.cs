@@ -296,7 +296,8 @@ namespace DorleMex.XtraBars.Tests {
 
 		/// <summary>
 		/// The main window under Xvfb: main menu, the two toolbars with the periods and the company
-		/// painted in their lookups, and the status bar whose spring pane takes the rest of the width.
+		/// painted in their lookups, the status bar whose spring pane takes the rest of the width, and
+		/// the MDI area between them.
 		/// </summary>
 		[Fact]
 		public void Window_ShowsTheBars() {
@@ -318,6 +319,11 @@ namespace DorleMex.XtraBars.Tests {
 			ShowWindow();
 			BarItemLink nameLink = name.Links[0];
 			Assert.Equal(window.BarDockControl2.Width, nameLink.BarControl.Width);
+			MdiClient client = null;
+			foreach(Control c in window.Controls) if(c is MdiClient) client = (MdiClient)c;
+			// The MDI area of AppMain lies between the bars.
+			Assert.Equal(window.BarDockControl1.Bottom, client.Top);
+			Assert.Equal(window.BarDockControl2.Top, client.Bottom);
 			Assert.Equal(nameLink.BarControl.Width - 2, nameLink.LinkViewInfo.LinkRect.Right);
 			Rectangle screen = window.RectangleToScreen(window.ClientRectangle);
 			using(Bitmap shot = new Bitmap(screen.Width, screen.Height)) {
@@ -329,6 +335,34 @@ namespace DorleMex.XtraBars.Tests {
 				Assert.Equal(SystemColors.Window.ToArgb(), shot.GetPixel(inEditor.X, inEditor.Y).ToArgb());
 				Assert.True(DarkPixels(shot, window.BarManager1.Bars[0].BarControl) > 20);
 			}
+		}
+		/// <summary>
+		/// A double click on the drag border of a toolbar floats it in a window of its own with the
+		/// bar's name as title; a double click on the title docks it back in its row.
+		/// </summary>
+		[Fact]
+		public void Toolbar_FloatsAndDocksBack() {
+			BarManager m = window.BarManager1;
+			Bar format = new Bar(m, "Format", BarDockStyle.Top, (BarOptionFlags)88, Rectangle.Empty, new LinksInfo(new object[] { new LinkPersistInfo(window.BarButtonItem5), new LinkPersistInfo(window.BarButtonItem3, true) }), new Point(0, 2), 0, BarCanDockStyle.All, Color.Empty, -1, -1);
+			ShowWindow();
+			Rectangle grip = ((DorleMex.XtraBars.ViewInfo.BarControlViewInfo)format.BarControl.BarViewInfo).DragBorderRect;
+			Point p = format.BarControl.PointToScreen(new Point(grip.X + grip.Width / 2, grip.Y + grip.Height / 2));
+			XInput.DoubleClick(p);
+			Assert.Equal(BarDockStyle.None, format.DockStyle);
+			FloatFormBarControl floating = (FloatFormBarControl)format.BarControl;
+			Assert.True(floating.Form.Visible);
+			Assert.Equal("Format", floating.Form.TitleBar.Caption);
+			Assert.Equal(new object[] { "Divise", "Parametri Bilancio" }, Captions(floating).ToArray());
+			using(Bitmap shot = new Bitmap(floating.Form.Width, floating.Form.Height)) {
+				using(Graphics g = Graphics.FromImage(shot)) g.CopyFromScreen(floating.Form.Location, Point.Empty, shot.Size);
+				shot.Save(Path.Combine(Path.GetTempPath(), "bars-floating.png"));
+			}
+			Rectangle title = floating.Form.TitleBar.ElementRectangle;
+			Point t = floating.Form.PointToScreen(new Point(title.X + 10, title.Y + title.Height / 2));
+			XInput.DoubleClick(t);
+			Assert.Equal(BarDockStyle.Top, format.DockStyle);
+			Assert.IsType<DockedBarControl>(format.BarControl);
+			Assert.False(floating.Form.Visible);
 		}
 		int DarkPixels(Bitmap shot, Control control) {
 			Rectangle r = window.RectangleToClient(control.RectangleToScreen(control.ClientRectangle));

@@ -121,6 +121,7 @@ namespace DorleMex.XtraBars.Tests {
 			AutoScaleBaseSize = new Size(5, 13);
 			ClientSize = new Size(784, 550);
 			Controls.AddRange(new Control[] { BarDockControl3, BarDockControl4, BarDockControl2, BarDockControl1 });
+			IsMdiContainer = true;
 			Text = "Applicazione Base";
 			((ISupportInitialize)BarManager1).EndInit();
 			ResumeLayout(false);

@@ -43,6 +43,15 @@ namespace DorleMex.XtraBars.Tests {
 			XFlush(Display);
 			Pump();
 		}
+		public static void DoubleClick(Point screen) {
+			MoveTo(screen);
+			for(int i = 0; i < 2; i++) {
+				XTestFakeButtonEvent(Display, 1, true, IntPtr.Zero);
+				XTestFakeButtonEvent(Display, 1, false, IntPtr.Zero);
+			}
+			XFlush(Display);
+			Pump();
+		}
 		/// <summary>
 		/// Presses the keys of an X keysym, with Control held when asked.
 		/// </summary>
