@@ -59,7 +59,6 @@ namespace DorleMex.XtraBars {
 			linkPainters[typeof(BarQuickCustListItem)] = new BarQuickCustListLinkPainter();
 			linkPainters[typeof(BarQuickCustomizationItem)] = new BarQuickCustomizationLinkPainter();
 		}
-		public BarManager(IContainer container) : this() { container.Add(this); }
 
 		public Bars Bars { get { return bars; } }
 		public BarItems Items { get { return items; } }
@@ -133,14 +132,6 @@ namespace DorleMex.XtraBars {
 		/// Dock controls the designer left without a side get Top, Bottom, Left and Right in the order
 		/// they were added.
 		/// </summary>
-		/// <summary>
-		/// Opens the customization window when the manager allows customization.
-		/// </summary>
-		public void Customize() {
-			if(!AllowCustomization) return;
-			DorleMex.XtraBars.Customization.CustomizationForm form = new DorleMex.XtraBars.Customization.CustomizationForm(this);
-			form.Show(Form);
-		}
 		internal void UpdateDocking() {
 			if(Form == null) return;
 			BarDockStyle[] styles = new BarDockStyle[] { BarDockStyle.Top, BarDockStyle.Bottom, BarDockStyle.Left, BarDockStyle.Right };

@@ -16,7 +16,6 @@ namespace DorleMex.XtraBars {
 		int initCount;
 		SubMenuFormBarControl menuControl;
 		public PopupMenu() { this.itemLinks = new BarItemLinks(this); }
-		public PopupMenu(IContainer container) : this() { container.Add(this); }
 		public BarManager Manager {
 			get { return manager; }
 			set {

@@ -27,8 +27,8 @@ namespace DorleMex.XtraBars.ViewInfo {
 				BarCustomContainerItemLink link = ItemLink as BarCustomContainerItemLink;
 				if(link.Opened) { 
 					if(ItemLink.Manager.IsCustomizing && DrawParameters.SelectionInfo.SelectedLink != ItemLink) return true;
-					// An opened container stays highlighted unless the hot-tracked link is one of
-					// its own submenu's visible links.
+					// An opened container stays highlighted unless the hot-tracked link is another
+					// link of the bar it is on.
 					if(!link.BarControl.VisibleLinks2.Contains(DrawParameters.SelectionInfo.HotTrackLink)) return true;
 				}
 				return res;
