@@ -179,9 +179,9 @@ Public Class DEUtenti
         End If
 
 
-        _Users.ParameterType = ParameterTypeAvaiable.MarkerColumnName
-        _UtentiACL.ParameterType = ParameterTypeAvaiable.MarkerColumnName
-        _UtentiCfg.ParameterType = ParameterTypeAvaiable.MarkerColumnName
+        _Users.ParameterType = ParameterTypeAvaiable.EXTERNAL
+        _UtentiACL.ParameterType = ParameterTypeAvaiable.EXTERNAL
+        _UtentiCfg.ParameterType = ParameterTypeAvaiable.EXTERNAL
 
         Rows = SelectRowChanged(System.Data.DataRowState.Modified)
         For y = 0 To Rows.GetUpperBound(0)
@@ -200,7 +200,7 @@ Public Class DEUtenti
             ' The original UserID goes into the WHERE clause, so a row whose UserID was edited
             ' still finds its old record.
             _Users.Param(4) = Rows(y)("UserID", DataRowVersion.Original)
-            _Users.ExecDirectCommand(AvaiableOperationType.UpdateCmd)
+            _Users.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
 
             _UtentiACL.Param(0) = _CodApp
             _UtentiACL.Param(1) = Rows(y)("UserID")
@@ -208,7 +208,7 @@ Public Class DEUtenti
             _UtentiACL.Param(3) = Rows(y)("Area")
             _UtentiACL.Param(4) = _CodApp
             _UtentiACL.Param(5) = Rows(y)("UserID", DataRowVersion.Original)
-            _UtentiACL.ExecDirectCommand(AvaiableOperationType.UpdateCmd)
+            _UtentiACL.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
 
 
             ' Accepting each row once it is written keeps it out of later SelectRowChanged
@@ -220,16 +220,16 @@ Public Class DEUtenti
         For y = 0 To Rows.GetUpperBound(0)
 
             _Users.Param(0) = Rows(y)("UserID", DataRowVersion.Original)
-            _Users.ExecDirectCommand(AvaiableOperationType.DeleteCmd)
+            _Users.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
 
             _UtentiACL.Param(0) = _CodApp
             _UtentiACL.Param(1) = Rows(y)("UserID", DataRowVersion.Original)
-            _UtentiACL.ExecDirectCommand(AvaiableOperationType.DeleteCmd)
+            _UtentiACL.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
 
             ' The configuration row is removed only for this application code.
             _UtentiCfg.Param(0) = _CodApp
             _UtentiCfg.Param(1) = Rows(y)("UserID", DataRowVersion.Original)
-            _UtentiCfg.ExecDirectCommand(AvaiableOperationType.DeleteCmd)
+            _UtentiCfg.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
 
             Rows(y).AcceptChanges()
         Next
@@ -245,13 +245,13 @@ Public Class DEUtenti
             _Users.Param(1) = Rows(y)("UserName")
             _Users.Param(2) = Rows(y)("Password")
             _Users.Param(3) = Rows(y)("EntitaLocale")
-            _Users.ExecDirectCommand(AvaiableOperationType.InsertCmd)
+            _Users.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
 
             _UtentiACL.Param(0) = _CodApp
             _UtentiACL.Param(1) = Rows(y)("UserID")
             _UtentiACL.Param(2) = Rows(y)("GruppoID")
             _UtentiACL.Param(3) = Rows(y)("Area")
-            _UtentiACL.ExecDirectCommand(AvaiableOperationType.InsertCmd)
+            _UtentiACL.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
 
             ' A new user gets a default configuration row. The three year slots hold the current
             ' year, the one before and the one before that.
@@ -270,7 +270,7 @@ Public Class DEUtenti
             _UtentiCfg.Param(12) = Date.Today.Year - 2
             _UtentiCfg.Param(13) = -1
             _UtentiCfg.Param(14) = -1
-            _UtentiCfg.ExecDirectCommand(AvaiableOperationType.InsertCmd)
+            _UtentiCfg.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
 
 
             Rows(y).AcceptChanges()

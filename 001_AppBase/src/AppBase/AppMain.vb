@@ -76,6 +76,12 @@ Public Class AppMain
         InitializeComponent()
 
     End Sub
+    ''' <summary>
+    ''' Used by the derived main windows, which keep the thread's current culture.
+    ''' </summary>
+    Public Sub New()
+        Me.New(Nothing)
+    End Sub
 
 
 
@@ -88,7 +94,7 @@ Public Class AppMain
         If Me.DesignMode Then Return
         ' Assigned before both branches because each one calls GetMenu.
         AppEnv.EnvMenu.MenuManager = BarManager1
-        If AppEnv.EnvConnGlobal.EnvConnState = EnvConnState.Correct And Not AppEnv.EnvLogin.LoginState = EnvLoginState.AppClose Then
+        If AppEnv.EnvConnGlobal.EnvConnState = ConnectionState.Open And Not AppEnv.EnvLogin.LoginState = EnvLoginState.AppClose Then
             AppEnv.GetAppConfig()
             ' Must run before the period fields below are read, since it calls GetUserConfig,
             ' which provides EsercizioConfig and MeseConfig.
@@ -133,13 +139,13 @@ Public Class AppMain
         Me.Icon = New Icon("Logo.ico")
         'Carico stringhe costanti dal file resource
         Select Case AppEnv.CodiceApplicazione
-            Case EnvCodApp.Consolidato
+            Case EnvCodApp.APP_CONSOLIDATO
                 Select Case AppEnv.TipoApplicazione
-                    Case EnvTypeApp.Consolidato
+                    Case EnvTypeApp.APP_CONSOLIDATO
                         Me.Text = ResourceMgr.GetObject("Titolo_Consolidato")
-                    Case EnvTypeApp.BilancioConsilidato
+                    Case EnvTypeApp.APP_CONSOLIDATO_BILANCIO
                         Me.Text = ResourceMgr.GetObject("Titolo_Consolidato_Bilancio")
-                    Case EnvTypeApp.XBRLBilancioConsilidato
+                    Case EnvTypeApp.APP_CONSOLIDATO_SITO
                         Me.Text = ResourceMgr.GetObject("Titolo_Consolidato_Sito")
                 End Select
         End Select
@@ -151,7 +157,7 @@ Public Class AppMain
     ''' </summary>
     Protected Overridable Sub CaricaContesto()
         ' SysAdmin sees every company, while other users get a list filtered by their UserID.
-        If AppEnv.EnvUser.UserGroup = UserGroup.SysAdmin Then
+        If AppEnv.EnvUser.UserGroup = UserGroup.Administrators Then
             prvElencoAziende = New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
         Else
             prvElencoAziende = New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende", AppEnv.EnvUser.UserID)
@@ -263,7 +269,7 @@ Public Class AppMain
     ''' loaded user settings does not write them back.
     ''' </summary>
     Private Sub AppMain_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
-        If AppEnv.EnvConnGlobal.EnvConnState = EnvConnState.Correct And Not AppEnv.EnvLogin.LoginState = EnvLoginState.AppClose Then
+        If AppEnv.EnvConnGlobal.EnvConnState = ConnectionState.Open And Not AppEnv.EnvLogin.LoginState = EnvLoginState.AppClose Then
             AppEnv.EnvUser.SetUserConfig(AppEnv.CodiceApplicazione, AppEnv.EnvLogin.LoginState)
         End If
 
@@ -344,7 +350,7 @@ Public Class AppMain
 
             ' Configurazione receives the toolbar BarEditItem objects themselves rather than their
             ' values, so it works on the same period and month selectors.
-            frmConfigurazione = New Configurazione()
+            frmConfigurazione = New Configurazione(AppEnv.EnvLanguage)
             frmConfigurazione.MdiParent = AppEnv.ApplContainer
             frmConfigurazione.AppEnv = AppEnv
             frmConfigurazione.PeriodoA = PeriodoA
@@ -393,7 +399,7 @@ Public Class AppMain
 
     Protected Overridable Sub F9()
         If frmTraciati Is Nothing OrElse frmTraciati.IsDisposed Then
-            frmTraciati = New TracciatiTeste
+            frmTraciati = New TracciatiTeste(AppEnv.EnvLanguage)
             frmTraciati.MdiParent = Me
             frmTraciati.appenv = AppEnv
             frmTraciati.Show()
@@ -501,7 +507,7 @@ Public Class AppMain
     Protected Overridable Sub F23()
         If frmGestioneBilancio Is Nothing OrElse frmGestioneBilancio.IsDisposed Then
 
-            frmGestioneBilancio = New GestioneBilancioForm()
+            frmGestioneBilancio = New GestioneBilancioForm(AppEnv.EnvLanguage)
             frmGestioneBilancio.MdiParent = AppEnv.ApplContainer
             frmGestioneBilancio.AppEnv = AppEnv
             frmGestioneBilancio.Show()
@@ -532,7 +538,7 @@ Public Class AppMain
     Protected Overridable Sub F26()
         If frmGestioneRettificato Is Nothing OrElse frmGestioneRettificato.IsDisposed Then
 
-            frmGestioneRettificato = New GestioneRettificato()
+            frmGestioneRettificato = New GestioneRettificato(AppEnv.EnvLanguage)
             frmGestioneRettificato.MdiParent = AppEnv.ApplContainer
             frmGestioneRettificato.AppEnv = AppEnv
             frmGestioneRettificato.Show()

@@ -63,7 +63,7 @@ Public Class Aziende : Inherits AppWindows.SinglePageForm
 
         ' Istanziazione dell'oggetto Contatori per la gestione dei codici di default
         prvAziendaID = New contatore(AppEnv.EnvConnGlobal.Conn, "Contatori")
-        prvAziendaID.GetCounter(AppDBBaseClass.Contatore.enumCounter.Aziende)
+        prvAziendaID.GetCounter(AppDBBaseClass.Contatore.Contatori.Aziende)
 
         ' Creazione del database table associato al form
         prvAziende = New TabAziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
@@ -96,7 +96,7 @@ Public Class Aziende : Inherits AppWindows.SinglePageForm
         Me.ListGrid.MasterView.Columns("RagioneSociale").SortIndex = 1
         Me.ListGrid.MasterView.Columns("RagioneSociale").SortOrder = DevExpress.XtraGrid.ColumnSortOrder.Ascending
 
-        If AppEnv.EnvUser.UserGroup = UserGroup.Administrators Or AppEnv.EnvUser.UserGroup = UserGroup.SuperUser Then
+        If AppEnv.EnvUser.UserGroup = UserGroup.Administrators Or AppEnv.EnvUser.UserGroup = UserGroup.Power_Users Then
             Me.DisableCommandBar()
         End If
 
@@ -114,14 +114,14 @@ Public Class Aziende : Inherits AppWindows.SinglePageForm
 
     Private Sub Aziende_AfterExecDataEntryCommand() Handles MyBase.AfterExecDataEntryCommand
         Select Case OperationSelected
-            Case Operation.IsNew
+            Case Operation.NEW_RECORD
                 'Compilazione del codice azienda
-                prvCodice = prvAziendaID.GetCounterValue(AppDBBaseClass.Contatore.enumCounterType.CodNumerico)
+                prvCodice = prvAziendaID.GetCounterValue(1)
                 prvAziende.Item("Codice") = prvCodice
                 ' The counter value is zero-padded to three digits, e.g. 5 becomes "005".
                 Me.txtCodAzienda.EditValue = prvCodice.ToString.PadLeft(3, "0"c)
                 Me.txtCodAzienda.DoValidate()
-            Case Operation.IsEditing
+            Case Operation.MODIFY_RECORD
                 ' The database and folders were named from the code when the company was created,
                 ' so the code stays locked while editing.
                 Me.txtCodAzienda.Properties.ReadOnly = True
@@ -176,7 +176,7 @@ Public Class Aziende : Inherits AppWindows.SinglePageForm
     End Sub
 
     Private Sub txtCapitaleSociale_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCapitaleSociale.Validated
-        If Me.DataEntryStatus = Operation.IsEditing Or Me.DataEntryStatus = Operation.IsNew Then
+        If Me.DataEntryStatus = Operation.MODIFY_RECORD Or Me.DataEntryStatus = Operation.NEW_RECORD Then
 
             'Rinforza assegnamento ----------------------------------
             CapitaleSociale = CDec(IIf(txtCapitaleSociale.Text = "", 0, txtCapitaleSociale.Text))
@@ -196,7 +196,7 @@ Public Class Aziende : Inherits AppWindows.SinglePageForm
     End Sub
 
     Private Sub txtQuote_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtQuote.Validated
-        If Me.DataEntryStatus = Operation.IsEditing Or Me.DataEntryStatus = Operation.IsNew Then
+        If Me.DataEntryStatus = Operation.MODIFY_RECORD Or Me.DataEntryStatus = Operation.NEW_RECORD Then
 
             'Rinforza assegnamento ----------------------------------
             CapitaleSociale = CDec(IIf(txtCapitaleSociale.Text = "", 0, txtCapitaleSociale.Text))
@@ -233,7 +233,7 @@ Public Class Aziende : Inherits AppWindows.SinglePageForm
     End Sub
 
     Private Sub Aziende_AfterUpdate() Handles MyBase.AfterUpdate
-        If Me.DataEntryStatus = Operation.IsNew Then
+        If Me.DataEntryStatus = Operation.NEW_RECORD Then
             'Creazione del database sul server
             Try
                 ' The database name comes from Codice, e.g. 7 gives "Merger007". PadLeft never
@@ -303,13 +303,13 @@ Public Class Aziende : Inherits AppWindows.SinglePageForm
     End Function
 
     Private Sub Aziende_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
-        If Me.DataEntryStatus = Operation.IsNew Then
+        If Me.DataEntryStatus = Operation.NEW_RECORD Then
             'Controlla che non si sia raggiunto  il limite dei DB che è possibile generare 
             '(valore contenuto nel file di licenza)
             If prvAziende.RecordCount >= AppEnv.NumeroDBGestiti Then
                 Cancel = True
                 ' The save is cancelled and the form leaves new-record mode.
-                Me.SetDataEntryStatus(Operation.IsNothing)
+                Me.SetDataEntryStatus(Operation.UNDO_RECORD)
                 MsgBox(ResourceMgr.GetObject("ErrorMsg_4"), MsgBoxStyle.Information)
                 Exit Sub
             End If

@@ -30,7 +30,7 @@ Public Class CambioStoricoDettaglio
 
         ' The "*" default is set on the row defaults and on the lookup's value and text, so a new
         ' row shows it at once.
-        If Me.OperationSelected = Operation.Inserimento Then
+        If Me.OperationSelected = Operation.NEW_RECORD Then
             If Dettaglio = True Then
                 Me.CambioStoricoRighe.DefaultValues("Operatore") = "*"
                 Me.luOperatore.EditValue = "*"
@@ -40,7 +40,7 @@ Public Class CambioStoricoDettaglio
 
         ' After a confirmed deletion the totals are rebuilt, so later periods stop including the
         ' removed row.
-        If Me.OperationSelected = Operation.Cancellazione And Me.DataEntryStatus = DataEntryCommands.Conferma Then
+        If Me.OperationSelected = Operation.DELETE_RECORD And Me.DataEntryStatus = Operation.SAVE_RECORD Then
             Call RicalcolaImportoStorico()
         End If
 
@@ -110,7 +110,8 @@ Public Class CambioStoricoDettaglio
                     PeriodoID = Contatore.GetCounterValue(1)
 
                     Periodo.Item("Codice") = PeriodoID
-                    Periodo.Item("TipoPeriodo") = AppDBBaseClass.Periodi.TipoPeriodo.Mese
+                    ' 0 is the monthly period type, the one AppDBBaseClass.Periodi itself writes.
+                    Periodo.Item("TipoPeriodo") = 0
                     Periodo.Item("Mese") = Me.CambioStoricoRighe("Mese")
                     Periodo.Item("Esercizio") = Me.CambioStoricoRighe("Esercizio")
                     ' LastDayOfMonth takes a zero-based month, hence Mese - 1. For example, Mese 4
@@ -252,7 +253,7 @@ Public Class CambioStoricoDettaglio
     ''' </summary>
     Private Sub beConto_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles beConto.Click
 
-        If Me.DataEntryStatus = Operation.Inserimento Then
+        If Me.DataEntryStatus = Operation.NEW_RECORD Then
 
             If Me.CodStruttura = -1 Then
                 MsgBox("Struttura di bilancio non selezionata.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly)
@@ -281,7 +282,7 @@ Public Class CambioStoricoDettaglio
 
     Private Sub beSottoconto_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles beSottoconto.Click
 
-        If Me.DataEntryStatus = Operation.Inserimento Then
+        If Me.DataEntryStatus = Operation.NEW_RECORD Then
 
             If Me.CodStruttura = -1 Then
                 MsgBox("Struttura di bilancio non selezionata.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly)

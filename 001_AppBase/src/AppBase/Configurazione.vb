@@ -76,7 +76,7 @@ Public Class Configurazione
 
         ' Without an open connection to a non-empty database, the options stored there are
         ' disabled and left unloaded. Button1_Click checks the same condition before saving them.
-        If AppEnv.EnvConnGlobal.EnvConnState <> CInt(ConnState.Opened) Or AppEnv.EnvConnGlobal.EnvDBState = AppDBState.EmptyDB Then
+        If AppEnv.EnvConnGlobal.EnvConnState <> CInt(ConnectionState.Open) Or AppEnv.EnvConnGlobal.EnvDBState = AppObject.AppEnv.DBState.NonInstallato Then
             GroupBox1.Enabled = False
             CheckEdit1.Enabled = False
             CheckEdit2.Enabled = False
@@ -108,7 +108,7 @@ Public Class Configurazione
 
             ' Truncation maps to CheckEdit1. Any other criterion selects CheckEdit2, which is
             ' saved back as prvSimmetrico.
-            If AppEnv.EnvCriterioArrotondamento = CriterioArrotondamento.prvTroncamento Then
+            If AppEnv.EnvCriterioArrotondamento = CriterioArrotondamento.Maggiore05 Then
                 CheckEdit1.CheckState = CheckState.Checked
             Else
                 CheckEdit2.CheckState = CheckState.Checked
@@ -173,7 +173,7 @@ Public Class Configurazione
 
         Else
 
-            If AppEnv.EnvConnGlobal.EnvConnState = CInt(ConnState.Opened) And AppEnv.EnvConnGlobal.EnvDBState <> AppDBState.EmptyDB Then
+            If AppEnv.EnvConnGlobal.EnvConnState = CInt(ConnectionState.Open) And AppEnv.EnvConnGlobal.EnvDBState <> AppObject.AppEnv.DBState.NonInstallato Then
 
                 Select Case ComboBox1.SelectedIndex
                     Case 0
@@ -185,9 +185,9 @@ Public Class Configurazione
                 End Select
 
                 If CheckEdit1.CheckState = CheckState.Checked Then
-                    AppEnv.EnvCriterioArrotondamento = CriterioArrotondamento.prvTroncamento
+                    AppEnv.EnvCriterioArrotondamento = CriterioArrotondamento.Maggiore05
                 Else
-                    AppEnv.EnvCriterioArrotondamento = CriterioArrotondamento.prvSimmetrico
+                    AppEnv.EnvCriterioArrotondamento = CriterioArrotondamento.MaggioreUguale05
                 End If
 
                 ' CBool of CheckState gives False only for Unchecked (0). Checked and

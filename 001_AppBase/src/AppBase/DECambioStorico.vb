@@ -43,9 +43,9 @@ Public Class DECambioStorico
 
 #Region "   Method Override    "
 	Public Overrides Function Update() As Object
-		wCambioStoricoTeste.ParameterType = AppDbTable.ParameterTypeAvaiable.NumericParamters
+		wCambioStoricoTeste.ParameterType = AppDbTable.ParameterTypeAvaiable.INTERNAL
 		wCambioStoricoTeste.FieldsNameList = "Codice,AziendaID,StrutturaBilancioID,PrimaDivisaID,SecondaDivisaID"
-		wCambioStoricoTeste.Update(Me.GetIntDataTable, True, AppDbTable.AvaiableOperationType.No_Update)
+		wCambioStoricoTeste.Update(Me.GetIntDataTable, True, AppDbTable.AvaiableOperationType.DB_INSERT Or AppDbTable.AvaiableOperationType.DB_DELETE)
 	End Function
 
     Public Overrides Function Validating() As Object

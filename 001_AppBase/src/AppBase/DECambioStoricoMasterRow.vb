@@ -66,9 +66,9 @@ Public Class DECambioStoricoMasterRow
 
 #Region "   Method Override    "
     Public Overrides Function Update() As Object
-        wCambioStoricoMasterRow.ParameterType = AppDbTable.ParameterTypeAvaiable.NumericParamters
+        wCambioStoricoMasterRow.ParameterType = AppDbTable.ParameterTypeAvaiable.INTERNAL
         wCambioStoricoMasterRow.FieldsNameList = "Codice,Conto,Sottoconto"
-        wCambioStoricoMasterRow.Update(Me.GetIntDataTable, True, AppDbTable.AvaiableOperationType.No_Update)
+        wCambioStoricoMasterRow.Update(Me.GetIntDataTable, True, AppDbTable.AvaiableOperationType.DB_INSERT Or AppDbTable.AvaiableOperationType.DB_DELETE)
     End Function
 #End Region
 

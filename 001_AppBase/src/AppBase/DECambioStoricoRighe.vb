@@ -62,9 +62,9 @@ Public Class DECambioStoricoRighe
     End Function
 
     Public Overrides Function Update() As Object
-        wCambioStoricoRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.NumericParamters
+        wCambioStoricoRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.INTERNAL
         wCambioStoricoRighe.FieldsNameList = "Codice,Conto,Sottoconto,PeriodoID,Importo,Operatore,Cambio,Valore,ImportoPD,ImportoSD"
-        wCambioStoricoRighe.Update(Me.GetIntDataTable, True, AppDbTable.AvaiableOperationType.No_Update)
+        wCambioStoricoRighe.Update(Me.GetIntDataTable, True, AppDbTable.AvaiableOperationType.DB_INSERT Or AppDbTable.AvaiableOperationType.DB_DELETE)
     End Function
 
 

@@ -26,7 +26,7 @@ Public Class ParametriImportazione
         CmdToolBar.Buttons(2).Visible = False
 
 
-        prvParametriImportazione = New AppDBBaseClass.ParametriImportazione(AppEnv.EnvConnGlobal.Conn)
+        prvParametriImportazione = New AppDBBaseClass.ParametriImportazione(AppEnv.EnvConnGlobal.Conn, "ParametriImportazione")
         prvParametriImportazione.GetTable()
 
 
@@ -50,7 +50,7 @@ Public Class ParametriImportazione
 
 
         'carico i tipi bilancio
-        prvTipoBilancio = New AppDBBaseClass.TipoBilancio(AppEnv.EnvConnGlobal.Conn)
+        prvTipoBilancio = New AppDBBaseClass.TipoBilancio(AppEnv.EnvConnGlobal.Conn, "TipoBilancio")
         prvTipoBilancio.GetTable()
         Do While Not prvTipoBilancio.NoMoreRows
             ' Keys are stored as Short; the editor matches the bound Tipo value against these

@@ -99,7 +99,7 @@ Namespace AppBase
             Me.LookUpPeriodi.Properties.LookUpData.KeyField = "Descrizione"
             Me.LookUpPeriodi.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
             Me.LookUpPeriodi.Properties.PopupWidth = 272
-            Me.LookUpPeriodi.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.None
+            Me.LookUpPeriodi.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
             Me.LookUpPeriodi.Size = New System.Drawing.Size(188, 21)
             Me.LookUpPeriodi.TabIndex = 161
             '
@@ -202,7 +202,7 @@ Namespace AppBase
             Me.Mese.Properties.LookUpData.KeyField = "Descrizione"
             Me.Mese.Properties.LookUpData.ListFields.Add(New DorleMex.XtraEditors.Controls.LookUpColumnInfo("Descrizione", 84, "Descrizione"))
             Me.Mese.Properties.PopupWidth = 272
-            Me.Mese.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.None
+            Me.Mese.Properties.ShowDropDown = DorleMex.XtraEditors.Controls.ShowDropDown.Never
             Me.Mese.Size = New System.Drawing.Size(188, 21)
             Me.Mese.TabIndex = 172
             '

@@ -85,7 +85,7 @@ Namespace AppBase
                 prvPeriodi.Param(0) = AppEnv.EnvPeriodi.PeriodoID(sender.editvalue)
                 prvPeriodi.GetTable()
 
-                If DataEntryStatus = Operation.Inserimento Then
+                If DataEntryStatus = Operation.NEW_RECORD Then
                     ' DataFine se aperta bloccata per l'immissione fino a che non aggiungo la lista
                     DataFine.Properties.ReadOnly = ListGrid.GridView2.RowCount <= 0
                     With DataFine.Properties.Buttons
@@ -165,16 +165,16 @@ Namespace AppBase
                     Case "D"
                         ' Indexes 2 and 3 are positions in the row returned by the "Periodi" view.
                         ' Reordering that view changes what is stored.
-                        AppEnv.EnvPeriodi.SetPeriodo(EnvPeriodi.TipoPeriodo.PeriodoD, RowSelected(2), RowSelected(3))  ' Anno e mese di RowSelected
+                        AppEnv.EnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoD, RowSelected(2), RowSelected(3))  ' Anno e mese di RowSelected
                         ' User settings are saved only with an open connection and a login state
                         ' other than SenzaSicurezza. Otherwise the period changes for this session
                         ' only.
-                        If AppEnv.EnvConnGlobal.EnvConnState = AppDBConnState.Opened And Not AppEnv.EnvLogin.LoginState = AppLoginState.SenzaSicurezza Then
+                        If AppEnv.EnvConnGlobal.EnvConnState = ConnectionState.Open And Not AppEnv.EnvLogin.LoginState = EnvLoginState.AppClose Then
                             AppEnv.EnvUser.SetUserConfig(AppEnv.CodiceApplicazione, AppEnv.EnvLogin.LoginState)
                         End If
                     Case "E"
-                        AppEnv.EnvPeriodi.SetPeriodo(EnvPeriodi.TipoPeriodo.PeriodoE, RowSelected(2), RowSelected(3))  ' Anno e mese di RowSelected
-                        If AppEnv.EnvConnGlobal.EnvConnState = AppDBConnState.Opened And Not AppEnv.EnvLogin.LoginState = AppLoginState.SenzaSicurezza Then
+                        AppEnv.EnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoE, RowSelected(2), RowSelected(3))  ' Anno e mese di RowSelected
+                        If AppEnv.EnvConnGlobal.EnvConnState = ConnectionState.Open And Not AppEnv.EnvLogin.LoginState = EnvLoginState.AppClose Then
                             AppEnv.EnvUser.SetUserConfig(AppEnv.CodiceApplicazione, AppEnv.EnvLogin.LoginState)
                         End If
                 End Select

@@ -72,8 +72,8 @@ Public Class SelezionaBackupDB
             System.IO.Directory.CreateDirectory(strNamePath & "\Strutture Base\Strutture Layout")
             System.IO.Directory.CreateDirectory(strNamePath & "\Strutture Base\Strutture Nota")
             System.IO.Directory.CreateDirectory(strNamePath & "\Database")
-            If Me.AppEnv.EnvConnGlobal.EnvConnState = AppObject.EnvConn.StateConn.Open Or _
-             Me.AppEnv.EnvConnGlobal.EnvDBState <> AppObject.EnvConn.StatoDB.DBNone Then
+            If Me.AppEnv.EnvConnGlobal.EnvConnState = ConnectionState.Open Or _
+             Me.AppEnv.EnvConnGlobal.EnvDBState <> AppObject.AppEnv.DBState.NonInstallato Then
                 strDirectory = EseguiBackup(AppEnv.EnvConnGlobal)
                 ' BACKUP TO DISK is written by SQL Server, so PathBck must point to the same place
                 ' for the server and for this client; otherwise this copy cannot find the file.
@@ -120,8 +120,8 @@ Public Class SelezionaBackupDB
                     'Apertura connessione azienda
                     wenvConn = New AppObject.EnvConn(AppEnv.CodiceApplicazione)
                     wenvConn.EnvConnOpen(strConnAziende)
-                    If wenvConn.EnvConnState = AppObject.EnvConn.StateConn.Open Or _
-                     wenvConn.EnvDBState <> AppObject.EnvConn.StatoDB.DBNone Then
+                    If wenvConn.EnvConnState = ConnectionState.Open Or _
+                     wenvConn.EnvDBState <> AppObject.AppEnv.DBState.NonInstallato Then
                         strDirectory = EseguiBackup(wenvConn)
                         System.IO.File.Copy(AppEnv.PathBck & "\" & strDirectory, strNamePath & "\Database\" & strDirectory)
 

@@ -208,9 +208,9 @@ Public Class Stili
   ''' is in progress.
   ''' </summary>
   Private Sub Stili_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
-    If OperationSelected = AppWindows.SinglePageForm.Operation.None Or _
-       OperationSelected = AppWindows.SinglePageForm.Operation.Delete Or _
-       OperationSelected = AppWindows.SinglePageForm.Operation.Restore Then
+    If OperationSelected = AppWindows.SinglePageForm.Operation.READ_RECORD Or _
+       OperationSelected = AppWindows.SinglePageForm.Operation.DELETE_RECORD Or _
+       OperationSelected = AppWindows.SinglePageForm.Operation.UNDO_RECORD Then
       CEBackColor.Properties.ReadOnly = True
       CEBackColor.Properties.Buttons(0).Enabled = False
     Else

@@ -198,7 +198,7 @@ Public Class TracciatiRighe
         pi.ReadOnly = True
         pi.BorderStyle = DorleMex.XtraEditors.Controls.BorderStyles.Style3D
         pi.BorderSides = DorleMex.XtraEditors.Controls.BorderSide.All
-        ListGrid.ListDataGrid.EditorsRepository.Items.Add(pi)
+        ListGrid.ListDataGrid.EditorsRepository.Items.Add(pi.CreateRepositoryItem)
         With ListGrid.GridView2
             .Columns("Necessario").Caption = ""
             .Columns("Necessario").Width = 10
@@ -225,7 +225,7 @@ Public Class TracciatiRighe
     End Sub
 
     Private Sub TracciatiRighe_RowChanged(ByRef sender As Object, ByVal rowtype As AppWindows.SinglePageForm.RowType) Handles MyBase.RowChanged
-        If DataEntryStatus = Operation.editing Then
+        If DataEntryStatus = Operation.MODIFY_RECORD Then
             DataEntryPanel.Enabled = True
         ElseIf IsDBNull(prvDef("Codice")) Then
         Else
@@ -246,7 +246,7 @@ Public Class TracciatiRighe
     Private Sub TracciatiRighe_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
         ' The preview cursor and the boundary menu items are enabled only while editing or
         ' inserting on flow 1. They are turned off again when the status returns to none.
-        If DataEntryStatus = Operation.editing Or DataEntryStatus = Operation.inserting Then
+        If DataEntryStatus = Operation.MODIFY_RECORD Or DataEntryStatus = Operation.NEW_RECORD Then
             DataEntryPanel.Enabled = True
             If TipoFlusso = 1 Then
                 ImpPreview.ShowCursor = True
@@ -298,7 +298,7 @@ Public Class TracciatiRighe
         Cancel = True
         prvDef.UpDate()
         ' Refreshes the panel for the detached row. Its null Codice skips the preview selection.
-        TracciatiRighe_RowChanged(Me, RowType.EditProperties)
+        TracciatiRighe_RowChanged(Me, RowType.MASTER_UNEXPANDABLE)
     End Sub
 
     Private Sub TracciatiRighe_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
@@ -341,7 +341,7 @@ Public Class TracciatiRighe
     End Sub
     'Doppio click nel preview
     Private Sub ImpPreview_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImpPreview.DoubleClick
-        If DataEntryStatus = Operation.editing Or DataEntryStatus = Operation.inserting Then
+        If DataEntryStatus = Operation.MODIFY_RECORD Or DataEntryStatus = Operation.NEW_RECORD Then
             Dim Sezione As AppComponents.TextFileViewer.Section
             'La conferma della sezione non va acquisita sul forzamento automatico 
             'updatedisplay con la  conferma
@@ -358,7 +358,7 @@ Public Class TracciatiRighe
     End Sub
 
     Private Sub TracciatiRighe_AfterExecDataEntryCommand() Handles MyBase.AfterExecDataEntryCommand
-        If DataEntryStatus = Operation.none Then
+        If DataEntryStatus = Operation.READ_RECORD Then
             If TipoFlusso = 1 Then
                 ImpPreview.ShowCursor = False
                 InsLimite.Enabled = False

@@ -31,7 +31,7 @@ Partial Public Class TracciatiTeste
 
     Dim prvCodTabDef As Integer
 
-    Dim currDettaglioCampi As New TracciatiRighe
+    Dim currDettaglioCampi As New TracciatiRighe(Nothing)
     ''' <summary>
     ''' Strings are looked up in the executing assembly, in the UI culture current at the moment of
     ''' each lookup.

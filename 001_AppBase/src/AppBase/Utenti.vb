@@ -86,9 +86,10 @@ Public Class Utenti
     End Sub
 
     Private Sub Utenti_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
-        If DataEntryStatus = AppWindows.SinglePageForm.Operation.BrowseRecord And OperationSelected = AppWindows.SinglePageForm.Operation.NewRecord Then
-            ' The code is taken from the counter only on the step from browsing to a new record,
-            ' so other commands never draw a value from it.
+        If DataEntryStatus = AppWindows.SinglePageForm.Operation.NEW_RECORD And OperationSelected = AppWindows.SinglePageForm.Operation.NEW_RECORD Then
+            ' The code is taken from the counter only on the step from browsing to a new record
+            ' (the base form has already entered new-record mode when it raises this event), so
+            ' other commands never draw a value from it.
             prvUtenti.DefaultValues("UserID") = UserID.GetCounterValue(1)
         End If
     End Sub
