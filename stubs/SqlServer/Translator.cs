@@ -131,6 +131,7 @@ namespace SqlServerStandIn
             else if (first.Is("CREATE")) CreateIndex(nodes, s);
             else if (first.Is("DROP") && s >= 0 && nodes[s].Is("INDEX")) DropIndex(nodes, s);
             else if (first.Is("DELETE")) DeleteFrom(nodes, f);
+            else if (first.Is("UPDATE")) UpdateFrom(nodes, f);
             Expressions(nodes);
             return Node.Text(nodes).Trim();
         }
@@ -186,16 +187,58 @@ namespace SqlServerStandIn
             return parts;
         }
 
-        // ---------------------------------------------------------------- DELETE T WHERE
+        // ---------------------------------------------------------------- DELETE T WHERE, DELETE FROM T FROM ...
 
         static void DeleteFrom(List<Node> l, int del)
         {
             int n = NextSig(l, del);
-            if (n < 0 || l[n].Is("FROM") || l[n].Is("TOP") || !l[n].IsIdent) return;
+            if (n < 0 || l[n].Is("TOP")) return;
+            int fromWord = -1;
+            if (l[n].Is("FROM")) { fromWord = n; n = NextSig(l, n); }
+            if (n < 0 || !l[n].IsIdent) return;
             Chain(l, n, out int last);
             int after = NextSig(l, last);
-            if (after >= 0 && l[after].Is("FROM")) return;   // DELETE alias FROM T alias JOIN ...
-            l.Insert(del + 1, Node.Raw(" FROM"));
+            if (after >= 0 && l[after].Is("FROM"))
+            {
+                if (fromWord >= 0) l.RemoveAt(fromWord);   // DELETE FROM T FROM T JOIN ... -> DELETE T FROM T JOIN ...
+                return;                                     // DELETE alias FROM T alias JOIN ...
+            }
+            if (fromWord < 0) l.Insert(del + 1, Node.Raw(" FROM"));
+        }
+
+        // ---------------------------------------------------------------- UPDATE T SET ... FROM
+
+        // UPDATE T SET a = x FROM T JOIN ... WHERE ... -> UPDATE T JOIN ... SET T.a = x WHERE ...,
+        // MariaDB's multi-table form (T names the table or its alias in the FROM list).
+        static void UpdateFrom(List<Node> l, int upd)
+        {
+            int n = NextSig(l, upd);
+            if (n < 0 || !l[n].IsIdent) return;
+            Chain(l, n, out int last);
+            int set = NextSig(l, last);
+            if (set < 0 || !l[set].Is("SET")) return;
+            int from = -1, end = l.Count;
+            for (int i = set + 1; i < l.Count; i++)
+            {
+                if (from < 0 && l[i].Is("FROM")) from = i;
+                else if (from >= 0 && (l[i].Is("WHERE") || l[i].Is("OPTION"))) { end = i; break; }
+            }
+            if (from < 0) return;
+            // SET columns belong to T: qualified, as MariaDB would find them ambiguous among the list's tables
+            var assignments = l.GetRange(set + 1, from - set - 1);
+            foreach (var item in SplitItems(assignments))
+            {
+                int c = FirstSig(item);
+                if (c >= 0 && item[c].IsIdent && !(c + 1 < item.Count && item[c + 1].IsKind(Tk.Dot)))
+                    assignments.InsertRange(assignments.IndexOf(item[c]), new[] { l[last], new Node { Tok = new Token(Tk.Dot, ".") } });
+            }
+            var result = l.GetRange(0, n);
+            result.AddRange(l.GetRange(from + 1, end - from - 1));
+            result.Add(Node.Raw(" SET"));
+            result.AddRange(assignments);
+            result.AddRange(l.GetRange(end, l.Count - end));
+            l.Clear();
+            l.AddRange(result);
         }
 
         // ---------------------------------------------------------------- expressions
