@@ -1,5 +1,5 @@
 // Stands in for SQL Server: turns one Transact-SQL statement into the MariaDB statement that
-// does the same work (TOP, ISNULL, '+' on strings, [names], db.dbo.T, DELETE T WHERE, the
+// does the same work (TOP, ISNULL, '+' on strings, [names], db.dbo.T, DELETE T WHERE, UPDATE/DELETE with a FROM list, the
 // column types of CREATE/ALTER TABLE, @@VERSION ...).
 using System;
 using System.Collections.Generic;
