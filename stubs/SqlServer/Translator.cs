@@ -1,5 +1,5 @@
 // Stands in for SQL Server: turns one Transact-SQL statement into the MariaDB statement that
-// does the same work (TOP, ISNULL, '+' on strings, [names], db.dbo.T, DELETE T WHERE, the
+// does the same work (TOP, ISNULL, '+' on strings, [names], db.dbo.T, DELETE T WHERE, UPDATE/DELETE with a FROM list, the
 // column types of CREATE/ALTER TABLE, @@VERSION ...).
 using System;
 using System.Collections.Generic;
@@ -38,7 +38,7 @@ namespace SqlServerStandIn
             if (!IsGroup)
             {
                 if (Tok.Kind == Tk.Quoted) sb.Append('`').Append(Tok.Value.Replace("`", "``")).Append('`');
-                else if (Tok.Kind == Tk.Str) sb.Append('\'').Append(Tok.Value.Replace("'", "''")).Append('\'');
+                else if (Tok.Kind == Tk.Str) sb.Append('\'').Append(Tok.Value.Replace("\\", "\\\\").Replace("'", "''")).Append('\'');   // MariaDB escapes with \
                 else sb.Append(Tok.Text);
                 return;
             }
@@ -131,6 +131,7 @@ namespace SqlServerStandIn
             else if (first.Is("CREATE")) CreateIndex(nodes, s);
             else if (first.Is("DROP") && s >= 0 && nodes[s].Is("INDEX")) DropIndex(nodes, s);
             else if (first.Is("DELETE")) DeleteFrom(nodes, f);
+            else if (first.Is("UPDATE")) UpdateFrom(nodes, f);
             Expressions(nodes);
             return Node.Text(nodes).Trim();
         }
@@ -186,16 +187,58 @@ namespace SqlServerStandIn
             return parts;
         }
 
-        // ---------------------------------------------------------------- DELETE T WHERE
+        // ---------------------------------------------------------------- DELETE T WHERE, DELETE FROM T FROM ...
 
         static void DeleteFrom(List<Node> l, int del)
         {
             int n = NextSig(l, del);
-            if (n < 0 || l[n].Is("FROM") || l[n].Is("TOP") || !l[n].IsIdent) return;
+            if (n < 0 || l[n].Is("TOP")) return;
+            int fromWord = -1;
+            if (l[n].Is("FROM")) { fromWord = n; n = NextSig(l, n); }
+            if (n < 0 || !l[n].IsIdent) return;
             Chain(l, n, out int last);
             int after = NextSig(l, last);
-            if (after >= 0 && l[after].Is("FROM")) return;   // DELETE alias FROM T alias JOIN ...
-            l.Insert(del + 1, Node.Raw(" FROM"));
+            if (after >= 0 && l[after].Is("FROM"))
+            {
+                if (fromWord >= 0) l.RemoveAt(fromWord);   // DELETE FROM T FROM T JOIN ... -> DELETE T FROM T JOIN ...
+                return;                                     // DELETE alias FROM T alias JOIN ...
+            }
+            if (fromWord < 0) l.Insert(del + 1, Node.Raw(" FROM"));
+        }
+
+        // ---------------------------------------------------------------- UPDATE T SET ... FROM
+
+        // UPDATE T SET a = x FROM T JOIN ... WHERE ... -> UPDATE T JOIN ... SET T.a = x WHERE ...,
+        // MariaDB's multi-table form (T names the table or its alias in the FROM list).
+        static void UpdateFrom(List<Node> l, int upd)
+        {
+            int n = NextSig(l, upd);
+            if (n < 0 || !l[n].IsIdent) return;
+            Chain(l, n, out int last);
+            int set = NextSig(l, last);
+            if (set < 0 || !l[set].Is("SET")) return;
+            int from = -1, end = l.Count;
+            for (int i = set + 1; i < l.Count; i++)
+            {
+                if (from < 0 && l[i].Is("FROM")) from = i;
+                else if (from >= 0 && (l[i].Is("WHERE") || l[i].Is("OPTION"))) { end = i; break; }
+            }
+            if (from < 0) return;
+            // SET columns belong to T: qualified, as MariaDB would find them ambiguous among the list's tables
+            var assignments = l.GetRange(set + 1, from - set - 1);
+            foreach (var item in SplitItems(assignments))
+            {
+                int c = FirstSig(item);
+                if (c >= 0 && item[c].IsIdent && !(c + 1 < item.Count && item[c + 1].IsKind(Tk.Dot)))
+                    assignments.InsertRange(assignments.IndexOf(item[c]), new[] { l[last], new Node { Tok = new Token(Tk.Dot, ".") } });
+            }
+            var result = l.GetRange(0, n);
+            result.AddRange(l.GetRange(from + 1, end - from - 1));
+            result.Add(Node.Raw(" SET"));
+            result.AddRange(assignments);
+            result.AddRange(l.GetRange(end, l.Count - end));
+            l.Clear();
+            l.AddRange(result);
         }
 
         // ---------------------------------------------------------------- expressions
@@ -377,7 +420,7 @@ namespace SqlServerStandIn
             switch (n.Tok.Kind)
             {
                 case Tk.Str: case Tk.Num: case Tk.Var: case Tk.Param: case Tk.Quoted: return true;
-                case Tk.Word: return !Keywords.Contains(n.Tok.Text) || n.Is("CASE");
+                case Tk.Word: return !Keywords.Contains(n.Tok.Text) || n.Is("CASE") || n.Is("LEFT") || n.Is("RIGHT");
                 case Tk.Raw: return n.Tok.Text.EndsWith("(") || n.Tok.Text.Length > 0 && char.IsLetter(n.Tok.Text[0]);
                 default: return false;
             }
@@ -389,7 +432,7 @@ namespace SqlServerStandIn
             if (n.IsGroup)
             {
                 int p = PrevSig(l, end);
-                if (p == end - 1 && p >= 0 && (l[p].IsIdent && !Keywords.Contains(l[p].Tok.Text) || l[p].IsKind(Tk.Raw))) return ChainStart(l, p);
+                if (p >= 0 && (IsFunctionName(l[p]) || (p == end - 1 && l[p].IsKind(Tk.Raw)))) return ChainStart(l, p);
                 return end;
             }
             if (n.Is("END"))
@@ -415,6 +458,13 @@ namespace SqlServerStandIn
             }
             if (n.IsIdent || n.IsOp("*")) return ChainStart(l, end);
             return end;
+        }
+
+        // a name before "(" that calls a function (LEFT and RIGHT are functions there too)
+        static bool IsFunctionName(Node n)
+        {
+            if (n.IsGroup || !n.Tok.IsIdent) return false;
+            return n.Tok.Kind == Tk.Quoted || !Keywords.Contains(n.Tok.Text) || n.Is("LEFT") || n.Is("RIGHT");
         }
 
         static int ChainStart(List<Node> l, int k)
@@ -451,7 +501,8 @@ namespace SqlServerStandIn
             {
                 int k = start;
                 if (n.IsIdent) Chain(l, start, out k);
-                if (k + 1 < l.Count && l[k + 1].IsGroup) return k + 1;   // function call
+                int g = NextSig(l, k);
+                if (g >= 0 && l[g].IsGroup && (n.IsKind(Tk.Raw) ? g == k + 1 : IsFunctionName(l[k]))) return g;   // function call
                 return k;
             }
             return start;
@@ -813,10 +864,7 @@ namespace SqlServerStandIn
             int t = NextSig(item, nameIdx);
             if (t < 0) return outp;
             if (item[t].Is("AS"))
-            {
-                // computed column: AS (expr) -> AS (expr) VIRTUAL with a type MariaDB can infer
-                throw new SqlError(2714, "Computed columns are not supported by this server.");
-            }
+                throw new SqlError(50000, "Computed columns are not supported by this server.");
             string typeName = item[t].Tok.Value;
             int after = t;
             if (item[t].Is("DOUBLE") && NextSig(item, t) >= 0 && item[NextSig(item, t)].Is("PRECISION")) { typeName = "float"; after = NextSig(item, t); }
