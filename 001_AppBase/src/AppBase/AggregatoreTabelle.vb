@@ -130,10 +130,10 @@ Public Class AggregatoreTabelle
         For Each BilancioAggregato As DataRow In prvTesteTabelleAggr.GetDataTable.Rows
           Dim RigaBilancio() As DataRow = prvTesteTabelle.SelectRow("CodInterno='" & BilancioAggregato("CodInterno") & "' AND CodEntitaColl=" & CodBilancio.ToString)
           If RigaBilancio.Length > 0 Then
-            ' A null Natura is set to DaTradurre in memory on both sides. The aggregated value
+            ' A null Natura is set to STANDARD in memory on both sides. The aggregated value
             ' later decides whether a table is summed.
-            If IsDBNull(RigaBilancio(0)("Natura")) Then RigaBilancio(0)("Natura") = AppDBBaseClass.TabelleTeste.NaturaTabella.DaTradurre
-            If IsDBNull(BilancioAggregato("Natura")) Then BilancioAggregato("Natura") = AppDBBaseClass.TabelleTeste.NaturaTabella.DaTradurre
+            If IsDBNull(RigaBilancio(0)("Natura")) Then RigaBilancio(0)("Natura") = AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD
+            If IsDBNull(BilancioAggregato("Natura")) Then BilancioAggregato("Natura") = AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD
             ' This points at the same array as Campi, so each field is compared under the same
             ' name on both sides. An empty name skips that field.
             CampiTabTestaOrig = Campi
@@ -157,7 +157,7 @@ Public Class AggregatoreTabelle
 
   ''' <summary>
   ''' When Verifica is True and the check fails, mismatched company tables are dropped before
-  ''' summing. Only aggregated tables whose Natura is Differenza are summed and saved. The result
+  ''' summing. Only aggregated tables whose Natura is VALORI_AGGREGATI are summed and saved. The result
   ''' holds the anomalies of the last summed table, and it is Nothing when no table was summed.
   ''' </summary>
   Private Function AggregaTabelleEVerifica(ByVal Verifica As Boolean) As CelleAnomaleCollection
@@ -200,7 +200,7 @@ Public Class AggregatoreTabelle
           ArrTabOrig.Add(TabellaCelleOrig)
         End If
       Next
-      If TabAggr("Natura") = AppDBBaseClass.TabelleTeste.NaturaTabella.Differenza Then
+      If TabAggr("Natura") = AppDBBaseClass.TabelleTeste.NaturaTabella.VALORI_AGGREGATI Then
         ' With no source tables this is an empty array, and SommaTabelle then sets every
         ' destination cell to zero.
         Dim TabTemp(ArrTabOrig.Count - 1) As VTabelleCelleDaAggregare
@@ -422,9 +422,9 @@ Public Class VTabelleCelleNumeriche
   ''' unlike the UpdateTable used for balance lines.
   ''' </summary>
   Public Overrides Function Update() As Object
-    wTabelleCelleContNum.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.None
+    wTabelleCelleContNum.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
     wTabelleCelleContNum.FieldsNameList = "Codice,PosRiga,PosCol,Valore1,Valore2"
-    wTabelleCelleContNum.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.ReplaceTable)
+    wTabelleCelleContNum.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
   End Function
 End Class
 End Namespace

@@ -37,7 +37,7 @@ Public Class AnalizzatoreTabelle
             prvBilRigheStr = New BilanciRigheRettificateTrad(MyEnv.EnvConnLocal.Conn, "BilRigheTrad")
             prvBilRigheStr.FieldsNameList = "BR.Conto,BR.Sottoconto"
             prvBilRigheStr.OrderFieldsList = "BR.Conto,BR.Sottoconto"
-            prvRigaDefault = New DETabelleRigheCol(MyEnv.EnvConnLocal.Conn, "RigaDefault", AppDBBaseClass.TabelleRigheCol.Tipo.Modello)
+            prvRigaDefault = New DETabelleRigheCol(MyEnv.EnvConnLocal.Conn, "RigaDefault", AppDBBaseClass.TabelleRigheCol.Tipo.Riga)
         End If
         prvAppEnv = MyEnv
     End Sub
@@ -53,8 +53,8 @@ Public Class AnalizzatoreTabelle
                 Dim idprec As Integer
                 Dim iprec As Integer
                 Dim p As String
-                ' Tables of type PrimaNota are not expanded.
-                If DefaultParameters.Item("TesteTabelle.TipoTabella") = TabelleTeste.TipoTabella.PrimaNota Then
+                ' Tables of type NOTA are not expanded.
+                If DefaultParameters.Item("TesteTabelle.TipoTabella") = TabelleTeste.TipoTabella.NOTA Then
                     Return ""
                 End If
                 ' The first removal drops the opening parenthesis, and the one after the loop
@@ -91,7 +91,7 @@ Public Class AnalizzatoreTabelle
                             ' on.
                             Totale = IIf(row.Item("StileStruttura") = "F", False, True)
                         Else
-                            prvErrore = Analizzatore.ErrorType.NoItemFound
+                            prvErrore = Analizzatore.ErrorType.OBJECT_NOT_FOUND
                             Return Nothing
                         End If
                     Case 2
@@ -100,14 +100,14 @@ Public Class AnalizzatoreTabelle
                         If GetAndCacheRows(prvBilanciTeste, "Codice=" & DefaultParameters.Item("BilanciTeste.Codice"), row) Then
                             idprec = row.Item("CodStruttura")
                         Else
-                            prvErrore = Analizzatore.ErrorType.NoItemFound
+                            prvErrore = Analizzatore.ErrorType.OBJECT_NOT_FOUND
                             Return Nothing
                         End If
                         If GetAndCacheRows(prvStampaTemplateTeste, "CodInterno='" & ls(1) & "' And CodStruttura=" & idprec, row) Then
                             idTempl = row.Item("Codice")
                             Totale = IIf(row.Item("StileStruttura") = "F", False, True)
                         Else
-                            prvErrore = Analizzatore.ErrorType.NoItemFound
+                            prvErrore = Analizzatore.ErrorType.OBJECT_NOT_FOUND
                             Return Nothing
                         End If
                 End Select
@@ -149,7 +149,7 @@ Public Class AnalizzatoreTabelle
                     SottocontoFilter &= "NaturaConto<>'O' AND "
                 End If
                 Select Case CType(DefaultParameters.Item("StampaBilancio.TipoBilRif"), CategoriaBilancio)
-                    Case CategoriaBilancio.Rettificato
+                    Case CategoriaBilancio.BILANCIO_RETTIFICATO
                         PostFix = "Rett"
                         ' "@2" selects the table the amount is read from: BRR for the adjusted
                         ' balance, BR otherwise.
@@ -345,8 +345,8 @@ Public Class AnalizzatoreTabelle
                 End While
                 CellDataTable.GetDataTable.AcceptChanges()
                 ' The cell's own result is replaced by the generated rows, so the call reports
-                ' EmptyItem and returns Nothing.
-                SetError(Analizzatore.ErrorType.EmptyItem)
+                ' OBJECT_NOT_FOUND and returns Nothing.
+                SetError(Analizzatore.ErrorType.OBJECT_NOT_FOUND)
                 Return Nothing
             Case Else
                 Return MyBase.CustomFunction(curr_token, Expression)
@@ -380,11 +380,11 @@ Public Class AnalizzatoreTabelle
             Dim CodHold As String
             Dim row As DataRow
             tk.token_item = "PERIODO"
-            tk.token_type = Analizzatore.TokenType.Function
+            tk.token_type = Analizzatore.TokenType.MATHFUNCTION
             ' The period text is resolved through the base PERIODO function. If that finds
             ' nothing, -1 is returned.
             idBil = MyBase.CustomFunction(tk, "('" & Periodo & "')")
-            If Errore = Analizzatore.ErrorType.NoItemFound Then Return -1
+            If Errore = Analizzatore.ErrorType.OBJECT_NOT_FOUND Then Return -1
             ' DBNull holding, scope or consolidation flag must match IS Null, not an equality.
             If CodHolding Is System.DBNull.Value Then
                 CodHold = " And CodHolding IS Null"
@@ -422,7 +422,7 @@ Public Class AnalizzatoreTabelle
         If Dati.Item("NoContenuto") = "F" Then
             Dim iprec As Integer = IIf(IsDBNull(Dati.Item("TipoBilancio")), DefaultParameters.Item("BilanciTeste.Tipo"), Dati.Item("TipoBilancio"))
             Select Case Dati.Item("TipoContenuto")
-                Case TemplateTipoContenuto.ContoSottoconto
+                Case TemplateTipoContenuto.Descrizione
                     Cella.Item("TipoContenuto") = 1
                     Dim currperiodo As String = Dati.Item("Periodo")
                     'Loop per inviare le query con periodi decrescenti
@@ -435,7 +435,7 @@ Public Class AnalizzatoreTabelle
                             Exit Do
                         End If
                     Loop
-                Case TemplateTipoContenuto.Rapporto
+                Case TemplateTipoContenuto.Importo
                     Cella.Item("TipoContenuto") = 3
                     ris = LGetAndCacheRows(prvBilRighe, New Object(2) {CodBilPerPeriodo.Item(Dati.Item("Periodo") & "_" & iprec), Conto, Sottoconto}, Split("BR.BilancioID,BR.Conto,BR.Sottoconto", ","))
                     If ris Then
@@ -448,7 +448,7 @@ Public Class AnalizzatoreTabelle
                         GetAndCacheRows(prvBilanciTeste, New Object() {prvBilRighe.Item("BilancioID")}, New String() {"Codice"})
                         Cella.Item("Formato") = CostruisciFormato(prvBilRighe.Item("BilancioID"), prvBilRighe.Item("Sottoconto"), DivisaLab)
                     End If
-                Case TemplateTipoContenuto.RapportoPercentuale
+                Case TemplateTipoContenuto.Percentuale
                     Cella.Item("TipoContenuto") = 2
                     ris = LGetAndCacheRows(prvBilRighe, New Object(2) {CodBilPerPeriodo.Item(Dati.Item("Periodo") & "_" & iprec), Conto, Sottoconto}, Split("BR.BilancioID,BR.Conto,BR.Sottoconto", ","))
                     If ris Then
@@ -458,7 +458,7 @@ Public Class AnalizzatoreTabelle
                         Cella.Item("PValore2") = prvBilRighe.Item("Percentuale" & Post)
                         Cella.Item("Formato") = CostruisciFormatoPerc(prvBilRighe.Item("BilancioID"))
                     End If
-                Case TemplateTipoContenuto.ContoTesto
+                Case TemplateTipoContenuto.Conto
                     Cella.Item("TipoContenuto") = 1
                     Dim currperiodo As String = Dati.Item("Periodo")
                     Do Until ris
@@ -470,7 +470,7 @@ Public Class AnalizzatoreTabelle
                             Exit Do
                         End If
                     Loop
-                Case TemplateTipoContenuto.SottocontoTesto
+                Case TemplateTipoContenuto.Sottoconto
                     Cella.Item("TipoContenuto") = 1
                     Dim currperiodo As String = Dati.Item("Periodo")
                     Do Until ris
@@ -482,7 +482,7 @@ Public Class AnalizzatoreTabelle
                             Exit Do
                         End If
                     Loop
-                Case TemplateTipoContenuto.Libera
+                Case TemplateTipoContenuto.Null
                     Cella.Item("TipoContenuto") = 1
                     Cella.Item("Contenuto") = ""
             End Select
@@ -571,8 +571,8 @@ Public Class AnalizzatoreTabelle
         c_Expr = Formula
         If Formula <> "" Then
             tk = get_token(c_Expr)
-            Do While tk.token_type <> Analizzatore.TokenType.EndOfString
-                If tk.token_type = Analizzatore.TokenType.Function Then
+            Do While tk.token_type <> Analizzatore.TokenType.EMPTY
+                If tk.token_type = Analizzatore.TokenType.MATHFUNCTION Then
                     ' Only CELLATRC(table;row;col) references are rewritten. Each Right(..., Len -
                     ' 1) skips one separator character.
                     If tk.token_item = "CELLATRC" Then
@@ -599,14 +599,14 @@ Public Class AnalizzatoreTabelle
                         ris &= tk.token_item
                     End If
                 Else
-                    If tk.token_type = Analizzatore.TokenType.ConstantString Then
+                    If tk.token_type = Analizzatore.TokenType.CHARACTERS Then
                         ' The tokenizer returns string constants without quotes, so they are
                         ' quoted again here.
                         ris &= "'" & tk.token_item & "'"
                     Else
                         ' An empty end-of-parameter token stands for ";", which is written out and
                         ' consumed here.
-                        If tk.token_type = Analizzatore.TokenType.EndOfParam And tk.token_item = "" Then
+                        If tk.token_type = Analizzatore.TokenType.SEPARATOR And tk.token_item = "" Then
                             ris &= ";"
                             c_Expr = Right(c_Expr, Len(c_Expr) - 1)
                         Else
@@ -630,8 +630,8 @@ Public Class AnalizzatoreTabelle
         c_Expr = Formula
         If Formula <> "" Then
             tk = get_token(c_Expr)
-            Do While tk.token_type <> Analizzatore.TokenType.EndOfString
-                If tk.token_type = Analizzatore.TokenType.CellRef Then
+            Do While tk.token_type <> Analizzatore.TokenType.EMPTY
+                If tk.token_type = Analizzatore.TokenType.SINGLECELL Then
                     ris &= CellRifAdd(tk.token_item, OffsetRiga, 0)
                 Else
                     ris &= tk.token_item
@@ -651,8 +651,8 @@ Public Class AnalizzatoreTabelle
         c_Expr = Formula
         If Formula <> "" Then
             tk = get_token(c_Expr)
-            Do While tk.token_type <> Analizzatore.TokenType.EndOfString
-                If tk.token_type = Analizzatore.TokenType.CellRef Then
+            Do While tk.token_type <> Analizzatore.TokenType.EMPTY
+                If tk.token_type = Analizzatore.TokenType.SINGLECELL Then
                     errCellRif = ""
                     DetCellRif(tk.token_item, v_Row, v_Col, flg_ColFix, flg_Row)
                     ' And binds tighter than Or. A reference to exactly the deleted row or column
@@ -668,10 +668,10 @@ Public Class AnalizzatoreTabelle
                         ris &= IIf(errCellRif = "", tk.token_item, errCellRif)
                     End If
                 Else
-                    If tk.token_type = Analizzatore.TokenType.ConstantString Then
+                    If tk.token_type = Analizzatore.TokenType.CHARACTERS Then
                         ris &= "'" & tk.token_item & "'"
                     Else
-                        If tk.token_type = Analizzatore.TokenType.EndOfParam And tk.token_item = "" Then
+                        If tk.token_type = Analizzatore.TokenType.SEPARATOR And tk.token_item = "" Then
                             ris &= ";"
                             c_Expr = Right(c_Expr, Len(c_Expr) - 1)
                         Else
@@ -699,7 +699,7 @@ Public Class AnalizzatoreTabelle
         ' True means the cell is already being evaluated, so a circular reference is reported.
         Dim flg_ok As Boolean = CheckAndPush(CellaRiferimento)
         If flg_ok Then
-            prvErrore = Analizzatore.ErrorType.CircularReference
+            prvErrore = Analizzatore.ErrorType.CYCLICAL_FORMULA
         Else
             Dim SringaCaricamento As String = "Codice=" & DefaultParameters.Item("TabelleCelle.Codice") & " And PosRiga=" & RowPos.ToString & " And PosCol=" & ColPos.ToString
             Dim StringDBCaricamento As String = "TC.Codice=" & DefaultParameters.Item("TabelleCelle.Codice") & " And TC.PosRiga=" & RowPos.ToString & " And TC.PosCol=" & ColPos.ToString
@@ -709,7 +709,7 @@ Public Class AnalizzatoreTabelle
                     ' The caller's error state is saved, then restored after evaluation, so the
                     ' referenced cell's errors do not leak into the outer expression.
                     errcod = prvErrore
-                    prvErrore = Analizzatore.ErrorType.Nessuno
+                    prvErrore = Analizzatore.ErrorType.NO_ERROR
                     'Verifica se il valore è già stato calcolato tramite la chiave della cella ed il tipo di importo richiesto
                     If TempCellValue.Contains(RowPos & "_" & ColPos & "_" & TipoImporto) Then
                         'Prende il valore già inserito nella tabella temporanea
@@ -721,7 +721,7 @@ Public Class AnalizzatoreTabelle
                             ris = prvAppEnv.Arrotonda(prvAppEnv.EnvCriterioArrotondamento, ris, dr.Item("NumeroDecimali"))
                         End If
                         ' A lookup that found nothing counts as 0.
-                        If prvErrore = Analizzatore.ErrorType.NoItemFound AndAlso ris Is Nothing Then
+                        If prvErrore = Analizzatore.ErrorType.OBJECT_NOT_FOUND AndAlso ris Is Nothing Then
                             ris = 0
                         End If
                         TempCellValue.Add(RowPos & "_" & ColPos & "_" & TipoImporto, ris)

@@ -62,9 +62,9 @@ Public Class DETabelleTesta
             TabellaOrig.WhereString = "CodInterno = ? AND CodEntitaColl = ? AND Tipo = ?"
             TabellaOrig.Param(0) = CodiceInterno
             ' Reference tables are stored with the structure code in CodEntitaColl. The type is
-            ' always the trial balance, whatever type the caller asked for.
+            ' always the balance structure, whatever type the caller asked for.
             TabellaOrig.Param(1) = CodiceStruttura
-            TabellaOrig.Param(2) = TabelleTeste.TipoTabella.BilancioDiVerifica
+            TabellaOrig.Param(2) = TabelleTeste.TipoTabella.STRUTTURA_BILANCIO
             TabellaOrig.GetTable()
             ' Only the first matching reference table is used. Tables without a counterpart are
             ' not touched.
@@ -87,17 +87,17 @@ Public Class DETabelleTesta
         Dim CelleTestoStr As String = "CodStile,NumeroDecimali,AppCambioRidDec,Bordo,Allineamento"
         Dim CelleTesto() As String = CelleTestoStr.Split(",")
         Dim Campo As String
-        Dim CellaStr As TabelleCelle
-        Dim Cella As TabelleCelle
+        Dim CellaStr As AppDBBaseClass.TabelleCelle
+        Dim Cella As AppDBBaseClass.TabelleCelle
         Dim RigaCellaOrig As DataRow
         Dim RigaCella As DataRow
         Dim CellaSel() As DataRow
 
-        CellaStr = New TabelleCelle(myEnv.EnvConnLocal.Conn, "TabelleCelle")
+        CellaStr = New AppDBBaseClass.TabelleCelle(myEnv.EnvConnLocal.Conn, "TabelleCelle")
         CellaStr.WhereString = "Codice=" & CodiceTabella.ToString
         CellaStr.GetTable()
 
-        Cella = New TabelleCelle(myEnv.EnvConnGlobal.Conn, "StrTabelleCelle")
+        Cella = New AppDBBaseClass.TabelleCelle(myEnv.EnvConnGlobal.Conn, "StrTabelleCelle")
         Cella.WhereString = "Codice=" & CodiceStrTabella.ToString
         Cella.GetTable()
 
@@ -135,7 +135,7 @@ Public Class DETabelleTesta
 
     Private Sub AggiornaFormule(ByVal CodiceTabella As Integer, ByVal CodiceStrTabella As Integer, ByVal Riga As Integer, ByVal Colonna As Integer, ByVal CodiceStrBilancio As Integer)
         Dim TabellaFormuleStr As TabelleCelleForm
-        Dim TabellaCellaStr As TabelleCelle
+        Dim TabellaCellaStr As AppDBBaseClass.TabelleCelle
         Dim cmd As New AppDbCommand(myEnv.EnvConnLocal.Conn.ProviderType)
         cmd.Connection = myEnv.EnvConnLocal.Conn
 
@@ -151,7 +151,7 @@ Public Class DETabelleTesta
         cmd.ExecuteNonQuery()
 
         TabellaFormuleStr = New TabelleCelleForm(myEnv.EnvConnLocal.Conn, "TabelleCelleForm")
-        TabellaCellaStr = New TabelleCelle(myEnv.EnvConnLocal.Conn, "TabelleCelle")
+        TabellaCellaStr = New AppDBBaseClass.TabelleCelle(myEnv.EnvConnLocal.Conn, "TabelleCelle")
         TabellaFormuleStr.Param(0) = CodiceTabella
         TabellaFormuleStr.WhereString = "Codice = ?"
         TabellaFormuleStr.GetTable()
@@ -164,7 +164,7 @@ Public Class DETabelleTesta
         ' applied after the reference formulas were copied.
         SostituisciCelle(CodiceStrBilancio, CodiceStrTabella, TabellaFormuleStr, TabellaCellaStr)
     End Sub
-    Private Sub SostituisciCelle(ByVal CodiceStruttura As Integer, ByVal CodiceTabella As Integer, ByRef TabellaFormule As TabelleCelleForm, ByRef TabellaCelle As TabelleCelle)
+    Private Sub SostituisciCelle(ByVal CodiceStruttura As Integer, ByVal CodiceTabella As Integer, ByRef TabellaFormule As TabelleCelleForm, ByRef TabellaCelle As AppDBBaseClass.TabelleCelle)
         Dim CelleHolding As New TabelleCelleHolding(myEnv.EnvConnGlobal.Conn, "CelleHolding")
         Dim FormuleHolding As New TabelleCelleFormHolding(myEnv.EnvConnGlobal.Conn, "FormuleHolding")
         Dim RigaCellaH As DataRow
@@ -264,7 +264,7 @@ Public Class DETabelleTesta
 
         ' Istanzio e carico oggette contentente tutte le celle (non solo quelle con etichette) di Tabella 
         ' origine.
-        Dim CelleTabOrigine As New TabelleCelle(myEnv.EnvConnLocal.Conn, "OldTabelleCelle")
+        Dim CelleTabOrigine As New AppDBBaseClass.TabelleCelle(myEnv.EnvConnLocal.Conn, "OldTabelleCelle")
         CelleTabOrigine.WhereString = "Codice=" & OldCodiceTabella
         CelleTabOrigine.GetTable()
 
@@ -282,7 +282,7 @@ Public Class DETabelleTesta
         Dim EtichetteTabDest As New TabelleCelleEtichette(myEnv.EnvConnLocal.Conn, "OldTabelleCelle", CodiceTabella)
         EtichetteTabDest.GetTable()
 
-        Dim Cella As New TabelleCelle(myEnv.EnvConnLocal.Conn, "TabelleCelle")
+        Dim Cella As New AppDBBaseClass.TabelleCelle(myEnv.EnvConnLocal.Conn, "TabelleCelle")
         Cella.WhereString = "Codice=" & CodiceTabella
         Cella.GetTable()
 

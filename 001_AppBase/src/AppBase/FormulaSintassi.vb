@@ -157,7 +157,7 @@ Public Class FormulaSintassi
 
         ' Administrators see every company. Other users only see the companies tied to their
         ' UserID, and SelTabelleNota_SelectedRow can only resolve those.
-        If Me.AppEnv.EnvUser.UserGroup = AppObject.UserGroup.Administrator Then
+        If Me.AppEnv.EnvUser.UserGroup = AppObject.UserGroup.Administrators Then
             Me.prvElencoAziende = New AppDBBaseClass.Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende")
         Else
             Me.prvElencoAziende = New AppDBBaseClass.Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende", Me.AppEnv.EnvUser.UserID)

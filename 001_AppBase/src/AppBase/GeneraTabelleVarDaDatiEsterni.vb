@@ -79,7 +79,7 @@ Public Class GeneraTabelleVarDaDatiEsterni
 		CellDataTable.Param(0) = cod
 		CellDataTable.GetTable()
 
-		RigaDefault = New DETabelleRigheCol(prvLocConn, "TabellaRigaDefault_temp", AppDBBaseClass.TabelleRigheCol.Tipo.rChiave)
+		RigaDefault = New DETabelleRigheCol(prvLocConn, "TabellaRigaDefault_temp", AppDBBaseClass.TabelleRigheCol.Tipo.Riga)
 		RigaDefault.WhereString = "Codice=?"
 		RigaDefault.Param(0) = cod
 		RigaDefault.GetTable()

@@ -58,17 +58,17 @@ Namespace AppBase
             ' visible needs no other change.
             MenuItem7.Visible = False
             MenuItem8.Visible = False
-            MenuItem7.Enabled = NaturaTabella = TabelleTeste.NaturaTabella.Facoltativa
-            MenuItem8.Enabled = NaturaTabella = TabelleTeste.NaturaTabella.Facoltativa
+            MenuItem7.Enabled = NaturaTabella = TabelleTeste.NaturaTabella.XBRL
+            MenuItem8.Enabled = NaturaTabella = TabelleTeste.NaturaTabella.XBRL
             ' Row commands are disabled for optional tables. Column commands stay enabled when the
             ' statement kind is TLine: an optional TLine table allows inserting and deleting
             ' columns but not rows.
-            MIInsertRowBelow.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.Facoltativa
-            MIInsertRowAbove.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.Facoltativa
-            MIInsertColLeft.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.Facoltativa Or isTLine
-            MIInsertColRight.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.Facoltativa Or isTLine
-            MIDeleteRow.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.Facoltativa
-            MIDeleteColumn.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.Facoltativa Or isTLine
+            MIInsertRowBelow.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.XBRL
+            MIInsertRowAbove.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.XBRL
+            MIInsertColLeft.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.XBRL Or isTLine
+            MIInsertColRight.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.XBRL Or isTLine
+            MIDeleteRow.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.XBRL
+            MIDeleteColumn.Enabled = NaturaTabella <> TabelleTeste.NaturaTabella.XBRL Or isTLine
 
             ' Only the cells of this table code are loaded. Setting DataSource binds the form's
             ' list and fields to them.
@@ -94,7 +94,7 @@ Namespace AppBase
             prvVistaTab = New VistaTabella(AppEnv, prvTesteTab, prvCelle, InfoEntitaColl)
 
             ' The amount type must be set before the view builds its table below.
-            prvVistaTab.TipoImporto = Analizzatore.TipiImporto.Contabile
+            prvVistaTab.TipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA
 
             ' From here on prvCol and prvRighe hold the view's own column and row collections, not
             ' the ones created above.
@@ -107,7 +107,7 @@ Namespace AppBase
             ' Stored styles with Codice>0 are read. Code 0 is then added by hand as "not defined",
             ' so it cannot clash with a stored row. The added values follow the order of
             ' FieldsNameList: Codice, then Nome.
-            prvStili = New Stili(AppEnv.EnvConnGlobal.Conn, "TabelleStili")
+            prvStili = New AppDBBaseClass.Stili(AppEnv.EnvConnGlobal.Conn, "TabelleStili")
             prvStili.FieldsNameList = "Codice,Nome"
             prvStili.WhereString = "Codice>0"
             prvStili.GetTable()

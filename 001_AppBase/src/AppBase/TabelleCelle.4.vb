@@ -16,7 +16,7 @@ Partial Public Class TabelleCelle
     ''' fields before auto-compute and remembers the position of a cell about to be deleted.
     ''' </summary>
     Private Sub TabelleCelle_BeforeExecDataEntryCommand() Handles Me.BeforeExecDataEntryCommand
-        If OperationSelected = MultiplePageForm.Operation.NewRecord And VistaTabella.Visible Then
+        If OperationSelected = MultiplePageForm.Operation.NEW_RECORD And VistaTabella.Visible Then
             Dim PosRiga, PosCol As Integer
             ' Grid handles are zero-based and cell positions are one-based: focused row handle 0
             ' and column handle 2 give PosRiga 1 and PosCol 3.
@@ -86,7 +86,7 @@ Partial Public Class TabelleCelle
             NuovoDaVistaTab = False
         End If
 
-        If OperationSelected = MultiplePageForm.Operation.BeforeAutoCompute Then
+        If OperationSelected = MultiplePageForm.Operation.SAVE_RECORD Then
             ' A type-1 cell with no translation takes the table header's default translation. An
             ' existing translation is never overwritten.
             If prvCelle("TipoContenuto") = 1 And IsDBNull(prvCelle("CodTraduzione")) Then
@@ -100,7 +100,7 @@ Partial Public Class TabelleCelle
             End If
         End If
 
-        If OperationSelected = MultiplePageForm.Operation.DeleteRecord Then
+        If OperationSelected = MultiplePageForm.Operation.DELETE_RECORD Then
             ' Read the position while the row is still current, before the delete removes it.
             DelRiga = prvCelle("PosRiga")
             DelCol = prvCelle("PosCol")
@@ -117,7 +117,7 @@ Partial Public Class TabelleCelle
             prvTabelleRigheCol = New TabelleRigheCol
             prvTabelleRigheCol.AppEnv = Me.AppEnv
             prvTabelleRigheCol.CodiceTabella = CodiceTabella
-            prvTabelleRigheCol.Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Righe
+            prvTabelleRigheCol.Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Riga
             prvTabelleRigheCol.TipoTabella = TipoTabella
             ' The +1 turns the stored position into the one-based numbering used for PosRiga.
             prvTabelleRigheCol.PosizioneCorrente = prvPosRiga + 1
@@ -128,7 +128,7 @@ Partial Public Class TabelleCelle
             prvTabelleRigheCol = New TabelleRigheCol
             prvTabelleRigheCol.AppEnv = Me.AppEnv
             prvTabelleRigheCol.CodiceTabella = CodiceTabella
-            prvTabelleRigheCol.Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Colonne
+            prvTabelleRigheCol.Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Colonna
             prvTabelleRigheCol.TipoTabella = TipoTabella
             ' The +1 turns the stored position into the one-based numbering used for PosCol.
             prvTabelleRigheCol.PosizioneCorrente = prvPosCol + 1
@@ -140,7 +140,7 @@ Partial Public Class TabelleCelle
         End If
 
         If e.Button.Equals(CelleUnione) Then
-            prvCelleUnione = New TabelleCelleUnione
+            prvCelleUnione = New TabelleCelleUnione(AppEnv.EnvLanguage)
             prvCelleUnione.AppEnv = Me.AppEnv
             prvCelleUnione.CodiceTabella = Me.CodiceTabella
             prvCelleUnione.TipoTabella = TipoTabella

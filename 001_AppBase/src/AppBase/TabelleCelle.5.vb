@@ -163,10 +163,10 @@ Partial Public Class TabelleCelle
             If CmdToolBar.Buttons(0).Enabled Then
                 ' SpostaSuVista is true only for the duration of the insert status change.
                 SpostaSuVista = True
-                SetDataEntryStatus(Operation.insert)
+                SetDataEntryStatus(Operation.NEW_RECORD)
                 SpostaSuVista = False
             Else
-                SetDataEntryStatus(Operation.change)
+                SetDataEntryStatus(Operation.MODIFY_RECORD)
             End If
             ShowInsertPanel = True
 
@@ -174,9 +174,9 @@ Partial Public Class TabelleCelle
             prvVistaTabView.ShowEditor()
             ' Runs after ShowEditor so the active editor exists. Insert starts empty and change
             ' loads the current content.
-            If OperationSelected = Operation.insert Then
+            If OperationSelected = Operation.NEW_RECORD Then
                 CType(prvVistaTabView.ActiveEditor, DorleMex.XtraEditors.MemoEdit).EditValue = ""
-            ElseIf OperationSelected = Operation.change Then
+            ElseIf OperationSelected = Operation.MODIFY_RECORD Then
                 CType(prvVistaTabView.ActiveEditor, DorleMex.XtraEditors.MemoEdit).EditValue = ReadCellContent()
             End If
         End If
@@ -185,7 +185,7 @@ Partial Public Class TabelleCelle
             ' The HiddenEditor handler is detached while the editor is hidden on cancel, then
             ' attached again.
             RemoveHandler prvVistaTabView.HiddenEditor, AddressOf prvVistaTabView_HiddenEditor
-            SetDataEntryStatus(Operation.undo)
+            SetDataEntryStatus(Operation.UNDO_RECORD)
             prvVistaTabView.HideEditor()
             prvEditorStatus = 0
             VistaTabGrid.GridView2.BehaviorOptions = VistaTabGrid.GridView2.BehaviorOptions And (Not DevExpress.XtraGrid.Views.Grid.BehaviorOptionsFlags.AllowEnterEditor)
@@ -197,6 +197,72 @@ Partial Public Class TabelleCelle
 
     Private Sub TabelleCelle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click
 
+    End Sub
+
+    ''' <summary>
+    ''' prvPosRiga and prvPosCol follow the focused cell of the view (0-based).
+    ''' </summary>
+    Private Sub VistaTabView_FocusedRowChanged(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs)
+        prvPosRiga = e.FocusedRowHandle
+        PosizionaCella()
+    End Sub
+
+    Private Sub VistaTabView_FocusedColumnChanged(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedColumnChangedEventArgs)
+        If e.FocusedColumn Is Nothing Then Exit Sub
+        prvPosCol = e.FocusedColumn.ColumnHandle
+        PosizionaCella()
+    End Sub
+
+    Private Sub RedrawHeaderAfterFocusedColumnChanged(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedColumnChangedEventArgs)
+        ' The focused column's caption is drawn bold, so the headers are painted again.
+        prvVistaTabView.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' While no record is edited, the cell stored at the focused position becomes the current
+    ''' record of the form; SpostaSuVista marks a move that comes from the record itself. Inserisci
+    ''' is offered on an empty position, Modifica and Elimina on a stored cell.
+    ''' </summary>
+    Private Sub PosizionaCella()
+        If prvCelle Is Nothing Then Exit Sub
+        Dim Celle() As DataRow = prvCelle.SelectRow("PosRiga=" & (prvPosRiga + 1).ToString & " And PosCol=" & (prvPosCol + 1).ToString)
+        If Celle.Length > 0 AndAlso Not SpostaSuVista AndAlso DataEntryStatus = Operation.READ_RECORD Then
+            SpostaSuVista = True
+            LevelBindManager(0).Find(New Object() {CodiceTabella, prvPosRiga + 1, prvPosCol + 1})
+            SpostaSuVista = False
+        End If
+        CmdToolBar.Buttons(0).Enabled = Celle.Length = 0
+        CmdToolBar.Buttons(1).Enabled = Celle.Length > 0
+        CmdToolBar.Buttons(2).Enabled = Celle.Length > 0
+        MostraCampoPerTipo()
+    End Sub
+
+    ''' <summary>
+    ''' The focused cell of the view follows the current record of the cell list.
+    ''' </summary>
+    Private Sub TabelleCelle_RowChanged(ByRef sender As Object, ByVal rowtype As RowType) Handles Me.RowChanged
+        If prvVistaTab Is Nothing Then Exit Sub
+        Dim Riga As DataRow = prvCelle.GetCurrentRow
+        If Not SpostaSuVista AndAlso DataEntryStatus = Operation.READ_RECORD AndAlso Not Riga Is Nothing AndAlso _
+           Riga.RowState <> DataRowState.Deleted AndAlso Riga.RowState <> DataRowState.Detached AndAlso _
+           Riga("PosRiga") <= prvVistaTab.NumeroRighe AndAlso Riga("PosCol") <= prvVistaTab.NumeroColonne Then
+            SpostaSuVista = True
+            prvVistaTabView.FocusedRowHandle = Riga("PosRiga") - 1
+            prvVistaTabView.FocusedColumn = prvVistaTabView.Columns(Riga("PosCol") - 1)
+            SpostaSuVista = False
+        End If
+        PosizionaCella()
+    End Sub
+
+    ''' <summary>
+    ''' Back on the view, the cells edited on the property panel are shown again.
+    ''' </summary>
+    Private Sub VistaTabella_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VistaTabella.VisibleChanged
+        If prvVistaTab Is Nothing OrElse Not VistaTabella.Visible Then Exit Sub
+        AggiornaVista()
+        VistaCellInfo = prvVistaTab.LeggiInfoCella()
+        prvVistaTabView.Invalidate()
+        PosizionaCella()
     End Sub
 #Region " Windows Form Designer generated code "
 

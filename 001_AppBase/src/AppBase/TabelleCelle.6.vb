@@ -89,9 +89,9 @@ Partial Public Class TabelleCelle
 
             Case "="
                 Select Case prvVistaTab.DetTipoFormula(str.Substring(1))
-                    Case AppObject.TipoFormula.StringaDaStringa, AppObject.TipoFormula.StringaDaValore
+                    Case AppObject.TipoFormula.Stringa
                         prvCelle.Item("TipoContenuto") = 1
-                    Case AppObject.TipoFormula.ValoreDaValore
+                    Case AppObject.TipoFormula.Numero
                         prvCelle.Item("TipoContenuto") = 3
                     ' An unrecognised formula returns False before any field is written, so the
                     ' cell keeps its previous content.
@@ -153,7 +153,7 @@ End_Label:
 
         ' Unchecking does nothing here; the display switches only when a box becomes checked.
         If PrimaDivisa.CheckState = CheckState.Checked Then
-            prvVistaTab.TipoImporto = AppObject.Analizzatore.TipiImporto.DivisaAttuale
+            prvVistaTab.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
 
             ' BeginUpdate/EndUpdate lets the view repaint once after all cells are refreshed.
             prvVistaTabView.BeginUpdate()
@@ -166,7 +166,7 @@ End_Label:
     Private Sub SecondaDivisa_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If SecondaDivisa.CheckState = CheckState.Checked Then
-            prvVistaTab.TipoImporto = AppObject.Analizzatore.TipiImporto.DivisaSecondaria
+            prvVistaTab.TipoImporto = AppObject.Analizzatore.TipiImporto.SECONDA_DIVISA
             prvVistaTabView.BeginUpdate()
             prvVistaTab.AggiornaVista(prvCelle)
             prvVistaTabView.EndUpdate()
@@ -180,7 +180,7 @@ End_Label:
 
 
             If SaveCellContent(prvCurrEditor.EditValue) Then
-                SetDataEntryStatus(Operation.DatoModificato)
+                SetDataEntryStatus(Operation.SAVE_RECORD)
             Else
                 ' On a rejected entry the method leaves before resetting prvEditorStatus and
                 ' refreshing the view.
@@ -188,9 +188,8 @@ End_Label:
                 Exit Sub
             End If
         Else
-            ' An empty editor value does not touch the cell; only the data-entry status is set
-            ' back to Modifica.
-            SetDataEntryStatus(Operation.Modifica)
+            ' An empty editor value does not touch the cell; the edit is undone.
+            SetDataEntryStatus(Operation.UNDO_RECORD)
 
         End If
 
@@ -248,9 +247,9 @@ End_Label:
 
     Private Sub Contenuto_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles Contenuto.ButtonClick
 
-        If e.Button.Index = 0 Then
+        If e.Button = 0 Then
             'Apertura di una nuova videata per la formattazione del tipo di contenuto delle celle
-            CelleTrad = New TabelleCelleTestoTrad
+            CelleTrad = New TabelleCelleTestoTrad(AppEnv.EnvLanguage)
             CelleTrad.AppEnv = AppEnv
             CelleTrad.TipoTabella = TipoTabella
             CelleTrad.CodiceTabella = CodiceTabella
@@ -512,8 +511,8 @@ End_Label:
         prvTipoContenuto = TipoContenuto.Properties.LookUpData.KeyValue
 
 
-        ' With DataEntryStatus -1 or in Modifica mode, the formula is not analysed.
-        If DataEntryStatus = -1 Or OperationSelected = Operation.Modifica Then
+        ' With DataEntryStatus -1 or while undoing, the formula is not analysed.
+        If DataEntryStatus = -1 Or OperationSelected = Operation.UNDO_RECORD Then
 
 
 
@@ -531,11 +530,11 @@ End_Label:
             MF.EditValue = str
 
             Select Case TipoFormula
-                Case AppObject.TipoFormula.StringaDaStringa
+                Case AppObject.TipoFormula.Stringa
                     prvTipoContenuto = 1
-                Case AppObject.TipoFormula.StringaDaValore, AppObject.TipoFormula.ValoreDaValore
+                Case AppObject.TipoFormula.Numero
                     prvTipoContenuto = 3
-                Case AppObject.TipoFormula.NessunaFormula
+                Case AppObject.TipoFormula.Indeterminata
                     ' A value detected as no formula cancels validation and keeps focus in the
                     ' field.
                     e.Cancel = True
@@ -549,7 +548,7 @@ End_Label:
 
     Private Sub Formula_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Formula.Validated
 
-        If DataEntryStatus = -1 Or OperationSelected = Operation.Modifica Then
+        If DataEntryStatus = -1 Or OperationSelected = Operation.UNDO_RECORD Then
 
         ElseIf Formula.EditValue & "" <> "" AndAlso prvCelle.Item("TipoContenuto") <> prvTipoContenuto Then
 
@@ -559,6 +558,22 @@ End_Label:
             MostraCampoPerTipo()
 
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the content field of the current cell's type: the text for type 1, the value for type
+    ''' 2, and the values of both currencies for type 3.
+    ''' </summary>
+    Private Sub MostraCampoPerTipo()
+        Dim Tipo As Integer = 1
+        If Not IsDBNull(TipoContenuto.EditValue) AndAlso Not TipoContenuto.EditValue Is Nothing Then Tipo = TipoContenuto.EditValue
+        Contenuto.Visible = Tipo = 1
+        Valore1.Visible = Tipo <> 1
+        Valore2.Visible = Tipo = 3
+    End Sub
+
+    Private Sub TipoContenuto_EditValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TipoContenuto.EditValueChanged
+        MostraCampoPerTipo()
     End Sub
 
 #End Region

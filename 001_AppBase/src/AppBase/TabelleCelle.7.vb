@@ -90,26 +90,26 @@ Partial Public Class TabelleCelle
 
     ''' <summary>
     ''' Does nothing in Say (view-only) mode. TipoTabella must be one of the cases below, or FS
-    ''' stays Nothing and the next property set throws. Report and PrimaNota need InfoEntitaColl to
+    ''' stays Nothing and the next property set throws. LAYOUT_STAMPA and NOTA need InfoEntitaColl to
     ''' be set.
     ''' </summary>
     Private Sub ApriFormulaSintassi(ByRef Controllo As BaseEdit, Optional ByRef preString As String = "")
-        If DataEntryStatus = Costanti.Operazione.Say Then Return
+        If DataEntryStatus = Operation.READ_RECORD Then Return
 
         Dim FS As FormulaSintassi
         Select Case TipoTabella
-            Case AppDBBaseClass.TabelleTeste.TipoTabella.Schemi, AppDBBaseClass.TabelleTeste.TipoTabella.SchemiVP, AppDBBaseClass.TabelleTeste.TipoTabella.SchemiXBRL
+            Case AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO, AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_NOTA, AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_LAYOUT_STAMPA
                 FS = New FormulaSintassi(FormulaSintassi.DataEntryStatus.Strutture)
                 FS.CodiceStruttura = prvTesteTab.Item("CodEntitaColl")
                 FS.CodiceTraduzione = Me.CodTraduzione
 
-            Case AppDBBaseClass.TabelleTeste.TipoTabella.Tabelle
+            Case AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO
                 FS = New FormulaSintassi(FormulaSintassi.DataEntryStatus.Tabelle)
                 FS.BilancioID = prvTesteTab.Item("CodEntitaColl")
                 FS.CodiceTraduzione = Me.CodTraduzione
 
 
-            Case AppDBBaseClass.TabelleTeste.TipoTabella.Report, AppDBBaseClass.TabelleTeste.TipoTabella.PrimaNota
+            Case AppDBBaseClass.TabelleTeste.TipoTabella.LAYOUT_STAMPA, AppDBBaseClass.TabelleTeste.TipoTabella.NOTA
                 FS = New FormulaSintassi(FormulaSintassi.DataEntryStatus.Tabelle)
                 FS.BilancioID = InfoEntitaColl.Item("Codice")
                 FS.CodiceTraduzione = Me.CodTraduzione
@@ -151,7 +151,7 @@ Partial Public Class TabelleCelle
             prvTabelleRigheCol = New TabelleRigheCol(AppEnv.EnvLanguage)
             prvTabelleRigheCol.AppEnv = AppEnv
             prvTabelleRigheCol.CodiceTabella = Me.CodiceTabella
-            prvTabelleRigheCol.Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Righe
+            prvTabelleRigheCol.Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Riga
             prvTabelleRigheCol.TipoTabella = Me.TipoTabella
             ' prvPosRiga and prvPosCol are 0-based, but the dialogs and the database use 1-based
             ' positions.
@@ -161,7 +161,7 @@ Partial Public Class TabelleCelle
             prvTabelleRigheCol = New TabelleRigheCol(AppEnv.EnvLanguage)
             prvTabelleRigheCol.AppEnv = AppEnv
             prvTabelleRigheCol.CodiceTabella = Me.CodiceTabella
-            prvTabelleRigheCol.Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Colonne
+            prvTabelleRigheCol.Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Colonna
             prvTabelleRigheCol.TipoTabella = Me.TipoTabella
             prvTabelleRigheCol.PosizioneCorrente = prvPosCol + 1
             prvTabelleRigheCol.Show()
@@ -280,7 +280,7 @@ Partial Public Class TabelleCelle
             prvRighe.InsertElements(Me.CodiceTabella, Posizione, NumeroRighe)
             ' Adds label elements for the new row across all NumColonne columns. Returns the new
             ' highest label number, which is stored back in the header.
-            prvTesteTab.Item("EtichettaMax") = prvTabelleCelleEtichette.InsertElements(CodiceTabella, AppDBBaseClass.TabelleRigheCol.Tipo.Righe, Posizione, prvTesteTab.Item("NumColonne"), prvTesteTab.Item("EtichettaMax"))
+            prvTesteTab.Item("EtichettaMax") = prvTabelleCelleEtichette.InsertElements(CodiceTabella, AppDBBaseClass.TabelleRigheCol.Tipo.Riga, Posizione, prvTesteTab.Item("NumColonne"), prvTesteTab.Item("EtichettaMax"))
             InserisciRigheExt(Posizione, NumeroRighe)
             prvTesteTab.Update()
             ' TestaTabella is a separate header object, so its counts and EtichettaMax are copied
@@ -348,7 +348,7 @@ Partial Public Class TabelleCelle
             prvTabelleCelleFormEsterne.Update()
 
             prvCol.InsertElements(Me.CodiceTabella, Posizione, NumeroColonne)
-            prvTesteTab.Item("EtichettaMax") = prvTabelleCelleEtichette.InsertElements(CodiceTabella, AppDBBaseClass.TabelleRigheCol.Tipo.Colonne, Posizione, prvTesteTab.Item("NumRighe"), prvTesteTab.Item("EtichettaMax"))
+            prvTesteTab.Item("EtichettaMax") = prvTabelleCelleEtichette.InsertElements(CodiceTabella, AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, Posizione, prvTesteTab.Item("NumRighe"), prvTesteTab.Item("EtichettaMax"))
             InserisciColonneExt(Posizione, NumeroColonne)
             prvTesteTab.Update()
             TestaTabella.Item("NumColonne") = prvTesteTab.Item("NumColonne")

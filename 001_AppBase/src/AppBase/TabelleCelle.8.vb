@@ -164,13 +164,13 @@ Partial Public Class TabelleCelle
         For i = 1 To CType(prvTesteTab("NumColonne"), Integer)
             DataRows = prvCol.GetDataTable.Select("Posizione = " & i.ToString)
             If DataRows.Length > 0 Then
-                prvTabelleRigheCol_DataChanged(DataRows(0), AppDBBaseClass.TabelleRigheCol.Tipo.Colonne, i)
+                prvTabelleRigheCol_DataChanged(DataRows(0), AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, i)
             End If
         Next
         For i = 1 To CType(prvTesteTab("NumRighe"), Integer)
             DataRows = prvRighe.GetDataTable.Select("Posizione = " & i.ToString)
             If DataRows.Length > 0 Then
-                prvTabelleRigheCol_DataChanged(DataRows(0), AppDBBaseClass.TabelleRigheCol.Tipo.Righe, i)
+                prvTabelleRigheCol_DataChanged(DataRows(0), AppDBBaseClass.TabelleRigheCol.Tipo.Riga, i)
             End If
         Next
     End Sub
@@ -294,10 +294,10 @@ Partial Public Class TabelleCelle
                 XBRLTabelleCelle.GetTable()
 
                 Do While Not XBRLTabelleCelle.NoMoreRows
-                    ' Mapping rows with PeriodoRiferimento BilancioCorrente are looked up in the
-                    ' previous-period lines, all others in the selected sheet. The match is
+                    ' Mapping rows whose PeriodoRiferimento is the prior year (PeriodoB) are looked
+                    ' up in the previous-period lines, all others in the selected sheet. The match is
                     ' ContoEsterno equal to TassonomiaID, and only the first row found is used.
-                    If XBRLTabelleCelle("PeriodoRiferimento") = Analizzatore.TipoPeriodoRiferimento.BilancioCorrente Then
+                    If XBRLTabelleCelle("PeriodoRiferimento") = EnvPeriodo.PeriodoB Then
                         DataRowAssocia = DEBilanciRigheRettificatePrec.SelectRow("ContoEsterno = '" & XBRLTabelleCelle("TassonomiaID").ToString & "'")
                     Else
                         DataRowAssocia = DEBilanciRigheRettificate.SelectRow("ContoEsterno = '" & XBRLTabelleCelle("TassonomiaID").ToString & "'")

@@ -116,9 +116,9 @@ Partial Public Class TabelleCelle
     Public CodiceEntitaColl As Integer
     Public TipoTabella As AppDBBaseClass.TabelleTeste.TipoTabella
     ''' <summary>
-    ''' Defaults to Ordinaria unless the caller assigns another value.
+    ''' Defaults to STANDARD unless the caller assigns another value.
     ''' </summary>
-    Public NaturaTabella As AppDBBaseClass.TabelleTeste.NaturaTabella = AppDBBaseClass.TabelleTeste.NaturaTabella.Ordinaria
+    Public NaturaTabella As AppDBBaseClass.TabelleTeste.NaturaTabella = AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD
     Public InfoEntitaColl As DataRow
 
     ''' <summary>

@@ -39,10 +39,10 @@ Public Class TabelleCelleFormEsterne
         '        User:		N/A
         '        Description:
         '        The multi-part identifier "TabelleCelleForm.Codice" could not be bound.
-        _TabelleCelleForm.ParameterType = ParameterTypeAvaiable.BindOn_PageProperty
+        _TabelleCelleForm.ParameterType = ParameterTypeAvaiable.INTERNAL
         ' Only Formula is written back. The key fields just locate the row.
         _TabelleCelleForm.FieldsNameList = "Formula"
-        _TabelleCelleForm.Update(GetIntDataTable, False, AvaiableOperationType.UpdateTable)
+        _TabelleCelleForm.Update(GetIntDataTable, False, AvaiableOperationType.DB_UPDATE)
     End Function
 End Class
 
@@ -86,7 +86,7 @@ Public Class DETabelleCelleTestoTrad
         Me.FieldsNameList = "TTT.Codice AS Codice,TTT.PosRiga AS PosRiga,TTT.PosCol AS PosCol,TTT.CodTraduzione,T.Descrizione AS LangDesc,TTT.Contenuto"
     End Sub
     Public Overrides Function Update()
-        prvTabelleCelleTesto.Update(GetIntDataTable, True, AvaiableOperationType.AllOperations)
+        prvTabelleCelleTesto.Update(GetIntDataTable, True, AvaiableOperationType.DB_INSERT Or AvaiableOperationType.DB_UPDATE Or AvaiableOperationType.DB_DELETE)
     End Function
 End Class
 
@@ -171,7 +171,9 @@ Public Class DETabelleCelleUnione
     End Function
 End Class
 
-
+' DETabelleRigheCol stands twice, here and in 012 ImpExpData (below 001): the 012 copy builds and
+' 001's callers reach it through the project's ImpExpData import, so this one is left out.
+#If False Then
 Public Class DETabelleRigheCol
     Inherits AppDBBaseClass.TabelleRigheCol
     Private prvTabelleRigheCol As AppDBBaseClass.TabelleRigheCol
@@ -228,4 +230,5 @@ Public Class DETabelleRigheCol
         Return CloneRow
     End Function
 End Class
+#End If
 End Namespace

@@ -46,8 +46,8 @@ Partial Public Class TabelleCelleTestoTrad
 
         ' Model lists and free tables read their translations through the global connection. Every
         ' other table type uses the local one.
-        If TipoTabella = TabelleTeste.TipoTabella.ModelloLista Or _
-            TipoTabella = TabelleTeste.TipoTabella.TabellaLibera Then
+        If TipoTabella = TabelleTeste.TipoTabella.STRUTTURA_BILANCIO Or _
+            TipoTabella = TabelleTeste.TipoTabella.STRUTTURA_NOTA Then
             prvTrad = New DETabelleCelleTestoTrad(AppEnv.EnvConnGlobal.Conn, "Tabelle_Traduzioni")
         Else
             prvTrad = New DETabelleCelleTestoTrad(AppEnv.EnvConnLocal.Conn, "Tabelle_Traduzioni")

@@ -57,9 +57,9 @@ Partial Public Class TabelleCelleUnione
 
     Private Sub TabelleCelleUnione_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Apro le connessioni alle tabelle principali, solo SE sono tabelle di sistema PRIMARIE, altrimenti apro le tabelle locali
-        If TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.Prodotti Or _
-           TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.Clienti Or _
-           TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.CoordVoci Then
+        If TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO Or _
+           TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_NOTA Or _
+           TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_LAYOUT_STAMPA Then
             ' Prodotti, Clienti and CoordVoci use the global connection. Every other type uses the
             ' local one.
             prvCelleUnione = New DETabelleCelleUnione(AppEnv.EnvConnGlobal.Conn, "TabelleCelleUnione")
@@ -88,11 +88,11 @@ Partial Public Class TabelleCelleUnione
             ResourceMgr.GetObject("ColumnCaptionList")
 
         ' Disabilito la possibilità di aggiungere nuovi elementi di uno specifica tabella....
-        If Not (TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.TipoContabilit Or _
+        If Not (TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO Or _
                 AppEnv.CodiceApplicazione = AppObject.EnvCodApp.CadEditor And AppEnv.TipoApplicazione <> AppObject.EnvTypeApp.CadServer And _
-                (TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.Prodotti Or TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.Conversioni)) AndAlso _
-           (AppEnv.EnvUser.UserGroup <> AppObject.UserGroup.Administrator OrElse _
-            Not (TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.Prodotti Or TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.Clienti)) Then
+                (TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO Or TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_NOTA)) AndAlso _
+           (AppEnv.EnvUser.UserGroup <> AppObject.UserGroup.Administrators OrElse _
+            Not (TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO Or TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_NOTA)) Then
             ' Reached unless the type is TipoContabilit, or CadEditor outside CadServer works on
             ' Prodotti/Conversioni, or an administrator works on Prodotti/Clienti. In the first
             ' test And binds tighter than Or.
@@ -121,7 +121,7 @@ Partial Public Class TabelleCelleUnione
 
     Private Sub TabelleCelleUnione_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
         ' Validation runs only for Add and Modify. Other commands, delete among them, skip it.
-        If OperationSelected = Add Or OperationSelected = Modify Then
+        If OperationSelected = NEW_RECORD Or OperationSelected = MODIFY_RECORD Then
             prvCelleUnione.ActivateValidating = True
         Else
             prvCelleUnione.ActivateValidating = False

@@ -69,10 +69,10 @@ Public Class VistaCella
         End If
         ' A circular reference flagged as reinitialized is cleared and treated as no error, so the
         ' cell content is still shown.
-        If prvAnaliz.Errore = AppObject.Analizzatore.ErrorType.RIF_CIRCOLARE_REINIZIALIZZATO Then
-            prvAnaliz.SetError(AppObject.Analizzatore.ErrorType.NO_ERR)
+        If prvAnaliz.Errore = AppObject.Analizzatore.ErrorType.NO_ERROR Then
+            prvAnaliz.SetError(AppObject.Analizzatore.ErrorType.NO_ERROR)
         End If
-        If prvAnaliz.Errore = AppObject.Analizzatore.ErrorType.NO_ERR Then
+        If prvAnaliz.Errore = AppObject.Analizzatore.ErrorType.NO_ERROR Then
             ' 1 is text, 2 is text formula, 3 is amount formula; any other type returns Nothing.
             Select Case Cella("TipoContenuto")
                 '*** cella str
@@ -99,12 +99,12 @@ Public Class VistaCella
                     End If
             End Select
         Else
-            If prvAnaliz.Errore = AppObject.Analizzatore.ErrorType.RIF_CIRCOLARE Then
+            If prvAnaliz.Errore = AppObject.Analizzatore.ErrorType.CYCLICAL_FORMULA Then
                 MsgBox("Errore riferimento circolare su cella (" & Cella("PosRiga") & "," & Cella("PosCol") & ")", MsgBoxStyle.Critical)
             End If
             ' The error is cleared after each cell so the next cell starts clean. Only a plain
             ' circular reference shows a message; other errors return an empty result.
-            prvAnaliz.SetError(AppObject.Analizzatore.ErrorType.NO_ERR)
+            prvAnaliz.SetError(AppObject.Analizzatore.ErrorType.NO_ERROR)
         End If
         Return str
     End Function
@@ -146,7 +146,7 @@ Public Class VistaCella
                     End Try
                     ' On a wrong tag name the method leaves early. PValore1 keeps Valore1, and the
                     ' rounding, the copy to PValore2 and AcceptChanges are all skipped.
-                    If prvAnaliz.Errore = AppObject.Analizzatore.ErrorType.NOME_TAG_ERRATO Then
+                    If prvAnaliz.Errore = AppObject.Analizzatore.ErrorType.FUNCTION_NOT_AVAIBLE Then
                         Exit Sub
                     End If
 

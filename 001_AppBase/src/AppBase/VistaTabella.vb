@@ -32,7 +32,7 @@ Public Class VistaTabella
     Private CacheStili As New Hashtable
 
     Public prvTabelleCol, prvTabelleRighe As AppDBBaseClass.TabelleRigheCol
-    Private prvCelleUnione As TabelleCelleUnione
+    Private prvCelleUnione As AppDBBaseClass.TabelleCelleUnione
     Private prvRiduzioneCifre As Integer
     Private prvTempCopyCelle As DataTable
     Private prvTipoImporto As Analizzatore.TipiImporto
@@ -72,7 +72,7 @@ Public Class VistaTabella
         End Set
     End Property
 
-    Public Sub New(ByRef MyEnv As AppEnv, ByRef Tabella As TabelleTeste, ByRef TabellaCelle As DETabellaCelle, ByRef InfoEntitaColl As DataRow, ByRef TabellaPropRighe As TabelleRigheCol, ByRef TabellaPropColonne As TabelleRigheCol)
+    Public Sub New(ByRef MyEnv As AppEnv, ByRef Tabella As TabelleTeste, ByRef TabellaCelle As DETabellaCelle, ByRef InfoEntitaColl As DataRow, Optional ByRef TabellaPropRighe As AppDBBaseClass.TabelleRigheCol = Nothing, Optional ByRef TabellaPropColonne As AppDBBaseClass.TabelleRigheCol = Nothing)
         Dim i, j As Integer
 
 
@@ -109,7 +109,7 @@ Public Class VistaTabella
         Select Case CInt(Tabella("Tipo"))
             Case 2, 4, 5
                 prvAnaTab = New AnalizzatoreTabelle(MyEnv)
-                prvAnaTab.TipoImporto = Analizzatore.TipiImporto.MonetaX
+                prvAnaTab.TipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA
                 prvAnaTab.Parameter("BilanciTeste.Codice") = Tabella("CodEntitaColl")
                 prvAnaTab.Parameter("BilanciTeste.Tipo") = InfoEntitaColl.Item("Tipo")
                 prvAnaTab.Parameter("BilanciTeste.CodStruttura") = InfoEntitaColl.Item("CodStruttura")
@@ -125,7 +125,7 @@ Public Class VistaTabella
                 prvAnaTab.Parameter("Intercompany.AziendaSrcID") = MyEnv.EnvAziende.AziendaCorrente
             Case 1
                 prvAnaTab = New AnalizzatoreTabelle(MyEnv)
-                prvAnaTab.TipoImporto = Analizzatore.TipiImporto.MonetaX
+                prvAnaTab.TipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA
                 prvAnaTab.Parameter("BilanciTeste.Codice") = InfoEntitaColl.Item("Codice")
                 prvAnaTab.Parameter("BilanciTeste.Tipo") = InfoEntitaColl.Item("Tipo")
                 prvAnaTab.Parameter("BilanciTeste.CodStruttura") = InfoEntitaColl.Item("CodStruttura")
@@ -140,7 +140,7 @@ Public Class VistaTabella
                 prvAnaTab.Parameter("Intercompany.AziendaSrcID") = MyEnv.EnvAziende.AziendaCorrente
             Case 3
                 prvAnaTab = New AnalizzatoreTabelle(MyEnv)
-                prvAnaTab.TipoImporto = Analizzatore.TipiImporto.MonetaX
+                prvAnaTab.TipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA
                 prvAnaTab.Parameter("BilanciTeste.Codice") = InfoEntitaColl.Item("Codice")
                 prvAnaTab.Parameter("BilanciTeste.Tipo") = InfoEntitaColl.Item("Tipo")
                 prvAnaTab.Parameter("BilanciTeste.CodStruttura") = InfoEntitaColl.Item("CodStruttura")
@@ -165,13 +165,13 @@ Public Class VistaTabella
         prvAnaTab.Parameter("StampaBilancio.EscludiSottocontiAZero") = "F"
         prvAnaTab.Parameter("StampaBilancio.EscludiContiAZero") = "F"
         prvAnaTab.Parameter("StampaBilancio.EscludiSoloContiConTuttiSottocontiAZero") = "F"
-        prvAnaTab.Parameter("StampaBilancio.Divisa") = Analizzatore.TipiImporto.MonetaX
+        prvAnaTab.Parameter("StampaBilancio.Divisa") = Analizzatore.TipiImporto.PRIMA_DIVISA
         prvAnaTab.CellDataTable = TabellaCelle
         prvAnaTab.CurrVistaTab = Me
         ' Properties are loaded here only when the caller passed none, ordered by Posizione as the
         ' cursor walks in the bitmap code require.
         If prvTabelleCol Is Nothing Then
-            prvTabelleCol = New AppDBBaseClass.TabelleRigheCol(Tabella.GetConnection, "VistaTab_RigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Colonne)
+            prvTabelleCol = New AppDBBaseClass.TabelleRigheCol(Tabella.GetConnection, "VistaTab_RigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Colonna)
             prvTabelleCol.WhereString = "Codice=?"
             prvTabelleCol.OrderFieldsList = "Posizione"
             prvTabelleCol.Param(0) = Tabella("Codice")
@@ -179,7 +179,7 @@ Public Class VistaTabella
         End If
 
         If prvTabelleRighe Is Nothing Then
-            prvTabelleRighe = New AppDBBaseClass.TabelleRigheCol(Tabella.GetConnection, "VistaTab_RigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Righe)
+            prvTabelleRighe = New AppDBBaseClass.TabelleRigheCol(Tabella.GetConnection, "VistaTab_RigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Riga)
             prvTabelleRighe.WhereString = "Codice=?"
             prvTabelleRighe.OrderFieldsList = "Posizione"
             prvTabelleRighe.Param(0) = Tabella("Codice")
@@ -187,7 +187,7 @@ Public Class VistaTabella
         End If
 
         If prvCelleUnione Is Nothing Then
-            prvCelleUnione = New TabelleCelleUnione(Tabella.GetConnection, "VistaTab_CelleUnione")
+            prvCelleUnione = New AppDBBaseClass.TabelleCelleUnione(Tabella.GetConnection, "VistaTab_CelleUnione")
             prvCelleUnione.WhereString = "Codice=?"
             prvCelleUnione.Param(0) = Tabella("Codice")
             prvCelleUnione.GetTable(True)
@@ -1019,23 +1019,23 @@ Public Class VistaTabella
         Dim RootNode As Object, NodeMess As String
 
         ' An empty formula falls through and returns the enum's zero value. A parse exception
-        ' means NonCorretta, a null result Vuota, and IsNumeric separates Numerica from
-        ' NonNumerica.
+        ' means Indeterminata, a null result Null, and IsNumeric separates Numero from
+        ' Stringa.
         If Not Formula = "" Then
             NodeMess = Formula
             Try
                 RootNode = prvAnaTab.Analizza(NodeMess)
             Catch ex As Exception
                 RootNode = Nothing
-                Return TipoFormula.NonCorretta
+                Return TipoFormula.Indeterminata
             End Try
             If IsDBNull(RootNode) OrElse RootNode Is Nothing Then
-                Return TipoFormula.Vuota
+                Return TipoFormula.Null
             End If
             If IsNumeric(RootNode) Then
-                Return TipoFormula.Numerica
+                Return TipoFormula.Numero
             End If
-            Return TipoFormula.NonNumerica
+            Return TipoFormula.Stringa
         End If
     End Function
 
@@ -1046,12 +1046,12 @@ Public Class VistaTabella
         For Each Row In Tabella.GetDataTable().Rows
             ' Assigning Contenuto to itself still raises the DataTable's column-change events, so
             ' any handler attached to them runs for each Numero cell with a formula.
-            If Row("TipoContenuto") = VistaCella.TipoContenuto.Numero And Row("Formula") & "" <> "" Then
+            If Row("TipoContenuto") = DETabellaCelle.TipiContenuto.Testo And Row("Formula") & "" <> "" Then
                 Row("Contenuto") = Row("Contenuto")
             End If
             ' Types above Numero have PValore1 and PValore2 copied into Valore1 and Valore2 before
             ' Update writes the table.
-            If Row("TipoContenuto") > VistaCella.TipoContenuto.Numero Then
+            If Row("TipoContenuto") > DETabellaCelle.TipiContenuto.Testo Then
                 Row("Valore1") = Row("PValore1")
                 Row("Valore2") = Row("PValore2")
             End If
@@ -1073,7 +1073,7 @@ Public Class VistaTabella
     Function LeggiTipoVisibilita(ByVal Tipo As AppDBBaseClass.TabelleRigheCol.Tipo, ByVal Posizione As Integer) As DETabelleRigheCol.TipoVisibilita
         Dim Riga() As DataRow
 
-        If Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Colonne Then
+        If Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Colonna Then
             Riga = prvTabelleCol.GetDataTable().Select("Posizione=" & Posizione.ToString)
         Else
             Riga = prvTabelleRighe.GetDataTable().Select("Posizione=" & Posizione.ToString)
@@ -1145,7 +1145,7 @@ Public Class VistaTabella
         Return ContenutoCella(Riga, Colonna, NumDec)
     End Function
     ''' <summary>
-    ''' True only when the row has at least one cell record and every Simbolo and Formula value in
+    ''' True only when the row has at least one cell record and every Numero and Formula value in
     ''' it is null or zero. Numero cells never count, and a row with no records returns False.
     ''' </summary>
     Function ContenutoRigaZero(ByVal Riga As Integer) As Boolean
@@ -1155,11 +1155,11 @@ Public Class VistaTabella
         If RowList.Length > 0 Then
             For Each Row In RowList
                 Select Case (Row("TipoContenuto"))
-                    Case VistaCella.TipoContenuto.Numero
-                    Case VistaCella.TipoContenuto.Simbolo
+                    Case DETabellaCelle.TipiContenuto.Testo
+                    Case DETabellaCelle.TipiContenuto.Numero
                         If Not CBool(IsDBNull(Row("Valore1"))) AndAlso CBool(Not (Row("Valore1") = 0)) Then Return False
-                    Case VistaCella.TipoContenuto.Formula
-                        If prvTipoImporto = Analizzatore.TipiImporto.MonetaX Then
+                    Case DETabellaCelle.TipiContenuto.Formula
+                        If prvTipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA Then
                             If Not CBool(IsDBNull(Row("Valore1"))) AndAlso CBool(Not (Row("Valore1") = 0)) Then Return False
                         Else
                             If Not CBool(IsDBNull(Row("Valore2"))) AndAlso CBool(Not (Row("Valore2") = 0)) Then Return False
@@ -1180,11 +1180,11 @@ Public Class VistaTabella
         If RowList.Length > 0 Then
             For Each Row In RowList
                 Select Case (Row("TipoContenuto"))
-                    Case VistaCella.TipoContenuto.Numero
-                    Case VistaCella.TipoContenuto.Simbolo
+                    Case DETabellaCelle.TipiContenuto.Testo
+                    Case DETabellaCelle.TipiContenuto.Numero
                         If Not CBool(IsDBNull(Row("Valore1"))) AndAlso CBool(Not (Row("Valore1") = 0)) Then Return False
-                    Case VistaCella.TipoContenuto.Formula
-                        If prvTipoImporto = Analizzatore.TipiImporto.MonetaX Then
+                    Case DETabellaCelle.TipiContenuto.Formula
+                        If prvTipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA Then
                             If Not CBool(IsDBNull(Row("Valore1"))) AndAlso CBool(Not (Row("Valore1") = 0)) Then Return False
                         Else
                             If Not CBool(IsDBNull(Row("Valore2"))) AndAlso CBool(Not (Row("Valore2") = 0)) Then Return False
@@ -1221,9 +1221,9 @@ Public Class VistaTabella
             End If
             ' A TipoContenuto outside these three cases returns Nothing rather than empty text.
             Select Case (Cella(0)("TipoContenuto"))
-                Case VistaCella.TipoContenuto.Numero
+                Case DETabellaCelle.TipiContenuto.Testo
                     RetValue = IIf(IsDBNull(Cella(0).Item("Contenuto")), "", Cella(0).Item("Contenuto"))
-                Case VistaCella.TipoContenuto.Simbolo
+                Case DETabellaCelle.TipiContenuto.Numero
                     ' Zero and null both display as empty text.
                     If Not CBool(IsDBNull(Cella(0).Item("Valore1"))) AndAlso CBool(Not (Cella(0).Item("Valore1") = 0)) Then
                         If Not IsDBNull(Cella(0).Item("Formato")) Then
@@ -1239,11 +1239,11 @@ Public Class VistaTabella
                     Else
                         RetValue = ""
                     End If
-                Case VistaCella.TipoContenuto.Formula
-                    ' Formula cells show Valore1 for MonetaX and Valore2 for any other amount
+                Case DETabellaCelle.TipiContenuto.Formula
+                    ' Formula cells show Valore1 for PRIMA_DIVISA and Valore2 for any other amount
                     ' type. A stored Formato wins over the decimals, and FormatoValuta is the last
                     ' format tried.
-                    If prvTipoImporto = Analizzatore.TipiImporto.MonetaX Then
+                    If prvTipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA Then
                         If Not CBool(IsDBNull(Cella(0).Item("Valore1"))) AndAlso CBool(Not (Cella(0).Item("Valore1") = 0)) Then
                             If Not IsDBNull(Cella(0).Item("Formato")) Then
                                 RetValue = Format(Cella(0).Item("Valore1"), Cella(0).Item("Formato"))
@@ -1302,7 +1302,7 @@ Public Class VistaTabella
         Return NumeroStr
     End Function
     Private Sub LoadCacheStili(ByRef MyEnv As AppEnv, ByRef Cache As Hashtable)
-        Dim StyleTable As New Stili(MyEnv.EnvConnGlobal.Conn, "Tabelle_Stili")
+        Dim StyleTable As New AppDBBaseClass.Stili(MyEnv.EnvConnGlobal.Conn, "Tabelle_Stili")
         Dim MyStyleFont As FontStyle
         Dim i As Integer, StrArray(2) As String
 
@@ -1511,7 +1511,7 @@ Public Class VistaTabella
 
     End Sub
 
-    Function GetIntCelleUnioneTab() As TabelleCelleUnione
+    Function GetIntCelleUnioneTab() As AppDBBaseClass.TabelleCelleUnione
         Return prvCelleUnione
     End Function
 
