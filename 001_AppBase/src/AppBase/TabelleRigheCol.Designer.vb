@@ -12,41 +12,44 @@ Namespace AppBase
         End Sub
 
         Private components As System.ComponentModel.IContainer
-
         Friend WithEvents lblPosizione As System.Windows.Forms.Label
         Friend WithEvents txtPosizione As DorleMex.XtraEditors.TextEdit
         Friend WithEvents lblCodStile As System.Windows.Forms.Label
-        Friend WithEvents txtCodStile As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lueCodStile As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblDimensione As System.Windows.Forms.Label
         Friend WithEvents txtDimensione As DorleMex.XtraEditors.TextEdit
         Friend WithEvents lblNumeroDecimali As System.Windows.Forms.Label
         Friend WithEvents txtNumeroDecimali As DorleMex.XtraEditors.TextEdit
         Friend WithEvents lblTipoVisibilita As System.Windows.Forms.Label
-        Friend WithEvents txtTipoVisibilita As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lueTipoVisibilita As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblTipoContenuto As System.Windows.Forms.Label
-        Friend WithEvents txtTipoContenuto As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lueTipoContenuto As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblAllineamento As System.Windows.Forms.Label
-        Friend WithEvents txtAllineamento As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lueAllineamento As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblBordo As System.Windows.Forms.Label
         Friend WithEvents txtBordo As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblAppCambioRidDec As System.Windows.Forms.Label
+        Friend WithEvents chkAppCambioRidDec As DorleMex.XtraEditors.CheckEdit
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
             Me.lblPosizione = New System.Windows.Forms.Label
             Me.txtPosizione = New DorleMex.XtraEditors.TextEdit
             Me.lblCodStile = New System.Windows.Forms.Label
-            Me.txtCodStile = New DorleMex.XtraEditors.TextEdit
+            Me.lueCodStile = New DorleMex.XtraEditors.LookUpEdit
             Me.lblDimensione = New System.Windows.Forms.Label
             Me.txtDimensione = New DorleMex.XtraEditors.TextEdit
             Me.lblNumeroDecimali = New System.Windows.Forms.Label
             Me.txtNumeroDecimali = New DorleMex.XtraEditors.TextEdit
             Me.lblTipoVisibilita = New System.Windows.Forms.Label
-            Me.txtTipoVisibilita = New DorleMex.XtraEditors.TextEdit
+            Me.lueTipoVisibilita = New DorleMex.XtraEditors.LookUpEdit
             Me.lblTipoContenuto = New System.Windows.Forms.Label
-            Me.txtTipoContenuto = New DorleMex.XtraEditors.TextEdit
+            Me.lueTipoContenuto = New DorleMex.XtraEditors.LookUpEdit
             Me.lblAllineamento = New System.Windows.Forms.Label
-            Me.txtAllineamento = New DorleMex.XtraEditors.TextEdit
+            Me.lueAllineamento = New DorleMex.XtraEditors.LookUpEdit
             Me.lblBordo = New System.Windows.Forms.Label
             Me.txtBordo = New DorleMex.XtraEditors.TextEdit
+            Me.lblAppCambioRidDec = New System.Windows.Forms.Label
+            Me.chkAppCambioRidDec = New DorleMex.XtraEditors.CheckEdit
             Me.SuspendLayout()
             '
             'lblPosizione
@@ -69,11 +72,12 @@ Namespace AppBase
             Me.lblCodStile.Size = New System.Drawing.Size(150, 16)
             Me.lblCodStile.Text = "Stile"
             '
-            'txtCodStile
+            'lueCodStile
             '
-            Me.txtCodStile.Location = New System.Drawing.Point(174, 46)
-            Me.txtCodStile.Name = "txtCodStile"
-            Me.txtCodStile.Size = New System.Drawing.Size(260, 21)
+            Me.lueCodStile.Location = New System.Drawing.Point(174, 46)
+            Me.lueCodStile.Name = "lueCodStile"
+            Me.lueCodStile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.lueCodStile.Size = New System.Drawing.Size(260, 21)
             '
             'lblDimensione
             '
@@ -93,7 +97,7 @@ Namespace AppBase
             Me.lblNumeroDecimali.Location = New System.Drawing.Point(16, 109)
             Me.lblNumeroDecimali.Name = "lblNumeroDecimali"
             Me.lblNumeroDecimali.Size = New System.Drawing.Size(150, 16)
-            Me.lblNumeroDecimali.Text = "Decimali"
+            Me.lblNumeroDecimali.Text = "Numero decimali"
             '
             'txtNumeroDecimali
             '
@@ -108,24 +112,26 @@ Namespace AppBase
             Me.lblTipoVisibilita.Size = New System.Drawing.Size(150, 16)
             Me.lblTipoVisibilita.Text = "Visibilità"
             '
-            'txtTipoVisibilita
+            'lueTipoVisibilita
             '
-            Me.txtTipoVisibilita.Location = New System.Drawing.Point(174, 136)
-            Me.txtTipoVisibilita.Name = "txtTipoVisibilita"
-            Me.txtTipoVisibilita.Size = New System.Drawing.Size(260, 21)
+            Me.lueTipoVisibilita.Location = New System.Drawing.Point(174, 136)
+            Me.lueTipoVisibilita.Name = "lueTipoVisibilita"
+            Me.lueTipoVisibilita.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.lueTipoVisibilita.Size = New System.Drawing.Size(260, 21)
             '
             'lblTipoContenuto
             '
             Me.lblTipoContenuto.Location = New System.Drawing.Point(16, 169)
             Me.lblTipoContenuto.Name = "lblTipoContenuto"
             Me.lblTipoContenuto.Size = New System.Drawing.Size(150, 16)
-            Me.lblTipoContenuto.Text = "Contenuto"
+            Me.lblTipoContenuto.Text = "Tipo contenuto"
             '
-            'txtTipoContenuto
+            'lueTipoContenuto
             '
-            Me.txtTipoContenuto.Location = New System.Drawing.Point(174, 166)
-            Me.txtTipoContenuto.Name = "txtTipoContenuto"
-            Me.txtTipoContenuto.Size = New System.Drawing.Size(260, 21)
+            Me.lueTipoContenuto.Location = New System.Drawing.Point(174, 166)
+            Me.lueTipoContenuto.Name = "lueTipoContenuto"
+            Me.lueTipoContenuto.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.lueTipoContenuto.Size = New System.Drawing.Size(260, 21)
             '
             'lblAllineamento
             '
@@ -134,11 +140,12 @@ Namespace AppBase
             Me.lblAllineamento.Size = New System.Drawing.Size(150, 16)
             Me.lblAllineamento.Text = "Allineamento"
             '
-            'txtAllineamento
+            'lueAllineamento
             '
-            Me.txtAllineamento.Location = New System.Drawing.Point(174, 196)
-            Me.txtAllineamento.Name = "txtAllineamento"
-            Me.txtAllineamento.Size = New System.Drawing.Size(260, 21)
+            Me.lueAllineamento.Location = New System.Drawing.Point(174, 196)
+            Me.lueAllineamento.Name = "lueAllineamento"
+            Me.lueAllineamento.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.lueAllineamento.Size = New System.Drawing.Size(260, 21)
             '
             'lblBordo
             '
@@ -153,10 +160,26 @@ Namespace AppBase
             Me.txtBordo.Name = "txtBordo"
             Me.txtBordo.Size = New System.Drawing.Size(260, 21)
             '
+            'lblAppCambioRidDec
+            '
+            Me.lblAppCambioRidDec.Location = New System.Drawing.Point(16, 259)
+            Me.lblAppCambioRidDec.Name = "lblAppCambioRidDec"
+            Me.lblAppCambioRidDec.Size = New System.Drawing.Size(150, 16)
+            Me.lblAppCambioRidDec.Text = "Cambio e riduzione decimali"
+            '
+            'chkAppCambioRidDec
+            '
+            Me.chkAppCambioRidDec.Location = New System.Drawing.Point(174, 256)
+            Me.chkAppCambioRidDec.Name = "chkAppCambioRidDec"
+            Me.chkAppCambioRidDec.Properties.Caption = ""
+            Me.chkAppCambioRidDec.Properties.ValueChecked = "T"
+            Me.chkAppCambioRidDec.Properties.ValueUnchecked = "F"
+            Me.chkAppCambioRidDec.Size = New System.Drawing.Size(260, 21)
+            '
             'TabelleRigheCol
             '
-            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblPosizione, Me.txtPosizione, Me.lblCodStile, Me.txtCodStile, Me.lblDimensione, Me.txtDimensione, Me.lblNumeroDecimali, Me.txtNumeroDecimali, Me.lblTipoVisibilita, Me.txtTipoVisibilita, Me.lblTipoContenuto, Me.txtTipoContenuto, Me.lblAllineamento, Me.txtAllineamento, Me.lblBordo, Me.txtBordo})
-            Me.ClientSize = New System.Drawing.Size(600, 440)
+            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblPosizione, Me.txtPosizione, Me.lblCodStile, Me.lueCodStile, Me.lblDimensione, Me.txtDimensione, Me.lblNumeroDecimali, Me.txtNumeroDecimali, Me.lblTipoVisibilita, Me.lueTipoVisibilita, Me.lblTipoContenuto, Me.lueTipoContenuto, Me.lblAllineamento, Me.lueAllineamento, Me.lblBordo, Me.txtBordo, Me.lblAppCambioRidDec, Me.chkAppCambioRidDec})
+            Me.ClientSize = New System.Drawing.Size(640, 440)
             Me.Name = "TabelleRigheCol"
             Me.Text = "Proprietà righe/colonne"
             Me.ResumeLayout(False)

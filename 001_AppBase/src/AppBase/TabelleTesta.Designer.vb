@@ -12,7 +12,6 @@ Namespace AppBase
         End Sub
 
         Private components As System.ComponentModel.IContainer
-
         Friend WithEvents lblCodice As System.Windows.Forms.Label
         Friend WithEvents txtCodice As DorleMex.XtraEditors.TextEdit
         Friend WithEvents lblCodInterno As System.Windows.Forms.Label
@@ -20,13 +19,17 @@ Namespace AppBase
         Friend WithEvents lblDescrizione As System.Windows.Forms.Label
         Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
         Friend WithEvents lblNatura As System.Windows.Forms.Label
-        Friend WithEvents txtNatura As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lueNatura As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblNumRighe As System.Windows.Forms.Label
         Friend WithEvents txtNumRighe As DorleMex.XtraEditors.TextEdit
         Friend WithEvents lblNumColonne As System.Windows.Forms.Label
         Friend WithEvents txtNumColonne As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblRiduzioneCifre As System.Windows.Forms.Label
+        Friend WithEvents txtRiduzioneCifre As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblTraduzioneDefault As System.Windows.Forms.Label
+        Friend WithEvents lueTraduzioneDefault As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblTipoBilRif As System.Windows.Forms.Label
-        Friend WithEvents txtTipoBilRif As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lueTipoBilRif As DorleMex.XtraEditors.LookUpEdit
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
             Me.lblCodice = New System.Windows.Forms.Label
@@ -36,13 +39,17 @@ Namespace AppBase
             Me.lblDescrizione = New System.Windows.Forms.Label
             Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit
             Me.lblNatura = New System.Windows.Forms.Label
-            Me.txtNatura = New DorleMex.XtraEditors.TextEdit
+            Me.lueNatura = New DorleMex.XtraEditors.LookUpEdit
             Me.lblNumRighe = New System.Windows.Forms.Label
             Me.txtNumRighe = New DorleMex.XtraEditors.TextEdit
             Me.lblNumColonne = New System.Windows.Forms.Label
             Me.txtNumColonne = New DorleMex.XtraEditors.TextEdit
+            Me.lblRiduzioneCifre = New System.Windows.Forms.Label
+            Me.txtRiduzioneCifre = New DorleMex.XtraEditors.TextEdit
+            Me.lblTraduzioneDefault = New System.Windows.Forms.Label
+            Me.lueTraduzioneDefault = New DorleMex.XtraEditors.LookUpEdit
             Me.lblTipoBilRif = New System.Windows.Forms.Label
-            Me.txtTipoBilRif = New DorleMex.XtraEditors.TextEdit
+            Me.lueTipoBilRif = New DorleMex.XtraEditors.LookUpEdit
             Me.SuspendLayout()
             '
             'lblCodice
@@ -91,11 +98,12 @@ Namespace AppBase
             Me.lblNatura.Size = New System.Drawing.Size(150, 16)
             Me.lblNatura.Text = "Natura"
             '
-            'txtNatura
+            'lueNatura
             '
-            Me.txtNatura.Location = New System.Drawing.Point(174, 106)
-            Me.txtNatura.Name = "txtNatura"
-            Me.txtNatura.Size = New System.Drawing.Size(260, 21)
+            Me.lueNatura.Location = New System.Drawing.Point(174, 106)
+            Me.lueNatura.Name = "lueNatura"
+            Me.lueNatura.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.lueNatura.Size = New System.Drawing.Size(260, 21)
             '
             'lblNumRighe
             '
@@ -123,23 +131,51 @@ Namespace AppBase
             Me.txtNumColonne.Name = "txtNumColonne"
             Me.txtNumColonne.Size = New System.Drawing.Size(260, 21)
             '
+            'lblRiduzioneCifre
+            '
+            Me.lblRiduzioneCifre.Location = New System.Drawing.Point(16, 199)
+            Me.lblRiduzioneCifre.Name = "lblRiduzioneCifre"
+            Me.lblRiduzioneCifre.Size = New System.Drawing.Size(150, 16)
+            Me.lblRiduzioneCifre.Text = "Riduzione cifre"
+            '
+            'txtRiduzioneCifre
+            '
+            Me.txtRiduzioneCifre.Location = New System.Drawing.Point(174, 196)
+            Me.txtRiduzioneCifre.Name = "txtRiduzioneCifre"
+            Me.txtRiduzioneCifre.Size = New System.Drawing.Size(260, 21)
+            '
+            'lblTraduzioneDefault
+            '
+            Me.lblTraduzioneDefault.Location = New System.Drawing.Point(16, 229)
+            Me.lblTraduzioneDefault.Name = "lblTraduzioneDefault"
+            Me.lblTraduzioneDefault.Size = New System.Drawing.Size(150, 16)
+            Me.lblTraduzioneDefault.Text = "Lingua predefinita"
+            '
+            'lueTraduzioneDefault
+            '
+            Me.lueTraduzioneDefault.Location = New System.Drawing.Point(174, 226)
+            Me.lueTraduzioneDefault.Name = "lueTraduzioneDefault"
+            Me.lueTraduzioneDefault.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.lueTraduzioneDefault.Size = New System.Drawing.Size(260, 21)
+            '
             'lblTipoBilRif
             '
-            Me.lblTipoBilRif.Location = New System.Drawing.Point(16, 199)
+            Me.lblTipoBilRif.Location = New System.Drawing.Point(16, 259)
             Me.lblTipoBilRif.Name = "lblTipoBilRif"
             Me.lblTipoBilRif.Size = New System.Drawing.Size(150, 16)
             Me.lblTipoBilRif.Text = "Bilancio di riferimento"
             '
-            'txtTipoBilRif
+            'lueTipoBilRif
             '
-            Me.txtTipoBilRif.Location = New System.Drawing.Point(174, 196)
-            Me.txtTipoBilRif.Name = "txtTipoBilRif"
-            Me.txtTipoBilRif.Size = New System.Drawing.Size(260, 21)
+            Me.lueTipoBilRif.Location = New System.Drawing.Point(174, 256)
+            Me.lueTipoBilRif.Name = "lueTipoBilRif"
+            Me.lueTipoBilRif.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.lueTipoBilRif.Size = New System.Drawing.Size(260, 21)
             '
             'TabelleTesta
             '
-            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblCodInterno, Me.txtCodInterno, Me.lblDescrizione, Me.txtDescrizione, Me.lblNatura, Me.txtNatura, Me.lblNumRighe, Me.txtNumRighe, Me.lblNumColonne, Me.txtNumColonne, Me.lblTipoBilRif, Me.txtTipoBilRif})
-            Me.ClientSize = New System.Drawing.Size(600, 440)
+            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblCodInterno, Me.txtCodInterno, Me.lblDescrizione, Me.txtDescrizione, Me.lblNatura, Me.lueNatura, Me.lblNumRighe, Me.txtNumRighe, Me.lblNumColonne, Me.txtNumColonne, Me.lblRiduzioneCifre, Me.txtRiduzioneCifre, Me.lblTraduzioneDefault, Me.lueTraduzioneDefault, Me.lblTipoBilRif, Me.lueTipoBilRif})
+            Me.ClientSize = New System.Drawing.Size(760, 440)
             Me.Name = "TabelleTesta"
             Me.Text = "Tabelle"
             Me.ResumeLayout(False)

@@ -12,6 +12,10 @@ Namespace AppBase
         Public ElencoTipoBilRif As New ArrayList
 
         Private prvTabella As AppDBBaseClass.TabelleTeste
+        Private prvContatore As AppDBBaseClass.Contatore
+        Private prvTraduzioni As AppDBBaseClass.Traduzioni
+        Private ElencoNatura As New ArrayList
+        Private btnCelle As System.Windows.Forms.ToolBarButton
 
         Public Sub New()
             MyBase.New()
@@ -19,19 +23,97 @@ Namespace AppBase
         End Sub
 
         Private Sub TabelleTesta_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-            prvTabella = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnLocal.Conn, "TabelleTesta")
+            ' Structure tables (negative kinds) are kept in the global database, the others in the
+            ' database of the company.
+            If TipoTabelle < 0 Then
+                prvTabella = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnGlobal.Conn, "TabelleTesta")
+            Else
+                prvTabella = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnLocal.Conn, "TabelleTesta")
+            End If
             prvTabella.WhereString = "CodEntitaColl = ? AND Tipo = ?"
             prvTabella.Param(0) = CodiceEntitaColl
             prvTabella.Param(1) = CInt(TipoTabelle)
-            prvTabella.GetTable()
+            prvTabella.OrderFieldsList = "CodInterno"
+            ' A new table takes its code from the counter of the table headers.
+            prvContatore = New AppDBBaseClass.Contatore(AppEnv.EnvConnGlobal.Conn, "TabelleTesta_Cont")
+            prvContatore.GetCounter(11)
             DataSource = prvTabella
-            Me.BindComponent(txtCodice, "EditValue", "Codice")
-            Me.BindComponent(txtCodInterno, "EditValue", "CodInterno")
-            Me.BindComponent(txtDescrizione, "EditValue", "Descrizione")
-            Me.BindComponent(txtNatura, "EditValue", "Natura")
-            Me.BindComponent(txtNumRighe, "EditValue", "NumRighe")
-            Me.BindComponent(txtNumColonne, "EditValue", "NumColonne")
-            Me.BindComponent(txtTipoBilRif, "EditValue", "TipoBilRif")
+
+            BindComponent(txtCodice, "EditValue", "Codice", True)
+            BindComponent(txtCodInterno, "EditValue", "CodInterno")
+            BindComponent(txtDescrizione, "EditValue", "Descrizione")
+            BindComponent(lueNatura, "EditValue", "Natura")
+            BindComponent(txtNumRighe, "EditValue", "NumRighe")
+            BindComponent(txtNumColonne, "EditValue", "NumColonne")
+            BindComponent(txtRiduzioneCifre, "EditValue", "RiduzioneCifre")
+            BindComponent(lueTraduzioneDefault, "EditValue", "TraduzioneDefault")
+            BindComponent(lueTipoBilRif, "EditValue", "TipoBilRif")
+
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD), "Standard"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STRUTTURA_FISSA), "Struttura fissa"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STRUTTURA_VARIABILE), "Struttura variabile"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.VALORI_AGGREGATI), "Valori aggregati"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.VALORI_UNITI), "Valori uniti"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.XBRL), "XBRL"))
+            ImpostaElenco(lueNatura, ElencoNatura, "StoreValue", "Description")
+            ImpostaElenco(lueTipoBilRif, ElencoTipoBilRif, "StoreValue", "Description")
+
+            prvTraduzioni = New AppDBBaseClass.Traduzioni(AppEnv.EnvConnGlobal.Conn, "TabelleTesta_Traduzioni")
+            prvTraduzioni.GetTable()
+            ImpostaElenco(lueTraduzioneDefault, prvTraduzioni.GetDataTable, "Codice", "Descrizione")
+
+            HideListGridColumnList("Codice,CodEntitaColl,Tipo,Natura,NumRighe,NumColonne,Larghezza,Stile,RiduzioneCifre,TraduzioneDefault,CodEsterno,TracciatoID,Sequenza,TipoVisibilita,TipoBilRif,AltezzaRighe,RuotaInStampa,EtichettaMax")
+            ListGrid.ColumnCaptionList = "Codice interno,Descrizione"
+
+            btnCelle = AddToolBarButton(System.Windows.Forms.ToolBarButtonStyle.PushButton, "Celle", Nothing)
+        End Sub
+
+        Private Sub ImpostaElenco(ByVal Elenco As DorleMex.XtraEditors.LookUpEdit, ByVal Dati As Object, ByVal Chiave As String, ByVal Descrizione As String)
+            Elenco.Properties.LookUpData.DataSource = Dati
+            Elenco.Properties.PopulateColumns()
+            Elenco.Properties.LookUpData.DisplayField = Descrizione
+            Elenco.Properties.LookUpData.KeyField = Chiave
+            For Each Campo As DorleMex.XtraEditors.Controls.LookUpColumnInfo In Elenco.Properties.LookUpData.ListFields
+                Campo.Visible = Campo.FieldName = Descrizione
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' A new table belongs to this entity and kind; its code comes from the counter, and the
+        ''' translation of the entity is its default language when none is chosen.
+        ''' </summary>
+        Private Sub TabelleTesta_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
+            If IsDBNull(prvTabella("Codice")) Then
+                prvTabella("Codice") = prvContatore.GetCounterValue(1)
+                prvTabella("CodEntitaColl") = CodiceEntitaColl
+                prvTabella("Tipo") = CInt(TipoTabelle)
+            End If
+            If IsDBNull(prvTabella("TraduzioneDefault")) Then
+                If Not InfoEntitaColl Is Nothing AndAlso InfoEntitaColl.Table.Columns.Contains("CodTradDef") AndAlso Not IsDBNull(InfoEntitaColl("CodTradDef")) Then
+                    prvTabella("TraduzioneDefault") = InfoEntitaColl("CodTradDef")
+                Else
+                    prvTabella("TraduzioneDefault") = 1
+                End If
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Celle opens the cell editor of the current table.
+        ''' </summary>
+        Private Sub TabelleTesta_CustomButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles MyBase.CustomButtonClick
+            If e.Button Is btnCelle AndAlso Not prvTabella.GetCurrentRow Is Nothing AndAlso Not IsDBNull(prvTabella("Codice")) Then
+                Dim frmCelle As New TabelleCelle(AppEnv.EnvLanguage)
+                frmCelle.AppEnv = AppEnv
+                frmCelle.TestaTabella = prvTabella
+                frmCelle.CodiceTabella = prvTabella("Codice")
+                frmCelle.CodTraduzione = IIf(IsDBNull(prvTabella("TraduzioneDefault")), 1, prvTabella("TraduzioneDefault"))
+                frmCelle.CodiceEntitaColl = CodiceEntitaColl
+                frmCelle.TipoTabella = TipoTabelle
+                frmCelle.NaturaTabella = IIf(IsDBNull(prvTabella("Natura")), AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD, prvTabella("Natura"))
+                frmCelle.InfoEntitaColl = InfoEntitaColl
+                frmCelle.MdiParent = MdiParent
+                frmCelle.Show()
+            End If
         End Sub
 
     End Class
