@@ -101,5 +101,132 @@ Partial Public Class TracciatiTeste
     Friend WithEvents SeparatoreDecimali As DorleMex.XtraEditors.LookUpEdit
     Friend WithEvents Label8 As System.Windows.Forms.Label
 
+    ''' <summary>
+    ''' Heads of the import layouts (Tracciati_Teste) on the global connection: the table they fill
+    ''' (TracciatiDefTabelle), the kind of file and flow, separators and delimiter. The Dettaglio
+    ''' button opens the layout's field rows (TracciatiRighe) and records whether the layout is usable.
+    ''' </summary>
+    Private Sub TracciatiTeste_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If DesignMode Then Exit Sub
+
+        ContTrac = New AppDBBaseClass.Contatore(appenv.EnvConnGlobal.Conn, "Contatori")
+        ContTrac.GetCounter(AppDBBaseClass.Contatore.Contatori.Tracciati_Teste)
+
+        prvTracciatiTeste = New TracciatoTeste(appenv.EnvConnGlobal.Conn, "Tracciati_Teste")
+        prvTracciatiTeste.OrderFieldsList = "Descrizione"
+        DataSource = prvTracciatiTeste
+
+        ElencoDefTab = New TracciatiDefTabelle(appenv.EnvConnGlobal.Conn, "TracciatiDefTabelle")
+        ElencoDefTab.GetTable()
+        NomeTabella.Properties.LookUpData.DataSource = ElencoDefTab.GetDataTable
+        NomeTabella.Properties.PopulateColumns()
+        NomeTabella.Properties.LookUpData.DisplayField = "Descrizione"
+        NomeTabella.Properties.LookUpData.KeyField = "Nome"
+        NomeTabella.Properties.LookUpData.ListFields("Codice").Visible = False
+
+        ' The kinds of source and of text flow that the import engines read
+        ' (ImpExpData.ExternalSourceType, ImpExpData.ExtSrcTxt.TypeIE).
+        ElencoTipoFileExt.Add(New ValueDescriptionItem(CInt(ImpExpData.ExternalSourceType.TEXT), ResourceMgr.GetString("TipoFileExt_Testo")))
+        ElencoTipoFileExt.Add(New ValueDescriptionItem(CInt(ImpExpData.ExternalSourceType.EXCEL), ResourceMgr.GetString("TipoFileExt_Excel")))
+        ElencoTipoFileExt.Add(New ValueDescriptionItem(CInt(ImpExpData.ExternalSourceType.XML), ResourceMgr.GetString("TipoFileExt_XML")))
+        ElencoTipoFlusso.Add(New ValueDescriptionItem(CInt(ImpExpData.ExtSrcTxt.TypeIE.Separator), ResourceMgr.GetString("TipoFlusso_Separatore")))
+        ElencoTipoFlusso.Add(New ValueDescriptionItem(CInt(ImpExpData.ExtSrcTxt.TypeIE.Fixed), ResourceMgr.GetString("TipoFlusso_Fisso")))
+        ElencoDelimCampo.Add(New ValueDescriptionItem(";", ";"))
+        ElencoDelimCampo.Add(New ValueDescriptionItem(",", ","))
+        ElencoDelimCampo.Add(New ValueDescriptionItem(Chr(9), ResourceMgr.GetString("Tabulazione")))
+        ElencoDelimCampo.Add(New ValueDescriptionItem("|", "|"))
+        ElencoDelimStringa.Add(New ValueDescriptionItem(System.DBNull.Value, ResourceMgr.GetString("Nessuno")))
+        ElencoDelimStringa.Add(New ValueDescriptionItem("""", """"))
+        ElencoDelimStringa.Add(New ValueDescriptionItem("'", "'"))
+        ' A null separator makes the engines use those of the current culture.
+        ElencoSepDecimali.Add(New ValueDescriptionItem(System.DBNull.Value, ResourceMgr.GetString("Predefinito")))
+        ElencoSepDecimali.Add(New ValueDescriptionItem(",", ","))
+        ElencoSepDecimali.Add(New ValueDescriptionItem(".", "."))
+        ElencoSepMigliaia.Add(New ValueDescriptionItem(System.DBNull.Value, ResourceMgr.GetString("Predefinito")))
+        ElencoSepMigliaia.Add(New ValueDescriptionItem(".", "."))
+        ElencoSepMigliaia.Add(New ValueDescriptionItem(",", ","))
+        ImpostaElenco(TipoFileExt, ElencoTipoFileExt)
+        ImpostaElenco(TipoFlusso, ElencoTipoFlusso)
+        ImpostaElenco(SeparatoreCampo, ElencoDelimCampo)
+        ImpostaElenco(DelimitStringa, ElencoDelimStringa)
+        ImpostaElenco(SeparatoreDecimali, ElencoSepDecimali)
+        ImpostaElenco(SeparatoreMigliaia, ElencoSepMigliaia)
+
+        NonImportareRigaSeErrore.Properties.Caption = ResourceMgr.GetString("NonImportareRigaSeErrore")
+
+        BindComponent(Descrizione, "EditValue", "Descrizione")
+        BindComponent(NomeTabella, "EditValue", "NomeTabella")
+        BindComponent(TipoFileExt, "EditValue", "TipoFileExt")
+        BindComponent(TipoFlusso, "EditValue", "TipoFlusso")
+        BindComponent(SeparatoreCampo, "EditValue", "SeparatoreCampo")
+        BindComponent(DelimitStringa, "EditValue", "DelimitStringa")
+        BindComponent(SeparatoreDecimali, "EditValue", "SeparatoreDecimali")
+        BindComponent(SeparatoreMigliaia, "EditValue", "SeparatoreMigliaia")
+        BindComponent(NonImportareRigaSeErrore, "EditValue", "NonImportareRigaSeErrore")
+
+        HideListGridColumnList("Codice,Sequenza,NomeTabella,TipoFileExt,TipoFlusso,SeparatoreCampo,DelimitStringa,SeparatoreDecimali,SeparatoreMigliaia,NonImportareRigaSeErrore,Utilizzabile,Ambito,TabellaLocale,TabellaGlobale")
+        ListGrid.ColumnCaption("Descrizione") = ResourceMgr.GetString("Col_Descrizione")
+
+        btnDettaglio = AddToolBarButton(ToolBarButtonStyle.PushButton, ResourceMgr.GetString("btnDettaglio"), ImageList2.Images(0))
+    End Sub
+
+    Private Sub ImpostaElenco(ByVal Editor As DorleMex.XtraEditors.LookUpEdit, ByVal Elenco As ArrayList)
+        Editor.Properties.LookUpData.DataSource = Elenco
+        Editor.Properties.PopulateColumns()
+        Editor.Properties.LookUpData.DisplayField = "Description"
+        Editor.Properties.LookUpData.KeyField = "StoreValue"
+        Editor.Properties.LookUpData.ListFields("StoreValue").Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' A new head takes its code from the Tracciati_Teste counter; its first table is sequence 1.
+    ''' </summary>
+    Private Sub TracciatiTeste_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
+        If IsDBNull(prvTracciatiTeste("Codice")) Then
+            prvTracciatiTeste("Codice") = ContTrac.GetCounterValue(1)
+            prvTracciatiTeste("Sequenza") = 1
+        End If
+    End Sub
+
+    Private Sub TracciatiTeste_RowValidatingError(ByVal e As AppDb.AppDbValidatingErrorEventArgs) Handles MyBase.RowValidatingError
+        Select Case e.ErrorCode
+            Case 1 To 4
+                MsgBox(ResourceMgr.GetString("ErrorMsg_" & e.ErrorCode.ToString), MsgBoxStyle.Critical)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Deleting a head also deletes its field rows and parameters.
+    ''' </summary>
+    Private Sub TracciatiTeste_BeforeDelete(ByRef Cancel As Boolean, ByVal DeleteQueryAnnswer As Boolean) Handles MyBase.BeforeDelete
+        If DeleteQueryAnnswer Then prvTracciatiTeste.DeleteAll(prvTracciatiTeste("Codice"), prvTracciatiTeste("Sequenza"))
+    End Sub
+
+    Private Sub TracciatiTeste_CustomButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles MyBase.CustomButtonClick
+        If Not e.Button Is btnDettaglio Then Exit Sub
+        If prvTracciatiTeste.RecordCount = 0 OrElse IsDBNull(prvTracciatiTeste("Codice")) Then Exit Sub
+
+        ' The field rows are those of the definition of the layout's table.
+        currDettaglioCampi = New TracciatiRighe(appenv.EnvLanguage)
+        currDettaglioCampi.AppEnv = appenv
+        currDettaglioCampi.CodiceDefinizione = ElencoDefTab.GetCodeFromName(prvTracciatiTeste("NomeTabella") & "")
+        currDettaglioCampi.CodiceTracciato = prvTracciatiTeste("Codice")
+        currDettaglioCampi.Sequenza = prvTracciatiTeste("Sequenza")
+        currDettaglioCampi.TipoFlusso = IIf(IsDBNull(prvTracciatiTeste("TipoFlusso")), 0, prvTracciatiTeste("TipoFlusso"))
+        currDettaglioCampi.FileName = NomeFilePredef.Text
+        currDettaglioCampi.ShowDialog()
+
+        prvTracciatiTeste("Utilizzabile") = IIf(currDettaglioCampi.TracciatoUtilizzabile, "T", "F")
+        prvTracciatiTeste.Update()
+        currDettaglioCampi.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' The file picked here is the sample that the field rows window shows for a fixed-width flow.
+    ''' </summary>
+    Private Sub NomeFilePredef_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles NomeFilePredef.ButtonClick
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then NomeFilePredef.Text = OpenFileDialog1.FileName
+    End Sub
+
 End Class
 End Namespace
