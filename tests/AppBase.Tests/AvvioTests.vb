@@ -13,7 +13,7 @@ Public Class AvvioTests
         Me.Prg = Prg
     End Sub
 
-    Private Function FinestraPrincipale(ByVal Env As AppEnv) As Principale
+    Private Shared Function FinestraPrincipale(ByVal Env As AppEnv) As Principale
         Dim Principale As New Principale
         Env.ApplContainer = Principale
         Principale.AppEnv = Env
@@ -31,7 +31,7 @@ Public Class AvvioTests
     Public Sub Accesso_FinestraPrincipaleConIlMenuDelDatabase()
         Using Risposte As New Schermo
             Dim Licenza As New AppCore.AppCore
-            Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO, Prg.Cartella)
+            Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO, Programma.Cartella)
             Env.NumeroDBGestiti = Licenza.GetNumeroDBGestiti
             Dim Accesso As New AppBase.Login
             Accesso.AppEnv = Env
@@ -69,7 +69,7 @@ Public Class AvvioTests
     <Fact>
     Public Sub Configurazione_ScriveLeImpostazioni()
         Using Risposte As New Schermo
-            Dim Principale As Principale = FinestraPrincipale(Prg.Accedi("admin", "admin"))
+            Dim Principale As Principale = FinestraPrincipale(Programma.Accedi("admin", "admin"))
             Try
                 Principale.Comando(6)
                 Dim Impostazioni As Form = Application.OpenForms("Configurazione")
@@ -82,6 +82,134 @@ Public Class AvvioTests
                 Assert.Single(Risposte.Messaggi)
             Finally
                 SaveSetting(Programma.Applicazione, "Connessione", "Initial Catalog", Programma.Catalogo)
+                Principale.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' With the licence of the AppCore stand-in (no databases) the companies window offers no New.
+    ''' Behind the check, a new company gets its database MergerNNN made by the program's script
+    ''' and its documents folder; once the licensed number is reached the next one is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub Aziende_NuovaAziendaEIlLimiteDellaLicenza()
+        Programma.InProprioProcesso(GetType(AvvioTests), "NuovaAzienda")
+    End Sub
+
+    Public Shared Sub NuovaAzienda()
+        Using Risposte As New Schermo
+            Dim Env As AppEnv = Programma.Accedi("rossi", "segreta")
+            Dim Principale As Principale = FinestraPrincipale(Env)
+            Try
+                Principale.Comando(8)
+                Dim Anagrafica As Form = Principale.Figlia("Aziende")
+                Assert.False(DirectCast(Schermo.Controllo(Anagrafica, "CmdToolBar"), ToolBar).Buttons(0).Enabled)
+                Anagrafica.Close()
+
+                Env.NumeroDBGestiti = 1
+                Principale.Comando(8)
+                Anagrafica = Principale.Figlia("Aziende")
+                Schermo.Premi(Anagrafica, "CmdToolBar", 0)
+                Assert.Equal("951", Schermo.Testo(Anagrafica, "txtCodAzienda"))
+                Schermo.Testo(Anagrafica, "txtRagioneSociale") = "Prova S.p.A."
+                Schermo.Premi(Anagrafica, "ConfToolBar", 0)
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal("Prova S.p.A.", Programma.Valore(Programma.Catalogo, "SELECT RagioneSociale FROM Aziende WHERE Codice = 951"))
+                Assert.True(CInt(Programma.Valore("Merger951", "SELECT COUNT(*) FROM RettificheTipi")) > 0)
+                Assert.True(Directory.Exists(Path.Combine(Path.Combine(Programma.Cartella, "Documenti"), "951")))
+
+                Schermo.Premi(Anagrafica, "CmdToolBar", 0)
+                Schermo.Testo(Anagrafica, "txtRagioneSociale") = "Seconda S.r.l."
+                Schermo.Premi(Anagrafica, "ConfToolBar", 0)
+                Assert.Equal("Il numero di aziende gestite dalla licenza è stato raggiunto: non è possibile crearne altre.", Risposte.Messaggi.Single)
+                Assert.Equal(1, CInt(Programma.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM Aziende")))
+                Assert.Equal(0, CInt(Programma.Valore("", "SELECT COUNT(*) FROM INFORMATION_SCHEMA.SCHEMATA WHERE SCHEMA_NAME = 'Merger952'")))
+            Finally
+                Principale.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' In the main window, the month and year of period A set those of B and C (a year and two
+    ''' earlier) and find the period recorded in Periodi, which the Periodi screen then shows.
+    ''' </summary>
+    <Fact>
+    Public Sub Periodi_MeseEAnnoDelPeriodoA()
+        Programma.Dati("DELETE FROM Periodi WHERE Codice = 501", _
+                       "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (501, 0, 12, 2023, '2023-12-31')")
+        Using Risposte As New Schermo
+            Dim Env As AppEnv = Programma.Accedi("admin", "admin")
+            Dim Principale As Principale = FinestraPrincipale(Env)
+            Try
+                Dim Elenco As Object = Principale.MeseA.Edit.Properties
+                Principale.MeseA.EditValue = 12
+                Elenco.RaiseCloseUp(Nothing, 12)
+                Elenco = Principale.PeriodoA.Edit.Properties
+                Principale.PeriodoA.EditValue = 2023
+                Elenco.RaiseCloseUp(Nothing, 2023)
+                Assert.Equal(2022, CInt(Principale.PeriodoB.EditValue))
+                Assert.Equal(2021, CInt(Principale.PeriodoC.EditValue))
+                Assert.Equal(501, Env.EnvPeriodi.PeriodoID("A"))
+                Assert.Equal(2022, Env.EnvPeriodi.Esercizio("B"))
+                Assert.Equal(12, Env.EnvPeriodi.Mese("C"))
+
+                Principale.Comando(14)
+                Assert.Equal("2023", Schermo.Testo(Principale.Figlia("Periodi"), "Anno"))
+                Assert.Empty(Risposte.Messaggi)
+            Finally
+                Principale.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A user added on the Utenti screen takes the next code, goes in its group for this program
+    ''' and can log in.
+    ''' </summary>
+    <Fact>
+    Public Sub Utenti_NuovoUtente()
+        Using Risposte As New Schermo
+            Dim Principale As Principale = FinestraPrincipale(Programma.Accedi("admin", "admin"))
+            Try
+                Principale.Comando(10)
+                Dim Schermata As Form = Principale.Figlia("Utenti")
+                Schermo.Premi(Schermata, "CmdToolBar", 0)
+                Schermo.Testo(Schermata, "txtUtente") = "bianchi"
+                Schermo.Testo(Schermata, "txtPwd") = "nuova"
+                Schermo.Scegli(Schermata, "Gruppo", CInt(UserGroup.Users))
+                Schermo.Premi(Schermata, "ConfToolBar", 0)
+                Assert.Empty(Risposte.Messaggi)
+            Finally
+                Principale.Close()
+            End Try
+            Dim Env As AppEnv = Programma.Accedi("bianchi", "nuova")
+            Assert.Equal(8, Env.EnvLogin.LoginState)
+            Assert.Equal(UserGroup.Users, Env.EnvLogin.UserGroup)
+            Assert.Equal(1, CInt(Programma.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM UtentiConfigurazioni WHERE UserID = 8 AND CodApp = 27")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Every setting-up command of the menu opens its screen.
+    ''' </summary>
+    <Fact>
+    Public Sub Comandi_ApronoLeLoroSchermate()
+        Using Risposte As New Schermo
+            Dim Principale As Principale = FinestraPrincipale(Programma.Accedi("admin", "admin"))
+            Try
+                For Each Comando As Integer In New Integer() {2, 5, 7, 9, 13, 15, 16, 28, 99, 100}
+                    Principale.Comando(Comando)
+                Next
+                Dim Aperte As New List(Of String)
+                For Each Finestra As Form In Principale.MdiChildren
+                    Aperte.Add(Finestra.Name)
+                Next
+                Aperte.Sort()
+                Assert.Equal("AbautBox,AnagraficaDivise,Attributi,Cambi,CambioStorico,InitRestore,ParametriImportazione,SelezionaBackupDB,Stili,TracciatiTeste", Join(Aperte.ToArray, ","))
+                Assert.Empty(Risposte.Messaggi)
+            Finally
                 Principale.Close()
             End Try
         End Using

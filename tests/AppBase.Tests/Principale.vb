@@ -14,10 +14,20 @@ Public Class Principale
 
     Public Sub Comando(ByVal Numero As Integer)
         Select Case Numero
+            Case 2 : F2()
+            Case 5 : F5()
             Case 6 : F6()
+            Case 7 : F7()
             Case 8 : F8()
+            Case 9 : F9()
             Case 10 : F10()
+            Case 13 : F13()
             Case 14 : F14()
+            Case 15 : F15()
+            Case 16 : F16()
+            Case 28 : F28()
+            Case 99 : F99()
+            Case 100 : F100()
         End Select
         Application.DoEvents()
     End Sub

@@ -18,14 +18,13 @@ Public Class Programma
     Private ReadOnly Sezioni() As String = {"Connessione", "Settings", "Utente"}
     Private ReadOnly Salvate As New Hashtable
     Private ReadOnly CartellaPrecedente As String
-    Public ReadOnly Cartella As String
+    Public Shared ReadOnly Cartella As String = Path.Combine(Path.GetTempPath, "AppBase.Tests")
 
     Public Sub New()
         For Each Sezione As String In Sezioni
             Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
         Next
         Dim Origine As String = Path.GetDirectoryName(GetType(Programma).Assembly.Location)
-        Cartella = Path.Combine(Path.GetTempPath, "AppBase.Tests")
         If Directory.Exists(Cartella) Then Directory.Delete(Cartella, True)
         Directory.CreateDirectory(Cartella)
         File.Copy(GetType(Programma).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
@@ -62,7 +61,7 @@ Public Class Programma
     ''' A session as Bilancio.NET starts it: AppEnv with the licence read by the AppCore stand-in,
     ''' then the login window with the user's name and password.
     ''' </summary>
-    Public Function Accedi(ByVal Utente As String, ByVal Password As String) As AppEnv
+    Public Shared Function Accedi(ByVal Utente As String, ByVal Password As String) As AppEnv
         Dim Licenza As New AppCore.AppCore
         Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO, Cartella)
         Env.NumeroDBGestiti = Licenza.GetNumeroDBGestiti
@@ -81,7 +80,7 @@ Public Class Programma
     ''' <summary>
     ''' Runs the statements on the global database.
     ''' </summary>
-    Public Sub Dati(ByVal ParamArray Sql() As String)
+    Public Shared Sub Dati(ByVal ParamArray Sql() As String)
         Dim Conn As AppDbConnection = Apri(Catalogo)
         Dim Cmd As New AppDbCommand(Conn.ProviderType)
         Cmd.Connection = Conn
@@ -95,7 +94,7 @@ Public Class Programma
     ''' <summary>
     ''' The first value the query returns on the database Db.
     ''' </summary>
-    Public Function Valore(ByVal Db As String, ByVal Sql As String) As Object
+    Public Shared Function Valore(ByVal Db As String, ByVal Sql As String) As Object
         Dim Conn As AppDbConnection = Apri(Db)
         Dim Cmd As New AppDbCommand(Conn.ProviderType)
         Cmd.Connection = Conn
@@ -104,12 +103,28 @@ Public Class Programma
         Conn.Close()
     End Function
 
-    Private Function Apri(ByVal Db As String) As AppDbConnection
+    Private Shared Function Apri(ByVal Db As String) As AppDbConnection
         Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
         Conn.ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Db = "", "", ";Initial Catalog=" & Db)
         Conn.Open()
         Return Conn
     End Function
+
+    ''' <summary>
+    ''' Runs the shared method Scenario of the test class Classe in a process of its own whose
+    ''' program folder is this assembly's (see Ospite); fails with what it wrote when it fails.
+    ''' </summary>
+    Public Shared Sub InProprioProcesso(ByVal Classe As Type, ByVal Scenario As String)
+        Dim Bin As String = Path.GetDirectoryName(GetType(Programma).Assembly.Location)
+        Dim Avvio As New Diagnostics.ProcessStartInfo("mono", """" & Path.Combine(Bin, "AppBase.Tests.Ospite.exe") & """ """ & _
+            GetType(Programma).Assembly.Location & """ " & Classe.FullName & " " & Scenario & " """ & Cartella & """")
+        Avvio.UseShellExecute = False
+        Avvio.RedirectStandardError = True
+        Dim Processo As Diagnostics.Process = Diagnostics.Process.Start(Avvio)
+        Dim Errori As String = Processo.StandardError.ReadToEnd
+        Processo.WaitForExit()
+        Assert.True(Processo.ExitCode = 0, Errori)
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = CartellaPrecedente

@@ -45,6 +45,15 @@ Public Class Schermo
     End Property
 
     ''' <summary>
+    ''' Chooses a value in the named editor (a lookup list, a date), as picking it does.
+    ''' </summary>
+    Public Shared Sub Scegli(ByVal Finestra As Control, ByVal Nome As String, ByVal Valore As Object)
+        Dim Editor As Object = Controllo(Finestra, Nome)
+        Editor.Focus()
+        Editor.EditValue = Valore
+    End Sub
+
+    ''' <summary>
     ''' Presses the button of the named toolbar as a click on it does.
     ''' </summary>
     Public Shared Sub Premi(ByVal Finestra As Control, ByVal Barra As String, ByVal Pulsante As Integer)
