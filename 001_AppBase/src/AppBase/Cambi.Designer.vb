@@ -14,13 +14,13 @@ Namespace AppBase
         Private components As System.ComponentModel.IContainer
 
         Friend WithEvents lblPeriodoID As System.Windows.Forms.Label
-        Friend WithEvents txtPeriodoID As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents txtPeriodoID As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblDivisaID1 As System.Windows.Forms.Label
-        Friend WithEvents txtDivisaID1 As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents txtDivisaID1 As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblDivisaID2 As System.Windows.Forms.Label
-        Friend WithEvents txtDivisaID2 As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents txtDivisaID2 As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblOperatore As System.Windows.Forms.Label
-        Friend WithEvents txtOperatore As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents txtOperatore As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblCambioAP As System.Windows.Forms.Label
         Friend WithEvents txtCambioAP As DorleMex.XtraEditors.TextEdit
         Friend WithEvents lblCambioN As System.Windows.Forms.Label
@@ -32,13 +32,13 @@ Namespace AppBase
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
             Me.lblPeriodoID = New System.Windows.Forms.Label
-            Me.txtPeriodoID = New DorleMex.XtraEditors.TextEdit
+            Me.txtPeriodoID = New DorleMex.XtraEditors.LookUpEdit
             Me.lblDivisaID1 = New System.Windows.Forms.Label
-            Me.txtDivisaID1 = New DorleMex.XtraEditors.TextEdit
+            Me.txtDivisaID1 = New DorleMex.XtraEditors.LookUpEdit
             Me.lblDivisaID2 = New System.Windows.Forms.Label
-            Me.txtDivisaID2 = New DorleMex.XtraEditors.TextEdit
+            Me.txtDivisaID2 = New DorleMex.XtraEditors.LookUpEdit
             Me.lblOperatore = New System.Windows.Forms.Label
-            Me.txtOperatore = New DorleMex.XtraEditors.TextEdit
+            Me.txtOperatore = New DorleMex.XtraEditors.LookUpEdit
             Me.lblCambioAP = New System.Windows.Forms.Label
             Me.txtCambioAP = New DorleMex.XtraEditors.TextEdit
             Me.lblCambioN = New System.Windows.Forms.Label
@@ -60,6 +60,7 @@ Namespace AppBase
             '
             Me.txtPeriodoID.Location = New System.Drawing.Point(174, 16)
             Me.txtPeriodoID.Name = "txtPeriodoID"
+            Me.txtPeriodoID.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.txtPeriodoID.Size = New System.Drawing.Size(260, 21)
             '
             'lblDivisaID1
@@ -73,6 +74,7 @@ Namespace AppBase
             '
             Me.txtDivisaID1.Location = New System.Drawing.Point(174, 46)
             Me.txtDivisaID1.Name = "txtDivisaID1"
+            Me.txtDivisaID1.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.txtDivisaID1.Size = New System.Drawing.Size(260, 21)
             '
             'lblDivisaID2
@@ -86,6 +88,7 @@ Namespace AppBase
             '
             Me.txtDivisaID2.Location = New System.Drawing.Point(174, 76)
             Me.txtDivisaID2.Name = "txtDivisaID2"
+            Me.txtDivisaID2.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.txtDivisaID2.Size = New System.Drawing.Size(260, 21)
             '
             'lblOperatore
@@ -99,6 +102,7 @@ Namespace AppBase
             '
             Me.txtOperatore.Location = New System.Drawing.Point(174, 106)
             Me.txtOperatore.Name = "txtOperatore"
+            Me.txtOperatore.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.txtOperatore.Size = New System.Drawing.Size(260, 21)
             '
             'lblCambioAP
