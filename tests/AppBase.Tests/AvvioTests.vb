@@ -90,7 +90,8 @@ Public Class AvvioTests
     ''' <summary>
     ''' With the licence of the AppCore stand-in (no databases) the companies window offers no New.
     ''' Behind the check, a new company gets its database MergerNNN made by the program's script
-    ''' and its documents folder; once the licensed number is reached the next one is refused.
+    ''' and its documents folder, and the main window can open it; once the licensed number is
+    ''' reached the next one is refused.
     ''' </summary>
     <Fact>
     Public Sub Aziende_NuovaAziendaEIlLimiteDellaLicenza()
@@ -118,6 +119,14 @@ Public Class AvvioTests
                 Assert.Equal("Prova S.p.A.", Programma.Valore(Programma.Catalogo, "SELECT RagioneSociale FROM Aziende WHERE Codice = 951"))
                 Assert.True(CInt(Programma.Valore("Merger951", "SELECT COUNT(*) FROM RettificheTipi")) > 0)
                 Assert.True(Directory.Exists(Path.Combine(Path.Combine(Programma.Cartella, "Documenti"), "951")))
+
+                ' The main window offers the new company (given to this user) and choosing it opens its database.
+                Principale.Azienda.EditValue = 951
+                Schermo.Convalida(Principale.Azienda)
+                Assert.Equal(951, Env.EnvAziende.AziendaCorrente)
+                Assert.Equal("951", Env.EnvAziende.CodAzienda)
+                Assert.Equal(ConnectionState.Open, Env.EnvConnLocal.Conn.State)
+                Assert.True(Principale.NewBilancio.Enabled)
 
                 Schermo.Premi(Anagrafica, "CmdToolBar", 0)
                 Schermo.Testo(Anagrafica, "txtRagioneSociale") = "Seconda S.r.l."

@@ -54,6 +54,15 @@ Public Class Schermo
     End Sub
 
     ''' <summary>
+    ''' Leaves the editor of a bar item after choosing a value, which validates it.
+    ''' </summary>
+    Public Shared Sub Convalida(ByVal Voce As DorleMex.XtraBars.BarEditItem)
+        Dim Proprieta As Object = Voce.Edit.Properties
+        Proprieta.GetType.GetMethod("RaiseValidating", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Proprieta, New Object() {Voce, New System.ComponentModel.CancelEventArgs})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Presses the button of the named toolbar as a click on it does.
     ''' </summary>
     Public Shared Sub Premi(ByVal Finestra As Control, ByVal Barra As String, ByVal Pulsante As Integer)
