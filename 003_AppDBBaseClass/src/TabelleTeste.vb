@@ -126,6 +126,8 @@ Public Class TabelleTeste : Inherits AppDbTable
     ''' only when every rule passes.
     ''' </summary>
     Public Overrides Function Validating()
+        ' With no current row (an empty list) there is nothing to check.
+        If GetCurrentRow() Is Nothing Then Return True
         If IsDBNull(MyBase.Item("CodInterno")) OrElse MyBase.Item("CodInterno") = "" Then
             MyBase.ErrorCode = 1
             Return False

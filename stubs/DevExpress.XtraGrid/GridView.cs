@@ -685,8 +685,9 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			}
 		}
 
+		/// <summary>Until a column is focused, the first shown column has the focus.</summary>
 		public GridColumn FocusedColumn {
-			get { return focusedColumn; }
+			get { return focusedColumn ?? (columns.Shown.Count > 0 ? columns.Shown[0] : null); }
 			set {
 				if(value == focusedColumn) return;
 				if(activeEditor != null) CloseEditor();

@@ -220,6 +220,7 @@ End_Label:
 
 
         Dim ValCol As Integer
+        If prvCelle.GetCurrentRow Is Nothing Then Exit Sub
         Dim str As String = DescCol.EditValue
         For k As Integer = 0 To str.Length - 1
             If Not Char.IsLetter(str.Chars(k)) Then
@@ -348,6 +349,8 @@ End_Label:
     'La checkbox deve reagire all'evento validate anzichè checkchange
     Private Sub BordoLatoUp_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles BordoLatoUp.Validated
         Dim Bordo As Integer
+        ' Under Mono closing the form validates the hidden editors too; with no cell there is nothing to write.
+        If prvCelle.GetCurrentRow Is Nothing Then Exit Sub
 
         If IsDBNull(prvCelle.Item("Bordo")) Then
             Bordo = 0
@@ -372,6 +375,7 @@ End_Label:
     'La checkbox deve reagire all'evento validate anzichè checkchange
     Private Sub BordoLatoSx_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles BordoLatoSx.Validated
         Dim Bordo As Integer
+        If prvCelle.GetCurrentRow Is Nothing Then Exit Sub
 
         If IsDBNull(prvCelle.Item("Bordo")) Then
             Bordo = 0
@@ -394,6 +398,7 @@ End_Label:
 
     Private Sub BordoLatoDw_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles BordoLatoDw.Validated
         Dim Bordo As Integer
+        If prvCelle.GetCurrentRow Is Nothing Then Exit Sub
 
         If IsDBNull(prvCelle.Item("Bordo")) Then
             Bordo = 0
@@ -415,6 +420,7 @@ End_Label:
 
     Private Sub BordoLatoDx_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles BordoLatoDx.Validated
         Dim Bordo As Integer
+        If prvCelle.GetCurrentRow Is Nothing Then Exit Sub
 
         If IsDBNull(prvCelle.Item("Bordo")) Then
             Bordo = 0

@@ -37,6 +37,15 @@ Namespace AppBase
             ' A new table takes its code from the counter of the table headers.
             prvContatore = New AppDBBaseClass.Contatore(AppEnv.EnvConnGlobal.Conn, "TabelleTesta_Cont")
             prvContatore.GetCounter(11)
+            ' A new table is a standard one referring to the first balance of the list, in the
+            ' language of the entity.
+            prvTabella.DefaultValues("Natura") = CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD)
+            If ElencoTipoBilRif.Count > 0 Then prvTabella.DefaultValues("TipoBilRif") = CType(ElencoTipoBilRif(0), AppObject.ValueDescriptionItem).StoreValue
+            If Not InfoEntitaColl Is Nothing AndAlso InfoEntitaColl.Table.Columns.Contains("CodTradDef") AndAlso Not IsDBNull(InfoEntitaColl("CodTradDef")) Then
+                prvTabella.DefaultValues("TraduzioneDefault") = InfoEntitaColl("CodTradDef")
+            Else
+                prvTabella.DefaultValues("TraduzioneDefault") = 1
+            End If
             DataSource = prvTabella
 
             BindComponent(txtCodice, "EditValue", "Codice", True)
@@ -63,7 +72,7 @@ Namespace AppBase
             ImpostaElenco(lueTraduzioneDefault, prvTraduzioni.GetDataTable, "Codice", "Descrizione")
 
             HideListGridColumnList("Codice,CodEntitaColl,Tipo,Natura,NumRighe,NumColonne,Larghezza,Stile,RiduzioneCifre,TraduzioneDefault,CodEsterno,TracciatoID,Sequenza,TipoVisibilita,TipoBilRif,AltezzaRighe,RuotaInStampa,EtichettaMax")
-            ListGrid.ColumnCaptionList = "Codice interno,Descrizione"
+            ListGrid.ColumnCaptionList = "CodInterno;Codice interno;Descrizione;Descrizione"
 
             btnCelle = AddToolBarButton(System.Windows.Forms.ToolBarButtonStyle.PushButton, "Celle", Nothing)
         End Sub
@@ -79,8 +88,7 @@ Namespace AppBase
         End Sub
 
         ''' <summary>
-        ''' A new table belongs to this entity and kind; its code comes from the counter, and the
-        ''' translation of the entity is its default language when none is chosen.
+        ''' A new table belongs to this entity and kind, and its code comes from the counter.
         ''' </summary>
         Private Sub TabelleTesta_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
             If IsDBNull(prvTabella("Codice")) Then
@@ -88,13 +96,25 @@ Namespace AppBase
                 prvTabella("CodEntitaColl") = CodiceEntitaColl
                 prvTabella("Tipo") = CInt(TipoTabelle)
             End If
-            If IsDBNull(prvTabella("TraduzioneDefault")) Then
-                If Not InfoEntitaColl Is Nothing AndAlso InfoEntitaColl.Table.Columns.Contains("CodTradDef") AndAlso Not IsDBNull(InfoEntitaColl("CodTradDef")) Then
-                    prvTabella("TraduzioneDefault") = InfoEntitaColl("CodTradDef")
-                Else
-                    prvTabella("TraduzioneDefault") = 1
-                End If
-            End If
+        End Sub
+
+        Private Sub TabelleTesta_RowValidatingError(ByVal e As AppDb.AppDbValidatingErrorEventArgs) Handles MyBase.RowValidatingError
+            Select Case e.ErrorCode
+                Case 1
+                    MsgBox("Indicare il codice interno della tabella.", MsgBoxStyle.Critical)
+                Case 3
+                    MsgBox("Indicare la lingua predefinita della tabella.", MsgBoxStyle.Critical)
+                Case 4
+                    MsgBox("Indicare il bilancio di riferimento della tabella.", MsgBoxStyle.Critical)
+                Case 5
+                    MsgBox("Indicare la natura della tabella.", MsgBoxStyle.Critical)
+                Case 6, 7
+                    MsgBox("Le tabelle a struttura fissa o variabile richiedono un tracciato e un codice esterno non usato da un'altra tabella.", MsgBoxStyle.Critical)
+            End Select
+        End Sub
+
+        Private Sub TabelleTesta_RowIndexViolatedError() Handles MyBase.RowIndexViolatedError
+            MsgBox("Esiste già una tabella con questo codice interno.", MsgBoxStyle.Critical)
         End Sub
 
         ''' <summary>

@@ -1537,6 +1537,8 @@ INSERT INTO [<Database Name>].dbo.TipoConto (TipoConto, Descrizione, Posizione) 
 
 INSERT INTO [<Database Name>].dbo.Divise (Codice, Descrizione, Simbolo, NumeroDecimali, TabellaGlobale, EntitaLocale) VALUES ('EUR', 'Euro', '€', 2, 'T', 'T')
 
+INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (0, 'Standard', 'Microsoft Sans Serif', 8.25, 'F', 'F', 'F', 'F', '255,255,255', '0,0,0', 'T', 'T')
+
 INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (-1, 'Obbligatorio', 'Microsoft Sans Serif', 8.25, 'T', 'F', 'F', 'F', NULL, '192,0,0', 'T', 'T')
 
 INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (-2, 'Cancellato', 'Microsoft Sans Serif', 8.25, 'F', 'F', 'F', 'T', NULL, '192,0,0', 'T', 'T')
