@@ -114,9 +114,12 @@ Public Class TabelleCelleUnione
     Public Function Intersect(ByRef CellUnion As DataRow) As Boolean
         Dim I As Boolean = False
         Dim Rettangolo As New Rectangle(CellUnion("PosCol"), CellUnion("PosRiga"), CellUnion("Larghezza"), CellUnion("Lunghezza"))
+        ' The region a stored row already has is its own, not an overlap.
+        Dim Proprio As Rectangle
+        If CellUnion.HasVersion(DataRowVersion.Original) Then Proprio = New Rectangle(CellUnion("PosCol", DataRowVersion.Original), CellUnion("PosRiga", DataRowVersion.Original), CellUnion("Larghezza", DataRowVersion.Original), CellUnion("Lunghezza", DataRowVersion.Original))
 
         For Each Rettangolo1 As Rectangle In CellRegion
-            If Rettangolo1.IntersectsWith(Rettangolo) Then
+            If Rettangolo1.IntersectsWith(Rettangolo) And Not Rettangolo1.Equals(Proprio) Then
                 I = True
             End If
         Next

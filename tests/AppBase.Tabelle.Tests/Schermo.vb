@@ -39,8 +39,11 @@ Public Class Schermo
     Public Shared Function Campo(ByVal Finestra As Object, ByVal Nome As String) As Object
         Dim Tipo As Type = Finestra.GetType
         Do Until Tipo Is Nothing
-            Dim Info As FieldInfo = Tipo.GetField(Nome, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly)
-            If Info IsNot Nothing Then Return Info.GetValue(Finestra)
+            ' A WithEvents field is kept under the name with a leading underscore.
+            For Each Nome1 As String In New String() {Nome, "_" & Nome}
+                Dim Info As FieldInfo = Tipo.GetField(Nome1, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly)
+                If Info IsNot Nothing Then Return Info.GetValue(Finestra)
+            Next
             Tipo = Tipo.BaseType
         Loop
         Throw New ArgumentException(Nome)

@@ -120,8 +120,9 @@ Partial Public Class TabelleCelleUnione
     End Sub
 
     Private Sub TabelleCelleUnione_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
-        ' Validation runs only for Add and Modify. Other commands, delete among them, skip it.
-        If OperationSelected = NEW_RECORD Or OperationSelected = MODIFY_RECORD Then
+        ' Validation runs when a region is added and when it is saved. Other commands, delete among
+        ' them, skip it.
+        If OperationSelected = NEW_RECORD Or OperationSelected = SAVE_RECORD Then
             prvCelleUnione.ActivateValidating = True
         Else
             prvCelleUnione.ActivateValidating = False

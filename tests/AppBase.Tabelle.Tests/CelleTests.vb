@@ -1,0 +1,166 @@
+Imports System.Reflection
+Imports DevExpress.XtraGrid.Views.Grid
+
+''' <summary>
+''' The editor of a table's cells (TabelleCelle) as the Celle command of the tables window opens
+''' it: cells written in the view, the recalculation, merged cells, row and column properties and
+''' the translations of a cell's text.
+''' </summary>
+<Collection("Archivio")>
+Public Class CelleTests
+    Private ReadOnly Arc As Archivio
+
+    Public Sub New(ByVal Arc As Archivio)
+        Me.Arc = Arc
+    End Sub
+
+    ''' <summary>
+    ''' The table Codice of the balance 1 with 4 rows and 3 columns: A1 "Voce", B1 "Importo",
+    ''' A2..A4 "Crediti", "Debiti", "Totale", B2 = CONTO('100'), B3 = CONTO('200'), B4 = B2+B3.
+    ''' </summary>
+    Friend Shared Sub Tabella(ByVal Codice As Integer)
+        Dim C As String = Codice.ToString
+        Archivio.Dati(Archivio.Azienda, _
+          "DELETE FROM TabelleTesta WHERE Codice = " & C, "DELETE FROM TabelleCelle WHERE Codice = " & C, _
+          "DELETE FROM TabelleCelleContTesto WHERE Codice = " & C, "DELETE FROM TabelleCelleContNum WHERE Codice = " & C, _
+          "DELETE FROM TabelleCelleForm WHERE Codice = " & C, "DELETE FROM TabelleCelleUnione WHERE Codice = " & C, _
+          "DELETE FROM TabelleRigheCol WHERE Codice = " & C, _
+          "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (" & C & ", 'T" & C & "', 1, 'Prova', 2, 1, 4, 3, 0, 1, 1)", _
+          "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (" & C & ", 1, 1, 1, -1, 'T', 0), (" & C & ", 1, 2, 1, -1, 'T', 0), (" & C & ", 2, 1, 1, -1, 'T', 0), (" & C & ", 2, 2, 3, -1, 'T', 0), (" & C & ", 3, 1, 1, -1, 'T', 0), (" & C & ", 3, 2, 3, -1, 'T', 0), (" & C & ", 4, 1, 1, -1, 'T', 0), (" & C & ", 4, 2, 3, -1, 'T', 0)", _
+          "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (" & C & ", 1, 1, 1, 'Voce'), (" & C & ", 1, 2, 1, 'Importo'), (" & C & ", 2, 1, 1, 'Crediti'), (" & C & ", 3, 1, 1, 'Debiti'), (" & C & ", 4, 1, 1, 'Totale')", _
+          "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (" & C & ", 2, 2, 0, 0), (" & C & ", 3, 2, 0, 0), (" & C & ", 4, 2, 0, 0)", _
+          "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (" & C & ", 2, 2, 1, 'CONTO(''100'')'), (" & C & ", 3, 2, 1, 'CONTO(''200'')'), (" & C & ", 4, 2, 1, 'B2+B3')")
+    End Sub
+
+    ''' <summary>
+    ''' The tables window of the balance, on the table Codice, with its cells opened by Celle.
+    ''' </summary>
+    Friend Shared Function ApriCelle(ByVal Env As AppEnv, ByVal Codice As Integer, ByRef Elenco As AppBase.TabelleTesta) As AppBase.TabelleCelle
+        Elenco = TabelleTests.ElencoTabelle(Env)
+        Dim Griglia As GridView = DirectCast(Schermo.Controllo(Elenco, "ListGrid"), AppComponents.AppGrid).GridView2
+        For i As Integer = 0 To Griglia.RowCount - 1
+            If Griglia.GetDataRow(i)("Codice") = Codice Then Griglia.FocusedRowHandle = i
+        Next
+        Schermo.Premi(Elenco, "CmdToolBar", "Celle")
+        Return Application.OpenForms("TabelleCelle")
+    End Function
+
+    Private Shared Function Vista(ByVal Celle As AppBase.TabelleCelle) As GridView
+        Return DirectCast(Schermo.Campo(Celle, "prvVistaTabView"), GridView)
+    End Function
+
+    ''' <summary>
+    ''' What the view shows at the row and column (1-based).
+    ''' </summary>
+    Friend Shared Function Mostrato(ByVal Celle As AppBase.TabelleCelle, ByVal Riga As Integer, ByVal Colonna As Integer) As String
+        Return Vista(Celle).GetRowCellValue(Riga - 1, Vista(Celle).Columns(Colonna - 1)).ToString
+    End Function
+
+    ''' <summary>
+    ''' Writes a cell in the view as the user does: focus, F2, the text, Enter.
+    ''' </summary>
+    Friend Shared Sub Scrivi(ByVal Celle As AppBase.TabelleCelle, ByVal Riga As Integer, ByVal Colonna As Integer, ByVal Testo As String)
+        Dim V As GridView = Vista(Celle)
+        V.FocusedRowHandle = Riga - 1
+        V.FocusedColumn = V.Columns(Colonna - 1)
+        Tasto(V, Keys.F2)
+        DirectCast(V.ActiveEditor, DorleMex.XtraEditors.BaseEdit).EditValue = Testo
+        V.HideEditor()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub Tasto(ByVal V As GridView, ByVal Tasto As Keys)
+        GetType(GridView).GetMethod("RaiseKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(V, New Object() {New KeyEventArgs(Tasto)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' A formula typed into an empty cell is stored as the cell's value formula and shown
+    ''' calculated; a text typed over a cell replaces its text; a number becomes an amount.
+    ''' </summary>
+    <Fact>
+    Public Sub ScritturaNellaVista_FormulaTestoNumero()
+        Tabella(901)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 901, Elenco)
+            Try
+                Assert.Equal("1,250.5", Mostrato(Celle, 4, 2))
+                Scrivi(Celle, 2, 3, "=B2*2")
+                Scrivi(Celle, 3, 1, "Fornitori")
+                Scrivi(Celle, 3, 3, "12.5")
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal("B2*2", Archivio.Valore(Archivio.Azienda, "SELECT Formula FROM TabelleCelleForm WHERE Codice = 901 AND PosRiga = 2 AND PosCol = 3 AND TipoFormula = 1"))
+                Assert.Equal(3, CInt(Archivio.Valore(Archivio.Azienda, "SELECT TipoContenuto FROM TabelleCelle WHERE Codice = 901 AND PosRiga = 2 AND PosCol = 3")))
+                Assert.Equal("Fornitori", Archivio.Valore(Archivio.Azienda, "SELECT Contenuto FROM TabelleCelleContTesto WHERE Codice = 901 AND PosRiga = 3 AND PosCol = 1 AND CodTraduzione = 1"))
+                Assert.Equal(12.5D, CDec(Archivio.Valore(Archivio.Azienda, "SELECT Valore1 FROM TabelleCelleContNum WHERE Codice = 901 AND PosRiga = 3 AND PosCol = 3")))
+                Assert.Equal("2,000", Mostrato(Celle, 2, 3))
+                Assert.Equal("Fornitori", Mostrato(Celle, 3, 1))
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
+    ''' Valorizza stores the calculated amounts of the formula cells as their values.
+    ''' </summary>
+    <Fact>
+    Public Sub Valorizza_SalvaGliImportiCalcolati()
+        Tabella(902)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 902, Elenco)
+            Try
+                Schermo.Premi(Celle, "CmdToolBar", "Valorizza")
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal(1000D, CDec(Archivio.Valore(Archivio.Azienda, "SELECT Valore1 FROM TabelleCelleContNum WHERE Codice = 902 AND PosRiga = 2 AND PosCol = 2")))
+                Assert.Equal(1250.5D, CDec(Archivio.Valore(Archivio.Azienda, "SELECT Valore1 FROM TabelleCelleContNum WHERE Codice = 902 AND PosRiga = 4 AND PosCol = 2")))
+                Assert.Equal(1250.5D, CDec(Archivio.Valore(Archivio.Azienda, "SELECT Valore2 FROM TabelleCelleContNum WHERE Codice = 902 AND PosRiga = 4 AND PosCol = 2")))
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
+    ''' Cells merged in the window of the merged cells (Celle unite) are stored and drawn as one
+    ''' region from their origin cell; a region over cells that hold content is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub CelleUnite_RegioneSalvataEVista()
+        Tabella(903)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 903, Elenco)
+            Try
+                Schermo.Premi(Celle, "CmdToolBar", "Celle unite")
+                Dim Unione As Form = Application.OpenForms("TabelleCelleUnione")
+                Schermo.Premi(Unione, "CmdToolBar", 0)
+                Schermo.Testo(Unione, "PosRiga") = "1"
+                Schermo.Testo(Unione, "DescPosCol") = "B"
+                Schermo.Testo(Unione, "Lunghezza") = "1"
+                Schermo.Testo(Unione, "Larghezza") = "2"
+                Schermo.Premi(Unione, "ConfToolBar", 0)
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal(2, CInt(Archivio.Valore(Archivio.Azienda, "SELECT Larghezza FROM TabelleCelleUnione WHERE Codice = 903 AND PosRiga = 1 AND PosCol = 2")))
+                Dim Vista As AppBase.VistaTabella = Schermo.Campo(Celle, "prvVistaTab")
+                Assert.Equal(New Rectangle(2, 1, 2, 1), Vista.LeggiInfoCellaUnione(1, 3))
+
+                Schermo.Premi(Unione, "CmdToolBar", 0)
+                Schermo.Testo(Unione, "PosRiga") = "2"
+                Schermo.Testo(Unione, "DescPosCol") = "A"
+                Schermo.Testo(Unione, "Lunghezza") = "2"
+                Schermo.Testo(Unione, "Larghezza") = "1"
+                Schermo.Premi(Unione, "ConfToolBar", 0)
+                Assert.Equal("Le celle da unire non sono vuote.", Risposte.Messaggi.Single)
+                Assert.Equal(1, CInt(Archivio.Valore(Archivio.Azienda, "SELECT COUNT(*) FROM TabelleCelleUnione WHERE Codice = 903")))
+                Schermo.Premi(Unione, "ConfToolBar", 1)
+                Unione.Close()
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+End Class
