@@ -78,6 +78,12 @@ Public Class Archivio
         Accesso.AcceptButton.PerformClick()
         Application.DoEvents()
         Assert.False(Accesso.AppClose)
+        ' What the main window sets up when it loads: the configuration, the table manager, the
+        ' periods (December 2023 and the year before) and the chosen company.
+        Env.GetAppConfig()
+        Env.EnvTabManager.InitializeTabManager()
+        Env.EnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoA, 12, 2023)
+        Env.EnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoB, 12, 2022)
         Env.EnvAziende.SetAzienda(961, "Tabelle S.p.A.")
         Env.EnvAziende.CodAzienda = "961"
         Env.EnvConnLocal.EnvConnOpen(Azienda)

@@ -144,8 +144,8 @@ Public Class CelleTests
                 Schermo.Premi(Unione, "ConfToolBar", 0)
                 Assert.Empty(Risposte.Messaggi)
                 Assert.Equal(2, CInt(Archivio.Valore(Archivio.Azienda, "SELECT Larghezza FROM TabelleCelleUnione WHERE Codice = 903 AND PosRiga = 1 AND PosCol = 2")))
-                Dim Vista As AppBase.VistaTabella = Schermo.Campo(Celle, "prvVistaTab")
-                Assert.Equal(New Rectangle(2, 1, 2, 1), Vista.LeggiInfoCellaUnione(1, 3))
+                Dim Mappa As AppBase.VistaTabella = Schermo.Campo(Celle, "prvVistaTab")
+                Assert.Equal(New Rectangle(2, 1, 2, 1), Mappa.LeggiInfoCellaUnione(1, 3))
 
                 Schermo.Premi(Unione, "CmdToolBar", 0)
                 Schermo.Testo(Unione, "PosRiga") = "2"
@@ -157,6 +157,70 @@ Public Class CelleTests
                 Assert.Equal(1, CInt(Archivio.Valore(Archivio.Azienda, "SELECT COUNT(*) FROM TabelleCelleUnione WHERE Codice = 903")))
                 Schermo.Premi(Unione, "ConfToolBar", 1)
                 Unione.Close()
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
+    ''' The properties of a column set in its window (Colonne) are stored and the view takes them:
+    ''' a right-aligned column.
+    ''' </summary>
+    <Fact>
+    Public Sub ProprietaColonna_SalvateEApplicateAllaVista()
+        Tabella(904)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 904, Elenco)
+            Try
+                Dim V As GridView = Vista(Celle)
+                V.FocusedColumn = V.Columns(1)
+                Application.DoEvents()
+                Schermo.Premi(Celle, "CmdToolBar", "Colonne")
+                Dim Proprieta As Form = Application.OpenForms("TabelleRigheCol")
+                Schermo.Premi(Proprieta, "CmdToolBar", 0)
+                Assert.Equal("2", Schermo.Testo(Proprieta, "txtPosizione"))
+                Schermo.Testo(Proprieta, "txtDimensione") = "150"
+                Schermo.Scegli(Proprieta, "lueAllineamento", 2S)
+                Schermo.Premi(Proprieta, "ConfToolBar", 0)
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal(150, CInt(Archivio.Valore(Archivio.Azienda, "SELECT Dimensione FROM TabelleRigheCol WHERE Codice = 904 AND Tipo = 'C' AND Posizione = 2")))
+                Dim Mappa As AppBase.VistaTabella = Schermo.Campo(Celle, "prvVistaTab")
+                Assert.Equal(&H40, Mappa.LeggiInfoCella(3, 2) And &H60)
+                Proprieta.Close()
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
+    ''' The button of a cell's text opens its translations: a text added in another language is
+    ''' stored beside the text of the table's language.
+    ''' </summary>
+    <Fact>
+    Public Sub Traduzioni_TestoInUnAltraLingua()
+        Tabella(905)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 905, Elenco)
+            Try
+                Dim V As GridView = Vista(Celle)
+                V.FocusedRowHandle = 1
+                Application.DoEvents()
+                Dim Testo As DorleMex.XtraEditors.ButtonEdit = Schermo.Controllo(Celle, "Contenuto")
+                GetType(DorleMex.XtraEditors.ButtonEdit).GetMethod("RaiseButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Testo, New Object() {0, 0, 0})
+                Application.DoEvents()
+                Dim Traduzioni As Form = Application.OpenForms("TabelleCelleTestoTrad")
+                Schermo.Premi(Traduzioni, "CmdToolBar", 0)
+                Schermo.Scegli(Traduzioni, "CodTraduzione", 2)
+                Schermo.Testo(Traduzioni, "Descrizione") = "Receivables"
+                Schermo.Premi(Traduzioni, "ConfToolBar", 0)
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal("Receivables", Archivio.Valore(Archivio.Azienda, "SELECT Contenuto FROM TabelleCelleContTesto WHERE Codice = 905 AND PosRiga = 2 AND PosCol = 1 AND CodTraduzione = 2"))
+                Assert.Equal("Crediti", Archivio.Valore(Archivio.Azienda, "SELECT Contenuto FROM TabelleCelleContTesto WHERE Codice = 905 AND PosRiga = 2 AND PosCol = 1 AND CodTraduzione = 1"))
+                Traduzioni.Close()
             Finally
                 Celle.Close()
                 Elenco.Close()
