@@ -227,4 +227,60 @@ Public Class CelleTests
             End Try
         End Using
     End Sub
+    ''' <summary>
+    ''' A double click on the formula of a cell being modified opens the formula editor: the function
+    ''' chosen in its list, with the value of its parameter, becomes the formula of the cell, which
+    ''' is saved and calculated.
+    ''' </summary>
+    <Fact>
+    Public Sub EditorFormule_FormulaDellaCella()
+        Tabella(906)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 906, Elenco)
+            Try
+                Vista(Celle).FocusedRowHandle = 2
+                Vista(Celle).FocusedColumn = Vista(Celle).Columns(1)
+                Application.DoEvents()
+                Schermo.Premi(Celle, "CmdToolBar", 1)
+                Dim Funzioni As New List(Of String)
+                Dim Editor As New Timer
+                Editor.Interval = 100
+                AddHandler Editor.Tick, Sub()
+                                            Dim Finestra As AppBase.FormulaSintassi = Application.OpenForms("FormulaSintassi")
+                                            If Finestra Is Nothing OrElse Not Finestra.Visible Then Return
+                                            Editor.Stop()
+                                            Dim Sintassi As DataTable = Schermo.Campo(Finestra, "SintassiFormula").GetDataTable
+                                            For Each Riga As DataRow In Sintassi.Rows
+                                                Funzioni.Add(Riga("Sintassi"))
+                                            Next
+                                            Dim Lista As GridView = DirectCast(Schermo.Controllo(Finestra, "ZoomGrid"), AppComponents.AppGrid).GridView2
+                                            For i As Integer = 0 To Lista.RowCount - 1
+                                                If Lista.GetDataRow(i) IsNot Nothing AndAlso Lista.GetDataRow(i)("Sintassi") = "Sottoconto(Conto;Sottoconto)" Then Lista.FocusedRowHandle = i
+                                            Next
+                                            Dim Parametri As Object = Schermo.Campo(Finestra, "ParamFormula")
+                                            Parametri.MoveToFirst()
+                                            Parametri.Item("Valore") = "'200'"
+                                            Parametri.GetNextRow()
+                                            Parametri.Item("Valore") = "'000'"
+                                            DirectCast(Schermo.Controllo(Finestra, "Button1"), Button).PerformClick()
+                                            DirectCast(Schermo.Controllo(Finestra, "Button3"), Button).PerformClick()
+                                        End Sub
+                Editor.Start()
+                Dim Formula As DorleMex.XtraEditors.MemoEdit = Schermo.Controllo(Celle, "Formula")
+                Formula.EditValue = ""
+                GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Formula, New Object() {EventArgs.Empty})
+                Assert.Contains("Conto(Conto)", Funzioni)
+                Assert.DoesNotContain("DatiEsterni(Nome colonna;Filtro)", Funzioni)
+                Assert.Equal("Sottoconto('200';'000')", Formula.EditValue)
+                Schermo.Lascia(Formula)
+                Schermo.Premi(Celle, "ConfToolBar", 0)
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal("Sottoconto('200';'000')", Archivio.Valore(Archivio.Azienda, "SELECT Formula FROM TabelleCelleForm WHERE Codice = 906 AND PosRiga = 3 AND PosCol = 2 AND TipoFormula = 1"))
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
 End Class

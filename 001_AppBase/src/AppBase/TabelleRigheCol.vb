@@ -94,6 +94,7 @@ Namespace AppBase
             HideListGridColumnList("Codice,Tipo,CodStile,Dimensione,NumeroDecimali,Sezione,TipoVisibilita,TipoContenuto,IndiceOrdinamento,AppCambioRidDec,Bordo,Allineamento")
             If Tipo = AppDBBaseClass.TabelleRigheCol.Tipo.Riga Then HideListGridColumnList("DescCol")
             ListGrid.Width = 150
+            ListGrid.ColumnCaptionList = "Posizione;Posizione;DescCol;Colonna"
 
             ' The record at the current position is shown first.
             Dim Chiave() As Object = New Object() {CodiceTabella, TipoRecord, PosizioneCorrente}

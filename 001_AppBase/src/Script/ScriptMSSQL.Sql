@@ -203,9 +203,10 @@ CREATE TABLE [<Database Name>].dbo.AttributiValori (
 
 CREATE TABLE [<Database Name>].dbo.FormulaSintassi (
 	Codice int NOT NULL,
-	Tipo int NULL,
+	Tipo nvarchar(50) NULL,
 	Sintassi nvarchar(255) NULL,
 	Descrizione nvarchar(255) NULL,
+	Ordine int NULL,
 	CONSTRAINT PK_FormulaSintassi PRIMARY KEY (Codice)
 )
 
@@ -1882,5 +1883,217 @@ INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemT
 INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 21, -1, 0, CHAR(63), 25, 'T', 'F')
 
 INSERT INTO [<Database Name>].dbo.MenuDefs (MenuID, ItemIndex, ItemParent, ItemType, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (2, 22, 21, 1, 'Informazioni', 26, 'T', 'F')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (1, 'Conto', 1, 'Conto del bilancio')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (2, 'Sottoconto', 1, 'Sottoconto del bilancio')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (3, 'Periodo', 10, 'Periodo gestito (A, B, C)')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (4, 'Mese', 3, 'Mese')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (5, 'Esercizio', 5, 'Esercizio')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (6, 'Azienda', 13, 'Codice della società')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (7, 'Riga', 15, 'Numero di riga')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (8, 'Colonna', 15, 'Numero di colonna')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (9, 'Tabella', 16, 'Codice interno della tabella')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (10, 'Cella iniziale', 0, 'Prima cella dellintervallo (es. A1)')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (11, 'Cella finale', 0, 'Ultima cella dellintervallo (es. C5)')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (12, 'Importo', 0, 'Importo o espressione')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (13, 'Decimali', 9, 'Numero di decimali')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (14, 'Valore', 0, 'Valore o espressione')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (15, 'Secondo valore', 0, 'Valore o espressione')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (16, 'Testo', 0, 'Testo')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (17, 'Secondo testo', 12, 'Testo')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (18, 'Formato', 12, 'Formato (es. #,##0.00)')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (19, 'Dato extra', 6, 'Codice del dato extra')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (20, 'Valuta', 12, 'Codice della divisa')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (21, 'Tipo cambio', 12, 'AP, N, E oppure O')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (22, 'Nome colonna', 11, 'Colonna dei dati esterni')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (23, 'Filtro', 12, 'Filtro sui dati esterni')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (24, 'Codice Azienda', 17, 'Società della tabella')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (25, 'Codice Bilancio', 0, 'Bilancio della tabella')
+
+INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (26, 'Codice Tabella', 0, 'Codice interno della tabella')
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (1, 'Bilancio', 'Conto(Conto)', 'Importo di un conto del bilancio', 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (1, 1, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (2, 'Bilancio', 'Conto(Periodo;Conto)', 'Importo di un conto del bilancio del periodo', 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (2, 3, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (2, 1, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (3, 'Bilancio', 'Sottoconto(Conto;Sottoconto)', 'Importo di un sottoconto del bilancio', 3)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (3, 1, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (3, 2, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (4, 'Bilancio', 'Sottoconto(Periodo;Conto;Sottoconto)', 'Importo di un sottoconto del bilancio del periodo', 4)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (4, 3, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (4, 1, 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (4, 2, 3)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (5, 'Bilancio', 'DescrConto(Conto)', 'Descrizione di un conto', 5)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (5, 1, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (6, 'Bilancio', 'ContoPerc(Conto)', 'Percentuale di un conto', 6)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (6, 1, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (7, 'Bilancio', 'Intercompany(Azienda;Conto)', 'Importo intercompany verso una società', 7)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (7, 6, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (7, 1, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (20, 'Tabelle', 'Cella(Riga;Colonna)', 'Valore di una cella della tabella', 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (20, 7, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (20, 8, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (21, 'Tabelle', 'CellaTRC(Tabella;Riga;Colonna)', 'Valore di una cella di un''altra tabella del bilancio', 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (21, 9, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (21, 7, 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (21, 8, 3)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (22, 'Tabelle', 'CellaTRC(Codice Azienda;Codice Bilancio;Codice Tabella;Riga;Colonna)', 'Valore di una cella della tabella di un altro bilancio', 3)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (22, 24, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (22, 25, 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (22, 26, 3)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (22, 7, 4)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (22, 8, 5)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (23, 'Tabelle', 'SommaCol(Cella iniziale;Cella finale)', 'Somma di un intervallo di celle per colonne', 4)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (23, 10, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (23, 11, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (24, 'Tabelle', 'SommaRiga(Cella iniziale;Cella finale)', 'Somma di un intervallo di celle per righe', 5)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (24, 10, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (24, 11, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (30, 'Periodi', 'Periodo(Mese;Esercizio)', 'Codice del periodo', 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (30, 4, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (30, 5, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (31, 'Periodi', 'Mese(Periodo)', 'Mese del periodo', 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (31, 3, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (32, 'Periodi', 'Esercizio(Periodo)', 'Esercizio del periodo', 3)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (32, 3, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (33, 'Periodi', 'PeriodoDataFine(Periodo)', 'Data di fine del periodo', 4)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (33, 3, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (40, 'Cambi', 'Cambio(Periodo;Valuta)', 'Cambio di una divisa nel periodo', 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (40, 3, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (40, 20, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (41, 'Cambi', 'TassoCambio(Periodo;Tipo cambio)', 'Tasso di cambio fra le divise del bilancio', 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (41, 3, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (41, 21, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (50, 'Funzioni', 'Arrotonda(Importo;Decimali)', 'Importo arrotondato', 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (50, 12, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (50, 13, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (51, 'Funzioni', 'SePositivo(Valore)', 'Il valore se positivo, altrimenti zero', 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (51, 14, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (52, 'Funzioni', 'SeNegativo(Valore)', 'Il valore se negativo, altrimenti zero', 3)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (52, 14, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (53, 'Funzioni', 'Somma(Valore;Secondo valore)', 'Somma di due valori', 4)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (53, 14, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (53, 15, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (54, 'Funzioni', 'Concatena(Testo;Secondo testo)', 'Unione di due testi', 5)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (54, 16, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (54, 17, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (55, 'Funzioni', 'Format(Valore;Formato)', 'Valore formattato', 6)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (55, 14, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (55, 18, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (60, 'Dati Extra', 'Extra(Dato extra)', 'Valore di un dato extra del bilancio', 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (60, 19, 1)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (61, 'Dati Extra', 'Extra(Periodo;Dato extra)', 'Valore di un dato extra del bilancio del periodo', 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (61, 3, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (61, 19, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (70, 'Dati Esterni', 'DatiEsterni(Nome colonna;Filtro)', 'Valore dei dati esterni', 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (70, 22, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (70, 23, 2)
+
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (71, 'Dati Esterni', 'SommaDatiEsterni(Nome colonna;Filtro)', 'Somma dei dati esterni', 2)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (71, 22, 1)
+
+INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (71, 23, 2)
 
 <END_SECTION>
