@@ -4,10 +4,10 @@ Imports System.Reflection
 ''' The program as the tests start it: its folder (with the program file NotaUE.NET.exe, whose
 ''' version AppEnv reads, and Logo.ico) as the current directory, the Connessione settings of
 ''' Bilancio.NET pointing at the SQL Server stand-in, the global database TabelleTests made by the
-''' sections of ScriptMSSQL.Sql that Creazione Archivi Base runs, and the database Merger961 of the
-''' company 961 made by the sections the Aziende screen runs. The company has the balance 1 (period
-''' December 2023, structure 5) with a few accounts. The settings found before are put back at the
-''' end.
+''' sections of ScriptMSSQL.Sql that Creazione Archivi Base runs, and the databases Merger961 and
+''' Merger962 of the companies 961 and 962 made by the sections the Aziende screen runs. The company
+''' 961 has the balance 1 (period December 2023, structure 5) with a few accounts. The settings
+''' found before are put back at the end.
 ''' </summary>
 Public Class Archivio
     Implements IDisposable
@@ -15,6 +15,7 @@ Public Class Archivio
     Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "" OrElse Environ("SQLSERVER_PORT") = "1433", "", "," & Environ("SQLSERVER_PORT"))
     Public Const Catalogo As String = "TabelleTests"
     Public Const Azienda As String = "Merger961"
+    Public Const SecondaAzienda As String = "Merger962"
     Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
     Public Shared ReadOnly Cartella As String = Path.Combine(Path.GetTempPath, "AppBase.Tabelle.Tests")
 
@@ -48,12 +49,15 @@ Public Class Archivio
         For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}
             Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
         Next
-        Esecutore.ParamSQL(0, 1) = Azienda
-        For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche"}
-            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
+        For Each Db As String In New String() {Azienda, SecondaAzienda}
+            Esecutore.ParamSQL(0, 1) = Db
+            For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche"}
+                Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
+            Next
         Next
         Conn.Close()
         Dati(Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (961, '961', 'Tabelle S.p.A.', 'F')", _
+             "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (962, '962', 'Controllata S.r.l.', 'F')", _
              "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (601, 0, 12, 2023, '2023-12-31')")
         Dati(Azienda, "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, DecimaliPerc, Predefinito, Origine, Ambito, PerConsolidare) " & _
                       "VALUES (1, 'Bilancio 2023', 5, 1, 1, 601, 'EUR', 1, 2, 2, 2, 'T', 0, 0, 'F')", _

@@ -283,4 +283,35 @@ Public Class CelleTests
             End Try
         End Using
     End Sub
+    ''' <summary>
+    ''' The cells linked to the balance taxonomy by the XBRL note (XBRLTabelleCelle, on a concept of
+    ''' the taxonomy of the balance's structure) are the ones the view highlights with "Tassonomie
+    ''' di bilancio".
+    ''' </summary>
+    <Fact>
+    Public Sub TassonomieXBRL_CelleCollegateEvidenziate()
+        Tabella(908)
+        Archivio.Dati(Archivio.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 5", "DELETE FROM XBRLTassonomieRighe WHERE Codice = 7", _
+          "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTassonomia) VALUES (5, 'S5', 'Struttura XBRL', 7)", _
+          "INSERT INTO XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine) VALUES (7, 'itcc-ci_Crediti', 'Crediti', 1)")
+        Archivio.Dati(Archivio.Azienda, "DELETE FROM Nota WHERE Codice = 50", "DELETE FROM XBRLTabelleCelle WHERE NotaID = 50", _
+          "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, Tipo) VALUES (50, 'Nota XBRL', 1, 3)", _
+          "INSERT INTO XBRLTabelleCelle (NotaID, CodTassonomia, ID, TassonomiaID, CodInterno, PosRiga, PosCol) VALUES (50, 7, 1, 'itcc-ci_Crediti', 'T908', 2, 2)")
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 908, Elenco)
+            Try
+                Schermo.Scegli(Celle, "lueEvidenziaCelle", 2S)
+                Application.DoEvents()
+                Assert.Equal(2, CInt(Schermo.Campo(Celle, "EvidenziaFormule")))
+                Dim Collegate As AppDbTable = Schermo.Campo(Celle, "TabelleCelleTassonomie")
+                Assert.Single(Collegate.SelectRow("PosRiga = 2 AND PosCol = 2"))
+                Assert.Equal(1, Collegate.RecordCount)
+                Assert.Empty(Risposte.Messaggi)
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
 End Class
