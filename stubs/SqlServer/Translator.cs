@@ -223,7 +223,7 @@ namespace SqlServerStandIn
                 if (from < 0 && l[i].Is("FROM")) from = i;
                 else if (from >= 0 && (l[i].Is("WHERE") || l[i].Is("OPTION"))) { end = i; break; }
             }
-            if (from < 0) return;
+            if (from < 0) { ShiftOrder(l, set, end); return; }
             // SET columns belong to T: qualified, as MariaDB would find them ambiguous among the list's tables
             var assignments = l.GetRange(set + 1, from - set - 1);
             foreach (var item in SplitItems(assignments))
@@ -239,6 +239,26 @@ namespace SqlServerStandIn
             result.AddRange(l.GetRange(end, l.Count - end));
             l.Clear();
             l.AddRange(result);
+        }
+
+        // SQL Server checks a key when the whole UPDATE is done, MariaDB row by row: SET k = k + n
+        // (k - n) on a key column shifting rows onto the keys of rows still to be moved would
+        // collide. Moving the rows from the far end (ORDER BY k DESC, ASC for -) gives the result
+        // SQL Server gives. SetWord is the SET of a single-table UPDATE ending at end.
+        static void ShiftOrder(List<Node> l, int setWord, int end)
+        {
+            for (int i = setWord + 1; i < end; i++) if (l[i].Is("ORDER")) return;
+            foreach (var item in SplitItems(l.GetRange(setWord + 1, end - setWord - 1)))
+            {
+                var sig = item.Where(x => x.IsSig).ToList();
+                if (sig.Count >= 5 && sig[0].IsIdent && sig[1].IsOp("=") && sig[2].IsIdent
+                    && string.Equals(sig[0].Tok.Value, sig[2].Tok.Value, StringComparison.OrdinalIgnoreCase)
+                    && (sig[3].IsOp("+") || sig[3].IsOp("-")) && sig[4].IsKind(Tk.Num))
+                {
+                    l.Add(Node.Raw(" ORDER BY " + sig[0].Tok.Value + (sig[3].IsOp("+") ? " DESC" : " ASC")));
+                    return;
+                }
+            }
         }
 
         // ---------------------------------------------------------------- expressions

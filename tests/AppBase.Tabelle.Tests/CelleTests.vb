@@ -314,4 +314,37 @@ Public Class CelleTests
             End Try
         End Using
     End Sub
+    ''' <summary>
+    ''' A row inserted below the focused one moves the rows after it and the references of the
+    ''' formulas to them; deleting the row again puts them back.
+    ''' </summary>
+    <Fact>
+    Public Sub InserisciEliminaRiga_FormuleRimappate()
+        Tabella(909)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 909, Elenco)
+            Try
+                Vista(Celle).FocusedRowHandle = 1
+                Application.DoEvents()
+                DirectCast(Schermo.Campo(Celle, "MIInsertRowBelow"), MenuItem).PerformClick()
+                Application.DoEvents()
+                Assert.Equal(5, CInt(Archivio.Valore(Archivio.Azienda, "SELECT NumRighe FROM TabelleTesta WHERE Codice = 909")))
+                Assert.Equal("Debiti", Archivio.Valore(Archivio.Azienda, "SELECT Contenuto FROM TabelleCelleContTesto WHERE Codice = 909 AND PosRiga = 4 AND PosCol = 1"))
+                Assert.Equal("B2+B4", Archivio.Valore(Archivio.Azienda, "SELECT Formula FROM TabelleCelleForm WHERE Codice = 909 AND PosRiga = 5 AND PosCol = 2"))
+                Assert.Equal("1,250.5", Mostrato(Celle, 5, 2))
+
+                Vista(Celle).FocusedRowHandle = 2
+                Application.DoEvents()
+                DirectCast(Schermo.Campo(Celle, "MIDeleteRow"), MenuItem).PerformClick()
+                Application.DoEvents()
+                Assert.Equal(4, CInt(Archivio.Valore(Archivio.Azienda, "SELECT NumRighe FROM TabelleTesta WHERE Codice = 909")))
+                Assert.Equal("B2+B3", Archivio.Valore(Archivio.Azienda, "SELECT Formula FROM TabelleCelleForm WHERE Codice = 909 AND PosRiga = 4 AND PosCol = 2"))
+                Assert.Equal("Sei sicuro di voler eliminare la riga corrente?", Risposte.Messaggi.Single)
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
 End Class
