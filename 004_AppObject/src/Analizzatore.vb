@@ -715,6 +715,8 @@ Public Class Analizzatore
                 '   Cella(Riga;Colonna) 
                 Expression = Expression.Remove(0, 1)
                 Dim RowPos As Integer = Me.livello1(Me.get_token(Expression), Expression)
+                ' The ";" between the two arguments stays in Expression, as get_token leaves it.
+                If Expression.Length > 0 AndAlso Expression.Chars(0) = ";" Then Expression = Expression.Remove(0, 1)
                 Dim ColPos As Integer = Me.livello1(Me.get_token(Expression), Expression)
 
                 Dim CurrentObject As New OggettoCella

@@ -256,7 +256,7 @@ Public Class CelleTests
                                             Next
                                             Dim Lista As GridView = DirectCast(Schermo.Controllo(Finestra, "ZoomGrid"), AppComponents.AppGrid).GridView2
                                             For i As Integer = 0 To Lista.RowCount - 1
-                                                If Lista.GetDataRow(i) IsNot Nothing AndAlso Lista.GetDataRow(i)("Sintassi") = "Sottoconto(Conto;Sottoconto)" Then Lista.FocusedRowHandle = i
+                                                If Lista.GetDataRow(i) IsNot Nothing AndAlso Lista.GetDataRow(i)("Sintassi") = "SOTTOCONTO(Conto;Sottoconto)" Then Lista.FocusedRowHandle = i
                                             Next
                                             Dim Parametri As Object = Schermo.Campo(Finestra, "ParamFormula")
                                             Parametri.MoveToFirst()
@@ -270,13 +270,13 @@ Public Class CelleTests
                 Dim Formula As DorleMex.XtraEditors.MemoEdit = Schermo.Controllo(Celle, "Formula")
                 Formula.EditValue = ""
                 GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Formula, New Object() {EventArgs.Empty})
-                Assert.Contains("Conto(Conto)", Funzioni)
-                Assert.DoesNotContain("DatiEsterni(Nome colonna;Filtro)", Funzioni)
-                Assert.Equal("Sottoconto('200';'000')", Formula.EditValue)
+                Assert.Contains("CONTO(Conto)", Funzioni)
+                Assert.DoesNotContain("DATIESTERNI(Nome colonna;Filtro)", Funzioni)
+                Assert.Equal("SOTTOCONTO('200';'000')", Formula.EditValue)
                 Schermo.Lascia(Formula)
                 Schermo.Premi(Celle, "ConfToolBar", 0)
                 Assert.Empty(Risposte.Messaggi)
-                Assert.Equal("Sottoconto('200';'000')", Archivio.Valore(Archivio.Azienda, "SELECT Formula FROM TabelleCelleForm WHERE Codice = 906 AND PosRiga = 3 AND PosCol = 2 AND TipoFormula = 1"))
+                Assert.Equal("SOTTOCONTO('200';'000')", Archivio.Valore(Archivio.Azienda, "SELECT Formula FROM TabelleCelleForm WHERE Codice = 906 AND PosRiga = 3 AND PosCol = 2 AND TipoFormula = 1"))
             Finally
                 Celle.Close()
                 Elenco.Close()

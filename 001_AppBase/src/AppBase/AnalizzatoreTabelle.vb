@@ -573,8 +573,9 @@ Public Class AnalizzatoreTabelle
             tk = get_token(c_Expr)
             Do While tk.token_type <> Analizzatore.TokenType.EMPTY
                 If tk.token_type = Analizzatore.TokenType.MATHFUNCTION Then
-                    ' Only CELLATRC(table;row;col) references are rewritten. Each Right(..., Len -
-                    ' 1) skips one separator character.
+                    ' Only CELLATRC('table';row;col) references are rewritten; the table code comes
+                    ' back from the tokenizer without its quotes. Each Right(..., Len - 1) skips one
+                    ' separator character.
                     If tk.token_item = "CELLATRC" Then
                         c_Expr = Right(c_Expr, Len(c_Expr) - 1)
                         tk = get_token(c_Expr)
@@ -594,7 +595,7 @@ Public Class AnalizzatoreTabelle
                             c_Col = c_Col + OffsetColonna
                         End If
                         c_Expr = Right(c_Expr, Len(c_Expr) - 1)
-                        ris &= "CELLATRC(" & c_Tab & ";" & c_Row.ToString & ";" & c_Col.ToString & ")"
+                        ris &= "CELLATRC('" & c_Tab & "';" & c_Row.ToString & ";" & c_Col.ToString & ")"
                     Else
                         ris &= tk.token_item
                     End If

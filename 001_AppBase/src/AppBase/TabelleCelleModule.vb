@@ -10,9 +10,9 @@ Public Class TabelleCelleFormEsterne
         MyBase.FromString = "TabelleCelleForm INNER JOIN TabelleTesta ON TabelleCelleForm.Codice = TabelleTesta.Codice"
         Me.KeyFieldsList = "Codice,PosRiga,PosCol,TipoFormula"
         Me.FieldsNameList = "TabelleCelleForm.Codice,TabelleCelleForm.PosRiga,TabelleCelleForm.PosCol,TabelleCelleForm.TipoFormula,TabelleCelleForm.Formula"
-        ' Selects formulas that contain CELLATRC(<CodInterno>;. Single quotes are doubled so the
+        ' Selects formulas that contain CELLATRC('<CodInterno>';. Single quotes are doubled so the
         ' value stays inside the string literal.
-        Me.WhereString = "TabelleCelleForm.Formula LIKE '%CELLATRC(" & Replace(CodInterno, "'", "''") & ";%' AND TabelleTesta.CodEntitaColl = " & CodEntitaColl.ToString & " AND TabelleTesta.Tipo = " & Tipo.ToString
+        Me.WhereString = "TabelleCelleForm.Formula LIKE '%CELLATRC(''" & Replace(CodInterno, "'", "''") & "'';%' AND TabelleTesta.CodEntitaColl = " & CodEntitaColl.ToString & " AND TabelleTesta.Tipo = " & Tipo.ToString
         ' A separate object bound to the plain table carries out the update, so the joined
         ' FromString never reaches the UPDATE statement.
         _TabelleCelleForm = New AppDBBaseClass.TabelleCelleForm(DataAdapterConn, "TabelleCelleForm")

@@ -1936,23 +1936,23 @@ INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Des
 
 INSERT INTO [<Database Name>].dbo.FormulaParametri (Codice, Parametro, Tipo, Descrizione) VALUES (26, 'Codice Tabella', 0, 'Codice interno della tabella')
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (1, 'Bilancio', 'Conto(Conto)', 'Importo di un conto del bilancio', 1)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (1, 'Bilancio', 'CONTO(Conto)', 'Importo di un conto del bilancio', 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (1, 1, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (2, 'Bilancio', 'Conto(Periodo;Conto)', 'Importo di un conto del bilancio del periodo', 2)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (2, 'Bilancio', 'CONTO(Periodo;Conto)', 'Importo di un conto del bilancio del periodo', 2)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (2, 3, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (2, 1, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (3, 'Bilancio', 'Sottoconto(Conto;Sottoconto)', 'Importo di un sottoconto del bilancio', 3)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (3, 'Bilancio', 'SOTTOCONTO(Conto;Sottoconto)', 'Importo di un sottoconto del bilancio', 3)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (3, 1, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (3, 2, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (4, 'Bilancio', 'Sottoconto(Periodo;Conto;Sottoconto)', 'Importo di un sottoconto del bilancio del periodo', 4)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (4, 'Bilancio', 'SOTTOCONTO(Periodo;Conto;Sottoconto)', 'Importo di un sottoconto del bilancio del periodo', 4)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (4, 3, 1)
 
@@ -1960,27 +1960,27 @@ INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Po
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (4, 2, 3)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (5, 'Bilancio', 'DescrConto(Conto)', 'Descrizione di un conto', 5)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (5, 'Bilancio', 'DESCRCONTO(Conto)', 'Descrizione di un conto', 5)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (5, 1, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (6, 'Bilancio', 'ContoPerc(Conto)', 'Percentuale di un conto', 6)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (6, 'Bilancio', 'CONTOPERC(Conto)', 'Percentuale di un conto', 6)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (6, 1, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (7, 'Bilancio', 'Intercompany(Azienda;Conto)', 'Importo intercompany verso una società', 7)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (7, 'Bilancio', 'INTERCOMPANY(Azienda;Conto)', 'Importo intercompany verso una società', 7)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (7, 6, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (7, 1, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (20, 'Tabelle', 'Cella(Riga;Colonna)', 'Valore di una cella della tabella', 1)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (20, 'Tabelle', 'CELLA(Riga;Colonna)', 'Valore di una cella della tabella', 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (20, 7, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (20, 8, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (21, 'Tabelle', 'CellaTRC(Tabella;Riga;Colonna)', 'Valore di una cella di un''altra tabella del bilancio', 2)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (21, 'Tabelle', 'CELLATRC(Tabella;Riga;Colonna)', 'Valore di una cella di un''altra tabella del bilancio', 2)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (21, 9, 1)
 
@@ -1988,7 +1988,7 @@ INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Po
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (21, 8, 3)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (22, 'Tabelle', 'CellaTRC(Codice Azienda;Codice Bilancio;Codice Tabella;Riga;Colonna)', 'Valore di una cella della tabella di un altro bilancio', 3)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (22, 'Tabelle', 'CELLATRC(Codice Azienda;Codice Bilancio;Codice Tabella;Riga;Colonna)', 'Valore di una cella della tabella di un altro bilancio', 3)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (22, 24, 1)
 
@@ -2000,97 +2000,97 @@ INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Po
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (22, 8, 5)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (23, 'Tabelle', 'SommaCol(Cella iniziale;Cella finale)', 'Somma di un intervallo di celle per colonne', 4)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (23, 'Tabelle', 'SOMMACOL(Cella iniziale;Cella finale)', 'Somma di un intervallo di celle per colonne', 4)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (23, 10, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (23, 11, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (24, 'Tabelle', 'SommaRiga(Cella iniziale;Cella finale)', 'Somma di un intervallo di celle per righe', 5)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (24, 'Tabelle', 'SOMMARIGA(Cella iniziale;Cella finale)', 'Somma di un intervallo di celle per righe', 5)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (24, 10, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (24, 11, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (30, 'Periodi', 'Periodo(Mese;Esercizio)', 'Codice del periodo', 1)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (30, 'Periodi', 'PERIODO(Mese;Esercizio)', 'Codice del periodo', 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (30, 4, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (30, 5, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (31, 'Periodi', 'Mese(Periodo)', 'Mese del periodo', 2)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (31, 'Periodi', 'MESE(Periodo)', 'Mese del periodo', 2)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (31, 3, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (32, 'Periodi', 'Esercizio(Periodo)', 'Esercizio del periodo', 3)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (32, 'Periodi', 'ESERCIZIO(Periodo)', 'Esercizio del periodo', 3)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (32, 3, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (33, 'Periodi', 'PeriodoDataFine(Periodo)', 'Data di fine del periodo', 4)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (33, 'Periodi', 'PERIODODATAFINE(Periodo)', 'Data di fine del periodo', 4)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (33, 3, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (40, 'Cambi', 'Cambio(Periodo;Valuta)', 'Cambio di una divisa nel periodo', 1)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (40, 'Cambi', 'CAMBIO(Periodo;Valuta)', 'Cambio di una divisa nel periodo', 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (40, 3, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (40, 20, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (41, 'Cambi', 'TassoCambio(Periodo;Tipo cambio)', 'Tasso di cambio fra le divise del bilancio', 2)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (41, 'Cambi', 'TASSOCAMBIO(Periodo;Tipo cambio)', 'Tasso di cambio fra le divise del bilancio', 2)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (41, 3, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (41, 21, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (50, 'Funzioni', 'Arrotonda(Importo;Decimali)', 'Importo arrotondato', 1)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (50, 'Funzioni', 'ARROTONDA(Importo;Decimali)', 'Importo arrotondato', 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (50, 12, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (50, 13, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (51, 'Funzioni', 'SePositivo(Valore)', 'Il valore se positivo, altrimenti zero', 2)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (51, 'Funzioni', 'SEPOSITIVO(Valore)', 'Il valore se positivo, altrimenti zero', 2)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (51, 14, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (52, 'Funzioni', 'SeNegativo(Valore)', 'Il valore se negativo, altrimenti zero', 3)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (52, 'Funzioni', 'SENEGATIVO(Valore)', 'Il valore se negativo, altrimenti zero', 3)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (52, 14, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (53, 'Funzioni', 'Somma(Valore;Secondo valore)', 'Somma di due valori', 4)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (53, 'Funzioni', 'SOMMA(Valore;Secondo valore)', 'Somma di due valori', 4)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (53, 14, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (53, 15, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (54, 'Funzioni', 'Concatena(Testo;Secondo testo)', 'Unione di due testi', 5)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (54, 'Funzioni', 'CONCATENA(Testo;Secondo testo)', 'Unione di due testi', 5)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (54, 16, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (54, 17, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (55, 'Funzioni', 'Format(Valore;Formato)', 'Valore formattato', 6)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (55, 'Funzioni', 'FORMAT(Valore;Formato)', 'Valore formattato', 6)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (55, 14, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (55, 18, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (60, 'Dati Extra', 'Extra(Dato extra)', 'Valore di un dato extra del bilancio', 1)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (60, 'Dati Extra', 'EXTRA(Dato extra)', 'Valore di un dato extra del bilancio', 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (60, 19, 1)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (61, 'Dati Extra', 'Extra(Periodo;Dato extra)', 'Valore di un dato extra del bilancio del periodo', 2)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (61, 'Dati Extra', 'EXTRA(Periodo;Dato extra)', 'Valore di un dato extra del bilancio del periodo', 2)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (61, 3, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (61, 19, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (70, 'Dati Esterni', 'DatiEsterni(Nome colonna;Filtro)', 'Valore dei dati esterni', 1)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (70, 'Dati Esterni', 'DATIESTERNI(Nome colonna;Filtro)', 'Valore dei dati esterni', 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (70, 22, 1)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (70, 23, 2)
 
-INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (71, 'Dati Esterni', 'SommaDatiEsterni(Nome colonna;Filtro)', 'Somma dei dati esterni', 2)
+INSERT INTO [<Database Name>].dbo.FormulaSintassi (Codice, Tipo, Sintassi, Descrizione, Ordine) VALUES (71, 'Dati Esterni', 'SOMMADATIESTERNI(Nome colonna;Filtro)', 'Somma dei dati esterni', 2)
 
 INSERT INTO [<Database Name>].dbo.FormuleParametri (CodFormula, CodParametro, Posizione) VALUES (71, 22, 1)
 
