@@ -30,6 +30,9 @@ Public Enum UserGroup
 End Enum
 
 Public Enum EnvTypeApp
+    ' What TipoApplicazione returns outside the consolidated application: a company's own
+    ' application.
+    Azienda = -1
     APP_CONSOLIDATO = 9
     APP_CONSOLIDATO_BILANCIO = 81
     APP_CONSOLIDATO_SITO = 243

@@ -140,10 +140,10 @@ Namespace AppBase
                     End If
                 End If
             Next
-            RigheSottoConti.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Nessuno
+            RigheSottoConti.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
             RigheSottoConti.FieldsNameList = "Importo"
             ' Only the Importo column is written back, as an update of existing rows.
-            RigheSottoConti.Update(RigheSottoConti.GetDataTable(), False, AppDb.AppDbTable.AvaiableOperationType.Modifica)
+            RigheSottoConti.Update(RigheSottoConti.GetDataTable(), False, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
             Intercompany.Update()
         End Sub
     End Class

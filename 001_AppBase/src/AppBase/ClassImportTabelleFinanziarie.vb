@@ -22,7 +22,7 @@ Namespace AppBase
             _BilanciTeste.FieldsNameList = "Codice,DescBilancio,CodStruttura,TipoCE,CodTradDef,Tipo,Periodo,CodPrimaDivisa,ArrotondaPD,DecimaliContoPD,DecimaliSottocontoPD,CodSecondaDivisa,ArrotondaSD,DecimaliContoSD,DecimaliSottocontoSD,DivisaPercRif,Intercompany,DecimaliPerc,SommaIntercompany,Predefinito,Origine,CodHolding,Ambito,PerConsolidare,RiclassificaBilSrc"
             ' Parameters are bound by position rather than by name, so this field list and the
             ' columns passed to the command have to stay in step.
-            _BilanciTeste.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _BilanciTeste.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -33,7 +33,7 @@ Namespace AppBase
         Public Overrides Function Update()
             ' Writes the rows read through the joined query by way of the single-table writer,
             ' whose field list holds only the header columns.
-            _BilanciTeste.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _BilanciTeste.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpBilanciRighe
@@ -53,7 +53,7 @@ Namespace AppBase
             _BilanciRighe.FieldsNameList = _
             "BilancioID,Conto,Sottoconto,NaturaConto,TipoConto,Parametro,Importo,ImportoSD," + _
             "Cambio,Decimali,Percentuale,DecimaliSD,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,ColonnaStampa,GruppoStampa,VediInConsolid"
-            _BilanciRighe.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _BilanciRighe.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -62,7 +62,7 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _BilanciRighe.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _BilanciRighe.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpBilanciTraduzioni
@@ -79,7 +79,7 @@ Namespace AppBase
             _BilanciTraduzioni = New BilanciTraduzioni(DataAdapterConn, "BilanciTeste")
             _BilanciTraduzioni.FieldsNameList = _
             "BilancioID,Conto,SottoConto,CodTraduzione,Descrizione"
-            _BilanciTraduzioni.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _BilanciTraduzioni.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -88,7 +88,7 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _BilanciTraduzioni.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _BilanciTraduzioni.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpRettificheRighe
@@ -107,7 +107,7 @@ Namespace AppBase
             ' columns.
             _RettificheRighe.FieldsNameList = _
             "Codice,BilancioID,Numero,Conto,Sottoconto,TipoConto,Dare,Avere,Escludi,CodAziendaDa,CodAziendaA"
-            _RettificheRighe.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _RettificheRighe.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -116,12 +116,12 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _RettificheRighe.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _RettificheRighe.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpAnagraficaXBRL
         Inherits AppDb.AppDbTable
-        Private _Aziende As Aziende
+        Private _Aziende As AppDBBaseClass.Aziende
         Private _CodiceAzienda As Integer
         Private _AnagraficaXBRL As New System.Data.DataTable("IE_AnagraficaXBRL")
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal CodiceAzienda As Integer)
@@ -131,9 +131,9 @@ Namespace AppBase
             ' The filter values are fixed here and are not affected by the company code.
             MyBase.WhereString = "Codice = 3 And TipoDati = 2"
 
-            _Aziende = New Aziende(DataAdapterConn, "Aziende")
+            _Aziende = New AppDBBaseClass.Aziende(DataAdapterConn, "Aziende")
             _Aziende.FieldsNameList = "Codice,CodAzienda,CodiceEsterno,RagioneSociale,PartitaIva,Indirizzo,Citta,Cap,Provincia,Stato,CapitaleSociale,Quote,ValoreNominale"
-            _Aziende.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _Aziende.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
             _CodiceAzienda = CodiceAzienda
         End Sub
         ''' <summary>
@@ -172,7 +172,7 @@ Namespace AppBase
     End Class
     Friend Class ImpExpIntercompany
         Inherits AppDb.AppDbTable
-        Private _Intercompany As Intercompany
+        Private _Intercompany As AppDBBaseClass.Intercompany
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
             MyBase.New(DataAdapterConn, Name)
             ' Same double join as the adjustments: the source and destination company ids each get
@@ -181,10 +181,10 @@ Namespace AppBase
                         "(Intercompany IC LEFT OUTER JOIN Aziende ADA ON IC.AziendaSrcId=ADA.Codice) LEFT OUTER JOIN Aziende AA ON IC.AziendaDestId=AA.Codice"
             MyBase.FieldsNameList = _
             "BilancioID,Conto,Sottoconto,TipoConto,AziendaSrcID,AziendaDestID,TipoIntercompany,Origine,DiArea,Escludi,Importo,ImportoSD,ImportoRettificheD,ImportoRettificheA,DivisaID,ImportoInValuta,PercCompetenza,DescrRettificaImporto,RettificaImporto,ADA.CodAzienda AS SiglaAziendaSrc,AA.CodAzienda AS SiglaAziendaDest"
-            _Intercompany = New Intercompany(DataAdapterConn, "Intercompany")
+            _Intercompany = New AppDBBaseClass.Intercompany(DataAdapterConn, "Intercompany")
             _Intercompany.FieldsNameList = _
             "BilancioID,Conto,Sottoconto,TipoConto,AziendaSrcID,AziendaDestID,TipoIntercompany,Origine,DiArea,Escludi,Importo,ImportoSD,ImportoRettificheD,ImportoRettificheA,DivisaID,ImportoInValuta,PercCompetenza,DescrRettificaImporto,RettificaImporto"
-            _Intercompany.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _Intercompany.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -193,7 +193,7 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _Intercompany.Update(MyBase.GetIntDataTable(), True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _Intercompany.Update(MyBase.GetIntDataTable(), True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpTrascodifica
@@ -209,7 +209,7 @@ Namespace AppBase
             _Trascodifica = New AppDBBaseClass.Trascodifica(DataAdapterConn, "Trascodifica")
             _Trascodifica.FieldsNameList = _
             "CodiceBilancio,ContoDatiBil,Conto,SottoConto,CapoConto,Segno,Regola,AppRegolaSuSottoConto,CodSocietaPoste"
-            _Trascodifica.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _Trascodifica.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -218,7 +218,7 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _Trascodifica.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _Trascodifica.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpTabelleTeste
@@ -234,7 +234,7 @@ Namespace AppBase
             "TT.Codice AS Codice,CodInterno,CodEntitaColl,TT.Descrizione AS Descrizione,Tipo,Natura,NumRighe,NumColonne,Larghezza,Stile,RiduzioneCifre,TraduzioneDefault,CodEsterno,TracciatoID,Sequenza,TipoVisibilita,TipoBilRif,AltezzaRighe,RuotaInStampa,EtichettaMax,Sigla"
             _TabelleTeste = New TabelleTeste(DataAdapterConn, "TabelleTeste")
             _TabelleTeste.FieldsNameList = "Codice,CodInterno,CodEntitaColl,Descrizione,Tipo,Natura,NumRighe,NumColonne,Larghezza,Stile,RiduzioneCifre,TraduzioneDefault,CodEsterno,TracciatoID,Sequenza,TipoVisibilita,TipoBilRif,AltezzaRighe,RuotaInStampa,EtichettaMax"
-            _TabelleTeste.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _TabelleTeste.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -243,7 +243,7 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _TabelleTeste.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _TabelleTeste.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpTabelleRigheCol
@@ -256,10 +256,10 @@ Namespace AppBase
             MyBase.FromString = "TabelleRigheCol TRC LEFT OUTER JOIN Stili S ON TRC.CodStile=S.Codice"
             MyBase.FieldsNameList = _
             "TRC.Codice AS Codice,Tipo,Posizione,CodStile,Dimensione,NumeroDecimali,Sezione,TipoVisibilita,TipoContenuto,IndiceOrdinamento,AppCambioRidDec,Bordo,Allineamento,Nome"
-            _TabelleRigheCol = New AppDBBaseClass.TabelleRigheCol(DataAdapterConn, "TabelleRigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Elementi)
+            _TabelleRigheCol = New AppDBBaseClass.TabelleRigheCol(DataAdapterConn, "TabelleRigheCol", AppDBBaseClass.TabelleRigheCol.Tipo.Tutto)
             _TabelleRigheCol.FieldsNameList = _
             "Codice,Tipo,Posizione,CodStile,Dimensione,NumeroDecimali,Sezione,TipoVisibilita,TipoContenuto,IndiceOrdinamento,AppCambioRidDec,Bordo,Allineamento"
-            _TabelleRigheCol.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _TabelleRigheCol.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -268,12 +268,12 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _TabelleRigheCol.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _TabelleRigheCol.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpTabelleCelle
         Inherits AppDb.AppDbTable
-        Private _TabelleCelle As TabelleCelle
+        Private _TabelleCelle As AppDBBaseClass.TabelleCelle
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
             MyBase.New(DataAdapterConn, Name)
             ' Style Nome is read here only for the export, and cells that have no style keep it
@@ -281,10 +281,10 @@ Namespace AppBase
             MyBase.FromString = "TabelleCelle TC LEFT OUTER JOIN Stili S ON TC.CodStile=S.Codice"
             MyBase.FieldsNameList = _
             "TC.Codice AS Codice,PosRiga,PosCol,TipoContenuto,CodStile,NumeroDecimali,AppCambioRidDec,Bordo,Allineamento,Nome"
-            _TabelleCelle = New TabelleCelle(DataAdapterConn, "TabelleCelle")
+            _TabelleCelle = New AppDBBaseClass.TabelleCelle(DataAdapterConn, "TabelleCelle")
             _TabelleCelle.FieldsNameList = _
             "Codice,PosRiga,PosCol,TipoContenuto,CodStile,NumeroDecimali,AppCambioRidDec,Bordo,Allineamento"
-            _TabelleCelle.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _TabelleCelle.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -293,7 +293,7 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _TabelleCelle.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _TabelleCelle.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     Friend Class ImpExpTabelleCelleContTesto
@@ -309,7 +309,7 @@ Namespace AppBase
             _TabelleCelleContTesto = New TabelleCelleContTesto(DataAdapterConn, "TabelleCelleContTesto")
             _TabelleCelleContTesto.FieldsNameList = _
             "Codice,PosRiga,PosCol,CodTraduzione,Contenuto"
-            _TabelleCelleContTesto.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.Positional
+            _TabelleCelleContTesto.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As System.Data.DataTable
             Return MyBase.GetIntDataTable()
@@ -318,7 +318,7 @@ Namespace AppBase
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _TabelleCelleContTesto.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _TabelleCelleContTesto.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     ''' <summary>

@@ -57,10 +57,10 @@ Namespace AppBase
 
 				' Parameters are positional and must follow the '?' order: translation, origin,
 				' reclassification code, then the WhereString filter.
-				Me.set_Param(0, CodTraduzione)
-				Me.set_Param(1, CodiceOrigine)
-				Me.set_Param(2, CodiceRiclassifica)
-				Me.set_Param(3, Codice)
+				Me.Param(0) = CodTraduzione
+				Me.Param(1) = CodiceOrigine
+				Me.Param(2) = CodiceRiclassifica
+				Me.Param(3) = Codice
 			Else
 				If TipoConto = TipoConto.Conto Then
 					Me.FromString = "(StruttureRighe BR LEFT OUTER JOIN " _
@@ -88,10 +88,10 @@ Namespace AppBase
 				& "BT.Descrizione AS Descrizione,CodTraduzione,TipoConto,Parametro,0 AS Importo,0 AS ImportoSD,CodStile,0 AS FormatCond,SRC.ContoDest AS ContoMancante"
 				Me.OrderFieldsList = "Conto,Sottoconto"
 
-				Me.set_Param(0, CodTraduzione)
-				Me.set_Param(1, CodiceOrigine)
-				Me.set_Param(2, CodiceRiclassifica)
-				Me.set_Param(3, Codice)
+				Me.Param(0) = CodTraduzione
+				Me.Param(1) = CodiceOrigine
+				Me.Param(2) = CodiceRiclassifica
+				Me.Param(3) = Codice
 			End If
 
 			CurrTable = MyBase.GetIntDataTable

@@ -61,9 +61,9 @@ Namespace AppBase
 
 				' Parameters follow the '?' order: translation, reclassification code, then the
 				' WhereString filter.
-				Me.set_Param(0, CodTraduzione)
-				Me.set_Param(1, CodiceRiclassifica)
-				Me.set_Param(2, Codice)
+				Me.Param(0) = CodTraduzione
+				Me.Param(1) = CodiceRiclassifica
+				Me.Param(2) = Codice
 			Else
 				If TipoConto = TipoConto.Conto Then
 					Me.FromString = "(StruttureRighe BR LEFT OUTER JOIN " _
@@ -90,9 +90,9 @@ Namespace AppBase
 				& "BT.Descrizione AS Descrizione,CodTraduzione,TipoConto,Parametro,0 AS Importo,0 AS ImportoSD,CodStile,NumContiRicl,BilanciamentoRegola,0 AS FormatCond"
 				Me.OrderFieldsList = "Conto,Sottoconto"
 
-				Me.set_Param(0, CodTraduzione)
-				Me.set_Param(1, CodiceRiclassifica)
-				Me.set_Param(2, Codice)
+				Me.Param(0) = CodTraduzione
+				Me.Param(1) = CodiceRiclassifica
+				Me.Param(2) = Codice
 			End If
 
 			CurrTable = MyBase.GetIntDataTable

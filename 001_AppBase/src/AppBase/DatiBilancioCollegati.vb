@@ -26,8 +26,8 @@ Public Class DatiBilancioCollegati
     Public Overrides Function Update() As Object
         ' Both writers save the same joined table: definitions first, then the links whose
         ' DatiBilancioID matches DDE.Codice.
-        wDefDati.Update(Me.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.All)
-        wBDB.Update(Me.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+        wDefDati.Update(Me.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
+        wBDB.Update(Me.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         Return Nothing
     End Function
 

@@ -28,7 +28,7 @@ Public Class ElencoImpDatiEsterni
         BDE.FieldsNameList = "BilancioID,DatiEsterniID"
 
         wDatiExtra = New DatiEsterni(DataAdapterConn, "wDatiEsterni")
-        wDatiExtra.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.PositionalParameters
+        wDatiExtra.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
 
         prvCodiceNota = CodiceBilancio
     End Sub
@@ -37,7 +37,7 @@ Public Class ElencoImpDatiEsterni
         MyBase.Update()
         ' The definitions are saved first, then the same rows write the BilanciDatiEsterni links.
         ' Only updates and inserts are allowed, so links are never deleted here.
-        BDE.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.UPDATE Or AppDb.AppDbTable.AvaiableOperationType.INSERT)
+        BDE.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
     End Function
 
     Public Overrides Function Delete() As Object

@@ -28,7 +28,7 @@ Public Class ElencoImpDatiExtra
         BDE.FieldsNameList = "BilancioID,DatiExtraID"
 
         wDatiExtra = New DatiExtra(DataAdapterConn, "wDatiExtra")
-        wDatiExtra.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.PositionalParameters
+        wDatiExtra.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
 
         prvCodiceNota = CodiceNota
     End Sub
@@ -37,7 +37,7 @@ Public Class ElencoImpDatiExtra
         MyBase.Update()
         ' The definitions are saved first, then the same rows write the statement links. Only
         ' updates and inserts are allowed, so links are never deleted here.
-        BDE.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.UPDATE Or AppDb.AppDbTable.AvaiableOperationType.INSERT)
+        BDE.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
     End Function
 
     Public Overrides Function Delete() As Object

@@ -21,6 +21,10 @@ Namespace AppBase
     Partial Public Class GestioneBilancioForm
         Inherits SinglePageForm
 
+        Public Sub New()
+            Me.New(Nothing)
+        End Sub
+
         Public Sub New(ByRef Language As String)
 
             MyBase.New(Language)

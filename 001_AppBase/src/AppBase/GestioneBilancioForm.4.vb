@@ -90,7 +90,7 @@ Partial Public Class GestioneBilancioForm
             prvTipoBilancio.GetNextRow()
         End While
 
-        prvAziende = New Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
+        prvAziende = New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
         prvAziende.FieldsNameList = "Codice,CodAzienda,RagioneSociale"
         ' The current company code is concatenated into the filter as a number.
         prvAziende.WhereString = "Codice = " & AppEnv.EnvAziende.AziendaCorrente.ToString()
@@ -319,7 +319,7 @@ Partial Public Class GestioneBilancioForm
             SetToolBar(prvTesteBilancio.Item("Origine"))
         End If
 
-        If AppEnv.TipoApplicazione = AppEnvEnums.TipoApplicazione.Azienda Then
+        If AppEnv.TipoApplicazione = EnvTypeApp.Azienda Then
             MIFlagBilRicl.Visible = False
         End If
 

@@ -11,12 +11,12 @@ Partial Public Class GestioneBilancioForm
 
     Private Sub NuovoBilancio_AfterExecDataEntryCommand() Handles Me.AfterExecDataEntryCommand
         Select Case DataEntryStatus
-            Case AppWindows.SinglePageForm.Operation.Add
+            Case AppWindows.SinglePageForm.Operation.NEW_RECORD
                 LookUpTipoBilancio.Enabled = True
                 ' Without a default parameter row a statement cannot be prefilled, so the add is
                 ' cancelled.
                 If prvParametriBilancio.NoMoreRows Then
-                    SetDataEntryStatus(SinglePageForm.Operation.Cancel)
+                    SetDataEntryStatus(SinglePageForm.Operation.UNDO_RECORD)
                     MsgBox(Msg02)
                 Else
                     Dim Key(0) As Object
@@ -41,7 +41,7 @@ Partial Public Class GestioneBilancioForm
                     prvTesteBilancio.Item("Intercompany") = prvParametriBilancio.Item("Intercompany")
                     prvTesteBilancio.Item("SommaIntercompany") = prvParametriBilancio.Item("SommaIntercompany")
                 End If
-            Case AppWindows.SinglePageForm.Operation.View
+            Case AppWindows.SinglePageForm.Operation.READ_RECORD
                 ' With no statements, only New is enabled and the commands that need a current
                 ' statement are switched off.
                 If prvTesteBilancio.RecordCount = 0 Then
@@ -73,12 +73,12 @@ Partial Public Class GestioneBilancioForm
 
     Private Sub NuovoBilancio_BeforeExecDataEntryCommand() Handles Me.BeforeExecDataEntryCommand
         Select Case OperationSelected
-            Case SinglePageForm.Operation.Add
+            Case SinglePageForm.Operation.NEW_RECORD
                 ' A new statement starts in scope 0 and not for consolidation.
                 prvTesteBilancio.DefaultValues("Ambito") = 0
                 prvTesteBilancio.DefaultValues("PerConsolidare") = "F"
-            Case SinglePageForm.Operation.Modify
-                If DataEntryStatus = SinglePageForm.Operation.Add Then
+            Case SinglePageForm.Operation.SAVE_RECORD
+                If DataEntryStatus = SinglePageForm.Operation.NEW_RECORD Then
                     Dim Key(0) As Object
                     ' The code comes from counter 1 only on the first save of a new statement.
                     ' Later Modify commands keep the existing code.
@@ -288,7 +288,7 @@ Partial Public Class GestioneBilancioForm
 
 	Protected Overridable Sub EseguiAggregazione(ByVal AzzeraImporti As Boolean)
 		Try
-			BilAggregato.AggregaBilanci(True, False, BilanciTeste.ColonneBilancio.Percentuali, BilanciTeste.ColonneBilancio.Importo, False)
+			BilAggregato.AggregaBilanci(True, False, BilanciTeste.ColonneBilancio.Prima, BilanciTeste.ColonneBilancio.Seconda, False)
 		Catch ex As Exception
 			MsgBox(ex.ToString)
 		End Try
@@ -301,7 +301,7 @@ Partial Public Class GestioneBilancioForm
 #End Region
 
     Private Sub NuovoBilancio_AfterUpdate() Handles Me.AfterUpdate
-        If DataEntryStatus = AppWindows.SinglePageForm.Operation.Add Then
+        If DataEntryStatus = AppWindows.SinglePageForm.Operation.NEW_RECORD Then
             ' The statement rows are inserted after the header is saved. The table is then
             ' reloaded.
             InsertRigheBilancio(wBilancioId, wCodStruttura)

@@ -71,7 +71,7 @@ Partial Public Class GestioneBilancioForm
             MsgBox(Me.Msg10, MsgBoxStyle.Information)
         Else
             If prvTesteBilancio.RecordCount > 0 Then
-                Me.SetDataEntryStatus(Operation.DeleteOperation)
+                Me.SetDataEntryStatus(Operation.DELETE_RECORD)
             End If
         End If
     End Sub
@@ -118,7 +118,7 @@ Partial Public Class GestioneBilancioForm
             EnvLocalTmp = New AppObject.EnvConn(AppEnv.CodiceApplicazione)
         End If
         If prvTrascodifica Is Nothing Then
-            prvTrascodifica = New TransAziende.TrascodificaValorizzata(Me.AppEnv.EnvConnLocal.Conn, "CopiaTrascodifica", CInt(Me.prvTesteBilancio("Codice")))
+            prvTrascodifica = New TrascodificaValorizzata(Me.AppEnv.EnvConnLocal.Conn, "CopiaTrascodifica", CInt(Me.prvTesteBilancio("Codice")))
         End If
 
 
@@ -137,7 +137,7 @@ Partial Public Class GestioneBilancioForm
 
     Private Sub MIModifica_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIModifica.Click
         If prvTesteBilancio.RecordCount > 0 Then
-            Me.SetDataEntryStatus(Operation.ModifyOperation)
+            Me.SetDataEntryStatus(Operation.MODIFY_RECORD)
             ' Tipo is part of the key that groups default statements, so it is locked while
             ' modifying, together with the parameter lookup button.
             Me.LookUpTipoBilancio.Enabled = False
@@ -164,7 +164,7 @@ Partial Public Class GestioneBilancioForm
     Private Sub prvTesteBilancio_PredefinitoChanged() Handles prvTesteBilancio.PredefinitoChanged
         Dim i As Integer
         Dim rw() As DataRow
-        If Me.OperationSelected <> Operation.ViewOperation Then
+        If Me.OperationSelected <> Operation.READ_RECORD Then
             ' Predefinito acts as a guard: it is cleared while other rows are demoted, so a
             ' PredefinitoChanged raised from inside the loop skips this block, and it is set back
             ' afterwards.
@@ -202,7 +202,7 @@ Partial Public Class GestioneBilancioForm
     Private Sub GestioneBilancio_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
         Dim rw() As DataRow
 
-        If Me.DataEntryStatus = Operation.ViewOperation Then
+        If Me.DataEntryStatus = Operation.READ_RECORD Then
             If Me.CurrAmbito = 0 Then
                 If prvTesteBilancio("PerConsolidare") Is System.DBNull.Value OrElse Me.prvTesteBilancio("PerConsolidare") = "F" Then
                     rw = prvTesteBilancio.GetDataTable.Select("(Ambito = 0 OR Ambito IS NULL) AND (PerConsolidare = 'F' OR PerConsolidare IS NULL) AND Predefinito = 'T' AND Codice <> " & prvTesteBilancio("Codice") & " AND CodStruttura = " & prvTesteBilancio("CodStruttura") & " AND Tipo = " & prvTesteBilancio("Tipo"))

@@ -54,7 +54,7 @@ Partial Public Class GestioneBilancioForm
 
             Word.AppEnv = AppEnv
 
-            Word.TipoNota = AppDBBaseClass.Nota.TipoNota.BilancioCee
+            Word.TipoNota = AppDBBaseClass.Nota.TipoNota.Locale
             Word.TestaBilancioColl = Me.prvTesteBilancio.GetCurrentRow
             Word.TipoBilRif = ParLayout.CategoriaBilancio
             Word.DivisaTabRif = ParLayout.TipoImporto
@@ -72,7 +72,7 @@ Partial Public Class GestioneBilancioForm
             Directory.CreateDirectory(AppEnv.Path & NomeSottocartella)
 
             Word.SetWaitFormProgressBar(10)
-            Word.PrepareToWord(AppObject.CategoriaBilancio.Ufficiale, AppObject.Analizzatore.TipiImporto.PrimaValuta)
+            Word.PrepareToWord(AppObject.CategoriaBilancio.BILANCIO, AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA)
             Word.SetWaitFormProgressBar(40)
             ' The output file goes in the period subfolder and is named "<DescBilancio>
             ' (<Codice>).Doc". The last argument is True only when VisualizzaGenerazione is "T".
@@ -97,7 +97,7 @@ Partial Public Class GestioneBilancioForm
     ''' Overridable factory. The base form opens the layout parameters with the Ufficiale category.
     ''' </summary>
     Protected Overridable Function CreateParametriLayoutForm() As ParametriLayout
-        Return New ParametriLayout(CategoriaBilancio.Ufficiale)
+        Return New ParametriLayout(AppEnv.EnvLanguage, CategoriaBilancio.BILANCIO)
     End Function
 
     Private Sub MICancellaTrascodifica_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MICancellaTrascodifica.Click
@@ -169,16 +169,16 @@ Partial Public Class GestioneBilancioForm
 
                 Case 3
                     Dim ImpExpBil As New ImportaEsportaBilanci(AppEnv)
-                    ' Answering Yes to Msg09 exports all information; No exports without
-                    ' sottoconti.
+                    ' Answering Yes to Msg09 exports all information; No exports the balance
+                    ' alone.
                     Dim Errore As Integer = MsgBox(ResourceMgr.GetObject("Msg09"), MsgBoxStyle.YesNo + MsgBoxStyle.Information)
 
                     If Errore = MsgBoxResult.Yes Then
                         'All
                         ImpExpBil.EsportaBilancio(FileDlg.FileName, prvTesteBilancio.Item("Codice"), ImportaEsportaBilanci.TipiInfoBilancio.Tutte)
                     Else
-                        'Senza sottoconti
-                        ImpExpBil.EsportaBilancio(FileDlg.FileName, prvTesteBilancio.Item("Codice"), ImportaEsportaBilanci.TipiInfoBilancio.SenzaSottoconti)
+                        'Solo bilancio
+                        ImpExpBil.EsportaBilancio(FileDlg.FileName, prvTesteBilancio.Item("Codice"), ImportaEsportaBilanci.TipiInfoBilancio.Bilancio)
                     End If
 
 
@@ -256,7 +256,7 @@ Partial Public Class GestioneBilancioForm
         SetMenuItem(MIFlagBilRicl, True)
 
         CurrOrigine = Origine.Bilancio_Riclassificato
-        CurrTipoGenerazione = TipoGenerazione.Riclassificato
+        CurrTipoGenerazione = TipoGenerazione.Riclassifica
     End Sub
 
     Private Sub MIFalgBil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIFalgBil.Click
@@ -276,7 +276,7 @@ Partial Public Class GestioneBilancioForm
         SetMenuItem(MIImportaBil, True)
 
         CurrOrigine = Origine.Bilancio_Importato
-        CurrTipoGenerazione = TipoGenerazione.Importazione
+        CurrTipoGenerazione = TipoGenerazione.Importa_Bilancio
     End Sub
 
     ''' <summary>
@@ -286,6 +286,26 @@ Partial Public Class GestioneBilancioForm
         MIBilancioXBRL.Enabled = IsBilancioXBRL()
         SetToolBar(prvTesteBilancio.Item("Origine"))
     End Sub
+
+    ''' <summary>
+    ''' True when the current balance can be exported as XBRL: a plain or reclassified balance
+    ''' whose structure has a taxonomy, with the Tassonomie_XBRL menu entry enabled.
+    ''' </summary>
+    Private Function IsBilancioXBRL() As Boolean
+        Dim rstVal As Boolean = False
+        Dim Key(0) As Object
+
+        If prvTesteBilancio("Origine") = Origine.Bilancio_Riclassificato Or prvTesteBilancio("Origine") = Origine.Bilancio Then
+            Key(0) = prvTesteBilancio("CodStruttura")
+            prvStrutture.SeekRow(Key)
+            If prvStrutture.GetCurrentRow IsNot Nothing Then
+                rstVal = Not IsDBNull(prvStrutture("CodTassonomia"))
+            End If
+            rstVal = rstVal And BilancioXBRL
+        End If
+
+        Return rstVal
+    End Function
 
     ''' <summary>
     ''' A DBNull Origine is treated as 0, a plain statement. Values other than 0 to 3 leave the

@@ -71,7 +71,7 @@ Partial Public Class GestioneBilancioForm
     Protected Overridable Sub MICOrdine_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MICOrdine.Click
         Dim frmRettifiche As Rettifiche
 
-        frmRettifiche = New Rettifiche
+        frmRettifiche = New Rettifiche(AppEnv.EnvLanguage)
         Me.OpenFormRettifiche(frmRettifiche, DERettificheTeste.GruppiRettifiche.ContiOrdine)
     End Sub
 
@@ -110,9 +110,9 @@ Partial Public Class GestioneBilancioForm
 
         If e.Button.Equals(btnNuovo) Then
             Select Case (CurrTipoGenerazione)
-                Case TipoGenerazione.Copia
+                Case TipoGenerazione.Bilancio
                     ' Copia da un bilancio già esistente
-                    SetDataEntryStatus(AppWindows.SinglePageForm.Operation.AddPressed)
+                    SetDataEntryStatus(AppWindows.SinglePageForm.Operation.NEW_RECORD)
                 Case TipoGenerazione.Riclassifica
                     ' Riclassifica un bilancio esistente
                     If prvTesteBilancio("Origine") = Origine.Bilancio_Riclassificato Then
@@ -128,7 +128,7 @@ Partial Public Class GestioneBilancioForm
             ' The detail form is reused while it is still open and recreated once it has been
             ' closed or disposed.
             If frmDettaglioBilancio Is Nothing OrElse frmDettaglioBilancio.IsDisposed Then
-                frmDettaglioBilancio = New DettaglioBilancio
+                frmDettaglioBilancio = New DettaglioBilancio(AppEnv.EnvLanguage)
             Else
                 frmDettaglioBilancio.Activate()
             End If
@@ -355,7 +355,7 @@ Partial Public Class GestioneBilancioForm
 
         ElseIf e.Button.Equals(btnRettifiche) Then
 
-            FormRettifiche = New Rettifiche
+            FormRettifiche = New Rettifiche(AppEnv.EnvLanguage)
             OpenFormRettifiche(FormRettifiche, DERettificheTeste.GruppiRettifiche.Società)
 
         ElseIf e.Button.Equals(btnStampe) Then
@@ -374,14 +374,14 @@ Partial Public Class GestioneBilancioForm
     Private Sub MIRettificheI_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MIRettificheI.Click
         Dim frmRettifiche As Rettifiche
 
-        frmRettifiche = New Rettifiche
+        frmRettifiche = New Rettifiche(AppEnv.EnvLanguage)
         Me.OpenFormRettifiche(frmRettifiche, DERettificheTeste.GruppiRettifiche.Intercompany)
     End Sub
 
     Private Sub MIRettificheICO_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MIRettificheICO.Click
         Dim frmRettifiche As Rettifiche
 
-        frmRettifiche = New Rettifiche
+        frmRettifiche = New Rettifiche(AppEnv.EnvLanguage)
         Me.OpenFormRettifiche(frmRettifiche, DERettificheTeste.GruppiRettifiche.Intercompany_ContiOrdine)
     End Sub
 

@@ -27,7 +27,7 @@ Partial Public Class GestioneBilancioForm
     ''' </summary>
     Private Function EsisteEntitaColl(ByVal PeriodoID As Integer, ByVal BilancioID As Integer) As Boolean
         Dim TB As AppDBBaseClass.BilanciDatiBilancio
-        Dim TN As New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "EsisteNota", AppDBBaseClass.Nota.TipoNota.NoteBilancio, BilancioID)
+        Dim TN As New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "EsisteNota", AppDBBaseClass.Nota.TipoNota.Locale, BilancioID)
         TN.GetTable()
         If Not TN.NoMoreRows Then
             Return True
@@ -64,20 +64,20 @@ Partial Public Class GestioneBilancioForm
     Private Function DeleteEntitaColl(ByVal PeriodoID As Integer, ByVal BilancioID As Integer) As Boolean
         Dim TB As AppDBBaseClass.BilanciDatiBilancio
         'Note Bilancio
-        Dim TN As New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "EsisteNota", AppDBBaseClass.Nota.TipoNota.NoteBilancio, BilancioID)
+        Dim TN As New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "EsisteNota", AppDBBaseClass.Nota.TipoNota.Locale, BilancioID)
         TN.GetTable()
         If Not TN.NoMoreRows Then
             ' The note rows go first, then the records hanging off those notes for this statement
             ' type and table.
             TN.Delete()
-            AppDBBaseClass.Nota.DeleteNotaEntitaColl(AppEnv.EnvConnLocal.Conn, AppDBBaseClass.Nota.TipoNota.NoteBilancio, AppDBBaseClass.TabelleTeste.TipoTabella.Bilanci, BilancioID, AppEnv.Path)
+            AppDBBaseClass.Nota.DeleteNotaEntitaColl(AppEnv.EnvConnLocal.Conn, AppDBBaseClass.Nota.TipoNota.Locale, AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, BilancioID, AppEnv.Path)
         End If
 
         TN = New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "EsisteNota", AppDBBaseClass.Nota.TipoNota.CommentoCDG, BilancioID)
         TN.GetTable()
         If Not TN.NoMoreRows Then
             TN.Delete()
-            AppDBBaseClass.Nota.DeleteNotaEntitaColl(AppEnv.EnvConnLocal.Conn, AppDBBaseClass.Nota.TipoNota.CommentoCDG, AppDBBaseClass.TabelleTeste.TipoTabella.Bilanci, BilancioID, AppEnv.Path)
+            AppDBBaseClass.Nota.DeleteNotaEntitaColl(AppEnv.EnvConnLocal.Conn, AppDBBaseClass.Nota.TipoNota.CommentoCDG, AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, BilancioID, AppEnv.Path)
         End If
 
         Dim DB As New DEBilanciRettificatiTeste(AppEnv.EnvConnLocal.Conn, "EsisteRettificato", PeriodoID)

@@ -20,7 +20,7 @@ Public Class ImpExpStrutture
             MyBase.FieldsNameList = "ST.Codice AS Codice,CodStruttura,DescStruttura,TipoCE,CodTradDef,StruttCompatibile,ST.TabellaGlobale AS TabellaGlobale,EntitaLocale,TR.Sigla"
             _StruttureTeste = New AppDBBaseClass.StruttureTeste(DataAdapterConn, "StruttureTeste")
             _StruttureTeste.FieldsNameList = "Codice,CodStruttura,DescStruttura,TipoCE,CodTradDef,StruttCompatibile,TabellaGlobale,EntitaLocale"
-            _StruttureTeste.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.NamedParameter
+            _StruttureTeste.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As DataTable
             Return MyBase.GetIntDataTable()
@@ -33,7 +33,7 @@ Public Class ImpExpStrutture
         ''' base-table wrapper.
         ''' </summary>
         Public Overrides Function Update()
-            _StruttureTeste.Update(MyBase.GetIntDataTable(), True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _StruttureTeste.Update(MyBase.GetIntDataTable(), True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
 
     End Class
@@ -49,7 +49,7 @@ Public Class ImpExpStrutture
             MyBase.FieldsNameList = "SR.Codice AS Codice,Conto,Sottoconto,NaturaConto,TipoConto,Parametro,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,Decimali,DecimaliSD,ColonnaStampa,GruppoStampa,VediInConsolid,S.Nome"
             _StruttureRighe = New AppDBBaseClass.StruttureRighe(DataAdapterConn, "StruttureRighe")
             _StruttureRighe.FieldsNameList = "Codice,Conto,Sottoconto,NaturaConto,TipoConto,Parametro,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,Decimali,DecimaliSD,ColonnaStampa,GruppoStampa,VediInConsolid"
-            _StruttureRighe.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.NamedParameter
+            _StruttureRighe.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As DataTable
             Return MyBase.GetIntDataTable()
@@ -58,7 +58,7 @@ Public Class ImpExpStrutture
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _StruttureRighe.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _StruttureRighe.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
     ''' <summary>
@@ -73,7 +73,7 @@ Public Class ImpExpStrutture
             MyBase.FieldsNameList = "STR.Codice AS Codice,Conto,SottoConto,CodTraduzione,STR.Descrizione AS Descrizione,Sigla"
             _StruttureRigheTrad = New AppDBBaseClass.StruttureRigheTrad(DataAdapterConn, "StruttureRigheTrad")
             _StruttureRigheTrad.FieldsNameList = "Codice,Conto,SottoConto,CodTraduzione,Descrizione"
-            _StruttureRigheTrad.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.NamedParameter
+            _StruttureRigheTrad.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As DataTable
             Return MyBase.GetIntDataTable()
@@ -82,7 +82,7 @@ Public Class ImpExpStrutture
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _StruttureRigheTrad.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _StruttureRigheTrad.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
 
@@ -95,7 +95,7 @@ Public Class ImpExpStrutture
             MyBase.FieldsNameList = "STR.Codice AS Codice,Conto,SottoConto,CodTraduzione,STR.Descrizione AS Descrizione,Sigla"
             _StruttureRigheTradEcc = New AppDBBaseClass.StruttureRigheTradEcc(DataAdapterConn, "StruttureRigheTrad")
             _StruttureRigheTradEcc.FieldsNameList = "Codice,Conto,SottoConto,CodTraduzione,Descrizione"
-            _StruttureRigheTradEcc.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.NamedParameter
+            _StruttureRigheTradEcc.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
         Public Function GetDataTable() As DataTable
             Return MyBase.GetIntDataTable()
@@ -104,7 +104,7 @@ Public Class ImpExpStrutture
             MyBase.GetTableSchema()
         End Sub
         Public Overrides Function Update()
-            _StruttureRigheTradEcc.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.All)
+            _StruttureRigheTradEcc.Update(MyBase.GetIntDataTable, True, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
         End Function
     End Class
 

@@ -72,11 +72,11 @@ Public Class ImportaEsportaBilanci
         MyEnv = CurrentEnvironment
 
         'Copia le tabelle globali
-        MyEnv.EnvTabManager.CopyTab(TipoTabManager.Traduzioni)
-        MyEnv.EnvTabManager.CopyTab(TipoTabManager.Aziende)
-        MyEnv.EnvTabManager.CopyTab(TipoTabManager.Divise)
-        MyEnv.EnvTabManager.CopyTab(TipoTabManager.Stili)
-        MyEnv.EnvTabManager.CopyTab(TipoTabManager.StruttureTeste)
+        MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.Traduzioni)
+        MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.Aziende)
+        MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.Divise)
+        MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.Stili)
+        MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.StruttureTeste)
 
         'Legge dalle tabelle locali i codici delle varie tabelle contenuti nello
         'hash, in modo che possano essere usati in seguito
@@ -319,7 +319,7 @@ Public Class ImportaEsportaBilanci
 
     Private Sub CreaTabelleTabelleBilancio(ByVal CodiceBilancio As Integer, ByVal CancellaTabella As Boolean)
         'Cerca le tabelle relative al bilancio
-        _ImpTabelleTeste.WhereString = "CodEntitaColl=" & CodiceBilancio & " AND Tipo=" & TabelleTeste.TipiTabelle.TabelleDelBilancio
+        _ImpTabelleTeste.WhereString = "CodEntitaColl=" & CodiceBilancio & " AND Tipo=" & AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO
         _ImpTabelleTeste.GetTable(CancellaTabella)
 
         ' The child tables are filled by appending once per table head, so they are cleared once
@@ -371,16 +371,16 @@ Public Class ImportaEsportaBilanci
         Contatore = New AppDBBaseClass.Contatore(MyEnv.EnvConnGlobal.Conn, "Contatore")
         ' Each counter hands out new codes through GetCounterValue(1) during remapping. All four
         ' must be ready before RimappaStruttureBilancio runs.
-        Contatore.GetCounter(TipoContatore.Bilancio)
+        Contatore.GetCounter(AppDBBaseClass.Contatore.Contatori.Bilancio)
 
         ContatoreRettRighe = New AppDBBaseClass.Contatore(MyEnv.EnvConnGlobal.Conn, "ContatoreRettificheRighe")
-        ContatoreRettRighe.GetCounter(TipoContatore.RettificheRighe)
+        ContatoreRettRighe.GetCounter(AppDBBaseClass.Contatore.Contatori.Righe_Rettifiche)
 
         ContatoreTesteTabelle = New AppDBBaseClass.Contatore(MyEnv.EnvConnGlobal.Conn, "ContatoreTesteTabelle")
-        ContatoreTesteTabelle.GetCounter(TipoContatore.TabelleTeste)
+        ContatoreTesteTabelle.GetCounter(AppDBBaseClass.Contatore.Contatori.Tabelle_Teste)
 
         ContatoreDatiBilancio = New AppDBBaseClass.Contatore(MyEnv.EnvConnGlobal.Conn, "DefinizioneDati")
-        ContatoreDatiBilancio.GetCounter(TipoContatore.DatiBilancio)
+        ContatoreDatiBilancio.GetCounter(AppDBBaseClass.Contatore.Contatori.Definizione_Dati)
 
         'Cambia le sigle delle strutture e delle traduzioni nei codici corrispondenti
         RimappaStruttureBilancio(CodicePeriodo, _ImpBilanciTeste.GetDataTable.Select)

@@ -20,7 +20,7 @@ Namespace AppBase
             _cmd.Connection = DataAdapterConn
             ' CommandTimeout counts seconds, so 600 allows ten minutes per query.
             _cmd.CommandTimeout = 600
-            Me.SetExternalCommand(AppDbTable.AvaiableOperationType.SelectOp) = _cmd
+            Me.SetExternalCommand(AppDbTable.AvaiableOperationType.DB_SELECT) = _cmd
 
         End Sub
 

@@ -122,7 +122,7 @@ Public Class TrascodificaValorizzata
     ''' again, and rows not yet reached keep their pending state.
     ''' </summary>
     Public Overrides Function Update()
-        CurrTras.ParameterType = ParameterTypeAvaiable.ByFieldName
+        CurrTras.ParameterType = ParameterTypeAvaiable.EXTERNAL
 
 
         Dim j As Integer
@@ -146,7 +146,7 @@ Public Class TrascodificaValorizzata
                 CurrTras.Param(11) = CurSel(j).Item("Conto", DataRowVersion.Original)
                 CurrTras.Param(12) = CurSel(j).Item("SottoConto", DataRowVersion.Original)
 
-                CurrTras.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.OPUpdate)
+                CurrTras.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
                 CurSel(j).AcceptChanges()
             Next
             ' Deleted rows expose only their Original version; reading the current version of a
@@ -157,7 +157,7 @@ Public Class TrascodificaValorizzata
                 CurrTras.Param(1) = CurSel(j).Item("ContoDatiBil", DataRowVersion.Original)
                 CurrTras.Param(2) = CurSel(j).Item("Conto", DataRowVersion.Original)
                 CurrTras.Param(3) = CurSel(j).Item("SottoConto", DataRowVersion.Original)
-                CurrTras.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.OPDelete)
+                CurrTras.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
                 CurSel(j).AcceptChanges()
             Next
             CurSel = MyBase.SelectRowChanged(DataRowState.Added)
@@ -171,7 +171,7 @@ Public Class TrascodificaValorizzata
                 CurrTras.Param(6) = CurSel(j).Item("Regola")
                 CurrTras.Param(7) = CurSel(j).Item("AppRegolaSuSottoConto")
                 CurrTras.Param(8) = CurSel(j).Item("CodSocietaPoste")
-                CurrTras.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.OPInsert)
+                CurrTras.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
                 CurSel(j).AcceptChanges()
             Next
         Catch
