@@ -20,7 +20,8 @@ Namespace AppBase
         Private Sub frmReportView_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
             Dim NomeFile As String
 
-            NomeFile = System.IO.Path.Combine(rptPath & "", rptName & "")
+            ' The callers write the folder with Windows separators.
+            NomeFile = System.IO.Path.Combine(rptPath & "", rptName & "").Replace("\"c, System.IO.Path.DirectorySeparatorChar)
             If Not System.IO.File.Exists(NomeFile) Then
                 MessageBox.Show("Report non trovato: " & NomeFile, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
