@@ -32,7 +32,7 @@ Public Class DatiBilImpEngine
     Public Event TrovatiDati(ByRef InfoTabella As InfoTrovatiDatiEventArgs)
     Public Event BeforeUpdate(ByRef Cancel As Boolean, ByVal PercentDone As Long, ByRef CurrentRow As DataRow)
 
-    Private Sub New(ByRef CodiceTracciato() As Integer, ByRef FileName As String, ByRef FilePath As String, ByRef CurrAppEnv As AppEnv)
+    Public Sub New(ByRef CodiceTracciato() As Integer, ByRef FileName As String, ByRef FilePath As String, ByRef CurrAppEnv As AppEnv)
         prvCodTracciato = CodiceTracciato
         prvFileName = FileName
         prvFilePath = FilePath
