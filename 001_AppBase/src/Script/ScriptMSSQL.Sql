@@ -338,7 +338,7 @@ CREATE TABLE [<Database Name>].dbo.TracciatiDefCampi (
 CREATE TABLE [<Database Name>].dbo.DefinizioneDatiExt (
 	Codice int NOT NULL,
 	Descrizione nvarchar(255) NULL,
-	Tipo int NULL,
+	Tipo char(1) NULL,
 	CodTracciato int NULL,
 	Sequenza int NULL,
 	NomeFile nvarchar(255) NULL,
