@@ -25,19 +25,8 @@ Namespace AppBase
         Public TipoImportazione As Tipo = Tipo.DATI_BILANCIO
         Public BloccaBilancio As Boolean
 
-        ''' <summary>A table read through its own select, for the lists of this window.</summary>
-        Private Class Elenco
-            Inherits AppDb.AppDbTable
-            Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
-                MyBase.New(DataAdapterConn, Name)
-            End Sub
-            Public Function GetDataTable() As DataTable
-                Return MyBase.GetIntDataTable
-            End Function
-        End Class
-
         Private prvElenco As Object
-        Private prvTracciati As Elenco
+        Private prvTracciati As ImportazioneDati.Elenco
         Private prvTabelle As AppDBBaseClass.TabelleTeste
         Private prvLogErrori As Object
         Private prvCodDefinizione As Integer
@@ -87,7 +76,7 @@ Namespace AppBase
             End Select
 
             ' The layouts that write into the table of this kind of data.
-            prvTracciati = New Elenco(AppEnv.EnvConnGlobal.Conn, "TracciatiDati")
+            prvTracciati = New ImportazioneDati.Elenco(AppEnv.EnvConnGlobal.Conn, "TracciatiDati")
             prvTracciati.FromString = "Tracciati_Teste"
             prvTracciati.FieldsNameList = "Codice,Sequenza,Descrizione"
             prvTracciati.WhereString = "NomeTabella=?"
@@ -134,7 +123,7 @@ Namespace AppBase
                 Case Tipo.DATI_ESTERNI
                     prvElenco = New ElencoImpDatiEsterni(AppEnv.EnvConnLocal.Conn, "ElencoImpDatiEsterni", CodiceBilancio)
                 Case Tipo.DATI_TABELLE
-                    prvElenco = New Elenco(AppEnv.EnvConnLocal.Conn, "ElencoImpDatiTabelle")
+                    prvElenco = New ImportazioneDati.Elenco(AppEnv.EnvConnLocal.Conn, "ElencoImpDatiTabelle")
                     prvElenco.FromString = "DefinizioneDatiExt DDE INNER JOIN BilanciDatiTabelle BDT ON (DDE.Codice=BDT.DatiTabelleID)"
                     prvElenco.FieldsNameList = "Codice,Descrizione,Data,NomeFile,Manuale,Periodo,Tipo,BilancioID,DatiTabelleID,CodInternoTab"
                     prvElenco.WhereString = "BDT.BilancioID=? And Tipo='T'"
@@ -183,13 +172,8 @@ Namespace AppBase
 
             Me.Cursor = Cursors.WaitCursor
             Try
-                Dim Contatore As New AppDBBaseClass.Contatore(AppEnv.EnvConnGlobal.Conn, "Contatori")
-                Contatore.GetCounter(AppDBBaseClass.Contatore.Contatori.Definizione_Dati)
-                prvCodDefinizione = Contatore.GetCounterValue(1)
-
-                Esegui("INSERT INTO DefinizioneDatiExt (Codice,Descrizione,Tipo,CodTracciato,Sequenza,NomeFile,Data,Periodo,Manuale) VALUES (?,?,?,?,?,?,?,?,?)", _
-                       prvCodDefinizione, txtDescrizione.Text, TipoDefinizione, Tracciato(0)("Codice"), Tracciato(0)("Sequenza"), _
-                       System.IO.Path.GetFileName(NomeFile), Now, AppEnv.EnvPeriodi.PeriodoID, "F")
+                prvCodDefinizione = ImportazioneDati.NuovaDefinizione(AppEnv, AppEnv.EnvConnLocal.Conn, txtDescrizione.Text, TipoDefinizione, _
+                                                                      CInt(Tracciato(0)("Codice")), CInt(Tracciato(0)("Sequenza")), System.IO.Path.GetFileName(NomeFile))
                 Select Case TipoImportazione
                     Case Tipo.DATI_BILANCIO
                         Esegui("INSERT INTO BilanciDatiBilancio (BilancioID,DatiBilancioID) VALUES (?,?)", CodiceBilancio, prvCodDefinizione)
@@ -272,18 +256,7 @@ Namespace AppBase
 
         ''' <summary>Runs one statement on the company database, the values bound in order.</summary>
         Private Sub Esegui(ByVal Testo As String, ByVal ParamArray Valori() As Object)
-            Dim Cmd As New AppDb.AppDbCommand(AppEnv.EnvConnLocal.Conn.ProviderType)
-            Dim Parametro As AppDb.AppDbDataParameter
-
-            Cmd.Connection = AppEnv.EnvConnLocal.Conn
-            For i As Integer = 0 To Valori.GetUpperBound(0)
-                Parametro = New AppDb.AppDbDataParameter(Cmd.Connection.ProviderType)
-                Parametro.ParameterName = "@p" & i.ToString
-                Parametro.Value = Valori(i)
-                Cmd.Parameters.Add(Parametro)
-            Next
-            Cmd.CommandText = Testo
-            Cmd.ExecuteNonQuery()
+            ImportazioneDati.Esegui(AppEnv.EnvConnLocal.Conn, Testo, Valori)
         End Sub
 
         Private Sub btnChiudi_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnChiudi.Click
