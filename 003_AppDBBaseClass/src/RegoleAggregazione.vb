@@ -16,4 +16,12 @@ Public Class RegoleAggregazione
         Return MyBase.GetIntDataTable()
     End Function
 
+    ''' <summary>
+    ''' Filter on the source balance of one rule, for the rows of that balance. The account filter
+    ''' (TipoFiltro, Filtro) is not applied, as DettaglioAggregato.VerificaConto keeps every row.
+    ''' </summary>
+    Public Shared Function SetFilter(ByVal Regola As DataRow) As String
+        Return "BilancioID=" & CInt(Regola.Item("CodBilancio")).ToString
+    End Function
+
 End Class

@@ -27,4 +27,7 @@ Public Enum CategoriaBilancio
 	BILANCIO_AGGREGATO = 3
 	BILANCIO_CONSOLIDATO = 4
 	BILANCIO_CONSOLIDATO_RETTIFICATO = 5
+	' Statement forms (ordinary, abridged) that QuadraturaLayout reads the result of from Risultato_Esercizio.
+	Ordinarioinforme = 6
+	Abbreviatoinforme = 7
 End Enum

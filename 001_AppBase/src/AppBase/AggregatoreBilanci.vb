@@ -125,7 +125,7 @@ Public Class AggregatoreBilanci
     '*******************************************************
 
     Private prvElencoAziendeInArea As New ArrayList
-    Private prvIntercompany As Intercompany
+    Private prvIntercompany As AppDBBaseClass.Intercompany
     Private prvAppEnv As AppObject.AppEnv
     Private prvCodAppl As Integer
     Private Stato As StatiAggregatore
@@ -158,7 +158,7 @@ Public Class AggregatoreBilanci
 
     Public Function VerificaParametriBilanci() As Boolean
 
-        Return VerificaParametriBilanci(True, True, BilanciTeste.ColonneBilancio.Primo, BilanciTeste.ColonneBilancio.Secondo)
+        Return VerificaParametriBilanci(True, True, BilanciTeste.ColonneBilancio.Prima, BilanciTeste.ColonneBilancio.Seconda)
 
     End Function
 
@@ -166,7 +166,7 @@ Public Class AggregatoreBilanci
         ' Eight slots: 0-3 hold the first column's currency, rounding and decimal fields, and 4-7
         ' hold the second's. A slot left "" is skipped in the comparison, so a column that is not
         ' aggregated is never checked. CamposDest pairs slot j with the target field it is
-        ' compared to. A destination other than Primo maps the source fields onto the S2 fields.
+        ' compared to. A destination other than Prima maps the source fields onto the S2 fields.
         Dim P() As String = {"", "", "", "", "", "", "", ""}
         Dim S1() As String = {"CodPrimaDivisa", "ArrotondaPD", "DecimaliContoPD", "DecimaliSottocontoPD"}
         Dim S2() As String = {"CodSecondaDivisa", "ArrotondaSD", "DecimaliContoSD", "DecimaliSottocontoSD"}
@@ -188,13 +188,13 @@ Public Class AggregatoreBilanci
         If AggregaSecondaColonna = True Then
             Array.Copy(S2, 0, P, 4, S2.Length)
         End If
-        If DestPrimaColonna = BilanciTeste.ColonneBilancio.Primo Then
+        If DestPrimaColonna = BilanciTeste.ColonneBilancio.Prima Then
             Array.Copy(S1, 0, CamposDest, 0, S1.Length)
         Else
             Array.Copy(S2, 0, CamposDest, 0, S2.Length)
         End If
 
-        If DestSecondaColonna = BilanciTeste.ColonneBilancio.Primo Then
+        If DestSecondaColonna = BilanciTeste.ColonneBilancio.Prima Then
             Array.Copy(S1, 0, CamposDest, 4, S1.Length)
         Else
             Array.Copy(S2, 0, CamposDest, 4, S2.Length)
@@ -251,12 +251,12 @@ Public Class AggregatoreBilanci
                 ' A different chart structure is recorded, but the currency fields are still
                 ' compared, so one balance can add several entries.
                 If TBD_BilOrig.GetDataTable.Rows(0).Item("CodStruttura") <> Me.prvBilancioAggregato.Item("CodStruttura") Then
-                    Me.prvIncompatibilita.Add(New InfoIncompatibilita(TBD_BilOrig.GetDataTable.Rows(0)))
+                    Me.prvIncompatibilita.Add(New InfoIncompatibilita(InfoIncompatibilita.TipoIncompatibilita.Struttura, "CodStruttura", TBD_BilOrig.GetDataTable.Rows(0)))
                 End If
 
                 For j As Integer = 0 To P.GetUpperBound(0)
                     If P(j) <> "" AndAlso TBD_BilOrig.GetDataTable.Rows(0).Item(P(j)) <> Me.prvBilancioAggregato.Item(CamposDest(j)) Then
-                        Me.prvIncompatibilita.Add(New InfoIncompatibilita(InfoIncompatibilita.TipoIncompatibilita.Divisa, P(j), TBD_BilOrig.GetDataTable.Rows(0)))
+                        Me.prvIncompatibilita.Add(New InfoIncompatibilita(InfoIncompatibilita.TipoIncompatibilita.Campo, P(j), TBD_BilOrig.GetDataTable.Rows(0)))
                     End If
                 Next
 
@@ -275,7 +275,7 @@ Public Class AggregatoreBilanci
 
         ' Verification only. AggregaConti is False, so no target amount is touched and nothing is
         ' saved. Parameters are checked for the first column alone.
-        Return Me.AggregaEVerifica(True, False, False, False, BilanciTeste.ColonneBilancio.Primo, BilanciTeste.ColonneBilancio.Secondo, False)
+        Return Me.AggregaEVerifica(True, False, False, False, BilanciTeste.ColonneBilancio.Prima, BilanciTeste.ColonneBilancio.Seconda, False)
 
     End Function
 
@@ -354,13 +354,13 @@ Public Class AggregatoreBilanci
             CampoSD = "ImportoSD"
         End If
 
-        If DestPrimaColonna = BilanciTeste.ColonneBilancio.Primo Then
+        If DestPrimaColonna = BilanciTeste.ColonneBilancio.Prima Then
             DestPrimaCol = "Importo"
         Else
             DestPrimaCol = "ImportoSD"
         End If
 
-        If DestSecondaColonna = BilanciTeste.ColonneBilancio.Primo Then
+        If DestSecondaColonna = BilanciTeste.ColonneBilancio.Prima Then
             DestSecondaCol = "Importo"
         Else
             DestSecondaCol = "ImportoSD"
@@ -381,7 +381,7 @@ Public Class AggregatoreBilanci
             Me.TrovaAziendeConsolidate(Me.prvCodAzienda, Me.prvBilancioAggregato.Item("Codice"))
 
             If Me.prvIntercompany Is Nothing Then
-                Me.prvIntercompany = New Intercompany(DBAzModello, "Intercompany")
+                Me.prvIntercompany = New AppDBBaseClass.Intercompany(DBAzModello, "Intercompany")
             Else
                 ' Clear drops rows gathered by an earlier run without marking them deleted.
                 Me.prvIntercompany.GetDataTable.Clear()
@@ -448,16 +448,16 @@ Public Class AggregatoreBilanci
                 End If
 
                 ' Runs whether or not amounts are aggregated. A missing account gives one
-                ' NonTrovato entry. Otherwise each differing field in CampiDaVerificare gives its
+                ' ContoInesistente entry. Otherwise each differing field in CampiDaVerificare gives its
                 ' own entry.
                 If VerificaConti = True Then
                     If QueryFind.Length <= 0 Then
-                        AggregaEVerifica.Add(New ContiAnomali(ContiAnomali.TipoAnomalia.NonTrovato, RigaOrig))
+                        AggregaEVerifica.Add(New ContiAnomali(ContiAnomali.TipoAnomalia.ContoInesistente, "", 0, RigaOrig))
                     Else
                         Dim RigaOrigCnt As DataRow = QueryFind(0)
                         For Each CampoVerifica As String In CampiDaVerificare
                             If RigaOrigCnt.Item(CampoVerifica) <> RigaOrig.Item(CampoVerifica) Then
-                                AggregaEVerifica.Add(New ContiAnomali(ContiAnomali.TipoAnomalia.DifformitaSuDato, CampoVerifica, 0, RigaOrig))
+                                AggregaEVerifica.Add(New ContiAnomali(ContiAnomali.TipoAnomalia.CampoNonConforme, CampoVerifica, 0, RigaOrig))
                             End If
                         Next
 
@@ -487,9 +487,9 @@ Public Class AggregatoreBilanci
     ''' </summary>
     Public Function AggregaIntercompany(ByRef RegolaAggregazione As DataRow)
 
-        Dim IntercompanyConn As Intercompany
+        Dim IntercompanyConn As AppDBBaseClass.Intercompany
 
-        IntercompanyConn = New Intercompany(Me.ConnDBLoc.Item(RegolaAggregazione.Item("CodAzienda")), "SrcIntercompany")
+        IntercompanyConn = New AppDBBaseClass.Intercompany(Me.ConnDBLoc.Item(RegolaAggregazione.Item("CodAzienda")), "SrcIntercompany")
 
         IntercompanyConn.WhereString = "BilancioID=" & RegolaAggregazione.Item("CodBilancio") & " AND DiArea='F' AND TipoIntercompany=1 AND Escludi='F'"
         IntercompanyConn.GetTable()
@@ -641,7 +641,7 @@ Public Class AggregatoreBilanci
         Me.TrovaAziendeConsolidate(Me.prvCodAzienda, Me.prvBilancioAggregato.Item("Codice"))
 
         If Me.prvIntercompany Is Nothing Then
-            Me.prvIntercompany = New Intercompany(ConnDbAziendaCorr, "Intercompany")
+            Me.prvIntercompany = New AppDBBaseClass.Intercompany(ConnDbAziendaCorr, "Intercompany")
         Else
             Me.prvIntercompany.GetDataTable.Clear()
         End If

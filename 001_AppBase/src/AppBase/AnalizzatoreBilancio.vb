@@ -30,7 +30,7 @@ Public Class AnalizzatoreBilancio
                 Parametri(1) = Conto
                 ' An account is read as the row whose sub-account is "000".
                 Parametri(2) = "000"
-                Parametri(3) = AppDBBaseClass.BilanciFormule.TipoFormula.Pseudonimo
+                Parametri(3) = AppDBBaseClass.BilanciFormule.TipoFormula.Conto
                 ' A Pseudonimo formula for the account takes precedence over the value in the
                 ' grid's table.
                 Me.BilanciFormule.SeekRow(Parametri)
@@ -82,7 +82,7 @@ Public Class AnalizzatoreBilancio
                 Parametri(0) = Me.CodiceBilancio
                 Parametri(1) = Conto
                 Parametri(2) = Sottoconto
-                Parametri(3) = AppDBBaseClass.BilanciFormule.TipoFormula.Pseudonimo
+                Parametri(3) = AppDBBaseClass.BilanciFormule.TipoFormula.Conto
                 Me.BilanciFormule.SeekRow(Parametri)
                 ' Unlike CONTO, a sub-account formula is always used when present, whatever
                 ' UsaValoriContoManuali says.
@@ -110,7 +110,7 @@ Public Class AnalizzatoreBilancio
                 If IsNumeric(Val) Then
                     Return IIf(Val > 0, Val, 0)
                 Else
-                    prvErrore = AppObject.Analizzatore.ErrorType.TYPE_ERROR
+                    prvErrore = AppObject.Analizzatore.ErrorType.TYPE_MISMATCH
                 End If
             Case "SENEGATIVO"
                 Dim Val As String
@@ -121,7 +121,7 @@ Public Class AnalizzatoreBilancio
                 If IsNumeric(Val) Then
                     Return IIf(Val < 0, Val, 0)
                 Else
-                    prvErrore = AppObject.Analizzatore.ErrorType.TYPE_ERROR
+                    prvErrore = AppObject.Analizzatore.ErrorType.TYPE_MISMATCH
                 End If
             Case "BILANCIO"
                 Dim fRigheBilancio As AppDBBaseClass.BilanciRighe

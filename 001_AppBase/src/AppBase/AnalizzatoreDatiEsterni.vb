@@ -30,7 +30,7 @@ Public Class AnalizzatoreDatiEsterni
 
         Espressione = Cella.Item("Formula")
         Tk = MyBase.get_token(Espressione)
-        If Tk.token_type = TokenType.CUSTOM_FUNCTION AndAlso _
+        If Tk.token_type = TokenType.MATHFUNCTION AndAlso _
            (UCase(Tk.token_item) = "IMPDATIESTERNI" Or UCase(Tk.token_item) = "IMPRAGGRUPPAMENTODATIESTERNI") Then
             Espressione = Cella.Item("Formula")
             Cella("Formula") = ""
@@ -119,7 +119,7 @@ Public Class AnalizzatoreDatiEsterni
                         End If
                     Case Else
                         CustomFunction = 0
-                        prvErrore = ErrorType.WRONG_NUMBER_OF_ARGS
+                        prvErrore = ErrorType.OBJECT_NOT_FOUND
                 End Select
 
                 prvDatiEsterniPerBilancio.Param(0) = DefaultParameters("BilanciTeste.Codice")
@@ -321,7 +321,7 @@ Public Class AnalizzatoreDatiEsterni
                         SubTotalCampoOrdinamento = TempParam(5)
                     Case Else
                         CustomFunction = 0
-                        prvErrore = ErrorType.WRONG_NUMBER_OF_ARGS
+                        prvErrore = ErrorType.OBJECT_NOT_FOUND
                 End Select
                 prvDatiEsterniPerBilancio.Param(0) = DefaultParameters("BilanciTeste.Codice")
                 prvDatiEsterniPerBilancio.WhereString = "CodTabella='" & Replace(CodTabella, "'", "''") & "'"
@@ -470,9 +470,9 @@ Public Class AnalizzatoreDatiEsterni
 
         If Not Formula = "" Then
             tok = MyBase.get_token(FormulaDaAnalizzare)
-            Do While Not tok.token_type = TokenType.EOE
+            Do While Not tok.token_type = TokenType.EMPTY
 
-                If tok.token_type = TokenType.CELL_RIF Then
+                If tok.token_type = TokenType.SINGLECELL Then
                     DetCellRif(tok.token_item, RigaCella, ColCella, RigaAssoluta, ColAssoluta)
                     If CellRowPos < 0 Then
                         Es = Es & MyBase.CellRifAdd(tok.token_item, OffsetRiga, 0, ChangeFixed)
@@ -489,7 +489,7 @@ Public Class AnalizzatoreDatiEsterni
                             Es = Es & tok.token_item
                         End If
                     End If
-                ElseIf tok.token_type = TokenType.STRING Then
+                ElseIf tok.token_type = TokenType.CHARACTERS Then
                     Es = Es & "'" & tok.token_item & "'"
                 ElseIf tok.token_type = TokenType.SEPARATOR And tok.token_item = "" Then
                     Es = Es & ";"
@@ -667,8 +667,8 @@ Public Class AnalizzatoreDatiEsterni
         If ValoriCampiDescr.Count > 0 Then
 
             Dim ValD() As DataRow
-            Dim ValDV As AttributiValori
-            ValDV = New AttributiValori(_myEnv.EnvConnGlobal.Conn, "AttributiValori")
+            Dim ValDV As AppDBBaseClass.AttributiValori
+            ValDV = New AppDBBaseClass.AttributiValori(_myEnv.EnvConnGlobal.Conn, "AttributiValori")
             ValDV.GetTable()
 
             For Each MD In TempDT.Rows

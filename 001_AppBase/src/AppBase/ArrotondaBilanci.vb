@@ -32,37 +32,37 @@ Public Class ArrotondaBilanci
         Dim Calcolo As String
         Dim strParametriRigheBilancio(,) As String = ParametriRigheBilancio.GetParametri
         Dim arDatitmp(1) As Object
-        ' The four special sub-accounts (Debitoria_VersoSoci, Creditoria_VersoSoci, Ratei_PA,
-        ' Ratei_PP) are saved and set to 0 before rounding. This keeps them out of the sums and
+        ' The four special sub-accounts (Arrotondamenti_Dare_SP, Arrotondamenti_Avere_SP, Arrotondamenti_Dare_CE,
+        ' Arrotondamenti_Avere_CE) are saved and set to 0 before rounding. This keeps them out of the sums and
         ' differences below. They are written back at the end only when both decimal counts are
         ' equal.
-        If TipoArrotondamento = AppObject.TipoArrotondamento.OgniSottoconto Or TipoArrotondamento = AppObject.TipoArrotondamento.ControllaScarto Then
-            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Debitoria_VersoSoci + OffsetIndiceParametro), 0)
-            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Debitoria_VersoSoci + OffsetIndiceParametro), 1)
+        If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Or TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
+            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_SP + OffsetIndiceParametro), 0)
+            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_SP + OffsetIndiceParametro), 1)
             RigheSottoConti.SeekRow(arDatitmp)
             If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                 TotaleDebitoria = RigheSottoConti("Importo")
                 RigheSottoConti("Importo") = 0
             End If
 
-            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Creditoria_VersoSoci + OffsetIndiceParametro), 0)
-            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Creditoria_VersoSoci + OffsetIndiceParametro), 1)
+            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_SP + OffsetIndiceParametro), 0)
+            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_SP + OffsetIndiceParametro), 1)
             RigheSottoConti.SeekRow(arDatitmp)
             If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                 TotaleCreditoria = RigheSottoConti("Importo")
                 RigheSottoConti("Importo") = 0
             End If
 
-            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PA + OffsetIndiceParametro), 0)
-            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PA + OffsetIndiceParametro), 1)
+            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
+            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
             RigheSottoConti.SeekRow(arDatitmp)
             If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                 TotaleRepPassivaPA = RigheSottoConti("Importo")
                 RigheSottoConti("Importo") = 0
             End If
 
-            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PP + OffsetIndiceParametro), 0)
-            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PP + OffsetIndiceParametro), 1)
+            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
+            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
             RigheSottoConti.SeekRow(arDatitmp)
             If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                 TotaleRepPassivaPP = RigheSottoConti("Importo")
@@ -75,10 +75,10 @@ Public Class ArrotondaBilanci
         Do While Not RigheSottoConti.NoMoreRows
             Select Case TipoArrotondamento
                 Case AppObject.TipoArrotondamento.Nessuno
-                Case AppObject.TipoArrotondamento.OgniSottoconto
+                Case AppObject.TipoArrotondamento.Su_Sottoconto
                     ' A null or negative Decimali on the row falls back to CifreDecimaliSC.
                     RigheSottoConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheSottoConti("Importo"), IIf(IsDBNull(RigheSottoConti("Decimali")) OrElse RigheSottoConti("Decimali") < 0, CifreDecimaliSC, RigheSottoConti("Decimali")))
-                Case AppObject.TipoArrotondamento.ControllaScarto
+                Case AppObject.TipoArrotondamento.Su_Conto
                     RigheSottoConti("Scarto") = RigheSottoConti("Importo")
                     RigheSottoConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheSottoConti("Importo"), IIf(IsDBNull(RigheSottoConti("Decimali")) OrElse RigheSottoConti("Decimali") < 0, CifreDecimaliSC, RigheSottoConti("Decimali")))
                     ' Scarto is the amount lost by rounding, signed by Somma. For example, 10.456
@@ -108,13 +108,13 @@ Public Class ArrotondaBilanci
             End If
             Select Case TipoArrotondamento
                 Case AppObject.TipoArrotondamento.Nessuno
-                Case AppObject.TipoArrotondamento.OgniSottoconto
+                Case AppObject.TipoArrotondamento.Su_Sottoconto
                     '16/10/2014
                     RigheConti.Item("Scarto") = RigheConti.Item("Importo")
                     RigheConti.Item("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti.Item("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                     RigheConti.Item("Scarto") = RigheConti.Item("Scarto") - RigheConti.Item("Importo")
-                Case AppObject.TipoArrotondamento.ControllaScarto
-                    ' Under ControllaScarto the account difference is the sum of its sub-accounts'
+                Case AppObject.TipoArrotondamento.Su_Conto
+                    ' Under Su_Conto the account difference is the sum of its sub-accounts'
                     ' signed differences, not a new rounding of the account.
                     RigheConti.Item("Scarto") = RigheSottoConti.Compute("SUM(Scarto)", "Conto = '" & RigheConti("Conto") & "'")
                     If RigheConti.Item("Scarto") Is DBNull.Value Then
@@ -131,7 +131,7 @@ Public Class ArrotondaBilanci
             .RigheSottoConti = RigheSottoConti
             .BilanciFormule = BilanciFormule
             .FieldName = "Scarto"
-            .TipoImporto = AppObject.Analizzatore.TipiImporto.AppImporto
+            .TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
         End With
 
         Dim TotaleConto As Decimal
@@ -154,7 +154,7 @@ Public Class ArrotondaBilanci
 
         Select Case TipoArrotondamento
             Case AppObject.TipoArrotondamento.Nessuno
-            Case AppObject.TipoArrotondamento.OgniSottoconto, AppObject.TipoArrotondamento.ControllaScarto
+            Case AppObject.TipoArrotondamento.Su_Sottoconto, AppObject.TipoArrotondamento.Su_Conto
                 Dim PassivoPatrimoniale As Decimal
                 Dim AttivoPatrimoniale As Decimal
                 Dim UtilePerdita As Decimal
@@ -196,8 +196,8 @@ Public Class ArrotondaBilanci
                 ' sub-account amount instead of adding to it.
                 If CifreDecimaliC = CifreDecimaliSC Then
                     If TotaleDebitoria <> 0 Then
-                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Debitoria_VersoSoci + OffsetIndiceParametro), 0)
-                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Debitoria_VersoSoci + OffsetIndiceParametro), 1)
+                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_SP + OffsetIndiceParametro), 0)
+                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_SP + OffsetIndiceParametro), 1)
                         RigheSottoConti.SeekRow(arDatitmp)
                         If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                             RigheSottoConti("Importo") = TotaleDebitoria
@@ -209,9 +209,9 @@ Public Class ArrotondaBilanci
                             If RigheConti("Importo") Is DBNull.Value Then
                                 RigheConti("Importo") = 0
                             Else
-                                ' Only OgniSottoconto rounds the recomputed account again.
-                                ' ControllaScarto leaves it at the plain sum.
-                                If TipoArrotondamento = AppObject.TipoArrotondamento.OgniSottoconto Then
+                                ' Only Su_Sottoconto rounds the recomputed account again.
+                                ' Su_Conto leaves it at the plain sum.
+                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
                                     RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                                 End If
                             End If
@@ -219,8 +219,8 @@ Public Class ArrotondaBilanci
                     End If
 
                     If TotaleCreditoria <> 0 Then
-                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Creditoria_VersoSoci + OffsetIndiceParametro), 0)
-                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Creditoria_VersoSoci + OffsetIndiceParametro), 1)
+                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_SP + OffsetIndiceParametro), 0)
+                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_SP + OffsetIndiceParametro), 1)
                         RigheSottoConti.SeekRow(arDatitmp)
                         If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                             RigheSottoConti("Importo") = TotaleCreditoria
@@ -230,7 +230,7 @@ Public Class ArrotondaBilanci
                             If RigheConti("Importo") Is DBNull.Value Then
                                 RigheConti("Importo") = 0
                             Else
-                                If TipoArrotondamento = AppObject.TipoArrotondamento.OgniSottoconto Then
+                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
                                     RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                                 End If
                             End If
@@ -238,8 +238,8 @@ Public Class ArrotondaBilanci
                     End If
 
                     If TotaleRepPassivaPA <> 0 Then
-                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PA + OffsetIndiceParametro), 0)
-                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PA + OffsetIndiceParametro), 1)
+                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
+                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
                         RigheSottoConti.SeekRow(arDatitmp)
                         If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                             RigheSottoConti("Importo") = TotaleRepPassivaPA
@@ -249,7 +249,7 @@ Public Class ArrotondaBilanci
                             If RigheConti("Importo") Is DBNull.Value Then
                                 RigheConti("Importo") = 0
                             Else
-                                If TipoArrotondamento = AppObject.TipoArrotondamento.OgniSottoconto Then
+                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
                                     RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                                 End If
                             End If
@@ -257,8 +257,8 @@ Public Class ArrotondaBilanci
                     End If
 
                     If TotaleRepPassivaPP <> 0 Then
-                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PP + OffsetIndiceParametro), 0)
-                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PP + OffsetIndiceParametro), 1)
+                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
+                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
                         RigheSottoConti.SeekRow(arDatitmp)
                         If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                             RigheSottoConti("Importo") = TotaleRepPassivaPP
@@ -268,7 +268,7 @@ Public Class ArrotondaBilanci
                             If RigheConti("Importo") Is DBNull.Value Then
                                 RigheConti("Importo") = 0
                             Else
-                                If TipoArrotondamento = AppObject.TipoArrotondamento.OgniSottoconto Then
+                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
                                     RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                                 End If
                             End If
@@ -276,12 +276,12 @@ Public Class ArrotondaBilanci
                     End If
                 End If
 
-                ' A zero result takes the Else branch, so it is posted to the Creditoria_VersoSoci
+                ' A zero result takes the Else branch, so it is posted to the Arrotondamenti_Avere_SP
                 ' sub-account. An "A" row adds the amount; a "P" or "N" row subtracts it. Any
                 ' other TipoConto leaves the row unchanged.
                 If UtilePerdita > 0 Then
-                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Debitoria_VersoSoci + OffsetIndiceParametro), 0)
-                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Debitoria_VersoSoci + OffsetIndiceParametro), 1)
+                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_SP + OffsetIndiceParametro), 0)
+                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_SP + OffsetIndiceParametro), 1)
                     RigheSottoConti.SeekRow(arDatitmp)
                     If Not RigheSottoConti.GetCurrentRow Is Nothing Then
 
@@ -293,8 +293,8 @@ Public Class ArrotondaBilanci
                         End Select
                     End If
                 Else
-                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Creditoria_VersoSoci + OffsetIndiceParametro), 0)
-                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Creditoria_VersoSoci + OffsetIndiceParametro), 1)
+                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_SP + OffsetIndiceParametro), 0)
+                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_SP + OffsetIndiceParametro), 1)
                     RigheSottoConti.SeekRow(arDatitmp)
                     If Not RigheSottoConti.GetCurrentRow Is Nothing Then
 
@@ -317,17 +317,17 @@ Public Class ArrotondaBilanci
                     If RigheConti("Importo") Is DBNull.Value Then
                         RigheConti("Importo") = 0
                     Else
-                        If TipoArrotondamento = AppObject.TipoArrotondamento.OgniSottoconto Then
+                        If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
                             RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                         End If
                     End If
                 End If
                 ' This is the income-statement result from the row set by
-                ' ParametriRigheBilancio_UtilePerditaCE. A positive value goes to Ratei_PA; zero
-                ' or negative goes to Ratei_PP. An "R" row adds it and a "C" row subtracts it.
+                ' ParametriRigheBilancio_UtilePerditaCE. A positive value goes to Arrotondamenti_Dare_CE; zero
+                ' or negative goes to Arrotondamenti_Avere_CE. An "R" row adds it and a "C" row subtracts it.
                 If TotaleAttivo > 0 Then
-                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PA + OffsetIndiceParametro), 0)
-                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PA + OffsetIndiceParametro), 1)
+                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
+                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
                     RigheSottoConti.SeekRow(arDatitmp)
                     If Not RigheSottoConti.GetCurrentRow Is Nothing Then
 
@@ -340,8 +340,8 @@ Public Class ArrotondaBilanci
                     End If
                 Else
                     '16/10/2014
-                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PP + OffsetIndiceParametro), 0)
-                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Ratei_PP + OffsetIndiceParametro), 1)
+                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
+                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
                     RigheSottoConti.SeekRow(arDatitmp)
                     If Not RigheSottoConti.GetCurrentRow Is Nothing Then
 
@@ -361,7 +361,7 @@ Public Class ArrotondaBilanci
                     If RigheConti("Importo") Is DBNull.Value Then
                         RigheConti("Importo") = 0
                     Else
-                        If TipoArrotondamento = AppObject.TipoArrotondamento.OgniSottoconto Then
+                        If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
                             RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                         End If
                     End If
@@ -373,7 +373,7 @@ Public Class ArrotondaBilanci
         ' when those are null or negative.
         With TotaliBilancio
             .FieldName = "Importo"
-            .TipoImporto = AppObject.Analizzatore.TipiImporto.AppImporto
+            .TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
         End With
         BilanciFormule.MoveToFirst()
         Do While Not BilanciFormule.NoMoreRows
@@ -396,15 +396,15 @@ Public Class ArrotondaBilanci
     ''' </summary>
     Private Function SetTotale() As Decimal
         Select Case TotaliBilancio.Errore
-            Case AppObject.Analizzatore.ErrorType.None
+            Case AppObject.Analizzatore.ErrorType.NO_ERROR
                 Try
                     Return CDec(TotaliBilancio.Risultato)
                 Catch
                     Return 0
                 End Try
-            Case AppObject.Analizzatore.ErrorType.ErrSintassi
+            Case AppObject.Analizzatore.ErrorType.TYPE_MISMATCH
                 Return 0
-            Case AppObject.Analizzatore.ErrorType.ErrRecord
+            Case AppObject.Analizzatore.ErrorType.OBJECT_NOT_FOUND
                 Return 0
             Case Else
                 Return 0
@@ -412,20 +412,20 @@ Public Class ArrotondaBilanci
 
     End Function
     ''' <summary>
-    ''' Rounds to a whole number, away from zero. SempreSopra rounds up only above one half: 2.5
-    ''' gives 2, 2.6 gives 3, -2.6 gives -3. StandardIntero rounds up from one half: 2.5 gives 3,
+    ''' Rounds to a whole number, away from zero. Maggiore05 rounds up only above one half: 2.5
+    ''' gives 2, 2.6 gives 3, -2.6 gives -3. MaggioreUguale05 rounds up from one half: 2.5 gives 3,
     ''' -2.5 gives -3. Any other criterion matches no Case and returns 0.
     ''' </summary>
     Public Shared Function Arrotonda(ByRef CriterioArrotondamento As AppObject.CriterioArrotondamento, ByVal Dato As Decimal) As Decimal
         Select Case CriterioArrotondamento
-            Case AppObject.CriterioArrotondamento.SempreSopra
+            Case AppObject.CriterioArrotondamento.Maggiore05
                 If Math.Abs(Dato - Fix(Dato)) > 0.5 Then
                     ' Arrotonda sempre per eccesso
                     Arrotonda = Dato - (Dato - Fix(Dato)) + (1 * Math.Sign(Dato))
                 Else
                     Arrotonda = Dato - (Dato - Fix(Dato))
                 End If
-            Case AppObject.CriterioArrotondamento.StandardIntero
+            Case AppObject.CriterioArrotondamento.MaggioreUguale05
                 If Math.Abs(Dato - Fix(Dato)) >= 0.5 Then
                     ' Arrotonda sempre per eccesso
                     Arrotonda = Dato - (Dato - Fix(Dato)) + (1 * Math.Sign(Dato))
@@ -442,7 +442,7 @@ Public Class ArrotondaBilanci
     ''' <returns>Il dato arrotondato</returns>
     Public Shared Function Arrotonda(ByRef CriterioArrotondamento As AppObject.CriterioArrotondamento, ByVal Dato As Decimal, ByVal NumeroDecimali As Integer) As Decimal
         ' Scales, rounds to a whole number, then scales back. For example, 12.345 at 2 decimals
-        ' with StandardIntero gives 1234.5, then 1235, then 12.35. A negative count rounds to
+        ' with MaggioreUguale05 gives 1234.5, then 1235, then 12.35. A negative count rounds to
         ' tens: 1234 at -1 gives 1230.
         Arrotonda = Arrotonda(CriterioArrotondamento, Dato * (10 ^ NumeroDecimali)) / (10 ^ NumeroDecimali)
     End Function

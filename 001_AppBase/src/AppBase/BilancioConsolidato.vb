@@ -15,7 +15,7 @@ Public Class BilancioConsolidato
 
     Public BilancioID As Integer
     Public CodiceTraduzione As Integer
-    Public TipoArrotondamento As AppObject.TipoArrotondamento = AppObject.TipoArrotondamento.Default
+    Public TipoArrotondamento As AppObject.TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto
     ''' <summary>
     ''' Decimals used for account rows whose own Decimali is null or negative.
     ''' </summary>
@@ -57,7 +57,7 @@ Public Class BilancioConsolidato
 
         ' Every error type and any result that cannot be converted give 0, so a failing formula
         ' writes 0 into its row instead of keeping the old amount.
-        If Errore = AppObject.Analizzatore.ErrorType.NoError Then
+        If Errore = AppObject.Analizzatore.ErrorType.NO_ERROR Then
             Try
                 Return CDec(Risultato)
             Catch
@@ -65,9 +65,9 @@ Public Class BilancioConsolidato
             End Try
         Else
             Select Case Errore
-                Case AppObject.Analizzatore.ErrorType.NotColumName
+                Case AppObject.Analizzatore.ErrorType.OBJECT_NOT_FOUND
                     Return 0
-                Case AppObject.Analizzatore.ErrorType.WrongSyntax
+                Case AppObject.Analizzatore.ErrorType.TYPE_MISMATCH
                     Return 0
                 Case Else
                     Return 0
@@ -139,7 +139,7 @@ Public Class BilancioConsolidato
         '' *******************************************************
         ''         Imposta l'importo delle formule
         '' *******************************************************
-        TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.Aggregato
+        TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
         TotaliBilancio.FieldName = "Importo"
 
         BilanciFormule.MoveToFirst()
@@ -223,7 +223,7 @@ Public Class BilancioConsolidato
             RigheConti.GetNextRow()
         Loop
 
-        TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.Aggregato
+        TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
         TotaliBilancio.FieldName = "Importo"
         BilanciFormule.MoveToFirst()
         Do While Not BilanciFormule.NoMoreRows
@@ -265,7 +265,7 @@ Public Class BilancioConsolidato
             ' This stays True for every later formula pass in this method, since it is never reset
             ' here.
             TotaliBilancio.UsaValoriContoManuali = True
-            TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.Aggregato
+            TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
             BilanciFormule.MoveToFirst()
             Do While Not BilanciFormule.NoMoreRows
                 CampoTotali(0) = BilanciFormule("Conto")
@@ -328,7 +328,7 @@ Public Class BilancioConsolidato
                 ''-----------------------------------------
                 '' Modifica Formule
                 ''-----------------------------------------
-                TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.Aggregato
+                TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
                 ' Formulas are evaluated again because totals that read the corrected account
                 ' would otherwise keep the old amount.
                 BilanciFormule.MoveToFirst()
@@ -375,7 +375,7 @@ Public Class BilancioConsolidato
             End If
         End If
 
-        TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.Aggregato
+        TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
         BilanciFormule.MoveToFirst()
         Do While Not BilanciFormule.NoMoreRows
             CampoTotali(0) = BilanciFormule("Conto")
@@ -439,7 +439,7 @@ Public Class BilancioConsolidato
                 ''-----------------------------------------
                 '' Modifica Formule
                 ''-----------------------------------------
-                TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.Aggregato
+                TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
                 BilanciFormule.MoveToFirst()
                 Do While Not BilanciFormule.NoMoreRows
                     CampoTotali(0) = BilanciFormule("Conto")

@@ -22,9 +22,9 @@ Namespace AppBase
             prvTipoBilancio = TipoBilancio
             prvTipoImporto = TipoImporto
             prvDecimali = Decimali
-            ' Loads only the CampoCalcolato formulas of this statement.
+            ' Loads only the percentage formulas of this statement.
             BilanciFormule = New AppDBBaseClass.BilanciFormule(AppEnv.EnvConnLocal.Conn, "BilanciFormule", BilancioID, _
-                                                               AppDBBaseClass.BilanciFormule.TipoFormula.CampoCalcolato)
+                                                               AppDBBaseClass.BilanciFormule.TipoFormula.Percentuale)
             BilanciFormule.GetTable()
         End Sub
 
@@ -56,12 +56,12 @@ Namespace AppBase
                 End Try
                 ' With any other statement type, the formulas are evaluated but nothing is stored.
                 Select Case prvTipoBilancio
-                    Case AppObject.CategoriaBilancio.ContoEconomico
+                    Case AppObject.CategoriaBilancio.BILANCIO
                         RigheConti.SeekRow(key)
                         If Not (RigheConti.GetCurrentRow Is Nothing) Then
                             RigheConti("Percentuale") = AppEnv.Arrotonda(AppEnv.EnvCriterioArrotondamento, valore, prvDecimali)
                         End If
-                    Case AppObject.CategoriaBilancio.ContoEconomicoRettificato
+                    Case AppObject.CategoriaBilancio.BILANCIO_RETTIFICATO
                         RigheContiRett.SeekRow(key)
                         If Not (RigheContiRett.GetCurrentRow Is Nothing) Then
                             RigheContiRett("Percentuale") = AppEnv.Arrotonda(AppEnv.EnvCriterioArrotondamento, valore, prvDecimali)
@@ -72,9 +72,9 @@ Namespace AppBase
 
             ' Only the Percentuale column is saved.
             Select Case prvTipoBilancio
-                Case AppObject.CategoriaBilancio.ContoEconomico
+                Case AppObject.CategoriaBilancio.BILANCIO
                     RigheConti.UpdateFieldsList("Percentuale")
-                Case AppObject.CategoriaBilancio.ContoEconomicoRettificato
+                Case AppObject.CategoriaBilancio.BILANCIO_RETTIFICATO
                     RigheContiRett.UpdateFieldsList("Percentuale")
             End Select
         End Sub

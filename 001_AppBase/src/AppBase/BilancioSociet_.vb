@@ -6,7 +6,7 @@ Namespace AppBase
 Public Class BilancioSocietà
     Public BilancioID As Integer
     Public CodiceTraduzione As Integer
-    Public TipoArrotondamento As AppObject.TipoArrotondamento = AppObject.TipoArrotondamento.SemiPari
+    Public TipoArrotondamento As AppObject.TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto
     Public CifreDecimaliC As Integer = 0
     Public CifreDecimaliSC As Integer = 0
     Public AzzeraImporti As Boolean = False
@@ -55,7 +55,7 @@ Public Class BilancioSocietà
         RigheSottoConti.GetTable()
         RigheConti = New DEBilanciConti(AppEnv.EnvConnLocal.Conn, "Conti", Me.BilancioID, Me.CodiceTraduzione, RigheSottoConti)
         RigheConti.GetTable()
-        BilanciFormule = New AppDbBaseClass.BilanciFormule(AppEnv.EnvConnLocal.Conn, "BilanciFormule", Me.BilancioID, AppDbBaseClass.BilanciFormule.TipoFormula.Dettaglio)
+        BilanciFormule = New AppDbBaseClass.BilanciFormule(AppEnv.EnvConnLocal.Conn, "BilanciFormule", Me.BilancioID, AppDbBaseClass.BilanciFormule.TipoFormula.Conto)
         BilanciFormule.GetTable()
 
         ParametriRigheBilancio = New ParametriRigheBilancio(AppEnv.EnvConnLocal.Conn, "BilanciRighe_Paramatro", Me.BilancioID)

@@ -109,7 +109,7 @@ Public Class DEBilanciRighe
     ' is handled below.
     UpdateFieldsList("Importo,ImportoSD,Cambio,Percentuale,RettificaImporto,RettificaImportoSD")
 
-    wBilanciTraduzioni.ParameterType = AppDbTable.ParameterTypeAvaiable.ParameterNamedByName
+    wBilanciTraduzioni.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
     R = SelectRowChanged(DataRowState.Modified)
     For i = 0 To R.GetUpperBound(0)
       ' Parameters 0-4 carry the current values and parameters 5-8 the original key values with
@@ -128,7 +128,7 @@ Public Class DEBilanciRighe
       If R(i)("ThereIsTrad") Is System.DBNull.Value Then
         If Not R(i)("Descrizione").ToString.Trim(" ") = "" Then 
           'inserire traduzione
-          wBilanciTraduzioni.ExecDirectCommand(AppDbTable.AvaiableOperationType.InsertOperation)
+          wBilanciTraduzioni.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_INSERT)
           ' Marks the row as translated so the next save updates the translation instead of
           ' inserting it again.
           R(i)("ThereIsTrad") = prvCodTraduzione
@@ -137,10 +137,10 @@ Public Class DEBilanciRighe
         ' Clearing the description removes the translation, and the null flag lets a later
         ' non-blank description be inserted.
         If R(i)("Descrizione").ToString.Trim(" ") = "" Then
-          wBilanciTraduzioni.ExecDirectCommand(AppDbTable.AvaiableOperationType.DeleteOperation)
+          wBilanciTraduzioni.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
           R(i)("ThereIsTrad") = DBNull.Value
         Else
-          wBilanciTraduzioni.ExecDirectCommand(AppDbTable.AvaiableOperationType.UpdateOperation)
+          wBilanciTraduzioni.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_UPDATE)
         End If
       End If
       ' Resets the row to Unchanged so a later Update does not select it as modified again.
@@ -149,10 +149,10 @@ Public Class DEBilanciRighe
   End Function
 
   Public Function UpdateFieldsList(ByVal FieldsList As String)
-    wBilanciRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.ParameterNamedByIndex
+    wBilanciRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.INTERNAL
     wBilanciRighe.FieldsNameList = FieldsList
     wBilanciRighe.RefreshUpdateCmd()
-    wBilanciRighe.Update(GetIntDataTable, False, AppDbTable.AvaiableOperationType.UpdateOperation)
+    wBilanciRighe.Update(GetIntDataTable, False, AppDbTable.AvaiableOperationType.DB_UPDATE)
   End Function
 End Class
 

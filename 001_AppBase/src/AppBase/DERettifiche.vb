@@ -6,8 +6,8 @@ Namespace AppBase
   Public Class DERettifiche
     Inherits AppDbTable
 
-    Private wStruttureRighe As StruttureRighe
-    Private wStruttureRigheTrad As StruttureRigheTrad
+    Private wStruttureRighe As AppDBBaseClass.StruttureRighe
+    Private wStruttureRigheTrad As AppDBBaseClass.StruttureRigheTrad
     Private wStruttureRigheForm As StruttureRigheForm
     Private wUpdSR As AppDbCommand
     Private prvCodTraduzione As Integer = 0
@@ -20,8 +20,8 @@ Namespace AppBase
       MyBase.FromString = "((StruttureRighe SR LEFT OUTER JOIN StruttureRigheTrad SRT ON (SR.Codice=SRT.Codice AND SR.Conto=SRT.Conto AND SR.SottoConto=SRT.SottoConto)) LEFT OUTER JOIN StruttureRigheForm SRF ON (SR.Codice=SRF.Codice AND SR.Conto=SRF.Conto AND SR.SottoConto=SRF.SottoConto)) LEFT OUTER JOIN ParametriVociConto PVC ON (PVC.Tipo=1 AND SR.Parametro=PVC.CodiceDb)"
       MyBase.KeyFieldsList = "Codice,Conto,Sottoconto,CodTraduzione"
       MyBase.FieldsNameList = "SR.Codice AS Codice,SR.Conto AS Conto,SR.Sottoconto AS Sottoconto,CodTraduzione,TipoConto,Parametro,Escludi,Rettifiche,Somma,ColonnaStampa,CodStile,ContoEsterno,Decimali,SRT.Descrizione AS Descrizione,Formula,GruppoStampa,PVC.Categoria AS Categoria,SRT.Codice AS ThereIsTrad,SRF.Codice AS ThereIsFor"
-      wStruttureRighe = New StruttureRighe(DataAdapterConn, "Conti_Int")
-      wStruttureRigheTrad = New StruttureRigheTrad(DataAdapterConn, "Conti_Trad")
+      wStruttureRighe = New AppDBBaseClass.StruttureRighe(DataAdapterConn, "Conti_Int")
+      wStruttureRigheTrad = New AppDBBaseClass.StruttureRigheTrad(DataAdapterConn, "Conti_Trad")
       wStruttureRigheForm = New StruttureRigheForm(DataAdapterConn, "Conti_For")
     End Sub
 
@@ -53,9 +53,9 @@ Namespace AppBase
     Public Overrides Function Update() As Object
       Dim Row() As DataRow, i As Integer
 
-      wStruttureRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.Simbolic
-      wStruttureRigheTrad.ParameterType = AppDbTable.ParameterTypeAvaiable.Simbolic
-      wStruttureRigheForm.ParameterType = AppDbTable.ParameterTypeAvaiable.Simbolic
+      wStruttureRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
+      wStruttureRigheTrad.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
+      wStruttureRigheForm.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
       Row = MyBase.SelectRowChanged(DataRowState.Modified)
       For i = 0 To Row.GetUpperBound(0)
         wStruttureRighe.Param(0) = Row(i)("Codice")
@@ -76,7 +76,7 @@ Namespace AppBase
         wStruttureRighe.Param(13) = Row(i)("Codice", DataRowVersion.Original)
         wStruttureRighe.Param(14) = Row(i)("Conto", DataRowVersion.Original)
         wStruttureRighe.Param(15) = Row(i)("SottoConto", DataRowVersion.Original)
-        wStruttureRighe.ExecDirectCommand(AppDbTable.AvaiableOperationType.Update)
+        wStruttureRighe.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_UPDATE)
 
         wStruttureRigheTrad.Param(0) = Row(i)("Codice")
         wStruttureRigheTrad.Param(1) = Row(i)("Conto")
@@ -92,7 +92,7 @@ Namespace AppBase
         ' description made only of tabs still counts as text and is written.
         If Row(i)("ThereIsTrad") Is DBNull.Value Then
           If Row(i)("Descrizione").ToString.Trim(" "c) <> "" Then
-            wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.Insert)
+            wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_INSERT)
             ' Only whether the flag is null is checked later, so a repeat save updates this row
             ' instead of inserting it again.
             Row(i)("ThereIsTrad") = prvCodTraduzione
@@ -100,10 +100,10 @@ Namespace AppBase
         Else
           ' A blank description removes the stored translation rather than saving an empty one.
           If Row(i)("Descrizione").ToString.Trim(" "c) = "" Then
-            wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.Delete)
+            wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             Row(i)("ThereIsTrad") = DBNull.Value
           Else
-            wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.Update)
+            wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_UPDATE)
           End If
         End If
 
@@ -116,16 +116,16 @@ Namespace AppBase
         wStruttureRigheForm.Param(6) = Row(i)("SottoConto", DataRowVersion.Original)
         If Row(i)("ThereIsFor") Is DBNull.Value Then
           If Row(i)("Formula").ToString.Trim(" "c) <> "" Then
-            wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.Insert)
+            wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_INSERT)
             Row(i)("ThereIsFor") = Row(i)("Codice")
           End If
         Else
           ' A blank formula likewise deletes the existing formula row.
           If Row(i)("Formula").ToString.Trim(" "c) = "" Then
-            wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.Delete)
+            wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
             Row(i)("ThereIsFor") = DBNull.Value
           Else
-            wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.Update)
+            wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_UPDATE)
           End If
         End If
         Row(i).AcceptChanges()
@@ -139,17 +139,17 @@ Namespace AppBase
         wStruttureRigheTrad.Param(1) = Row(i)("Conto", DataRowVersion.Original)
         wStruttureRigheTrad.Param(2) = Row(i)("SottoConto", DataRowVersion.Original)
         wStruttureRigheTrad.Param(3) = Row(i)("CodTraduzione", DataRowVersion.Original)
-        wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.Delete)
+        wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
 
         wStruttureRigheForm.Param(0) = Row(i)("Codice", DataRowVersion.Original)
         wStruttureRigheForm.Param(1) = Row(i)("Conto", DataRowVersion.Original)
         wStruttureRigheForm.Param(2) = Row(i)("SottoConto", DataRowVersion.Original)
-        wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.Delete)
+        wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
 
         wStruttureRighe.Param(0) = Row(i)("Codice", DataRowVersion.Original)
         wStruttureRighe.Param(1) = Row(i)("Conto", DataRowVersion.Original)
         wStruttureRighe.Param(2) = Row(i)("SottoConto", DataRowVersion.Original)
-        wStruttureRighe.ExecDirectCommand(AppDbTable.AvaiableOperationType.Delete)
+        wStruttureRighe.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
 
         ' Accepting a deleted row removes it from the table, so it is not processed again.
         Row(i).AcceptChanges()
@@ -170,7 +170,7 @@ Namespace AppBase
         wStruttureRighe.Param(10) = Row(i)("Decimali")
         wStruttureRighe.Param(11) = Row(i)("ColonnaStampa")
         wStruttureRighe.Param(12) = Row(i)("GruppoStampa")
-        wStruttureRighe.ExecDirectCommand(AppDbTable.AvaiableOperationType.Insert)
+        wStruttureRighe.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_INSERT)
 
         ' No translation or formula row is created for an added line whose text is blank. The
         ' flags stay null, so a later edit inserts them.
@@ -180,7 +180,7 @@ Namespace AppBase
           wStruttureRigheTrad.Param(2) = Row(i)("SottoConto")
           wStruttureRigheTrad.Param(3) = prvCodTraduzione
           wStruttureRigheTrad.Param(4) = Row(i)("Descrizione")
-          wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.Insert)
+          wStruttureRigheTrad.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_INSERT)
           Row(i)("ThereIsTrad") = Row(i)("Codice")
           ' This keeps CodTraduzione in step with the stored translation row, because it is part
           ' of the key.
@@ -192,7 +192,7 @@ Namespace AppBase
           wStruttureRigheForm.Param(1) = Row(i)("Conto")
           wStruttureRigheForm.Param(2) = Row(i)("SottoConto")
           wStruttureRigheForm.Param(3) = Row(i)("Formula")
-          wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.Insert)
+          wStruttureRigheForm.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_INSERT)
           Row(i)("ThereIsFor") = Row(i)("Codice")
         End If
         Row(i).AcceptChanges()

@@ -44,7 +44,7 @@ Public Class DESelezionaConto
         If Not Struttura Then
             ' The LEFT OUTER JOINs keep rows that have no translation or formula. ThereIsTrad and
             ' ThereIsFor are then null, which tells whether one exists.
-            Me.FromString = "((BilanciRighe BR LEFT OUTER JOIN  (SELECT * FROM BilanciTraduzioni WHERE CodTraduzione = ?) BT ON (BR.BilancioID=BT.BilancioID AND BR.Conto=BT.Conto AND BR.SottoConto=BT.SottoConto)) LEFT OUTER JOIN (SELECT * FROM BilanciFormule WHERE Tipo = " & CType(BilancioFormulaTipo.Prospetto, Integer) & ") BF ON (BR.BilancioID=BF.BilancioID AND BR.Conto=BF.Conto AND BR.SottoConto=BF.SottoConto))"
+            Me.FromString = "((BilanciRighe BR LEFT OUTER JOIN  (SELECT * FROM BilanciTraduzioni WHERE CodTraduzione = ?) BT ON (BR.BilancioID=BT.BilancioID AND BR.Conto=BT.Conto AND BR.SottoConto=BT.SottoConto)) LEFT OUTER JOIN (SELECT * FROM BilanciFormule WHERE Tipo = " & CType(AppDBBaseClass.BilanciFormule.TipoFormula.Conto, Integer) & ") BF ON (BR.BilancioID=BF.BilancioID AND BR.Conto=BF.Conto AND BR.SottoConto=BF.SottoConto))"
 
             MyBase.KeyFieldsList = "Conto,Sottoconto"
             MyBase.FieldsNameList = "BR.BilancioID AS BilancioID,BR.Conto AS Conto,BR.Sottoconto AS Sottoconto,BT.Descrizione AS Descrizione,CodTraduzione,TipoConto,Parametro,Importo,Cambio,ImportoSD,Decimali,DecimaliSD,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,ColonnaStampa,GruppoStampa,Formula,BT.BilancioID AS ThereIsTrad,BF.BilancioID AS ThereIsFor"
@@ -71,7 +71,7 @@ Public Class DESelezionaConto
             MyBase.Param(1) = Codice
 
         Else
-            Me.FromString = "((StruttureRighe BR LEFT OUTER JOIN  (SELECT * FROM StruttureRigheTrad WHERE CodTraduzione = ?) BT ON (BR.Codice=BT.Codice AND BR.Conto=BT.Conto AND BR.SottoConto=BT.SottoConto)) LEFT OUTER JOIN (SELECT * FROM StruttureRigheForm WHERE Tipo = " & CType(BilancioFormulaTipo.Prospetto, Integer) & ") BF ON (BR.Codice=BF.Codice AND BR.Conto=BF.Conto AND BR.SottoConto=BF.SottoConto))"
+            Me.FromString = "((StruttureRighe BR LEFT OUTER JOIN  (SELECT * FROM StruttureRigheTrad WHERE CodTraduzione = ?) BT ON (BR.Codice=BT.Codice AND BR.Conto=BT.Conto AND BR.SottoConto=BT.SottoConto)) LEFT OUTER JOIN (SELECT * FROM StruttureRigheForm WHERE Tipo = " & CType(AppDBBaseClass.BilanciFormule.TipoFormula.Conto, Integer) & ") BF ON (BR.Codice=BF.Codice AND BR.Conto=BF.Conto AND BR.SottoConto=BF.SottoConto))"
             MyBase.KeyFieldsList = "Conto,Sottoconto"
             ' Structures hold no amounts. Importo, Cambio and ImportoSD are returned as 0, and
             ' Codice is aliased as BilancioID, so both branches give the same columns.
@@ -98,7 +98,7 @@ Public Class DESelezionaConto
         MyBase.New(DataAdapterConn, Name)
 
         If Not Struttura Then
-            Me.FromString = "((BilanciRighe BR LEFT OUTER JOIN  (SELECT * FROM BilanciTraduzioni WHERE CodTraduzione = ?) BT ON (BR.BilancioID=BT.BilancioID AND BR.Conto=BT.Conto AND BR.SottoConto=BT.SottoConto)) LEFT OUTER JOIN (SELECT * FROM BilanciFormule WHERE Tipo = " & CType(BilancioFormulaTipo.Prospetto, Integer) & ") BF ON (BR.BilancioID=BF.BilancioID AND BR.Conto=BF.Conto AND BR.SottoConto=BF.SottoConto))"
+            Me.FromString = "((BilanciRighe BR LEFT OUTER JOIN  (SELECT * FROM BilanciTraduzioni WHERE CodTraduzione = ?) BT ON (BR.BilancioID=BT.BilancioID AND BR.Conto=BT.Conto AND BR.SottoConto=BT.SottoConto)) LEFT OUTER JOIN (SELECT * FROM BilanciFormule WHERE Tipo = " & CType(AppDBBaseClass.BilanciFormule.TipoFormula.Conto, Integer) & ") BF ON (BR.BilancioID=BF.BilancioID AND BR.Conto=BF.Conto AND BR.SottoConto=BF.SottoConto))"
 
             MyBase.FieldsNameList = "BR.BilancioID AS BilancioID,BR.Conto AS Conto,BR.Sottoconto AS Sottoconto,BT.Descrizione AS Descrizione,CodTraduzione,TipoConto,Parametro,Importo,Cambio,ImportoSD,Decimali,DecimaliSD,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,ColonnaStampa,GruppoStampa,Formula,BT.BilancioID AS ThereIsTrad,BF.BilancioID AS ThereIsFor"
             MyBase.KeyFieldsList = "Conto,Sottoconto"
@@ -136,7 +136,7 @@ Public Class DESelezionaConto
             MyBase.Param(1) = Codice
 
         Else
-            Me.FromString = "((StruttureRighe BR LEFT OUTER JOIN  (SELECT * FROM StruttureRigheTrad WHERE CodTraduzione = ?) BT ON (BR.Codice=BT.Codice AND BR.Conto=BT.Conto AND BR.SottoConto=BT.SottoConto)) LEFT OUTER JOIN (SELECT * FROM StruttureRigheForm WHERE Tipo = " & CType(BilancioFormulaTipo.Prospetto, Integer) & ") BF ON (BR.Codice=BF.Codice AND BR.Conto=BF.Conto AND BR.SottoConto=BF.SottoConto))"
+            Me.FromString = "((StruttureRighe BR LEFT OUTER JOIN  (SELECT * FROM StruttureRigheTrad WHERE CodTraduzione = ?) BT ON (BR.Codice=BT.Codice AND BR.Conto=BT.Conto AND BR.SottoConto=BT.SottoConto)) LEFT OUTER JOIN (SELECT * FROM StruttureRigheForm WHERE Tipo = " & CType(AppDBBaseClass.BilanciFormule.TipoFormula.Conto, Integer) & ") BF ON (BR.Codice=BF.Codice AND BR.Conto=BF.Conto AND BR.SottoConto=BF.SottoConto))"
             MyBase.FieldsNameList = "BR.Codice AS BilancioID,BR.Conto AS Conto,BR.Sottoconto AS Sottoconto,BT.Descrizione AS Descrizione,CodTraduzione,TipoConto,Parametro,0 AS Importo,0 AS Cambio,0 AS ImportoSD,Decimali,DecimaliSD,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,ColonnaStampa,GruppoStampa,Formula,BT.Codice AS ThereIsTrad,BF.Codice AS ThereIsFor"
             MyBase.KeyFieldsList = "Conto,Sottoconto"
 

@@ -15,7 +15,7 @@ Namespace AppBase
         Private RegoleAggregazione As RegoleAggregazione
         Private Rows() As DataRow
         Private RigheBilanci As VBilanciRigheRettificateTrad
-        Private prvPeriodi As Periodi
+        Private prvPeriodi As AppDBBaseClass.Periodi
 
 
         Private ContenutoCella As TabelleCelleContNum
@@ -50,7 +50,7 @@ Namespace AppBase
         End Property
 
         Private prvAppEnv As AppEnv
-        Private Aziende As Aziende
+        Private Aziende As AppDBBaseClass.Aziende
 
         ''' <summary>
         ''' Loads the rules of BilancioID and adds the display columns; Periodi and Aziende are read
@@ -91,14 +91,14 @@ Namespace AppBase
             RegoleAggregazione.GetDataTable.Columns.Add(EsclusoColumn)
 
 
-            prvPeriodi = New Periodi(AppEnv.EnvConnGlobal.Conn, "Periodi")
+            prvPeriodi = New AppDBBaseClass.Periodi(AppEnv.EnvConnGlobal.Conn, "Periodi")
             prvPeriodi.GetTable()
 
             EnvLocalTmp = New EnvConn(AppEnv.CodiceApplicazione)
 
             prvAppEnv = AppEnv
 
-            Aziende = New Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
+            Aziende = New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
             Aziende.GetTable()
 
         End Sub
@@ -219,9 +219,9 @@ Namespace AppBase
                     ' Ambito 1 selects the consolidated table type; any other value selects the
                     ' plain type.
                     If Bilancio.Item("Ambito") = 1 Then
-                        JTC.Param(2) = TabelleTeste.TipoTabella.PAT_Consolidato
+                        JTC.Param(2) = TabelleTeste.TipoTabella.BILANCIO_CONSOLIDATO
                     Else
-                        JTC.Param(2) = TabelleTeste.TipoTabella.PAT
+                        JTC.Param(2) = TabelleTeste.TipoTabella.BILANCIO
                     End If
                     JTC.GetTable(True)
                     If JTC.GetDataTable.Rows.Count > 0 Then

@@ -12,6 +12,10 @@ Namespace AppBase
     Partial Public Class DettaglioBilancio
         Inherits AppWindows.MultiplePageForm
 
+        Public Sub New()
+            Me.New(Nothing)
+        End Sub
+
         ''' <summary>
         ''' Sets the UI culture before InitializeComponent, so the ApplyResources calls there load
         ''' this culture. If the culture name is invalid, the thread keeps its current culture after
@@ -70,7 +74,7 @@ Namespace AppBase
 
         Public DecimaliPerc As Integer = 0
         Public DivisaPercRif As Analizzatore.TipiImporto
-        Public CategoriaBilancio As AppObject.CategoriaBilancio = AppObject.CategoriaBilancio.Ufficiale
+        Public CategoriaBilancio As AppObject.CategoriaBilancio = AppObject.CategoriaBilancio.BILANCIO
         Public BloccaBilancio As Boolean = False
 
         Public DescBilancio As String
@@ -211,13 +215,13 @@ Namespace AppBase
         End Sub
 
         Private Sub DettaglioBilancio_BeforeExecDataEntryCommand() Handles Me.BeforeExecDataEntryCommand
-            If DataEntryStatus = AppWindows.MultiplePageForm.Operation.Update Then UnlockGrid()
-            If OperationSelected = AppWindows.MultiplePageForm.Operation.Update Then
+            If DataEntryStatus = AppWindows.MultiplePageForm.Operation.MODIFY_RECORD Then UnlockGrid()
+            If OperationSelected = AppWindows.MultiplePageForm.Operation.MODIFY_RECORD Then
                 RigheConti.AttivaTotaleSuConto(True)
             End If
         End Sub
         Private Sub DettaglioBilancio_AfterExecDataEntryCommand() Handles Me.AfterExecDataEntryCommand
-            If DataEntryStatus = AppWindows.MultiplePageForm.Operation.None Then
+            If DataEntryStatus = AppWindows.MultiplePageForm.Operation.READ_RECORD Then
                 LockGrid()
 
                 RigheConti.AttivaTotaleSuConto(False)
@@ -330,7 +334,7 @@ Namespace AppBase
                 If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     ' The dialog's values go to the calculation only. DecimaliPerc and
                     ' DivisaPercRif keep their earlier values.
-                    Dim bp As BilancioPercentuale = New BilancioPercentuale(BilancioID, AppObject.CategoriaBilancio.Ufficiale, frm.TipoImporto, frm.Decimali, AppEnv)
+                    Dim bp As BilancioPercentuale = New BilancioPercentuale(BilancioID, AppObject.CategoriaBilancio.BILANCIO, frm.TipoImporto, frm.Decimali, AppEnv)
                     bp.RigheConti = RigheConti
                     bp.CalcolaPercentuale()
                 End If
@@ -433,9 +437,9 @@ Namespace AppBase
         End Sub
 
         Private Sub DettaglioBilancio_RowChanged(ByRef sender As Object, ByVal rowtype As AppWindows.MultiplePageForm.RowType) Handles Me.RowChanged
-            ' Any row type other than SubRow counts as an account. Before the first RowChanged,
+            ' Any row type other than CHILD counts as an account. Before the first RowChanged,
             ' IsConto is False.
-            IsConto = rowtype <> AppWindows.MultiplePageForm.RowType.SubRow
+            IsConto = rowtype <> AppWindows.MultiplePageForm.RowType.CHILD
         End Sub
 
         ''' <summary>

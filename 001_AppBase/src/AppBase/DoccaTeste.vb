@@ -57,7 +57,7 @@ Public Class DERettificheRighe
 
 
         ' Parameters are bound by position, so the Param indexes must keep this order.
-        wRettificheRighe.ParameterType = ParameterTypeAvaiable.ByIndex
+        wRettificheRighe.ParameterType = ParameterTypeAvaiable.EXTERNAL
 
         'Aggiornamento RigheRettifiche modifcate
         RowToUpdate = MyBase.SelectRowChanged(DataRowState.Modified)
@@ -77,7 +77,7 @@ Public Class DERettificheRighe
             wRettificheRighe.Param(11) = RowToUpdate(Riga).Item("Note")
             ' The original key lets an edit change Codice and still reach the stored row.
             wRettificheRighe.Param(12) = RowToUpdate(Riga).Item("Codice", DataRowVersion.Original)
-            wRettificheRighe.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Update)
+            wRettificheRighe.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
             RowToUpdate(Riga).AcceptChanges()
         Next
 
@@ -87,7 +87,7 @@ Public Class DERettificheRighe
         For Riga = 0 To UBoundValue
             ' A deleted row only exposes its Original version, so the key must be read from it.
             wRettificheRighe.Param(0) = RowToUpdate(Riga).Item("Codice", DataRowVersion.Original)
-            wRettificheRighe.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Delete)
+            wRettificheRighe.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
             RowToUpdate(Riga).AcceptChanges()
         Next
 
@@ -107,7 +107,7 @@ Public Class DERettificheRighe
             wRettificheRighe.Param(9) = RowToUpdate(Riga).Item("CodAziendaDa")
             wRettificheRighe.Param(10) = RowToUpdate(Riga).Item("CodAziendaA")
             wRettificheRighe.Param(11) = RowToUpdate(Riga).Item("Note")
-            wRettificheRighe.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Insert)
+            wRettificheRighe.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
             RowToUpdate(Riga).AcceptChanges()
         Next
 
@@ -302,7 +302,7 @@ Public Class DERettificheTeste
         ' Nothing is written when Validating fails. Validating checks only the current header, so
         ' other changed headers are saved without their own balance or type check.
         If Validating() Then
-            wRettificheTeste.ParameterType = ParameterTypeAvaiable.ByIndex
+            wRettificheTeste.ParameterType = ParameterTypeAvaiable.EXTERNAL
 
             'Aggiornamento Testateb rettificate modifcate
             RowToUpdate = MyBase.SelectRowChanged(DataRowState.Modified)
@@ -324,7 +324,7 @@ Public Class DERettificheTeste
                 ' stored header.
                 wRettificheTeste.Param(12) = RowToUpdate(Riga).Item("BilancioID", DataRowVersion.Original)
                 wRettificheTeste.Param(13) = RowToUpdate(Riga).Item("Numero", DataRowVersion.Original)
-                wRettificheTeste.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Update)
+                wRettificheTeste.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
                 RowToUpdate(Riga).AcceptChanges()
             Next
 
@@ -335,7 +335,7 @@ Public Class DERettificheTeste
                 ' Deleted rows only expose their Original values.
                 wRettificheTeste.Param(0) = RowToUpdate(Riga).Item("BilancioID", DataRowVersion.Original)
                 wRettificheTeste.Param(1) = RowToUpdate(Riga).Item("Numero", DataRowVersion.Original)
-                wRettificheTeste.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Delete)
+                wRettificheTeste.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
                 RowToUpdate(Riga).AcceptChanges()
             Next
 
@@ -355,7 +355,7 @@ Public Class DERettificheTeste
                 wRettificheTeste.Param(9) = RowToUpdate(Riga).Item("EffettoSuUTotale")
                 wRettificheTeste.Param(10) = RowToUpdate(Riga).Item("Abilita")
                 wRettificheTeste.Param(11) = RowToUpdate(Riga).Item("Note")
-                wRettificheTeste.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Insert)
+                wRettificheTeste.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
                 RowToUpdate(Riga).AcceptChanges()
             Next
         End If
@@ -423,7 +423,7 @@ Public Class DESelezionaRettifiche
         Dim UBoundValue As Integer
 
 
-        wRettificheTeste.ParameterType = ParameterTypeAvaiable.ByIndex
+        wRettificheTeste.ParameterType = ParameterTypeAvaiable.EXTERNAL
 
         'Aggiornamento Testateb rettificate modifcate
         RowToUpdate = MyBase.SelectRowChanged(DataRowState.Modified)
@@ -443,7 +443,7 @@ Public Class DESelezionaRettifiche
             wRettificheTeste.Param(11) = RowToUpdate(Riga).Item("Note")
             wRettificheTeste.Param(12) = RowToUpdate(Riga).Item("BilancioID", DataRowVersion.Original)
             wRettificheTeste.Param(13) = RowToUpdate(Riga).Item("Numero", DataRowVersion.Original)
-            wRettificheTeste.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Update)
+            wRettificheTeste.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
             RowToUpdate(Riga).AcceptChanges()
         Next
 

@@ -22,6 +22,10 @@ Public Class Intercompany
 
     Private ResourceMgr As System.Resources.ResourceManager
 
+	Public Sub New()
+		Me.New(Nothing)
+	End Sub
+
 	Public Sub New(ByRef Language As String)
 				MyBase.New(Language)
 
@@ -125,7 +129,7 @@ Public Class Intercompany
         Dim Totale As Decimal
         Dim Valori(0) As Object
 
-		If Me.DataEntryStatus = Operation.dseNew Then
+		If Me.DataEntryStatus = Operation.NEW_RECORD Then
 			If d("AziendaDestID") Is DBNull.Value Then
 				Cancel = True
                 MsgBox(CStr(ResourceMgr.GetObject("ErrorMsg1")))
@@ -166,7 +170,7 @@ Public Class Intercompany
 	Private Sub Intercompany_AfterExecDataEntryCommand() Handles MyBase.AfterExecDataEntryCommand
 		Dim i As Integer
 
-		If Me.OperationSelected = Operation.dseNew Then
+		If Me.OperationSelected = Operation.NEW_RECORD Then
 			' On a new entry, the lookup offers only companies with no AziendaDestID. If none
 			' remain, the lookup is locked, because every counterpart already has a row.
 			prvElencoAziende.WhereString = "Codice<>" & AppEnv.EnvAziende.AziendaCorrente & " AND AziendaDestID IS NULL"
@@ -178,13 +182,13 @@ Public Class Intercompany
 				Next
 			End If
 
-		ElseIf Me.OperationSelected = Operation.dseEdit Then
+		ElseIf Me.OperationSelected = Operation.MODIFY_RECORD Then
 			' The counterpart of an existing row cannot be changed, only its amounts.
 			LookUpAziende.Properties.ReadOnly = True
 			For i = 0 To LookUpAziende.Properties.Buttons.Count - 1
 				LookUpAziende.Properties.Buttons(i).Enabled = False
 			Next
-		ElseIf Me.DataEntryStatus = Operation.dseCancel Then
+		ElseIf Me.DataEntryStatus = Operation.READ_RECORD Then
 			'Se annullo un inserimento, si ricaricano i possibili Soci, poichè non è presente alcuna trigger temporanea
 			prvElencoAziende.WhereString = "Codice<>" & AppEnv.EnvAziende.AziendaCorrente
 			prvElencoAziende.GetTable()
@@ -204,7 +208,7 @@ Public Class Intercompany
     End Function
 
     Private Sub Intercompany_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
-        If Me.OperationSelected = Operation.dseNew Then
+        If Me.OperationSelected = Operation.NEW_RECORD Then
             ' Group-row summaries are off while a new row is entered. They are switched back on
             ' only by Delete or None.
             wGridView.BehaviorOptions = (ListGrid.GridView2.BehaviorOptions And (Not DevExpress.XtraGrid.Views.Grid.BehaviorOptionsFlags.ShowSummariesInGroupRows))
@@ -221,7 +225,7 @@ Public Class Intercompany
             d.DefaultValues("RettificaImporto") = 0
         End If
 
-        If Me.OperationSelected = Operation.dseDelete Or Me.OperationSelected = Operation.dseNone Then
+        If Me.OperationSelected = Operation.DELETE_RECORD Or Me.OperationSelected = Operation.READ_RECORD Then
             wGridView.BehaviorOptions = (ListGrid.GridView2.BehaviorOptions Or DevExpress.XtraGrid.Views.Grid.BehaviorOptionsFlags.ShowSummariesInGroupRows)
         End If
     End Sub

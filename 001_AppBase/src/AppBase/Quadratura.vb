@@ -16,14 +16,14 @@ Public Class Quadratura
 	Public ParametriRigheBilancio As ParametriRigheBilancio
 
 	Public CodPrimaDivisa As String
-	Public TipoArrotondamentoPD As AppObject.TipoArrotondamento = AppObject.TipoArrotondamento.Standard
+	Public TipoArrotondamentoPD As AppObject.TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto
 	' Cifre Decimali Conti
 	Public CifreDecimaliCPD As Integer = 0
 	' Cifre Decimali Sottoconti
 	Public CifreDecimaliSCPD As Integer = 0
 
 	Public CodSecondaDivisa As String
-	Public TipoArrotondamentoSD As AppObject.TipoArrotondamento = AppObject.TipoArrotondamento.Standard
+	Public TipoArrotondamentoSD As AppObject.TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto
 	' Cifre Decimali Conti
 	Public CifreDecimaliCSD As Integer = 0
 	' Cifre Decimali Sottoconti
@@ -61,7 +61,7 @@ Public Class Quadratura
 	''' its row instead of stopping the run.
 	''' </summary>
 	Private Function SetRisultato(ByVal Risultato As Object, ByVal Errore As ErrorType) As Decimal
-		If Errore = ErrorType.NoError Then
+		If Errore = ErrorType.NO_ERROR Then
 			Try
 				SetRisultato = CDec(Risultato)
 			Catch
@@ -69,10 +69,10 @@ Public Class Quadratura
 			End Try
 		Else
 			Select Case Errore
-				Case ErrorType.ErroreDiSintassi
+				Case ErrorType.TYPE_MISMATCH
 					SetRisultato = 0
 
-				Case ErrorType.DiviioneperZero
+				Case ErrorType.DIVIDE_BY_ZERO
 					SetRisultato = 0
 
 				Case Else
@@ -251,7 +251,7 @@ Public Class Quadratura
 		RigheConti.GetDataTable.Columns.Add(rsRigheConti)
 		RigheConti.GetDataTable.Columns.Add(rsScartoConti)
 
-		rsFormule = New AppDBBaseClass.BilanciFormule(AppEnv.EnvConnLocal.Conn, "BilanciFormule", BilancioID, AppDBBaseClass.BilanciFormule.TipoFormula.ConSottoConti)
+		rsFormule = New AppDBBaseClass.BilanciFormule(AppEnv.EnvConnLocal.Conn, "BilanciFormule", BilancioID, AppDBBaseClass.BilanciFormule.TipoFormula.Conto)
 		rsFormule.GetTable()
 
 		Analizzatore.CodiceBilancio = BilancioID
@@ -290,7 +290,7 @@ Public Class Quadratura
 
 				Analizzatore.FieldName = "Importo"
 				Analizzatore.UsaValoriContoManuali = True
-				Analizzatore.TipoImporto = TipiImporto.Standard
+				Analizzatore.TipoImporto = TipiImporto.PRIMA_DIVISA
 				rsFormule.MoveToFirst()
 
 				' Conti
@@ -469,7 +469,7 @@ Public Class Quadratura
 
 		' Conti
 		Analizzatore.FieldName = "ImportoSD"
-		Analizzatore.TipoImporto = TipiImporto.Alternativo
+		Analizzatore.TipoImporto = TipiImporto.SECONDA_DIVISA
 		rsFormule.MoveToFirst()
 		Do While Not rsFormule.NoMoreRows
 			AppKey(0) = rsFormule("Conto")
@@ -485,12 +485,12 @@ Public Class Quadratura
 		Loop
 
 		' The profit-and-loss exchange difference is posted only when the currencies differ, or
-		' when they match but the second currency's rounding type is not Standard. The row at
+		' when they match but the second currency's rounding type is not Su_Conto. The row at
 		' pTmp(6) is converted again as one amount, at CambioE or the row's own Cambio and rounded
 		' to CifreDecimaliCSD, and the formula-derived ImportoSD is subtracted. For example,
 		' Importo 1000 at CambioE 1.1 with "*" gives 1100; if the formulas gave 1099.98, the
 		' difference is 0.02.
-		If CodPrimaDivisa <> CodSecondaDivisa Or (CodPrimaDivisa = CodSecondaDivisa And TipoArrotondamentoSD <> AppObject.TipoArrotondamento.Standard) Then
+		If CodPrimaDivisa <> CodSecondaDivisa Or (CodPrimaDivisa = CodSecondaDivisa And TipoArrotondamentoSD <> AppObject.TipoArrotondamento.Su_Conto) Then
 			' Determino la Differenza Cambi Dare/Avere nel Conto Economico
 			' Dare
 			AppKey(0) = pTmp(6, 0)
@@ -542,7 +542,7 @@ Public Class Quadratura
 
 					End If
 
-					Analizzatore.TipoImporto = TipiImporto.Alternativo
+					Analizzatore.TipoImporto = TipiImporto.SECONDA_DIVISA
 					rsFormule.MoveToFirst()
 					Do While Not rsFormule.NoMoreRows
 						AppKey(0) = rsFormule("Conto")
@@ -588,7 +588,7 @@ Public Class Quadratura
 			End If
 		End If
 
-		Analizzatore.TipoImporto = TipiImporto.Alternativo
+		Analizzatore.TipoImporto = TipiImporto.SECONDA_DIVISA
 		rsFormule.MoveToFirst()
 		Do While Not rsFormule.NoMoreRows
 			AppKey(0) = rsFormule("Conto")
@@ -604,7 +604,7 @@ Public Class Quadratura
 		Loop
 
 		' Inizio - Verifica Sbilancio SP
-		If CodPrimaDivisa <> CodSecondaDivisa Or (CodPrimaDivisa = CodSecondaDivisa And TipoArrotondamentoSD <> AppObject.TipoArrotondamento.Standard) Then
+		If CodPrimaDivisa <> CodSecondaDivisa Or (CodPrimaDivisa = CodSecondaDivisa And TipoArrotondamentoSD <> AppObject.TipoArrotondamento.Su_Conto) Then
 			' This is the balance-sheet check: the pTmp(1) total minus the pTmp(2) total. A
 			' positive gap goes to Differenza_Cambi_Avere_SP and a negative one to
 			' Differenza_Cambi_Dare_SP. An A row subtracts it, P/N rows add it, and formulas are
@@ -645,7 +645,7 @@ Public Class Quadratura
 
 					End If
 
-					Analizzatore.TipoImporto = TipiImporto.Alternativo
+					Analizzatore.TipoImporto = TipiImporto.SECONDA_DIVISA
 					rsFormule.MoveToFirst()
 					Do While Not rsFormule.NoMoreRows
 						AppKey(0) = rsFormule("Conto")

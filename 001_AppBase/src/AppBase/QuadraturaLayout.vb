@@ -65,15 +65,19 @@ Partial Public Class QuadraturaLayout
     Public CifreDecimaliCSD As Integer = 0
 
     ''' <summary>
-    ''' Defaults to Ordinario when the caller does not set it.
+    ''' Defaults to BILANCIO when the caller does not set it.
     ''' </summary>
-    Public CategoriaBilancio As AppObject.CategoriaBilancio = AppObject.CategoriaBilancio.Ordinario
+    Public CategoriaBilancio As AppObject.CategoriaBilancio = AppObject.CategoriaBilancio.BILANCIO
 
     ''' <summary>
     ''' Strings are looked up against the current UI culture at the moment of each lookup, so they
     ''' follow the language set in the constructor.
     ''' </summary>
     Private ResourceMgr As New Resources.ResourceManager("AppBase._QuadraturaLayout", System.Reflection.Assembly.GetExecutingAssembly())
+
+    Public Sub New()
+        Me.New(Nothing)
+    End Sub
 
     ''' <summary>
     ''' Sets the thread's UI culture before InitializeComponent so the localized layout and texts

@@ -19,7 +19,7 @@ Public Class Rettifiche
 	Private prvContatore As Contatore
 
 	Private ElencoTipiRettifiche As RettificheTipiGruppiTrad
-	Private Stili As Stili
+	Private Stili As AppDBBaseClass.Stili
 	Private DettaglioRettifica As Boolean = False
 	Private Numero As Integer = -1
 	Private bckNumero As Integer = -1
@@ -27,7 +27,7 @@ Public Class Rettifiche
 	Private RowHandle As Integer = -1
 	Private TipoSelezioneBase As Integer = 0
 	Protected WithEvents wGridView As DevExpress.XtraGrid.Views.Grid.GridView
-	Private ElencoAziende As Aziende
+	Private ElencoAziende As AppDBBaseClass.Aziende
 
 	Private prvEffettoSuPNTotale As Decimal = 0
 	Private prvEffettoSuUTotale As Decimal = 0
@@ -58,6 +58,10 @@ Public Class Rettifiche
 	Private btnRettifiche As System.Windows.Forms.ToolBarButton
 
 #Region " Codice generato da Progettazione Windows Form "
+
+	Public Sub New()
+		Me.New(Nothing)
+	End Sub
 
 	Public Sub New(ByRef Language As String)
 		MyBase.New(Language)
@@ -123,7 +127,7 @@ Public Class Rettifiche
 			' name the same fields in the same order.
 			Me.MasterFieldsList = "BilancioID,Numero"
 			Me.DetailFieldsList = "BilancioID,Numero"
-			Me.set_DetailDataSource("Rettifiche_Righe", 1, RettificheRighe)
+			Me.DetailDataSource("Rettifiche_Righe", 1) = RettificheRighe
 
 			Select Case GruppoRettifiche
 				Case DERettificheTeste.GruppiRettifiche.ContiOrdine
@@ -177,7 +181,7 @@ Public Class Rettifiche
 			Me.prvContatore.GetCounter(7)
 
 			ListGrid.ColumnWidthList = "30,60,200"
-			ListGrid.set_ColumnWidthList(Me.RelationName, "60,40,20,200,80,80")
+			ListGrid.ColumnWidthList(Me.RelationName) = "60,40,20,200,80,80"
 
 			If Me.ListGrid.GridView2.RowCount > 0 Then
 				Me.ListGrid.GridView2.FocusedRowHandle = Me.SetFocusedRow
@@ -197,9 +201,9 @@ Public Class Rettifiche
 					' User group 0 loads every company. Other groups pass their user ID to the
 					' list.
 					If Me.AppEnv.EnvUser.UserGroup = 0 Then
-						Me.ElencoAziende = New Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende")
+						Me.ElencoAziende = New AppDBBaseClass.Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende")
 					Else
-						Me.ElencoAziende = New Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende", Me.AppEnv.EnvUser.UserID)
+						Me.ElencoAziende = New AppDBBaseClass.Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende", Me.AppEnv.EnvUser.UserID)
 					End If
 					Me.ElencoAziende.FieldsNameList = "Codice,CodAzienda,CodiceEsterno,RagioneSociale"
 					Me.ElencoAziende.OrderFieldsList = "RagioneSociale"
@@ -214,9 +218,9 @@ Public Class Rettifiche
 					Me.GroupBox1.Visible = IIf(GruppoRettifiche = DERettificheTeste.GruppiRettifiche.Società, False, True)
 			End Select
 
-			ListGrid.ListDataGrid.Styles.AddReplace("FocusedCell", New DorleMex.Utils.ViewStyle("FocusedCell"))
+			ListGrid.ListDataGrid.Styles.AddReplace("FocusedCell", New DorleMex.Utils.ViewStyle("FocusedCell", ""))
 
-			Me.Stili = New Stili(Me.AppEnv.EnvConnGlobal.Conn, "Stili")
+			Me.Stili = New AppDBBaseClass.Stili(Me.AppEnv.EnvConnGlobal.Conn, "Stili")
 			Me.Stili.WhereString = "Codice<0"
 			Me.Stili.GetTable()
 			ListGrid.LoadStyles(Me.Stili)
@@ -333,13 +337,13 @@ Public Class Rettifiche
 	End Sub
 
 	Private Sub StruttureRighe_AfterExecDataEntryCommand() Handles MyBase.AfterExecDataEntryCommand
-		If Me.DataEntryStatus = Operation.DEStatusDisabled Then
+		If Me.DataEntryStatus = Operation.NEW_RECORD Then
 			If Me.DettaglioRettifica Then
 				' Only on the first detail action is the focused header taken as the one being
 				' edited. From then on, its number is held in Numero.
 				If Me.Numero = -1 Then
-					Me.SetDataEntryStatus(Operation.InsertStatus)								'Metto in modifica tutto perchè diversamente la set_listener mi scatena una serie di eventi che io non gradisco!!!
-					Me.SetDataEntryStatus(Operation.EditStatus)
+					Me.SetDataEntryStatus(Operation.UNDO_RECORD)								'Metto in modifica tutto perchè diversamente la set_listener mi scatena una serie di eventi che io non gradisco!!!
+					Me.SetDataEntryStatus(Operation.MODIFY_RECORD)
 					If Not ConfToolBar.Buttons.Contains(btnRettifiche) Then
 						ConfToolBar.Buttons.Add(btnSeparator1)
 						ConfToolBar.Buttons.Add(btnRettifiche)
@@ -362,7 +366,7 @@ Public Class Rettifiche
 				RettificheTeste.Item("Abilita") = "T"
 
 				Select Case GruppoRettifiche
-					Case DERettificheTeste.GruppiRettifiche.ScritturaGiroScorte
+					Case DERettificheTeste.GruppiRettifiche.Società
 						RettificheTeste.Item("Tipo") = 0
 					Case DERettificheTeste.GruppiRettifiche.ContiOrdine
 						RettificheTeste.Item("Tipo") = 8
@@ -370,7 +374,7 @@ Public Class Rettifiche
 						RettificheTeste.Item("Tipo") = 100
 					Case DERettificheTeste.GruppiRettifiche.Intercompany_ContiOrdine
 						RettificheTeste.Item("Tipo") = 101
-					Case DERettificheTeste.GruppiRettifiche.EliminazioneReciproci
+					Case DERettificheTeste.GruppiRettifiche.Consolidato
 						RettificheTeste.Item("Tipo") = 2
 				End Select
 
@@ -379,7 +383,7 @@ Public Class Rettifiche
 			End If
 		End If
 
-		If Me.DataEntryStatus = Operation.EditStatus Then
+		If Me.DataEntryStatus = Operation.MODIFY_RECORD Then
 			If Not ConfToolBar.Buttons.Contains(btnRettifiche) Then
 				ConfToolBar.Buttons.Add(btnSeparator1)
 				ConfToolBar.Buttons.Add(btnRettifiche)
@@ -391,8 +395,8 @@ Public Class Rettifiche
 		' After a delete, every header's effects are recomputed and saved in one Update, because a
 		' removed row changes its header's totals. The loop walks all headers, not just the one
 		' that was touched.
-		If Me.DataEntryStatus = Operation.Cancel Then
-			If Me.OperationSelected = Operation.DeleteRow Then
+		If Me.DataEntryStatus = Operation.READ_RECORD Then
+			If Me.OperationSelected = Operation.DELETE_RECORD Then
 				RettificheTeste.MoveToFirst()
 				Do While Not RettificheTeste.NoMoreRows
 					Me.CalcoloTotali(RettificheTeste.Item("Numero"))
@@ -427,7 +431,7 @@ Public Class Rettifiche
 			' The header panel is editable only while a header row has focus and no entry is open.
 			Me.PanelAccessStatus(Me.DatiRettifica, IIf(Me.DettaglioRettifica, False, True))
 		Else
-			If Me.DataEntryStatus = AppWindows.MultiplePageForm.Operation.EditStatus Then
+			If Me.DataEntryStatus = AppWindows.MultiplePageForm.Operation.MODIFY_RECORD Then
 				' The insert-row button and the grid unlock follow the focus. They stay only while
 				' the focused header, or a detail row under it, belongs to the entry being edited.
 				If (Me.Numero = RettificheRighe.Item("Numero") And Not GridView.DetailLevel = 0) Or _

@@ -18,9 +18,9 @@ Public Class ChkBilanciRigheTemp
         ' Stored columns carry a Chk prefix so the temp and stored values sit side by side in one
         ' row and can be compared field by field.
         Me.FieldsNameList = "BRT.BilancioID,BRT.Conto,BRT.Sottoconto,BRT.NaturaConto,BRT.TipoConto,BRT.Parametro,BRT.Importo,BRT.ImportoSD,BRT.Cambio,BRT.Decimali,BRT.DecimaliSD,BRT.Percentuale,BRT.Escludi,BRT.Rettifiche, BRT.Somma, BRT.CodStile, BRT.ContoEsterno, BRT.ColonnaStampa, BRT.GruppoStampa, BRT.VediInConsolid,BRT.StatoAggiornamento,BR.BilancioID AS ChkBilancioID, BR.Conto AS ChkConto, BR.Sottoconto AS ChkSottoconto, BR.NaturaConto AS ChkNaturaConto, BR.TipoConto AS ChkTipoConto,BR.Parametro AS ChkParametro,BR.Importo AS ChkImporto,BR.ImportoSD AS ChkImportoSD,BR.Cambio AS ChkCambio,BR.Decimali AS ChkDecimali,BR.DecimaliSD AS ChkDecimaliSD,BR.Percentuale AS ChkPercentualeD,BR.Escludi AS ChkEscludi,BR.Rettifiche AS ChkRettifiche,BR.Somma AS ChkSomma,BR.CodStile AS ChkCodStile,BR.ContoEsterno AS ChkContoEsterno,BR.ColonnaStampa AS ChkColonnaStampa,BR.GruppoStampa AS ChkGruppoStampa,BR.VediInConsolid AS ChkVediInConsolid"
-        ' Only temp lines still marked DaAggiornare are loaded, so a line whose state has been
+        ' Only temp lines still marked Invariato are loaded, so a line whose state has been
         ' changed drops out on the next read.
-        Me.WhereString = "(BRT.StatoAggiornamento = " & AppDb.AppDbTable.AvaiableStatoUpDateType.DaAggiornare & ")"
+        Me.WhereString = "(BRT.StatoAggiornamento = " & AggiornaBilancio.StatoAggiornamento.Invariato & ")"
         _BilanciRigheTemp = New BilanciRigheTemp(DataAdapterConn, "BilanciRigheTemp")
     End Sub
 
@@ -48,9 +48,9 @@ Public Class ChkBilanciRigheTemp
     ''' listed columns are written.
     ''' </summary>
     Public Function UpdateFieldsList(ByVal FieldsList As String)
-        _BilanciRigheTemp.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.FieldType
+        _BilanciRigheTemp.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         _BilanciRigheTemp.FieldsNameList = FieldsList
-        _BilanciRigheTemp.Update(Me.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.Aggiornamento)
+        _BilanciRigheTemp.Update(Me.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
     End Function
 
 End Class
@@ -88,9 +88,9 @@ Public Class ChkBilanciFormuleTemp
     End Function
 
     Public Function UpdateFieldsList(ByVal FieldsList As String)
-        _BilanciFormuleTemp.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.FieldType
+        _BilanciFormuleTemp.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         _BilanciFormuleTemp.FieldsNameList = FieldsList
-        _BilanciFormuleTemp.Update(Me.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.Aggiornamento)
+        _BilanciFormuleTemp.Update(Me.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
     End Function
 
 End Class
@@ -125,9 +125,9 @@ Public Class ChkBilanciTraduzioniTemp
     End Function
 
     Public Function UpdateFieldsList(ByVal FieldsList As String)
-        _BilanciTraduzioniTemp.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.FieldType
+        _BilanciTraduzioniTemp.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         _BilanciTraduzioniTemp.FieldsNameList = FieldsList
-        _BilanciTraduzioniTemp.Update(Me.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.Aggiornamento)
+        _BilanciTraduzioniTemp.Update(Me.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
     End Function
 
 End Class

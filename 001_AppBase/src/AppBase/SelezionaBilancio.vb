@@ -97,11 +97,11 @@ Namespace AppBase
         End Sub
 
         Protected Sub SetColumnStyle(ByVal GW As DevExpress.XtraGrid.Views.Grid.GridView, ByVal c As DevExpress.XtraGrid.Columns.GridColumn)
-            Dim newstyle As DevExpress.XtraGrid.ViewStyle
+            Dim newstyle As DorleMex.Utils.ViewStyle
 
             If (c.Style Is Nothing) Then
                 newstyle = Me.AppGrid1.ListDataGrid.Styles("HAlignmentNear")
-                newstyle.Options = DevExpress.XtraGrid.StyleOptions.UseHorzAlignment
+                newstyle.Options = DorleMex.Utils.StyleOptions.UseHorzAlignment
                 c.StyleName = newstyle.StyleName
             End If
             c.Style.HAlignment = DorleMex.Utils.HorzAlignment.Near

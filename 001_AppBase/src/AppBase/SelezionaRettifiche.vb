@@ -99,7 +99,7 @@ Public Class SelezionaRettifiche
 
             ListGrid.ColumnWidthList = "50,180,40"
 
-            SetDataEntryStatus(AppWindows.MultiplePageForm.Operation.Search)
+            SetDataEntryStatus(AppWindows.MultiplePageForm.Operation.MODIFY_RECORD)
 
         Else
             Me.RettificheRighe = New DERettificheRighe(Me.Conn, "RettificheRighe", Me.BilancioID, Me.CodiceTraduzione, Me.GruppoRettifiche)
@@ -200,11 +200,11 @@ Public Class SelezionaRettifiche
         ' Only duplicate and update close the form. Duplicate asks for the adjusted balance to be
         ' regenerated (True) and update does not (False). The event is raised before Close, so
         ' handlers still see the open form.
-        If DataEntryStatus = AppWindows.MultiplePageForm.Status.DataEntry Then
-            If OperationSelected = AppWindows.MultiplePageForm.Operation.DataDuplicate Then
+        If DataEntryStatus = AppWindows.MultiplePageForm.Operation.READ_RECORD Then
+            If OperationSelected = AppWindows.MultiplePageForm.Operation.SAVE_RECORD Then
                 RaiseEvent GeneraRettificato(True)
                 Me.Close()
-            ElseIf OperationSelected = AppWindows.MultiplePageForm.Operation.DataUpdate Then
+            ElseIf OperationSelected = AppWindows.MultiplePageForm.Operation.UNDO_RECORD Then
                 RaiseEvent GeneraRettificato(False)
                 Me.Close()
             End If
