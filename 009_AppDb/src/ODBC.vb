@@ -243,8 +243,9 @@ Public Class AppBindingManager
 		prvValidationError = False
 
 		' Validating is asked before uncheckedMoveTo, so it still sees the row being left;
-		' moving first would check the newly selected row instead.
-		If IsValidationActive AndAlso Not prvAppDbTableObj.Validating Then
+		' moving first would check the newly selected row instead. A change that stays on the
+		' table's current row leaves none (Mono's AddNew raises one more on the new row).
+		If IsValidationActive AndAlso Not (prvBindingManager.Position > -1 AndAlso CType(prvBindingManager.Current, DataRowView).Row Is prvAppDbTableObj.GetCurrentRow) AndAlso Not prvAppDbTableObj.Validating Then
 			prvValidationError = True
 			Dim Ex As New AppDbValidatingErrorEventArgs(prvAppDbTableObj)
 			RaiseEvent RowValidatingError(Ex)
