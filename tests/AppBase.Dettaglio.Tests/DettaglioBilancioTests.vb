@@ -64,4 +64,59 @@ Public Class DettaglioBilancioTests
         f.Close()
         Main.Close()
     End Sub
+
+    <Fact>
+    Public Sub Percentuali_CalcolateConLeFormuleDelBilancio()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Bilancio.Crea(Prg, Db, 6, TipoArrotondamento.Su_Conto, 0, "EUR")
+        ' Costs as a percentage of revenues.
+        Prg.Esegui(Db, "INSERT INTO BilanciFormule (BilancioID, Conto, SottoConto, Tipo, Formula) VALUES (6, '40', '000', 2, 'CONTO(''40'')/CONTO(''50'')*100')")
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        GeneraBilancioTests.Genera(Env, 6)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As DettaglioBilancio = Apri(Env, Main, 6)
+
+        QuandoAperta(Of ParametriPercentuale)(Sub(p)
+                                                   p.Decimali = 2
+                                                   CType(Membro(p, "btnOK"), Button).PerformClick()
+                                               End Sub)
+        Premi(f, "CmdToolBar", Membro(f, "btnPercentuale"))
+
+        ' 60 / 81 * 100, rounded to the two decimals chosen.
+        Assert.Equal({"74.07"}, Prg.Righe(Db, "SELECT CAST(Percentuale AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 6 AND Conto = '40' AND Sottoconto = '000'"))
+        f.Close()
+        Main.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A manual amount given to an account in the account changes window replaces the one worked
+    ''' out, and the totals the check recomputes take it in.
+    ''' </summary>
+    <Fact>
+    Public Sub VariazioneConto_EntraNellaQuadratura()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Bilancio.Crea(Prg, Db, 7, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        GeneraBilancioTests.Genera(Env, 7)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As DettaglioBilancio = Apri(Env, Main, 7)
+
+        f.ListGrid.MasterView.FocusedRowHandle = 2
+        Clicca(Membro(f, "MenuItem1"))
+        Dim v As VariazioniConto = Main.MdiChildren.OfType(Of VariazioniConto).Single
+        Assert.Equal("Variazioni Conto 20", v.Text)
+        Dim Conti As DataTable = CType(Membro(v, "prvVariazioni"), DEVariazioneConti).GetDataTable
+        Assert.Equal({"20"}, From r As DataRow In Conti.Rows Select CStr(r("Conto")))
+        Conti.Rows(0)("RettificaImporto") = 181
+        CType(Membro(v, "btnSalva"), Button).PerformClick()
+        v.Close()
+        Assert.Equal({"181.00"}, Prg.Righe(Db, "SELECT CAST(RettificaImporto AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 7 AND Conto = '20' AND Sottoconto = '000'"))
+
+        QuandoAperta(Of QuadraturaLayout)(Sub(q) Return)
+        Premi(f, "CmdToolBar", Membro(f, "btnQuadratura"))
+        Assert.Equal("181.00 181.00", Bilancio.Importi(Prg, Db, 7, "20", "000"))
+        Assert.Equal("302.00 302.00", Bilancio.Importi(Prg, Db, 7, "92", "000"))
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

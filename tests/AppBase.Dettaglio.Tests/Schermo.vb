@@ -68,8 +68,9 @@ Friend Module Schermo
                                    For Each F As Form In New ArrayList(Application.OpenForms)
                                        If F.Modal AndAlso F.GetType.Name.Contains("MessageBox") Then
                                            Timer.Stop()
-                                           For Each C As Control In F.Controls
-                                               Testo.Append(C.Text)
+                                           ' The text is drawn, not held by a control: it is the form's own string field.
+                                           For Each Campo As Reflection.FieldInfo In F.GetType.GetFields(Tutti)
+                                               If Campo.FieldType Is GetType(String) Then Testo.Append(Campo.GetValue(F)).Append(" ")
                                            Next
                                            F.DialogResult = Risposta
                                        End If

@@ -15,10 +15,12 @@ Namespace AppBase
 
         Friend WithEvents AppGrid1 As AppComponents.AppGrid
         Friend WithEvents btnChiudi As System.Windows.Forms.Button
+        Friend WithEvents btnSalva As System.Windows.Forms.Button
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
             Me.AppGrid1 = New AppComponents.AppGrid
             Me.btnChiudi = New System.Windows.Forms.Button
+            Me.btnSalva = New System.Windows.Forms.Button
             Me.SuspendLayout()
             '
             'AppGrid1
@@ -34,10 +36,18 @@ Namespace AppBase
             Me.btnChiudi.Size = New System.Drawing.Size(90, 24)
             Me.btnChiudi.Text = "Chiudi"
             '
+            'btnSalva
+            '
+            Me.btnSalva.Location = New System.Drawing.Point(364, 380)
+            Me.btnSalva.Name = "btnSalva"
+            Me.btnSalva.Size = New System.Drawing.Size(90, 24)
+            Me.btnSalva.Text = "Salva"
+            '
             'VariazioniConto
             '
             Me.Controls.Add(Me.AppGrid1)
             Me.Controls.Add(Me.btnChiudi)
+            Me.Controls.Add(Me.btnSalva)
             Me.ClientSize = New System.Drawing.Size(560, 420)
             Me.Name = "VariazioniConto"
             Me.Text = "Variazioni Conto"
