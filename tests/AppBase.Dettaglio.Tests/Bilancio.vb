@@ -12,10 +12,14 @@ Public Class Bilancio
         {"10", "002", "A", "0", "+", "Crediti diversi"},
         {"15", "000", "A", "0", "+", "Arrotondamenti attivi"},
         {"15", "001", "A", "19", "+", "Arrotondamento dare SP"},
+        {"16", "000", "A", "0", "+", "Differenze cambio attive SP"},
+        {"16", "001", "A", "21", "+", "Differenza cambi dare SP"},
         {"20", "000", "P", "0", "+", "Debiti"},
         {"20", "001", "P", "0", "+", "Debiti verso fornitori"},
         {"25", "000", "P", "0", "+", "Arrotondamenti passivi"},
         {"25", "001", "P", "20", "+", "Arrotondamento avere SP"},
+        {"26", "000", "P", "0", "+", "Differenze cambio passive SP"},
+        {"26", "001", "P", "22", "+", "Differenza cambi avere SP"},
         {"30", "000", "N", "0", "+", "Patrimonio netto"},
         {"30", "001", "N", "0", "+", "Capitale"},
         {"30", "002", "N", "15", "+", "Utile d'esercizio"},
@@ -24,10 +28,14 @@ Public Class Bilancio
         {"40", "001", "C", "0", "+", "Acquisti"},
         {"45", "000", "C", "0", "+", "Arrotondamenti passivi CE"},
         {"45", "001", "C", "17", "+", "Arrotondamento dare CE"},
+        {"46", "000", "C", "0", "+", "Differenze cambio passive"},
+        {"46", "001", "C", "23", "+", "Differenza cambi dare CE"},
         {"50", "000", "R", "0", "+", "Ricavi"},
         {"50", "001", "R", "0", "+", "Vendite"},
         {"55", "000", "R", "0", "+", "Arrotondamenti attivi CE"},
         {"55", "001", "R", "18", "+", "Arrotondamento avere CE"},
+        {"56", "000", "R", "0", "+", "Differenze cambio attive"},
+        {"56", "001", "R", "24", "+", "Differenza cambi avere CE"},
         {"91", "000", "A", "1", "+", "Totale attività"},
         {"92", "000", "P", "2", "+", "Totale passività"},
         {"93", "000", "R", "6", "+", "Risultato d'esercizio"},
@@ -35,10 +43,10 @@ Public Class Bilancio
         {"95", "000", "N", "3", "+", "Utile/perdita"}}
 
     Public Shared ReadOnly Formule(,) As String = {
-        {"91", "CONTO('10')+CONTO('15')"},
-        {"92", "CONTO('20')+CONTO('25')+CONTO('30')"},
-        {"93", "CONTO('50')+CONTO('55')-CONTO('40')-CONTO('45')"},
-        {"94", "CONTO('50')+CONTO('55')-CONTO('40')-CONTO('45')"},
+        {"91", "CONTO('10')+CONTO('15')+CONTO('16')"},
+        {"92", "CONTO('20')+CONTO('25')+CONTO('26')+CONTO('30')"},
+        {"93", "CONTO('50')+CONTO('55')+CONTO('56')-CONTO('40')-CONTO('45')-CONTO('46')"},
+        {"94", "CONTO('50')+CONTO('55')+CONTO('56')-CONTO('40')-CONTO('45')-CONTO('46')"},
         {"95", "SOTTOCONTO('30';'002')-SOTTOCONTO('30';'003')"}}
 
     ''' <summary>Source figures: account of the source data, amount, sub-account it is transcoded on.</summary>
@@ -82,6 +90,15 @@ Public Class Bilancio
         Next
         Prg.Esegui(Db, CType(Sql.ToArray(GetType(String)), String()))
     End Sub
+
+    ''' <summary>The number of accounts (rows of sub-account 000).</summary>
+    Public Shared Function Conti() As Integer
+        Dim n As Integer
+        For i As Integer = 0 To Righe.GetUpperBound(0)
+            If Righe(i, 1) = "000" Then n += 1
+        Next
+        Return n
+    End Function
 
     ''' <summary>Importo and ImportoSD of one row, as "Importo ImportoSD" with two decimals.</summary>
     Public Shared Function Importi(ByVal Prg As Programma, ByVal Db As String, ByVal Codice As Integer, ByVal Conto As String, ByVal Sottoconto As String) As String

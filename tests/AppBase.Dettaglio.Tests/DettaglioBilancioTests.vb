@@ -50,7 +50,7 @@ Public Class DettaglioBilancioTests
         Dim Main As Form = FinestraPrincipale()
         Dim f As DettaglioBilancio = Apri(Env, Main, 2)
 
-        Assert.Equal(Bilancio.Righe.GetLength(0) - 12, f.ListGrid.MasterView.RowCount)
+        Assert.Equal(Bilancio.Conti, f.ListGrid.MasterView.RowCount)
         Dim Totali As String = ""
         QuandoAperta(Of QuadraturaLayout)(Sub(q)
                                                Totali = Membro(q, "txtTotaleAttivitàPD").Text & " " & Membro(q, "txtTotalePassivitàPD").Text & " " &
@@ -101,7 +101,7 @@ Public Class DettaglioBilancioTests
         Dim Main As Form = FinestraPrincipale()
         Dim f As DettaglioBilancio = Apri(Env, Main, 7)
 
-        f.ListGrid.MasterView.FocusedRowHandle = 2
+        f.ListGrid.MasterView.FocusedRowHandle = 3
         Clicca(Membro(f, "MenuItem1"))
         Dim v As VariazioniConto = Main.MdiChildren.OfType(Of VariazioniConto).Single
         Assert.Equal("Variazioni Conto 20", v.Text)

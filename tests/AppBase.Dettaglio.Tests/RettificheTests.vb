@@ -57,7 +57,7 @@ Public Class RettificheTests
         Premi(f, "CmdToolBar", Membro(f, "Inserisci"))
         ScegliSottoconto(0, 0)
         Premi(f, "ConfToolBar", Membro(f, "btnRettifiche"))
-        ScegliSottoconto(2, 0)
+        ScegliSottoconto(3, 0)
         Premi(f, "ConfToolBar", Membro(f, "btnRettifiche"))
         Dim Righe As DataTable = CType(Membro(f, "RettificheRighe"), DERettificheRighe).GetDataTable
         Assert.Equal(2, Righe.Rows.Count)

@@ -1,0 +1,80 @@
+''' <summary>
+''' The aggregated balance: each rule brings the figures of one company's balance in, weighted by
+''' its factor, onto the accounts of the aggregated balance; balances kept in other currencies or
+''' with other rounding are refused.
+''' </summary>
+<Collection("Programma")>
+Public Class AggregazioneTests
+    Private ReadOnly Prg As Programma
+
+    Public Sub New(ByVal Prg As Programma)
+        Me.Prg = Prg
+    End Sub
+
+    ''' <summary>What the balance screen's Genera button does for a balance of origin 1.</summary>
+    Private Function Aggregatore(ByVal Env As AppEnv, ByVal Codice As Integer) As AggregatoreBilanci
+        Dim Teste As New AppDBBaseClass.BilanciTeste(Env.EnvConnLocal.Conn, "BilanciTeste")
+        Teste.WhereString = "Codice = " & Codice
+        Teste.GetTable()
+        Dim Regole As New AppDBBaseClass.RegoleAggregazione(Env.EnvConnLocal.Conn, "RegoleAggregazione")
+        Regole.WhereString = "BilancioID=? AND CodBilancio>0"
+        Regole.Param(0) = Codice
+        Regole.GetTable()
+        Dim Aggr As New AggregatoreBilanci(Env)
+        Aggr.CodAzienda = Env.EnvAziende.AziendaCorrente
+        Aggr.BilancioAggregato = Teste.GetCurrentRow
+        Aggr.RegoleAggregazione = Regole.GetDataTable.Select()
+        Return Aggr
+    End Function
+
+    ''' <summary>Source balances 21 of this company and 22 of the other, generated; aggregated balance 20.</summary>
+    Private Function Prepara(ByVal SecondaDivisaAltra As String) As AppEnv
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Dim Altro As String = Programma.Database(Programma.AltraAzienda)
+        Bilancio.Crea(Prg, Db, 20, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Prg.Esegui(Db, "UPDATE BilanciTeste SET Origine = 1 WHERE Codice = 20")
+        Bilancio.Crea(Prg, Db, 21, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Prg, Altro, 22, TipoArrotondamento.Su_Conto, 0, SecondaDivisaAltra)
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        GeneraBilancioTests.Genera(Env, 21)
+        Dim AltroEnv As AppEnv = Prg.NuovoAppEnv(Programma.AltraAzienda)
+        GeneraBilancioTests.Genera(AltroEnv, 22)
+        Prg.Esegui(Db, "DELETE FROM RegoleAggregazione WHERE BilancioID = 20",
+                   "INSERT INTO RegoleAggregazione (BilancioID, CodAzienda, CodBilancio, TipoFiltro, Filtro, Fattore) VALUES (20, 771, 21, 0, NULL, 1)",
+                   "INSERT INTO RegoleAggregazione (BilancioID, CodAzienda, CodBilancio, TipoFiltro, Filtro, Fattore) VALUES (20, 772, 22, 0, NULL, 0.5)")
+        Return Env
+    End Function
+
+    <Fact>
+    Public Sub Aggrega_SommaLeSocietaPesateDalFattore()
+        Dim Env As AppEnv = Prepara("EUR")
+        Dim Aggr As AggregatoreBilanci = Aggregatore(Env, 20)
+        Aggr.RiduzioneCifreImporti = 0
+
+        Aggr.AggregaBilanci(True, False, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda, False)
+
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        ' 100 + 100 * 0.5 on the sub-account, 300 + 300 * 0.5 on the account.
+        Assert.Equal("150.00 0.00", Bilancio.Importi(Prg, Db, 20, "10", "001"))
+        Assert.Equal("450.00 0.00", Bilancio.Importi(Prg, Db, 20, "10", "000"))
+        Assert.Equal("-1.50 0.00", Bilancio.Importi(Prg, Db, 20, "55", "001"))
+
+        ' Three digits less: thousands.
+        Aggr.RiduzioneCifreImporti = 3
+        Aggr.AggregaBilanci(True, False, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda, False)
+        Assert.Equal("0.45 0.00", Bilancio.Importi(Prg, Db, 20, "10", "000"))
+    End Sub
+
+    <Fact>
+    Public Sub Aggrega_RifiutaUnaSocietaInAltraDivisa()
+        Dim Env As AppEnv = Prepara("USD")
+        Dim Aggr As AggregatoreBilanci = Aggregatore(Env, 20)
+
+        Assert.False(Aggr.VerificaParametriBilanci(True, True, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda))
+        Dim Info As InfoIncompatibilita = Aggr.Incompatibilita(0)
+        Assert.Equal(InfoIncompatibilita.TipoIncompatibilita.Campo, Info.Tipo)
+        Assert.Equal("CodSecondaDivisa", Info.NomeCampo)
+        Assert.Equal(22, Info.Bilancio("Codice"))
+        Assert.Throws(Of ParametriBilanciNonValidiException)(Sub() Aggr.AggregaBilanci(True, True, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda, False))
+    End Sub
+End Class
