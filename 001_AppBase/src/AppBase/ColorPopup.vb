@@ -761,5 +761,60 @@ Namespace AppBase
         End Property
 
 #End Region
+
+#Region " Layout "
+
+        ''' <summary>
+        ''' Builds the three pages (the grid of custom colours, the web colours and the system
+        ''' colours) and the list; the custom page is shown first.
+        ''' </summary>
+        Private Sub InitializeComponent()
+            tabControl = New TabControl(Me)
+            tabControl.AddTab("Custom")
+            tabControl.AddTab("Web")
+            tabControl.AddTab("System")
+            AddHandler tabControl.TabChanged, AddressOf OnTabChanged
+
+            lbColors = New System.Windows.Forms.ListBox
+            lbColors.DrawMode = DrawMode.OwnerDrawFixed
+            lbColors.ItemHeight = 16
+            lbColors.IntegralHeight = False
+            lbColors.Visible = False
+            AddHandler lbColors.DrawItem, AddressOf OnDrawListBoxItem
+            AddHandler lbColors.KeyPress, AddressOf OnKeyPressListBox
+            AddHandler lbColors.Click, AddressOf OnClickListBox
+            Me.Controls.Add(lbColors)
+
+            InitCustomColors()
+            SetStyle(ControlStyles.DoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint, True)
+            tabControl.ClientRect = Me.ClientRectangle
+            CellSize = New Size(18, 18)
+        End Sub
+
+        ''' <summary>
+        ''' Places the 64 cells of the custom page in eight rows under the tab headers (3 pixels
+        ''' apart, 5 pixels from the sides) and sizes the control to hold them.
+        ''' </summary>
+        Protected Sub RecalcColorCells()
+            Const gap As Integer = 3
+            Const margin As Integer = 5
+            If tabControl Is Nothing OrElse _cellSize.IsEmpty Then Return
+
+            Dim top As Integer = tabControl.MinSize.Height + margin
+            Dim r, c As Integer
+            For r = 0 To 7
+                For c = 0 To 7
+                    customColors((8 * r) + c).Rect = New Rectangle(margin + c * (_cellSize.Width + gap), top + r * (_cellSize.Height + gap), _cellSize.Width, _cellSize.Height)
+                Next
+            Next
+
+            Dim needed As New Size(8 * _cellSize.Width + 7 * gap + 2 * margin, top + 8 * _cellSize.Height + 7 * gap + margin)
+            If Not Me.Size.Equals(needed) Then
+                Me.Size = needed
+            End If
+            Me.Invalidate()
+        End Sub
+
+#End Region
     End Class ' ColorPopup 
 End Namespace

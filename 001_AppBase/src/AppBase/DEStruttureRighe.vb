@@ -12,8 +12,8 @@ Namespace AppBase
 Public Class DEStruttureRighe
     Inherits AppDbTable
 
-    Private wStruttureRighe As StruttureRighe
-    Private wStruttureRigheTrad As StruttureRigheTrad
+    Private wStruttureRighe As AppDBBaseClass.StruttureRighe
+    Private wStruttureRigheTrad As AppDBBaseClass.StruttureRigheTrad
     Private wStruttureRigheForm As StruttureRigheForm
 
     Private wUpdSR As AppDbCommand
@@ -48,8 +48,8 @@ Public Class DEStruttureRighe
         KeyFieldsList = "Codice,Conto,Sottoconto,CodTraduzione"
         OrderFieldsList = "Codice,Conto,Sottoconto"
         FieldsNameList = "SR.Codice AS Codice,SR.Conto AS Conto,SR.Sottoconto AS Sottoconto,CodTraduzione,NaturaConto,TipoConto,Parametro,Escludi,Rettifiche,Somma,ColonnaStampa,CodStile,ContoEsterno,Decimali,DecimaliSD,SRT.Descrizione AS Descrizione,SRF.Formula AS Formula,SRFP.Formula AS FormulaPer,GruppoStampa,VediInConsolid,PVC.Categoria AS Categoria,SRT.Codice AS ThereIsTrad,SRF.Codice AS ThereIsFor,SRFP.Codice AS ThereIsForP"
-        wStruttureRighe = New StruttureRighe(DataAdapterConn, "Conti_Int")
-        wStruttureRigheTrad = New StruttureRigheTrad(DataAdapterConn, "Conti_Trad")
+        wStruttureRighe = New AppDBBaseClass.StruttureRighe(DataAdapterConn, "Conti_Int")
+        wStruttureRigheTrad = New AppDBBaseClass.StruttureRigheTrad(DataAdapterConn, "Conti_Trad")
         wStruttureRigheForm = New StruttureRigheForm(DataAdapterConn, "Conti_For")
 
         ' Descrizione, Formula and FormulaPer get no default, so a new row writes only
@@ -118,9 +118,9 @@ Public Class DEStruttureRighe
 
         ' Parameters are bound by position, so the index of each Param below must follow the order
         ' of the placeholders in that helper's command text.
-        wStruttureRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.Positional
-        wStruttureRigheTrad.ParameterType = AppDbTable.ParameterTypeAvaiable.Positional
-        wStruttureRigheForm.ParameterType = AppDbTable.ParameterTypeAvaiable.Positional
+        wStruttureRighe.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
+        wStruttureRigheTrad.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
+        wStruttureRigheForm.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
         wRows = SelectRowChanged(DataRowState.Modified)
         For i = 0 To wRows.GetUpperBound(0)
             wStruttureRighe.Param(0) = wRows(i).Item("Codice")
@@ -144,7 +144,7 @@ Public Class DEStruttureRighe
             wStruttureRighe.Param(16) = wRows(i).Item("Codice", DataRowVersion.Original)
             wStruttureRighe.Param(17) = wRows(i).Item("Conto", DataRowVersion.Original)
             wStruttureRighe.Param(18) = wRows(i).Item("SottoConto", DataRowVersion.Original)
-            wStruttureRighe.ExecDirectCommand(AvaiableOperationType.OperationUpdate)
+            wStruttureRighe.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
 
             ' StruttureRigheTrad
             wStruttureRigheTrad.Param(0) = wRows(i).Item("Codice")
@@ -165,17 +165,17 @@ Public Class DEStruttureRighe
                 ' Trim(" ") strips only spaces, and a DBNull description gives "" from ToString,
                 ' so a null or all-space text counts as blank.
                 If wRows(i).Item("Descrizione").ToString.Trim(" ") <> "" Then
-                    wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.OperationInsert)
+                    wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     ' ATTENZIONE NON VIENE FATTA LA LETTURA A CAMPI DOPO!!!!
                     wRows(i).Item("ThereIsTrad") = prvCodTraduzione
                 End If
             Else
                 If wRows(i).Item("Descrizione").ToString.Trim(" ") = "" Then
-                    wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.OperationDelete)
+                    wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
                     ' ATTENZIONE NON VIENE FATTA LA LETTURA A CAMPI DOPO!!!!
                     wRows(i).Item("ThereIsTrad") = DBNull.Value
                 Else
-                    wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.OperationUpdate)
+                    wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
                 End If
             End If
 
@@ -194,17 +194,17 @@ Public Class DEStruttureRighe
 
             If wRows(i).Item("ThereIsFor") Is DBNull.Value Then
                 If wRows(i).Item("Formula").ToString.Trim(" ") <> "" Then
-                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationInsert)
+                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     ' ATTENZIONE NON VIENE FATTA LA LETTURA A CAMPI DOPO!!!!
                     wRows(i).Item("ThereIsFor") = wRows(i).Item("Codice")
                 End If
             Else
                 If wRows(i).Item("Formula").ToString.Trim(" ") = "" Then
-                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationDelete)
+                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
                     ' ATTENZIONE NON VIENE FATTA LA LETTURA A CAMPI DOPO!!!!
                     wRows(i).Item("ThereIsFor") = DBNull.Value
                 Else
-                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationUpdate)
+                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
                 End If
             End If
 
@@ -222,17 +222,17 @@ Public Class DEStruttureRighe
 
             If wRows(i).Item("ThereIsForP") Is DBNull.Value Then
                 If wRows(i).Item("FormulaPer").ToString.Trim(" ") <> "" Then
-                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationInsert)
+                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     ' ATTENZIONE NON VIENE FATTA LA LETTURA A CAMPI DOPO!!!!
                     wRows(i).Item("ThereIsForP") = wRows(i).Item("Codice")
                 End If
             Else
                 If wRows(i).Item("FormulaPer").ToString.Trim(" ") = "" Then
-                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationDelete)
+                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
                     ' ATTENZIONE NON VIENE FATTA LA LETTURA A CAMPI DOPO!!!!
                     wRows(i).Item("ThereIsForP") = DBNull.Value
                 Else
-                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationUpdate)
+                    wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
                 End If
             End If
             ' Accepting after all writes also commits the hand-set ThereIs columns, so the row is
@@ -251,7 +251,7 @@ Public Class DEStruttureRighe
             wStruttureRigheTrad.Param(1) = wRows(i).Item("Conto", DataRowVersion.Original)
             wStruttureRigheTrad.Param(2) = wRows(i).Item("SottoConto", DataRowVersion.Original)
             wStruttureRigheTrad.Param(3) = wRows(i).Item("CodTraduzione", DataRowVersion.Original)
-            wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.OperationDelete)
+            wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             ' Codice must convert to Integer and Conto and SottoConto to String, or CInt and CStr
             ' throw and the remaining rows are not written.
             wStruttureRigheTrad.DeleteTrad(CInt(wRows(i).Item("Codice", DataRowVersion.Original)),
@@ -261,18 +261,18 @@ Public Class DEStruttureRighe
             wStruttureRigheForm.Param(1) = wRows(i).Item("Conto", DataRowVersion.Original)
             wStruttureRigheForm.Param(2) = wRows(i).Item("SottoConto", DataRowVersion.Original)
             wStruttureRigheForm.Param(3) = 1
-            wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationDelete)
+            wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             wStruttureRigheForm.Param(0) = wRows(i).Item("Codice", DataRowVersion.Original)
             wStruttureRigheForm.Param(1) = wRows(i).Item("Conto", DataRowVersion.Original)
             wStruttureRigheForm.Param(2) = wRows(i).Item("SottoConto", DataRowVersion.Original)
             wStruttureRigheForm.Param(3) = 2
-            wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationDelete)
+            wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
 
             wrkC = wStruttureRighe
             wrkC.Param(0) = wRows(i).Item("Codice", DataRowVersion.Original)
             wrkC.Param(1) = wRows(i).Item("Conto", DataRowVersion.Original)
             wrkC.Param(2) = wRows(i).Item("SottoConto", DataRowVersion.Original)
-            wrkC.ExecDirectCommand(AvaiableOperationType.OperationDelete)
+            wrkC.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
 
             ' For a deleted row AcceptChanges removes it from the table.
             wRows(i).AcceptChanges()
@@ -298,7 +298,7 @@ Public Class DEStruttureRighe
             wStruttureRighe.Param(13) = wRows(i).Item("ColonnaStampa")
             wStruttureRighe.Param(14) = wRows(i).Item("GruppoStampa")
             wStruttureRighe.Param(15) = wRows(i).Item("VediInConsolid")
-            wStruttureRighe.ExecDirectCommand(AvaiableOperationType.OperationInsert)
+            wStruttureRighe.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
 
             ' StruttureRigheTrad
             If wRows(i).Item("Descrizione").ToString.Trim(" ") <> "" Then
@@ -307,7 +307,7 @@ Public Class DEStruttureRighe
                 wStruttureRigheTrad.Param(2) = wRows(i).Item("SottoConto")
                 wStruttureRigheTrad.Param(3) = prvCodTraduzione
                 wStruttureRigheTrad.Param(4) = wRows(i).Item("Descrizione")
-                wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.OperationInsert)
+                wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                 wRows(i).Item("ThereIsTrad") = wRows(i).Item("Codice")
                 ' CodTraduzione is a key column, so it is set to the code the translation was
                 ' stored with.
@@ -321,7 +321,7 @@ Public Class DEStruttureRighe
                 wStruttureRigheForm.Param(2) = wRows(i).Item("SottoConto")
                 wStruttureRigheForm.Param(3) = 1
                 wStruttureRigheForm.Param(4) = wRows(i).Item("Formula")
-                wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationInsert)
+                wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                 wRows(i).Item("ThereIsFor") = wRows(i).Item("Codice")
             End If
 
@@ -331,7 +331,7 @@ Public Class DEStruttureRighe
                 wStruttureRigheForm.Param(2) = wRows(i).Item("SottoConto")
                 wStruttureRigheForm.Param(3) = 2
                 wStruttureRigheForm.Param(4) = wRows(i).Item("FormulaPer")
-                wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.OperationInsert)
+                wStruttureRigheForm.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                 wRows(i).Item("ThereIsForP") = wRows(i).Item("Codice")
             End If
 

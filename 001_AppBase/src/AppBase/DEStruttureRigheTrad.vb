@@ -33,9 +33,9 @@ Public Class DEStruttureRigheTrad
     ''' </summary>
     Public Overrides Function Update() As Object
         If prvEccezioni Then
-            wStruttureRigheTradEcc.Update(MyBase.GetIntDataTable, True, InsertCommand Or UpdateCommand Or DeleteCommand)
+            wStruttureRigheTradEcc.Update(MyBase.GetIntDataTable, True, AvaiableOperationType.DB_INSERT Or AvaiableOperationType.DB_UPDATE Or AvaiableOperationType.DB_DELETE)
         Else
-            wStruttureRigheTrad.Update(MyBase.GetIntDataTable, True, InsertCommand Or UpdateCommand Or DeleteCommand)
+            wStruttureRigheTrad.Update(MyBase.GetIntDataTable, True, AvaiableOperationType.DB_INSERT Or AvaiableOperationType.DB_UPDATE Or AvaiableOperationType.DB_DELETE)
         End If
     End Function
 End Class

@@ -72,7 +72,7 @@ Public Class DEStruttureTeste
             wStruttureTeste.Param(9) = wRows(i)("CodTassonomia")
             ' The original Codice finds the stored row even when the key was edited.
             wStruttureTeste.Param(10) = wRows(i)("Codice", DataRowVersion.Original)
-            wStruttureTeste.ExecDirectCommand(UpdateCommand)
+            wStruttureTeste.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
             wRows(i).AcceptChanges()
         Next
         wRows = SelectRowChanged(DataRowState.Deleted)
@@ -80,7 +80,7 @@ Public Class DEStruttureTeste
             ' The structure's rows in the detail tables are removed before the header.
             DeleteAll(wRows(i)("Codice", DataRowVersion.Original))
             wStruttureTeste.Param(0) = wRows(i)("Codice", DataRowVersion.Original) 'Aggiunto il 04/11/2004
-            wStruttureTeste.ExecDirectCommand(DeleteCommand)
+            wStruttureTeste.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             wRows(i).AcceptChanges()
         Next
         wRows = SelectRowChanged(DataRowState.Added)
@@ -95,7 +95,7 @@ Public Class DEStruttureTeste
             wStruttureTeste.Param(7) = wRows(i)("EntitaLocale")
             wStruttureTeste.Param(8) = wRows(i)("TipoStruttura")
             wStruttureTeste.Param(9) = wRows(i)("CodTassonomia")
-            wStruttureTeste.ExecDirectCommand(InsertCommand)
+            wStruttureTeste.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
             wRows(i).AcceptChanges()
         Next
     End Function
@@ -119,16 +119,16 @@ Public Class DEStruttureTeste
             .FromString = "StruttureRighe"
             .WhereString = "Codice=?"
             .Param(0) = Codice
-            .ExecDirectCommand(DeleteCommand)
+            .ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             .FromString = "StruttureRigheTrad"
             .Param(0) = Codice
-            .ExecDirectCommand(DeleteCommand)
+            .ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             .FromString = "StruttureRigheForm"
             .Param(0) = Codice
-            .ExecDirectCommand(DeleteCommand)
+            .ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             .FromString = "StruttureRigheTradEcc"
             .Param(0) = Codice
-            .ExecDirectCommand(DeleteCommand)
+            .ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             .Dispose()
         End With
     End Sub

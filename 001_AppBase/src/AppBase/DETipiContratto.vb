@@ -47,13 +47,13 @@ Public Class DETassonomieRighe
         Dim nCount As Integer
 
         'Salva le tracce
-        TassonomieRighe.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.ParameterByPos
+        TassonomieRighe.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         TassonomieRighe.FieldsNameList = "Codice,TassonomiaID,TipoDati,TipoContenuto,TipoPeriodo,Ordine,TipoConto"
         ' Taxonomy rows are written first, while their row states are still pending. The loops
         ' below accept each row afterwards.
-        TassonomieRighe.Update(GetIntDataTable(), False, AppDb.AppDbTable.AvaiableOperationType.Insert Or AppDb.AppDbTable.AvaiableOperationType.Update Or AppDb.AppDbTable.AvaiableOperationType.Delete)
+        TassonomieRighe.Update(GetIntDataTable(), False, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
 
-        TassonomieTraduzioni.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.ParameterByOrder
+        TassonomieTraduzioni.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.EXTERNAL
         ' For a modified row with no translation, non-blank text inserts one and blank text writes
         ' nothing. For a row that has a translation, blank text deletes it and non-blank text
         ' updates it.
@@ -75,17 +75,17 @@ Public Class DETassonomieRighe
             If RowsSelected(nCount)("ThereIsTrad") Is DBNull.Value Then
                 ' Trim(" ") strips only spaces, so text made only of tabs counts as non-blank.
                 If RowsSelected(nCount)("Descrizione").ToString.Trim(" ") <> "" Then
-                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Insert)
+                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
                     ' This keeps ThereIsTrad in step with the database, so a later save of the
                     ' same row updates the translation instead of inserting it again.
                     RowsSelected(nCount)("ThereIsTrad") = prvCodTraduzione
                 End If
             Else
                 If RowsSelected(nCount)("Descrizione").ToString.Trim(" ") = "" Then
-                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Delete)
+                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
                     RowsSelected(nCount)("ThereIsTrad") = System.DBNull.Value
                 Else
-                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Update)
+                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
                 End If
             End If
             ' The row is marked saved even when no translation command ran.
@@ -100,7 +100,7 @@ Public Class DETassonomieRighe
             TassonomieTraduzioni.Param(1) = RowsSelected(nCount)("TassonomiaID", DataRowVersion.Original) 'Codice Originale
             TassonomieTraduzioni.Param(2) = prvCodTraduzione
             TassonomieTraduzioni.Param(3) = RowsSelected(nCount)("ID", DataRowVersion.Original) 'Codice Originale
-            TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Delete)
+            TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
             RowsSelected(nCount).AcceptChanges()
         Next
 
@@ -114,7 +114,7 @@ Public Class DETassonomieRighe
                 TassonomieTraduzioni.Param(2) = prvCodTraduzione
                 TassonomieTraduzioni.Param(3) = RowsSelected(nCount)("Descrizione")
                 TassonomieTraduzioni.Param(4) = 0 'Ordine Default
-                TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Insert)
+                TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
 
                 RowsSelected(nCount)("ThereIsTrad") = prvCodTraduzione
             End If
@@ -168,11 +168,11 @@ Public Class DETassonomieRighe_NI
         Dim nCount As Integer
 
         'Salva le tracce
-        TassonomieRigheNI.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.ParameterByPos
+        TassonomieRigheNI.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         TassonomieRigheNI.FieldsNameList = "Codice,ID,TassonomiaID,TipoContenuto,TipoPeriodo"
-        TassonomieRigheNI.Update(GetIntDataTable(), False, AppDb.AppDbTable.AvaiableOperationType.Insert Or AppDb.AppDbTable.AvaiableOperationType.Update Or AppDb.AppDbTable.AvaiableOperationType.Delete)
+        TassonomieRigheNI.Update(GetIntDataTable(), False, AppDb.AppDbTable.AvaiableOperationType.DB_INSERT Or AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE Or AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
 
-        TassonomieTraduzioni.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.ParameterByOrder
+        TassonomieTraduzioni.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.EXTERNAL
         Dim RowsSelected As DataRow() = SelectRowChanged(System.Data.DataRowState.Modified)
         For nCount = 0 To RowsSelected.GetUpperBound(0)
             TassonomieTraduzioni.Param(0) = RowsSelected(nCount)("Codice")
@@ -188,15 +188,15 @@ Public Class DETassonomieRighe_NI
 
             If RowsSelected(nCount)("ThereIsTrad") Is DBNull.Value Then
                 If RowsSelected(nCount)("Descrizione").ToString.Trim(" ") <> "" Then
-                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Insert)
+                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
                     RowsSelected(nCount)("ThereIsTrad") = prvCodTraduzione
                 End If
             Else
                 If RowsSelected(nCount)("Descrizione").ToString.Trim(" ") = "" Then
-                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Delete)
+                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
                     RowsSelected(nCount)("ThereIsTrad") = System.DBNull.Value
                 Else
-                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Update)
+                    TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
                 End If
             End If
             RowsSelected(nCount).AcceptChanges()
@@ -208,7 +208,7 @@ Public Class DETassonomieRighe_NI
             TassonomieTraduzioni.Param(0) = RowsSelected(nCount)("Codice", DataRowVersion.Original) 'Codice Originale
             TassonomieTraduzioni.Param(1) = RowsSelected(nCount)("TassonomiaID", DataRowVersion.Original) 'Codice Originale
             TassonomieTraduzioni.Param(2) = prvCodTraduzione
-            TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Delete)
+            TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
             RowsSelected(nCount).AcceptChanges()
         Next
 
@@ -220,7 +220,7 @@ Public Class DETassonomieRighe_NI
                 TassonomieTraduzioni.Param(1) = RowsSelected(nCount)("TassonomiaID")
                 TassonomieTraduzioni.Param(2) = prvCodTraduzione
                 TassonomieTraduzioni.Param(3) = RowsSelected(nCount)("Descrizione")
-                TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Insert)
+                TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
 
                 RowsSelected(nCount)("ThereIsTrad") = prvCodTraduzione
             End If
@@ -267,12 +267,12 @@ Public Class DETassonomieTeste
             With DeletingTable
                 .UseIndexForUpdate = False
                 .UseWhereForUpdate = True
-                .ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.ParameterByOrder
+                .ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.EXTERNAL
                 .FromString() = ""
                 .WhereString = "Codice=?"
                 .Param(0) = Codice
                 ' Removes every Struttura_Gen row with this Codice in one command.
-                .ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.Delete)
+                .ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
 
             End With
             DeletingTable.Dispose()
@@ -284,11 +284,11 @@ Public Class DETassonomieTeste
     End Function
 
     Public Overrides Function Update()
-        _XBRLTassonomieTeste.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.ParameterByPos
+        _XBRLTassonomieTeste.ParameterType() = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
         _XBRLTassonomieTeste.FieldsNameList = "Codice,DescTassonomia,Versione,Tipo,CodTradDef"
         ' Only edits to existing headers are written. Added or removed header rows are not saved
         ' by this method.
-        _XBRLTassonomieTeste.Update(GetIntDataTable(), False, AppDb.AppDbTable.AvaiableOperationType.Update)
+        _XBRLTassonomieTeste.Update(GetIntDataTable(), False, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
 
     End Function
 

@@ -28,7 +28,7 @@ Partial Public Class StruttureRighe
     Private Sub StruttureRighe_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'attiva in Internazionale
-        If AppEnv.CodiceApplicazione = AppObject.EnvCodApp.Internazionale Then
+        If AppEnv.CodiceApplicazione = AppObject.EnvCodApp.APP_CONSOLIDATO Then
             Label4.Visible = True
             VediInConsolid.Visible = True
             Label5.Visible = True
@@ -272,7 +272,7 @@ Partial Public Class StruttureRighe
         End If
         ' In the international application, modification stays enabled only for the group head or
         ' a local entity.
-        If AppEnv.CodiceApplicazione = AppObject.EnvCodApp.Internazionale AndAlso AppEnv.TipoApplicazione <> AppObject.EnvTypeApp.CapoGruppo AndAlso Not EntitaLocale Then
+        If AppEnv.CodiceApplicazione = AppObject.EnvCodApp.APP_CONSOLIDATO AndAlso AppEnv.TipoApplicazione <> AppObject.EnvTypeApp.APP_CONSOLIDATO AndAlso Not EntitaLocale Then
             DisableCommandBar(0, AppWindows.MultiplePageForm.BarCommand.BtModifica)
         End If
 
@@ -335,7 +335,7 @@ Partial Public Class StruttureRighe
 #Region " Update to DB "
     Private Sub StruttureRighe_BeforeExecDataEntryCommand() Handles Me.BeforeExecDataEntryCommand
         ' In edit mode the list grid is released from its lock before the command runs.
-        If DataEntryStatus = AppWindows.MultiplePageForm.Operation.Modifica Then
+        If DataEntryStatus = AppWindows.MultiplePageForm.Operation.MODIFY_RECORD Then
             ' Libera dal lock il DataGrid
             UnlockGrid()      ' Libera la Lista dal lock
         End If
@@ -343,7 +343,7 @@ Partial Public Class StruttureRighe
         ' both an account row and a sub-account row are current. Descrizione, NaturaConto, Formula
         ' and FormulaPer are not copied. Codice and CodTraduzione are filled in BeforeUpdate
         ' instead.
-        If OperationSelected = AppWindows.MultiplePageForm.Operation.Inserimento And UsaPredef.Checked And Not StruttConti.GetCurrentRow Is Nothing And Not StruttSottoConti.GetCurrentRow Is Nothing Then
+        If OperationSelected = AppWindows.MultiplePageForm.Operation.NEW_RECORD And UsaPredef.Checked And Not StruttConti.GetCurrentRow Is Nothing And Not StruttSottoConti.GetCurrentRow Is Nothing Then
             StruttConti.DefaultValues("Conto") = StruttConti.Item("Conto")
             StruttConti.DefaultValues("Sottoconto") = StruttConti.Item("Sottoconto")
             StruttConti.DefaultValues("TipoConto") = StruttConti.Item("TipoConto")

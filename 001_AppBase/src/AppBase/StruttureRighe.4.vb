@@ -80,7 +80,7 @@ Partial Public Class StruttureRighe
 
     Private Sub StruttureRighe_AfterExecDataEntryCommand() Handles Me.AfterExecDataEntryCommand
         ' A new sub-account takes its Conto from the current account and then stays locked to it.
-        If DataEntryStatus = Operation.Add Then
+        If DataEntryStatus = Operation.NEW_RECORD Then
             If DatiSottoConto.Visible Then
                 SConto.Text = Conto.Text
                 SConto.DoValidate()
@@ -88,13 +88,13 @@ Partial Public Class StruttureRighe
             SConto.Properties.ReadOnly = True
         End If
         ' Account and sub-account codes are locked while editing an existing row.
-        If DataEntryStatus = Operation.Edit Then
+        If DataEntryStatus = Operation.MODIFY_RECORD Then
             Conto.Properties.ReadOnly = True
             SottoConto.Properties.ReadOnly = True
             SConto.Properties.ReadOnly = True
             SSottoConto.Properties.ReadOnly = True
         End If
-        If DataEntryStatus = Operation.Undo Then
+        If DataEntryStatus = Operation.UNDO_RECORD Then
             Call LockGrid()
         End If
     End Sub
@@ -316,7 +316,7 @@ Partial Public Class StruttureRighe
     End Sub
 
     Protected Overridable Sub currZoom_SelectedRow(ByVal RowSelected As System.Data.DataRow) Handles currZoom.SelectedRow
-        Dim frmTemplateCol As New TemplateColonne()
+        Dim frmTemplateCol As New TemplateColonne(AppEnv.EnvLanguage)
 
         OpenTemplateColForm(frmTemplateCol, RowSelected)
 

@@ -154,7 +154,7 @@ Partial Public Class StruttureRighe
         CType(DR, SelezionaStruttureXBRL).ZoomGrid.RepositoryItemCheckEdit1.Properties.ValueUnchecked = False
         CType(DR, SelezionaStruttureXBRL).ZoomGrid.RepositoryItemCheckEdit1.Properties.AllowGrayed = False
         CType(DR, SelezionaStruttureXBRL).ZoomGrid.RepositoryItemCheckEdit1.Properties.CheckStyle = CheckStyles.Standard
-        CType(DR, SelezionaStruttureXBRL).ZoomGrid.RepositoryItemCheckEdit1.Properties.NullStyle = StyleIndeterminate.Grayed
+        CType(DR, SelezionaStruttureXBRL).ZoomGrid.RepositoryItemCheckEdit1.Properties.NullStyle = StyleIndeterminate.Inactive
 
         CType(DR, SelezionaStruttureXBRL).ZoomGrid.GridView2.BehaviorOptions = CType(DR, SelezionaStruttureXBRL).ZoomGrid.GridView2.BehaviorOptions Or CType(16, BehaviorOptionsFlags)
 

@@ -175,6 +175,36 @@ Partial Public Class TabControl
         End Set
     End Property
 
+    ''' <summary>
+    ''' Lays the tab headers side by side at the top of the client rectangle; the active one stands
+    ''' two pixels higher and wider, and its neighbours hide the edge next to it.
+    ''' </summary>
+    Protected Sub RecalcPageInfo()
+        Dim tp As TabPageInfo
+        Dim x As Integer = Me.rect.Left + 2
+        Dim fnt As New Font("Arial", 8)
+        Dim height As Integer = fnt.Height + 6
+        Dim index As Integer = Me.tabs.IndexOf(Me._activeTab)
+        Dim width As Integer
+        Dim i As Integer
+
+        For i = 0 To Me.tabs.Count - 1
+            tp = DirectCast(Me.tabs(i), TabPageInfo)
+            width = TextRenderer.MeasureText(tp.tabName, fnt).Width + 12
+            tp.active = tp Is Me._activeTab
+            If tp.active Then
+                tp.tabRect = New Rectangle(x - 2, Me.rect.Top, width + 4, height + 2)
+            Else
+                tp.tabRect = New Rectangle(x, Me.rect.Top + 2, width, height)
+            End If
+            tp.canDrawLeftEdge = tp.active OrElse i <> index + 1
+            tp.canDrawRightEdge = tp.active OrElse i <> index - 1
+            x += width
+        Next
+        fnt.Dispose()
+        If Not Me.ownerContainer Is Nothing Then Me.ownerContainer.Invalidate()
+    End Sub
+
     Friend ReadOnly Property MinSize() As Size
         Get
             If Me.tabs.Count = 0 Then

@@ -12,8 +12,8 @@ Public Class TassonomieDatiAnagraficiAziende
     Public AppEnv As AppObject.AppEnv
     Public Codice As Integer
 
-    Dim XBRLDatiAnagrafici As XBRLTassonomieDatiAnagrafici
-    Dim prvAziende As Aziende
+    Dim XBRLDatiAnagrafici As AppDBBaseClass.XBRLTassonomieDatiAnagrafici
+    Dim prvAziende As AppDBBaseClass.Aziende
     Dim prvTassonomieTrad As XBRLTassonomieRigheTrad
     Dim LookUpAziende As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
     Dim LookUpTassonomieTrad As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit
@@ -28,7 +28,7 @@ Public Class TassonomieDatiAnagraficiAziende
         If DataEntryStatus = -1 Then
             LockGrid()
         End If
-        If DataEntryStatus = Operation.AbortOperation Then
+        If DataEntryStatus = Operation.UNDO_RECORD Then
             btnAggiorna.Enabled = True
         End If
 
@@ -37,7 +37,7 @@ Public Class TassonomieDatiAnagraficiAziende
     Private Sub TassonomieDatiAnagraficiAziende_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
 
         ' In add mode only the values become editable; the description lookup stays read-only.
-        If DataEntryStatus = Operation.AddNewMode Then
+        If DataEntryStatus = Operation.NEW_RECORD Then
             UnlockGrid()
             LookUpTassonomieTrad.Properties.ReadOnly = True
         End If
@@ -76,12 +76,12 @@ Public Class TassonomieDatiAnagraficiAziende
     Private Sub currZoom_SelezionaAnagraficaXBRL(ByVal RowSelected As System.Data.DataRow) Handles currZoom.SelezionaAnagraficaXBRL
         Dim r As DataRow
         Dim res() As DataRow
-        Dim DatiAnagraficiCopiaDA As XBRLTassonomieDatiAnagrafici
+        Dim DatiAnagraficiCopiaDA As AppDBBaseClass.XBRLTassonomieDatiAnagrafici
 
         ' Answering No leaves every row untouched.
         If MessageBox.Show("Attenzione, i dati presenti verranno sovrascritti." & vbCrLf & "Si vuole continuare?", "Avviso", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
 
-        DatiAnagraficiCopiaDA = New XBRLTassonomieDatiAnagrafici(Me.AppEnv.EnvConnGlobal.Conn, "XBRLDatiAnagrafici_SRC", CInt(RowSelected("Codice")))
+        DatiAnagraficiCopiaDA = New AppDBBaseClass.XBRLTassonomieDatiAnagrafici(Me.AppEnv.EnvConnGlobal.Conn, "XBRLDatiAnagrafici_SRC", CInt(RowSelected("Codice")))
 
         With DatiAnagraficiCopiaDA
             .FieldsNameList = "AziendaID,Codice,TassonomiaID,TipoContenuto,Valore"
@@ -121,7 +121,7 @@ Public Class TassonomieDatiAnagraficiAziende
         btnCopia = AddToolBarButton(ToolBarButtonStyle.PushButton, "Copia", ImageList2.Images.Item(3))
 
 
-        XBRLDatiAnagrafici = New XBRLTassonomieDatiAnagrafici(AppEnv.EnvConnGlobal.Conn, "XBRLDatiAnagrafici", Codice)
+        XBRLDatiAnagrafici = New AppDBBaseClass.XBRLTassonomieDatiAnagrafici(AppEnv.EnvConnGlobal.Conn, "XBRLDatiAnagrafici", Codice)
         XBRLDatiAnagrafici.FieldsNameList = "AziendaID,Codice,TassonomiaID,TipoContenuto,Valore"
         Me.DataSource = XBRLDatiAnagrafici
         Me.HideListGridColumnList("Codice,TipoContenuto")
@@ -132,7 +132,7 @@ Public Class TassonomieDatiAnagraficiAziende
             ' Groups the rows by company.
             .Columns("AziendaID").GroupIndex = 1
         End With
-        prvAziende = New Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende")
+        prvAziende = New AppDBBaseClass.Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende")
         prvAziende.FieldsNameList = "Codice,CodAzienda,RagioneSociale"
         prvAziende.GetTable()
 

@@ -30,19 +30,19 @@ Namespace AppBase
 
         Private Sub XBRLTassonomieDatiAnagrafici_AfterExecDataEntryCommand() Handles Me.AfterExecDataEntryCommand
             ' The grid stays locked while browsing and is unlocked only when leaving add-new mode.
-            If DataEntryStatus = AppWindows.MultiplePageForm.Operation.Browse Then LockGrid()
+            If DataEntryStatus = AppWindows.MultiplePageForm.Operation.READ_RECORD Then LockGrid()
         End Sub
 
         Private Sub XBRLTassonomieDatiAnagrafici_BeforeExecDataEntryCommand() Handles Me.BeforeExecDataEntryCommand
-            If DataEntryStatus = AppWindows.MultiplePageForm.Operation.AddNew Then
+            If DataEntryStatus = AppWindows.MultiplePageForm.Operation.NEW_RECORD Then
                 UnlockGrid()
             End If
 
             ' A new row is tied to this taxonomy's Codice, typed as company master data, and
             ' starts at order 0.
-            If OperationSelected = AppWindows.MultiplePageForm.Operation.AddNew Then
+            If OperationSelected = AppWindows.MultiplePageForm.Operation.NEW_RECORD Then
                 TassonomieRighe.DefaultValues("Codice") = Codice
-                TassonomieRighe.DefaultValues("TipoDati") = AppDBBaseClass.XBRLTassonomieTeste.TipoDati.DatiAnagrafici
+                TassonomieRighe.DefaultValues("TipoDati") = AppDBBaseClass.XBRLTassonomieTeste.TipoDati.Dati_Anagrafici
                 TassonomieRighe.DefaultValues("Ordine") = 0
             End If
         End Sub

@@ -210,6 +210,7 @@ namespace DorleMex.Utils {
 	public class ViewStyle : AppearanceObject {
 		string styleName, parentName, imageListName;
 		public ViewStyle() : this("", "") { }
+		public ViewStyle(string styleName) : this(styleName, "") { }
 		public ViewStyle(string styleName, string parentName) {
 			this.styleName = styleName == null ? "" : styleName;
 			this.parentName = parentName == null ? "" : parentName;
