@@ -66,7 +66,7 @@ Public Class DEParametriBilancio
         Dim ciclo As Integer
 
         ' Params 15 and 16 carry the original key values of each modified row.
-        Me.wParametriBilancio.ParameterType = ParameterTypeAvaiable.OriginalValue
+        Me.wParametriBilancio.ParameterType = ParameterTypeAvaiable.EXTERNAL
 
         Dim rows As DataRow() = Me.SelectRowChanged(DataRowState.Modified)
 
@@ -91,11 +91,11 @@ Public Class DEParametriBilancio
             ' A modified row with no ThereIsRecord is a company that had no settings row, so it
             ' must be inserted, not updated.
             If rows(ciclo)("ThereIsRecord") Is DBNull.Value Then
-                Me.wParametriBilancio.ExecDirectCommand(AvaiableOperationType.Insert)
+                Me.wParametriBilancio.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                 ' Marks the row as stored, so a later change to it is sent as an update.
                 rows(ciclo)("ThereIsRecord") = rows(ciclo)("AziendaID")
             Else
-                Me.wParametriBilancio.ExecDirectCommand(AvaiableOperationType.Update)
+                Me.wParametriBilancio.ExecDirectCommand(AvaiableOperationType.DB_UPDATE)
             End If
             ' Accepting each row once it is written keeps it from being picked up again by a later
             ' pass.
@@ -108,7 +108,7 @@ Public Class DEParametriBilancio
         For ciclo = 0 To rows.GetUpperBound(0)
             Me.wParametriBilancio.Param(0) = rows(ciclo)("ParametriBilancioID", DataRowVersion.Original)
             Me.wParametriBilancio.Param(1) = rows(ciclo)("AziendaID", DataRowVersion.Original)
-            Me.wParametriBilancio.ExecDirectCommand(AvaiableOperationType.Delete)
+            Me.wParametriBilancio.ExecDirectCommand(AvaiableOperationType.DB_DELETE)
             rows(ciclo).AcceptChanges()
         Next
 
@@ -129,7 +129,7 @@ Public Class DEParametriBilancio
             Me.wParametriBilancio.Param(12) = rows(ciclo)("Intercompany")
             Me.wParametriBilancio.Param(13) = rows(ciclo)("SommaIntercompany")
             Me.wParametriBilancio.Param(14) = rows(ciclo)("TabellaGlobale")
-            Me.wParametriBilancio.ExecDirectCommand(AvaiableOperationType.Insert)
+            Me.wParametriBilancio.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
             rows(ciclo)("ThereIsRecord") = rows(ciclo)("AziendaID")
             rows(ciclo).AcceptChanges()
         Next

@@ -13,186 +13,235 @@ Namespace AppBase
 
         Private components As System.ComponentModel.IContainer
 
-        Friend WithEvents lblCodice As System.Windows.Forms.Label
-        Friend WithEvents txtCodice As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDescrizione As System.Windows.Forms.Label
-        Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblStrutturaBilancio As System.Windows.Forms.Label
-        Friend WithEvents txtStrutturaBilancio As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblPrimaDivisa As System.Windows.Forms.Label
-        Friend WithEvents txtPrimaDivisa As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDecimaliContoPD As System.Windows.Forms.Label
-        Friend WithEvents txtDecimaliContoPD As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDecimaliSottocontoPD As System.Windows.Forms.Label
-        Friend WithEvents txtDecimaliSottocontoPD As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblSecondaDivisa As System.Windows.Forms.Label
-        Friend WithEvents txtSecondaDivisa As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDecimaliContoSD As System.Windows.Forms.Label
-        Friend WithEvents txtDecimaliContoSD As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDecimaliSottocontoSD As System.Windows.Forms.Label
-        Friend WithEvents txtDecimaliSottocontoSD As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblIntercompany As System.Windows.Forms.Label
-        Friend WithEvents txtIntercompany As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LDescrizione As System.Windows.Forms.Label
+        Friend WithEvents Descrizione As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LStrutturaBilancio As System.Windows.Forms.Label
+        Friend WithEvents StrutturaBilancio As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LPrimaDivisa As System.Windows.Forms.Label
+        Friend WithEvents PrimaDivisa As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LArrotondaPD As System.Windows.Forms.Label
+        Friend WithEvents ArrotondaPD As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LDecimaliContoPD As System.Windows.Forms.Label
+        Friend WithEvents DecimaliContoPD As DorleMex.XtraEditors.SpinEdit
+        Friend WithEvents LDecimaliSottocontoPD As System.Windows.Forms.Label
+        Friend WithEvents DecimaliSottocontoPD As DorleMex.XtraEditors.SpinEdit
+        Friend WithEvents LSecondaDivisa As System.Windows.Forms.Label
+        Friend WithEvents SecondaDivisa As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LArrotondaSD As System.Windows.Forms.Label
+        Friend WithEvents ArrotondaSD As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LDecimaliContoSD As System.Windows.Forms.Label
+        Friend WithEvents DecimaliContoSD As DorleMex.XtraEditors.SpinEdit
+        Friend WithEvents LDecimaliSottocontoSD As System.Windows.Forms.Label
+        Friend WithEvents DecimaliSottocontoSD As DorleMex.XtraEditors.SpinEdit
+        Friend WithEvents LIntercompany As System.Windows.Forms.Label
+        Friend WithEvents Intercompany As DorleMex.XtraEditors.CheckEdit
+        Friend WithEvents LSommaIntercompany As System.Windows.Forms.Label
+        Friend WithEvents SommaIntercompany As DorleMex.XtraEditors.CheckEdit
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-            Me.lblCodice = New System.Windows.Forms.Label
-            Me.txtCodice = New DorleMex.XtraEditors.TextEdit
-            Me.lblDescrizione = New System.Windows.Forms.Label
-            Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit
-            Me.lblStrutturaBilancio = New System.Windows.Forms.Label
-            Me.txtStrutturaBilancio = New DorleMex.XtraEditors.TextEdit
-            Me.lblPrimaDivisa = New System.Windows.Forms.Label
-            Me.txtPrimaDivisa = New DorleMex.XtraEditors.TextEdit
-            Me.lblDecimaliContoPD = New System.Windows.Forms.Label
-            Me.txtDecimaliContoPD = New DorleMex.XtraEditors.TextEdit
-            Me.lblDecimaliSottocontoPD = New System.Windows.Forms.Label
-            Me.txtDecimaliSottocontoPD = New DorleMex.XtraEditors.TextEdit
-            Me.lblSecondaDivisa = New System.Windows.Forms.Label
-            Me.txtSecondaDivisa = New DorleMex.XtraEditors.TextEdit
-            Me.lblDecimaliContoSD = New System.Windows.Forms.Label
-            Me.txtDecimaliContoSD = New DorleMex.XtraEditors.TextEdit
-            Me.lblDecimaliSottocontoSD = New System.Windows.Forms.Label
-            Me.txtDecimaliSottocontoSD = New DorleMex.XtraEditors.TextEdit
-            Me.lblIntercompany = New System.Windows.Forms.Label
-            Me.txtIntercompany = New DorleMex.XtraEditors.TextEdit
+            Me.LDescrizione = New System.Windows.Forms.Label
+            Me.Descrizione = New DorleMex.XtraEditors.TextEdit
+            Me.LStrutturaBilancio = New System.Windows.Forms.Label
+            Me.StrutturaBilancio = New DorleMex.XtraEditors.LookUpEdit
+            Me.LPrimaDivisa = New System.Windows.Forms.Label
+            Me.PrimaDivisa = New DorleMex.XtraEditors.LookUpEdit
+            Me.LArrotondaPD = New System.Windows.Forms.Label
+            Me.ArrotondaPD = New DorleMex.XtraEditors.LookUpEdit
+            Me.LDecimaliContoPD = New System.Windows.Forms.Label
+            Me.DecimaliContoPD = New DorleMex.XtraEditors.SpinEdit
+            Me.LDecimaliSottocontoPD = New System.Windows.Forms.Label
+            Me.DecimaliSottocontoPD = New DorleMex.XtraEditors.SpinEdit
+            Me.LSecondaDivisa = New System.Windows.Forms.Label
+            Me.SecondaDivisa = New DorleMex.XtraEditors.LookUpEdit
+            Me.LArrotondaSD = New System.Windows.Forms.Label
+            Me.ArrotondaSD = New DorleMex.XtraEditors.LookUpEdit
+            Me.LDecimaliContoSD = New System.Windows.Forms.Label
+            Me.DecimaliContoSD = New DorleMex.XtraEditors.SpinEdit
+            Me.LDecimaliSottocontoSD = New System.Windows.Forms.Label
+            Me.DecimaliSottocontoSD = New DorleMex.XtraEditors.SpinEdit
+            Me.LIntercompany = New System.Windows.Forms.Label
+            Me.Intercompany = New DorleMex.XtraEditors.CheckEdit
+            Me.LSommaIntercompany = New System.Windows.Forms.Label
+            Me.SommaIntercompany = New DorleMex.XtraEditors.CheckEdit
             Me.SuspendLayout()
             '
-            'lblCodice
+            'LDescrizione
             '
-            Me.lblCodice.Location = New System.Drawing.Point(16, 19)
-            Me.lblCodice.Name = "lblCodice"
-            Me.lblCodice.Size = New System.Drawing.Size(150, 16)
-            Me.lblCodice.Text = "Codice"
+            Me.LDescrizione.Location = New System.Drawing.Point(16, 19)
+            Me.LDescrizione.Name = "LDescrizione"
+            Me.LDescrizione.Size = New System.Drawing.Size(150, 16)
+            Me.LDescrizione.Text = "Descrizione"
             '
-            'txtCodice
+            'Descrizione
             '
-            Me.txtCodice.Location = New System.Drawing.Point(174, 16)
-            Me.txtCodice.Name = "txtCodice"
-            Me.txtCodice.Size = New System.Drawing.Size(260, 21)
+            Me.Descrizione.Location = New System.Drawing.Point(174, 16)
+            Me.Descrizione.Name = "Descrizione"
+            Me.Descrizione.Size = New System.Drawing.Size(260, 21)
             '
-            'lblDescrizione
+            'LStrutturaBilancio
             '
-            Me.lblDescrizione.Location = New System.Drawing.Point(16, 49)
-            Me.lblDescrizione.Name = "lblDescrizione"
-            Me.lblDescrizione.Size = New System.Drawing.Size(150, 16)
-            Me.lblDescrizione.Text = "Descrizione"
+            Me.LStrutturaBilancio.Location = New System.Drawing.Point(16, 49)
+            Me.LStrutturaBilancio.Name = "LStrutturaBilancio"
+            Me.LStrutturaBilancio.Size = New System.Drawing.Size(150, 16)
+            Me.LStrutturaBilancio.Text = "Struttura di bilancio"
             '
-            'txtDescrizione
+            'StrutturaBilancio
             '
-            Me.txtDescrizione.Location = New System.Drawing.Point(174, 46)
-            Me.txtDescrizione.Name = "txtDescrizione"
-            Me.txtDescrizione.Size = New System.Drawing.Size(260, 21)
+            Me.StrutturaBilancio.Location = New System.Drawing.Point(174, 46)
+            Me.StrutturaBilancio.Name = "StrutturaBilancio"
+            Me.StrutturaBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.StrutturaBilancio.Size = New System.Drawing.Size(260, 21)
             '
-            'lblStrutturaBilancio
+            'LPrimaDivisa
             '
-            Me.lblStrutturaBilancio.Location = New System.Drawing.Point(16, 79)
-            Me.lblStrutturaBilancio.Name = "lblStrutturaBilancio"
-            Me.lblStrutturaBilancio.Size = New System.Drawing.Size(150, 16)
-            Me.lblStrutturaBilancio.Text = "Struttura"
+            Me.LPrimaDivisa.Location = New System.Drawing.Point(16, 79)
+            Me.LPrimaDivisa.Name = "LPrimaDivisa"
+            Me.LPrimaDivisa.Size = New System.Drawing.Size(150, 16)
+            Me.LPrimaDivisa.Text = "Prima divisa"
             '
-            'txtStrutturaBilancio
+            'PrimaDivisa
             '
-            Me.txtStrutturaBilancio.Location = New System.Drawing.Point(174, 76)
-            Me.txtStrutturaBilancio.Name = "txtStrutturaBilancio"
-            Me.txtStrutturaBilancio.Size = New System.Drawing.Size(260, 21)
+            Me.PrimaDivisa.Location = New System.Drawing.Point(174, 76)
+            Me.PrimaDivisa.Name = "PrimaDivisa"
+            Me.PrimaDivisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.PrimaDivisa.Size = New System.Drawing.Size(260, 21)
             '
-            'lblPrimaDivisa
+            'LArrotondaPD
             '
-            Me.lblPrimaDivisa.Location = New System.Drawing.Point(16, 109)
-            Me.lblPrimaDivisa.Name = "lblPrimaDivisa"
-            Me.lblPrimaDivisa.Size = New System.Drawing.Size(150, 16)
-            Me.lblPrimaDivisa.Text = "Prima divisa"
+            Me.LArrotondaPD.Location = New System.Drawing.Point(16, 109)
+            Me.LArrotondaPD.Name = "LArrotondaPD"
+            Me.LArrotondaPD.Size = New System.Drawing.Size(150, 16)
+            Me.LArrotondaPD.Text = "Arrotondamento"
             '
-            'txtPrimaDivisa
+            'ArrotondaPD
             '
-            Me.txtPrimaDivisa.Location = New System.Drawing.Point(174, 106)
-            Me.txtPrimaDivisa.Name = "txtPrimaDivisa"
-            Me.txtPrimaDivisa.Size = New System.Drawing.Size(260, 21)
+            Me.ArrotondaPD.Location = New System.Drawing.Point(174, 106)
+            Me.ArrotondaPD.Name = "ArrotondaPD"
+            Me.ArrotondaPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.ArrotondaPD.Size = New System.Drawing.Size(260, 21)
             '
-            'lblDecimaliContoPD
+            'LDecimaliContoPD
             '
-            Me.lblDecimaliContoPD.Location = New System.Drawing.Point(16, 139)
-            Me.lblDecimaliContoPD.Name = "lblDecimaliContoPD"
-            Me.lblDecimaliContoPD.Size = New System.Drawing.Size(150, 16)
-            Me.lblDecimaliContoPD.Text = "Decimali conto"
+            Me.LDecimaliContoPD.Location = New System.Drawing.Point(16, 139)
+            Me.LDecimaliContoPD.Name = "LDecimaliContoPD"
+            Me.LDecimaliContoPD.Size = New System.Drawing.Size(150, 16)
+            Me.LDecimaliContoPD.Text = "Decimali conti"
             '
-            'txtDecimaliContoPD
+            'DecimaliContoPD
             '
-            Me.txtDecimaliContoPD.Location = New System.Drawing.Point(174, 136)
-            Me.txtDecimaliContoPD.Name = "txtDecimaliContoPD"
-            Me.txtDecimaliContoPD.Size = New System.Drawing.Size(260, 21)
+            Me.DecimaliContoPD.Location = New System.Drawing.Point(174, 136)
+            Me.DecimaliContoPD.Name = "DecimaliContoPD"
+            Me.DecimaliContoPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+            Me.DecimaliContoPD.Size = New System.Drawing.Size(260, 21)
             '
-            'lblDecimaliSottocontoPD
+            'LDecimaliSottocontoPD
             '
-            Me.lblDecimaliSottocontoPD.Location = New System.Drawing.Point(16, 169)
-            Me.lblDecimaliSottocontoPD.Name = "lblDecimaliSottocontoPD"
-            Me.lblDecimaliSottocontoPD.Size = New System.Drawing.Size(150, 16)
-            Me.lblDecimaliSottocontoPD.Text = "Decimali sottoconto"
+            Me.LDecimaliSottocontoPD.Location = New System.Drawing.Point(16, 169)
+            Me.LDecimaliSottocontoPD.Name = "LDecimaliSottocontoPD"
+            Me.LDecimaliSottocontoPD.Size = New System.Drawing.Size(150, 16)
+            Me.LDecimaliSottocontoPD.Text = "Decimali sottoconti"
             '
-            'txtDecimaliSottocontoPD
+            'DecimaliSottocontoPD
             '
-            Me.txtDecimaliSottocontoPD.Location = New System.Drawing.Point(174, 166)
-            Me.txtDecimaliSottocontoPD.Name = "txtDecimaliSottocontoPD"
-            Me.txtDecimaliSottocontoPD.Size = New System.Drawing.Size(260, 21)
+            Me.DecimaliSottocontoPD.Location = New System.Drawing.Point(174, 166)
+            Me.DecimaliSottocontoPD.Name = "DecimaliSottocontoPD"
+            Me.DecimaliSottocontoPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+            Me.DecimaliSottocontoPD.Size = New System.Drawing.Size(260, 21)
             '
-            'lblSecondaDivisa
+            'LSecondaDivisa
             '
-            Me.lblSecondaDivisa.Location = New System.Drawing.Point(16, 199)
-            Me.lblSecondaDivisa.Name = "lblSecondaDivisa"
-            Me.lblSecondaDivisa.Size = New System.Drawing.Size(150, 16)
-            Me.lblSecondaDivisa.Text = "Seconda divisa"
+            Me.LSecondaDivisa.Location = New System.Drawing.Point(16, 199)
+            Me.LSecondaDivisa.Name = "LSecondaDivisa"
+            Me.LSecondaDivisa.Size = New System.Drawing.Size(150, 16)
+            Me.LSecondaDivisa.Text = "Seconda divisa"
             '
-            'txtSecondaDivisa
+            'SecondaDivisa
             '
-            Me.txtSecondaDivisa.Location = New System.Drawing.Point(174, 196)
-            Me.txtSecondaDivisa.Name = "txtSecondaDivisa"
-            Me.txtSecondaDivisa.Size = New System.Drawing.Size(260, 21)
+            Me.SecondaDivisa.Location = New System.Drawing.Point(174, 196)
+            Me.SecondaDivisa.Name = "SecondaDivisa"
+            Me.SecondaDivisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.SecondaDivisa.Size = New System.Drawing.Size(260, 21)
             '
-            'lblDecimaliContoSD
+            'LArrotondaSD
             '
-            Me.lblDecimaliContoSD.Location = New System.Drawing.Point(16, 229)
-            Me.lblDecimaliContoSD.Name = "lblDecimaliContoSD"
-            Me.lblDecimaliContoSD.Size = New System.Drawing.Size(150, 16)
-            Me.lblDecimaliContoSD.Text = "Decimali conto (2a)"
+            Me.LArrotondaSD.Location = New System.Drawing.Point(16, 229)
+            Me.LArrotondaSD.Name = "LArrotondaSD"
+            Me.LArrotondaSD.Size = New System.Drawing.Size(150, 16)
+            Me.LArrotondaSD.Text = "Arrotondamento"
             '
-            'txtDecimaliContoSD
+            'ArrotondaSD
             '
-            Me.txtDecimaliContoSD.Location = New System.Drawing.Point(174, 226)
-            Me.txtDecimaliContoSD.Name = "txtDecimaliContoSD"
-            Me.txtDecimaliContoSD.Size = New System.Drawing.Size(260, 21)
+            Me.ArrotondaSD.Location = New System.Drawing.Point(174, 226)
+            Me.ArrotondaSD.Name = "ArrotondaSD"
+            Me.ArrotondaSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.ArrotondaSD.Size = New System.Drawing.Size(260, 21)
             '
-            'lblDecimaliSottocontoSD
+            'LDecimaliContoSD
             '
-            Me.lblDecimaliSottocontoSD.Location = New System.Drawing.Point(16, 259)
-            Me.lblDecimaliSottocontoSD.Name = "lblDecimaliSottocontoSD"
-            Me.lblDecimaliSottocontoSD.Size = New System.Drawing.Size(150, 16)
-            Me.lblDecimaliSottocontoSD.Text = "Decimali sottoconto (2a)"
+            Me.LDecimaliContoSD.Location = New System.Drawing.Point(16, 259)
+            Me.LDecimaliContoSD.Name = "LDecimaliContoSD"
+            Me.LDecimaliContoSD.Size = New System.Drawing.Size(150, 16)
+            Me.LDecimaliContoSD.Text = "Decimali conti"
             '
-            'txtDecimaliSottocontoSD
+            'DecimaliContoSD
             '
-            Me.txtDecimaliSottocontoSD.Location = New System.Drawing.Point(174, 256)
-            Me.txtDecimaliSottocontoSD.Name = "txtDecimaliSottocontoSD"
-            Me.txtDecimaliSottocontoSD.Size = New System.Drawing.Size(260, 21)
+            Me.DecimaliContoSD.Location = New System.Drawing.Point(174, 256)
+            Me.DecimaliContoSD.Name = "DecimaliContoSD"
+            Me.DecimaliContoSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+            Me.DecimaliContoSD.Size = New System.Drawing.Size(260, 21)
             '
-            'lblIntercompany
+            'LDecimaliSottocontoSD
             '
-            Me.lblIntercompany.Location = New System.Drawing.Point(16, 289)
-            Me.lblIntercompany.Name = "lblIntercompany"
-            Me.lblIntercompany.Size = New System.Drawing.Size(150, 16)
-            Me.lblIntercompany.Text = "Intercompany (T/F)"
+            Me.LDecimaliSottocontoSD.Location = New System.Drawing.Point(16, 289)
+            Me.LDecimaliSottocontoSD.Name = "LDecimaliSottocontoSD"
+            Me.LDecimaliSottocontoSD.Size = New System.Drawing.Size(150, 16)
+            Me.LDecimaliSottocontoSD.Text = "Decimali sottoconti"
             '
-            'txtIntercompany
+            'DecimaliSottocontoSD
             '
-            Me.txtIntercompany.Location = New System.Drawing.Point(174, 286)
-            Me.txtIntercompany.Name = "txtIntercompany"
-            Me.txtIntercompany.Size = New System.Drawing.Size(260, 21)
+            Me.DecimaliSottocontoSD.Location = New System.Drawing.Point(174, 286)
+            Me.DecimaliSottocontoSD.Name = "DecimaliSottocontoSD"
+            Me.DecimaliSottocontoSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+            Me.DecimaliSottocontoSD.Size = New System.Drawing.Size(260, 21)
+            '
+            'LIntercompany
+            '
+            Me.LIntercompany.Location = New System.Drawing.Point(16, 319)
+            Me.LIntercompany.Name = "LIntercompany"
+            Me.LIntercompany.Size = New System.Drawing.Size(150, 16)
+            Me.LIntercompany.Text = "Intercompany"
+            '
+            'Intercompany
+            '
+            Me.Intercompany.Location = New System.Drawing.Point(174, 316)
+            Me.Intercompany.Name = "Intercompany"
+            Me.Intercompany.Properties.Caption = ""
+            Me.Intercompany.Properties.ValueChecked = "T"
+            Me.Intercompany.Properties.ValueUnchecked = "F"
+            Me.Intercompany.Size = New System.Drawing.Size(24, 21)
+            '
+            'LSommaIntercompany
+            '
+            Me.LSommaIntercompany.Location = New System.Drawing.Point(16, 349)
+            Me.LSommaIntercompany.Name = "LSommaIntercompany"
+            Me.LSommaIntercompany.Size = New System.Drawing.Size(150, 16)
+            Me.LSommaIntercompany.Text = "Somma intercompany"
+            '
+            'SommaIntercompany
+            '
+            Me.SommaIntercompany.Location = New System.Drawing.Point(174, 346)
+            Me.SommaIntercompany.Name = "SommaIntercompany"
+            Me.SommaIntercompany.Properties.Caption = ""
+            Me.SommaIntercompany.Properties.ValueChecked = "T"
+            Me.SommaIntercompany.Properties.ValueUnchecked = "F"
+            Me.SommaIntercompany.Size = New System.Drawing.Size(24, 21)
             '
             'ParametriBilancio
             '
-            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblDescrizione, Me.txtDescrizione, Me.lblStrutturaBilancio, Me.txtStrutturaBilancio, Me.lblPrimaDivisa, Me.txtPrimaDivisa, Me.lblDecimaliContoPD, Me.txtDecimaliContoPD, Me.lblDecimaliSottocontoPD, Me.txtDecimaliSottocontoPD, Me.lblSecondaDivisa, Me.txtSecondaDivisa, Me.lblDecimaliContoSD, Me.txtDecimaliContoSD, Me.lblDecimaliSottocontoSD, Me.txtDecimaliSottocontoSD, Me.lblIntercompany, Me.txtIntercompany})
-            Me.ClientSize = New System.Drawing.Size(600, 440)
+            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.LDescrizione, Me.Descrizione, Me.LStrutturaBilancio, Me.StrutturaBilancio, Me.LPrimaDivisa, Me.PrimaDivisa, Me.LArrotondaPD, Me.ArrotondaPD, Me.LDecimaliContoPD, Me.DecimaliContoPD, Me.LDecimaliSottocontoPD, Me.DecimaliSottocontoPD, Me.LSecondaDivisa, Me.SecondaDivisa, Me.LArrotondaSD, Me.ArrotondaSD, Me.LDecimaliContoSD, Me.DecimaliContoSD, Me.LDecimaliSottocontoSD, Me.DecimaliSottocontoSD, Me.LIntercompany, Me.Intercompany, Me.LSommaIntercompany, Me.SommaIntercompany})
+            Me.ClientSize = New System.Drawing.Size(760, 480)
             Me.Name = "ParametriBilancio"
-            Me.Text = "Parametri Bilancio"
+            Me.Text = "Parametri di Bilancio"
             Me.ResumeLayout(False)
         End Sub
 

@@ -13,101 +13,89 @@ Namespace AppBase
 
         Private components As System.ComponentModel.IContainer
 
-        Friend WithEvents lblCodice As System.Windows.Forms.Label
-        Friend WithEvents txtCodice As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDescrizione As System.Windows.Forms.Label
-        Friend WithEvents txtDescrizione As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblStrutturaSrc As System.Windows.Forms.Label
-        Friend WithEvents txtStrutturaSrc As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblStrutturaDest As System.Windows.Forms.Label
-        Friend WithEvents txtStrutturaDest As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblUsaSecondaDivisa As System.Windows.Forms.Label
-        Friend WithEvents txtUsaSecondaDivisa As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LDescrizione As System.Windows.Forms.Label
+        Friend WithEvents Descrizione As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LStrutturaSrc As System.Windows.Forms.Label
+        Friend WithEvents StrutturaSrc As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LStrutturaDest As System.Windows.Forms.Label
+        Friend WithEvents StrutturaDest As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LUsaSecondaDivisa As System.Windows.Forms.Label
+        Friend WithEvents UsaSecondaDivisa As DorleMex.XtraEditors.CheckEdit
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-            Me.lblCodice = New System.Windows.Forms.Label
-            Me.txtCodice = New DorleMex.XtraEditors.TextEdit
-            Me.lblDescrizione = New System.Windows.Forms.Label
-            Me.txtDescrizione = New DorleMex.XtraEditors.TextEdit
-            Me.lblStrutturaSrc = New System.Windows.Forms.Label
-            Me.txtStrutturaSrc = New DorleMex.XtraEditors.TextEdit
-            Me.lblStrutturaDest = New System.Windows.Forms.Label
-            Me.txtStrutturaDest = New DorleMex.XtraEditors.TextEdit
-            Me.lblUsaSecondaDivisa = New System.Windows.Forms.Label
-            Me.txtUsaSecondaDivisa = New DorleMex.XtraEditors.TextEdit
+            Me.LDescrizione = New System.Windows.Forms.Label
+            Me.Descrizione = New DorleMex.XtraEditors.TextEdit
+            Me.LStrutturaSrc = New System.Windows.Forms.Label
+            Me.StrutturaSrc = New DorleMex.XtraEditors.LookUpEdit
+            Me.LStrutturaDest = New System.Windows.Forms.Label
+            Me.StrutturaDest = New DorleMex.XtraEditors.LookUpEdit
+            Me.LUsaSecondaDivisa = New System.Windows.Forms.Label
+            Me.UsaSecondaDivisa = New DorleMex.XtraEditors.CheckEdit
             Me.SuspendLayout()
             '
-            'lblCodice
+            'LDescrizione
             '
-            Me.lblCodice.Location = New System.Drawing.Point(16, 19)
-            Me.lblCodice.Name = "lblCodice"
-            Me.lblCodice.Size = New System.Drawing.Size(150, 16)
-            Me.lblCodice.Text = "Codice"
+            Me.LDescrizione.Location = New System.Drawing.Point(16, 19)
+            Me.LDescrizione.Name = "LDescrizione"
+            Me.LDescrizione.Size = New System.Drawing.Size(150, 16)
+            Me.LDescrizione.Text = "Descrizione"
             '
-            'txtCodice
+            'Descrizione
             '
-            Me.txtCodice.Location = New System.Drawing.Point(174, 16)
-            Me.txtCodice.Name = "txtCodice"
-            Me.txtCodice.Size = New System.Drawing.Size(260, 21)
+            Me.Descrizione.Location = New System.Drawing.Point(174, 16)
+            Me.Descrizione.Name = "Descrizione"
+            Me.Descrizione.Size = New System.Drawing.Size(260, 21)
             '
-            'lblDescrizione
+            'LStrutturaSrc
             '
-            Me.lblDescrizione.Location = New System.Drawing.Point(16, 49)
-            Me.lblDescrizione.Name = "lblDescrizione"
-            Me.lblDescrizione.Size = New System.Drawing.Size(150, 16)
-            Me.lblDescrizione.Text = "Descrizione"
+            Me.LStrutturaSrc.Location = New System.Drawing.Point(16, 49)
+            Me.LStrutturaSrc.Name = "LStrutturaSrc"
+            Me.LStrutturaSrc.Size = New System.Drawing.Size(150, 16)
+            Me.LStrutturaSrc.Text = "Struttura di origine"
             '
-            'txtDescrizione
+            'StrutturaSrc
             '
-            Me.txtDescrizione.Location = New System.Drawing.Point(174, 46)
-            Me.txtDescrizione.Name = "txtDescrizione"
-            Me.txtDescrizione.Size = New System.Drawing.Size(260, 21)
+            Me.StrutturaSrc.Location = New System.Drawing.Point(174, 46)
+            Me.StrutturaSrc.Name = "StrutturaSrc"
+            Me.StrutturaSrc.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.StrutturaSrc.Size = New System.Drawing.Size(260, 21)
             '
-            'lblStrutturaSrc
+            'LStrutturaDest
             '
-            Me.lblStrutturaSrc.Location = New System.Drawing.Point(16, 79)
-            Me.lblStrutturaSrc.Name = "lblStrutturaSrc"
-            Me.lblStrutturaSrc.Size = New System.Drawing.Size(150, 16)
-            Me.lblStrutturaSrc.Text = "Struttura origine"
+            Me.LStrutturaDest.Location = New System.Drawing.Point(16, 79)
+            Me.LStrutturaDest.Name = "LStrutturaDest"
+            Me.LStrutturaDest.Size = New System.Drawing.Size(150, 16)
+            Me.LStrutturaDest.Text = "Struttura di destinazione"
             '
-            'txtStrutturaSrc
+            'StrutturaDest
             '
-            Me.txtStrutturaSrc.Location = New System.Drawing.Point(174, 76)
-            Me.txtStrutturaSrc.Name = "txtStrutturaSrc"
-            Me.txtStrutturaSrc.Size = New System.Drawing.Size(260, 21)
+            Me.StrutturaDest.Location = New System.Drawing.Point(174, 76)
+            Me.StrutturaDest.Name = "StrutturaDest"
+            Me.StrutturaDest.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.StrutturaDest.Size = New System.Drawing.Size(260, 21)
             '
-            'lblStrutturaDest
+            'LUsaSecondaDivisa
             '
-            Me.lblStrutturaDest.Location = New System.Drawing.Point(16, 109)
-            Me.lblStrutturaDest.Name = "lblStrutturaDest"
-            Me.lblStrutturaDest.Size = New System.Drawing.Size(150, 16)
-            Me.lblStrutturaDest.Text = "Struttura destinazione"
+            Me.LUsaSecondaDivisa.Location = New System.Drawing.Point(16, 109)
+            Me.LUsaSecondaDivisa.Name = "LUsaSecondaDivisa"
+            Me.LUsaSecondaDivisa.Size = New System.Drawing.Size(150, 16)
+            Me.LUsaSecondaDivisa.Text = "Usa la seconda divisa"
             '
-            'txtStrutturaDest
+            'UsaSecondaDivisa
             '
-            Me.txtStrutturaDest.Location = New System.Drawing.Point(174, 106)
-            Me.txtStrutturaDest.Name = "txtStrutturaDest"
-            Me.txtStrutturaDest.Size = New System.Drawing.Size(260, 21)
-            '
-            'lblUsaSecondaDivisa
-            '
-            Me.lblUsaSecondaDivisa.Location = New System.Drawing.Point(16, 139)
-            Me.lblUsaSecondaDivisa.Name = "lblUsaSecondaDivisa"
-            Me.lblUsaSecondaDivisa.Size = New System.Drawing.Size(150, 16)
-            Me.lblUsaSecondaDivisa.Text = "Usa seconda divisa (T/F)"
-            '
-            'txtUsaSecondaDivisa
-            '
-            Me.txtUsaSecondaDivisa.Location = New System.Drawing.Point(174, 136)
-            Me.txtUsaSecondaDivisa.Name = "txtUsaSecondaDivisa"
-            Me.txtUsaSecondaDivisa.Size = New System.Drawing.Size(260, 21)
+            Me.UsaSecondaDivisa.Location = New System.Drawing.Point(174, 106)
+            Me.UsaSecondaDivisa.Name = "UsaSecondaDivisa"
+            Me.UsaSecondaDivisa.Properties.Caption = ""
+            Me.UsaSecondaDivisa.Properties.ValueChecked = "T"
+            Me.UsaSecondaDivisa.Properties.ValueUnchecked = "F"
+            Me.UsaSecondaDivisa.Size = New System.Drawing.Size(24, 21)
             '
             'StruttureRiclassificheTeste
             '
-            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblDescrizione, Me.txtDescrizione, Me.lblStrutturaSrc, Me.txtStrutturaSrc, Me.lblStrutturaDest, Me.txtStrutturaDest, Me.lblUsaSecondaDivisa, Me.txtUsaSecondaDivisa})
-            Me.ClientSize = New System.Drawing.Size(600, 440)
+            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.LDescrizione, Me.Descrizione, Me.LStrutturaSrc, Me.StrutturaSrc, Me.LStrutturaDest, Me.StrutturaDest, Me.LUsaSecondaDivisa, Me.UsaSecondaDivisa})
+            Me.ClientSize = New System.Drawing.Size(720, 460)
             Me.Name = "StruttureRiclassificheTeste"
-            Me.Text = "Riclassifiche"
+            Me.Text = "Strutture di riclassifica"
             Me.ResumeLayout(False)
         End Sub
 

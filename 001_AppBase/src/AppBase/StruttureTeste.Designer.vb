@@ -13,133 +13,158 @@ Namespace AppBase
 
         Private components As System.ComponentModel.IContainer
 
-        Friend WithEvents lblCodice As System.Windows.Forms.Label
-        Friend WithEvents txtCodice As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblCodStruttura As System.Windows.Forms.Label
-        Friend WithEvents txtCodStruttura As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDescStruttura As System.Windows.Forms.Label
-        Friend WithEvents txtDescStruttura As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblTipoCE As System.Windows.Forms.Label
-        Friend WithEvents txtTipoCE As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblCodTradDef As System.Windows.Forms.Label
-        Friend WithEvents txtCodTradDef As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblTipoStruttura As System.Windows.Forms.Label
-        Friend WithEvents txtTipoStruttura As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblCodTassonomia As System.Windows.Forms.Label
-        Friend WithEvents txtCodTassonomia As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LCodStruttura As System.Windows.Forms.Label
+        Friend WithEvents CodStruttura As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LDescStruttura As System.Windows.Forms.Label
+        Friend WithEvents DescStruttura As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LTipoCE As System.Windows.Forms.Label
+        Friend WithEvents TipoCE As DorleMex.XtraEditors.SpinEdit
+        Friend WithEvents LCodTradDef As System.Windows.Forms.Label
+        Friend WithEvents CodTradDef As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LStruttCompatibile As System.Windows.Forms.Label
+        Friend WithEvents StruttCompatibile As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LTipoStruttura As System.Windows.Forms.Label
+        Friend WithEvents TipoStruttura As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LCodTassonomia As System.Windows.Forms.Label
+        Friend WithEvents CodTassonomia As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents LEntitaLocale As System.Windows.Forms.Label
+        Friend WithEvents EntitaLocale As DorleMex.XtraEditors.CheckEdit
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-            Me.lblCodice = New System.Windows.Forms.Label
-            Me.txtCodice = New DorleMex.XtraEditors.TextEdit
-            Me.lblCodStruttura = New System.Windows.Forms.Label
-            Me.txtCodStruttura = New DorleMex.XtraEditors.TextEdit
-            Me.lblDescStruttura = New System.Windows.Forms.Label
-            Me.txtDescStruttura = New DorleMex.XtraEditors.TextEdit
-            Me.lblTipoCE = New System.Windows.Forms.Label
-            Me.txtTipoCE = New DorleMex.XtraEditors.TextEdit
-            Me.lblCodTradDef = New System.Windows.Forms.Label
-            Me.txtCodTradDef = New DorleMex.XtraEditors.TextEdit
-            Me.lblTipoStruttura = New System.Windows.Forms.Label
-            Me.txtTipoStruttura = New DorleMex.XtraEditors.TextEdit
-            Me.lblCodTassonomia = New System.Windows.Forms.Label
-            Me.txtCodTassonomia = New DorleMex.XtraEditors.TextEdit
+            Me.LCodStruttura = New System.Windows.Forms.Label
+            Me.CodStruttura = New DorleMex.XtraEditors.TextEdit
+            Me.LDescStruttura = New System.Windows.Forms.Label
+            Me.DescStruttura = New DorleMex.XtraEditors.TextEdit
+            Me.LTipoCE = New System.Windows.Forms.Label
+            Me.TipoCE = New DorleMex.XtraEditors.SpinEdit
+            Me.LCodTradDef = New System.Windows.Forms.Label
+            Me.CodTradDef = New DorleMex.XtraEditors.LookUpEdit
+            Me.LStruttCompatibile = New System.Windows.Forms.Label
+            Me.StruttCompatibile = New DorleMex.XtraEditors.LookUpEdit
+            Me.LTipoStruttura = New System.Windows.Forms.Label
+            Me.TipoStruttura = New DorleMex.XtraEditors.LookUpEdit
+            Me.LCodTassonomia = New System.Windows.Forms.Label
+            Me.CodTassonomia = New DorleMex.XtraEditors.LookUpEdit
+            Me.LEntitaLocale = New System.Windows.Forms.Label
+            Me.EntitaLocale = New DorleMex.XtraEditors.CheckEdit
             Me.SuspendLayout()
             '
-            'lblCodice
+            'LCodStruttura
             '
-            Me.lblCodice.Location = New System.Drawing.Point(16, 19)
-            Me.lblCodice.Name = "lblCodice"
-            Me.lblCodice.Size = New System.Drawing.Size(150, 16)
-            Me.lblCodice.Text = "Codice"
+            Me.LCodStruttura.Location = New System.Drawing.Point(16, 19)
+            Me.LCodStruttura.Name = "LCodStruttura"
+            Me.LCodStruttura.Size = New System.Drawing.Size(150, 16)
+            Me.LCodStruttura.Text = "Codice struttura"
             '
-            'txtCodice
+            'CodStruttura
             '
-            Me.txtCodice.Location = New System.Drawing.Point(174, 16)
-            Me.txtCodice.Name = "txtCodice"
-            Me.txtCodice.Size = New System.Drawing.Size(260, 21)
+            Me.CodStruttura.Location = New System.Drawing.Point(174, 16)
+            Me.CodStruttura.Name = "CodStruttura"
+            Me.CodStruttura.Size = New System.Drawing.Size(260, 21)
             '
-            'lblCodStruttura
+            'LDescStruttura
             '
-            Me.lblCodStruttura.Location = New System.Drawing.Point(16, 49)
-            Me.lblCodStruttura.Name = "lblCodStruttura"
-            Me.lblCodStruttura.Size = New System.Drawing.Size(150, 16)
-            Me.lblCodStruttura.Text = "Codice struttura"
+            Me.LDescStruttura.Location = New System.Drawing.Point(16, 49)
+            Me.LDescStruttura.Name = "LDescStruttura"
+            Me.LDescStruttura.Size = New System.Drawing.Size(150, 16)
+            Me.LDescStruttura.Text = "Descrizione"
             '
-            'txtCodStruttura
+            'DescStruttura
             '
-            Me.txtCodStruttura.Location = New System.Drawing.Point(174, 46)
-            Me.txtCodStruttura.Name = "txtCodStruttura"
-            Me.txtCodStruttura.Size = New System.Drawing.Size(260, 21)
+            Me.DescStruttura.Location = New System.Drawing.Point(174, 46)
+            Me.DescStruttura.Name = "DescStruttura"
+            Me.DescStruttura.Size = New System.Drawing.Size(260, 21)
             '
-            'lblDescStruttura
+            'LTipoCE
             '
-            Me.lblDescStruttura.Location = New System.Drawing.Point(16, 79)
-            Me.lblDescStruttura.Name = "lblDescStruttura"
-            Me.lblDescStruttura.Size = New System.Drawing.Size(150, 16)
-            Me.lblDescStruttura.Text = "Descrizione"
+            Me.LTipoCE.Location = New System.Drawing.Point(16, 79)
+            Me.LTipoCE.Name = "LTipoCE"
+            Me.LTipoCE.Size = New System.Drawing.Size(150, 16)
+            Me.LTipoCE.Text = "Tipo conto economico"
             '
-            'txtDescStruttura
+            'TipoCE
             '
-            Me.txtDescStruttura.Location = New System.Drawing.Point(174, 76)
-            Me.txtDescStruttura.Name = "txtDescStruttura"
-            Me.txtDescStruttura.Size = New System.Drawing.Size(260, 21)
+            Me.TipoCE.Location = New System.Drawing.Point(174, 76)
+            Me.TipoCE.Name = "TipoCE"
+            Me.TipoCE.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
+            Me.TipoCE.Size = New System.Drawing.Size(260, 21)
             '
-            'lblTipoCE
+            'LCodTradDef
             '
-            Me.lblTipoCE.Location = New System.Drawing.Point(16, 109)
-            Me.lblTipoCE.Name = "lblTipoCE"
-            Me.lblTipoCE.Size = New System.Drawing.Size(150, 16)
-            Me.lblTipoCE.Text = "Tipo conto economico"
+            Me.LCodTradDef.Location = New System.Drawing.Point(16, 109)
+            Me.LCodTradDef.Name = "LCodTradDef"
+            Me.LCodTradDef.Size = New System.Drawing.Size(150, 16)
+            Me.LCodTradDef.Text = "Lingua predefinita"
             '
-            'txtTipoCE
+            'CodTradDef
             '
-            Me.txtTipoCE.Location = New System.Drawing.Point(174, 106)
-            Me.txtTipoCE.Name = "txtTipoCE"
-            Me.txtTipoCE.Size = New System.Drawing.Size(260, 21)
+            Me.CodTradDef.Location = New System.Drawing.Point(174, 106)
+            Me.CodTradDef.Name = "CodTradDef"
+            Me.CodTradDef.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.CodTradDef.Size = New System.Drawing.Size(260, 21)
             '
-            'lblCodTradDef
+            'LStruttCompatibile
             '
-            Me.lblCodTradDef.Location = New System.Drawing.Point(16, 139)
-            Me.lblCodTradDef.Name = "lblCodTradDef"
-            Me.lblCodTradDef.Size = New System.Drawing.Size(150, 16)
-            Me.lblCodTradDef.Text = "Traduzione"
+            Me.LStruttCompatibile.Location = New System.Drawing.Point(16, 139)
+            Me.LStruttCompatibile.Name = "LStruttCompatibile"
+            Me.LStruttCompatibile.Size = New System.Drawing.Size(150, 16)
+            Me.LStruttCompatibile.Text = "Struttura compatibile"
             '
-            'txtCodTradDef
+            'StruttCompatibile
             '
-            Me.txtCodTradDef.Location = New System.Drawing.Point(174, 136)
-            Me.txtCodTradDef.Name = "txtCodTradDef"
-            Me.txtCodTradDef.Size = New System.Drawing.Size(260, 21)
+            Me.StruttCompatibile.Location = New System.Drawing.Point(174, 136)
+            Me.StruttCompatibile.Name = "StruttCompatibile"
+            Me.StruttCompatibile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.StruttCompatibile.Size = New System.Drawing.Size(260, 21)
             '
-            'lblTipoStruttura
+            'LTipoStruttura
             '
-            Me.lblTipoStruttura.Location = New System.Drawing.Point(16, 169)
-            Me.lblTipoStruttura.Name = "lblTipoStruttura"
-            Me.lblTipoStruttura.Size = New System.Drawing.Size(150, 16)
-            Me.lblTipoStruttura.Text = "Tipo struttura"
+            Me.LTipoStruttura.Location = New System.Drawing.Point(16, 169)
+            Me.LTipoStruttura.Name = "LTipoStruttura"
+            Me.LTipoStruttura.Size = New System.Drawing.Size(150, 16)
+            Me.LTipoStruttura.Text = "Tipo struttura"
             '
-            'txtTipoStruttura
+            'TipoStruttura
             '
-            Me.txtTipoStruttura.Location = New System.Drawing.Point(174, 166)
-            Me.txtTipoStruttura.Name = "txtTipoStruttura"
-            Me.txtTipoStruttura.Size = New System.Drawing.Size(260, 21)
+            Me.TipoStruttura.Location = New System.Drawing.Point(174, 166)
+            Me.TipoStruttura.Name = "TipoStruttura"
+            Me.TipoStruttura.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.TipoStruttura.Size = New System.Drawing.Size(260, 21)
             '
-            'lblCodTassonomia
+            'LCodTassonomia
             '
-            Me.lblCodTassonomia.Location = New System.Drawing.Point(16, 199)
-            Me.lblCodTassonomia.Name = "lblCodTassonomia"
-            Me.lblCodTassonomia.Size = New System.Drawing.Size(150, 16)
-            Me.lblCodTassonomia.Text = "Tassonomia XBRL"
+            Me.LCodTassonomia.Location = New System.Drawing.Point(16, 199)
+            Me.LCodTassonomia.Name = "LCodTassonomia"
+            Me.LCodTassonomia.Size = New System.Drawing.Size(150, 16)
+            Me.LCodTassonomia.Text = "Tassonomia XBRL"
             '
-            'txtCodTassonomia
+            'CodTassonomia
             '
-            Me.txtCodTassonomia.Location = New System.Drawing.Point(174, 196)
-            Me.txtCodTassonomia.Name = "txtCodTassonomia"
-            Me.txtCodTassonomia.Size = New System.Drawing.Size(260, 21)
+            Me.CodTassonomia.Location = New System.Drawing.Point(174, 196)
+            Me.CodTassonomia.Name = "CodTassonomia"
+            Me.CodTassonomia.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.CodTassonomia.Size = New System.Drawing.Size(260, 21)
+            '
+            'LEntitaLocale
+            '
+            Me.LEntitaLocale.Location = New System.Drawing.Point(16, 229)
+            Me.LEntitaLocale.Name = "LEntitaLocale"
+            Me.LEntitaLocale.Size = New System.Drawing.Size(150, 16)
+            Me.LEntitaLocale.Text = "Entità locale"
+            '
+            'EntitaLocale
+            '
+            Me.EntitaLocale.Location = New System.Drawing.Point(174, 226)
+            Me.EntitaLocale.Name = "EntitaLocale"
+            Me.EntitaLocale.Properties.Caption = ""
+            Me.EntitaLocale.Properties.ValueChecked = "T"
+            Me.EntitaLocale.Properties.ValueUnchecked = "F"
+            Me.EntitaLocale.Size = New System.Drawing.Size(24, 21)
             '
             'StruttureTeste
             '
-            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblCodStruttura, Me.txtCodStruttura, Me.lblDescStruttura, Me.txtDescStruttura, Me.lblTipoCE, Me.txtTipoCE, Me.lblCodTradDef, Me.txtCodTradDef, Me.lblTipoStruttura, Me.txtTipoStruttura, Me.lblCodTassonomia, Me.txtCodTassonomia})
-            Me.ClientSize = New System.Drawing.Size(600, 440)
+            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.LCodStruttura, Me.CodStruttura, Me.LDescStruttura, Me.DescStruttura, Me.LTipoCE, Me.TipoCE, Me.LCodTradDef, Me.CodTradDef, Me.LStruttCompatibile, Me.StruttCompatibile, Me.LTipoStruttura, Me.TipoStruttura, Me.LCodTassonomia, Me.CodTassonomia, Me.LEntitaLocale, Me.EntitaLocale})
+            Me.ClientSize = New System.Drawing.Size(720, 460)
             Me.Name = "StruttureTeste"
             Me.Text = "Strutture di Bilancio"
             Me.ResumeLayout(False)

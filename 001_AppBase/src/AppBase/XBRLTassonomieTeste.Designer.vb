@@ -13,167 +13,83 @@ Namespace AppBase
 
         Private components As System.ComponentModel.IContainer
 
-        Friend WithEvents lblCodice As System.Windows.Forms.Label
-        Friend WithEvents txtCodice As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDescTassonomia As System.Windows.Forms.Label
-        Friend WithEvents txtDescTassonomia As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblVersione As System.Windows.Forms.Label
-        Friend WithEvents txtVersione As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblTipo As System.Windows.Forms.Label
-        Friend WithEvents txtTipo As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblTipoDati As System.Windows.Forms.Label
-        Friend WithEvents txtTipoDati As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblTassonomia As System.Windows.Forms.Label
-        Friend WithEvents txtTassonomia As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblNameSpace As System.Windows.Forms.Label
-        Friend WithEvents txtNameSpace As DorleMex.XtraEditors.TextEdit
-        Friend WithEvents lblDataRilascio As System.Windows.Forms.Label
-        Friend WithEvents txtDataRilascio As DorleMex.XtraEditors.DateEdit
-        Friend WithEvents lblNomeFileSchema As System.Windows.Forms.Label
-        Friend WithEvents txtNomeFileSchema As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LDescTassonomia As System.Windows.Forms.Label
+        Friend WithEvents DescTassonomia As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LVersione As System.Windows.Forms.Label
+        Friend WithEvents Versione As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LTipo As System.Windows.Forms.Label
+        Friend WithEvents Tipo As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents LCodTradDef As System.Windows.Forms.Label
+        Friend WithEvents CodTradDef As DorleMex.XtraEditors.LookUpEdit
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-            Me.lblCodice = New System.Windows.Forms.Label
-            Me.txtCodice = New DorleMex.XtraEditors.TextEdit
-            Me.lblDescTassonomia = New System.Windows.Forms.Label
-            Me.txtDescTassonomia = New DorleMex.XtraEditors.TextEdit
-            Me.lblVersione = New System.Windows.Forms.Label
-            Me.txtVersione = New DorleMex.XtraEditors.TextEdit
-            Me.lblTipo = New System.Windows.Forms.Label
-            Me.txtTipo = New DorleMex.XtraEditors.TextEdit
-            Me.lblTipoDati = New System.Windows.Forms.Label
-            Me.txtTipoDati = New DorleMex.XtraEditors.TextEdit
-            Me.lblTassonomia = New System.Windows.Forms.Label
-            Me.txtTassonomia = New DorleMex.XtraEditors.TextEdit
-            Me.lblNameSpace = New System.Windows.Forms.Label
-            Me.txtNameSpace = New DorleMex.XtraEditors.TextEdit
-            Me.lblDataRilascio = New System.Windows.Forms.Label
-            Me.txtDataRilascio = New DorleMex.XtraEditors.DateEdit
-            Me.lblNomeFileSchema = New System.Windows.Forms.Label
-            Me.txtNomeFileSchema = New DorleMex.XtraEditors.TextEdit
+            Me.LDescTassonomia = New System.Windows.Forms.Label
+            Me.DescTassonomia = New DorleMex.XtraEditors.TextEdit
+            Me.LVersione = New System.Windows.Forms.Label
+            Me.Versione = New DorleMex.XtraEditors.TextEdit
+            Me.LTipo = New System.Windows.Forms.Label
+            Me.Tipo = New DorleMex.XtraEditors.TextEdit
+            Me.LCodTradDef = New System.Windows.Forms.Label
+            Me.CodTradDef = New DorleMex.XtraEditors.LookUpEdit
             Me.SuspendLayout()
             '
-            'lblCodice
+            'LDescTassonomia
             '
-            Me.lblCodice.Location = New System.Drawing.Point(16, 19)
-            Me.lblCodice.Name = "lblCodice"
-            Me.lblCodice.Size = New System.Drawing.Size(150, 16)
-            Me.lblCodice.Text = "Codice"
+            Me.LDescTassonomia.Location = New System.Drawing.Point(16, 19)
+            Me.LDescTassonomia.Name = "LDescTassonomia"
+            Me.LDescTassonomia.Size = New System.Drawing.Size(150, 16)
+            Me.LDescTassonomia.Text = "Descrizione"
             '
-            'txtCodice
+            'DescTassonomia
             '
-            Me.txtCodice.Location = New System.Drawing.Point(174, 16)
-            Me.txtCodice.Name = "txtCodice"
-            Me.txtCodice.Size = New System.Drawing.Size(260, 21)
+            Me.DescTassonomia.Location = New System.Drawing.Point(174, 16)
+            Me.DescTassonomia.Name = "DescTassonomia"
+            Me.DescTassonomia.Size = New System.Drawing.Size(260, 21)
             '
-            'lblDescTassonomia
+            'LVersione
             '
-            Me.lblDescTassonomia.Location = New System.Drawing.Point(16, 49)
-            Me.lblDescTassonomia.Name = "lblDescTassonomia"
-            Me.lblDescTassonomia.Size = New System.Drawing.Size(150, 16)
-            Me.lblDescTassonomia.Text = "Descrizione"
+            Me.LVersione.Location = New System.Drawing.Point(16, 49)
+            Me.LVersione.Name = "LVersione"
+            Me.LVersione.Size = New System.Drawing.Size(150, 16)
+            Me.LVersione.Text = "Versione"
             '
-            'txtDescTassonomia
+            'Versione
             '
-            Me.txtDescTassonomia.Location = New System.Drawing.Point(174, 46)
-            Me.txtDescTassonomia.Name = "txtDescTassonomia"
-            Me.txtDescTassonomia.Size = New System.Drawing.Size(260, 21)
+            Me.Versione.Location = New System.Drawing.Point(174, 46)
+            Me.Versione.Name = "Versione"
+            Me.Versione.Size = New System.Drawing.Size(260, 21)
             '
-            'lblVersione
+            'LTipo
             '
-            Me.lblVersione.Location = New System.Drawing.Point(16, 79)
-            Me.lblVersione.Name = "lblVersione"
-            Me.lblVersione.Size = New System.Drawing.Size(150, 16)
-            Me.lblVersione.Text = "Versione"
+            Me.LTipo.Location = New System.Drawing.Point(16, 79)
+            Me.LTipo.Name = "LTipo"
+            Me.LTipo.Size = New System.Drawing.Size(150, 16)
+            Me.LTipo.Text = "Tipo"
             '
-            'txtVersione
+            'Tipo
             '
-            Me.txtVersione.Location = New System.Drawing.Point(174, 76)
-            Me.txtVersione.Name = "txtVersione"
-            Me.txtVersione.Size = New System.Drawing.Size(260, 21)
+            Me.Tipo.Location = New System.Drawing.Point(174, 76)
+            Me.Tipo.Name = "Tipo"
+            Me.Tipo.Size = New System.Drawing.Size(260, 21)
             '
-            'lblTipo
+            'LCodTradDef
             '
-            Me.lblTipo.Location = New System.Drawing.Point(16, 109)
-            Me.lblTipo.Name = "lblTipo"
-            Me.lblTipo.Size = New System.Drawing.Size(150, 16)
-            Me.lblTipo.Text = "Tipo"
+            Me.LCodTradDef.Location = New System.Drawing.Point(16, 109)
+            Me.LCodTradDef.Name = "LCodTradDef"
+            Me.LCodTradDef.Size = New System.Drawing.Size(150, 16)
+            Me.LCodTradDef.Text = "Lingua predefinita"
             '
-            'txtTipo
+            'CodTradDef
             '
-            Me.txtTipo.Location = New System.Drawing.Point(174, 106)
-            Me.txtTipo.Name = "txtTipo"
-            Me.txtTipo.Size = New System.Drawing.Size(260, 21)
-            '
-            'lblTipoDati
-            '
-            Me.lblTipoDati.Location = New System.Drawing.Point(16, 139)
-            Me.lblTipoDati.Name = "lblTipoDati"
-            Me.lblTipoDati.Size = New System.Drawing.Size(150, 16)
-            Me.lblTipoDati.Text = "Tipo dati"
-            '
-            'txtTipoDati
-            '
-            Me.txtTipoDati.Location = New System.Drawing.Point(174, 136)
-            Me.txtTipoDati.Name = "txtTipoDati"
-            Me.txtTipoDati.Size = New System.Drawing.Size(260, 21)
-            '
-            'lblTassonomia
-            '
-            Me.lblTassonomia.Location = New System.Drawing.Point(16, 169)
-            Me.lblTassonomia.Name = "lblTassonomia"
-            Me.lblTassonomia.Size = New System.Drawing.Size(150, 16)
-            Me.lblTassonomia.Text = "Tassonomia"
-            '
-            'txtTassonomia
-            '
-            Me.txtTassonomia.Location = New System.Drawing.Point(174, 166)
-            Me.txtTassonomia.Name = "txtTassonomia"
-            Me.txtTassonomia.Size = New System.Drawing.Size(260, 21)
-            '
-            'lblNameSpace
-            '
-            Me.lblNameSpace.Location = New System.Drawing.Point(16, 199)
-            Me.lblNameSpace.Name = "lblNameSpace"
-            Me.lblNameSpace.Size = New System.Drawing.Size(150, 16)
-            Me.lblNameSpace.Text = "Namespace"
-            '
-            'txtNameSpace
-            '
-            Me.txtNameSpace.Location = New System.Drawing.Point(174, 196)
-            Me.txtNameSpace.Name = "txtNameSpace"
-            Me.txtNameSpace.Size = New System.Drawing.Size(260, 21)
-            '
-            'lblDataRilascio
-            '
-            Me.lblDataRilascio.Location = New System.Drawing.Point(16, 229)
-            Me.lblDataRilascio.Name = "lblDataRilascio"
-            Me.lblDataRilascio.Size = New System.Drawing.Size(150, 16)
-            Me.lblDataRilascio.Text = "Data rilascio"
-            '
-            'txtDataRilascio
-            '
-            Me.txtDataRilascio.Location = New System.Drawing.Point(174, 226)
-            Me.txtDataRilascio.Name = "txtDataRilascio"
-            Me.txtDataRilascio.Size = New System.Drawing.Size(260, 21)
-            '
-            'lblNomeFileSchema
-            '
-            Me.lblNomeFileSchema.Location = New System.Drawing.Point(16, 259)
-            Me.lblNomeFileSchema.Name = "lblNomeFileSchema"
-            Me.lblNomeFileSchema.Size = New System.Drawing.Size(150, 16)
-            Me.lblNomeFileSchema.Text = "File schema"
-            '
-            'txtNomeFileSchema
-            '
-            Me.txtNomeFileSchema.Location = New System.Drawing.Point(174, 256)
-            Me.txtNomeFileSchema.Name = "txtNomeFileSchema"
-            Me.txtNomeFileSchema.Size = New System.Drawing.Size(260, 21)
+            Me.CodTradDef.Location = New System.Drawing.Point(174, 106)
+            Me.CodTradDef.Name = "CodTradDef"
+            Me.CodTradDef.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.CodTradDef.Size = New System.Drawing.Size(260, 21)
             '
             'XBRLTassonomieTeste
             '
-            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblDescTassonomia, Me.txtDescTassonomia, Me.lblVersione, Me.txtVersione, Me.lblTipo, Me.txtTipo, Me.lblTipoDati, Me.txtTipoDati, Me.lblTassonomia, Me.txtTassonomia, Me.lblNameSpace, Me.txtNameSpace, Me.lblDataRilascio, Me.txtDataRilascio, Me.lblNomeFileSchema, Me.txtNomeFileSchema})
-            Me.ClientSize = New System.Drawing.Size(600, 440)
+            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.LDescTassonomia, Me.DescTassonomia, Me.LVersione, Me.Versione, Me.LTipo, Me.Tipo, Me.LCodTradDef, Me.CodTradDef})
+            Me.ClientSize = New System.Drawing.Size(720, 460)
             Me.Name = "XBRLTassonomieTeste"
             Me.Text = "Tassonomie XBRL"
             Me.ResumeLayout(False)
