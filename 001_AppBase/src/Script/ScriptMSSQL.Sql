@@ -453,6 +453,8 @@ CREATE TABLE [<Database Name>].dbo.StampaTemplateColonne (
 	Divisa int NULL,
 	Periodo nvarchar(5) NULL,
 	Bordo int NULL,
+	Stile int NULL,
+	Allineamento smallint NULL,
 	CONSTRAINT PK_StampaTemplateColonne PRIMARY KEY (Codice, Conto, Sottoconto, Posizione)
 )
 
@@ -1145,7 +1147,7 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieRighe (
 	Descrizione nvarchar(255) NULL,
 	Ordine int NULL,
 	TipoDati int NULL,
-	TipoContenuto int NULL,
+	TipoContenuto char(1) NULL,
 	TipoConto nvarchar(20) NULL,
 	TipoPeriodo nvarchar(20) NULL,
 	AnagraficaAssociata nvarchar(50) NULL,
@@ -1196,7 +1198,7 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieDatiAnagrafici (
 	AziendaID int NOT NULL,
 	Codice int NOT NULL,
 	TassonomiaID nvarchar(255) NOT NULL,
-	TipoContenuto int NULL,
+	TipoContenuto char(1) NULL,
 	Valore nvarchar(255) NULL,
 	CONSTRAINT PK_XBRLTassonomieDatiAnagrafici PRIMARY KEY (AziendaID, Codice, TassonomiaID)
 )
