@@ -40,7 +40,7 @@ Partial Public Class Capitoli
     End Sub
 
     Private Sub Capitoli_BeforeExecDataEntryCommand() Handles Me.BeforeExecDataEntryCommand
-        If (Me.OperationSelected = Operation.NEW) Then
+        If (Me.OperationSelected = Operation.NEW_RECORD) Then
             ' This runs only for a new row. It proposes the highest existing section number plus
             ' one, e.g. 7 gives 8. Another save can still claim the same number first.
             CapitoliStandard.DefaultValues("Capitolo") = CapitoliStandard.GetMaxCapitolo() + 1

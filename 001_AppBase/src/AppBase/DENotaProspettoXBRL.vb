@@ -110,10 +110,10 @@ Namespace AppBase
         ''' database.
         ''' </summary>
         Public Overrides Function Update()
-            _XBRLNotaRighe.ParameterType() = AppDbTable.ParameterTypeAvaiable.ParameterQuestions
+            _XBRLNotaRighe.ParameterType() = AppDbTable.ParameterTypeAvaiable.INTERNAL
             _XBRLNotaRighe.FieldsNameList = "Contenuto,PeriodoRiferimento"
             _XBRLNotaRighe.RefreshUpdateCmd()
-            _XBRLNotaRighe.Update(MyBase.GetIntDataTable, False, AppDbTable.AvaiableOperationType.OperationUpdate)
+            _XBRLNotaRighe.Update(MyBase.GetIntDataTable, False, AppDbTable.AvaiableOperationType.DB_UPDATE)
 
         End Function
     End Class

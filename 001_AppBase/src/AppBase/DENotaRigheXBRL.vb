@@ -62,10 +62,10 @@ Namespace AppBase
 
         Public Overrides Function Update() As Object
 
-            _XBRLNotaRighe.ParameterType = ParameterTypeAvaiable.Integer
+            _XBRLNotaRighe.ParameterType = ParameterTypeAvaiable.INTERNAL
             _XBRLNotaRighe.FieldsNameList = "Contenuto,UsaValoriManuali"
             _XBRLNotaRighe.RefreshUpdateCmd()
-            _XBRLNotaRighe.Update(MyBase.GetIntDataTable(), True, AvaiableOperationType.Update)
+            _XBRLNotaRighe.Update(MyBase.GetIntDataTable(), True, AvaiableOperationType.DB_UPDATE)
 
         End Function
         Public Sub ValorizzaProspetto(ByVal AppEnv As AppEnv, ByVal NotaID As Integer, ByVal CodTassonomia As Integer, ByVal CodEntitaColl As Integer, ByVal DivisaTabRif As Analizzatore.TipiImporto, ByVal CodStrutturaBil As Integer)
@@ -99,7 +99,7 @@ Namespace AppBase
             colName = "Valore1"
             ColOffVal = 1
 
-            If DivisaTabRif = Analizzatore.TipiImporto.Importo2 Then
+            If DivisaTabRif = Analizzatore.TipiImporto.SECONDA_DIVISA Then
                 colName = "Valore2"
             End If
 
@@ -118,7 +118,7 @@ Namespace AppBase
             While Not XBRLRigheProspetto.NoMoreRows
                 TrovatoValore = False
 
-                sql = "SELECT Codice FROM TabelleTesta WHERE (CodInterno = '" & XBRLRigheProspetto("LinkTabella").ToString() & "')" & " AND (CodEntitaColl = " & CodEntitaColl.ToString() & ")" & " AND (Tipo = " & TabelleTeste.TipoTabella.TabellaIncomplete & ")" & " AND (Natura = " & TabelleTeste.NaturaTabella.Bilanci & ")"
+                sql = "SELECT Codice FROM TabelleTesta WHERE (CodInterno = '" & XBRLRigheProspetto("LinkTabella").ToString() & "')" & " AND (CodEntitaColl = " & CodEntitaColl.ToString() & ")" & " AND (Tipo = " & TabelleTeste.TipoTabella.NOTA & ")" & " AND (Natura = " & TabelleTeste.NaturaTabella.XBRL & ")"
                 Cmd2.CommandText = sql
                 CodTabella = Cmd2.ExecuteScalar()
 
@@ -512,7 +512,7 @@ Namespace AppBase
                         WhereCodTab = "Codice = " & CodTabella
                     Else
                         ConnTabelle = AppEnv.EnvConnLocal.Conn
-                        WhereCodTab = "CodEntitaColl = " & CodNotaColl & " AND CodInterno = '" & XBRLNotaRighe("LinkTabella") & "' AND (Tipo = " & TabelleTeste.TipoTabella.TabellaIncomplete & ") AND (Natura = " & TabelleTeste.NaturaTabella.Bilanci & ")"
+                        WhereCodTab = "CodEntitaColl = " & CodNotaColl & " AND CodInterno = '" & XBRLNotaRighe("LinkTabella") & "' AND (Tipo = " & TabelleTeste.TipoTabella.NOTA & ") AND (Natura = " & TabelleTeste.NaturaTabella.XBRL & ")"
                     End If
 
                     TabelleTeste = New TabelleTeste(ConnTabelle, "TesteTabXBRL")
@@ -643,7 +643,7 @@ Namespace AppBase
             DocuMgrLocal.NewDocument()
             TabelleTeste = New TabelleTeste(AppEnv.EnvConnLocal.Conn, "TesteTabXBRL")
 
-            TabelleTeste.WhereString = "CodEntitaColl = " & CodBilColl & " AND CodInterno = '" & LinkTabella & "' AND (Tipo = " & TabelleTeste.TipoTabella.TabellaIncomplete & ") AND (Natura = " & TabelleTeste.NaturaTabella.Bilanci & ")"
+            TabelleTeste.WhereString = "CodEntitaColl = " & CodBilColl & " AND CodInterno = '" & LinkTabella & "' AND (Tipo = " & TabelleTeste.TipoTabella.NOTA & ") AND (Natura = " & TabelleTeste.NaturaTabella.XBRL & ")"
             TabelleTeste.GetTable()
 
             If Not TabelleTeste.NoMoreRows Then

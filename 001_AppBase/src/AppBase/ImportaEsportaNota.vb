@@ -93,7 +93,7 @@ Public Class ImportaEsportaNota
     ''' Maps each style name to its Codice, and the first row for a name wins.
     ''' </summary>
     Private Sub LeggiCodiciStili()
-        Dim Stili As New Stili(MyEnv.EnvConnGlobal.Conn, "Stili")
+        Dim Stili As New AppDBBaseClass.Stili(MyEnv.EnvConnGlobal.Conn, "Stili")
         Stili.GetTable()
         Dim Riga As DataRow
         For Each Riga In Stili.GetDataTable.Rows
@@ -276,7 +276,7 @@ Public Class ImportaEsportaNota
         CreaTabelleStrutturaNota(CodiceStrutturaNota, True)
         CreaNotaRTF(NomeFileRTF)
         CreaTabelleNotaCapitoli(CodiceStrutturaNota)
-        CreaTabelleTabelleBilancio(CodiceStruttura, True, TabelleTeste.TipoTabella.NoTab)
+        CreaTabelleTabelleBilancio(CodiceStruttura, True, TabelleTeste.TipoTabella.NOTA)
         expds.WriteXml(NomeFileExp, XmlWriteMode.WriteSchema)
     End Sub
 
@@ -355,7 +355,7 @@ Public Class ImportaEsportaNota
         RimappaStruttureNota(NuovoCodEntitaColl, TesteNota, False, "")
     End Sub
     Private Sub RimappaStruttureNota(ByVal NuovoCodEntitaColl As Integer, ByRef TesteNota() As DataRow, ByVal Struttura As Boolean, ByVal SiglaStrutturaCorrente As String)
-        Dim Aziende As New Aziende(MyEnv.EnvConnGlobal.Conn, "Aziende")
+        Dim Aziende As New AppDBBaseClass.Aziende(MyEnv.EnvConnGlobal.Conn, "Aziende")
         Aziende.FieldsNameList = "Codice,CodAzienda,RagioneSociale"
         Aziende.WhereString = "Codice = " & MyEnv.EnvAziende.AziendaCorrente.ToString
         Aziende.GetTable()
@@ -492,7 +492,7 @@ Public Class ImportaEsportaNota
                                      "TipoBilRif,DivisaTabRif,ST.CodStruttura as Sigla"
             _StrutturaNota = New AppDBBaseClass.Nota(DataAdapterConn, "StruttureNota")
             _StrutturaNota.FieldsNameList = "Codice,Descrizione,CodEntitaColl,NomeFile,Tipo,TipoBilRif,DivisaTabRif"
-            _StrutturaNota.ParameterType = AppDbTable.ParameterTypeAvaiable.Question
+            _StrutturaNota.ParameterType = AppDbTable.ParameterTypeAvaiable.INTERNAL
         End Sub
     End Class
 End Class

@@ -50,7 +50,7 @@ Partial Public Class SelezionaTabelleNota
 
 #Region " Private Control variables "
 
-    Private prvAziende As Aziende
+    Private prvAziende As AppDBBaseClass.Aziende
     Private prvPeriodiTmp As DETabellePeriodi
     Private prvTesteBilanci As DETabelleBilanci
     Private prvTesteBilanciTemp As DETabelleBilanci
@@ -126,14 +126,14 @@ Partial Public Class SelezionaTabelleNota
     ''' Inizializza le variabili relative alle tabelle di database<newpara></newpara>
     ''' Inizializza il controllo DataGrid collegadolo alle relative tabelle di database</remarks>
     Private Sub SelezionaNotaTabelle_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If AppEnv.EnvTabManager.chkLoadTab(TipoTab.BMK_ESERCIZI) Then
-            AppEnv.EnvTabManager.CopyTab(TipoTab.BMK_ESERCIZI)
+        If AppEnv.EnvTabManager.chkLoadTab(TabManager.TabID.Periodi) Then
+            AppEnv.EnvTabManager.CopyTab(TabManager.TabID.Periodi)
         End If
         EnvLocalTmp = New EnvConn(AppEnv.CodiceApplicazione)
-        If AppEnv.EnvUser.UserGroup = Global.AppObject.UserGroup.admin Then
-            prvAziende = New Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
+        If AppEnv.EnvUser.UserGroup = Global.AppObject.UserGroup.Administrators Then
+            prvAziende = New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
         Else
-            prvAziende = New Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende", AppEnv.EnvUser.UserID)
+            prvAziende = New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende", AppEnv.EnvUser.UserID)
         End If
         prvAziende.FieldsNameList = "Codice,CodAzienda,RagioneSociale,CodiceEsterno"
         prvAziende.OrderFieldsList = "RagioneSociale"
@@ -274,7 +274,7 @@ Partial Public Class SelezionaTabelleNota
 
             ' If the database cannot be opened, nothing is imported and the row expands with no
             ' periods.
-            If EnvLocalTmp.EnvConnState <> ConnState.Closed Then
+            If EnvLocalTmp.EnvConnState <> ConnectionState.Closed Then
 
                 ' This keeps the same constructor choice as the Load method, so imported
                 ' statements match the filter of the local table.
@@ -446,12 +446,12 @@ Partial Public Class SelezionaTabelleNota
                     If Natura = CType(Nothing, TabelleTeste.NaturaTabella) Then
                         prvNotaTemp = New DETabelleNota(EnvLocalTmp.Conn, "SelezionaNotaTemp", sender.GetRowCellValue(e.RowHandle, sender.Columns("CodAzienda")), sender.GetRowCellValue(e.RowHandle, sender.Columns("Codice")))
                     Else
-                        prvNotaTemp = New DETabelleNota(EnvLocalTmp.Conn, "SelezionaNotaTemp", sender.GetRowCellValue(e.RowHandle, sender.Columns("CodAzienda")), sender.GetRowCellValue(e.RowHandle, sender.Columns("Codice")), Natura)
+                        prvNotaTemp = New DETabelleNota(EnvLocalTmp.Conn, "SelezionaNotaTemp", CInt(sender.GetRowCellValue(e.RowHandle, sender.Columns("CodAzienda"))), CInt(sender.GetRowCellValue(e.RowHandle, sender.Columns("Codice"))), Natura)
                     End If
                 Else
                     ' With a structure, CodiceStruttura goes before the statement code, which is
                     ' the opposite of the order in the overloads above.
-                    prvNotaTemp = New DETabelleNota(EnvLocalTmp.Conn, "SelezionaNotaTemp", sender.GetRowCellValue(e.RowHandle, sender.Columns("CodAzienda")), Me.CodiceStruttura, sender.GetRowCellValue(e.RowHandle, sender.Columns("Codice")))
+                    prvNotaTemp = New DETabelleNota(EnvLocalTmp.Conn, "SelezionaNotaTemp", CInt(sender.GetRowCellValue(e.RowHandle, sender.Columns("CodAzienda"))), Me.CodiceStruttura, CInt(sender.GetRowCellValue(e.RowHandle, sender.Columns("Codice"))))
                 End If
 
                 prvNotaTemp.GetTable()

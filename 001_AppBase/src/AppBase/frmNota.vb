@@ -183,7 +183,7 @@ Public Class frmNota
         ' at most one branch runs and no Id is assigned twice. TipoNota and AppEnv must be set
         ' before Load, because this method reads both.
         If TipoNota = AppDBBaseClass.Nota.TipoNota.Locale Then
-            If AppEnv.CodiceApplicazione = EnvCodApp.AppBilanci Then
+            If AppEnv.CodiceApplicazione = EnvCodApp.APP_BILANCIO Then
                 ElencoTabelleBil = New DorleMex.XtraBars.BarButtonItem
                 barManager1.Items.AddRange(New DorleMex.XtraBars.BarItem() {Me.ElencoTabelleBil})
                 ' Index 6 is Formula here. The next two inserts also use 6, so each lands in front
@@ -707,7 +707,7 @@ Public Class frmNota
                 ' Layout and Globale read from the global connection, Locale and XBRL from the
                 ' local one. This matches the connection used for Capitoli in frmNota_Load.
                 currZoom.Connection = AppEnv.EnvConnGlobal.Conn
-                currZoom.WhereString = "StampaTemplateTeste.CodStruttura = " & CodEntitaColl.ToString & " And TabelleTesta.Tipo = " & CInt(TabelleTeste.TipoTabella.NotaCommentoLayout)
+                currZoom.WhereString = "StampaTemplateTeste.CodStruttura = " & CodEntitaColl.ToString & " And TabelleTesta.Tipo = " & CInt(TabelleTeste.TipoTabella.STRUTTURA_LAYOUT_STAMPA)
                 currZoom.FieldsNameList = "TabelleTesta.Codice, TabelleTesta.CodInterno, TabelleTesta.Descrizione, TabelleTesta.CodEntitaColl, StampaTemplateTeste.CodInterno, StampaTemplateTeste.CodStruttura"
                 currZoom.ViewDef = "TabelleTesta INNER JOIN StampaTemplateTeste ON TabelleTesta.CodEntitaColl = StampaTemplateTeste.Codice"
             Case AppDBBaseClass.Nota.TipoNota.Globale
@@ -822,6 +822,13 @@ Public Class frmNota
     End Function
 
 
+    ''' <summary>
+    ''' Keeps the client position of the last click; RimuoviTag removes the tag found there.
+    ''' </summary>
+    Private Sub rtPad_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Point = New Point(e.X, e.Y)
+    End Sub
+
     Private Sub rtPad_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rtPad.MouseUp
         ' MouseButtons is a flag set, so the test is a bit AND. The popup opens only when the
         ' button is released inside the client area; MousePosition is in screen coordinates.
@@ -911,10 +918,10 @@ Public Class frmNota
         ' Ambito 0 selects the company balance-sheet tables; any other value selects the registry
         ' tables.
         If TestaBilancioColl("Ambito") = 0 Then 'bilanci societari
-            currZoom.WhereString = "Tipo = " + CStr(TabelleTeste.TipoTabella.TabelleBilancio) + " AND CodEntitaColl = " & CStr(CodEntitaColl)
+            currZoom.WhereString = "Tipo = " + CStr(TabelleTeste.TipoTabella.BILANCIO) + " AND CodEntitaColl = " & CStr(CodEntitaColl)
             'ELSE TABELLE ANAGRAFICHE
         Else
-            currZoom.WhereString = "Tipo = " + CStr(TabelleTeste.TipoTabella.AnagraficheTabelleBilancio) + " AND CodEntitaColl = " & CStr(CodEntitaColl)
+            currZoom.WhereString = "Tipo = " + CStr(TabelleTeste.TipoTabella.BILANCIO_CONSOLIDATO) + " AND CodEntitaColl = " & CStr(CodEntitaColl)
         End If
         currZoom.FieldsNameList = "TabelleTesta.Codice, TabelleTesta.CodInterno, TabelleTesta.Descrizione"
         currZoom.ViewDef = "TabelleTesta"
@@ -936,7 +943,7 @@ Public Class frmNota
         Dim TabAziende As AppDBBaseClass.Aziende
         ' Administrators load every company; other users load the list built for their UserID. The
         ' row's company is looked up in that list below.
-        If AppEnv.EnvUser.UserGroup = UserGroup.Amministratore Then
+        If AppEnv.EnvUser.UserGroup = UserGroup.Administrators Then
             TabAziende = New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
         Else
             TabAziende = New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende", AppEnv.EnvUser.UserID)

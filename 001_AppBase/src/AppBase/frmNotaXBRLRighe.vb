@@ -45,7 +45,7 @@ Public Class frmNotaXBRLRighe
     Private DENotaRigheXBRL As DENotaRigheXBRL
     Private SezioniXBRL As XBRLTassonomieSezioni
 
-    Private Stili As Stili
+    Private Stili As AppDBBaseClass.Stili
 
     Private wrow As DataRow
 
@@ -128,7 +128,7 @@ Public Class frmNotaXBRLRighe
         Me.ListGrid.GridView2.Columns("Valorizzato").ColumnEdit = Me.ListGrid.RepositoryItemCheckEdit1
 
         'Carico gli stili di colonne
-        Me.Stili = New Stili(Me.AppEnv.EnvConnGlobal.Conn, "Stili")
+        Me.Stili = New AppDBBaseClass.Stili(Me.AppEnv.EnvConnGlobal.Conn, "Stili")
         ' Only style rows with a negative Codice are loaded.
         Me.Stili.WhereString = "Codice < 0"
         Me.Stili.GetTable()
@@ -209,7 +209,7 @@ Public Class frmNotaXBRLRighe
 
     Private Sub frmNotaXBRL_BeforeExecDataEntryCommand() Handles Me.BeforeExecDataEntryCommand
 
-        If Me.OperationSelected = AppWindows.SinglePageForm.Operation.Update Then
+        If Me.OperationSelected = AppWindows.SinglePageForm.Operation.MODIFY_RECORD Then
             Me.CheckEdit1.CheckState = CheckState.Unchecked
             ' Turns the stored &amp; back into & so the editor shows the text as typed. The
             ' preview is unchecked first, which hides Panel2 and blanks the browser during
@@ -368,7 +368,7 @@ Public Class frmNotaXBRLRighe
 
             Cursor.Current = Cursors.WaitCursor
             'Stampa tassonomie
-            Dim tabAziende As New Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende")
+            Dim tabAziende As New AppDBBaseClass.Aziende(Me.AppEnv.EnvConnGlobal.Conn, "Aziende")
             tabAziende.FieldsNameList = "Codice,CodAzienda,RagioneSociale"
             tabAziende.WhereString = "Codice = " & AppEnv.EnvAziende.AziendaCorrente.ToString()
             tabAziende.GetTable()
@@ -465,7 +465,7 @@ Public Class frmNotaXBRLRighe
 
         Me.currZoom.Connection = Me.AppEnv.EnvConnLocal.Conn
         ' Only tables of type InformazioneAggiuntiva that belong to entity cod are offered.
-        Me.currZoom.WhereString = "Tipo = " & AppDBBaseClass.TabelleTeste.TipoTabella.InformazioneAggiuntiva & " AND CodEntitaColl = " & cod
+        Me.currZoom.WhereString = "Tipo = " & AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO & " AND CodEntitaColl = " & cod
         Me.currZoom.FieldsNameList = "TabelleTesta.Codice, TabelleTesta.CodInterno, TabelleTesta.Descrizione"
         Me.currZoom.ViewDef = "TabelleTesta"
         Me.currZoom.VisibleColumnList = "CodInterno,Descrizione"
