@@ -49,6 +49,38 @@ Public Class EnhRichTextBox
    End Sub
 
    ''' <summary>
+   ''' Format 0 (DataFormats.GetFormat(0), which Mono does not name) asks whether the clipboard holds
+   ''' anything the box can paste, i.e. rich or plain text; other formats are checked by RichTextBox.
+   ''' </summary>
+   Public Shadows Function CanPaste(ByVal clipFormat As DataFormats.Format) As Boolean
+      If clipFormat Is Nothing OrElse clipFormat.Id = 0 Then
+         Return Clipboard.ContainsText(TextDataFormat.Rtf) OrElse Clipboard.ContainsText()
+      End If
+      Return MyBase.CanPaste(clipFormat)
+   End Function
+
+   ''' <summary>
+   ''' Searches the text as RichTextBox.Find does and selects the text found, which Mono's
+   ''' RichTextBox leaves unselected; returns its position, -1 when it is not found.
+   ''' </summary>
+   Public Shadows Function Find(ByVal str As String, ByVal options As RichTextBoxFinds) As Integer
+      Return Seleziona(MyBase.Find(str, options), str)
+   End Function
+
+   Public Shadows Function Find(ByVal str As String, ByVal start As Integer, ByVal options As RichTextBoxFinds) As Integer
+      Return Seleziona(MyBase.Find(str, start, options), str)
+   End Function
+
+   Public Shadows Function Find(ByVal str As String, ByVal start As Integer, ByVal [end] As Integer, ByVal options As RichTextBoxFinds) As Integer
+      Return Seleziona(MyBase.Find(str, start, [end], options), str)
+   End Function
+
+   Private Function Seleziona(ByVal Pos As Integer, ByVal str As String) As Integer
+      If Pos >= 0 Then Me.Select(Pos, str.Length)
+      Return Pos
+   End Function
+
+   ''' <summary>
    ''' Writes the tag in place of the selection, in the given colour, and leaves the caret after it.
    ''' Text typed afterwards takes the colour the caret had before.
    ''' </summary>

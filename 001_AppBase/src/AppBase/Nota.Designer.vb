@@ -56,7 +56,7 @@ Namespace AppBase
             '
             Me.txtDescrizione.Location = New System.Drawing.Point(174, 49)
             Me.txtDescrizione.Name = "txtDescrizione"
-            Me.txtDescrizione.Size = New System.Drawing.Size(300, 21)
+            Me.txtDescrizione.Size = New System.Drawing.Size(260, 21)
             '
             'lblTipoBilRif
             '
@@ -70,7 +70,7 @@ Namespace AppBase
             Me.leTipoBilRif.Location = New System.Drawing.Point(174, 79)
             Me.leTipoBilRif.Name = "leTipoBilRif"
             Me.leTipoBilRif.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
-            Me.leTipoBilRif.Size = New System.Drawing.Size(300, 21)
+            Me.leTipoBilRif.Size = New System.Drawing.Size(260, 21)
             '
             'lblDivisaTabRif
             '
@@ -84,7 +84,7 @@ Namespace AppBase
             Me.leDivisaTabRif.Location = New System.Drawing.Point(174, 109)
             Me.leDivisaTabRif.Name = "leDivisaTabRif"
             Me.leDivisaTabRif.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
-            Me.leDivisaTabRif.Size = New System.Drawing.Size(300, 21)
+            Me.leDivisaTabRif.Size = New System.Drawing.Size(260, 21)
             '
             'lblNotaStandard
             '
@@ -98,12 +98,12 @@ Namespace AppBase
             Me.leNotaStandard.Location = New System.Drawing.Point(174, 139)
             Me.leNotaStandard.Name = "leNotaStandard"
             Me.leNotaStandard.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
-            Me.leNotaStandard.Size = New System.Drawing.Size(300, 21)
+            Me.leNotaStandard.Size = New System.Drawing.Size(260, 21)
             '
             'Nota
             '
             Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblTitolo, Me.lblDescrizione, Me.txtDescrizione, Me.lblTipoBilRif, Me.leTipoBilRif, Me.lblDivisaTabRif, Me.leDivisaTabRif, Me.lblNotaStandard, Me.leNotaStandard})
-            Me.ClientSize = New System.Drawing.Size(760, 440)
+            Me.ClientSize = New System.Drawing.Size(860, 440)
             Me.Name = "Nota"
             Me.Text = "Nota Integrativa"
             Me.ResumeLayout(False)

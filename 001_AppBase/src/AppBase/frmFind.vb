@@ -5,9 +5,9 @@ Namespace AppBase
     ''' </summary>
     Public Class frmFind
 
-        Protected prvTesto As System.Windows.Forms.RichTextBox
+        Protected prvTesto As AppComponents.EnhRichTextBox
 
-        Public Sub New(ByVal Testo As System.Windows.Forms.RichTextBox, ByVal OwnerBounds As System.Drawing.Rectangle)
+        Public Sub New(ByVal Testo As AppComponents.EnhRichTextBox, ByVal OwnerBounds As System.Drawing.Rectangle)
             MyBase.New()
             InitializeComponent()
             prvTesto = Testo

@@ -11,33 +11,37 @@ Namespace AppBase
         Friend WithEvents btnSostituisci As System.Windows.Forms.Button
         Friend WithEvents btnSostituisciTutto As System.Windows.Forms.Button
 
-        Public Sub New(ByVal Testo As System.Windows.Forms.RichTextBox, ByVal OwnerBounds As System.Drawing.Rectangle)
+        Public Sub New(ByVal Testo As AppComponents.EnhRichTextBox, ByVal OwnerBounds As System.Drawing.Rectangle)
             MyBase.New(Testo, OwnerBounds)
             Me.Label2 = New System.Windows.Forms.Label
             Me.txtSostituisci = New System.Windows.Forms.TextBox
             Me.btnSostituisci = New System.Windows.Forms.Button
             Me.btnSostituisciTutto = New System.Windows.Forms.Button
             Me.SuspendLayout()
+            Me.Label2.Name = "Label2"
             Me.Label2.Location = New System.Drawing.Point(8, 40)
             Me.Label2.Size = New System.Drawing.Size(62, 16)
             Me.Label2.Text = "Sostituisci:"
+            Me.txtSostituisci.Name = "txtSostituisci"
             Me.txtSostituisci.Location = New System.Drawing.Point(72, 37)
             Me.txtSostituisci.Size = New System.Drawing.Size(220, 20)
             Me.txtSostituisci.TabIndex = 1
             Me.chkMaiuscole.Top = 66
             Me.chkParola.Top = 88
+            Me.btnSostituisci.Name = "btnSostituisci"
             Me.btnSostituisci.Location = New System.Drawing.Point(304, 39)
-            Me.btnSostituisci.Size = New System.Drawing.Size(90, 24)
+            Me.btnSostituisci.Size = New System.Drawing.Size(110, 24)
             Me.btnSostituisci.Text = "Sostituisci"
+            Me.btnSostituisciTutto.Name = "btnSostituisciTutto"
             Me.btnSostituisciTutto.Location = New System.Drawing.Point(304, 69)
-            Me.btnSostituisciTutto.Size = New System.Drawing.Size(90, 24)
+            Me.btnSostituisciTutto.Size = New System.Drawing.Size(110, 24)
             Me.btnSostituisciTutto.Text = "Sostituisci tutto"
             Me.btnChiudi.Top = 99
             Me.Controls.Add(Me.Label2)
             Me.Controls.Add(Me.txtSostituisci)
             Me.Controls.Add(Me.btnSostituisci)
             Me.Controls.Add(Me.btnSostituisciTutto)
-            Me.ClientSize = New System.Drawing.Size(404, 132)
+            Me.ClientSize = New System.Drawing.Size(424, 132)
             Me.Text = "Sostituisci"
             Me.ResumeLayout(False)
         End Sub

@@ -1120,6 +1120,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleTassonomieNITrad (
 CREATE TABLE [<Database Name>].dbo.XBRLTassonomieTeste (
 	Codice int NOT NULL,
 	DescTassonomia nvarchar(255) NULL,
+	Descrizione nvarchar(255) NULL,
 	Versione nvarchar(50) NULL,
 	Tipo nvarchar(50) NULL,
 	TipoDati int NULL,
