@@ -1,0 +1,164 @@
+''' <summary>
+''' The program as the tests start it: its folder (with the program file whose version AppEnv reads,
+''' and the note folders Strutture Base\Nota\NT1 and Strutture Base\Strutture Nota that a new company
+''' and the base archives make), the Connessione settings of Bilancio.NET pointing at the SQL Server
+''' stand-in, the global database and the company database Merger873 made by the program's own script.
+''' The global database holds the company NT1 and the structure 1 with its standard note 5001 (two
+''' chapters, one table); the company holds balance 10 of that structure and the XBRL balance 11
+''' reclassified from it. The settings found before are put back at the end.
+''' </summary>
+Public Class Ambiente
+    Implements IDisposable
+
+    Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "" OrElse Environ("SQLSERVER_PORT") = "1433", "", "," & Environ("SQLSERVER_PORT"))
+    Public Const Catalogo As String = "AppBaseNoteTests"
+    Public Const CodiceAzienda As Integer = 873
+    Public Const Azienda As String = "Merger873"
+    Public Const Sigla As String = "NT1"
+    Public Const Struttura As Integer = 1
+    Public Const Bilancio As Integer = 10
+    Public Const NotaStandard As Integer = 5001
+    Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
+
+    Private ReadOnly Sezioni() As String = {"Connessione", "Settings"}
+    Private ReadOnly Salvate As New Hashtable
+    Private ReadOnly CartellaPrecedente As String
+    Public ReadOnly Cartella As String
+
+    Public Sub New()
+        For Each Sezione As String In Sezioni
+            Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
+        Next
+        Cartella = Path.Combine(Path.GetTempPath, "AppBase.Note.Tests")
+        If Directory.Exists(Cartella) Then Directory.Delete(Cartella, True)
+        Directory.CreateDirectory(Path.Combine(Cartella, "Strutture Base", "Nota", Sigla))
+        Directory.CreateDirectory(Path.Combine(Cartella, "Strutture Base", "Strutture Nota"))
+        File.Copy(GetType(Ambiente).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
+        CartellaPrecedente = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Cartella
+
+        SaveSetting(Applicazione, "Connessione", "Provider", "1")
+        SaveSetting(Applicazione, "Connessione", "Data Source", Server)
+        SaveSetting(Applicazione, "Connessione", "User ID", "sa")
+        SaveSetting(Applicazione, "Connessione", "Password", "sa")
+        SaveSetting(Applicazione, "Connessione", "Initial Catalog", Catalogo)
+        SaveSetting(Applicazione, "Settings", "EncryptedPwd", "0")
+
+        Dim Script As String = Path.Combine(Path.GetDirectoryName(GetType(Ambiente).Assembly.Location), "ScriptMSSQL.Sql")
+        Dim Conn As AppDbConnection = Apri("")
+        Dim Esecutore As New ScriptSQL(Cartella)
+        For Each Db As String In New String() {Catalogo, Azienda}
+            Esecutore.ParamSQL(0, 1) = Db
+            For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle"}
+                Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
+            Next
+        Next
+        Esecutore.ParamSQL(0, 1) = Catalogo
+        For Each Sezione As String In New String() {"Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}
+            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
+        Next
+        Conn.Close()
+
+        Esegui(Catalogo, _
+            "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (873, 'NT1', 'Note Test', 'T')", _
+            "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale) VALUES (1, 'S1', 'Struttura ordinaria', 1, 'T')", _
+            "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (5001, 'Nota standard', 1, '\Strutture Base\Strutture Nota\SN5001.rtf', 4)", _
+            "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (5001, '1', 'Criteri di valutazione')", _
+            "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (5001, '2', 'Movimenti delle immobilizzazioni')", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, TraduzioneDefault, Sequenza) VALUES (9001, 'IMM', 1, 'Immobilizzazioni', 1, 1, 2, 2, 1, 1)", _
+            "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9001, 1, 1, 1, 'Terreni')")
+        File.WriteAllText(Path.Combine(Cartella, "Strutture Base", "Strutture Nota", "SN5001.rtf"), _
+            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Criteri di valutazione del bilancio.\par < Tabella : IMM >\par}")
+        Esegui(Azienda, _
+            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito) VALUES (10, 'Bilancio 2024', 1, 1, 1, 1, 0)")
+    End Sub
+
+    ''' <summary>
+    ''' A session as the program has it once the company NT1 is chosen: AppEnv of Bilancio.NET with
+    ''' the global connection and the company connection open and the program folder as its Path.
+    ''' </summary>
+    Public Function NuovoAppEnv() As AppEnv
+        Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
+        Env.Path = Cartella
+        Env.EnvConnGlobal.EnvConnOpen()
+        Env.EnvConnLocal.EnvConnOpen(Azienda)
+        Env.EnvAziende.SetAzienda(CodiceAzienda, "Note Test")
+        Env.EnvAziende.CodAzienda = Sigla
+        Return Env
+    End Function
+
+    ''' <summary>
+    ''' The header row of balance Codice as GestioneRettificato hands it on (BilanciRettificatiTeste).
+    ''' </summary>
+    Public Function TestaBilancio(ByVal Env As AppEnv, ByVal Codice As Integer) As DataRow
+        Dim Teste As New AppDBBaseClass.BilanciTeste(Env.EnvConnLocal.Conn, "BilanciTeste")
+        Teste.WhereString = "Codice = " & Codice.ToString
+        Teste.GetTable()
+        Return Teste.GetCurrentRow
+    End Function
+
+    Public Sub Esegui(ByVal Db As String, ByVal ParamArray Sql() As String)
+        Using Conn As System.Data.SqlClient.SqlConnection = Connessione(Db)
+            For Each Testo As String In Sql
+                Using Cmd As New System.Data.SqlClient.SqlCommand(Testo, Conn)
+                    Cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The rows the query returns on the database Db, each as its values joined by blanks.
+    ''' </summary>
+    Public Function Righe(ByVal Db As String, ByVal Sql As String) As String()
+        Dim Elenco As New List(Of String)
+        Using Conn As System.Data.SqlClient.SqlConnection = Connessione(Db)
+            Using Cmd As New System.Data.SqlClient.SqlCommand(Sql, Conn)
+                Using Lettore As System.Data.SqlClient.SqlDataReader = Cmd.ExecuteReader()
+                    While Lettore.Read()
+                        Dim Valori(Lettore.FieldCount - 1) As String
+                        For i As Integer = 0 To Lettore.FieldCount - 1
+                            Valori(i) = Lettore(i).ToString
+                        Next
+                        Elenco.Add(Join(Valori, " "))
+                    End While
+                End Using
+            End Using
+        End Using
+        Return Elenco.ToArray
+    End Function
+
+    Private Function Connessione(ByVal Db As String) As System.Data.SqlClient.SqlConnection
+        Dim Conn As New System.Data.SqlClient.SqlConnection("Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Db = "", "", ";Initial Catalog=" & Db))
+        Conn.Open()
+        Return Conn
+    End Function
+
+    Private Function Apri(ByVal Db As String) As AppDbConnection
+        Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
+        Conn.ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Db = "", "", ";Initial Catalog=" & Db)
+        Conn.Open()
+        Return Conn
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.CurrentDirectory = CartellaPrecedente
+        For Each Sezione As String In Sezioni
+            Try
+                DeleteSetting(Applicazione, Sezione)
+            Catch
+            End Try
+            Dim Valori(,) As String = Salvate(Sezione)
+            If Valori IsNot Nothing Then
+                For i As Integer = 0 To Valori.GetUpperBound(0)
+                    SaveSetting(Applicazione, Sezione, Valori(i, 0), Valori(i, 1))
+                Next
+            End If
+        Next
+    End Sub
+End Class
+
+<CollectionDefinition("Ambiente")>
+Public Class AmbienteCollection
+    Implements ICollectionFixture(Of Ambiente)
+End Class

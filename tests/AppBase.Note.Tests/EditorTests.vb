@@ -1,0 +1,103 @@
+''' <summary>
+''' The text of a note in the editor frmNota, opened from the list of the balance's notes.
+''' </summary>
+<Collection("Ambiente")>
+Public Class EditorTests
+    Private ReadOnly Amb As Ambiente
+
+    Public Sub New(ByVal Amb As Ambiente)
+        Me.Amb = Amb
+        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
+        Amb.Esegui(Ambiente.Azienda, _
+            "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)", _
+            "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (700, '1', 'Premessa')", _
+            "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (700, '2', 'Criteri')")
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), _
+            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Il bilancio chiude in utile. Il bilancio e' redatto in euro.\par}")
+    End Sub
+
+    Private Function ApriNote(ByVal Env As AppEnv) As Nota
+        Dim Finestra As New Nota(Env.EnvLanguage)
+        Finestra.TipoNota = AppDBBaseClass.Nota.TipoNota.Locale
+        Finestra.CodEntitaColl = Ambiente.Bilancio
+        Finestra.TipoBilancio = 1
+        Finestra.CodiceStruttura = Ambiente.Struttura
+        Finestra.AppEnv = Env
+        Finestra.TestaBilancioColl = Amb.TestaBilancio(Env, Ambiente.Bilancio)
+        Finestra.Show()
+        Attendi()
+        Return Finestra
+    End Function
+
+    <Fact>
+    Public Sub Testo_ApertoModificatoESalvato()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Dim Testo As AppComponents.EnhRichTextBox = Editor.rtPad
+            Testo.Select(Testo.TextLength, 0)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "SaltoPagina"))
+
+            AllaProssima("SelezionaCapitoli", Sub(f)
+                                                  Fotografa("note-capitoli.png")
+                                                  Campo(Of ListBox)(f, "lstCapitoli").SelectedIndex = 1
+                                                  Campo(Of Button)(f, "btnOK").PerformClick()
+                                              End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Sezione"))
+
+            AllaProssima("SelezionaTabella", Sub(f)
+                                                 Fotografa("note-tabella.png")
+                                                 DoppioClic(Voce(Of AppComponents.AppGrid)(f, "ZoomGrid"))
+                                             End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Tabella"))
+
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "iReplace"))
+            Dim Sostituisci As frmReplace = Application.OpenForms.OfType(Of frmReplace).Single
+            Campo(Of TextBox)(Sostituisci, "txtTrova").Text = "bilancio"
+            Campo(Of TextBox)(Sostituisci, "txtSostituisci").Text = "rendiconto"
+            Fotografa("note-sostituisci.png")
+            Rispondi(DialogResult.OK)
+            Campo(Of Button)(Sostituisci, "btnSostituisciTutto").PerformClick()
+            Sostituisci.Close()
+
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "iSave"))
+            Fotografa("note-editor.png")
+            Editor.Close()
+        End Using
+
+        Dim Salvato As New AppComponents.EnhRichTextBox
+        Salvato.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"))
+        Assert.Equal("Il rendiconto chiude in utile. Il rendiconto e' redatto in euro." & vbLf & _
+                     "< Interruzione di Pagina >" & vbLf & "< Inizio Sezione : 2 >" & vbLf & "< Tabella : CRED >", Salvato.Text.TrimEnd(ControlChars.Lf))
+    End Sub
+
+    ''' <summary>
+    ''' A section added in the sections window of the editor takes the next free number and appears in the
+    ''' editor's list of sections.
+    ''' </summary>
+    <Fact>
+    Public Sub Sezioni_NuovaSezione()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "GestioneCapitoli"))
+            Dim Sezioni As Capitoli = Application.OpenForms.OfType(Of Capitoli).Single
+            Attendi()
+            Clicca(Sezioni, "Inserisci")
+            Assert.Equal("3", Campo(Of DorleMex.XtraEditors.BaseEdit)(Sezioni, "Capitolo").Text)
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Sezioni, "Descrizione"), "Fatti successivi")
+            Clicca(Sezioni, "Conferma")
+            Fotografa("note-sezioni.png")
+            Sezioni.Close()
+            Dim Elenco As DataTable = Voce(Of DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit)(Editor, "RepositoryItemLookUpEdit1").Properties.LookUpData.DataSource
+            Assert.Equal(3, Elenco.Rows.Count)
+            Editor.Close()
+        End Using
+
+        Assert.Equal({"1 Premessa", "2 Criteri", "3 Fatti successivi"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = 700 ORDER BY Capitolo"))
+    End Sub
+
+End Class

@@ -1,0 +1,109 @@
+''' <summary>
+''' The notes of a balance, as GestioneRettificato opens them with its Nota button: the list of the
+''' balance's notes, a new note made from the standard note of the structure, its text opened in the
+''' editor, a note deleted, a note exported and imported again.
+''' </summary>
+<Collection("Ambiente")>
+Public Class NotaTests
+    Private ReadOnly Amb As Ambiente
+
+    Public Sub New(ByVal Amb As Ambiente)
+        Me.Amb = Amb
+        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
+    End Sub
+
+    ''' <summary>
+    ''' The window as OpenFormNotaStd of GestioneRettificato fills it for balance 10.
+    ''' </summary>
+    Private Function ApriNote(ByVal Env As AppEnv) As Nota
+        Dim Finestra As New Nota(Env.EnvLanguage)
+        Finestra.TipoNota = AppDBBaseClass.Nota.TipoNota.Locale
+        Finestra.CodEntitaColl = Ambiente.Bilancio
+        Finestra.TipoBilancio = 1
+        Finestra.CodiceStruttura = Ambiente.Struttura
+        Finestra.AppEnv = Env
+        Finestra.TestaBilancioColl = Amb.TestaBilancio(Env, Ambiente.Bilancio)
+        Finestra.BilancioRif.Add(New AppObject.ValueDescriptionItem(1S, "Bilancio"))
+        Finestra.BilancioRif.Add(New AppObject.ValueDescriptionItem(2S, "Bilancio Rettificato"))
+        Finestra.Show()
+        Attendi()
+        Return Finestra
+    End Function
+
+    <Fact>
+    Public Sub NuovaNota_CopiataDallaNotaStandard()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Finestra As Nota = ApriNote(Env)
+            Clicca(Finestra, "Inserisci")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "txtDescrizione"), "Nota integrativa 2024")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leTipoBilRif"), 2S)
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leNotaStandard"), Ambiente.NotaStandard)
+            Clicca(Finestra, "Conferma")
+            Fotografa("note-nota.png")
+        End Using
+
+        Dim Codice As Integer = CInt(Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0))
+        Assert.Equal({Codice & " Nota integrativa 2024 10 \Strutture Base\Nota\NT1\BN" & Codice & ".rtf 1 2 5001"}, _
+                     Amb.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, CodNotaColl FROM Nota"))
+        Assert.Contains("Criteri di valutazione del bilancio.", File.ReadAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Codice & ".rtf")))
+        Assert.Equal({"1 Criteri di valutazione", "2 Movimenti delle immobilizzazioni"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = " & Codice & " ORDER BY Capitolo"))
+        Assert.Equal({"IMM 10 1 Terreni"}, Amb.Righe(Ambiente.Azienda, "SELECT T.CodInterno, T.CodEntitaColl, T.Tipo, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice"))
+    End Sub
+
+    ''' <summary>
+    ''' Note 700 of balance 10 with its two chapters, its table and its file.
+    ''' </summary>
+    Private Sub NotaEsistente()
+        Amb.Esegui(Ambiente.Azienda, _
+            "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)", _
+            "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (700, '1', 'Premessa')", _
+            "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (700, '2', 'Criteri')", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, TraduzioneDefault) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 1, 1, 1)", _
+            "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9101, 1, 1, 1, 'Clienti')")
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), _
+            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Il bilancio chiude in utile.\par < Tabella : CRED >\par}")
+    End Sub
+
+    <Fact>
+    Public Sub NotaEliminata_ConCapitoliEFile()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        NotaEsistente()
+        Using Finestra As Nota = ApriNote(Env)
+            Rispondi(DialogResult.Yes)
+            Clicca(Finestra, "Elimina")
+        End Using
+
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli"))
+        Assert.False(File.Exists(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf")))
+        Assert.Equal({"CRED"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno FROM TabelleTesta"))
+    End Sub
+
+    ''' <summary>
+    ''' A note exported with its text, chapters and the balance's tables comes back under a new code,
+    ''' with a new file of the same text and its chapters and tables moved onto it.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaEsportataEReimportata()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim FileNota As String = Path.Combine(Amb.Cartella, "Nota700.xml")
+        NotaEsistente()
+        Using Finestra As Nota = ApriNote(Env)
+            Finestra.Esporta(FileNota)
+        End Using
+        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
+        Using Finestra As Nota = ApriNote(Env)
+            Finestra.Importa(FileNota)
+            Assert.Equal(1, Finestra.ListGrid.GridView2.RowCount)
+        End Using
+
+        Dim Codice As String = Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
+        Assert.Equal({Codice & " Nota 2024 10 \Strutture Base\Nota\NT1\BN" & Codice & ".rtf"}, Amb.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, NomeFile FROM Nota"))
+        Assert.Equal({"1 Premessa", "2 Criteri"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = " & Codice & " ORDER BY Capitolo"))
+        Assert.Equal({"CRED 10 Clienti"}, Amb.Righe(Ambiente.Azienda, "SELECT T.CodInterno, T.CodEntitaColl, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice"))
+        Dim Testo As New AppComponents.EnhRichTextBox
+        Testo.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Codice & ".rtf"))
+        Assert.Equal("Il bilancio chiude in utile." & vbLf & "< Tabella : CRED >", Testo.Text.TrimEnd(ControlChars.Lf))
+    End Sub
+
+End Class

@@ -1,0 +1,119 @@
+''' <summary>
+''' What a user does on the screens: clicks toolbar buttons and bar items, enters values, answers
+''' the message boxes and dialogs the code shows.
+''' </summary>
+Friend Module Utente
+
+    ''' <summary>
+    ''' Clicks the button with the caption Testo on one of the form's toolbars (those of a data-entry
+    ''' window: Inserisci, Modifica, Elimina and the added ones; Conferma, Annulla).
+    ''' </summary>
+    Public Sub Clicca(ByVal Finestra As Form, ByVal Testo As String)
+        For Each Barra As ToolBar In Controlli(Of ToolBar)(Finestra)
+            For Each Pulsante As ToolBarButton In Barra.Buttons
+                If Pulsante.Text = Testo Then
+                    GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Barra, {New ToolBarButtonClickEventArgs(Pulsante)})
+                    Return
+                End If
+            Next
+        Next
+        Throw New ArgumentException("Nessun pulsante " & Testo)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the first link of a bar item, as a click on it in a menu or a bar does.
+    ''' </summary>
+    Public Sub Clicca(ByVal Voce As DorleMex.XtraBars.BarItem)
+        Dim Link As Object = Voce.Links(0)
+        Link.GetType.GetMethod("OnLinkClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Link, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Enters a value in an editor: the editor gets the focus and is left when the next command runs.
+    ''' </summary>
+    Public Sub Scrivi(ByVal Editor As DorleMex.XtraEditors.BaseEdit, ByVal Valore As Object)
+        Editor.FindForm.ActiveControl = Editor
+        Editor.EditValue = Valore
+    End Sub
+
+    ''' <summary>
+    ''' Runs Azione on the next modal window of type T once it shows (a dialog or a message box,
+    ''' whose type name holds "MessageBox").
+    ''' </summary>
+    Public Sub AllaProssima(ByVal NomeTipo As String, ByVal Azione As Action(Of Form))
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In New ArrayList(Application.OpenForms)
+                                   If f.Visible AndAlso f.GetType.Name.Contains(NomeTipo) Then
+                                       t.Stop()
+                                       Azione(f)
+                                       Return
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+
+    Public Sub Rispondi(ByVal Risposta As DialogResult)
+        AllaProssima("MessageBox", Sub(f) f.DialogResult = Risposta)
+    End Sub
+
+    ''' <summary>
+    ''' The control named Nome on the window.
+    ''' </summary>
+    Public Function Campo(Of T As Control)(ByVal Finestra As Control, ByVal Nome As String) As T
+        Return Controlli(Of T)(Finestra).Find(Function(c) c.Name = Nome)
+    End Function
+
+    Public Function Controlli(Of T As Control)(ByVal Radice As Control) As List(Of T)
+        Dim Trovati As New List(Of T)
+        For Each c As Control In Radice.Controls
+            If TypeOf c Is T Then Trovati.Add(CType(c, T))
+            Trovati.AddRange(Controlli(Of T)(c))
+        Next
+        Return Trovati
+    End Function
+
+    ''' <summary>
+    ''' The item or control a window keeps under the name Nome (its designer field).
+    ''' </summary>
+    Public Function Voce(Of T)(ByVal Finestra As Object, ByVal Nome As String) As T
+        Dim Tipo As Type = Finestra.GetType
+        While Tipo IsNot Nothing
+            Dim Proprieta As Reflection.PropertyInfo = Tipo.GetProperty(Nome, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly)
+            If Proprieta IsNot Nothing Then Return CType(Proprieta.GetValue(Finestra), T)
+            Dim Campo As Reflection.FieldInfo = Tipo.GetField(Nome, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly)
+            If Campo IsNot Nothing Then Return CType(Campo.GetValue(Finestra), T)
+            Tipo = Tipo.BaseType
+        End While
+        Throw New ArgumentException("Nessuna voce " & Nome)
+    End Function
+
+    ''' <summary>
+    ''' Double-clicks the first row of the grid, as a user picks a line of a list.
+    ''' </summary>
+    Public Sub DoppioClic(ByVal Griglia As AppComponents.AppGrid)
+        Dim Vista As DataGridView = Controlli(Of DataGridView)(Griglia)(0)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Vista, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Gives the windows time to handle their messages.
+    ''' </summary>
+    Public Sub Attendi()
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Saves a picture of the screen to the file Nome in the temporary folder (needs ImageMagick's import).
+    ''' </summary>
+    Public Sub Fotografa(ByVal Nome As String)
+        Attendi()
+        Try
+            Process.Start("import", "-window root " & Path.Combine(Path.GetTempPath, Nome)).WaitForExit()
+        Catch
+        End Try
+    End Sub
+End Module
