@@ -69,8 +69,38 @@ Public Class Ambiente
             "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9001, 1, 1, 1, 'Terreni')")
         File.WriteAllText(Path.Combine(Cartella, "Strutture Base", "Strutture Nota", "SN5001.rtf"), _
             "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Criteri di valutazione del bilancio.\par < Tabella : IMM >\par}")
+        ' The XBRL structure 2 with the balance taxonomy 40 and the note taxonomy 41 of its version: an
+        ' introduction, a comment and the schedule PROSP, whose column COLVAL holds the cells TERRENI
+        ' and FABBRICATI, taken from the structure table IMMXBRL.
+        Esegui(Catalogo, _
+            "INSERT INTO XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, TipoDati, CodTradDef) VALUES (40, 'Bilancio', 'Bilancio', 'itcc-ci-2018-11-04', 1, 1)", _
+            "INSERT INTO XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, TipoDati, CodTradDef) VALUES (41, 'Nota integrativa', 'Nota integrativa', 'itcc-ci-2018-11-04', 3, 1)", _
+            "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale, CodTassonomia) VALUES (2, 'XB', 'Struttura XBRL', 1, 'T', 40)", _
+            "INSERT INTO XBRLTassonomieSezioni (SezioneID, Ordine, Descrizione) VALUES (1, 1, 'Parte iniziale')", _
+            "INSERT INTO XBRLTassonomieSezioni (SezioneID, Ordine, Descrizione) VALUES (2, 2, 'Prospetti')", _
+            "INSERT INTO XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, Sequenza) VALUES (41, 1, 'INTRO', 1, 'Introduzione', NULL, NULL, NULL, 1)", _
+            "INSERT INTO XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, Sequenza) VALUES (41, 2, 'CRITERI', 1, 'Commento', NULL, NULL, NULL, 2)", _
+            "INSERT INTO XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, Sequenza) VALUES (41, 3, 'PROSP', 2, 'Prospetto', NULL, '', 'PROSP', 3)", _
+            "INSERT INTO XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, Sequenza) VALUES (41, 4, 'COLVAL', 2, 'Colonna', 'PROSP', NULL, NULL, 4)", _
+            "INSERT INTO XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, Sequenza) VALUES (41, 5, 'TERRENI', 2, 'Cella', 'COLVAL', NULL, NULL, 5)", _
+            "INSERT INTO XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, Sequenza) VALUES (41, 6, 'FABBRICATI', 2, 'Cella', 'COLVAL', NULL, NULL, 6)", _
+            "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 1, 'INTRO', 1, 'Introduzione')", _
+            "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 2, 'CRITERI', 1, 'Criteri di valutazione')", _
+            "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 3, 'PROSP', 1, 'Immobilizzazioni materiali')", _
+            "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 4, 'COLVAL', 1, 'Valore di bilancio')", _
+            "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 5, 'TERRENI', 1, 'Terreni')", _
+            "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 6, 'FABBRICATI', 1, 'Fabbricati')", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, TraduzioneDefault, Sequenza) VALUES (9201, 'IMMXBRL', 2, 'Immobilizzazioni XBRL', 1, 6, 2, 2, 1, 1)", _
+            "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9201, 1, 1, 1, 'Terreni')", _
+            "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9201, 2, 1, 1, 'Fabbricati')", _
+            "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (9201, 1, 2, 1500, 0)", _
+            "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (9201, 2, 2, 2300, 0)", _
+            "INSERT INTO TabelleTassonomieNI (Codice, CodTassonomia, ID, TassonomiaID, CodStruttura, ColonnaOffset) VALUES (9201, 41, 3, 'PROSP', 2, 1)", _
+            "INSERT INTO TabelleCelleTassonomieNI (Codice, PosRiga, PosCol, CodTassonomia, ID, TassonomiaID) VALUES (9201, 1, 2, 41, 5, 'TERRENI')", _
+            "INSERT INTO TabelleCelleTassonomieNI (Codice, PosRiga, PosCol, CodTassonomia, ID, TassonomiaID) VALUES (9201, 2, 2, 41, 6, 'FABBRICATI')")
         Esegui(Azienda, _
-            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito) VALUES (10, 'Bilancio 2024', 1, 1, 1, 1, 0)")
+            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito) VALUES (10, 'Bilancio 2024', 1, 1, 1, 1, 0)", _
+            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito, RiclassificaBilSrc) VALUES (11, 'Bilancio XBRL 2024', 2, 1, 1, 1, 0, 10)")
     End Sub
 
     ''' <summary>
@@ -80,7 +110,7 @@ Public Class Ambiente
     Public Function NuovoAppEnv() As AppEnv
         Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
         Env.Path = Cartella
-        Env.EnvConnGlobal.EnvConnOpen()
+        Env.EnvConnGlobal.EnvConnOpen(Catalogo)
         Env.EnvConnLocal.EnvConnOpen(Azienda)
         Env.EnvAziende.SetAzienda(CodiceAzienda, "Note Test")
         Env.EnvAziende.CodAzienda = Sigla

@@ -37,14 +37,14 @@ Friend Module Utente
     End Sub
 
     ''' <summary>
-    ''' Runs Azione on the next modal window of type T once it shows (a dialog or a message box,
-    ''' whose type name holds "MessageBox").
+    ''' Runs Azione on the next modal window once it shows: a dialog whose type name holds NomeTipo
+    ''' (a message box's holds "MessageBox") or whose title begins with it (an input box).
     ''' </summary>
     Public Sub AllaProssima(ByVal NomeTipo As String, ByVal Azione As Action(Of Form))
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each f As Form In New ArrayList(Application.OpenForms)
-                                   If f.Visible AndAlso f.GetType.Name.Contains(NomeTipo) Then
+                                   If f.Visible AndAlso f.Modal AndAlso (f.GetType.Name.Contains(NomeTipo) OrElse f.Text.StartsWith(NomeTipo)) Then
                                        t.Stop()
                                        Azione(f)
                                        Return

@@ -1,0 +1,109 @@
+''' <summary>
+''' The XBRL notes of the XBRL balance 11, as GestioneRettificato opens them with its Nota XBRL button:
+''' a new note gets the rows of the note taxonomy and the tables linked to it, its rows are edited
+''' and a schedule shows its values and its HTML table.
+''' </summary>
+<Collection("Ambiente")>
+Public Class XBRLTests
+    Private ReadOnly Amb As Ambiente
+
+    Public Sub New(ByVal Amb As Ambiente)
+        Me.Amb = Amb
+        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM XBRLNotaRighe", "DELETE FROM XBRLTabelleCelle", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContNum", "DELETE FROM TabelleCelleContTesto")
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1)")
+    End Sub
+
+    ''' <summary>
+    ''' The window as the Nota XBRL button of GestioneRettificato fills it for balance 11.
+    ''' </summary>
+    Private Function ApriNoteXBRL(ByVal Env As AppEnv) As frmNotaXBRL
+        Dim Finestra As New frmNotaXBRL()
+        Finestra.AppEnv = Env
+        Finestra.CodTassonomia = AppDBBaseClass.StruttureTeste.GetCodTassonomiaNI(Env.EnvConnGlobal.Conn, 2)
+        Finestra.CodTraduzione = 1
+        Finestra.CodBilSrcRicl = AppDBBaseClass.BilanciTeste.GetBilSrcRiclassifica(Env.EnvConnLocal.Conn, 11)
+        Finestra.TipoNota = AppDBBaseClass.Nota.TipoNota.XBRL
+        Finestra.CodEntitaColl = 11
+        Finestra.TipoBilancio = 1
+        Finestra.TestaBilancioColl = Amb.TestaBilancio(Env, 11)
+        Finestra.Show()
+        Attendi()
+        Return Finestra
+    End Function
+
+    <Fact>
+    Public Sub NuovaNotaXBRL_RigheETabelleDallaTassonomia()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            AllaProssima("Nota XBRL", Sub(f)
+                                         Controlli(Of TextBox)(f)(0).Text = "Nota XBRL 2024"
+                                         Controlli(Of Button)(f).Find(Function(b) b.Text = "OK").PerformClick()
+                                     End Sub)
+            Campo(Of Button)(Finestra, "btnNuova").PerformClick()
+            Fotografa("note-xbrl.png")
+        End Using
+
+        Dim Codice As String = Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
+        Assert.Equal({Codice & " Nota XBRL 2024 11 3 700"}, Amb.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, Tipo, CodNotaColl FROM Nota WHERE Tipo = 3"))
+        Assert.Equal({"INTRO 0 Introduzione ", "CRITERI 0 Commento ", "PROSP 0 Prospetto IMMXBRL", "COLVAL 1 Colonna ", "TERRENI 1 Cella ", "FABBRICATI 1 Cella "}, _
+                     Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Colonna, TipoTassonomia, LinkTabella FROM XBRLNotaRighe WHERE NotaID = " & Codice & " ORDER BY ID"))
+        Assert.Equal({"TERRENI IMMXBRL 1 2", "FABBRICATI IMMXBRL 2 2"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, CodInterno, PosRiga, PosCol FROM XBRLTabelleCelle WHERE NotaID = " & Codice & " ORDER BY PosRiga"))
+        Assert.Equal({"IMMXBRL 11 1 6"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno, CodEntitaColl, Tipo, Natura FROM TabelleTesta"))
+    End Sub
+
+    ''' <summary>
+    ''' The rows of a new note: a comment written as HTML is kept with its ampersands escaped; the schedule
+    ''' PROSP opens on its two cells, whose edited values are saved and shown in its HTML table.
+    ''' </summary>
+    <Fact>
+    Public Sub RigheEProspetto_ModificatiESalvati()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Finestra.Close()
+        End Using
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Righe.ListGrid.GridView2
+            Vista.FocusedRowHandle = Riga(Vista, "CRITERI")
+            Clicca(Righe, "Modifica")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Righe, "meContenuto"), "<p>Costi & ricavi per competenza</p>")
+            Clicca(Righe, "Conferma")
+            Fotografa("note-xbrl-righe.png")
+
+            Vista.FocusedRowHandle = Riga(Vista, "PROSP")
+            Clicca(Righe, "Prospetto")
+            Dim Prospetto As frmNotaXBRLProspetto = Application.OpenForms.OfType(Of frmNotaXBRLProspetto).Single
+            Attendi()
+            Dim Celle As DataTable = Campo(Of AppComponents.AppGrid)(Prospetto, "AppGrid1").DataSource
+            Assert.Equal({"TERRENI", "FABBRICATI"}, Array.ConvertAll(Celle.Select("", "ID"), Function(r) r("TassonomiaID").ToString))
+            Celle.Select("TassonomiaID = 'TERRENI'")(0)("Contenuto") = "1500"
+            Celle.Select("TassonomiaID = 'FABBRICATI'")(0)("Contenuto") = "2300"
+            Campo(Of Button)(Prospetto, "btnSalva").PerformClick()
+            Dim Html As String = Prospetto.TabellaHTML()
+            Fotografa("note-xbrl-prospetto.png")
+            Prospetto.Close()
+            Righe.Close()
+
+            Assert.Contains("1500", Html)
+            Assert.Contains("2300", Html)
+        End Using
+
+        Assert.Equal({"<p>Costi &amp; ricavi per competenza</p>"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'"))
+        Assert.Equal({"TERRENI 1500", "FABBRICATI 2300"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TipoTassonomia = 'Cella' ORDER BY ID"))
+    End Sub
+
+    ''' <summary>
+    ''' The handle of the grid row of the taxonomy item TassonomiaID.
+    ''' </summary>
+    Private Function Riga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal TassonomiaID As String) As Integer
+        For i As Integer = 0 To Vista.RowCount - 1
+            Dim r As DataRow = Vista.GetDataRow(i)
+            If r IsNot Nothing AndAlso r("TassonomiaID").ToString = TassonomiaID Then Return i
+        Next
+        Throw New ArgumentException(TassonomiaID)
+    End Function
+
+End Class
