@@ -182,7 +182,11 @@ Public Class AppBindingManager
 			RaiseEvent RowValidatingError(e)
 		Else
 			Try
-				' Pushes values still held in controls into the row before it is written.
+				' Pushes values still held in controls into the row before it is written. Mono's
+				' EndCurrentEdit does not pull them from the controls first, as .NET's does.
+				For Each Legame As Binding In prvBindingManager.Bindings
+					Legame.WriteValue()
+				Next
 				prvBindingManager.EndCurrentEdit()
 				prvAppDbTableObj.Update()
 			Catch cex As System.Data.ConstraintException

@@ -294,8 +294,11 @@ Partial Public Class GestioneBilancioForm
     Private Function IsBilancioXBRL() As Boolean
         Dim rstVal As Boolean = False
         Dim Key(0) As Object
+        Dim Orig As Object = prvTesteBilancio("Origine")
 
-        If prvTesteBilancio("Origine") = Origine.Bilancio_Riclassificato Or prvTesteBilancio("Origine") = Origine.Bilancio Then
+        ' As in SetToolBar, a DBNull Origine is a plain balance.
+        If Orig Is DBNull.Value Then Orig = Origine.Bilancio
+        If Orig = Origine.Bilancio_Riclassificato Or Orig = Origine.Bilancio Then
             Key(0) = prvTesteBilancio("CodStruttura")
             prvStrutture.SeekRow(Key)
             If prvStrutture.GetCurrentRow IsNot Nothing Then

@@ -1,0 +1,186 @@
+''' <summary>
+''' The program as the tests start it: the Connessione settings of Bilancio.NET pointing at the SQL
+''' Server stand-in, the global database and two company databases (Merger901, Merger902) made by
+''' the program's own script, with one balance structure, the default balance parameters of the
+''' first company, the working period and an import layout of balance data. The settings found
+''' before are put back and the databases dropped at the end.
+''' </summary>
+Public Class Archivio
+    Implements IDisposable
+
+    Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "" OrElse Environ("SQLSERVER_PORT") = "1433", "", "," & Environ("SQLSERVER_PORT"))
+    Public Const Catalogo As String = "BilancioSocietaTests"
+    Public Const Azienda As Integer = 901
+    Public Const AltraAzienda As Integer = 902
+    Public Const Periodo As Integer = 1
+    Public Const Tracciato As Integer = 901
+    Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
+
+    Private ReadOnly Sezioni() As String = {"Connessione", "Settings"}
+    Private ReadOnly Salvate As New Hashtable
+    Private ReadOnly CartellaPrecedente As String
+    Public ReadOnly Cartella As String
+    Public ReadOnly Contenitore As Form
+
+    Public Shared Function Db(ByVal CodAzienda As Integer) As String
+        Return "Merger" & CodAzienda.ToString.PadLeft(3, "0"c)
+    End Function
+
+    Public Sub New()
+        For Each Sezione As String In Sezioni
+            Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
+        Next
+        Cartella = Path.Combine(Path.GetTempPath, "AppBase.Bilancio.Tests")
+        If Directory.Exists(Cartella) Then Directory.Delete(Cartella, True)
+        Directory.CreateDirectory(Cartella)
+        ' The program's folder with its program file, whose version AppEnv reads.
+        File.Copy(GetType(Archivio).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
+        CartellaPrecedente = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Cartella
+
+        SaveSetting(Applicazione, "Connessione", "Provider", "1")
+        SaveSetting(Applicazione, "Connessione", "Data Source", Server)
+        SaveSetting(Applicazione, "Connessione", "User ID", "sa")
+        SaveSetting(Applicazione, "Connessione", "Password", "sa")
+        SaveSetting(Applicazione, "Connessione", "Initial Catalog", Catalogo)
+        SaveSetting(Applicazione, "Settings", "EncryptedPwd", "0")
+
+        ' The databases are made as the program makes them: the global one by the sections that
+        ' "Creazione Archivi Base" runs, the company ones by those that a new company runs.
+        Dim Script As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ScriptMSSQL.Sql")
+        Dim Conn As AppDbConnection = Apri("")
+        Dim Esecutore As New ScriptSQL(Cartella)
+        For Each Nome As String In New String() {Catalogo, Db(Azienda), Db(AltraAzienda)}
+            Esecutore.ParamSQL(0, 1) = Nome
+            For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche"}
+                Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
+            Next
+        Next
+        Esecutore.ParamSQL(0, 1) = Catalogo
+        For Each Sezione As String In New String() {"Crea Tabelle Archivi Base", "Record Archivi Base"}
+            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
+        Next
+        Conn.Close()
+
+        Dati(Catalogo, _
+            "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, CodiceEsterno, TabellaGlobale, StrutturaID, Tipo) VALUES (901, 'S901', 'Società Uno', 'EXT901', 'T', 1, 1)", _
+            "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, CodiceEsterno, TabellaGlobale, StrutturaID, Tipo) VALUES (902, 'S902', 'Società Due', 'EXT902', 'T', 1, 1)", _
+            "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, StruttCompatibile, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'CEE', 'Schema CEE', 0, 1, 0, 'T', 'T', 0)", _
+            "INSERT INTO ParametriBilancio (Codice, AziendaID, Descrizione, StrutturaBilancio, PrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, SecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, Intercompany, SommaIntercompany, TabellaGlobale) " & _
+            "VALUES (1, 901, 'Bilancio d''esercizio', 1, 'EUR', 1, 2, 2, 'EUR', 1, 2, 2, 'F', 'F', 'T')", _
+            "INSERT INTO Aziende_ParametriBilancio (AziendaID, ParametroID, Predefinito) VALUES (901, 1, 'T')", _
+            "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (1, 0, 12, 2025, '20251231')", _
+            "UPDATE Contatori SET Valore = 1 WHERE ID = 5", _
+            "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) " & _
+            "VALUES (901, 1, 'Saldi contabili', 'DatiBilancio', 0, ';', ',', '.', 'F', 'T')", _
+            "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (901, 1, 'CodDefinizione', '0')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Riga', 1, NULL, 'CodInterno', 1, 'T')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Conto', 2, NULL, 'CodConto', 10, 'F')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Descr', 3, NULL, 'Descrizione', 10, 'F')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Saldo', 4, NULL, 'Importo', 1, 'F')")
+        ' The structure: two accounts, each with its total row (sub-account 000) and two sub-accounts.
+        For Each Riga As String() In New String()() {New String() {"10", "000", "Crediti"}, New String() {"10", "001", "Crediti verso clienti"}, New String() {"10", "002", "Crediti verso altri"}, _
+                                                     New String() {"20", "000", "Debiti"}, New String() {"20", "001", "Debiti verso fornitori"}, New String() {"20", "002", "Debiti tributari"}}
+            Dati(Catalogo, _
+                "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) " & _
+                "VALUES (1, '" & Riga(0) & "', '" & Riga(1) & "', 'P', '" & IIf(Riga(1) = "000", "C", "S") & "', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
+                "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '" & Riga(0) & "', '" & Riga(1) & "', 1, '" & Riga(2) & "')")
+        Next
+
+        Contenitore = New Form
+        Contenitore.IsMdiContainer = True
+        Contenitore.Size = New Drawing.Size(1200, 800)
+        Contenitore.Show()
+    End Sub
+
+    ''' <summary>
+    ''' A session as the main window leaves it for the Bilancio Società screen: Bilancio.NET with its
+    ''' global connection, the first company current with its database open, the working period set.
+    ''' </summary>
+    Public Function NuovoAppEnv() As AppEnv
+        Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
+        Env.Path = Cartella
+        ' The catalog is named here too, as the settings are shared with every program on this machine.
+        Env.EnvConnGlobal.EnvConnOpen(Catalogo)
+        Env.EnvTabManager.InitializeTabManager()
+        Env.EnvAziende.SetAzienda(Azienda, "Società Uno")
+        Env.EnvAziende.CodAzienda = "S901"
+        Env.EnvConnLocal.EnvConnOpen(Db(Azienda))
+        Env.EnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoA, 12, 2025)
+        Env.ApplContainer = Contenitore
+        Return Env
+    End Function
+
+    ''' <summary>Runs the statements on the database Nome.</summary>
+    Public Sub Dati(ByVal Nome As String, ByVal ParamArray Sql() As String)
+        Dim Conn As AppDbConnection = Apri(Nome)
+        Dim Cmd As New AppDbCommand(Conn.ProviderType)
+        Cmd.Connection = Conn
+        For Each Testo As String In Sql
+            Cmd.CommandText = Testo
+            Cmd.ExecuteNonQuery()
+        Next
+        Conn.Close()
+    End Sub
+
+    ''' <summary>The first value the query returns on the database Nome.</summary>
+    Public Function Valore(ByVal Nome As String, ByVal Sql As String) As Object
+        Dim Conn As AppDbConnection = Apri(Nome)
+        Dim Cmd As New AppDbCommand(Conn.ProviderType)
+        Cmd.Connection = Conn
+        Cmd.CommandText = Sql
+        Valore = Cmd.ExecuteScalar
+        Conn.Close()
+    End Function
+
+    ''' <summary>The rows of the query on the database Nome, each as its values joined by spaces, joined by "|".</summary>
+    Public Function Righe(ByVal Nome As String, ByVal Sql As String) As String
+        Dim Conn As AppDbConnection = Apri(Nome)
+        Dim Cmd As New AppDbCommand(Conn.ProviderType)
+        Dim Lettore As IDataReader
+        Dim Elenco As New List(Of String)
+        Cmd.Connection = Conn
+        Cmd.CommandText = Sql
+        Lettore = Cmd.ExecuteReader
+        While Lettore.Read
+            Dim Valori(Lettore.FieldCount - 1) As String
+            For i As Integer = 0 To Lettore.FieldCount - 1
+                Valori(i) = Convert.ToString(Lettore(i), Globalization.CultureInfo.InvariantCulture)
+            Next
+            Elenco.Add(Join(Valori, " "))
+        End While
+        Lettore.Close()
+        Conn.Close()
+        Return Join(Elenco.ToArray, "|")
+    End Function
+
+    Private Function Apri(ByVal Nome As String) As AppDbConnection
+        Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
+        Conn.ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Nome = "", "", ";Initial Catalog=" & Nome)
+        Conn.Open()
+        Return Conn
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Contenitore.Close()
+        Environment.CurrentDirectory = CartellaPrecedente
+        Dati("", "DROP DATABASE [" & Catalogo & "]", "DROP DATABASE [" & Db(Azienda) & "]", "DROP DATABASE [" & Db(AltraAzienda) & "]")
+        For Each Sezione As String In Sezioni
+            Try
+                DeleteSetting(Applicazione, Sezione)
+            Catch
+            End Try
+            Dim Valori(,) As String = Salvate(Sezione)
+            If Valori IsNot Nothing Then
+                For i As Integer = 0 To Valori.GetUpperBound(0)
+                    SaveSetting(Applicazione, Sezione, Valori(i, 0), Valori(i, 1))
+                Next
+            End If
+        Next
+    End Sub
+End Class
+
+<CollectionDefinition("Archivio")>
+Public Class ArchivioCollection
+    Implements ICollectionFixture(Of Archivio)
+End Class

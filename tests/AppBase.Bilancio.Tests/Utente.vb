@@ -1,0 +1,89 @@
+Imports System.Reflection
+
+''' <summary>
+''' What a user does on the screens: clicks on the toolbar buttons and menu items, values typed
+''' into the editors, answers to the message boxes and file dialogs the code shows.
+''' </summary>
+Friend Module Utente
+    Private Const Tutti As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>
+    ''' A field of the screen, whatever its access, looked up from its class up; a WithEvents field
+    ''' is read through its property.
+    ''' </summary>
+    Public Function Campo(ByVal Oggetto As Object, ByVal Nome As String) As Object
+        Dim Tipo As Type = Oggetto.GetType
+        While Tipo IsNot Nothing
+            Dim Info As FieldInfo = Tipo.GetField(Nome, Tutti Or BindingFlags.DeclaredOnly)
+            If Info IsNot Nothing Then Return Info.GetValue(Oggetto)
+            Dim Proprieta As PropertyInfo = Tipo.GetProperty(Nome, Tutti Or BindingFlags.DeclaredOnly)
+            If Proprieta IsNot Nothing Then Return Proprieta.GetValue(Oggetto)
+            Tipo = Tipo.BaseType
+        End While
+        Throw New ArgumentException(Nome)
+    End Function
+
+    ''' <summary>A click on a button of the command toolbar of a data-entry window.</summary>
+    Public Sub Clicca(ByVal Finestra As AppWindows.SinglePageForm, ByVal Bottone As ToolBarButton)
+        GetType(AppWindows.SinglePageForm).GetMethod("CmdToolBar_ButtonClick", Tutti).Invoke(Finestra, {Finestra, New ToolBarButtonClickEventArgs(Bottone)})
+    End Sub
+
+    Public Sub Clicca(ByVal Finestra As AppWindows.SinglePageForm, ByVal NomeBottone As String)
+        Clicca(Finestra, CType(Campo(Finestra, NomeBottone), ToolBarButton))
+    End Sub
+
+    ''' <summary>A click on Conferma (or Annulla) of the confirm toolbar of a data-entry window.</summary>
+    Public Sub Conferma(ByVal Finestra As AppWindows.SinglePageForm, Optional ByVal NomeBottone As String = "Conferma")
+        GetType(AppWindows.SinglePageForm).GetMethod("ConfToolBar_ButtonClick", Tutti).Invoke(Finestra, {Finestra, New ToolBarButtonClickEventArgs(CType(Campo(Finestra, NomeBottone), ToolBarButton))})
+    End Sub
+
+    Public Sub Menu(ByVal Finestra As Object, ByVal NomeVoce As String)
+        CType(Campo(Finestra, NomeVoce), MenuItem).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Enters a value in an editor as a user does: the editor gets the focus and is left when the
+    ''' next one is entered or a command is clicked.
+    ''' </summary>
+    Public Sub Scrivi(ByVal Editor As DorleMex.XtraEditors.BaseEdit, ByVal Valore As Object)
+        Editor.FindForm.ActiveControl = Editor
+        Editor.EditValue = Valore
+    End Sub
+
+    ''' <summary>
+    ''' Answers the message boxes the code shows from now on with the given answers, in order; the
+    ''' texts shown are kept in Testi. Stop ends it.
+    ''' </summary>
+    Public Class Risposte
+        Public ReadOnly Testi As New List(Of String)
+        Private ReadOnly Elenco As New Queue(Of DialogResult)
+        Private ReadOnly Orologio As New Timer With {.Interval = 50}
+
+        Public Sub New(ByVal ParamArray Risposte() As DialogResult)
+            For Each Risposta As DialogResult In Risposte
+                Elenco.Enqueue(Risposta)
+            Next
+            AddHandler Orologio.Tick, AddressOf Controlla
+            Orologio.Start()
+        End Sub
+
+        Private Sub Controlla(ByVal sender As Object, ByVal e As EventArgs)
+            For Each f As Form In New ArrayList(Application.OpenForms)
+                If f.Modal AndAlso f.Visible AndAlso f.GetType.Name.Contains("MessageBox") Then
+                    Testi.Add(TestoDi(f))
+                    f.DialogResult = If(Elenco.Count > 0, Elenco.Dequeue(), DialogResult.OK)
+                End If
+            Next
+        End Sub
+
+        Private Shared Function TestoDi(ByVal f As Form) As String
+            Dim Campo As FieldInfo = f.GetType.GetField("msgbox_text", Tutti)
+            If Campo IsNot Nothing AndAlso Campo.GetValue(f) IsNot Nothing Then Return CStr(Campo.GetValue(f))
+            Return f.Text
+        End Function
+
+        Public Sub [Stop]()
+            Orologio.Stop()
+        End Sub
+    End Class
+End Module
