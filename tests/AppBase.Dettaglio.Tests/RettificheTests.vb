@@ -70,4 +70,84 @@ Public Class RettificheTests
         f.Close()
         Main.Close()
     End Sub
+
+    ''' <summary>
+    ''' An adjustment copied from a balance of another company: the balance is picked among the
+    ''' companies' balances, the adjustment among that balance's ones, and it comes in under a new
+    ''' number with its rows.
+    ''' </summary>
+    <Fact>
+    Public Sub CopiaDaAltroBilancio_TestataERigheConNuovoNumero()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Dim Altro As String = Programma.Database(Programma.AltraAzienda)
+        Bilancio.Crea(Prg, Altro, 24, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Prg.Esegui(Altro, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, TotaleDare, TotaleAvere, EffettoSuPN, EffettoSuU, EffettoSuPNTotale, EffettoSuUTotale, Abilita) VALUES (24, 1, 3, 'Riclassifica crediti', 30, 30, 0, 0, 0, 0, 'T')",
+                   "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi) VALUES (9001, 24, 1, '10', '001', 'A', 30, 0, 'F')",
+                   "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi) VALUES (9002, 24, 1, '10', '002', 'A', 0, 30, 'F')")
+        Bilancio.Crea(Prg, Db, 25, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Prg.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (25, 1, 0, 'Giro scorte', 'T')")
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As Rettifiche = Apri(Env, Main, 25, DERettificheTeste.GruppiRettifiche.Società)
+
+        QuandoAperta(Of SelezionaBilancio)(Sub(b)
+                                                Dim Griglia As AppComponents.AppGrid = Membro(b, "AppGrid1")
+                                                Dim Aziende As DevExpress.XtraGrid.Views.Grid.GridView = Griglia.MasterView
+                                                Aziende.SetMasterRowExpanded(1, True)
+                                                Attendi()
+                                                Dim Periodi As DevExpress.XtraGrid.Views.Grid.GridView = Griglia.ChildView("AziendePeriodi")
+                                                Periodi.SetMasterRowExpanded(0, True)
+                                                Attendi()
+                                                Dim Bilanci As DevExpress.XtraGrid.Views.Grid.GridView = Griglia.ChildView("PeriodiBilanci")
+                                                Assert.Equal("Bilancio 24", Bilanci.GetRowCellValue(0, Bilanci.Columns("DescBilancio")))
+                                                Bilanci.FocusedRowHandle = 0
+                                                QuandoAperta(Of SelezionaRettifiche)(Sub(r)
+                                                                                         r.ListGrid.MasterView.SetRowCellValue(0, r.ListGrid.MasterView.Columns("Selezione"), True)
+                                                                                         Premi(r, "CmdToolBar", Membro(r, "btnConferma"))
+                                                                                     End Sub)
+                                                Focus(Griglia, 2)
+                                                DoppioClic(Griglia, 2)
+                                            End Sub)
+        Clicca(Membro(f, "MenuItem2"))
+
+        Assert.Equal({"1 0 Giro scorte", "2 3 Riclassifica crediti"}, Prg.Righe(Db, "SELECT Numero, Tipo, Descrizione FROM RettificheTeste WHERE BilancioID = 25 ORDER BY Numero"))
+        Assert.Equal({"2 10 001 30.00 0.00", "2 10 002 0.00 30.00"},
+                     Prg.Righe(Db, "SELECT Numero, Conto, Sottoconto, CAST(Dare AS DECIMAL(19,2)), CAST(Avere AS DECIMAL(19,2)) FROM RettificheRighe WHERE BilancioID = 25 ORDER BY Codice"))
+        f.Close()
+        Main.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The choice of the adjustments that make up the adjusted balance: a cleared Abilita is saved
+    ''' and the adjusted balance is asked for; leaving without saving asks for nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub ScelteRettificheDelRettificato_SalvaEChiedeLaGenerazione()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Bilancio.Crea(Prg, Db, 26, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Prg.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (26, 1, 0, 'Giro scorte', 'T')",
+                   "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (26, 2, 1, 'Rettifica fondi', 'T')")
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Dim Richieste As New List(Of Boolean)
+
+        For Each Comando As String In New String() {"Conferma", "Annulla"}
+            Dim s As New SelezionaRettifiche
+            AddHandler s.GeneraRettificato, Sub(Valore As Boolean) Richieste.Add(Valore)
+            s.AppEnv = Env
+            s.Conn = Env.EnvConnLocal.Conn
+            s.BilancioID = 26
+            s.GruppoRettifiche = DERettificheTeste.GruppiRettifiche.Genera_RettificatoSocietà
+            s.TipoSelezione = 0
+            QuandoAperta(Of SelezionaRettifiche)(Sub(f)
+                                                     ' The adjustments are grouped by type: the first one is under the first group.
+                                                     f.ListGrid.MasterView.ExpandAllGroups()
+                                                     ClicCella(f.ListGrid, 0, 1, "Abilita")
+                                                     Premi(f, "ConfToolBar", Membro(f, Comando))
+                                                 End Sub)
+            s.ShowDialog()
+        Next
+
+        Assert.Equal({True, False}, Richieste)
+        Assert.Equal({"1 F", "2 T"}, Prg.Righe(Db, "SELECT Numero, Abilita FROM RettificheTeste WHERE BilancioID = 26 ORDER BY Numero"))
+    End Sub
 End Class

@@ -120,4 +120,11 @@ Friend Module Schermo
         Editor.EditValue = Valore
         Attendi()
     End Sub
+
+    ''' <summary>Clicks a cell of a view of the grid: a check cell is ticked or cleared by the click.</summary>
+    Public Sub ClicCella(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer, ByVal Riga As Integer, ByVal Campo As String)
+        Dim Dgv As DataGridView = Vista(Griglia, Livello)
+        GetType(DataGridView).GetMethod("OnCellClick", Tutti).Invoke(Dgv, {New DataGridViewCellEventArgs(Dgv.Columns(Campo).Index, Riga)})
+        Attendi()
+    End Sub
 End Module

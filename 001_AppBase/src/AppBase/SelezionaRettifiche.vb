@@ -161,6 +161,10 @@ Public Class SelezionaRettifiche
         ' Captions are applied after either branch, once each mode has hidden its columns.
         ListGrid.ColumnCaptionList = ResourceMgr.GetObject("ColumnCaptionList")
 
+        ' The check columns (Abilita, Selezione, AzzeraImporti) are ticked in the grid.
+        UnLockGrid()
+        LockGridColumnList = "Numero,Descrizione"
+
     End Sub
 
 
