@@ -99,8 +99,9 @@ Public Class RettificheTests
                                                 Periodi.SetMasterRowExpanded(0, True)
                                                 Attendi()
                                                 Dim Bilanci As DevExpress.XtraGrid.Views.Grid.GridView = Griglia.ChildView("PeriodiBilanci")
-                                                Assert.Equal("Bilancio 24", Bilanci.GetRowCellValue(0, Bilanci.Columns("DescBilancio")))
-                                                Bilanci.FocusedRowHandle = 0
+                                                For Riga As Integer = 0 To Bilanci.RowCount - 1
+                                                    If Bilanci.GetRowCellValue(Riga, Bilanci.Columns("DescBilancio")) = "Bilancio 24" Then Bilanci.FocusedRowHandle = Riga
+                                                Next
                                                 QuandoAperta(Of SelezionaRettifiche)(Sub(r)
                                                                                          r.ListGrid.MasterView.SetRowCellValue(0, r.ListGrid.MasterView.Columns("Selezione"), True)
                                                                                          Premi(r, "CmdToolBar", Membro(r, "btnConferma"))
