@@ -77,4 +77,34 @@ Public Class AggregazioneTests
         Assert.Equal(22, Info.Bilancio("Codice"))
         Assert.Throws(Of ParametriBilanciNonValidiException)(Sub() Aggr.AggregaBilanci(True, True, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda, False))
     End Sub
+
+    ''' <summary>
+    ''' The detail of an aggregated balance's account: the contribution of each company's balance,
+    ''' as the detail screen's Dettaglio button shows it.
+    ''' </summary>
+    <Fact>
+    Public Sub DettaglioAggregato_ContributoDiOgniSocieta()
+        Dim Env As AppEnv = Prepara("EUR")
+        Dim Aggr As AggregatoreBilanci = Aggregatore(Env, 20)
+        Aggr.AggregaBilanci(True, False, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda, False)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As DettaglioBilancio = DettaglioBilancioTests.Apri(Env, Main, 20)
+
+        Dim Righe As New List(Of String)
+        QuandoAperta(Of AppWindows.PreviewForm)(Sub(p)
+                                                     Assert.Equal("Conto 10 000 Crediti", p.Text)
+                                                     Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = p.ZoomGrid.GridView2
+                                                     For Riga As Integer = 0 To Vista.RowCount - 1
+                                                         Righe.Add(Vista.GetRowCellDisplayText(Riga, Vista.Columns("DescBilancio")) & " " & Vista.GetRowCellDisplayText(Riga, Vista.Columns("DescPeriodo")) & " " &
+                                                                   CDec(Vista.GetRowCellValue(Riga, Vista.Columns("Importo"))).ToString("0.00", Globalization.CultureInfo.InvariantCulture))
+                                                     Next
+                                                 End Sub)
+        f.ListGrid.MasterView.FocusedRowHandle = 0
+        Focus(f.ListGrid, 0)
+        Premi(f, "CmdToolBar", Membro(f, "btnDettaglioAggregato"))
+
+        Assert.Equal({"Bilancio 21 2023 Dicembre 300.00", "Bilancio 22 2023 Dicembre 150.00"}, Righe)
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

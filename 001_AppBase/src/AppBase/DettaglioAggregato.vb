@@ -160,7 +160,7 @@ Namespace AppBase
                     ' of 0 and the rule is not marked excluded.
                     If Not RigheBilanci.NoMoreRows Then
                         ' Verifico che sia il caso di non escludere la riga
-                        Dim Verifica As Boolean = VerificaConto(RegoleAggregazione.Item("TipoFiltro"), RegoleAggregazione.Item("Filtro"))
+                        Dim Verifica As Boolean = VerificaConto(Val(RegoleAggregazione.Item("TipoFiltro") & ""), RegoleAggregazione.Item("Filtro") & "")
                         If Verifica Then
                             ' A null amount counts as zero. The result is scaled by the rule's
                             ' Fattore: 1000 with Fattore 0.6 gives 600.
