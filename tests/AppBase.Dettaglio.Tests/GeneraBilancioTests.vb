@@ -49,4 +49,24 @@ Public Class GeneraBilancioTests
         Assert.Equal("301.00 0.00", Bilancio.Importi(Prg, Db, 1, "92", "000"))
         Assert.Equal("20.00 0.00", Bilancio.Importi(Prg, Db, 1, "93", "000"))
     End Sub
+
+    ''' <summary>
+    ''' Figures transcoded with another company of the group become intercompany entries of the
+    ''' sub-account, taken out of it unless the balance adds them up; a new generation replaces them.
+    ''' </summary>
+    <Fact>
+    Public Sub GeneraPD_PosteIntercompanyDallaTrascodifica()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        For Each Somma As String In New String() {"F", "T"}
+            Bilancio.Crea(Prg, Db, 9, TipoArrotondamento.Su_Conto, 0, "EUR")
+            Prg.Esegui(Db, "UPDATE BilanciTeste SET Intercompany = 'T', SommaIntercompany = '" & Somma & "' WHERE Codice = 9",
+                       "UPDATE Trascodifica SET CodSocietaPoste = 772 WHERE CodiceBilancio = 9 AND ContoDatiBil = 'C101'")
+            Genera(Env, 9)
+            Genera(Env, 9)
+
+            Assert.Equal({"10 001 771 772 0 100.40 1"}, Prg.Righe(Db, "SELECT Conto, Sottoconto, AziendaSrcID, AziendaDestID, TipoIntercompany, CAST(Importo AS DECIMAL(19,2)), Origine FROM Intercompany WHERE BilancioID = 9"))
+            Assert.Equal(IIf(Somma = "T", "100.00 0.00", "0.00 0.00"), Bilancio.Importi(Prg, Db, 9, "10", "001"))
+        Next
+    End Sub
 End Class
