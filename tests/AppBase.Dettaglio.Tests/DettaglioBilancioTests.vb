@@ -15,7 +15,7 @@ Public Class DettaglioBilancioTests
         Dim Teste As New AppDBBaseClass.BilanciTeste(Env.EnvConnLocal.Conn, "BilanciTeste")
         Teste.WhereString = "Codice = " & Codice
         Teste.GetTable()
-        Dim f As New DettaglioBilancio
+        Dim f As New DettaglioBilancio(Env.EnvLanguage)
         f.AppEnv = Env
         f.PeriodoID = Teste.Item("Periodo")
         f.BilancioID = Teste.Item("Codice")

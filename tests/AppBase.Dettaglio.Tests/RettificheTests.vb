@@ -12,7 +12,7 @@ Public Class RettificheTests
 
     ''' <summary>What OpenFormRettifiche of the balance screen sets before Show.</summary>
     Friend Shared Function Apri(ByVal Env As AppEnv, ByVal Main As Form, ByVal Codice As Integer, ByVal Gruppo As DERettificheTeste.GruppiRettifiche) As Rettifiche
-        Dim f As New Rettifiche
+        Dim f As New Rettifiche(Env.EnvLanguage)
         f.AppEnv = Env
         f.BilancioID = Codice
         f.CodiceStruttura = 1

@@ -12,10 +12,6 @@ Namespace AppBase
     Partial Public Class DettaglioBilancio
         Inherits AppWindows.MultiplePageForm
 
-        Public Sub New()
-            Me.New(Nothing)
-        End Sub
-
         ''' <summary>
         ''' Sets the UI culture before InitializeComponent, so the ApplyResources calls there load
         ''' this culture. If the culture name is invalid, the thread keeps its current culture after
