@@ -12,36 +12,19 @@ Public Class EnhRichTextBox
    Private Const BookMarkTag As String = "< SegnaLibro >"
 
    ''' <summary>
-   ''' Kinds of tag the export recognises in a document.
+   ''' Kinds of tag the export recognises in a document, in the order of its list of tag texts.
    ''' </summary>
    Public Enum TipoTag
       PageBreak
-      ColumnBreak
-      ColBreak
-      ElencoTabelle
-      ElencoTabelleBilancio
       Tabella
-      Table
-      TabeBilancio
-      TableBilancio
-      TabeBilancioTraslato
-      TableMergerSocieta
-      TableMerger
-      TabellaGenerica
       TabellaDuplicaOpen
       TabellaDuplicaClose
-      SetPrintStart
-      SetPrintStop
-      Tabella_Html
-      Immagine
-      Capitolo
-      Sezione
-      TitoloForm
-      ElementoNota
-      Formule
-      Tassonomia_Doc
-      Schema
-      DataSource
+      TabeBilancio
+      TabeBilancioTraslato
+      ColumnBreak
+      ElencoTabelle
+      ElencoTabelleBilancio
+      TabellaGenerica
    End Enum
 
    Public Sub New()

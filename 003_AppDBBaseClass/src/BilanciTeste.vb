@@ -10,6 +10,12 @@ Public Class BilanciTeste
         Prima = 1
         Seconda = 2
     End Enum
+    ''' <summary>
+    ''' Stored in Ambito: 0 is the company's own balance.
+    ''' </summary>
+    Public Enum TipoAmbito
+        AmbitoIndividuale = 0
+    End Enum
     Public Event PredefinitoChanged()
     Private WithEvents CurrTable As DataTable
 

@@ -8,14 +8,15 @@ Public Class Nota
     ''' <summary>
     ''' Stored in Tipo. Locale, CommentoCDG and XBRL notes belong to a balance (CodEntitaColl is
     ''' the balance code, company database); Globale and Layout notes belong to a structure
-    ''' (global database).
+    ''' (global database). The balance screens list their print layouts as the structure's notes
+    ''' of Tipo 2, and the batch print takes a balance's notes of Tipo 1.
     ''' </summary>
     Public Enum TipoNota
         Locale = 1
-        CommentoCDG = 2
+        Layout = 2
         XBRL = 3
         Globale = 4
-        Layout = 5
+        CommentoCDG = 5
     End Enum
 
     Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)

@@ -102,6 +102,15 @@ Public Class TabelleRigheCol
     End Enum
 
     ''' <summary>
+    ''' Stored in Allineamento, as the table editor offers it.
+    ''' </summary>
+    Public Enum Allineamento
+        Sinistra = 1
+        Destra = 2
+        Centro = 3
+    End Enum
+
+    ''' <summary>
     ''' Shifts positions to open a gap and inserts no record. Example: Posizione 3 and 2 elements
     ''' turn 3, 4, 5 into 5, 6, 7. Returns the number of rows shifted.
     ''' </summary>

@@ -18,11 +18,11 @@ Public Class BilancioRettificato
     ''' The C decimals apply to account rows and the SC decimals to subaccount rows. They are used
     ''' whenever a row's own Decimali or DecimaliSD is missing or negative.
     ''' </summary>
-    Public TipoArrotondamentoPD As TipoArrotondamento = TipoArrotondamento.Due
+    Public TipoArrotondamentoPD As TipoArrotondamento = TipoArrotondamento.Su_Conto
     Public CifreDecimaliCPD As Integer = 0
     Public CifreDecimaliSCPD As Integer = 0
     Public CodSecondaDivisa As String
-    Public TipoArrotondamentoSD As TipoArrotondamento = TipoArrotondamento.Due
+    Public TipoArrotondamentoSD As TipoArrotondamento = TipoArrotondamento.Su_Conto
     Public CifreDecimaliCSD As Integer = 0
     Public CifreDecimaliSCSD As Integer = 0
     Public AppEnv As AppEnv
@@ -57,7 +57,7 @@ Public Class BilancioRettificato
     ''' failing formula therefore writes zero into its row.
     ''' </summary>
     Private Function SetRisultato(ByVal Risultato As Object, ByVal Errore As Analizzatore.ErrorType) As Decimal
-        If Errore = Analizzatore.ErrorType.None Then
+        If Errore = Analizzatore.ErrorType.NO_ERROR Then
             Try
                 Return CDec(Risultato)
             Catch
@@ -65,9 +65,9 @@ Public Class BilancioRettificato
             End Try
         Else
             Select Case Errore
-                Case Analizzatore.ErrorType.DivideByZero
+                Case Analizzatore.ErrorType.DIVIDE_BY_ZERO
                     Return 0
-                Case Analizzatore.ErrorType.NoResult
+                Case Analizzatore.ErrorType.OBJECT_NOT_FOUND
                     Return 0
                 Case Else
                     Return 0
@@ -166,7 +166,7 @@ Public Class BilancioRettificato
                 "FROM Intercompany WHERE BilancioID = ? AND TipoIntercompany = 0"
             CmdIntercompany.ExecuteNonQuery()
 
-            Dim Intercompany As New Intercompany(AppEnv.EnvConnLocal.Conn, "Intercompany")
+            Dim Intercompany As New AppDBBaseClass.Intercompany(AppEnv.EnvConnLocal.Conn, "Intercompany")
 
             ' Recupero le rettifiche di intercompany
             Dim RettificheIntercompany As New DERettificheIntercompany(AppEnv.EnvConnLocal.Conn, "RettificheIntercompany", BilancioID)
@@ -398,7 +398,7 @@ Public Class BilancioRettificato
         RigheConti.GetTable()
         RigheConti.AddColumns()
 
-        FormuleBilancio = New BilanciFormule(AppEnv.EnvConnLocal.Conn, "BilanciFormule", BilancioID, BilanciFormule.TipoFormula.Valore)
+        FormuleBilancio = New BilanciFormule(AppEnv.EnvConnLocal.Conn, "BilanciFormule", BilancioID, BilanciFormule.TipoFormula.Conto)
         FormuleBilancio.GetTable()
 
         ParametriRigheBilancio = New ParametriRigheBilancio(AppEnv.EnvConnLocal.Conn, "BilanciRighe_Paramatro", BilancioID)
@@ -470,7 +470,7 @@ Public Class BilancioRettificato
 
                 AnalizzatoreBilanci.FieldName = "Importo"
                 AnalizzatoreBilanci.UsaValoriContoManuali = True
-                AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.Importo
+                AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA
                 FormuleBilancio.MoveToFirst()
                 Do While Not FormuleBilancio.NoMoreRows
                     ParametriChiusura(0) = FormuleBilancio("Conto")
@@ -575,7 +575,7 @@ Public Class BilancioRettificato
 
         ' Inserisco le formule
 
-        AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.Importo
+        AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA
         AnalizzatoreBilanci.FieldName = "Importo"
 
         ' Formulas are evaluated again after the result has been placed in equity, so that the
@@ -826,7 +826,7 @@ Public Class BilancioRettificato
 
         ' Formula rows are evaluated on ImportoSD only after the account totals exist, since
         ' formulas read them.
-        AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.ImportoSD
+        AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.SECONDA_DIVISA
         AnalizzatoreBilanci.FieldName = "ImportoSD"
         FormuleBilancio.MoveToFirst()
         Do While Not FormuleBilancio.NoMoreRows
@@ -849,8 +849,8 @@ Public Class BilancioRettificato
         Loop
 
         ' The CE exchange difference is skipped only when the currencies match and
-        ' TipoArrotondamentoSD is Due.
-        If Not (CodPrimaDivisa = CodSecondaDivisa And TipoArrotondamentoSD = TipoArrotondamento.Due) Then
+        ' TipoArrotondamentoSD is Su_Conto.
+        If Not (CodPrimaDivisa = CodSecondaDivisa And TipoArrotondamentoSD = TipoArrotondamento.Su_Conto) Then
 
             ' Gestione della differenza cambi sull'utile/perdita CE
 
@@ -911,7 +911,7 @@ Public Class BilancioRettificato
                         If RigheConti.Item("ImportoSD") Is DBNull.Value Then RigheConti.Item("ImportoSD") = 0
                     End If
 
-                    AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.ImportoSD
+                    AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.SECONDA_DIVISA
                     ' Ricalcolo formule collegate al sottoconto
                     FormuleBilancio.MoveToFirst()
                     Do While Not FormuleBilancio.NoMoreRows
@@ -964,7 +964,7 @@ Public Class BilancioRettificato
 
         ' This pass carries the equity result into the balance-sheet totals before the SP
         ' imbalance is measured.
-        AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.ImportoSD
+        AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.SECONDA_DIVISA
         FormuleBilancio.MoveToFirst()
         Do While Not FormuleBilancio.NoMoreRows
             ParametriChiusura(0) = FormuleBilancio("Conto")
@@ -983,7 +983,7 @@ Public Class BilancioRettificato
         Loop
 
         ' The balance-sheet exchange difference is governed by the same condition as the CE one.
-        If Not (CodPrimaDivisa = CodSecondaDivisa And TipoArrotondamentoSD = TipoArrotondamento.Due) Then
+        If Not (CodPrimaDivisa = CodSecondaDivisa And TipoArrotondamentoSD = TipoArrotondamento.Su_Conto) Then
 
             ' Gestione della differenza cambi nello stato patrimoniale
 
@@ -1025,7 +1025,7 @@ Public Class BilancioRettificato
                         If RigheConti.Item("ImportoSD") Is DBNull.Value Then RigheConti.Item("ImportoSD") = 0
                     End If
 
-                    AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.ImportoSD
+                    AnalizzatoreBilanci.TipoImporto = Analizzatore.TipiImporto.SECONDA_DIVISA
                     ' Ricalcolo formule collegate al sottoconto
                     FormuleBilancio.MoveToFirst()
                     Do While Not FormuleBilancio.NoMoreRows

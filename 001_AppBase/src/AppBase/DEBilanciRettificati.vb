@@ -225,7 +225,7 @@ Public Class DEBilanciRigheRettificate
 
         ' The whole loaded table is passed, so every changed row is saved through the separate
         ' table object in one call.
-        wBilanciRigheRettificate.Update(MyBase.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.Save)
+        wBilanciRigheRettificate.Update(MyBase.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
 
     End Function
 

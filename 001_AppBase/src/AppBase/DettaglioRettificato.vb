@@ -44,7 +44,7 @@ Public Class DettaglioRettificato
     Public CodiceTraduzione As Integer
     Public CifreDecimaliP As Integer = 0
     Public DivisaPercRif As AppObject.Analizzatore.TipiImporto
-    Public CategoriaBilancio As AppObject.CategoriaBilancio = AppObject.CategoriaBilancio.Consolidato
+    Public CategoriaBilancio As AppObject.CategoriaBilancio = AppObject.CategoriaBilancio.BILANCIO_RETTIFICATO
     Public BloccaBilancio As Boolean = False
 #End Region
 
@@ -152,7 +152,7 @@ Public Class DettaglioRettificato
         ' image.
         pi.Items.Add(New DorleMex.XtraEditors.Controls.PickImageItem("", BilancioID, 1))
         pi.SmallImages = ImageList2
-        ListGrid.ListDataGrid.EditorsRepository.Items.Add(pi)
+        ListGrid.ListDataGrid.EditorsRepository.Items.Add(pi.CreateRepositoryItem)
         ' Rimpiazza la colonna con la colonna con le immagine
         ListGrid.GridView2.Columns("BilancioID1").Caption = ""
         ListGrid.GridView2.Columns("BilancioID1").Width = 20
@@ -353,7 +353,7 @@ Public Class DettaglioRettificato
             P.TipoImporto = DivisaPercRif
             ' The percentage is computed only when the parameters dialog is confirmed with OK.
             If P.ShowDialog = DialogResult.OK Then
-                Dim Percentuale As New BilancioPercentuale(BilancioID, AppObject.CategoriaBilancio.Consolidato, DivisaPercRif, CifreDecimaliP, AppEnv)
+                Dim Percentuale As New BilancioPercentuale(BilancioID, AppObject.CategoriaBilancio.BILANCIO_RETTIFICATO, DivisaPercRif, CifreDecimaliP, AppEnv)
                 Percentuale.RigheContiRett = RigheConti
                 Percentuale.CalcolaPercentuale()
             End If

@@ -30,7 +30,7 @@ Public Class ExpDettRett
         intRettifiche.GetTable()
         TotaliBilancio = New AnalizzatoreBilancio(CurrentEnv)
 
-        BilanciFormule = New AppDBBaseClass.BilanciFormule(CurrentEnv.EnvConnLocal.Conn, "FormuleRettifiche", CodiceBilancio, AppDBBaseClass.BilanciFormule.TipoFormula.RuledBySP)
+        BilanciFormule = New AppDBBaseClass.BilanciFormule(CurrentEnv.EnvConnLocal.Conn, "FormuleRettifiche", CodiceBilancio, AppDBBaseClass.BilanciFormule.TipoFormula.Conto)
         BilanciFormule.GetTable()
 
         tempRigheSConti = New DEBilanciSottoconti(CurrentEnv.EnvConnLocal.Conn, "tempSottoConti", CodiceBilancio, CodiceTraduzione)
@@ -230,7 +230,7 @@ Public Class ExpDettRett
         TotaliBilancio.RigheConti = tempRigheConti
         TotaliBilancio.RigheSottoConti = tempRigheSConti
         TotaliBilancio.FieldName = "Importo"
-        TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.RelativoAnno
+        TotaliBilancio.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
         Dim Formula As String
         Dim Conto As String
         Dim Sottoconto As String
@@ -277,13 +277,13 @@ Public Class ExpDettRett
             End Try
         Else
             Select Case TotaliBilancio.Errore
-                Case AppObject.Analizzatore.ErrorType.DivisionByZero
+                Case AppObject.Analizzatore.ErrorType.DIVIDE_BY_ZERO
                     'Indica divisione per zero
                     Return 0
-                Case AppObject.Analizzatore.ErrorType.Underflow
+                Case AppObject.Analizzatore.ErrorType.OBJECT_NOT_FOUND
                     'Indica che non viene raggiunto un fondo
                     Return 0
-                Case AppObject.Analizzatore.ErrorType.Overflow
+                Case AppObject.Analizzatore.ErrorType.TYPE_MISMATCH
                     'Indica che il numero dei decimali viene oversato
                     Return 0
             End Select
@@ -306,7 +306,7 @@ Public Class ExpDettRett
             ' Only headers with Abilita='T' and group 5 count. BilancioID is built into the text,
             ' so it must stay an Integer.
             wSelectCmd.CommandText = "SELECT Conto,Sottoconto,SUM(Dare) AS Dare,SUM(Avere) AS Avere FROM (RettificheTeste RT LEFT OUTER JOIN RettificheRighe RR ON RT.BilancioID=RR.BilancioID AND RT.Numero=RR.Numero) INNER JOIN RettificheGruppi RG ON RT.Tipo=RG.Tipo WHERE RT.BilancioID=" & BilancioID & " AND RG.Gruppo=5 AND RT.Abilita='T' GROUP BY Conto,Sottoconto"
-            MyBase.SetExternalCommand(AppDb.AppDbTable.AvaiableOperationType.Select_) = wSelectCmd
+            MyBase.SetExternalCommand(AppDb.AppDbTable.AvaiableOperationType.DB_SELECT) = wSelectCmd
 
             wCalcSQl = New AppDb.AppDbCommand(DataAdapterConn.ProviderType)
             wCalcSQl.Connection = DataAdapterConn

@@ -56,7 +56,7 @@ Public Class ExpDettRettTrasc
         TotaliBilancio = New AnalizzatoreBilancio(CurrentEnv)
         BilanciFormule = New BilanciFormule _
                 (CurrentEnv.EnvConnLocal.Conn, _
-                 "FormuleRettifiche", CodiceBilancio, BilanciFormule.TipoFormula.Rettifica)
+                 "FormuleRettifiche", CodiceBilancio, BilanciFormule.TipoFormula.Conto)
         BilanciFormule.GetTable()
 
         tempRigheSConti = New DEBilanciSottoconti(CurrentEnv.EnvConnLocal.Conn, "tempSottoConti", CodiceBilancio, CType(CodiceTraduzione, Integer))
@@ -345,7 +345,7 @@ Public Class ExpDettRettTrasc
             .RigheConti = tempRigheConti
             .RigheSottoConti = tempRigheSConti
             .FieldName = "Importo"
-            .TipoImporto = Analizzatore.TipiImporto.Interscambio
+            .TipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA
 
         End With
 
@@ -389,7 +389,7 @@ Public Class ExpDettRettTrasc
     ''' exported as zero and the export does not stop.
     ''' </summary>
     Private Function Risultato() As Decimal
-        If TotaliBilancio.Errore = Analizzatore.ErrorType.NoError Then
+        If TotaliBilancio.Errore = Analizzatore.ErrorType.NO_ERROR Then
             Try
                 Return (TotaliBilancio.Risultato)
             Catch
@@ -397,9 +397,9 @@ Public Class ExpDettRettTrasc
             End Try
         Else
             Select Case TotaliBilancio.Errore
-                Case Analizzatore.ErrorType.SyntaxError
+                Case Analizzatore.ErrorType.FUNCTION_NOT_AVAIBLE
                     Return (0)
-                Case Analizzatore.ErrorType.Unknown
+                Case Analizzatore.ErrorType.OBJECT_NOT_FOUND
                     Return (0)
                 Case Else
                     Return (0)
@@ -427,7 +427,7 @@ Public Class ExpDettRettTrasc
                 "INNER JOIN RettificheGruppi AS RG ON RT.Tipo = RG.Tipo " & _
                 "WHERE (RT.BilancioID = " & CStr(BilancioID) & ") AND (RT.Tipo <> 100) AND (RT.Tipo <> 101) AND (RG.Gruppo = 5) AND (RT.Abilita = 'T') " & _
                 "GROUP BY RR.Conto, RR.Sottoconto"
-            SetExternalCommand(AppDb.AppDbTable.AvaiableOperationType.SelectOp) = wSelectCmd
+            SetExternalCommand(AppDb.AppDbTable.AvaiableOperationType.DB_SELECT) = wSelectCmd
 
             wCalcSQl = New AppDb.AppDbCommand(DataAdapterConn.ProviderType)
             wCalcSQl.Connection = DataAdapterConn
@@ -470,7 +470,7 @@ Public Class ExpDettRettTrasc
                 "WHERE (RT.BilancioID = " & CStr(BilancioID) & ") AND (RT.Tipo <> 100) AND (RT.Tipo <> 101) AND (RG.Gruppo = 5) AND (RT.Abilita = 'T') " & _
                 "ORDER BY RR.Conto, RR.Sottoconto, RR.Numero"
 
-            SetExternalCommand(AppDb.AppDbTable.AvaiableOperationType.SelectOp) = wSelectCmd
+            SetExternalCommand(AppDb.AppDbTable.AvaiableOperationType.DB_SELECT) = wSelectCmd
 
         End Sub
 

@@ -264,7 +264,7 @@ Public Class GestioneRettificato
 
         ' Index 5 is Nota in the designer's button order. Inserting a button before it changes
         ' which button is hidden for client installations.
-        If AppEnv.TipoApplicazione = AppObject.EnvTipoApplicazione.Cliente Then
+        If AppEnv.TipoApplicazione = AppObject.EnvTypeApp.APP_CONSOLIDATO_SITO Then
             ToolBar1.Buttons(5).Visible = False
             Me.MenuItem6.Visible = False
         End If
@@ -303,7 +303,7 @@ Public Class GestioneRettificato
                 ToolBar1_ButtonClick(Me, New System.Windows.Forms.ToolBarButtonClickEventArgs(Dettaglio))
             End If
         ElseIf e.Button.Equals(Elimina1) Then
-            SetDataEntryStatus(AppWindows.SinglePageForm.Operation.DELETE)
+            SetDataEntryStatus(AppWindows.SinglePageForm.Operation.DELETE_RECORD)
         ElseIf e.Button.Equals(Nota) Then
             frmNotaStandard = New Nota(AppEnv.EnvLanguage)
             Me.OpenFormNotaStd(frmNotaStandard)
@@ -315,7 +315,7 @@ Public Class GestioneRettificato
                prvTesteBilancio("Rettificato") = 0 Then
                 MsgBox("Bilancio Rettificato non disponibile.")
             Else
-                frmDettaglio = New DettaglioRettificato
+                frmDettaglio = New DettaglioRettificato(AppEnv.EnvLanguage)
                 OpenFormDettBilRett(frmDettaglio)
             End If
         ElseIf e.Button.Equals(DatiExtra) Then
@@ -338,7 +338,7 @@ Public Class GestioneRettificato
                 If MsgBox("Generare Tabelle al Bilancio?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     ' Copies the table layout from the structure into the balance. The loop below
                     ' then pairs each copied table with its structure table by CodInterno.
-                    AppObject.ObjCopy.CopiaTab(AppEnv, AppEnv.EnvConnGlobal.Conn, CType(prvTesteBilancio("Codice"), Integer), CType(prvTesteBilancio("CodStruttura"), Integer), AppDBBaseClass.TabelleTeste.TipoTabella.Bilancio, AppDBBaseClass.TabelleTeste.TipoTabella.Struttura, AppDBBaseClass.TabelleTeste.NaturaTabella.Standard)
+                    AppObject.ObjCopy.CopiaTab(AppEnv, AppEnv.EnvConnGlobal.Conn, CType(prvTesteBilancio("Codice"), Integer), CType(prvTesteBilancio("CodStruttura"), Integer), AppDBBaseClass.TabelleTeste.TipoTabella.Bilancio, AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO, AppDBBaseClass.TabelleTeste.NaturaTabella.Standard)
 
                     Dim StruttureTeste_Strutture As New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnGlobal.Conn, "TabelleTeste")
                     Dim BilancioTabForm_BilancioTabForm As New AppDBBaseClass.TabelleCelleForm(AppEnv.EnvConnLocal.Conn, "TabelleCelleForm")
@@ -346,7 +346,7 @@ Public Class GestioneRettificato
 
                     ' Structure tables are read from the global database, while the balance's
                     ' tables and cells are local.
-                    StruttureTeste_Strutture.WhereString = "CodEntitaColl = " & CInt(prvTesteBilancio("CodStruttura")) & " AND Tipo = " & AppDBBaseClass.TabelleTeste.TipoTabella.Struttura
+                    StruttureTeste_Strutture.WhereString = "CodEntitaColl = " & CInt(prvTesteBilancio("CodStruttura")) & " AND Tipo = " & AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO
                     StruttureTeste_Strutture.GetTable()
 
                     frmTabelleTeste.WhereString = "CodEntitaColl = " & CInt(prvTesteBilancio("Codice")) & " AND Tipo = " & AppDBBaseClass.TabelleTeste.TipoTabella.Bilancio
@@ -518,7 +518,7 @@ Public Class GestioneRettificato
     End Sub
 
     Protected Overridable Sub OpenFormNotaStd(ByRef frmNotaStandard As Nota)
-        frmNotaStandard.TipoNota = AppDBBaseClass.Nota.TipoNota.Nota
+        frmNotaStandard.TipoNota = AppDBBaseClass.Nota.TipoNota.Locale
         frmNotaStandard.CodEntitaColl = prvTesteBilancio.Item("Codice")
         frmNotaStandard.TipoBilancio = prvTesteBilancio.Item("Tipo")
         frmNotaStandard.CodiceStruttura = prvTesteBilancio.Item("CodStruttura")
@@ -592,7 +592,7 @@ Public Class GestioneRettificato
             frmToWord.ShowWaitForm()
 
             frmToWord.AppEnv = AppEnv
-            frmToWord.TipoNota = AppDBBaseClass.Nota.TipoNota.FoglioNotaTesta
+            frmToWord.TipoNota = AppDBBaseClass.Nota.TipoNota.Locale
 
             frmToWord.TestaBilancioColl = prvTesteBilancio.GetCurrentRow
             frmToWord.TipoBilRif = frmParamLayout.CategoriaBilancio
@@ -823,7 +823,7 @@ Public Class GestioneRettificato
                 MsgBox(ResourceMgr.GetObject("InfoMsg3"), MsgBoxStyle.Information)
                 Exit Sub
             End If
-            SetDataEntryStatus(AppWindows.SinglePageForm.Operation.DELETE)
+            SetDataEntryStatus(AppWindows.SinglePageForm.Operation.DELETE_RECORD)
         ElseIf e.Button.Equals(btnNota) Then
             frmNotaStandard = New Nota(AppEnv.EnvLanguage)
             Me.OpenFormNotaStd(frmNotaStandard)
@@ -834,7 +834,7 @@ Public Class GestioneRettificato
                prvTesteBilancio("Rettificato") = 0 Then
                 MsgBox("Bilancio Rettificato non disponibile.")
             Else
-                frmDettaglio = New DettaglioRettificato
+                frmDettaglio = New DettaglioRettificato(AppEnv.EnvLanguage)
                 OpenFormDettBilRett(frmDettaglio)
             End If
         ElseIf e.Button.Equals(btnDatiExtra) Then
@@ -877,7 +877,7 @@ Public Class GestioneRettificato
                     Dim CodStrutturaBilConsolidamento As Integer = StruttureHolding_StruttureHolding.CodiceStrutturaBilConsolidamento(CType(prvTesteBilancio("Periodo"), Integer), _
                                                                                                   CType(prvTesteBilancio("CodHolding"), Integer))
 
-                    AppObject.ObjCopy.CopiaTab(AppEnv, AppEnv.EnvConnGlobal.Conn, CType(prvTesteBilancio("Codice"), Integer), CodStrutturaBilConsolidamento, AppDBBaseClass.TabelleTeste.TipoTabella.Bilancio, AppDBBaseClass.TabelleTeste.TipoTabella.Struttura, AppDBBaseClass.TabelleTeste.NaturaTabella.Standard)
+                    AppObject.ObjCopy.CopiaTab(AppEnv, AppEnv.EnvConnGlobal.Conn, CType(prvTesteBilancio("Codice"), Integer), CodStrutturaBilConsolidamento, AppDBBaseClass.TabelleTeste.TipoTabella.Bilancio, AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO, AppDBBaseClass.TabelleTeste.NaturaTabella.Standard)
 
                     'A questo punto il dd di tabelle è stato riportato sul db globale
                     'apro in insert lo Stutture_Strutture e poi lo scorro completamente
@@ -891,7 +891,7 @@ Public Class GestioneRettificato
 
 
                     Dim ContoTabCella_ContoTabCella As New AppDBBaseClass.TabelleCelle(AppEnv.EnvConnLocal.Conn, "TabelleCelle")
-                    StruttureTeste_StruttureGlob.WhereString = "CodEntitaColl = " & CodStrutturaBilConsolidamento & " AND Tipo = " & AppDBBaseClass.TabelleTeste.TipoTabella.Struttura
+                    StruttureTeste_StruttureGlob.WhereString = "CodEntitaColl = " & CodStrutturaBilConsolidamento & " AND Tipo = " & AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO
                     StruttureTeste_StruttureGlob.GetTable()
 
                     frmTabelleTeste.WhereString = "CodEntitaColl = " & CInt(prvTesteBilancio("Codice")) & " AND Tipo = " & AppDBBaseClass.TabelleTeste.TipoTabella.Bilancio
@@ -1188,7 +1188,7 @@ Public Class GestioneRettificato
             ' currTassonomia("Codice") is the personal-data taxonomy, while the structure's own
             ' code is taken from currStruttura.
             currTassonomia.Param(0) = currTassonomia("Versione")
-            currTassonomia.Param(1) = AppDBBaseClass.XBRLTassonomieTeste.TipoDati.DatiAnagrafici
+            currTassonomia.Param(1) = AppDBBaseClass.XBRLTassonomieTeste.TipoDati.Dati_Anagrafici
             currTassonomia.GetTable()
 
             'Dati anagrafici

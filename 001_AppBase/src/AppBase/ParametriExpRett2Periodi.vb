@@ -12,7 +12,7 @@ Public Class ParametriExpRett2Periodi
     Public TestaBilancio As BilanciRettificatiTeste
 
     Private ElencoAnni As ArrayList = New ArrayList
-    Private prvPeriodi As Periodi
+    Private prvPeriodi As AppDBBaseClass.Periodi
     Private ElencoSezioni As String
 
     Private Sub ParametriExpDettConsExt_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -24,7 +24,7 @@ Public Class ParametriExpRett2Periodi
             ' item.
             Me.ElencoAnni.Add(New ValueDescriptionItem(CShort(AnnoCorrente), AnnoCorrente.ToString))
         Next
-        prvPeriodi = New Periodi(Me.CurrAppEnv.EnvConnGlobal.Conn, "Periodi")
+        prvPeriodi = New AppDBBaseClass.Periodi(Me.CurrAppEnv.EnvConnGlobal.Conn, "Periodi")
 
         'prima coppia anno mese
         With Me.AnnoSP1

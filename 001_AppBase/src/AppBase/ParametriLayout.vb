@@ -6,6 +6,13 @@ Imports AppObject
 Namespace AppBase
 Public Class ParametriLayout
 
+	''' <summary>
+	''' Keeps the caller's UI culture: the screens that print set it when they open.
+	''' </summary>
+	Public Sub New(ByVal BilancioRif As Int32)
+		Me.New(Nothing, BilancioRif)
+	End Sub
+
 	Public Sub New(ByRef Language As String, ByVal BilancioRif As Int32)
 		MyBase.New()
 
@@ -54,7 +61,7 @@ Public Class ParametriLayout
 	''' switch in the constructor, so ResourceMgr must stay declared above these and their captions
 	''' use the thread's UI culture at that point.
 	''' </summary>
-	Protected CategBil_Ret As New ValueDescriptionItem(CategoriaBilancio.BilancioRettificato, ResourceMgr.GetObject("BilancioRettificato"))
+	Protected CategBil_Ret As New ValueDescriptionItem(CategoriaBilancio.BILANCIO_RETTIFICATO, ResourceMgr.GetObject("BilancioRettificato"))
 
 #End Region
 
@@ -63,8 +70,8 @@ Public Class ParametriLayout
 	Handles Button1.Click
 		' The balance category comes from the constructor argument, not from the form.
 		CategoriaBilancio = prvBilancioRif
-		' CheckEdit2 is never read: an unchecked CheckEdit1 selects Importo2.
-		TipoImporto = IIf(CheckEdit1.EditValue, Analizzatore.TipiImporto.Importo1, Analizzatore.TipiImporto.Importo2)
+		' CheckEdit2 is never read: an unchecked CheckEdit1 selects the second currency.
+		TipoImporto = IIf(CheckEdit1.EditValue, Analizzatore.TipiImporto.PRIMA_DIVISA, Analizzatore.TipiImporto.SECONDA_DIVISA)
 		EscludiCommenti = IIf(CheckEdit5.EditValue, "T", "F")
 		' Flags are only ever set to "T" here and otherwise keep their field values; case 4
 		' changes none of them.

@@ -212,7 +212,7 @@ Public Class StampaWord
         While Not prvParametriImportazione.NoMoreRows
             If Not prvParametriImportazione.Item("StrutturaID") Is DBNull.Value Then
                 EnvLocalTmp.EnvConnOpen("Merger" & prvParametriImportazione.Item("Codice").ToString.PadLeft(3, "0"))
-                If EnvLocalTmp.EnvConnState <> EnvConn.seStatoConnessione.NonConnesso Then
+                If EnvLocalTmp.EnvConnState <> ConnectionState.Closed Then
                     TestBilanci = New BilanciTeste(EnvLocalTmp.Conn, "BilanciTeste", AppEnv.EnvPeriodi.PeriodoID)
                     TestBilanci.GetTable()
 
@@ -325,7 +325,7 @@ Public Class StampaWord
                     If Not dest.DocumentError Then
                         SezioniSelezionate = New DESelezionaSezioni(EnvLocalTmp.Conn, "SelezionaSezioni", RowNote.Item("Codice"))
                         SezioniSelezionate.GetTable()
-                        Dim Aziende As New Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
+                        Dim Aziende As New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
                         Aziende.FieldsNameList = "Codice,CodAzienda,RagioneSociale"
                         Aziende.GetTable()
                         ' Takes the first company with this Codice; if there is none, the indexer
@@ -339,7 +339,7 @@ Public Class StampaWord
                         StatusInfo.Refresh()
                         dest.AppEnv = AppEnv
                         dest.NotaID = CInt(RowNote.Item("Codice"))
-                        dest.TipoNota = AppDBBaseClass.Nota.TipoNota.DOC
+                        dest.TipoNota = AppDBBaseClass.Nota.TipoNota.Locale
                         dest.TestaBilancioColl = TestBilanci.GetCurrentRow
                         dest.Sezioni = SezioniSelezionate.IntDataTable.Select()
                         dest.DivisaTabRif = RowNote.Item("DivisaTabRif")

@@ -86,39 +86,39 @@ Partial Public Class ToWord
                             Case TipoTag.ColumnBreak
                                 WW.Selection.InsertBreak(Word.WdBreakType.wdColumnBreak)
                             Case TipoTag.ElencoTabelle
-                                WW.Selection.TypeText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.Tabella))
+                                WW.Selection.TypeText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.NOTA))
                             Case TipoTag.ElencoTabelleBilancio
 
                                 ' An Ambito of 0 picks the base balance tables; any other value
                                 ' picks the reconciliation tables.
                                 If TestaBilancioColl.Item("Ambito") = 0 Then 'Impianto di base
-                                    WW.Selection.TypeText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.BilancioTabella))
+                                    WW.Selection.TypeText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO))
                                 Else
-                                    WW.Selection.TypeText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.RaccordoTabella))
+                                    WW.Selection.TypeText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO_CONSOLIDATO))
                                 End If
 
                             Case TipoTag.Tabella
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.RTF
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         ' Mid is 1-based and the length drops the final closing
                                         ' character. "< Tabella : 12>" (15 chars, 12-char prefix)
                                         ' gives Mid(tag, 13, 2) = "12". Only Tabella is handled
                                         ' for XBRL notes; every other table tag inserts nothing
                                         ' for them.
-                                        TabelleToWord(WW, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.Tabella)
+                                        TabelleToWord(WW, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.NOTA)
                                     Case AppDBBaseClass.Nota.TipoNota.XBRL
-                                        TabelleToWord(WW, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.CoNTabella)
+                                        TabelleToWord(WW, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO)
                                 End Select
 
                             Case TipoTag.TabeBilancio
 
                                 Select Case TipoNota
 
-                                    Case AppDBBaseClass.Nota.TipoNota.RTF
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         If TestaBilancioColl.Item("Ambito") = 0 Then 'Impianto di base
-                                            TabelleToWord(WW, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BilancioTabella)
+                                            TabelleToWord(WW, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO)
                                         Else
-                                            TabelleToWord(WW, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.RaccordoTabella)
+                                            TabelleToWord(WW, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO_CONSOLIDATO)
                                         End If
                                 End Select
 
@@ -126,7 +126,7 @@ Partial Public Class ToWord
 
                                 Select Case TipoNota
 
-                                    Case AppDBBaseClass.Nota.TipoNota.RTF
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         ' Fields are split on ";". The first is the company code,
                                         ' and up to three more are rejoined with ";". Parts beyond
                                         ' the fourth are dropped. Fewer than two parts inserts
@@ -166,7 +166,7 @@ Partial Public Class ToWord
                                                 If TestaBilancioCollOther.GetDataTable.Rows.Count > 0 Then
                                                     Dim DataRow As DataRow = TestaBilancioCollOther.GetDataTable.Rows(0)
 
-                                                    TabelleToWord(EnvConn.Conn, WW, GetTabParm(strSubFCodBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.BilancioTabella, DataRow)
+                                                    TabelleToWord(EnvConn.Conn, WW, GetTabParm(strSubFCodBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, DataRow)
                                                 End If
                                             End If
                                         End If
@@ -175,7 +175,7 @@ Partial Public Class ToWord
                             Case TipoTag.TabellaGenerica
 
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.RTF
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         ' Needs at least three ";" fields: company code, balance
                                         ' field, format code. Up to two further parts are appended
                                         ' to the format code, and the rest are dropped.
@@ -223,7 +223,7 @@ Partial Public Class ToWord
                                             If TestaBilancioCollOther.GetDataTable.Rows.Count > 0 Then
                                                 Dim DataRow As DataRow = TestaBilancioCollOther.GetDataTable.Rows(0)
 
-                                                TabelleToWord(EnvConn.Conn, WW, GetTabParm(strCodFormatoBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.Tabella, DataRow)
+                                                TabelleToWord(EnvConn.Conn, WW, GetTabParm(strCodFormatoBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.NOTA, DataRow)
                                             End If
                                         End If
                                 End Select
@@ -305,41 +305,41 @@ Partial Public Class ToWord
                         Case TipoTag.ColumnBreak
                             docMgr.InsertColumnBreak()
                         Case TipoTag.ElencoTabelle
-                            docMgr.AppendRtfText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.Tabella))
+                            docMgr.AppendRtfText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.NOTA))
                         Case TipoTag.ElencoTabelleBilancio
                             If TestaBilancioColl.Item("Ambito") = 0 Then 'Impianto di base
-                                docMgr.AppendRtfText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.BilancioTabella))
+                                docMgr.AppendRtfText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO))
                             Else
-                                docMgr.AppendRtfText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.RaccordoTabella))
+                                docMgr.AppendRtfText(GetElencoTabelle(AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO_CONSOLIDATO))
                             End If
 
                         Case TipoTag.Tabella
 
                             Select Case TipoNota
-                                Case AppDBBaseClass.Nota.TipoNota.RTF
+                                Case AppDBBaseClass.Nota.TipoNota.Locale
                                     ' Same prefix parsing as in the Word path.
-                                    TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.Tabella)
+                                    TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.NOTA)
                                 Case AppDBBaseClass.Nota.TipoNota.XBRL
-                                    TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.CoNTabella)
+                                    TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO)
                             End Select
 
                         Case TipoTag.TabeBilancio
 
                             Select Case TipoNota
 
-                                Case AppDBBaseClass.Nota.TipoNota.RTF
+                                Case AppDBBaseClass.Nota.TipoNota.Locale
 
                                     If TestaBilancioColl.Item("Ambito") = 0 Then 'Impianto di base
-                                        TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BilancioTabella)
+                                        TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO)
                                     Else
-                                        TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.RaccordoTabella)
+                                        TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO_CONSOLIDATO)
                                     End If
                             End Select
 
                         Case TipoTag.TabeBilancioTraslato
 
                             Select Case TipoNota
-                                Case AppDBBaseClass.Nota.TipoNota.RTF
+                                Case AppDBBaseClass.Nota.TipoNota.Locale
                                     ' Same field rules and database naming as the company-table
                                     ' tag in the Word path.
                                     Dim arr As String() = Mid(CurrentTag, Len("< Tabella Società : ") + 1, Len(CurrentTag) - Len("< Tabella Società : ") - 1).Split(";")
@@ -372,7 +372,7 @@ Partial Public Class ToWord
                                             If TestaBilancioCollOther.GetDataTable.Rows.Count > 0 Then
                                                 Dim DataRow As DataRow = TestaBilancioCollOther.GetDataTable.Rows(0)
 
-                                                TabelleToWord1(EnvConn.Conn, GetTabParm(strSubFCodBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.BilancioTabella, DataRow)
+                                                TabelleToWord1(EnvConn.Conn, GetTabParm(strSubFCodBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, DataRow)
                                             End If
                                         End If
                                     End If
@@ -380,7 +380,7 @@ Partial Public Class ToWord
                         Case TipoTag.TabellaGenerica
 
                             Select Case TipoNota
-                                Case AppDBBaseClass.Nota.TipoNota.RTF
+                                Case AppDBBaseClass.Nota.TipoNota.Locale
                                     ' Same field rules as the generic-table tag in the Word path.
                                     ' A non-numeric balance id throws at CInt.
                                     Dim arr As String() = Mid(CurrentTag, Len("< Tabella Generica : ") + 1, Len(CurrentTag) - Len("< Tabella Generica : ") - 1).Split(";")
@@ -419,7 +419,7 @@ Partial Public Class ToWord
                                         If TestaBilancioCollOther.GetDataTable.Rows.Count > 0 Then
                                             Dim DataRow As DataRow = TestaBilancioCollOther.GetDataTable.Rows(0)
 
-                                            TabelleToWord1(EnvConn.Conn, GetTabParm(strCodFormatoBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.Tabella, DataRow)
+                                            TabelleToWord1(EnvConn.Conn, GetTabParm(strCodFormatoBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.NOTA, DataRow)
                                         End If
                                     End If
                             End Select

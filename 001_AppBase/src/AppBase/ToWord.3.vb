@@ -78,21 +78,21 @@ Partial Public Class ToWord
                             Case AppComponents.EnhRichTextBox.TipoTag.PageBreak
                                 objWordApp.Selection.InsertBreak(Word.WdBreakType.wdPageBreak)
                                 objWordApp.Selection.TypeParagraph()
-                            Case AppComponents.EnhRichTextBox.TipoTag.ColBreak
+                            Case AppComponents.EnhRichTextBox.TipoTag.ColumnBreak
                                 objWordApp.Selection.InsertBreak(Word.WdBreakType.wdColumnBreak)
-                            Case AppComponents.EnhRichTextBox.TipoTag.Table
+                            Case AppComponents.EnhRichTextBox.TipoTag.Tabella
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.Commento
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         '******** Scrittura delle tabelle generiche con tabelle tratte da bilancio facendo riferimento alla società
                                         TabelleToWord(Conn, objWordApp, _
                                                    GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), 1)
-                                    Case AppDBBaseClass.Nota.TipoNota.TestoSemplice
+                                    Case AppDBBaseClass.Nota.TipoNota.Layout
                                         '******* Scrittura delle tabelle normali
                                         TabelleToWord(objWordApp, GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), -3)
                                 End Select
-                            Case AppComponents.EnhRichTextBox.TipoTag.TableBilancio
+                            Case AppComponents.EnhRichTextBox.TipoTag.TabeBilancio
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.Commento
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         If TestaBilancioColl("Ambito") = AppDBBaseClass.BilanciTeste.TipoAmbito.AmbitoIndividuale Then
                                             '******** Scrittura delle tabelle generiche con tabelle tratte da bilancio facendo riferimento al bilancio corrente
                                             TabelleToWord(Conn, objWordApp, _
@@ -103,9 +103,9 @@ Partial Public Class ToWord
 
                                         End If
                                 End Select
-                            Case AppComponents.EnhRichTextBox.TipoTag.TableMergerSocieta
+                            Case AppComponents.EnhRichTextBox.TipoTag.TabeBilancioTraslato
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.Commento
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         Dim sTag As String = Mid(CurrentTag, Len("< Tabella Società : ") + 1, Len(CurrentTag) - Len("< Tabella Società : ") - 1)
                                         Dim Parms() As String = sTag.Split(";")
                                         If Parms.Length >= 2 Then
@@ -137,9 +137,9 @@ Partial Public Class ToWord
                                             End If
                                         End If
                                 End Select
-                            Case AppComponents.EnhRichTextBox.TipoTag.TableMerger
+                            Case AppComponents.EnhRichTextBox.TipoTag.TabellaGenerica
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.Commento
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         Dim sTag As String = Mid(CurrentTag, Len("< Tabella Generica : ") + 1, Len(CurrentTag) - Len("< Tabella Generica : ") - 1)
                                         Dim Parms() As String = sTag.Split(";")
                                         If Parms.Length >= 3 Then
@@ -172,10 +172,10 @@ Partial Public Class ToWord
                                 End Select
                         End Select
                     End If
-                    If TypeTag = AppComponents.EnhRichTextBox.TipoTag.SetPrintStart Then
+                    If TypeTag = AppComponents.EnhRichTextBox.TipoTag.TabellaDuplicaOpen Then
                         FlagPrintRTF = True
                     End If
-                    If TypeTag = AppComponents.EnhRichTextBox.TipoTag.SetPrintStop Then
+                    If TypeTag = AppComponents.EnhRichTextBox.TipoTag.TabellaDuplicaClose Then
                         FlagPrintRTF = False
                     End If
                     LastPos = CurrentPos + CurrentTag.Length
@@ -231,28 +231,28 @@ Partial Public Class ToWord
                         Select Case TypeTag
                             Case AppComponents.EnhRichTextBox.TipoTag.PageBreak
                                 docMgr.InsertPageBreak()
-                            Case AppComponents.EnhRichTextBox.TipoTag.ColBreak
+                            Case AppComponents.EnhRichTextBox.TipoTag.ColumnBreak
                                 docMgr.InsertColumnBreak()
                             ' The table spec is the tag text minus the 12-character "< Tabella : "
                             ' prefix and minus its last character. For a 20-character tag, Mid
-                            ' takes characters 13 to 19. Only Commento and TestoSemplice notes
+                            ' takes characters 13 to 19. Only Locale and Layout notes
                             ' produce a table; other note types write nothing for this tag.
-                            Case AppComponents.EnhRichTextBox.TipoTag.Table
+                            Case AppComponents.EnhRichTextBox.TipoTag.Tabella
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.Commento
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         '******** Scrittura delle tabelle generiche con tabelle tratte da bilancio facendo riferimento alla società
                                         TabelleToWord1(Conn, _
                                                       GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), 1)
-                                    Case AppDBBaseClass.Nota.TipoNota.TestoSemplice
+                                    Case AppDBBaseClass.Nota.TipoNota.Layout
                                         '******* Scrittura delle tabelle normali
                                         TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), -3)
                                 End Select
                             ' The spec is cut the same way after the "< Tabella Bilancio : "
-                            ' prefix. Only Commento notes produce a table. Mode 2 is used when the
+                            ' prefix. Only Locale notes produce a table. Mode 2 is used when the
                             ' current statement's Ambito is individual, and 5 otherwise.
-                            Case AppComponents.EnhRichTextBox.TipoTag.TableBilancio
+                            Case AppComponents.EnhRichTextBox.TipoTag.TabeBilancio
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.Commento
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         If TestaBilancioColl("Ambito") = AppDBBaseClass.BilanciTeste.TipoAmbito.AmbitoIndividuale Then
                                             '******** Scrittura delle tabelle generiche con tabelle tratte da bilancio facendo riferimento al bilancio corrente
                                             TabelleToWord1(Conn, _
@@ -266,9 +266,9 @@ Partial Public Class ToWord
                             ' The spec is "company;table" plus up to two more parts, which are
                             ' rejoined with ";" into the table spec. Fewer than two parts writes
                             ' nothing, and any parts after the fourth are dropped.
-                            Case AppComponents.EnhRichTextBox.TipoTag.TableMergerSocieta
+                            Case AppComponents.EnhRichTextBox.TipoTag.TabeBilancioTraslato
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.Commento
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         Dim sTag As String = Mid(CurrentTag, Len("< Tabella Società : ") + 1, Len(CurrentTag) - Len("< Tabella Società : ") - 1)
                                         Dim Parms() As String = sTag.Split(";")
                                         If Parms.Length >= 2 Then
@@ -311,9 +311,9 @@ Partial Public Class ToWord
                             ' This tag needs at least three parts: company name, statement
                             ' reference and table spec. Up to two extra parts are rejoined with
                             ' ";", and any parts after the fifth are dropped.
-                            Case AppComponents.EnhRichTextBox.TipoTag.TableMerger
+                            Case AppComponents.EnhRichTextBox.TipoTag.TabellaGenerica
                                 Select Case TipoNota
-                                    Case AppDBBaseClass.Nota.TipoNota.Commento
+                                    Case AppDBBaseClass.Nota.TipoNota.Locale
                                         Dim sTag As String = Mid(CurrentTag, Len("< Tabella Generica : ") + 1, Len(CurrentTag) - Len("< Tabella Generica : ") - 1)
                                         Dim Parms() As String = sTag.Split(";")
                                         If Parms.Length >= 3 Then
@@ -357,10 +357,10 @@ Partial Public Class ToWord
                     ' The start and stop flags are checked after the tag is handled, whatever the
                     ' flag was before. A SetPrintStop therefore always turns output back on for
                     ' the next segment.
-                    If TypeTag = AppComponents.EnhRichTextBox.TipoTag.SetPrintStart Then
+                    If TypeTag = AppComponents.EnhRichTextBox.TipoTag.TabellaDuplicaOpen Then
                         FlagPrintRTF = True
                     End If
-                    If TypeTag = AppComponents.EnhRichTextBox.TipoTag.SetPrintStop Then
+                    If TypeTag = AppComponents.EnhRichTextBox.TipoTag.TabellaDuplicaClose Then
                         FlagPrintRTF = False
                     End If
 

@@ -121,25 +121,25 @@ Partial Public Class ToWord
         If IndEnd <> Indice Then 'append value if exists a new row
           Select Case i
             Case 0
-              TypeTag = EnhRichTextBox.TipoTag.Tabella_Html
+              TypeTag = EnhRichTextBox.TipoTag.PageBreak
             Case 1
-              TypeTag = EnhRichTextBox.TipoTag.Immagine
+              TypeTag = EnhRichTextBox.TipoTag.Tabella
             Case 2
-              TypeTag = EnhRichTextBox.TipoTag.Capitolo
+              TypeTag = EnhRichTextBox.TipoTag.TabellaDuplicaOpen
             Case 3
-              TypeTag = EnhRichTextBox.TipoTag.Sezione
+              TypeTag = EnhRichTextBox.TipoTag.TabellaDuplicaClose
             Case 4
-              TypeTag = EnhRichTextBox.TipoTag.TitoloForm
+              TypeTag = EnhRichTextBox.TipoTag.TabeBilancio
             Case 5
-              TypeTag = EnhRichTextBox.TipoTag.ElementoNota
+              TypeTag = EnhRichTextBox.TipoTag.TabeBilancioTraslato
             Case 6
-              TypeTag = EnhRichTextBox.TipoTag.Formule
+              TypeTag = EnhRichTextBox.TipoTag.ColumnBreak
             Case 7
-              TypeTag = EnhRichTextBox.TipoTag.Tassonomia_Doc
+              TypeTag = EnhRichTextBox.TipoTag.ElencoTabelle
             Case 8
-              TypeTag = EnhRichTextBox.TipoTag.Schema
+              TypeTag = EnhRichTextBox.TipoTag.ElencoTabelleBilancio
             Case 9
-              TypeTag = EnhRichTextBox.TipoTag.DataSource
+              TypeTag = EnhRichTextBox.TipoTag.TabellaGenerica
           End Select
 
           ' GetTag leaves the tag selected, which is why SelectedRtf on the next line holds only
@@ -259,9 +259,9 @@ Partial Public Class ToWord
     IntEnd = rtfDocument.TextLength 'deve cominciare dalla lunghezza dell'rtf  perchè elimino elementi dalla fine al fondo.
     ' Any other TipoNota leaves CapNota as Nothing, so GetTable below throws.
     Select Case TipoNota
-      Case AppDBBaseClass.Nota.TipoNota.InformativaSuBilancio, AppDBBaseClass.Nota.TipoNota.NotaIntegrativaAlBilancio
+      Case AppDBBaseClass.Nota.TipoNota.Globale, AppDBBaseClass.Nota.TipoNota.Layout
         CapNota = New NotaCapitoli(AppEnv.EnvConnGlobal.Conn, "CapitoliNota", NotaID)
-      Case AppDBBaseClass.Nota.TipoNota.NotaIntegrativaAlBilancioCollegato, AppDBBaseClass.Nota.TipoNota.InformativaSuBilancioConsolidato
+      Case AppDBBaseClass.Nota.TipoNota.Locale, AppDBBaseClass.Nota.TipoNota.XBRL
         CapNota = New NotaCapitoli(Conn, "CapitoliNota", NotaID)
     End Select
     CapNota.GetTable()

@@ -78,7 +78,7 @@ Partial Public Class ToWord
         parametroAutofit = CodTabParm(2) = "AUTOFIT"
 
         Select Case TipoNota
-            Case AppDBBaseClass.Nota.TipoNota.Tabella
+            Case AppDBBaseClass.Nota.TipoNota.Locale
                 Tabella = New TabelleTeste(Conn, "TesteTab")
                 If TestaBilancioTabColl Is Nothing Then
                     Tabella.WhereString = "CodInterno = '" & Replace(VocePadre, "'", "''") & "' AND Tipo = " & TipoTab.ToString & " AND CodEntitaColl = " & TestaBilancioColl.Item(0)
@@ -86,7 +86,7 @@ Partial Public Class ToWord
                     Tabella.WhereString = "CodInterno = '" & Replace(VocePadre, "'", "''") & "' AND Tipo = " & TipoTab.ToString & " AND CodEntitaColl = " & TestaBilancioTabColl.Item(0)
                 End If
 
-            Case AppDBBaseClass.Nota.TipoNota.TabellaBilancio
+            Case AppDBBaseClass.Nota.TipoNota.Layout
                 ' For balance tables VocePadre must hold "tableCode;layoutCode", so at least two
                 ' parts are needed.
                 params = Split(VocePadre, ";")
@@ -106,16 +106,16 @@ Partial Public Class ToWord
         End If
 
         Select Case TipoNota
-            Case AppDBBaseClass.Nota.TipoNota.Tabella
+            Case AppDBBaseClass.Nota.TipoNota.Locale
                 If TestaBilancioTabColl Is Nothing Then
                     TabellaCelle = New DETabellaCelle(Conn, "TabelleCelle", TestaBilancioColl.Item("CodTradDef"))
                 Else
                     TabellaCelle = New DETabellaCelle(Conn, "TabelleCelle", TestaBilancioTabColl.Item("CodTradDef"))
                 End If
-            Case AppDBBaseClass.Nota.TipoNota.TabellaBilancio
+            Case AppDBBaseClass.Nota.TipoNota.Layout
                 TabellaCelle = New DETabellaCelle(AppEnv.EnvConnGlobal.Conn, "TabelleCelle", TestaBilancioColl.Item("CodTradDef"))
                 ' Tipo is overwritten only on the loaded row, before the view is built from it.
-                Tabella.Item("Tipo") = TabelleTeste.TipoTabella.Struttura
+                Tabella.Item("Tipo") = TabelleTeste.TipoTabella.STRUTTURA_BILANCIO
         End Select
         TabellaCelle.WhereString = "TC.Codice = " & Tabella.Item("Codice")
         TabellaCelle.GetTable()
@@ -128,7 +128,7 @@ Partial Public Class ToWord
         VM.TipoImporto = DivisaTabRif
         VM.AutoCalc = AutoCalc
         Select Case TipoNota
-            Case AppDBBaseClass.Nota.TipoNota.TabellaBilancio
+            Case AppDBBaseClass.Nota.TipoNota.Layout
                 VM.TipoBilRif = TipoBilRif
                 VM.EscludiCommenti = EscludiCommenti
                 VM.EscludiSottoconti = EscludiSottoconti
@@ -436,13 +436,13 @@ Partial Public Class ToWord
         Next Row
         'elimina righe senza titolo
         For Row = maxrow To 1 Step -1
-            ' Rows are deleted bottom-up so earlier row indices stay valid. NascostaSeZero rows
+            ' Rows are deleted bottom-up so earlier row indices stay valid. NonInStampaSeZero rows
             ' are deleted only when ContenutoRigaZero is true.
             Select Case VM.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Riga, Row)
                 Case DETabelleRigheCol.TipoVisibilita.NonInStampa
                     RighePadre.cell(Row, 1).select()
                     WordApp.Selection.Rows.Delete()
-                Case DETabelleRigheCol.TipoVisibilita.NascostaSeZero
+                Case DETabelleRigheCol.TipoVisibilita.NonInStampaSeZero
                     If VM.ContenutoRigaZero(Row) Then
                         RighePadre.cell(Row, 1).select()
                         WordApp.Selection.Rows.Delete()

@@ -31,7 +31,7 @@ Partial Public Class ToWord
 
 
         For i = PosCol To 1 Step -1
-            If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.ColonnaObbligatoria, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+            If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                 _HideColSx = _HideColSx + 1
             End If
         Next
@@ -47,7 +47,7 @@ Partial Public Class ToWord
 
 
         For i = PosCol To NumCol - 1
-            If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.ColonnaObbligatoria, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+            If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                 _HideColDx = _HideColDx + 1
             End If
         Next
@@ -144,7 +144,7 @@ Partial Public Class ToWord
             AutoFit = CodTabParm(2) = "AUTOFIT"
 
             Select Case TipoNota
-                Case AppDBBaseClass.Nota.TipoNota.Tabelle
+                Case AppDBBaseClass.Nota.TipoNota.Locale
                     TesteTab = New AppDBBaseClass.TabelleTeste(Conn, "TesteTab")
                     If TestaBilancioTabColl Is Nothing Then
                         ' Quotes in the code are doubled before it goes into the filter. The
@@ -159,7 +159,7 @@ Partial Public Class ToWord
                             "AND CodEntitaColl = " & TestaBilancioTabColl(0)
                     End If
 
-                Case AppDBBaseClass.Nota.TipoNota.TabelleGlobali
+                Case AppDBBaseClass.Nota.TipoNota.Layout
                     Dim CodParti() As String
                     Dim LayoutTeste As AppDBBaseClass.LayoutTeste
                     'Recupera il prefisso (codinterno layout)
@@ -180,15 +180,15 @@ Partial Public Class ToWord
             If TesteTab.NoMoreRows Then Exit Sub
 
             Select Case TipoNota
-                Case AppDBBaseClass.Nota.TipoNota.Tabelle
+                Case AppDBBaseClass.Nota.TipoNota.Locale
                     If TestaBilancioTabColl Is Nothing Then
                         CellaCollTab = New DETabellaCelle(Conn, "TabelleCelle", TestaBilancioColl("CodTradDef"))
                     Else
                         CellaCollTab = New DETabellaCelle(Conn, "TabelleCelle", TestaBilancioTabColl("CodTradDef"))
                     End If
-                Case AppDBBaseClass.Nota.TipoNota.TabelleGlobali
+                Case AppDBBaseClass.Nota.TipoNota.Layout
                     CellaCollTab = New DETabellaCelle(AppEnv.EnvConnGlobal.Conn, "TabelleCelle", TestaBilancioColl("CodTradDef"))
-                    TesteTab("Tipo") = AppDBBaseClass.TabelleTeste.TipoTabella.TabelleGlobali
+                    TesteTab("Tipo") = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO
             End Select
 
             CellaCollTab.WhereString = "TC.Codice = " & TesteTab("Codice")
@@ -204,14 +204,14 @@ Partial Public Class ToWord
             VistaTabella.AutoCalc = AutoCalc
             Select Case TipoNota
                 ' The exclusion flags reach the view only for global tables.
-                Case AppDBBaseClass.Nota.TipoNota.TabelleGlobali
+                Case AppDBBaseClass.Nota.TipoNota.Layout
                     VistaTabella.TipoBilRif = TipoBilRif
                     VistaTabella.EscludiCommenti = EscludiCommenti
                     VistaTabella.EscludiSottoconti = EscludiSottoconti
                     VistaTabella.EscludiSottocontiAZero = EscludiSottocontiAZero
                     VistaTabella.EscludiContiAZero = EscludiContiAZero
                     VistaTabella.EscludiSoloContiConTuttiSottocontiAZero = EscludiSoloContiConTuttiSottocontiAZero
-                Case AppDBBaseClass.Nota.TipoNota.Tabelle
+                Case AppDBBaseClass.Nota.TipoNota.Locale
             End Select
             VistaTabella.AggiornaVista(CellaCollTab)
             'Carica Array dimensioni max necessarie
@@ -242,7 +242,7 @@ Partial Public Class ToWord
             TotLargTabCol = 0
 
             For j = 1 To y
-                If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.ColonnaObbligatoria, j) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+                If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, j) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                     NumColNoView = NumColNoView + 1
                 Else
                     If VistaTabella.LeggiLarghezzaCol(j) >= 0 Then
@@ -266,7 +266,7 @@ Partial Public Class ToWord
             End If
             ' Hidden columns keep width 0 from the ReDim.
             For j = 1 To y
-                If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.ColonnaObbligatoria, j) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+                If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, j) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                 Else
                     If LargTab >= TotLargTabCol Then
                         TabLargCol(0, j - 1) = IIf(VistaTabella.LeggiLarghezzaCol(j) >= 0, VistaTabella.LeggiLarghezzaCol(j), LargReale)
@@ -377,10 +377,10 @@ Partial Public Class ToWord
             ' descending order. If the list is removed in order, earlier removals do not shift the
             ' indices still to be removed.
             For j = y To 1 Step -1
-                Select Case VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.ColonnaObbligatoria, j)
+                Select Case VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, j)
                     Case DETabelleRigheCol.TipoVisibilita.NonInStampa
                         ColonneDaCancellare.Add(j - 1)
-                    Case DETabelleRigheCol.TipoVisibilita.SeNonVuotePerTutteLeRighe
+                    Case DETabelleRigheCol.TipoVisibilita.NonInStampaSeZero
                         If VistaTabella.ContenutoColonnaZero(j) Then
                             ColonneDaCancellare.Add(j - 1)
                         End If
@@ -391,7 +391,7 @@ Partial Public Class ToWord
                 For j = y To 1 Step -1
                     ' Only columns whose visibility is Sempre are checked for merges, and bit &H4
                     ' marks a cell that belongs to a merge.
-                    If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.ColonnaObbligatoria, j) = DETabelleRigheCol.TipoVisibilita.Sempre Then
+                    If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, j) = DETabelleRigheCol.TipoVisibilita.Sempre Then
                         InfoCella = VistaTabella.LeggiInfoCella(i, j)
 
                         If (InfoCella And &H4) <> 0 Then
@@ -436,10 +436,10 @@ Partial Public Class ToWord
             ' Rows are listed the same way: 0-based, in descending order, and dropped when hidden
             ' in print or when every cell of the row is zero.
             For i = z To 1 Step -1
-                Select Case VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.RigaObbligatoria, i)
+                Select Case VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Riga, i)
                     Case DETabelleRigheCol.TipoVisibilita.NonInStampa
                         RigheDaCancellare.Add(i - 1)
-                    Case DETabelleRigheCol.TipoVisibilita.SeNonVuotePerTutteLeRighe
+                    Case DETabelleRigheCol.TipoVisibilita.NonInStampaSeZero
                         If VistaTabella.ContenutoRigaZero(i) Then
                             RigheDaCancellare.Add(i - 1)
                         End If

@@ -76,7 +76,7 @@ Partial Public Class ToWord
                 VistaTabellaCelle = New VistaTabella(AppEnv, prvTesteTab, tabellaCelle, _TestaBilancioColl)
                 ' Final amounts and automatic calculation are set before AggiornaVista, so the
                 ' contents and row/column counts read below reflect the computed values.
-                VistaTabellaCelle.TipoImporto = AppObject.Analizzatore.TipiImporto.Finale
+                VistaTabellaCelle.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
                 VistaTabellaCelle.AutoCalc = True
                 VistaTabellaCelle.AggiornaVista(tabellaCelle)
 
@@ -118,7 +118,7 @@ Partial Public Class ToWord
                     ' Columns marked NonInStampa are counted in numColumnShow and excluded from
                     ' width sharing. Only visible columns with a non-negative width add to
                     ' totColWidth.
-                    If VistaTabellaCelle.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.StampaCalcoloAvanzato, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+                    If VistaTabellaCelle.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                         numColumnShow += 1
                     Else
                         If VistaTabellaCelle.LeggiLarghezzaCol(i) >= 0 Then
@@ -141,7 +141,7 @@ Partial Public Class ToWord
 
                 ' NonInStampa columns keep width 0, the array default.
                 For i = 1 To colsNo
-                    If VistaTabellaCelle.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.StampaCalcoloAvanzato, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
+                    If VistaTabellaCelle.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                     Else
                         If preferedWidth >= totColWidth Then
                             cellWidth(0, i - 1) = IIf(VistaTabellaCelle.LeggiLarghezzaCol(i) >= 0, VistaTabellaCelle.LeggiLarghezzaCol(i), defaultColWidth)
@@ -555,16 +555,16 @@ Public Class NotaValorizzata
         AnalizzatoreFormule.Parameter("BilanciTeste.CodHolding") = prvCodHolding
         AnalizzatoreFormule.Parameter("BilanciTeste.Ambito") = prvAmbito
 
-        ' Periodo and Budget use the original intercompany type; every other category uses the
+        ' BILANCIO and BILANCIO_AGGREGATO use the original intercompany type; every other category uses the
         ' signed one.
-        If prvBilancioRiferimento = AppObject.CategoriaBilancio.Periodo Or prvBilancioRiferimento = AppObject.CategoriaBilancio.Budget Then
-            AnalizzatoreFormule.Parameter("Intercompany.TipoIntercompany") = AppObject.Intercompany.TipiIntercompany.IntercompanyOriginale
+        If prvBilancioRiferimento = AppObject.CategoriaBilancio.BILANCIO Or prvBilancioRiferimento = AppObject.CategoriaBilancio.BILANCIO_AGGREGATO Then
+            AnalizzatoreFormule.Parameter("Intercompany.TipoIntercompany") = AppDBBaseClass.Intercompany.TipiIntercompany.IntercompanyOriginale
         Else
-            AnalizzatoreFormule.Parameter("Intercompany.TipoIntercompany") = AppObject.Intercompany.TipiIntercompany.IntercompanySegno
+            AnalizzatoreFormule.Parameter("Intercompany.TipoIntercompany") = AppDBBaseClass.Intercompany.TipiIntercompany.IntercompanySegno
         End If
 
         AnalizzatoreFormule.Parameter("Intercompany.AziendaSrcID") = AppEnv.EnvAziende.AziendaCorrente
-        AnalizzatoreFormule.Parameter("Tabelle.Tipo") = AppDBBaseClass.TabelleTeste.TipoTabella.StampaFiscale
+        AnalizzatoreFormule.Parameter("Tabelle.Tipo") = AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO
 
     End Sub
 

@@ -17,8 +17,8 @@ Namespace AppBase
 
         Public DocumentError As Boolean = False
 
-        Public DivisaTabRif As AppObject.Analizzatore.TipiImporto = AppObject.Analizzatore.TipiImporto.Unita
-        Public TipoBilRif As AppObject.CategoriaBilancio = AppObject.CategoriaBilancio.Unica
+        Public DivisaTabRif As AppObject.Analizzatore.TipiImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
+        Public TipoBilRif As AppObject.CategoriaBilancio = AppObject.CategoriaBilancio.BILANCIO
 
         Public AutoCalc As Boolean = True
 

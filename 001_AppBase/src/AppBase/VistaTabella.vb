@@ -72,7 +72,7 @@ Public Class VistaTabella
         End Set
     End Property
 
-    Public Sub New(ByRef MyEnv As AppEnv, ByRef Tabella As TabelleTeste, ByRef TabellaCelle As DETabellaCelle, ByRef InfoEntitaColl As DataRow, ByRef TabellaPropRighe As TabelleRigheCol, ByRef TabellaPropColonne As TabelleRigheCol)
+    Public Sub New(ByRef MyEnv As AppEnv, ByRef Tabella As TabelleTeste, ByRef TabellaCelle As DETabellaCelle, ByRef InfoEntitaColl As DataRow, Optional ByRef TabellaPropRighe As TabelleRigheCol = Nothing, Optional ByRef TabellaPropColonne As TabelleRigheCol = Nothing)
         Dim i, j As Integer
 
 

@@ -36,9 +36,9 @@ Public Class VBilanciRigheRettificateTrad
   ''' other fields are read only here.
   ''' </summary>
   Public Overrides Function Update() As Object
-    wBilanciRighe.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.None
+    wBilanciRighe.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
     wBilanciRighe.FieldsNameList = "Importo,ImportoSD"
-    wBilanciRighe.Update(MyBase.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.UpdateTable)
+    wBilanciRighe.Update(MyBase.GetIntDataTable, False, AppDb.AppDbTable.AvaiableOperationType.DB_UPDATE)
   End Function
 End Class
 End Namespace
