@@ -27,15 +27,15 @@ Public Class AppMainNota
         Dim Menu As DTMenu.Menu = DTMenu.Menu.BILANCIO
 
         ' English menus are stored under the Italian menu ID plus 10.
-        If UCase(EnvLanguage) = "EN" Then
+        If UCase(AppEnv.EnvLanguage) = "EN" Then
             Menu += 10
         End If
         ' Set before branching, so MenuID keeps the language-adjusted value even when the XML file
         ' is used.
-        MenuID = Menu
+        AppEnv.MenuID = Menu
 
-        If EnvConnGlobal.EnvConnState = ConnState.Open And EnvConnGlobal.EnvDBState <> DBState.Not_Exists Then
-            Table = New DTMenu(EnvConnGlobal.Conn, "Menu")
+        If AppEnv.EnvConnGlobal.EnvConnState = ConnectionState.Open And AppEnv.EnvConnGlobal.EnvDBState <> AppEnv.DBState.NonInstallato Then
+            Table = New DTMenu(AppEnv.EnvConnGlobal.Conn, "Menu")
             Table.Param(0) = Menu
             Table.WhereString = "MenuID = ?"
             Table.OrderFieldsList = "MenuID,MenuItemOrder"
@@ -50,7 +50,7 @@ Public Class AppMainNota
         Else
             Dim menuset As New DataSet
             Dim menu_name As String
-            Select Case UCase(EnvLanguage)
+            Select Case UCase(AppEnv.EnvLanguage)
                 Case "EN"
                     menu_name = "Menu_EN"
                 Case Else
@@ -70,7 +70,7 @@ Public Class AppMainNota
     ''' Italian captions come from the designer; only English needs overriding.
     ''' </summary>
     Protected Overrides Sub InitializeMenu()
-        Select Case UCase(EnvLanguage)
+        Select Case UCase(AppEnv.EnvLanguage)
             Case "EN"
                 Me.Azienda.Caption = "Company "
                 Me.PeriodoA.Caption = "Period A "
@@ -83,14 +83,14 @@ Public Class AppMainNota
 
     Protected Overrides Sub CustomizeMenu()
         ' -1 marks an unselected company, year or month; both items share this condition.
-        AppMenu.GetBarItem("Bilancio_Societa").Enabled = (EnvConnLocal.Conn.State = ConnectionState.Open And _
-                                EnvAziende.AziendaCorrente <> -1 And _
-                                EnvPeriodi.Esercizio <> -1 And _
-                                EnvPeriodi.Mese <> -1)
-        AppMenu.GetBarItem("Bilancio_Rettificato").Enabled = (EnvConnLocal.Conn.State = ConnectionState.Open And _
-                               EnvAziende.AziendaCorrente <> -1 And _
-                               EnvPeriodi.Esercizio <> -1 And _
-                               EnvPeriodi.Mese <> -1)
+        AppMenu.GetBarItem("Bilancio_Societa").Enabled = (AppEnv.EnvConnLocal.Conn.State = ConnectionState.Open And _
+                                AppEnv.EnvAziende.AziendaCorrente <> -1 And _
+                                AppEnv.EnvPeriodi.Esercizio <> -1 And _
+                                AppEnv.EnvPeriodi.Mese <> -1)
+        AppMenu.GetBarItem("Bilancio_Rettificato").Enabled = (AppEnv.EnvConnLocal.Conn.State = ConnectionState.Open And _
+                               AppEnv.EnvAziende.AziendaCorrente <> -1 And _
+                               AppEnv.EnvPeriodi.Esercizio <> -1 And _
+                               AppEnv.EnvPeriodi.Mese <> -1)
     End Sub
 
     ''' <summary>

@@ -9,7 +9,7 @@ Public AppEnv As AppObject.AppEnv
         Try
             Dim MyApp As AppCore.AppCore
             MyApp = New AppCore.AppCore
-            AppEnv = New AppObject.AppEnv(AppObject.EnvCodApp.NOTARILE, Application.StartupPath)
+            AppEnv = New AppObject.AppEnv(AppObject.EnvCodApp.APP_BILANCIO, Application.StartupPath)
             With AppEnv
                 .NumeroDBGestiti = MyApp.GetNumeroDBGestiti
                 .FonteDatiEsterna = CBool(MyApp.GetFonteDatiEsterna)

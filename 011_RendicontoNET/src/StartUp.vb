@@ -2,6 +2,7 @@ Module StartUp
 
     Public AppEnv As AppObject.AppEnv
 
+    <STAThread()>
     Sub main()
         Dim m As AppMainRend
         Dim Login As LoginRend
@@ -10,7 +11,7 @@ Module StartUp
         Try
             Dim AC As AppCore.AppCore
             AC = New AppCore.AppCore()
-            AppEnv = New AppObject.AppEnv(AppObject.EnvCodApp.Rendiconto, Application.StartupPath)
+            AppEnv = New AppObject.AppEnv(AppObject.EnvCodApp.APP_RENDICONTO, Application.StartupPath)
             AppEnv.NumeroDBGestiti = AC.GetNumeroDBGestiti
             AppEnv.FonteDatiEsterna = CBool(AC.GetFonteDatiEsterna)
             ' XBRL handling is always off in this application.

@@ -23,12 +23,20 @@ namespace CrystalDecisions.CrystalReports.Engine
         private string[] layout;
         private object dataSource;
         private List<string> pages;
-        private readonly Dictionary<string, object> parameters = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+        internal readonly Dictionary<string, object> parameters = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
 
         /// <summary>Reads the report file; lines starting with '#' are comments.</summary>
         public void Load(string filename)
         {
             layout = File.ReadAllLines(filename).Where(l => !l.StartsWith("#")).ToArray();
+            pages = null;
+        }
+
+        /// <summary>Reads a report from a stream (a report a program carries inside it, see ReportClass).</summary>
+        internal void Load(Stream stream)
+        {
+            using (StreamReader reader = new StreamReader(stream))
+                layout = reader.ReadToEnd().Split(new[] { "\r\n", "\n" }, StringSplitOptions.None).Where(l => !l.StartsWith("#")).ToArray();
             pages = null;
         }
 
