@@ -15,7 +15,7 @@ Public Class DettaglioRettificatoRend
 
 #Region "Form Style"
 Public Sub New()
-    MyBase.New()
+    MyBase.New(Nothing)
 
     'This call is required by the Windows Form Designer.
     InitializeComponent()
