@@ -73,8 +73,8 @@ Public Class Bilancio
         Sql.Add("DELETE FROM Trascodifica WHERE CodiceBilancio = " & C)
         Sql.Add("DELETE FROM DatiBilancio WHERE CodDefinizione = " & C)
         Sql.Add("INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, " &
-                "CodSecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, DivisaPercRif, DecimaliPerc, Intercompany, SommaIntercompany, Origine, Ambito, BloccaBilancio) VALUES (" &
-                C & ", 'Bilancio " & C & "', 1, 1, 1, 1, 'EUR', " & ArrotondaPD & ", " & DecimaliPD & ", " & DecimaliPD & ", '" & SecondaDivisa & "', " & ArrotondaPD & ", " & DecimaliPD & ", " & DecimaliPD & ", 1, 2, 'F', 'F', 0, 0, 'F')")
+                "CodSecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, DivisaPercRif, DecimaliPerc, Intercompany, SommaIntercompany, Origine, Ambito, BloccaBilancio, Predefinito, PerConsolidare) VALUES (" &
+                C & ", 'Bilancio " & C & "', 1, 1, 1, 1, 'EUR', " & ArrotondaPD & ", " & DecimaliPD & ", " & DecimaliPD & ", '" & SecondaDivisa & "', " & ArrotondaPD & ", " & DecimaliPD & ", " & DecimaliPD & ", 1, 2, 'F', 'F', 0, 0, 'F', 'F', 'F')")
         For i As Integer = 0 To Righe.GetUpperBound(0)
             Sql.Add("INSERT INTO BilanciRighe (BilancioID, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Importo, ImportoSD, Cambio, Decimali, DecimaliSD, Percentuale, Escludi, Rettifiche, Somma, CodStile, RettificaImporto, RettificaImportoSD) VALUES (" &
                     C & ", '" & Righe(i, 0) & "', '" & Righe(i, 1) & "', 'S', '" & Righe(i, 2) & "', " & Righe(i, 3) & ", 0, 0, 0, -1, -1, 0, 'F', 'F', '" & Righe(i, 4) & "', 0, 0, 0)")

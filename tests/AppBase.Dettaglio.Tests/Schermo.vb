@@ -99,7 +99,7 @@ Friend Module Schermo
         Attendi()
     End Sub
 
-    Private Function Vista(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer) As Control
+    Public Function Vista(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer) As Control
         Dim Viste As New List(Of Control)
         Dim Trova As Action(Of Control) = Sub(c As Control)
                                               If TypeOf c Is DataGridView Then Viste.Add(c)
