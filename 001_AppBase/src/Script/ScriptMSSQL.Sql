@@ -339,7 +339,7 @@ CREATE TABLE [<Database Name>].dbo.TracciatiDefCampi (
 CREATE TABLE [<Database Name>].dbo.DefinizioneDatiExt (
 	Codice int NOT NULL,
 	Descrizione nvarchar(255) NULL,
-	Tipo int NULL,
+	Tipo char(1) NULL,
 	CodTracciato int NULL,
 	Sequenza int NULL,
 	NomeFile nvarchar(255) NULL,
@@ -454,6 +454,8 @@ CREATE TABLE [<Database Name>].dbo.StampaTemplateColonne (
 	Divisa int NULL,
 	Periodo nvarchar(5) NULL,
 	Bordo int NULL,
+	Stile int NULL,
+	Allineamento smallint NULL,
 	CONSTRAINT PK_StampaTemplateColonne PRIMARY KEY (Codice, Conto, Sottoconto, Posizione)
 )
 
@@ -1121,6 +1123,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleTassonomieNITrad (
 CREATE TABLE [<Database Name>].dbo.XBRLTassonomieTeste (
 	Codice int NOT NULL,
 	DescTassonomia nvarchar(255) NULL,
+	Descrizione nvarchar(255) NULL,
 	Versione nvarchar(50) NULL,
 	Tipo nvarchar(50) NULL,
 	TipoDati int NULL,
@@ -1146,7 +1149,7 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieRighe (
 	Descrizione nvarchar(255) NULL,
 	Ordine int NULL,
 	TipoDati int NULL,
-	TipoContenuto int NULL,
+	TipoContenuto char(1) NULL,
 	TipoConto nvarchar(20) NULL,
 	TipoPeriodo nvarchar(20) NULL,
 	AnagraficaAssociata nvarchar(50) NULL,
@@ -1197,7 +1200,7 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieDatiAnagrafici (
 	AziendaID int NOT NULL,
 	Codice int NOT NULL,
 	TassonomiaID nvarchar(255) NOT NULL,
-	TipoContenuto int NULL,
+	TipoContenuto char(1) NULL,
 	Valore nvarchar(255) NULL,
 	CONSTRAINT PK_XBRLTassonomieDatiAnagrafici PRIMARY KEY (AziendaID, Codice, TassonomiaID)
 )
