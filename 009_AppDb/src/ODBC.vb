@@ -68,7 +68,23 @@ Public Class AppBindingManager
 	End Sub
 
 	Public Function BindColumnToProperty(ByRef Component As Object, ByVal PropertyName As String, ByVal ColumnName As String)
-		Component.DataBindings.Add(New Binding(PropertyName, prvTableDataView, ColumnName))
+		Dim Legame As New Binding(PropertyName, prvTableDataView, ColumnName)
+		AddHandler Legame.Format, AddressOf Me.ValoreMostrato
+		Component.DataBindings.Add(Legame)
+	End Function
+
+	' The value each bound control was last given by the row, as text. Update writes back only the
+	' controls changed since, as .NET pulls only modified bindings: a field the code set on the row
+	' is not overwritten by a control left as it was.
+	Private prvMostrati As New Hashtable
+
+	Private Sub ValoreMostrato(ByVal sender As Object, ByVal e As ConvertEventArgs)
+		prvMostrati(sender) = Testo(e.Value)
+	End Sub
+
+	Private Shared Function Testo(ByVal Valore As Object) As String
+		If Valore Is Nothing OrElse IsDBNull(Valore) Then Return ""
+		Return Valore.ToString
 	End Function
 
 	Public Function BindToComponent(ByRef Component As IAppBindingManagerManageable)
@@ -185,7 +201,7 @@ Public Class AppBindingManager
 				' Pushes values still held in controls into the row before it is written. Mono's
 				' EndCurrentEdit does not pull them from the controls first, as .NET's does.
 				For Each Legame As Binding In prvBindingManager.Bindings
-					Legame.WriteValue()
+					If Not prvMostrati.Contains(Legame) OrElse Testo(Legame.Control.GetType.GetProperty(Legame.PropertyName).GetValue(Legame.Control, Nothing)) <> prvMostrati(Legame) Then Legame.WriteValue()
 				Next
 				prvBindingManager.EndCurrentEdit()
 				prvAppDbTableObj.Update()
