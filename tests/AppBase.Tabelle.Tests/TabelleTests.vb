@@ -67,4 +67,36 @@ Public Class TabelleTests
             End Try
         End Using
     End Sub
+    ''' <summary>
+    ''' The tables of the balance's structure (kind STRUTTURA_BILANCIO on the global database) are
+    ''' generated into the balance as GestioneRettificato's Tabelle does (ObjCopy.CopiaTab), with
+    ''' their cells and formulas, and the tables window lists them and calculates them.
+    ''' </summary>
+    <Fact>
+    Public Sub TabelleGenerateDallaStruttura()
+        Archivio.Dati(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 7001", "DELETE FROM TabelleCelle WHERE Codice = 7001", _
+            "DELETE FROM TabelleCelleContTesto WHERE Codice = 7001", "DELETE FROM TabelleCelleForm WHERE Codice = 7001", "DELETE FROM TabelleCelleContNum WHERE Codice = 7001", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (7001, 'STR1', 5, 'Crediti da struttura', -2, 1, 1, 2, 0, 1, 1)", _
+            "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (7001, 1, 1, 1, -1, 'T', 0), (7001, 1, 2, 3, -1, 'T', 0)", _
+            "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (7001, 1, 1, 1, 'Crediti')", _
+            "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (7001, 1, 2, 0, 0)", _
+            "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (7001, 1, 2, 1, 'CONTO(''100'')')")
+        Archivio.Dati(Archivio.Azienda, "DELETE FROM TabelleTesta WHERE CodInterno = 'STR1'")
+        Using Risposte As New Schermo
+            Dim Env As AppEnv = Archivio.Accedi()
+            AppObject.ObjCopy.CopiaTab(Env, Env.EnvConnGlobal.Conn, 1, 5, AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO, AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD)
+            Dim Codice As Integer = CInt(Archivio.Valore(Archivio.Azienda, "SELECT Codice FROM TabelleTesta WHERE CodInterno = 'STR1' AND CodEntitaColl = 1 AND Tipo = 2"))
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = CelleTests.ApriCelle(Env, Codice, Elenco)
+            Try
+                Assert.Equal("STR1 - Crediti da struttura", Celle.Text)
+                Assert.Equal("Crediti", CelleTests.Mostrato(Celle, 1, 1))
+                Assert.Equal("1,000", CelleTests.Mostrato(Celle, 1, 2))
+                Assert.Empty(Risposte.Messaggi)
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
 End Class
