@@ -100,4 +100,39 @@ Public Class EditorTests
         Assert.Equal({"1 Premessa", "2 Criteri", "3 Fatti successivi"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = 700 ORDER BY Capitolo"))
     End Sub
 
+    ''' <summary>
+    ''' In Bilancio.NET the editor of a balance note offers the text items of the note taxonomy of the XBRL
+    ''' balances reclassified from it (balance 11); the item chosen goes in as its opening or closing tag.
+    ''' </summary>
+    <Fact>
+    Public Sub TassonomiaXBRL_TagInserito()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(0, 0)
+            AllaProssima("SelezionaTassonomiaXBRL", Sub(f)
+                                                        Dim Griglia As AppComponents.AppGrid = Voce(Of AppComponents.AppGrid)(f, "ZoomGrid")
+                                                        Fotografa("note-tassonomie.png")
+                                                        Griglia.GridView2.FocusedRowHandle = 1
+                                                        DoppioClic(Griglia)
+                                                    End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "TassonomieXBRL"))
+            Editor.rtPad.Select(Editor.rtPad.TextLength, 0)
+            AllaProssima("SelezionaTassonomiaXBRL", Sub(f)
+                                                        Dim Griglia As AppComponents.AppGrid = Voce(Of AppComponents.AppGrid)(f, "ZoomGrid")
+                                                        Campo(Of CheckBox)(f, "CheckBox1").Checked = True
+                                                        Griglia.GridView2.FocusedRowHandle = 1
+                                                        DoppioClic(Griglia)
+                                                    End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "TassonomieXBRL"))
+
+            Assert.Equal("<CRITERI>Il bilancio chiude in utile. Il bilancio e' redatto in euro." & vbLf & "</CRITERI>", Editor.rtPad.Text)
+            Editor.rtPad.Select(0, 9)
+            Assert.Equal(Color.Brown.ToArgb, Editor.rtPad.SelectionColor.ToArgb)
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
 End Class

@@ -40,11 +40,11 @@ Friend Module Utente
     ''' Runs Azione on the next modal window once it shows: a dialog whose type name holds NomeTipo
     ''' (a message box's holds "MessageBox") or whose title begins with it (an input box).
     ''' </summary>
-    Public Sub AllaProssima(ByVal NomeTipo As String, ByVal Azione As Action(Of Form))
+    Public Sub AllaProssima(ByVal NomeTipo As String, ByVal Azione As Action(Of Form), Optional ByVal Escludi As Form = Nothing)
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each f As Form In New ArrayList(Application.OpenForms)
-                                   If f.Visible AndAlso f.Modal AndAlso (f.GetType.Name.Contains(NomeTipo) OrElse f.Text.StartsWith(NomeTipo)) Then
+                                   If f IsNot Escludi AndAlso f.Visible AndAlso f.Modal AndAlso (f.GetType.Name.Contains(NomeTipo) OrElse f.Text.StartsWith(NomeTipo)) Then
                                        t.Stop()
                                        Azione(f)
                                        Return
@@ -54,8 +54,21 @@ Friend Module Utente
         t.Start()
     End Sub
 
-    Public Sub Rispondi(ByVal Risposta As DialogResult)
-        AllaProssima("MessageBox", Sub(f) f.DialogResult = Risposta)
+    ''' <summary>
+    ''' Answers the next message boxes the code shows, one answer each, in turn.
+    ''' </summary>
+    Public Sub Rispondi(ByVal ParamArray Risposte() As DialogResult)
+        Rispondi(Nothing, Risposte)
+    End Sub
+
+    Private Sub Rispondi(ByVal Precedente As Form, ByVal Risposte() As DialogResult)
+        If Risposte.Length = 0 Then Return
+        AllaProssima("MessageBox", Sub(f)
+                                       Dim Altre(Risposte.Length - 2) As DialogResult
+                                       Array.Copy(Risposte, 1, Altre, 0, Altre.Length)
+                                       f.DialogResult = Risposte(0)
+                                       Rispondi(f, Altre)
+                                   End Sub, Precedente)
     End Sub
 
     ''' <summary>

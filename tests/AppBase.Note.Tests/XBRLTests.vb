@@ -96,6 +96,38 @@ Public Class XBRLTests
     End Sub
 
     ''' <summary>
+    ''' The texts marked for manual values in another XBRL note of the company, picked from the list of its
+    ''' notes, replace those of the note whose rows are open.
+    ''' </summary>
+    <Fact>
+    Public Sub ValoriManuali_CopiatiDaUnAltraNota()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Precedente, Corrente As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Precedente = Finestra.NuovaNota("Nota XBRL 2023")
+            Corrente = Finestra.NuovaNota("Nota XBRL 2024")
+            Finestra.Close()
+        End Using
+        Amb.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<p>Criteri invariati</p>', UsaValoriManuali = 'T' WHERE NotaID = " & Precedente & " AND TassonomiaID = 'CRITERI'")
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Campo(Of AppComponents.AppGrid)(Finestra, "AppGrid1").GridView2.FocusedRowHandle = 1
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            AllaProssima("SelezionaNota", Sub(f)
+                                              Dim Griglia As AppComponents.AppGrid = Campo(Of AppComponents.AppGrid)(f, "AppGrid1")
+                                              Fotografa("note-seleziona.png")
+                                              Griglia.GridView2.FocusedRowHandle = 0
+                                              Rispondi(DialogResult.Yes, DialogResult.OK)
+                                              DoppioClic(Griglia)
+                                          End Sub)
+            Voce(Of MenuItem)(Righe, "MenuItem12").PerformClick()
+            Righe.Close()
+        End Using
+
+        Assert.Equal({"<p>Criteri invariati</p> T"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto, UsaValoriManuali FROM XBRLNotaRighe WHERE NotaID = " & Corrente & " AND TassonomiaID = 'CRITERI'"))
+    End Sub
+
+    ''' <summary>
     ''' The handle of the grid row of the taxonomy item TassonomiaID.
     ''' </summary>
     Private Function Riga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal TassonomiaID As String) As Integer

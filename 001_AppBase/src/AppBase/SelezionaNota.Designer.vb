@@ -23,7 +23,7 @@ Namespace AppBase
             '
             Me.AppGrid1.Location = New System.Drawing.Point(8, 8)
             Me.AppGrid1.Name = "AppGrid1"
-            Me.AppGrid1.Size = New System.Drawing.Size(544, 360)
+            Me.AppGrid1.Size = New System.Drawing.Size(544, 404)
             '
             'SelezionaNota
             '

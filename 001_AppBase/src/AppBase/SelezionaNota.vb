@@ -1,6 +1,8 @@
 Namespace AppBase
     ''' <summary>
-    ''' Picks a note (Nota) of the entity CodEntitaColl; FiltroNotaXBRL keeps only the XBRL notes. A double click raises SelectedRow and closes the window.
+    ''' Picks a note (Nota) of the current company's balances, shown with its balance and period; FiltroNotaXBRL keeps only the XBRL
+    ''' notes, ApplicaFiltroStrutture only the balances of the structure CodiceStruttura. CodEntitaColl is the balance the note is
+    ''' chosen for. Each row carries the company code CodAzienda; a double click raises SelectedRow and closes the window.
     ''' </summary>
     Public Class SelezionaNota
 
@@ -17,25 +19,40 @@ Namespace AppBase
 
         Public Event SelectedRow(ByRef Row As DataRow)
 
-        Private prvNote As AppDBBaseClass.Nota
-        Private VistaDati As AppDb.AppBindingManager
+        Private prvNote As AppDb.AppDbTable
         Private WithEvents wview As DevExpress.XtraGrid.Views.Grid.GridView
 
         Private Sub SelezionaNota_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-            Dim Filtro As String = "CodEntitaColl = ?"
-            Dim NumParam As Integer = 1
+            Dim Filtro As New ArrayList
+            Dim NumParam As Integer = 0
+            Dim Azienda As DataColumn
 
-            prvNote = New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "SelezionaNota")
-            prvNote.Param(0) = CodEntitaColl
+            prvNote = New AppDb.AppDbTable(AppEnv.EnvConnLocal.Conn, "SelezionaNota")
+            prvNote.FromString = "Nota N INNER JOIN BilanciTeste B ON N.CodEntitaColl = B.Codice"
+            prvNote.FieldsNameList = "N.Codice AS Codice,N.Descrizione AS Descrizione,B.DescBilancio AS DescBilancio,B.Periodo AS Periodo,N.CodEntitaColl AS CodEntitaColl,N.Tipo AS Tipo"
+            prvNote.OrderFieldsList = "B.Periodo DESC,N.CodEntitaColl,N.Codice"
             If FiltroNotaXBRL Then
-                Filtro &= " AND Tipo = ?"
+                Filtro.Add("N.Tipo = ?")
                 prvNote.Param(NumParam) = CInt(AppDBBaseClass.Nota.TipoNota.XBRL)
+                NumParam += 1
             End If
-            prvNote.WhereString = Filtro
+            If ApplicaFiltroStrutture Then
+                Filtro.Add("B.CodStruttura = ?")
+                prvNote.Param(NumParam) = CodiceStruttura
+            End If
+            prvNote.WhereString = Join(Filtro.ToArray, " AND ")
             prvNote.GetTable()
-            VistaDati = New AppDb.AppBindingManager(Me.BindingContext, prvNote)
-            VistaDati.BindToComponent(AppGrid1)
+            Azienda = New DataColumn("CodAzienda", GetType(System.Int32))
+            Azienda.DefaultValue = AppEnv.EnvAziende.AziendaCorrente
+            prvNote.GetDefaultView.Table.Columns.Add(Azienda)
+
+            AppGrid1.DataSource = prvNote.GetDefaultView
             wview = AppGrid1.GridView2
+            For Each Colonna As String In Split("CodEntitaColl,Tipo,CodAzienda", ",")
+                AppGrid1.ColumnVisible(Colonna) = False
+            Next
+            AppGrid1.ColumnCaption("DescBilancio") = "Bilancio"
+            AppGrid1.ColumnWidthList = "60,200,200,60"
         End Sub
 
         Private Sub wview_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles wview.DoubleClick
