@@ -3,9 +3,9 @@
 ''' and the note folders Strutture Base\Nota\NT1 and Strutture Base\Strutture Nota that a new company
 ''' and the base archives make), the Connessione settings of Bilancio.NET pointing at the SQL Server
 ''' stand-in, the global database and the company database Merger873 made by the program's own script.
-''' The global database holds the company NT1 and the structure 1 with its standard note 5001 (two
-''' chapters, one table); the company holds balance 10 of that structure and the XBRL balance 11
-''' reclassified from it. The settings found before are put back at the end.
+''' The global database holds the company NT1, the period 12/2024 and the structure 1 with its
+''' standard note 5001 (two chapters, one table); the company holds balance 10 of that structure and
+''' the XBRL balance 11 reclassified from it. The settings found before are put back at the end.
 ''' </summary>
 Public Class Ambiente
     Implements IDisposable
@@ -62,6 +62,7 @@ Public Class Ambiente
         Esegui(Catalogo, _
             "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (873, 'NT1', 'Note Test', 'T')", _
             "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale) VALUES (1, 'S1', 'Struttura ordinaria', 1, 'T')", _
+            "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (1, 1, 12, 2024, '20241231')", _
             "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (5001, 'Nota standard', 1, '\Strutture Base\Strutture Nota\SN5001.rtf', 4)", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (5001, '1', 'Criteri di valutazione')", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (5001, '2', 'Movimenti delle immobilizzazioni')", _
@@ -104,14 +105,19 @@ Public Class Ambiente
     End Sub
 
     ''' <summary>
-    ''' A session as the program has it once the company NT1 is chosen: AppEnv of Bilancio.NET with
-    ''' the global connection and the company connection open and the program folder as its Path.
+    ''' A session as the program has it once the administrator has logged in and chosen the company
+    ''' NT1: AppEnv of Bilancio.NET with the global connection and the company connection open and
+    ''' the program folder as its Path.
     ''' </summary>
     Public Function NuovoAppEnv() As AppEnv
         Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
         Env.Path = Cartella
         Env.EnvConnGlobal.EnvConnOpen(Catalogo)
         Env.EnvConnLocal.EnvConnOpen(Azienda)
+        Env.EnvLogin.UserName = "admin"
+        Env.EnvLogin.Password = "admin"
+        Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
+        Env.EnvTabManager.InitializeTabManager()
         Env.EnvAziende.SetAzienda(CodiceAzienda, "Note Test")
         Env.EnvAziende.CodAzienda = Sigla
         Return Env

@@ -135,4 +135,34 @@ Public Class EditorTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The picker of a table of any company's balance that the editor opens outside Bilancio.NET (Tabella
+    ''' Generica): company, period, balance, table; the table chosen comes with its company's connection.
+    ''' </summary>
+    <Fact>
+    Public Sub TabellaGenerica_SceltaTraSocietaPeriodiEBilanci()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Scelta As DataRow = Nothing
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
+        Using Tabelle As New SelezionaTabelleNota
+            Tabelle.AppEnv = Env
+            Tabelle.CodEntitaColl = Ambiente.Bilancio
+            Tabelle.CodiceStruttura = -1
+            Tabelle.LinkTabella = True
+            AddHandler Tabelle.SelectedRow, Sub(ByRef Row As DataRow, ByRef SrcConn As EnvConn, ByVal OrientamentoStampa As Boolean, ByVal AutoFitWindow As Boolean) Scelta = Row
+            AllaProssima("SelezionaTabelleNota", Sub(f)
+                                                     Dim Griglia As AppComponents.AppGrid = Campo(Of AppComponents.AppGrid)(f, "AppGrid1")
+                                                     Griglia.GridView2.SetMasterRowExpanded(0, True)
+                                                     Griglia.ChildView("AziendePeriodi").SetMasterRowExpanded(0, True)
+                                                     Griglia.ChildView("PeriodiBilanci").SetMasterRowExpanded(0, True)
+                                                     Fotografa("note-tabellagenerica.png")
+                                                     DoppioClic(Griglia, 3)
+                                                 End Sub)
+            Tabelle.ShowDialog()
+            Assert.Equal("Bilancio 2024 12/2024", Tabelle.Descrizione_Bilancio & " " & Tabelle.Descrizione_Periodo)
+        End Using
+
+        Assert.Equal("CRED 873 10", Scelta("CodInterno") & " " & Scelta("CodAzienda") & " " & Scelta("BilancioID"))
+    End Sub
+
 End Class

@@ -103,10 +103,11 @@ Friend Module Utente
     End Function
 
     ''' <summary>
-    ''' Double-clicks the first row of the grid, as a user picks a line of a list.
+    ''' Double-clicks the focused row of a view of the grid (the main view, or the detail view of that
+    ''' level), as a user picks a line of a list.
     ''' </summary>
-    Public Sub DoppioClic(ByVal Griglia As AppComponents.AppGrid)
-        Dim Vista As DataGridView = Controlli(Of DataGridView)(Griglia)(0)
+    Public Sub DoppioClic(ByVal Griglia As AppComponents.AppGrid, Optional ByVal Livello As Integer = 0)
+        Dim Vista As DataGridView = Controlli(Of DataGridView)(Griglia)(Livello)
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Vista, {EventArgs.Empty})
     End Sub
 

@@ -13,41 +13,48 @@ Namespace AppBase
 
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal CodAzienda As Integer)
             MyBase.New(DataAdapterConn, Name)
-            Inizializza(CodAzienda)
+            Prepara()
+            AggiungiAzienda(CodAzienda)
         End Sub
 
         ''' <summary>Balances holding tables that are not XBRL tables.</summary>
         Public Sub New(ByVal Name As String, ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal CodAzienda As Integer)
             MyBase.New(DataAdapterConn, Name)
+            Prepara()
             MyBase.WhereString = "Codice IN (SELECT CodEntitaColl FROM TabelleTesta WHERE Natura <> ?)"
             MyBase.Param(0) = CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.XBRL)
-            Inizializza(CodAzienda)
+            AggiungiAzienda(CodAzienda)
         End Sub
 
         ''' <summary>Balances holding tables of the given nature.</summary>
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal CodAzienda As Integer, ByVal Natura As AppDBBaseClass.TabelleTeste.NaturaTabella)
             MyBase.New(DataAdapterConn, Name)
+            Prepara()
             MyBase.WhereString = "Codice IN (SELECT CodEntitaColl FROM TabelleTesta WHERE Natura = ?)"
             MyBase.Param(0) = CInt(Natura)
-            Inizializza(CodAzienda)
+            AggiungiAzienda(CodAzienda)
         End Sub
 
         ''' <summary>Balances of one structure and scope.</summary>
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal CodAzienda As Integer, ByVal CodiceStruttura As Integer, ByVal Ambito As Integer)
             MyBase.New(DataAdapterConn, Name)
+            Prepara()
             MyBase.WhereString = "CodStruttura = ? AND Ambito = ?"
             MyBase.Param(0) = CodiceStruttura
             MyBase.Param(1) = Ambito
-            Inizializza(CodAzienda)
+            AggiungiAzienda(CodAzienda)
         End Sub
 
-        Private Sub Inizializza(ByVal CodAzienda As Integer)
-            Dim FieldAzienda As DataColumn
-
+        ''' <summary>The source and the columns; set first, since setting the source drops the parameters.</summary>
+        Private Sub Prepara()
             MyBase.FromString = "BilanciTeste"
             MyBase.KeyFieldsList = "Codice"
             MyBase.FieldsNameList = CAMPI
             MyBase.OrderFieldsList = "Periodo,Codice"
+        End Sub
+
+        Private Sub AggiungiAzienda(ByVal CodAzienda As Integer)
+            Dim FieldAzienda As DataColumn
             prvCodAzienda = CodAzienda
             GetTableSchema()
             FieldAzienda = New DataColumn("CodAzienda", GetType(System.Int32))

@@ -16,36 +16,42 @@ Namespace AppBase
         ''' <summary>Tables of one balance.</summary>
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal CodAzienda As Integer, ByVal BilancioID As Integer)
             MyBase.New(DataAdapterConn, Name)
+            Prepara()
             MyBase.WhereString = "BT.Codice = ?"
             MyBase.Param(0) = BilancioID
-            Inizializza(CodAzienda)
+            AggiungiAzienda(CodAzienda)
         End Sub
 
         ''' <summary>Tables of one nature of one balance.</summary>
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal CodAzienda As Integer, ByVal BilancioID As Integer, ByVal Natura As AppDBBaseClass.TabelleTeste.NaturaTabella)
             MyBase.New(DataAdapterConn, Name)
+            Prepara()
             MyBase.WhereString = "BT.Codice = ? AND TT.Natura = ?"
             MyBase.Param(0) = BilancioID
             MyBase.Param(1) = CInt(Natura)
-            Inizializza(CodAzienda)
+            AggiungiAzienda(CodAzienda)
         End Sub
 
         ''' <summary>Tables of one balance when that balance has the given structure.</summary>
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal CodAzienda As Integer, ByVal CodiceStruttura As Integer, ByVal BilancioID As Integer)
             MyBase.New(DataAdapterConn, Name)
+            Prepara()
             MyBase.WhereString = "BT.CodStruttura = ? AND BT.Codice = ?"
             MyBase.Param(0) = CodiceStruttura
             MyBase.Param(1) = BilancioID
-            Inizializza(CodAzienda)
+            AggiungiAzienda(CodAzienda)
         End Sub
 
-        Private Sub Inizializza(ByVal CodAzienda As Integer)
-            Dim FieldAzienda As DataColumn
-
+        ''' <summary>The source and the columns; set first, since setting the source drops the parameters.</summary>
+        Private Sub Prepara()
             MyBase.FromString = "TabelleTesta TT INNER JOIN BilanciTeste BT ON TT.CodEntitaColl = BT.Codice"
             MyBase.KeyFieldsList = "Codice"
             MyBase.FieldsNameList = CAMPI
             MyBase.OrderFieldsList = "TT.Sequenza,TT.Codice"
+        End Sub
+
+        Private Sub AggiungiAzienda(ByVal CodAzienda As Integer)
+            Dim FieldAzienda As DataColumn
             prvCodAzienda = CodAzienda
             GetTableSchema()
             FieldAzienda = New DataColumn("CodAzienda", GetType(System.Int32))
