@@ -60,6 +60,23 @@ Public Class EnhRichTextBox
    End Function
 
    ''' <summary>
+   ''' The font of the selection, Nothing when the selection has no single font, as in RichTextBox;
+   ''' Mono's RichTextBox throws instead where no piece of text follows the caret.
+   ''' </summary>
+   Public Shadows Property SelectionFont() As Font
+      Get
+         Try
+            Return MyBase.SelectionFont
+         Catch ex As NullReferenceException
+            Return Nothing
+         End Try
+      End Get
+      Set(ByVal Value As Font)
+         MyBase.SelectionFont = Value
+      End Set
+   End Property
+
+   ''' <summary>
    ''' Searches the text as RichTextBox.Find does and selects the text found, which Mono's
    ''' RichTextBox leaves unselected; returns its position, -1 when it is not found.
    ''' </summary>

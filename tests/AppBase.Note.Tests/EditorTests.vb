@@ -101,6 +101,65 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
+    ''' Find goes on from the caret, starts again from the top past the last match and tells when the
+    ''' text is not there.
+    ''' </summary>
+    <Fact>
+    Public Sub Trova_RiprendeDallInizio()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Messaggio As String = ""
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(20, 0)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "iFind"))
+            Dim Trova As frmFind = Application.OpenForms.OfType(Of frmFind).Single
+            Campo(Of TextBox)(Trova, "txtTrova").Text = "bilancio"
+            Campo(Of Button)(Trova, "btnTrova").PerformClick()
+            Assert.Equal({32, 8}, {Editor.rtPad.SelectionStart, Editor.rtPad.SelectionLength})
+            Campo(Of Button)(Trova, "btnTrova").PerformClick()
+            Assert.Equal({3, 8}, {Editor.rtPad.SelectionStart, Editor.rtPad.SelectionLength})
+
+            Campo(Of TextBox)(Trova, "txtTrova").Text = "perdita"
+            AllaProssima("MessageBox", Sub(f)
+                                           Messaggio = TestoMessaggio(f)
+                                           f.DialogResult = DialogResult.OK
+                                       End Sub)
+            Campo(Of Button)(Trova, "btnTrova").PerformClick()
+            Trova.Close()
+            Editor.Close()
+        End Using
+        Assert.Equal("Testo non trovato: perdita", Messaggio)
+    End Sub
+
+    ''' <summary>
+    ''' Bookmarks: the first one is found from the top, the next one from the selection on, and all of
+    ''' them go at once.
+    ''' </summary>
+    <Fact>
+    Public Sub Segnalibri_TrovatiERimossi()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Dim Testo As AppComponents.EnhRichTextBox = Editor.rtPad
+            Testo.Select(3, 0)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Segnalibro"))
+            Testo.Select(Testo.TextLength, 0)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Segnalibro"))
+
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "VaiSegnalibro"))
+            Assert.Equal(3, Testo.SelectionStart)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "SegnalibroSuccessivo"))
+            Assert.Equal(Testo.Text.LastIndexOf("< SegnaLibro >"), Testo.SelectionStart)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "RimuoviSegnalibri"))
+            Assert.Equal("Il bilancio chiude in utile. Il bilancio e' redatto in euro.", Testo.Text.TrimEnd(ControlChars.Lf))
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' In Bilancio.NET the editor of a balance note offers the text items of the note taxonomy of the XBRL
     ''' balances reclassified from it (balance 11); the item chosen goes in as its opening or closing tag.
     ''' </summary>

@@ -51,6 +51,64 @@ Public Class NotaTests
     End Sub
 
     ''' <summary>
+    ''' Without a standard note the new note gets an empty document and nothing else.
+    ''' </summary>
+    <Fact>
+    Public Sub NuovaNota_SenzaNotaStandard_DocumentoVuoto()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Finestra As Nota = ApriNote(Env)
+            Clicca(Finestra, "Inserisci")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "txtDescrizione"), "Nota libera")
+            Clicca(Finestra, "Conferma")
+        End Using
+
+        Dim Codice As String = Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota")(0)
+        Dim Testo As New AppComponents.EnhRichTextBox
+        Testo.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Codice & ".rtf"))
+        Assert.Equal("", Testo.Text.Trim)
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM TabelleTesta"))
+    End Sub
+
+    ''' <summary>
+    ''' A table of the standard note that the balance already has is not copied a second time.
+    ''' </summary>
+    <Fact>
+    Public Sub NuovaNota_TabelleGiaPresentiNonRicopiate()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9301, 'IMM', 10, 'Immobilizzazioni', 1, 1, 2, 2)")
+        Using Finestra As Nota = ApriNote(Env)
+            Clicca(Finestra, "Inserisci")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "txtDescrizione"), "Seconda nota")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leNotaStandard"), Ambiente.NotaStandard)
+            Clicca(Finestra, "Conferma")
+        End Using
+
+        Assert.Equal({"9301 IMM"}, Amb.Righe(Ambiente.Azienda, "SELECT Codice, CodInterno FROM TabelleTesta"))
+        Assert.Equal(2, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli").Length)
+    End Sub
+
+    ''' <summary>
+    ''' A note whose file is gone shows the error and opens no editor.
+    ''' </summary>
+    <Fact>
+    Public Sub Testo_FileMancante_EditorNonAperto()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Messaggio As String = ""
+        NotaEsistente()
+        File.Delete(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"))
+        Using Finestra As Nota = ApriNote(Env)
+            AllaProssima("MessageBox", Sub(f)
+                                           Messaggio = TestoMessaggio(f)
+                                           f.DialogResult = DialogResult.OK
+                                       End Sub)
+            Clicca(Finestra, "Testo")
+            Assert.Empty(Application.OpenForms.OfType(Of frmNota))
+        End Using
+        Assert.Contains("Errore durante l'apertura del documento.", Messaggio)
+    End Sub
+
+    ''' <summary>
     ''' Note 700 of balance 10 with its two chapters, its table and its file.
     ''' </summary>
     Private Sub NotaEsistente()

@@ -55,6 +55,15 @@ Friend Module Utente
     End Sub
 
     ''' <summary>
+    ''' The text a message box shows (Mono's message box paints it, in its field msgbox_text).
+    ''' </summary>
+    Public Function TestoMessaggio(ByVal Messaggio As Form) As String
+        Dim Campo As Reflection.FieldInfo = Messaggio.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If Campo Is Nothing Then Return ""
+        Return CStr(Campo.GetValue(Messaggio))
+    End Function
+
+    ''' <summary>
     ''' Answers the next message boxes the code shows, one answer each, in turn.
     ''' </summary>
     Public Sub Rispondi(ByVal ParamArray Risposte() As DialogResult)

@@ -52,6 +52,24 @@ Public Class XBRLTests
     End Sub
 
     ''' <summary>
+    ''' Deleting an XBRL note takes its rows and its cell links with it; the balance's tables stay.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaXBRLEliminata_ConRigheECelle()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Finestra.NuovaNota("Nota XBRL 2024")
+            Rispondi(DialogResult.Yes)
+            Campo(Of Button)(Finestra, "btnElimina").PerformClick()
+        End Using
+
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota WHERE Tipo = 3"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLNotaRighe"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLTabelleCelle"))
+        Assert.Equal({"IMMXBRL"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno FROM TabelleTesta"))
+    End Sub
+
+    ''' <summary>
     ''' The rows of a new note: a comment written as HTML is kept with its ampersands escaped; the schedule
     ''' PROSP opens on its two cells, whose edited values are saved and shown in its HTML table.
     ''' </summary>
