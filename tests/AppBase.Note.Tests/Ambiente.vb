@@ -62,7 +62,7 @@ Public Class Ambiente
         Esegui(Catalogo, _
             "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (873, 'NT1', 'Note Test', 'T')", _
             "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale) VALUES (1, 'S1', 'Struttura ordinaria', 1, 'T')", _
-            "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (1, 1, 12, 2024, '20241231')", _
+            "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (1, 0, 12, 2024, '20241231')", _
             "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (5001, 'Nota standard', 1, '\Strutture Base\Strutture Nota\SN5001.rtf', 4)", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (5001, '1', 'Criteri di valutazione')", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (5001, '2', 'Movimenti delle immobilizzazioni')", _
@@ -106,7 +106,7 @@ Public Class Ambiente
 
     ''' <summary>
     ''' A session as the program has it once the administrator has logged in and chosen the company
-    ''' NT1: AppEnv of Bilancio.NET with the global connection and the company connection open and
+    ''' NT1 and the period 12/2024: AppEnv of Bilancio.NET with the global connection and the company connection open and
     ''' the program folder as its Path.
     ''' </summary>
     Public Function NuovoAppEnv() As AppEnv
@@ -118,6 +118,8 @@ Public Class Ambiente
         Env.EnvLogin.Password = "admin"
         Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
         Env.EnvTabManager.InitializeTabManager()
+        Env.EnvPeriodi.SetPeriodo(0, 12, 2024)
+        Env.EnvPeriodi.GetPeriodo()
         Env.EnvAziende.SetAzienda(CodiceAzienda, "Note Test")
         Env.EnvAziende.CodAzienda = Sigla
         Return Env

@@ -146,6 +146,27 @@ Public Class XBRLTests
     End Sub
 
     ''' <summary>
+    ''' The HTML of a note is written in the company's documents of the period, with the texts of its rows.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaHTML_ScrittaNeiDocumenti()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Amb.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<b>Criteri costanti</b>' WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.OK)
+            Clicca(Righe, "HTML")
+            Righe.Close()
+        End Using
+
+        Dim Documento As String = Path.Combine(Amb.Cartella, "Documenti", "NT1", "2024 12", "Nota XBRL 2024 (" & Codice & ").html")
+        Assert.Contains("font-weight:bold"">Criteri costanti<", File.ReadAllText(Documento))
+    End Sub
+
+    ''' <summary>
     ''' The handle of the grid row of the taxonomy item TassonomiaID.
     ''' </summary>
     Private Function Riga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal TassonomiaID As String) As Integer
