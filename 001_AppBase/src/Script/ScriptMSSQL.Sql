@@ -338,7 +338,7 @@ CREATE TABLE [<Database Name>].dbo.TracciatiDefCampi (
 CREATE TABLE [<Database Name>].dbo.DefinizioneDatiExt (
 	Codice int NOT NULL,
 	Descrizione nvarchar(255) NULL,
-	Tipo int NULL,
+	Tipo char(1) NULL,
 	CodTracciato int NULL,
 	Sequenza int NULL,
 	NomeFile nvarchar(255) NULL,
@@ -453,6 +453,8 @@ CREATE TABLE [<Database Name>].dbo.StampaTemplateColonne (
 	Divisa int NULL,
 	Periodo nvarchar(5) NULL,
 	Bordo int NULL,
+	Stile int NULL,
+	Allineamento smallint NULL,
 	CONSTRAINT PK_StampaTemplateColonne PRIMARY KEY (Codice, Conto, Sottoconto, Posizione)
 )
 
@@ -1146,7 +1148,7 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieRighe (
 	Descrizione nvarchar(255) NULL,
 	Ordine int NULL,
 	TipoDati int NULL,
-	TipoContenuto int NULL,
+	TipoContenuto char(1) NULL,
 	TipoConto nvarchar(20) NULL,
 	TipoPeriodo nvarchar(20) NULL,
 	AnagraficaAssociata nvarchar(50) NULL,
@@ -1197,7 +1199,7 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieDatiAnagrafici (
 	AziendaID int NOT NULL,
 	Codice int NOT NULL,
 	TassonomiaID nvarchar(255) NOT NULL,
-	TipoContenuto int NULL,
+	TipoContenuto char(1) NULL,
 	Valore nvarchar(255) NULL,
 	CONSTRAINT PK_XBRLTassonomieDatiAnagrafici PRIMARY KEY (AziendaID, Codice, TassonomiaID)
 )
@@ -1537,6 +1539,8 @@ INSERT INTO [<Database Name>].dbo.TipoConto (TipoConto, Descrizione, Posizione) 
 INSERT INTO [<Database Name>].dbo.TipoConto (TipoConto, Descrizione, Posizione) VALUES ('O', 'Conti d''ordine', 6)
 
 INSERT INTO [<Database Name>].dbo.Divise (Codice, Descrizione, Simbolo, NumeroDecimali, TabellaGlobale, EntitaLocale) VALUES ('EUR', 'Euro', '€', 2, 'T', 'T')
+
+INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (0, 'Standard', 'Microsoft Sans Serif', 8.25, 'F', 'F', 'F', 'F', '255,255,255', '0,0,0', 'T', 'T')
 
 INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (-1, 'Obbligatorio', 'Microsoft Sans Serif', 8.25, 'T', 'F', 'F', 'F', NULL, '192,0,0', 'T', 'T')
 
