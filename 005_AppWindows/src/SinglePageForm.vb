@@ -416,6 +416,7 @@ Public Class SinglePageForm
                     Me.prvOperationSelected = Operation.MODIFY_RECORD
                     Me.prvDataEntryStatus = Operation.MODIFY_RECORD
                     RaiseEvent BeforeExecDataEntryCommand()
+                    Me.AllineaControlli(True)
                     Me.EnableDataEntry()
                     Me.CmdToolBar.Visible = False
                     Me.ConfToolBar.Visible = True
@@ -485,12 +486,14 @@ Public Class SinglePageForm
             Case 0
                 'Conferma
                 Me.prvOperationSelected = Operation.SAVE_RECORD
+                Me.AllineaControlli(False)
                 RaiseEvent BeforeExecDataEntryCommand()
                 RaiseEvent BeforeUpdate(Cancel)
 
                 ' A handler that cancels BeforeUpdate leaves the form in edit mode with the
                 ' confirm toolbar shown, and AfterExecDataEntryCommand is not raised.
                 If Cancel Then Return
+                Me.AllineaControlli(True)
 
                 ' Only the check made by this save counts: a row move while the row was being
                 ' entered (the refresh after GetNewRow is one) can leave the flag set.
@@ -548,6 +551,20 @@ Public Class SinglePageForm
 #End Region
 
 #Region " Gestione Dati DataEntry "
+    ''' <summary>
+    ''' Writes the values the bound editors hold into the row, as their validation does when the
+    ''' focus leaves them for a toolbar (Leggi False), or shows in them the values the handlers of
+    ''' the commands have written into the row (Leggi True). Mono validates neither the composite
+    ''' editors on that focus change nor updates bound controls when the row changes.
+    ''' </summary>
+    Private Sub AllineaControlli(ByVal Leggi As Boolean)
+        For Each Controllo As Control In Me.BindComponents
+            For Each Legame As Binding In Controllo.DataBindings
+                If Leggi Then Legame.ReadValue() Else Legame.WriteValue()
+            Next
+        Next
+    End Sub
+
     Private Sub CheckTableEmpty(ByRef DataSource As AppDb.AppDbTable)
         Dim ndx As Integer
 

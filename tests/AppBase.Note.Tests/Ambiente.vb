@@ -91,7 +91,7 @@ Public Class Ambiente
             "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 4, 'COLVAL', 1, 'Valore di bilancio')", _
             "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 5, 'TERRENI', 1, 'Terreni')", _
             "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 6, 'FABBRICATI', 1, 'Fabbricati')", _
-            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, TraduzioneDefault, Sequenza) VALUES (9201, 'IMMXBRL', 2, 'Immobilizzazioni XBRL', 1, 6, 2, 2, 1, 1)", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, Sequenza) VALUES (9201, 'IMMXBRL', 2, 'Immobilizzazioni XBRL', 1, 6, 2, 2, 0, 1, 1)", _
             "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9201, 1, 1, 1, 'Terreni')", _
             "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9201, 2, 1, 1, 'Fabbricati')", _
             "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (9201, 1, 2, 1500, 0)", _

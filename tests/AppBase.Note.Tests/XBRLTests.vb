@@ -105,8 +105,8 @@ Public Class XBRLTests
             Prospetto.Close()
             Righe.Close()
 
-            Assert.Contains("1500", Html)
-            Assert.Contains("2300", Html)
+            Assert.Contains(Format(1500, "#,##0"), Html)
+            Assert.Contains(Format(2300, "#,##0"), Html)
         End Using
 
         Assert.Equal({"<p>Costi &amp; ricavi per competenza</p>"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'"))
