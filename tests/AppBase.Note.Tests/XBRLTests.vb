@@ -10,7 +10,7 @@ Public Class XBRLTests
     Public Sub New(ByVal Amb As Ambiente)
         Me.Amb = Amb
         Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM XBRLNotaRighe", "DELETE FROM XBRLTabelleCelle", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContNum", "DELETE FROM TabelleCelleContTesto")
-        Amb.Esegui(Ambiente.Azienda, "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1)")
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)")
     End Sub
 
     ''' <summary>
@@ -143,6 +143,29 @@ Public Class XBRLTests
         End Using
 
         Assert.Equal({"<p>Criteri invariati</p> T"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto, UsaValoriManuali FROM XBRLNotaRighe WHERE NotaID = " & Corrente & " AND TassonomiaID = 'CRITERI'"))
+    End Sub
+
+    ''' <summary>
+    ''' Valorizza fills the schedule's cells from the balance's table and the texts from the tagged parts of
+    ''' the linked balance note.
+    ''' </summary>
+    <Fact>
+    Public Sub Valorizza_CelleDallaTabellaETestiDallaNota()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), _
+            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Premessa.\par <CRITERI>Valutazione al costo.</CRITERI>\par}")
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.Yes, DialogResult.OK)
+            Clicca(Righe, "Valorizza")
+            Righe.Close()
+        End Using
+
+        Assert.Equal({"PROSP Prospetto valorizzato.", "TERRENI 1500", "FABBRICATI 2300"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID IN ('PROSP', 'TERRENI', 'FABBRICATI') ORDER BY ID"))
+        Assert.Contains("Valutazione al costo.", Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")(0))
     End Sub
 
     ''' <summary>

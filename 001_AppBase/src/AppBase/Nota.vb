@@ -32,6 +32,10 @@ Namespace AppBase
 
         Private Sub Nota_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
             prvTabella = New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "Nota", TipoNota, CodEntitaColl)
+            ' A new note refers to the first balance offered and takes its tables in the first currency.
+            prvTabella.LoadDefaultValue = True
+            If BilancioRif.Count > 0 Then prvTabella.DefaultValues("TipoBilRif") = CType(BilancioRif(0), AppObject.ValueDescriptionItem).StoreValue
+            prvTabella.DefaultValues("DivisaTabRif") = CShort(AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA)
             DataSource = prvTabella
             HideListGridColumnList("CodEntitaColl,NomeFile,Tipo,TipoBilRif,DivisaTabRif,CodNotaColl")
             ListGrid.ColumnWidthList = "50,200"
