@@ -126,13 +126,13 @@ Public Class Ambiente
     End Function
 
     ''' <summary>
-    ''' The header row of balance Codice as GestioneRettificato hands it on (BilanciRettificatiTeste).
+    ''' The header row of balance Codice as GestioneRettificato hands it on: a row of the balances of the
+    ''' current period (BilanciRettificatiTeste).
     ''' </summary>
     Public Function TestaBilancio(ByVal Env As AppEnv, ByVal Codice As Integer) As DataRow
-        Dim Teste As New AppDBBaseClass.BilanciTeste(Env.EnvConnLocal.Conn, "BilanciTeste")
-        Teste.WhereString = "Codice = " & Codice.ToString
+        Dim Teste As New AppDBBaseClass.BilanciRettificatiTeste(Env.EnvConnLocal.Conn, "BilanciTeste", Env.EnvPeriodi.PeriodoID, 0)
         Teste.GetTable()
-        Return Teste.GetCurrentRow
+        Return Teste.SelectRow("Codice = " & Codice.ToString)(0)
     End Function
 
     Public Sub Esegui(ByVal Db As String, ByVal ParamArray Sql() As String)

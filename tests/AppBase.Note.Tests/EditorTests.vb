@@ -101,6 +101,28 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
+    ''' A formula written in the formula window of the balance goes in as a formula tag at the caret.
+    ''' </summary>
+    <Fact>
+    Public Sub Formula_TagInserito()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(Editor.rtPad.TextLength, 0)
+            AllaProssima("FormulaSintassi", Sub(f)
+                                                Fotografa("note-formula.png")
+                                                Voce(Of DorleMex.XtraEditors.MemoEdit)(f, "MemoEdit2").Text = "Saldo('10')"
+                                                f.Close()
+                                            End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Formula"))
+            Assert.EndsWith("< Formula : Saldo('10') >", Editor.rtPad.Text)
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Find goes on from the caret, starts again from the top past the last match and tells when the
     ''' text is not there.
     ''' </summary>

@@ -206,6 +206,7 @@ CREATE TABLE [<Database Name>].dbo.FormulaSintassi (
 	Tipo int NULL,
 	Sintassi nvarchar(255) NULL,
 	Descrizione nvarchar(255) NULL,
+	Ordine int NULL,
 	CONSTRAINT PK_FormulaSintassi PRIMARY KEY (Codice)
 )
 
