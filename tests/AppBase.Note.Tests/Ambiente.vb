@@ -100,8 +100,8 @@ Public Class Ambiente
             "INSERT INTO TabelleCelleTassonomieNI (Codice, PosRiga, PosCol, CodTassonomia, ID, TassonomiaID) VALUES (9201, 1, 2, 41, 5, 'TERRENI')", _
             "INSERT INTO TabelleCelleTassonomieNI (Codice, PosRiga, PosCol, CodTassonomia, ID, TassonomiaID) VALUES (9201, 2, 2, 41, 6, 'FABBRICATI')")
         Esegui(Azienda, _
-            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito, PerConsolidare, CodPrimaDivisa, CodSecondaDivisa) VALUES (10, 'Bilancio 2024', 1, 1, 1, 1, 0, 'F', 'EUR', 'EUR')", _
-            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito, PerConsolidare, CodPrimaDivisa, CodSecondaDivisa, RiclassificaBilSrc) VALUES (11, 'Bilancio XBRL 2024', 2, 1, 1, 1, 0, 'F', 'EUR', 'EUR', 10)")
+            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito, PerConsolidare, CodPrimaDivisa, CodSecondaDivisa, Origine) VALUES (10, 'Bilancio 2024', 1, 1, 1, 1, 0, 'F', 'EUR', 'EUR', 0)", _
+            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito, PerConsolidare, CodPrimaDivisa, CodSecondaDivisa, Origine, RiclassificaBilSrc) VALUES (11, 'Bilancio XBRL 2024', 2, 1, 1, 1, 0, 'F', 'EUR', 'EUR', 0, 10)")
     End Sub
 
     ''' <summary>

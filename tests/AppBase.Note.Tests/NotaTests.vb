@@ -30,6 +30,46 @@ Public Class NotaTests
         Return Finestra
     End Function
 
+    ''' <summary>
+    ''' The balance screen, opened as the main window opens it with the XBRL handling on, opens the notes of
+    ''' the balance chosen with its Nota button and the XBRL notes of an XBRL balance with its Nota XBRL one.
+    ''' </summary>
+    <Fact>
+    Public Sub NoteDalBilancioRettificato()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        NotaEsistente()
+        Env.GestioneXBRL = True
+        Using Rettificato As New GestioneRettificato(Env.EnvLanguage)
+            Rettificato.AppEnv = Env
+            Rettificato.Show()
+            Attendi()
+            Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Rettificato.ListGrid.GridView2
+            Vista.FocusedRowHandle = Riga(Vista, 10)
+            Clicca(Rettificato, "Nota")
+            Using Note As Nota = Application.OpenForms.OfType(Of Nota).Single
+                Attendi()
+                Fotografa("note-rettificato.png")
+                Assert.Equal({700}, {CInt(Note.ListGrid.GridView2.GetDataRow(0)("Codice"))})
+                Assert.Equal(1, Note.ListGrid.GridView2.RowCount)
+            End Using
+
+            Vista.FocusedRowHandle = Riga(Vista, 11)
+            Clicca(Rettificato, "Nota XBRL")
+            Using NoteXBRL As frmNotaXBRL = Application.OpenForms.OfType(Of frmNotaXBRL).Single
+                Attendi()
+                Assert.Equal(41, NoteXBRL.CodTassonomia)
+                Assert.Equal(10, NoteXBRL.CodBilSrcRicl)
+            End Using
+        End Using
+    End Sub
+
+    Private Function Riga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal Codice As Integer) As Integer
+        For i As Integer = 0 To Vista.RowCount - 1
+            If CInt(Vista.GetDataRow(i)("Codice")) = Codice Then Return i
+        Next
+        Throw New ArgumentException(Codice.ToString)
+    End Function
+
     <Fact>
     Public Sub NuovaNota_CopiataDallaNotaStandard()
         Dim Env As AppEnv = Amb.NuovoAppEnv()
