@@ -41,14 +41,12 @@ Public Class EditorTests
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "SaltoPagina"))
 
             AllaProssima("SelezionaCapitoli", Sub(f)
-                                                  Fotografa("note-capitoli.png")
                                                   Campo(Of ListBox)(f, "lstCapitoli").SelectedIndex = 1
                                                   Campo(Of Button)(f, "btnOK").PerformClick()
                                               End Sub)
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Sezione"))
 
             AllaProssima("SelezionaTabella", Sub(f)
-                                                 Fotografa("note-tabella.png")
                                                  DoppioClic(Voce(Of AppComponents.AppGrid)(f, "ZoomGrid"))
                                              End Sub)
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Tabella"))
@@ -57,13 +55,11 @@ Public Class EditorTests
             Dim Sostituisci As frmReplace = Application.OpenForms.OfType(Of frmReplace).Single
             Campo(Of TextBox)(Sostituisci, "txtTrova").Text = "bilancio"
             Campo(Of TextBox)(Sostituisci, "txtSostituisci").Text = "rendiconto"
-            Fotografa("note-sostituisci.png")
             Rispondi(DialogResult.OK)
             Campo(Of Button)(Sostituisci, "btnSostituisciTutto").PerformClick()
             Sostituisci.Close()
 
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "iSave"))
-            Fotografa("note-editor.png")
             Editor.Close()
         End Using
 
@@ -90,7 +86,6 @@ Public Class EditorTests
             Assert.Equal("3", Campo(Of DorleMex.XtraEditors.BaseEdit)(Sezioni, "Capitolo").Text)
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Sezioni, "Descrizione"), "Fatti successivi")
             Clicca(Sezioni, "Conferma")
-            Fotografa("note-sezioni.png")
             Sezioni.Close()
             Dim Elenco As DataTable = Voce(Of DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit)(Editor, "RepositoryItemLookUpEdit1").Properties.LookUpData.DataSource
             Assert.Equal(3, Elenco.Rows.Count)
@@ -111,7 +106,6 @@ Public Class EditorTests
             Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
             Editor.rtPad.Select(Editor.rtPad.TextLength, 0)
             AllaProssima("FormulaSintassi", Sub(f)
-                                                Fotografa("note-formula.png")
                                                 Voce(Of DorleMex.XtraEditors.MemoEdit)(f, "MemoEdit2").Text = "Saldo('10')"
                                                 f.Close()
                                             End Sub)
@@ -194,7 +188,6 @@ Public Class EditorTests
             Editor.rtPad.Select(0, 0)
             AllaProssima("SelezionaTassonomiaXBRL", Sub(f)
                                                         Dim Griglia As AppComponents.AppGrid = Voce(Of AppComponents.AppGrid)(f, "ZoomGrid")
-                                                        Fotografa("note-tassonomie.png")
                                                         Griglia.GridView2.FocusedRowHandle = 1
                                                         DoppioClic(Griglia)
                                                     End Sub)
@@ -236,7 +229,6 @@ Public Class EditorTests
                                                      Griglia.GridView2.SetMasterRowExpanded(0, True)
                                                      Griglia.ChildView("AziendePeriodi").SetMasterRowExpanded(0, True)
                                                      Griglia.ChildView("PeriodiBilanci").SetMasterRowExpanded(0, True)
-                                                     Fotografa("note-tabellagenerica.png")
                                                      DoppioClic(Griglia, 3)
                                                  End Sub)
             Tabelle.ShowDialog()

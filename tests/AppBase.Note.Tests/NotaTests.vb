@@ -48,7 +48,6 @@ Public Class NotaTests
             Clicca(Rettificato, "Nota")
             Using Note As Nota = Application.OpenForms.OfType(Of Nota).Single
                 Attendi()
-                Fotografa("note-rettificato.png")
                 Assert.Equal({700}, {CInt(Note.ListGrid.GridView2.GetDataRow(0)("Codice"))})
                 Assert.Equal(1, Note.ListGrid.GridView2.RowCount)
             End Using
@@ -79,7 +78,6 @@ Public Class NotaTests
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leTipoBilRif"), 2S)
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leNotaStandard"), Ambiente.NotaStandard)
             Clicca(Finestra, "Conferma")
-            Fotografa("note-nota.png")
         End Using
 
         Dim Codice As Integer = CInt(Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0))

@@ -128,15 +128,4 @@ Friend Module Utente
             Application.DoEvents()
         Next
     End Sub
-
-    ''' <summary>
-    ''' Saves a picture of the screen to the file Nome in the temporary folder (needs ImageMagick's import).
-    ''' </summary>
-    Public Sub Fotografa(ByVal Nome As String)
-        Attendi()
-        Try
-            Process.Start("import", "-window root " & Path.Combine(Path.GetTempPath, Nome)).WaitForExit()
-        Catch
-        End Try
-    End Sub
 End Module

@@ -40,7 +40,6 @@ Public Class XBRLTests
                                          Controlli(Of Button)(f).Find(Function(b) b.Text = "OK").PerformClick()
                                      End Sub)
             Campo(Of Button)(Finestra, "btnNuova").PerformClick()
-            Fotografa("note-xbrl.png")
         End Using
 
         Dim Codice As String = Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
@@ -89,7 +88,6 @@ Public Class XBRLTests
             Clicca(Righe, "Modifica")
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Righe, "meContenuto"), "<p>Costi & ricavi per competenza</p>")
             Clicca(Righe, "Conferma")
-            Fotografa("note-xbrl-righe.png")
 
             Vista.FocusedRowHandle = Riga(Vista, "PROSP")
             Clicca(Righe, "Prospetto")
@@ -101,7 +99,6 @@ Public Class XBRLTests
             Celle.Select("TassonomiaID = 'FABBRICATI'")(0)("Contenuto") = "2300"
             Campo(Of Button)(Prospetto, "btnSalva").PerformClick()
             Dim Html As String = Prospetto.TabellaHTML()
-            Fotografa("note-xbrl-prospetto.png")
             Prospetto.Close()
             Righe.Close()
 
@@ -133,7 +130,6 @@ Public Class XBRLTests
             Attendi()
             AllaProssima("SelezionaNota", Sub(f)
                                               Dim Griglia As AppComponents.AppGrid = Campo(Of AppComponents.AppGrid)(f, "AppGrid1")
-                                              Fotografa("note-seleziona.png")
                                               Griglia.GridView2.FocusedRowHandle = 0
                                               Rispondi(DialogResult.Yes, DialogResult.OK)
                                               DoppioClic(Griglia)
