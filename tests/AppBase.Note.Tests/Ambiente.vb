@@ -3,9 +3,9 @@
 ''' and the note folders Strutture Base\Nota\NT1 and Strutture Base\Strutture Nota that a new company
 ''' and the base archives make), the Connessione settings of Bilancio.NET pointing at the SQL Server
 ''' stand-in, the global database and the company database Merger873 made by the program's own script.
-''' The global database holds the company NT1 and the structure 1 with its standard note 5001 (two
-''' chapters, one table); the company holds balance 10 of that structure and the XBRL balance 11
-''' reclassified from it. The settings found before are put back at the end.
+''' The global database holds the company NT1, the period 12/2024 and the structure 1 with its
+''' standard note 5001 (two chapters, one table); the company holds balance 10 of that structure and
+''' the XBRL balance 11 reclassified from it. The settings found before are put back at the end.
 ''' </summary>
 Public Class Ambiente
     Implements IDisposable
@@ -62,6 +62,7 @@ Public Class Ambiente
         Esegui(Catalogo, _
             "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (873, 'NT1', 'Note Test', 'T')", _
             "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale) VALUES (1, 'S1', 'Struttura ordinaria', 1, 'T')", _
+            "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (1, 0, 12, 2024, '20241231')", _
             "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (5001, 'Nota standard', 1, '\Strutture Base\Strutture Nota\SN5001.rtf', 4)", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (5001, '1', 'Criteri di valutazione')", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (5001, '2', 'Movimenti delle immobilizzazioni')", _
@@ -90,7 +91,7 @@ Public Class Ambiente
             "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 4, 'COLVAL', 1, 'Valore di bilancio')", _
             "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 5, 'TERRENI', 1, 'Terreni')", _
             "INSERT INTO XBRLTassonomieRigheTrad (Codice, ID, TassonomiaID, CodTraduzione, Descrizione) VALUES (41, 6, 'FABBRICATI', 1, 'Fabbricati')", _
-            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, TraduzioneDefault, Sequenza) VALUES (9201, 'IMMXBRL', 2, 'Immobilizzazioni XBRL', 1, 6, 2, 2, 1, 1)", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, Sequenza) VALUES (9201, 'IMMXBRL', 2, 'Immobilizzazioni XBRL', 1, 6, 2, 2, 0, 1, 1)", _
             "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9201, 1, 1, 1, 'Terreni')", _
             "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9201, 2, 1, 1, 'Fabbricati')", _
             "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (9201, 1, 2, 1500, 0)", _
@@ -99,32 +100,39 @@ Public Class Ambiente
             "INSERT INTO TabelleCelleTassonomieNI (Codice, PosRiga, PosCol, CodTassonomia, ID, TassonomiaID) VALUES (9201, 1, 2, 41, 5, 'TERRENI')", _
             "INSERT INTO TabelleCelleTassonomieNI (Codice, PosRiga, PosCol, CodTassonomia, ID, TassonomiaID) VALUES (9201, 2, 2, 41, 6, 'FABBRICATI')")
         Esegui(Azienda, _
-            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito) VALUES (10, 'Bilancio 2024', 1, 1, 1, 1, 0)", _
-            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito, RiclassificaBilSrc) VALUES (11, 'Bilancio XBRL 2024', 2, 1, 1, 1, 0, 10)")
+            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito, PerConsolidare, CodPrimaDivisa, CodSecondaDivisa, Origine) VALUES (10, 'Bilancio 2024', 1, 1, 1, 1, 0, 'F', 'EUR', 'EUR', 0)", _
+            "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Ambito, PerConsolidare, CodPrimaDivisa, CodSecondaDivisa, Origine, RiclassificaBilSrc) VALUES (11, 'Bilancio XBRL 2024', 2, 1, 1, 1, 0, 'F', 'EUR', 'EUR', 0, 10)")
     End Sub
 
     ''' <summary>
-    ''' A session as the program has it once the company NT1 is chosen: AppEnv of Bilancio.NET with
-    ''' the global connection and the company connection open and the program folder as its Path.
+    ''' A session as the program has it once the administrator has logged in and chosen the company
+    ''' NT1 and the period 12/2024: AppEnv of Bilancio.NET with the global connection and the company connection open and
+    ''' the program folder as its Path.
     ''' </summary>
     Public Function NuovoAppEnv() As AppEnv
         Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
         Env.Path = Cartella
         Env.EnvConnGlobal.EnvConnOpen(Catalogo)
         Env.EnvConnLocal.EnvConnOpen(Azienda)
+        Env.EnvLogin.UserName = "admin"
+        Env.EnvLogin.Password = "admin"
+        Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
+        Env.EnvTabManager.InitializeTabManager()
+        Env.EnvPeriodi.SetPeriodo(0, 12, 2024)
+        Env.EnvPeriodi.GetPeriodo()
         Env.EnvAziende.SetAzienda(CodiceAzienda, "Note Test")
         Env.EnvAziende.CodAzienda = Sigla
         Return Env
     End Function
 
     ''' <summary>
-    ''' The header row of balance Codice as GestioneRettificato hands it on (BilanciRettificatiTeste).
+    ''' The header row of balance Codice as GestioneRettificato hands it on: a row of the balances of the
+    ''' current period (BilanciRettificatiTeste).
     ''' </summary>
     Public Function TestaBilancio(ByVal Env As AppEnv, ByVal Codice As Integer) As DataRow
-        Dim Teste As New AppDBBaseClass.BilanciTeste(Env.EnvConnLocal.Conn, "BilanciTeste")
-        Teste.WhereString = "Codice = " & Codice.ToString
+        Dim Teste As New AppDBBaseClass.BilanciRettificatiTeste(Env.EnvConnLocal.Conn, "BilanciTeste", Env.EnvPeriodi.PeriodoID, 0)
         Teste.GetTable()
-        Return Teste.GetCurrentRow
+        Return Teste.SelectRow("Codice = " & Codice.ToString)(0)
     End Function
 
     Public Sub Esegui(ByVal Db As String, ByVal ParamArray Sql() As String)

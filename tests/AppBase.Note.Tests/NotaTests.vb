@@ -30,6 +30,45 @@ Public Class NotaTests
         Return Finestra
     End Function
 
+    ''' <summary>
+    ''' The balance screen, opened as the main window opens it with the XBRL handling on, opens the notes of
+    ''' the balance chosen with its Nota button and the XBRL notes of an XBRL balance with its Nota XBRL one.
+    ''' </summary>
+    <Fact>
+    Public Sub NoteDalBilancioRettificato()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        NotaEsistente()
+        Env.GestioneXBRL = True
+        Using Rettificato As New GestioneRettificato(Env.EnvLanguage)
+            Rettificato.AppEnv = Env
+            Rettificato.Show()
+            Attendi()
+            Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Rettificato.ListGrid.GridView2
+            Vista.FocusedRowHandle = Riga(Vista, 10)
+            Clicca(Rettificato, "Nota")
+            Using Note As Nota = Application.OpenForms.OfType(Of Nota).Single
+                Attendi()
+                Assert.Equal({700}, {CInt(Note.ListGrid.GridView2.GetDataRow(0)("Codice"))})
+                Assert.Equal(1, Note.ListGrid.GridView2.RowCount)
+            End Using
+
+            Vista.FocusedRowHandle = Riga(Vista, 11)
+            Clicca(Rettificato, "Nota XBRL")
+            Using NoteXBRL As frmNotaXBRL = Application.OpenForms.OfType(Of frmNotaXBRL).Single
+                Attendi()
+                Assert.Equal(41, NoteXBRL.CodTassonomia)
+                Assert.Equal(10, NoteXBRL.CodBilSrcRicl)
+            End Using
+        End Using
+    End Sub
+
+    Private Function Riga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal Codice As Integer) As Integer
+        For i As Integer = 0 To Vista.RowCount - 1
+            If CInt(Vista.GetDataRow(i)("Codice")) = Codice Then Return i
+        Next
+        Throw New ArgumentException(Codice.ToString)
+    End Function
+
     <Fact>
     Public Sub NuovaNota_CopiataDallaNotaStandard()
         Dim Env As AppEnv = Amb.NuovoAppEnv()
@@ -39,7 +78,6 @@ Public Class NotaTests
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leTipoBilRif"), 2S)
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leNotaStandard"), Ambiente.NotaStandard)
             Clicca(Finestra, "Conferma")
-            Fotografa("note-nota.png")
         End Using
 
         Dim Codice As Integer = CInt(Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0))
@@ -48,6 +86,64 @@ Public Class NotaTests
         Assert.Contains("Criteri di valutazione del bilancio.", File.ReadAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Codice & ".rtf")))
         Assert.Equal({"1 Criteri di valutazione", "2 Movimenti delle immobilizzazioni"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = " & Codice & " ORDER BY Capitolo"))
         Assert.Equal({"IMM 10 1 Terreni"}, Amb.Righe(Ambiente.Azienda, "SELECT T.CodInterno, T.CodEntitaColl, T.Tipo, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice"))
+    End Sub
+
+    ''' <summary>
+    ''' Without a standard note the new note gets an empty document and nothing else.
+    ''' </summary>
+    <Fact>
+    Public Sub NuovaNota_SenzaNotaStandard_DocumentoVuoto()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Finestra As Nota = ApriNote(Env)
+            Clicca(Finestra, "Inserisci")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "txtDescrizione"), "Nota libera")
+            Clicca(Finestra, "Conferma")
+        End Using
+
+        Dim Codice As String = Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota")(0)
+        Dim Testo As New AppComponents.EnhRichTextBox
+        Testo.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Codice & ".rtf"))
+        Assert.Equal("", Testo.Text.Trim)
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM TabelleTesta"))
+    End Sub
+
+    ''' <summary>
+    ''' A table of the standard note that the balance already has is not copied a second time.
+    ''' </summary>
+    <Fact>
+    Public Sub NuovaNota_TabelleGiaPresentiNonRicopiate()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9301, 'IMM', 10, 'Immobilizzazioni', 1, 1, 2, 2)")
+        Using Finestra As Nota = ApriNote(Env)
+            Clicca(Finestra, "Inserisci")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "txtDescrizione"), "Seconda nota")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leNotaStandard"), Ambiente.NotaStandard)
+            Clicca(Finestra, "Conferma")
+        End Using
+
+        Assert.Equal({"9301 IMM"}, Amb.Righe(Ambiente.Azienda, "SELECT Codice, CodInterno FROM TabelleTesta"))
+        Assert.Equal(2, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli").Length)
+    End Sub
+
+    ''' <summary>
+    ''' A note whose file is gone shows the error and opens no editor.
+    ''' </summary>
+    <Fact>
+    Public Sub Testo_FileMancante_EditorNonAperto()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Messaggio As String = ""
+        NotaEsistente()
+        File.Delete(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"))
+        Using Finestra As Nota = ApriNote(Env)
+            AllaProssima("MessageBox", Sub(f)
+                                           Messaggio = TestoMessaggio(f)
+                                           f.DialogResult = DialogResult.OK
+                                       End Sub)
+            Clicca(Finestra, "Testo")
+            Assert.Empty(Application.OpenForms.OfType(Of frmNota))
+        End Using
+        Assert.Contains("Errore durante l'apertura del documento.", Messaggio)
     End Sub
 
     ''' <summary>
