@@ -41,6 +41,8 @@ Namespace AppBase
             ' language of the entity.
             prvTabella.DefaultValues("Natura") = CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD)
             If ElencoTipoBilRif.Count > 0 Then prvTabella.DefaultValues("TipoBilRif") = CType(ElencoTipoBilRif(0), AppObject.ValueDescriptionItem).StoreValue
+            prvTabella.DefaultValues("CodEntitaColl") = CodiceEntitaColl
+            prvTabella.DefaultValues("Tipo") = CInt(TipoTabelle)
             If Not InfoEntitaColl Is Nothing AndAlso InfoEntitaColl.Table.Columns.Contains("CodTradDef") AndAlso Not IsDBNull(InfoEntitaColl("CodTradDef")) Then
                 prvTabella.DefaultValues("TraduzioneDefault") = InfoEntitaColl("CodTradDef")
             Else
@@ -88,13 +90,12 @@ Namespace AppBase
         End Sub
 
         ''' <summary>
-        ''' A new table belongs to this entity and kind, and its code comes from the counter.
+        ''' A new table takes its code from the counter when it starts, so the (locked) code editor
+        ''' shows it and writes back a valid number on saving.
         ''' </summary>
-        Private Sub TabelleTesta_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
-            If IsDBNull(prvTabella("Codice")) Then
-                prvTabella("Codice") = prvContatore.GetCounterValue(1)
-                prvTabella("CodEntitaColl") = CodiceEntitaColl
-                prvTabella("Tipo") = CInt(TipoTabelle)
+        Private Sub TabelleTesta_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
+            If DataEntryStatus = AppWindows.SinglePageForm.Operation.NEW_RECORD And OperationSelected = AppWindows.SinglePageForm.Operation.NEW_RECORD Then
+                prvTabella.DefaultValues("Codice") = prvContatore.GetCounterValue(1)
             End If
         End Sub
 
