@@ -27,6 +27,11 @@ Public Class Archivio
     End Function
 
     Public Sub New()
+        ' The program runs on Italian machines: under Mono the numbers are read with the culture
+        ' that Application.CurrentCulture gives (the screens' language), so the threads' culture is
+        ' the same.
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("it-IT")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         For Each Sezione As String In Sezioni
             Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
         Next
@@ -110,6 +115,35 @@ Public Class Archivio
         Env.ApplContainer = Contenitore
         Return Env
     End Function
+
+    ''' <summary>
+    ''' A balance of the working period in the company's database, with the structure's rows as
+    ''' the program copies them.
+    ''' </summary>
+    Public Sub Bilancio(ByVal CodAzienda As Integer, ByVal Codice As Integer, ByVal Descrizione As String, ByVal Predefinito As String)
+        Dati(Db(CodAzienda), "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, TipoCE, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, " & _
+             "CodSecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, DivisaPercRif, DecimaliPerc, Intercompany, SommaIntercompany, Predefinito, Origine, Ambito, PerConsolidare, BloccaBilancio) " & _
+             "VALUES (" & Codice & ", '" & Descrizione & "', 1, 0, 1, 1, 1, 'EUR', 1, 2, 2, 'EUR', 1, 2, 2, 1, 2, 'F', 'F', '" & Predefinito & "', 0, 0, 'F', 'F')")
+        Dim Globale As AppDbConnection = Apri(Catalogo)
+        Dim Locale As AppDbConnection = Apri(Db(CodAzienda))
+        Dim Teste As New AppDBBaseClass.BilanciTeste(Locale, "BilanciTeste")
+        Teste.InsertRigheBilancio(Globale, Locale, False, Codice, 1)
+        Globale.Close()
+        Locale.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A data set of balance data imported into the balance: its definition, its link and its rows
+    ''' (account, description, amount).
+    ''' </summary>
+    Public Sub DatiBilancio(ByVal CodAzienda As Integer, ByVal Bilancio As Integer, ByVal Definizione As Integer, ByVal ParamArray Righe()() As Object)
+        Dati(Db(CodAzienda), "INSERT INTO DefinizioneDatiExt (Codice, Descrizione, Tipo, Periodo, Manuale) VALUES (" & Definizione & ", 'Saldi', 'B', 1, 'F')", _
+             "INSERT INTO BilanciDatiBilancio (BilancioID, DatiBilancioID) VALUES (" & Bilancio & ", " & Definizione & ")")
+        For i As Integer = 0 To Righe.GetUpperBound(0)
+            Dati(Db(CodAzienda), "INSERT INTO DatiBilancio (CodDefinizione, CodInterno, CodConto, Descrizione, Importo) VALUES (" & Definizione & ", " & i + 1 & ", '" & Righe(i)(0) & "', '" & Righe(i)(1) & "', " & _
+                 Convert.ToString(Righe(i)(2), Globalization.CultureInfo.InvariantCulture) & ")")
+        Next
+    End Sub
 
     ''' <summary>Runs the statements on the database Nome.</summary>
     Public Sub Dati(ByVal Nome As String, ByVal ParamArray Sql() As String)

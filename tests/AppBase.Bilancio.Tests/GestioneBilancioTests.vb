@@ -9,8 +9,10 @@ Public Class GestioneBilancioTests
 
     Public Sub New(ByVal Arc As Archivio)
         Me.Arc = Arc
-        Arc.Dati(Archivio.Db(Archivio.Azienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM Trascodifica", _
-                 "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio")
+        For Each Azienda As Integer In New Integer() {Archivio.Azienda, Archivio.AltraAzienda}
+            Arc.Dati(Archivio.Db(Azienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM BilanciFormule", "DELETE FROM Trascodifica", _
+                     "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp")
+        Next
         Env = Arc.NuovoAppEnv()
     End Sub
 
@@ -44,6 +46,98 @@ Public Class GestioneBilancioTests
             Assert.Equal(6, CInt(Arc.Valore(Archivio.Db(Archivio.Azienda), "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=" & Codice)))
             Assert.Equal("10 001 Crediti verso clienti", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT Conto, SottoConto, Descrizione FROM BilanciTraduzioni WHERE Conto='10' AND SottoConto='001'"))
         End Using
+    End Sub
+
+    Private ReadOnly Property Societa() As String
+        Get
+            Return Archivio.Db(Archivio.Azienda)
+        End Get
+    End Property
+
+    Private Sub Seleziona(ByVal f As GestioneBilancioForm, ByVal Codice As Integer)
+        Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = f.ListGrid.GridView2
+        For i As Integer = 0 To Vista.RowCount - 1
+            If CInt(Vista.GetDataRow(i)("Codice")) = Codice Then Vista.FocusedRowHandle = i
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Modifica saves the new description; Elimina, confirmed twice because the balance has a
+    ''' transcoding, deletes it with its rows and its transcoding.
+    ''' </summary>
+    <Fact>
+    Public Sub ModificaEdEliminaBilancio()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Bilancio(Archivio.Azienda, 101, "Bilancio 2025 bis", "F")
+        Arc.Dati(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (101, 'C01', '10', '001', 'F', 1, 0, 'T')")
+        Dim Messaggi As New Risposte(DialogResult.Yes, DialogResult.Yes)
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Seleziona(f, 100)
+            Menu(f, "MIModifica")
+            Scrivi(Campo(f, "ButtonEditDesc"), "Bilancio 2025 definitivo")
+            Conferma(f)
+            Seleziona(f, 101)
+            Menu(f, "MIElimina")
+        End Using
+        Messaggi.Stop()
+
+        Assert.Equal("100 Bilancio 2025 definitivo T", Arc.Righe(Societa, "SELECT Codice, DescBilancio, Predefinito FROM BilanciTeste"))
+        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=101")))
+        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM Trascodifica")))
+        Assert.Equal(2, Messaggi.Testi.Count)
+    End Sub
+
+    ''' <summary>
+    ''' The default balance of a structure and type cannot be deleted while another balance of the
+    ''' same structure and type is there.
+    ''' </summary>
+    <Fact>
+    Public Sub IlPredefinitoNonSiEliminaFinceCeNeSonoAltri()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Bilancio(Archivio.Azienda, 101, "Bilancio 2025 bis", "F")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Seleziona(f, 100)
+            Menu(f, "MIElimina")
+        End Using
+        Messaggi.Stop()
+
+        Assert.Equal(2, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciTeste")))
+        Assert.Equal({"Il bilancio predefinito non può essere cancellato finché esistono altri bilanci con la stessa struttura e lo stesso tipo."}, Messaggi.Testi.ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' Dati Bilancio imports a file through a layout of balance data: the rows go under a new data
+    ''' set of the balance; Elimina removes the data set with its rows.
+    ''' </summary>
+    <Fact>
+    Public Sub DatiBilancioImportatiEdEliminati()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Dim NomeFile As String = Path.Combine(Arc.Cartella, "Saldi.csv")
+        File.WriteAllLines(NomeFile, {"1;C01;Clienti Italia;1.500,50", "2;C02;Clienti estero;300", "3;F01;Fornitori;-900"})
+        Dim Messaggi As New Risposte(DialogResult.OK, DialogResult.Yes)
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Clicca(f, "btnDatiBilancio")
+            Dim Importa As ImportaDatiExt = Finestra(Of ImportaDatiExt)()
+            Scrivi(Campo(Importa, "LookUpTracciato"), Archivio.Tracciato)
+            Scrivi(Campo(Importa, "ButtonEditFile"), NomeFile)
+            Scrivi(Campo(Importa, "txtDescrizione"), "Saldi di dicembre")
+            CType(Campo(Importa, "btnImporta"), Button).PerformClick()
+
+            Dim Definizione As Object = Arc.Valore(Societa, "SELECT DatiBilancioID FROM BilanciDatiBilancio WHERE BilancioID=100")
+            Assert.Equal("Saldi di dicembre B 901 Saldi.csv 1", Arc.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato, NomeFile, Periodo FROM DefinizioneDatiExt WHERE Codice=" & Definizione))
+            Assert.Equal("C01 1500.50000|C02 300.00000|F01 -900.00000", Arc.Righe(Societa, "SELECT CodConto, Importo FROM DatiBilancio WHERE CodDefinizione=" & Definizione & " ORDER BY CodConto"))
+            Assert.Equal(1, CType(Campo(Importa, "AppGrid1"), AppComponents.AppGrid).GridView2.RowCount)
+
+            CType(Campo(Importa, "btnElimina"), Button).PerformClick()
+            Importa.Close()
+        End Using
+        Messaggi.Stop()
+
+        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM DatiBilancio")))
+        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciDatiBilancio")))
+        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM DefinizioneDatiExt")))
     End Sub
 
 End Class

@@ -86,4 +86,51 @@ Friend Module Utente
             Orologio.Stop()
         End Sub
     End Class
+
+    ''' <summary>
+    ''' Answers the next file dialog the code shows as a user does: chooses the file type (its
+    ''' position in the filter, from 1), types the file name and clicks Open or Save.
+    ''' </summary>
+    Public Sub RispondiFile(ByVal NomeFile As String, Optional ByVal Filtro As Integer = 1)
+        Dim Orologio As New Timer With {.Interval = 50}
+        AddHandler Orologio.Tick, Sub()
+                                      For Each f As Form In New ArrayList(Application.OpenForms)
+                                          If f.Modal AndAlso f.Visible AndAlso f.GetType.Name = "DialogForm" Then
+                                              Orologio.Stop()
+                                              Dim Dialogo As Object = Campo(f, "owner")
+                                              CType(Campo(Dialogo, "fileTypeComboBox"), ComboBox).SelectedIndex = Filtro - 1
+                                              CType(Campo(Dialogo, "fileNameComboBox"), ComboBox).Text = NomeFile
+                                              CType(Campo(Dialogo, "openSaveButton"), Button).PerformClick()
+                                          End If
+                                      Next
+                                  End Sub
+        Orologio.Start()
+    End Sub
+
+    ''' <summary>The open window of the given type, if any.</summary>
+    Public Function Finestra(Of T As Form)() As T
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is T Then Return CType(f, T)
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Reads the next modal window of the given type once shown (the text of a report, the rows of
+    ''' a preview...) through Leggi, then closes it with the given result.
+    ''' </summary>
+    Public Sub QuandoAperta(Of T As Form)(ByVal Leggi As Action(Of T), ByVal Risultato As DialogResult)
+        Dim Orologio As New Timer With {.Interval = 50}
+        AddHandler Orologio.Tick, Sub()
+                                      For Each f As Form In New ArrayList(Application.OpenForms)
+                                          If f.Visible AndAlso TypeOf f Is T Then
+                                              Orologio.Stop()
+                                              Leggi(CType(f, T))
+                                              f.DialogResult = Risultato
+                                              f.Close()
+                                          End If
+                                      Next
+                                  End Sub
+        Orologio.Start()
+    End Sub
 End Module

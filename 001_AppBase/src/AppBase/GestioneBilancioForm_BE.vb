@@ -69,34 +69,49 @@ Partial Public Class GestioneBilancioForm
         If Not TN.NoMoreRows Then
             ' The note rows go first, then the records hanging off those notes for this statement
             ' type and table.
-            TN.Delete()
+            EliminaRighe(TN)
             AppDBBaseClass.Nota.DeleteNotaEntitaColl(AppEnv.EnvConnLocal.Conn, AppDBBaseClass.Nota.TipoNota.Locale, AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, BilancioID, AppEnv.Path)
         End If
 
         TN = New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "EsisteNota", AppDBBaseClass.Nota.TipoNota.CommentoCDG, BilancioID)
         TN.GetTable()
         If Not TN.NoMoreRows Then
-            TN.Delete()
+            EliminaRighe(TN)
             AppDBBaseClass.Nota.DeleteNotaEntitaColl(AppEnv.EnvConnLocal.Conn, AppDBBaseClass.Nota.TipoNota.CommentoCDG, AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, BilancioID, AppEnv.Path)
         End If
 
         Dim DB As New DEBilanciRettificatiTeste(AppEnv.EnvConnLocal.Conn, "EsisteRettificato", PeriodoID)
         DB.GetTable()
         If DB.EsisteBilancio(BilancioID) Then
-            DB.Delete()
+            ' The adjusted balance is the adjusted lines of the balance.
+            Dim Cmd As New AppDbCommand(AppEnv.EnvConnLocal.Conn.ProviderType)
+            Cmd.Connection = AppEnv.EnvConnLocal.Conn
+            Cmd.Parameters.Add(New AppDbDataParameter(Cmd.Connection.ProviderType))
+            Cmd.Parameters(0).ParameterName = "@BilancioID"
+            Cmd.Parameters(0).Value = BilancioID
+            Cmd.CommandText = "DELETE FROM BilanciRigheRettificate WHERE BilancioID=?"
+            Cmd.ExecuteNonQuery()
         End If
         Dim T As New AppDBBaseClass.Trascodifica(AppEnv.EnvConnLocal.Conn, "EsisteTrascodifica")
         T.WhereString = "CodiceBilancio = " & BilancioID.ToString
         T.GetTable()
         If Not T.NoMoreRows Then
-            T.Delete()
+            EliminaRighe(T)
         End If
         TB = New AppDBBaseClass.BilanciDatiBilancio(AppEnv.EnvConnLocal.Conn, "EsisteTrascodifica", BilancioID)
         TB.GetTable()
         If Not TB.NoMoreRows Then
-            TB.Delete()
+            EliminaRighe(TB)
         End If
     End Function
+
+    ''' <summary>All the rows the table read are deleted from the database.</summary>
+    Private Sub EliminaRighe(ByVal Tabella As Object)
+        For Each Riga As DataRow In Tabella.GetDataTable.Select()
+            Riga.Delete()
+        Next
+        Tabella.Update()
+    End Sub
 
 #Region "Menu"
 
