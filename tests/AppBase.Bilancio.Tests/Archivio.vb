@@ -145,6 +145,19 @@ Public Class Archivio
         Next
     End Sub
 
+    ''' <summary>The row of a balance as the balance picker lists it: its header with the company code.</summary>
+    Public Function RigaBilancio(ByVal CodAzienda As Integer, ByVal Codice As Integer) As DataRow
+        Dim Conn As AppDbConnection = Apri(Db(CodAzienda))
+        Dim Teste As New AppDBBaseClass.BilanciTeste(Conn, "BilanciTeste")
+        Teste.WhereString = "Codice=" & Codice
+        Teste.GetTable()
+        Conn.Close()
+        Dim Tabella As DataTable = Teste.GetDataTable.Copy
+        Tabella.Columns.Add("CodAzienda", GetType(Integer)).DefaultValue = CodAzienda
+        Tabella.Rows(0)("CodAzienda") = CodAzienda
+        Return Tabella.Rows(0)
+    End Function
+
     ''' <summary>Runs the statements on the database Nome.</summary>
     Public Sub Dati(ByVal Nome As String, ByVal ParamArray Sql() As String)
         Dim Conn As AppDbConnection = Apri(Nome)

@@ -140,4 +140,85 @@ Public Class GestioneBilancioTests
         Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM DefinizioneDatiExt")))
     End Sub
 
+    ''' <summary>
+    ''' Trascodifica maps an account of the imported data on a sub-account of the balance: the
+    ''' mapping is saved with its sign and rule and shows the amount it takes.
+    ''' </summary>
+    <Fact>
+    Public Sub TrascodificaDiUnConto()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D}, New Object() {"C02", "Clienti estero", 300D})
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Clicca(f, "btnTrascodifica")
+            Dim t As Trascodifica = Finestra(Of Trascodifica)()
+            Clicca(t, "Inserisci")
+            Scrivi(Campo(t, "txtContoDatiBil"), "C01")
+            Scrivi(Campo(t, "LookUpConto"), "10")
+            Scrivi(Campo(t, "LookUpSottoConto"), "001")
+            Scrivi(Campo(t, "LookUpSegno"), CShort(-1))
+            Scrivi(Campo(t, "LookUpRegola"), CShort(0))
+            Conferma(t)
+
+            Assert.Equal("100 C01 10 001 F -1 0 T", Arc.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto FROM Trascodifica"))
+            Assert.Equal(-1500.5D, CDec(t.ListGrid.GridView2.GetDataRow(0)("Importo")))
+            t.Close()
+        End Using
+        Messaggi.Stop()
+        Assert.Empty(Messaggi.Testi)
+    End Sub
+
+    ''' <summary>
+    ''' The transcoding of another balance, of another company, is copied over the balance's own;
+    ''' Cancella trascodifica then deletes it.
+    ''' </summary>
+    <Fact>
+    Public Sub TrascodificaCopiataECancellata()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
+        Arc.Dati(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'X99', '20', '002', 'F', 1, 0, 'T')")
+        Arc.Dati(Archivio.Db(Archivio.AltraAzienda), _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (200, 'C01', '10', '001', 'F', 1, 0, 'T')", _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (200, 'F', '20', '001', 'T', -1, 1, 'T')")
+        Dim Messaggi As New Risposte(DialogResult.Yes)
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Menu(f, "MICopiaTrascodifica")
+            Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
+            Scegli(Selettore, Arc.RigaBilancio(Archivio.AltraAzienda, 200))
+            Selettore.Close()
+            Assert.Equal("100 C01 10 001 F 1 0|100 F 20 001 T -1 1", Arc.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola FROM Trascodifica ORDER BY ContoDatiBil"))
+
+            Menu(f, "MICancellaTrascodifica")
+        End Using
+        Messaggi.Stop()
+
+        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM Trascodifica")))
+        Assert.Equal({"Cancellare la trascodifica del bilancio?"}, Messaggi.Testi.ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' Copia bilancio takes a balance of another company into the working period, with its rows
+    ''' and translations, as the default when no other balance of its structure and type is.
+    ''' </summary>
+    <Fact>
+    Public Sub BilancioCopiatoDaUnAltraSocieta()
+        Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
+        Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 125 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Menu(f, "MICopiaBilancio")
+            Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
+            Scegli(Selettore, Arc.RigaBilancio(Archivio.AltraAzienda, 200))
+            Selettore.Close()
+            Assert.Equal(1, f.ListGrid.GridView2.RowCount)
+        End Using
+        Messaggi.Stop()
+
+        Dim Codice As Object = Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste")
+        Assert.StartsWith("Bilancio Due", CStr(Arc.Valore(Societa, "SELECT DescBilancio FROM BilanciTeste")))
+        Assert.Equal("1 T 1", Arc.Righe(Societa, "SELECT Periodo, Predefinito, CodStruttura FROM BilanciTeste"))
+        Assert.Equal("125.00000", Arc.Righe(Societa, "SELECT Importo FROM BilanciRighe WHERE BilancioID=" & Codice & " AND Conto='10' AND Sottoconto='001'"))
+        Assert.Equal(6, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciTraduzioni WHERE BilancioID=" & Codice)))
+    End Sub
+
 End Class

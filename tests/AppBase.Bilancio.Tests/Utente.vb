@@ -116,6 +116,15 @@ Friend Module Utente
     End Function
 
     ''' <summary>
+    ''' A choice in the balance picker (SelezionaBilancio): the balance row, as a double click on
+    ''' it hands it to the window that opened the picker.
+    ''' </summary>
+    Public Sub Scegli(ByVal Selettore As SelezionaBilancio, ByVal Riga As DataRow)
+        Dim Gestore As [Delegate] = CType(Campo(Selettore, "SelectedRowEvent"), [Delegate])
+        Gestore.DynamicInvoke(Riga, Nothing)
+    End Sub
+
+    ''' <summary>
     ''' Reads the next modal window of the given type once shown (the text of a report, the rows of
     ''' a preview...) through Leggi, then closes it with the given result.
     ''' </summary>

@@ -83,7 +83,7 @@ Public Class TrascodificaValorizzata
         End Get
     End Property
 
-    Public Function GetTable()
+    Public Overrides Function GetTable()
         MyBase.GetTableSchema()
         ' CurrTable is WithEvents, so assigning it again attaches RowChanged to the table that is
         ' about to be filled.
