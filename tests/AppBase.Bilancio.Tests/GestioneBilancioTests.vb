@@ -221,4 +221,79 @@ Public Class GestioneBilancioTests
         Assert.Equal(6, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciTraduzioni WHERE BilancioID=" & Codice)))
     End Sub
 
+    ''' <summary>
+    ''' Esporta writes the balance lines to a fixed-width text file and to an Excel workbook, and
+    ''' the whole balance to XML; a balance imported from that XML comes back under a new code
+    ''' with its rows, transcoding and amounts.
+    ''' </summary>
+    <Fact>
+    Public Sub BilancioEsportatoEReimportato()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 1234.5, ImportoSD = 1234.5 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')")
+        Dim Testo As String = Path.Combine(Arc.Cartella, "Bilancio.txt")
+        Dim Excel As String = Path.Combine(Arc.Cartella, "Bilancio.xls")
+        Dim Xml As String = Path.Combine(Arc.Cartella, "Bilancio.xml")
+        Dim Messaggi As New Risposte(DialogResult.OK, DialogResult.OK, DialogResult.Yes, DialogResult.OK, DialogResult.OK)
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            RispondiFile(Testo, 1)
+            Menu(f, "MIEsporta")
+            RispondiFile(Excel, 2)
+            Menu(f, "MIEsporta")
+            RispondiFile(Xml, 3)
+            Menu(f, "MIEsporta")
+
+            Menu(f, "MIImportaBil")
+            RispondiFile(Xml)
+            Clicca(f, "btnNuovo")
+            Assert.Equal(2, f.ListGrid.GridView2.RowCount)
+        End Using
+        Messaggi.Stop()
+
+        Dim Righe() As String = File.ReadAllLines(Testo)
+        Assert.Equal(6, Righe.Length)
+        Assert.Equal("".PadRight(20) & " 10     001 " & "Crediti verso clienti".PadRight(100) & " " & "1234,50000".PadLeft(20) & " " & "1234,50000".PadLeft(20), Righe(1))
+        Assert.True(New FileInfo(Excel).Length > 0)
+        Dim Nuovo As Object = Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Codice <> 100")
+        Assert.Equal("Bilancio 2025 0 T", Arc.Righe(Societa, "SELECT DescBilancio, Origine, Predefinito FROM BilanciTeste WHERE Codice=" & Nuovo))
+        Assert.Equal("F", Arc.Valore(Societa, "SELECT Predefinito FROM BilanciTeste WHERE Codice=100"))
+        Assert.Equal("1234.50000", Arc.Righe(Societa, "SELECT Importo FROM BilanciRighe WHERE BilancioID=" & Nuovo & " AND Conto='10' AND Sottoconto='001'"))
+        Assert.Equal("C01 10 001", Arc.Righe(Societa, "SELECT ContoDatiBil, Conto, SottoConto FROM Trascodifica WHERE CodiceBilancio=" & Nuovo))
+        Assert.Equal({"Esportazione completata.", "Esportazione completata.", Messaggi.Testi(2), "Esportazione completata.", "Importazione del bilancio completata."}, Messaggi.Testi.ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' Stampe, Trascodifica dati di bilancio: the viewer gets the report file of the program's
+    ''' Report folder with each mapping and the amount of its account in the imported data.
+    ''' </summary>
+    <Fact>
+    Public Sub StampaDellaTrascodifica()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D})
+        Arc.Dati(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')")
+        Dim Viewer As frmReportView = Nothing
+        ' The viewer reads the folder of the program, here the test runner's: the report is shown
+        ' again from the folder the build puts beside the program.
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            QuandoAperta(Of frmReportView)(Sub(r) Viewer = r, DialogResult.OK)
+            Menu(f, "MITDB")
+        End Using
+        Messaggi.Stop()
+        Using Mostra As New frmReportView
+            Mostra.rptPath = AppDomain.CurrentDomain.BaseDirectory & "\Report"
+            Mostra.rptName = Viewer.rptName
+            Mostra.rptTable = Viewer.rptTable
+            Mostra.rptParameters = Viewer.rptParameters
+            Mostra.Show()
+            Dim Stampa As String = CType(Campo(Campo(Mostra, "CrystalReportViewer1"), "pageView"), TextBox).Text
+
+            Assert.Equal("rptTrascodifica.rpt", Viewer.rptName)
+            Assert.Contains("TRASCODIFICA DATI DI BILANCIO - Società Uno", Stampa)
+            Assert.Contains("Conto dati bilancio : C01  Clienti Italia", Stampa)
+            Assert.Contains("Conto / sottoconto  : 10 / 001", Stampa)
+            Assert.Contains("Importo             : 1.500,50", Stampa)
+        End Using
+    End Sub
+
 End Class

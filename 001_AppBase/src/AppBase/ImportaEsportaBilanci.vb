@@ -77,6 +77,8 @@ Public Class ImportaEsportaBilanci
         MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.Divise)
         MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.Stili)
         MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.StruttureTeste)
+        ' The heads are read joined to the periods of the company database.
+        MyEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.Periodi)
 
         'Legge dalle tabelle locali i codici delle varie tabelle contenuti nello
         'hash, in modo che possano essere usati in seguito
