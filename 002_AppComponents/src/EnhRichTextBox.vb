@@ -12,41 +12,73 @@ Public Class EnhRichTextBox
    Private Const BookMarkTag As String = "< SegnaLibro >"
 
    ''' <summary>
-   ''' Kinds of tag the export recognises in a document.
+   ''' Kinds of tag the export recognises in a document, in the order of its list of tag texts.
    ''' </summary>
    Public Enum TipoTag
       PageBreak
-      ColumnBreak
-      ColBreak
-      ElencoTabelle
-      ElencoTabelleBilancio
       Tabella
-      Table
-      TabeBilancio
-      TableBilancio
-      TabeBilancioTraslato
-      TableMergerSocieta
-      TableMerger
-      TabellaGenerica
       TabellaDuplicaOpen
       TabellaDuplicaClose
-      SetPrintStart
-      SetPrintStop
-      Tabella_Html
-      Immagine
-      Capitolo
-      Sezione
-      TitoloForm
-      ElementoNota
-      Formule
-      Tassonomia_Doc
-      Schema
-      DataSource
+      TabeBilancio
+      TabeBilancioTraslato
+      ColumnBreak
+      ElencoTabelle
+      ElencoTabelleBilancio
+      TabellaGenerica
    End Enum
 
    Public Sub New()
       MyBase.New()
    End Sub
+
+   ''' <summary>
+   ''' Format 0 (DataFormats.GetFormat(0), which Mono does not name) asks whether the clipboard holds
+   ''' anything the box can paste, i.e. rich or plain text; other formats are checked by RichTextBox.
+   ''' </summary>
+   Public Shadows Function CanPaste(ByVal clipFormat As DataFormats.Format) As Boolean
+      If clipFormat Is Nothing OrElse clipFormat.Id = 0 Then
+         Return Clipboard.ContainsText(TextDataFormat.Rtf) OrElse Clipboard.ContainsText()
+      End If
+      Return MyBase.CanPaste(clipFormat)
+   End Function
+
+   ''' <summary>
+   ''' The font of the selection, Nothing when the selection has no single font, as in RichTextBox;
+   ''' Mono's RichTextBox throws instead where no piece of text follows the caret.
+   ''' </summary>
+   Public Shadows Property SelectionFont() As Font
+      Get
+         Try
+            Return MyBase.SelectionFont
+         Catch ex As NullReferenceException
+            Return Nothing
+         End Try
+      End Get
+      Set(ByVal Value As Font)
+         MyBase.SelectionFont = Value
+      End Set
+   End Property
+
+   ''' <summary>
+   ''' Searches the text as RichTextBox.Find does and selects the text found, which Mono's
+   ''' RichTextBox leaves unselected; returns its position, -1 when it is not found.
+   ''' </summary>
+   Public Shadows Function Find(ByVal str As String, ByVal options As RichTextBoxFinds) As Integer
+      Return Seleziona(MyBase.Find(str, options), str)
+   End Function
+
+   Public Shadows Function Find(ByVal str As String, ByVal start As Integer, ByVal options As RichTextBoxFinds) As Integer
+      Return Seleziona(MyBase.Find(str, start, options), str)
+   End Function
+
+   Public Shadows Function Find(ByVal str As String, ByVal start As Integer, ByVal [end] As Integer, ByVal options As RichTextBoxFinds) As Integer
+      Return Seleziona(MyBase.Find(str, start, [end], options), str)
+   End Function
+
+   Private Function Seleziona(ByVal Pos As Integer, ByVal str As String) As Integer
+      If Pos >= 0 Then Me.Select(Pos, str.Length)
+      Return Pos
+   End Function
 
    ''' <summary>
    ''' Writes the tag in place of the selection, in the given colour, and leaves the caret after it.

@@ -12,6 +12,10 @@ Namespace AppBase
         Public ElencoTipoBilRif As New ArrayList
 
         Private prvTabella As AppDBBaseClass.TabelleTeste
+        Private prvContatore As AppDBBaseClass.Contatore
+        Private prvTraduzioni As AppDBBaseClass.Traduzioni
+        Private ElencoNatura As New ArrayList
+        Private btnCelle As System.Windows.Forms.ToolBarButton
 
         Public Sub New()
             MyBase.New()
@@ -19,19 +23,118 @@ Namespace AppBase
         End Sub
 
         Private Sub TabelleTesta_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-            prvTabella = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnLocal.Conn, "TabelleTesta")
+            ' Structure tables (negative kinds) are kept in the global database, the others in the
+            ' database of the company.
+            If TipoTabelle < 0 Then
+                prvTabella = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnGlobal.Conn, "TabelleTesta")
+            Else
+                prvTabella = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnLocal.Conn, "TabelleTesta")
+            End If
             prvTabella.WhereString = "CodEntitaColl = ? AND Tipo = ?"
             prvTabella.Param(0) = CodiceEntitaColl
             prvTabella.Param(1) = CInt(TipoTabelle)
-            prvTabella.GetTable()
+            prvTabella.OrderFieldsList = "CodInterno"
+            ' A new table takes its code from the counter of the table headers.
+            prvContatore = New AppDBBaseClass.Contatore(AppEnv.EnvConnGlobal.Conn, "TabelleTesta_Cont")
+            prvContatore.GetCounter(11)
+            ' A new table is a standard one referring to the first balance of the list, in the
+            ' language of the entity.
+            prvTabella.DefaultValues("Natura") = CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD)
+            If ElencoTipoBilRif.Count > 0 Then prvTabella.DefaultValues("TipoBilRif") = CType(ElencoTipoBilRif(0), AppObject.ValueDescriptionItem).StoreValue
+            prvTabella.DefaultValues("CodEntitaColl") = CodiceEntitaColl
+            prvTabella.DefaultValues("Tipo") = CInt(TipoTabelle)
+            If Not InfoEntitaColl Is Nothing AndAlso InfoEntitaColl.Table.Columns.Contains("CodTradDef") AndAlso Not IsDBNull(InfoEntitaColl("CodTradDef")) Then
+                prvTabella.DefaultValues("TraduzioneDefault") = InfoEntitaColl("CodTradDef")
+            Else
+                prvTabella.DefaultValues("TraduzioneDefault") = 1
+            End If
             DataSource = prvTabella
-            Me.BindComponent(txtCodice, "EditValue", "Codice")
-            Me.BindComponent(txtCodInterno, "EditValue", "CodInterno")
-            Me.BindComponent(txtDescrizione, "EditValue", "Descrizione")
-            Me.BindComponent(txtNatura, "EditValue", "Natura")
-            Me.BindComponent(txtNumRighe, "EditValue", "NumRighe")
-            Me.BindComponent(txtNumColonne, "EditValue", "NumColonne")
-            Me.BindComponent(txtTipoBilRif, "EditValue", "TipoBilRif")
+
+            BindComponent(txtCodice, "EditValue", "Codice", True)
+            BindComponent(txtCodInterno, "EditValue", "CodInterno")
+            BindComponent(txtDescrizione, "EditValue", "Descrizione")
+            BindComponent(lueNatura, "EditValue", "Natura")
+            BindComponent(txtNumRighe, "EditValue", "NumRighe")
+            BindComponent(txtNumColonne, "EditValue", "NumColonne")
+            BindComponent(txtRiduzioneCifre, "EditValue", "RiduzioneCifre")
+            BindComponent(lueTraduzioneDefault, "EditValue", "TraduzioneDefault")
+            BindComponent(lueTipoBilRif, "EditValue", "TipoBilRif")
+
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD), "Standard"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STRUTTURA_FISSA), "Struttura fissa"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STRUTTURA_VARIABILE), "Struttura variabile"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.VALORI_AGGREGATI), "Valori aggregati"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.VALORI_UNITI), "Valori uniti"))
+            ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.XBRL), "XBRL"))
+            ImpostaElenco(lueNatura, ElencoNatura, "StoreValue", "Description")
+            ImpostaElenco(lueTipoBilRif, ElencoTipoBilRif, "StoreValue", "Description")
+
+            prvTraduzioni = New AppDBBaseClass.Traduzioni(AppEnv.EnvConnGlobal.Conn, "TabelleTesta_Traduzioni")
+            prvTraduzioni.GetTable()
+            ImpostaElenco(lueTraduzioneDefault, prvTraduzioni.GetDataTable, "Codice", "Descrizione")
+
+            HideListGridColumnList("Codice,CodEntitaColl,Tipo,Natura,NumRighe,NumColonne,Larghezza,Stile,RiduzioneCifre,TraduzioneDefault,CodEsterno,TracciatoID,Sequenza,TipoVisibilita,TipoBilRif,AltezzaRighe,RuotaInStampa,EtichettaMax")
+            ListGrid.ColumnCaptionList = "CodInterno;Codice interno;Descrizione;Descrizione"
+
+            btnCelle = AddToolBarButton(System.Windows.Forms.ToolBarButtonStyle.PushButton, "Celle", Nothing)
+        End Sub
+
+        Private Sub ImpostaElenco(ByVal Elenco As DorleMex.XtraEditors.LookUpEdit, ByVal Dati As Object, ByVal Chiave As String, ByVal Descrizione As String)
+            Elenco.Properties.LookUpData.DataSource = Dati
+            Elenco.Properties.PopulateColumns()
+            Elenco.Properties.LookUpData.DisplayField = Descrizione
+            Elenco.Properties.LookUpData.KeyField = Chiave
+            For Each Campo As DorleMex.XtraEditors.Controls.LookUpColumnInfo In Elenco.Properties.LookUpData.ListFields
+                Campo.Visible = Campo.FieldName = Descrizione
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' A new table takes its code from the counter when it starts, so the (locked) code editor
+        ''' shows it and writes back a valid number on saving.
+        ''' </summary>
+        Private Sub TabelleTesta_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
+            If DataEntryStatus = AppWindows.SinglePageForm.Operation.NEW_RECORD And OperationSelected = AppWindows.SinglePageForm.Operation.NEW_RECORD Then
+                prvTabella.DefaultValues("Codice") = prvContatore.GetCounterValue(1)
+            End If
+        End Sub
+
+        Private Sub TabelleTesta_RowValidatingError(ByVal e As AppDb.AppDbValidatingErrorEventArgs) Handles MyBase.RowValidatingError
+            Select Case e.ErrorCode
+                Case 1
+                    MsgBox("Indicare il codice interno della tabella.", MsgBoxStyle.Critical)
+                Case 3
+                    MsgBox("Indicare la lingua predefinita della tabella.", MsgBoxStyle.Critical)
+                Case 4
+                    MsgBox("Indicare il bilancio di riferimento della tabella.", MsgBoxStyle.Critical)
+                Case 5
+                    MsgBox("Indicare la natura della tabella.", MsgBoxStyle.Critical)
+                Case 6, 7
+                    MsgBox("Le tabelle a struttura fissa o variabile richiedono un tracciato e un codice esterno non usato da un'altra tabella.", MsgBoxStyle.Critical)
+            End Select
+        End Sub
+
+        Private Sub TabelleTesta_RowIndexViolatedError() Handles MyBase.RowIndexViolatedError
+            MsgBox("Esiste già una tabella con questo codice interno.", MsgBoxStyle.Critical)
+        End Sub
+
+        ''' <summary>
+        ''' Celle opens the cell editor of the current table.
+        ''' </summary>
+        Private Sub TabelleTesta_CustomButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles MyBase.CustomButtonClick
+            If e.Button Is btnCelle AndAlso Not prvTabella.GetCurrentRow Is Nothing AndAlso Not IsDBNull(prvTabella("Codice")) Then
+                Dim frmCelle As New TabelleCelle(AppEnv.EnvLanguage)
+                frmCelle.AppEnv = AppEnv
+                frmCelle.TestaTabella = prvTabella
+                frmCelle.CodiceTabella = prvTabella("Codice")
+                frmCelle.CodTraduzione = IIf(IsDBNull(prvTabella("TraduzioneDefault")), 1, prvTabella("TraduzioneDefault"))
+                frmCelle.CodiceEntitaColl = CodiceEntitaColl
+                frmCelle.TipoTabella = TipoTabelle
+                frmCelle.NaturaTabella = IIf(IsDBNull(prvTabella("Natura")), AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD, prvTabella("Natura"))
+                frmCelle.InfoEntitaColl = InfoEntitaColl
+                frmCelle.MdiParent = MdiParent
+                frmCelle.Show()
+            End If
         End Sub
 
     End Class

@@ -1,0 +1,199 @@
+''' <summary>
+''' The XBRL notes of the XBRL balance 11, as GestioneRettificato opens them with its Nota XBRL button:
+''' a new note gets the rows of the note taxonomy and the tables linked to it, its rows are edited
+''' and a schedule shows its values and its HTML table.
+''' </summary>
+<Collection("Ambiente")>
+Public Class XBRLTests
+    Private ReadOnly Amb As Ambiente
+
+    Public Sub New(ByVal Amb As Ambiente)
+        Me.Amb = Amb
+        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM XBRLNotaRighe", "DELETE FROM XBRLTabelleCelle", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContNum", "DELETE FROM TabelleCelleContTesto")
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)")
+    End Sub
+
+    ''' <summary>
+    ''' The window as the Nota XBRL button of GestioneRettificato fills it for balance 11.
+    ''' </summary>
+    Private Function ApriNoteXBRL(ByVal Env As AppEnv) As frmNotaXBRL
+        Dim Finestra As New frmNotaXBRL()
+        Finestra.AppEnv = Env
+        Finestra.CodTassonomia = AppDBBaseClass.StruttureTeste.GetCodTassonomiaNI(Env.EnvConnGlobal.Conn, 2)
+        Finestra.CodTraduzione = 1
+        Finestra.CodBilSrcRicl = AppDBBaseClass.BilanciTeste.GetBilSrcRiclassifica(Env.EnvConnLocal.Conn, 11)
+        Finestra.TipoNota = AppDBBaseClass.Nota.TipoNota.XBRL
+        Finestra.CodEntitaColl = 11
+        Finestra.TipoBilancio = 1
+        Finestra.TestaBilancioColl = Amb.TestaBilancio(Env, 11)
+        Finestra.Show()
+        Attendi()
+        Return Finestra
+    End Function
+
+    <Fact>
+    Public Sub NuovaNotaXBRL_RigheETabelleDallaTassonomia()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            AllaProssima("Nota XBRL", Sub(f)
+                                         Controlli(Of TextBox)(f)(0).Text = "Nota XBRL 2024"
+                                         Controlli(Of Button)(f).Find(Function(b) b.Text = "OK").PerformClick()
+                                     End Sub)
+            Campo(Of Button)(Finestra, "btnNuova").PerformClick()
+        End Using
+
+        Dim Codice As String = Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
+        Assert.Equal({Codice & " Nota XBRL 2024 11 3 700"}, Amb.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, Tipo, CodNotaColl FROM Nota WHERE Tipo = 3"))
+        Assert.Equal({"INTRO 0 Introduzione ", "CRITERI 0 Commento ", "PROSP 0 Prospetto IMMXBRL", "COLVAL 1 Colonna ", "TERRENI 1 Cella ", "FABBRICATI 1 Cella "}, _
+                     Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Colonna, TipoTassonomia, LinkTabella FROM XBRLNotaRighe WHERE NotaID = " & Codice & " ORDER BY ID"))
+        Assert.Equal({"TERRENI IMMXBRL 1 2", "FABBRICATI IMMXBRL 2 2"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, CodInterno, PosRiga, PosCol FROM XBRLTabelleCelle WHERE NotaID = " & Codice & " ORDER BY PosRiga"))
+        Assert.Equal({"IMMXBRL 11 1 6"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno, CodEntitaColl, Tipo, Natura FROM TabelleTesta"))
+    End Sub
+
+    ''' <summary>
+    ''' Deleting an XBRL note takes its rows and its cell links with it; the balance's tables stay.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaXBRLEliminata_ConRigheECelle()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Finestra.NuovaNota("Nota XBRL 2024")
+            Rispondi(DialogResult.Yes)
+            Campo(Of Button)(Finestra, "btnElimina").PerformClick()
+        End Using
+
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota WHERE Tipo = 3"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLNotaRighe"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLTabelleCelle"))
+        Assert.Equal({"IMMXBRL"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno FROM TabelleTesta"))
+    End Sub
+
+    ''' <summary>
+    ''' The rows of a new note: a comment written as HTML is kept with its ampersands escaped; the schedule
+    ''' PROSP opens on its two cells, whose edited values are saved and shown in its HTML table.
+    ''' </summary>
+    <Fact>
+    Public Sub RigheEProspetto_ModificatiESalvati()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Finestra.Close()
+        End Using
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Righe.ListGrid.GridView2
+            Vista.FocusedRowHandle = Riga(Vista, "CRITERI")
+            Clicca(Righe, "Modifica")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Righe, "meContenuto"), "<p>Costi & ricavi per competenza</p>")
+            Clicca(Righe, "Conferma")
+
+            Vista.FocusedRowHandle = Riga(Vista, "PROSP")
+            Clicca(Righe, "Prospetto")
+            Dim Prospetto As frmNotaXBRLProspetto = Application.OpenForms.OfType(Of frmNotaXBRLProspetto).Single
+            Attendi()
+            Dim Celle As DataTable = Campo(Of AppComponents.AppGrid)(Prospetto, "AppGrid1").DataSource
+            Assert.Equal({"TERRENI", "FABBRICATI"}, Array.ConvertAll(Celle.Select("", "ID"), Function(r) r("TassonomiaID").ToString))
+            Celle.Select("TassonomiaID = 'TERRENI'")(0)("Contenuto") = "1500"
+            Celle.Select("TassonomiaID = 'FABBRICATI'")(0)("Contenuto") = "2300"
+            Campo(Of Button)(Prospetto, "btnSalva").PerformClick()
+            Dim Html As String = Prospetto.TabellaHTML()
+            Prospetto.Close()
+            Righe.Close()
+
+            Assert.Contains(Format(1500, "#,##0"), Html)
+            Assert.Contains(Format(2300, "#,##0"), Html)
+        End Using
+
+        Assert.Equal({"<p>Costi &amp; ricavi per competenza</p>"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'"))
+        Assert.Equal({"TERRENI 1500", "FABBRICATI 2300"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TipoTassonomia = 'Cella' ORDER BY ID"))
+    End Sub
+
+    ''' <summary>
+    ''' The texts marked for manual values in another XBRL note of the company, picked from the list of its
+    ''' notes, replace those of the note whose rows are open.
+    ''' </summary>
+    <Fact>
+    Public Sub ValoriManuali_CopiatiDaUnAltraNota()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Precedente, Corrente As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Precedente = Finestra.NuovaNota("Nota XBRL 2023")
+            Corrente = Finestra.NuovaNota("Nota XBRL 2024")
+            Finestra.Close()
+        End Using
+        Amb.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<p>Criteri invariati</p>', UsaValoriManuali = 'T' WHERE NotaID = " & Precedente & " AND TassonomiaID = 'CRITERI'")
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Campo(Of AppComponents.AppGrid)(Finestra, "AppGrid1").GridView2.FocusedRowHandle = 1
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            AllaProssima("SelezionaNota", Sub(f)
+                                              Dim Griglia As AppComponents.AppGrid = Campo(Of AppComponents.AppGrid)(f, "AppGrid1")
+                                              Griglia.GridView2.FocusedRowHandle = 0
+                                              Rispondi(DialogResult.Yes, DialogResult.OK)
+                                              DoppioClic(Griglia)
+                                          End Sub)
+            Voce(Of MenuItem)(Righe, "MenuItem12").PerformClick()
+            Righe.Close()
+        End Using
+
+        Assert.Equal({"<p>Criteri invariati</p> T"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto, UsaValoriManuali FROM XBRLNotaRighe WHERE NotaID = " & Corrente & " AND TassonomiaID = 'CRITERI'"))
+    End Sub
+
+    ''' <summary>
+    ''' Valorizza fills the schedule's cells from the balance's table and the texts from the tagged parts of
+    ''' the linked balance note.
+    ''' </summary>
+    <Fact>
+    Public Sub Valorizza_CelleDallaTabellaETestiDallaNota()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), _
+            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Premessa.\par <CRITERI>Valutazione al costo.</CRITERI>\par}")
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.Yes, DialogResult.OK)
+            Clicca(Righe, "Valorizza")
+            Righe.Close()
+        End Using
+
+        Assert.Equal({"PROSP Prospetto valorizzato.", "TERRENI 1500", "FABBRICATI 2300"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID IN ('PROSP', 'TERRENI', 'FABBRICATI') ORDER BY ID"))
+        Assert.Contains("Valutazione al costo.", Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")(0))
+    End Sub
+
+    ''' <summary>
+    ''' The HTML of a note is written in the company's documents of the period, with the texts of its rows.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaHTML_ScrittaNeiDocumenti()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Amb.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<b>Criteri costanti</b>' WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.OK)
+            Clicca(Righe, "HTML")
+            Righe.Close()
+        End Using
+
+        Dim Documento As String = Path.Combine(Amb.Cartella, "Documenti", "NT1", "2024 12", "Nota XBRL 2024 (" & Codice & ").html")
+        Assert.Contains("font-weight:bold"">Criteri costanti<", File.ReadAllText(Documento))
+    End Sub
+
+    ''' <summary>
+    ''' The handle of the grid row of the taxonomy item TassonomiaID.
+    ''' </summary>
+    Private Function Riga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal TassonomiaID As String) As Integer
+        For i As Integer = 0 To Vista.RowCount - 1
+            Dim r As DataRow = Vista.GetDataRow(i)
+            If r IsNot Nothing AndAlso r("TassonomiaID").ToString = TassonomiaID Then Return i
+        Next
+        Throw New ArgumentException(TassonomiaID)
+    End Function
+
+End Class
