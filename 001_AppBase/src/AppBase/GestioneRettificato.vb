@@ -1264,7 +1264,7 @@ Public Class GestioneRettificato
         Dim rstVal As Boolean = False
 
         If prvTesteBilancio("Origine") = 2 Or prvTesteBilancio("Origine") = 0 Then
-            prvStrutture.SeekRow(prvTesteBilancio("CodStruttura"))
+            prvStrutture.SeekRow(New Object() {prvTesteBilancio("CodStruttura")})
             If prvStrutture.GetCurrentRow IsNot Nothing Then
                 rstVal = Not IsDBNull(prvStrutture("CodTassonomia"))
             End If

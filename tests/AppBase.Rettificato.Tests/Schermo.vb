@@ -1,0 +1,123 @@
+''' <summary>
+''' What a user does on a window: the program's members that a window keeps to itself are reached
+''' by name, a toolbar button is pressed as a click on it raises ButtonClick, and a modal window
+''' is handled by a timer once it is shown.
+''' </summary>
+Friend Module Schermo
+    Private Const Tutti As Reflection.BindingFlags = Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>A field or property of the object, public or not, declared by its class or a base.</summary>
+    Public Function Membro(ByVal Oggetto As Object, ByVal Nome As String) As Object
+        Dim T As Type = Oggetto.GetType
+        Do While T IsNot Nothing
+            Dim P As Reflection.PropertyInfo = T.GetProperty(Nome, Tutti Or Reflection.BindingFlags.DeclaredOnly)
+            If P IsNot Nothing AndAlso P.GetIndexParameters.Length = 0 Then Return P.GetValue(Oggetto, Nothing)
+            Dim F As Reflection.FieldInfo = T.GetField(Nome, Tutti Or Reflection.BindingFlags.DeclaredOnly)
+            If F IsNot Nothing Then Return F.GetValue(Oggetto)
+            T = T.BaseType
+        Loop
+        Throw New MissingMemberException(Oggetto.GetType.Name, Nome)
+    End Function
+
+    ''' <summary>Presses a button of a toolbar of the window.</summary>
+    Public Sub Premi(ByVal Finestra As Form, ByVal Barra As String, ByVal Pulsante As ToolBarButton)
+        Dim Tb As ToolBar = Membro(Finestra, Barra)
+        GetType(ToolBar).GetMethod("OnButtonClick", Tutti).Invoke(Tb, {New ToolBarButtonClickEventArgs(Pulsante)})
+        Attendi()
+    End Sub
+
+    ''' <summary>Clicks a menu item.</summary>
+    Public Sub Clicca(ByVal Voce As MenuItem)
+        Voce.PerformClick()
+        Attendi()
+    End Sub
+
+    ''' <summary>Lets the window handle what is pending.</summary>
+    Public Sub Attendi()
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Once a window of type T is shown, runs Azione on it (on the user's behalf) and closes it
+    ''' unless Azione has closed it.
+    ''' </summary>
+    Public Sub QuandoAperta(Of T As Form)(ByVal Azione As Action(Of T))
+        Dim Timer As New Timer With {.Interval = 50}
+        AddHandler Timer.Tick, Sub()
+                                   For Each F As Form In New ArrayList(Application.OpenForms)
+                                       If TypeOf F Is T AndAlso F.Visible Then
+                                           Timer.Stop()
+                                           Attendi()
+                                           Azione(CType(F, T))
+                                           If Not F.IsDisposed AndAlso F.Visible Then F.Close()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+        Timer.Start()
+    End Sub
+
+    ''' <summary>Answers the next message box the code shows and keeps its text.</summary>
+    Public Function RispondiAlMessaggio(ByVal Risposta As DialogResult) As Text.StringBuilder
+        Dim Testo As New Text.StringBuilder
+        Dim Timer As New Timer With {.Interval = 50}
+        AddHandler Timer.Tick, Sub()
+                                   For Each F As Form In New ArrayList(Application.OpenForms)
+                                       If F.Modal AndAlso F.GetType.Name.Contains("MessageBox") Then
+                                           Timer.Stop()
+                                           ' The text is drawn, not held by a control: it is the form's own string field.
+                                           For Each Campo As Reflection.FieldInfo In F.GetType.GetFields(Tutti)
+                                               If Campo.FieldType Is GetType(String) Then Testo.Append(Campo.GetValue(F)).Append(" ")
+                                           Next
+                                           F.DialogResult = Risposta
+                                       End If
+                                   Next
+                               End Sub
+        Timer.Start()
+        Return Testo
+    End Function
+
+    ''' <summary>The MDI main window the program's screens open in.</summary>
+    Public Function FinestraPrincipale() As Form
+        Dim Main As New Form With {.IsMdiContainer = True, .Width = 1100, .Height = 760}
+        Main.Show()
+        Return Main
+    End Function
+
+    ''' <summary>Double-clicks a view of the grid: 0 the main view, 1 the detail view shown.</summary>
+    Public Sub DoppioClic(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer)
+        GetType(Control).GetMethod("OnDoubleClick", Tutti).Invoke(Vista(Griglia, Livello), {EventArgs.Empty})
+        Attendi()
+    End Sub
+
+    ''' <summary>Gives the keyboard focus to a view of the grid, as a click on one of its rows does.</summary>
+    Public Sub Focus(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer)
+        Griglia.FindForm.ActiveControl = Vista(Griglia, Livello)
+        Attendi()
+    End Sub
+
+    Private Function Vista(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer) As Control
+        Dim Viste As New List(Of Control)
+        Dim Trova As Action(Of Control) = Sub(c As Control)
+                                              If TypeOf c Is DataGridView Then Viste.Add(c)
+                                              For Each Figlio As Control In c.Controls
+                                                  Trova(Figlio)
+                                              Next
+                                          End Sub
+        Trova(Griglia)
+        Return Viste(Livello)
+    End Function
+
+    ''' <summary>
+    ''' Enters a value in an editor as a user does: the editor gets the focus and is left when the
+    ''' next one is entered or a command is pressed.
+    ''' </summary>
+    Public Sub Scrivi(ByVal Editor As DorleMex.XtraEditors.BaseEdit, ByVal Valore As Object)
+        Editor.FindForm.ActiveControl = Editor
+        Editor.EditValue = Valore
+        Attendi()
+    End Sub
+End Module
