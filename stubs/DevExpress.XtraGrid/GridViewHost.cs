@@ -700,6 +700,11 @@ namespace DevExpress.XtraGrid.Views.Grid {
 				host.paintDepth++;
 				try { base.OnPaint(e); } finally { host.paintDepth--; }
 			}
+			// A double click may close the window that holds the grid (a pick list choosing its row):
+			// what DataGridView does after raising the event then finds the grid disposed.
+			protected override void OnDoubleClick(EventArgs e) {
+				try { base.OnDoubleClick(e); } catch(ObjectDisposedException) when(IsDisposed) { }
+			}
 			protected override bool ProcessCmdKey(ref Message msg, Keys keyData) {
 				if(host.editor != null && host.ProcessKey(keyData)) return true;
 				return base.ProcessCmdKey(ref msg, keyData);

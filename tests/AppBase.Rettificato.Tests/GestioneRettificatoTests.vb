@@ -1,33 +1,96 @@
 ''' <summary>
 ''' The jobs of the Bilancio Rettificato screen: generation of the adjusted balance with the choice
-''' of the adjustments, its detail, its deletion.
+''' of the adjustments, its deletion, the notes of the balance and the report of the adjustments.
 ''' </summary>
 <Collection("Programma")>
 Public Class GestioneRettificatoTests
     Private ReadOnly Prg As Programma
+    Private ReadOnly Db As String = Programma.Database(Programma.Azienda)
 
     Public Sub New(ByVal Prg As Programma)
         Me.Prg = Prg
     End Sub
 
+    Private Function Righe(ByVal Codice As Integer) As Integer
+        Return CInt(Prg.Righe(Db, "SELECT COUNT(*) FROM BilanciRigheRettificate WHERE BilancioID = " & Codice)(0))
+    End Function
+
     <Fact>
     Public Sub Genera_ApplicaLeRettificheScelteEApreIlDettaglio()
-        Dim Db As String = Programma.Database(Programma.Azienda)
         Rettificato.Crea(Prg, Db, 11)
-        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Dim Main As Form = FinestraPrincipale()
-        Dim f As GestioneRettificato = Rettificato.Apri(Env, Main)
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 11)
 
-        Dim Righe As Integer = -1
+        Dim Conti As Integer = -1
         QuandoAperta(Of SelezionaRettifiche)(Sub(s) Premi(s, "ConfToolBar", CType(Membro(s, "ConfToolBar"), ToolBar).Buttons(0)))
         QuandoAperta(Of DettaglioRettificato)(Sub(d)
-                                                   Righe = d.ListGrid.MasterView.RowCount
+                                                   Conti = d.ListGrid.MasterView.RowCount
                                                    d.Close()
                                                End Sub)
         Premi(f, "CmdToolBar", Membro(f, "btnGenera"))
 
-        Assert.Equal(Bilancio.Conti, Righe)
+        Assert.Equal(Bilancio.Conti, Conti)
+        ' 10 more on the receivables (A, Dare) and on the payables (P, Avere).
         Assert.Equal({"110.40", "190.30"}, Prg.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 11 AND Conto IN ('10', '20') AND Sottoconto = '001' ORDER BY Conto"))
+        Assert.Equal("310.80", Prg.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 11 AND Conto = '91'")(0))
+        f.Close()
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Elimina_CancellaIlBilancioRettificato()
+        Rettificato.Crea(Prg, Db, 12)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 12)
+        Rettificato.Genera(f)
+        Assert.Equal(Bilancio.Righe.GetLength(0), Righe(12))
+
+        RispondiAlMessaggio(DialogResult.Yes)
+        Premi(f, "CmdToolBar", Membro(f, "btnElimina1"))
+
+        Assert.Equal(0, Righe(12))
+        ' The balance itself stays.
+        Assert.Single(Prg.Righe(Db, "SELECT Codice FROM BilanciTeste WHERE Codice = 12"))
+        f.Close()
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub GeneraEdElimina_RifiutatiSeBloccatoONonGenerato()
+        Rettificato.Crea(Prg, Db, 13)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 13)
+
+        ' Not generated yet: nothing to delete.
+        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
+        Premi(f, "CmdToolBar", Membro(f, "btnElimina1"))
+        Assert.Contains("non è stato generato", Messaggio.ToString)
+
+        ' A locked balance is neither generated nor deleted.
+        CType(Membro(f, "prvTesteBilancio"), AppDb.AppDbTable).Item("BloccaBilancio") = "T"
+        Messaggio = RispondiAlMessaggio(DialogResult.OK)
+        Premi(f, "CmdToolBar", Membro(f, "btnGenera"))
+        Assert.Contains("bloccato", Messaggio.ToString)
+        Assert.Equal(0, Righe(13))
+        f.Close()
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub NoteDiBilancio_SalvaEdEliminaLaNota()
+        Rettificato.Crea(Prg, Db, 14)
+        Prg.Esegui(Db, "DELETE FROM BilanciMemo WHERE Codice = 14")
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 14)
+
+        For Each Testo As String In New String() {"Prima nota", "Nota rivista", ""}
+            QuandoAperta(Of NoteDiBilancio)(Sub(n)
+                                                 CType(Membro(n, "txtContenuto"), TextBox).Text = Testo
+                                                 CType(Membro(n, "btnSalva"), Button).PerformClick()
+                                             End Sub)
+            Clicca(Membro(f, "miNoteDiBilancio"))
+            Assert.Equal(IIf(Testo = "", New String() {}, {Testo}), Prg.Righe(Db, "SELECT Contenuto FROM BilanciMemo WHERE Codice = 14"))
+        Next
         f.Close()
         Main.Close()
     End Sub

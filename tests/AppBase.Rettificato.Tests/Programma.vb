@@ -28,6 +28,9 @@ Public Class Programma
         Cartella = Path.Combine(Path.GetTempPath, "AppBase.Rettificato.Tests")
         Directory.CreateDirectory(Cartella)
         File.Copy(GetType(Programma).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
+        ' The program's folder holds the export template that the Excel export reads.
+        Directory.CreateDirectory(Path.Combine(Cartella, "Strutture Base"))
+        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Programma).Assembly.Location), "Strutture Base", "ExcExp02.xls"), Path.Combine(Cartella, "Strutture Base", "ExcExp02.xls"), True)
         CartellaPrecedente = Environment.CurrentDirectory
         Environment.CurrentDirectory = Cartella
 
@@ -77,6 +80,7 @@ Public Class Programma
         Env.EnvPeriodi.SetPeriodo(0, 1)
         Env.GetAppConfig()
         Env.EnvTabManager.InitializeTabManager()
+        Env.Path = Cartella
         Return Env
     End Function
 

@@ -6,15 +6,30 @@
 Friend Module Rettificato
 
     ''' <summary>What F26 of the main window does.</summary>
-    Public Function Apri(ByVal Env As AppEnv, ByVal Main As Form) As GestioneRettificato
+    Public Function Apri(ByVal Env As AppEnv, ByVal Main As Form, ByVal Codice As Integer) As GestioneRettificato
         Env.ApplContainer = Main
         Dim f As New GestioneRettificato(Env.EnvLanguage)
         f.MdiParent = Env.ApplContainer
         f.AppEnv = Env
         f.Show()
         Attendi()
+        ' The balance Codice is chosen in the list, as a user clicks its row.
+        Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = f.ListGrid.GridView2
+        For i As Integer = 0 To Vista.RowCount - 1
+            If CInt(Vista.GetDataRow(i)("Codice")) = Codice Then Vista.FocusedRowHandle = i
+        Next
+        Attendi()
         Return f
     End Function
+
+    ''' <summary>
+    ''' Genera as a user runs it: the adjustments are confirmed as listed, the detail that opens is closed.
+    ''' </summary>
+    Public Sub Genera(ByVal f As GestioneRettificato)
+        QuandoAperta(Of SelezionaRettifiche)(Sub(s) Premi(s, "ConfToolBar", CType(Membro(s, "ConfToolBar"), ToolBar).Buttons(0)))
+        QuandoAperta(Of DettaglioRettificato)(Sub(d) d.Close())
+        Premi(f, "CmdToolBar", Membro(f, "btnGenera"))
+    End Sub
 
     ''' <summary>
     ''' Balance Codice with its figures generated as the balance screen's Genera button does, and
@@ -35,7 +50,9 @@ Friend Module Rettificato
         BilSocieta.CifreDecimaliSC = Teste.Item("DecimaliSottocontoPD")
         BilSocieta.GeneraPD()
         Dim C As String = Codice.ToString
-        Prg.Esegui(Db, "DELETE FROM BilanciRigheRettificate WHERE BilancioID = " & C,
+        ' PerConsolidare "F" as the balance screen gives a new balance.
+        Prg.Esegui(Db, "UPDATE BilanciTeste SET PerConsolidare = 'F', Predefinito = 'T' WHERE Codice = " & C,
+                   "DELETE FROM BilanciRigheRettificate WHERE BilancioID = " & C,
                    "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita, TotaleDare, TotaleAvere, EffettoSuPN, EffettoSuU) VALUES (" & C & ", 1, 0, 'Fattura da ricevere', 'T', 10, 10, 0, 0)",
                    "INSERT INTO RettificheRighe (BilancioID, Numero, Codice, Conto, Sottoconto, TipoConto, Dare, Avere) VALUES (" & C & ", 1, " & C & "01, '10', '001', 'A', 10, 0)",
                    "INSERT INTO RettificheRighe (BilancioID, Numero, Codice, Conto, Sottoconto, TipoConto, Dare, Avere) VALUES (" & C & ", 1, " & C & "02, '20', '001', 'P', 0, 10)")

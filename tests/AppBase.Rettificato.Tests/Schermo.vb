@@ -120,4 +120,30 @@ Friend Module Schermo
         Editor.EditValue = Valore
         Attendi()
     End Sub
+    ''' <summary>
+    ''' Once a file dialog is shown, picks the file type Tipo (1 the first of its filter, 0 leaves
+    ''' it) and saves or opens the file Percorso, as a user writes its name and presses the button.
+    ''' </summary>
+    Public Sub QuandoFileDialog(ByVal Percorso As String, Optional ByVal Tipo As Integer = 0)
+        Dim Timer As New Timer With {.Interval = 50}
+        AddHandler Timer.Tick, Sub()
+                                   For Each F As Form In New ArrayList(Application.OpenForms)
+                                       If F.GetType.Name = "DialogForm" AndAlso F.Visible Then
+                                           Timer.Stop()
+                                           Attendi()
+                                           Dim Caselle As New List(Of ComboBox)
+                                           Dim Pulsanti As New List(Of Button)
+                                           For Each c As Control In F.Controls
+                                               If c.GetType Is GetType(ComboBox) Then Caselle.Add(c)
+                                               If TypeOf c Is Button Then Pulsanti.Add(c)
+                                           Next
+                                           If Tipo > 0 Then Caselle(0).SelectedIndex = Tipo - 1
+                                           Caselle(1).Text = Percorso
+                                           Pulsanti(1).PerformClick()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+        Timer.Start()
+    End Sub
 End Module
