@@ -1,0 +1,71 @@
+''' <summary>
+''' The exports of the adjusted balance from the Genera menu of the Bilancio Rettificato screen:
+''' text and Excel files of the balance, the adjustments detail, the comparison of periods.
+''' </summary>
+<Collection("Programma")>
+Public Class EsportazioniTests
+    Private ReadOnly Prg As Programma
+    Private ReadOnly Db As String = Programma.Database(Programma.Azienda)
+
+    Public Sub New(ByVal Prg As Programma)
+        Me.Prg = Prg
+    End Sub
+
+    Private Function Generato(ByVal Main As Form, ByVal Codice As Integer) As GestioneRettificato
+        Rettificato.Crea(Prg, Db, Codice)
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, Codice)
+        Rettificato.Genera(f)
+        Return f
+    End Function
+
+    ''' <summary>Runs a menu item of the screen that asks for a file, answering with File (of type Tipo) and OK.</summary>
+    Private Function Esporta(ByVal f As GestioneRettificato, ByVal Voce As String, ByVal File As String, Optional ByVal Tipo As Integer = 0) As String
+        QuandoFileDialog(File, Tipo)
+        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
+        Clicca(Membro(f, Voce))
+        Return Messaggio.ToString
+    End Function
+
+    <Fact>
+    Public Sub Esporta_TestoExcelDaModelloEFoglio()
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Generato(Main, 21)
+        Dim Testo As String = Nuovo(Prg, "Rettificato21.txt"), Modello As String = Nuovo(Prg, "Rettificato21m.xls"), Foglio As String = Nuovo(Prg, "Rettificato21f.xls")
+
+        Assert.Contains("completata", Esporta(f, "MIEsporta", Testo, 1))
+        Esporta(f, "MIEsporta", Modello, 2)
+        Esporta(f, "MIEsporta", Foglio, 3)
+
+        ' Fixed columns: external account 20, account 6, sub-account 3, description 100, amounts 20.
+        Dim Riga As String = File.ReadAllLines(Testo)(1)
+        Assert.Equal("10     001 Crediti verso clienti", Riga.Substring(21, 32))
+        Assert.Matches("^ +110[.,]40000$", Riga.Substring(Riga.Length - 41, 20))
+        Assert.Equal(Bilancio.Righe.GetLength(0), File.ReadAllLines(Testo).Length)
+        Assert.Matches("10 001 Crediti verso clienti 110.4", RigaExcel(Modello, "Crediti verso clienti"))
+        Assert.Equal("10 001 Crediti verso clienti 110.4 110.4", RigaExcel(Foglio, "Crediti verso clienti"))
+        f.Close()
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EsportaDettaglioRettifiche_ImportoRettificheERettificato()
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Generato(Main, 22)
+        Dim Dettaglio As String = Nuovo(Prg, "Dettaglio22.xls"), Trascodifica As String = Nuovo(Prg, "Trascodifica22.xls")
+
+        QuandoAperta(Of ExpDettRettParam)(Sub(p) CType(Membro(p, "Button1"), Button).PerformClick())
+        Esporta(f, "MIExpBillRett", Dettaglio)
+        Esporta(f, "MIExpBillRettTras", Trascodifica)
+
+        ' Conto, Sottoconto, Descrizione, Importo, Rettifiche Dare, Rettifiche Avere, Importo Rettificato.
+        Assert.Equal("10 001 Crediti verso clienti 100.4 10 0 110.4", RigaExcel(Dettaglio, "Crediti verso clienti"))
+        Assert.Equal("20 001 Debiti verso fornitori 180.3 0 10 190.3", RigaExcel(Dettaglio, "Debiti verso fornitori"))
+        Assert.Equal("10 000 Crediti 300.8 10 0 310.8", RigaExcel(Dettaglio, "Crediti"))
+        ' The transcoded export adds under each sub-account its source figures and its adjustments.
+        Assert.Equal("10 001  Crediti verso clienti 100.4 10 0 110.4", RigaExcel(Trascodifica, "Crediti verso clienti"))
+        Assert.Equal("10 001 C101 Dato C101 100.4 0 0 0", RigaExcel(Trascodifica, "Dato C101"))
+        Assert.Equal("10 001 n° 1 Fattura da ricevere 0 10 0 0", RigaExcel(Trascodifica, "Fattura da ricevere"))
+        f.Close()
+        Main.Close()
+    End Sub
+End Class
