@@ -68,4 +68,47 @@ Public Class EsportazioniTests
         f.Close()
         Main.Close()
     End Sub
+    <Fact>
+    Public Sub EsportaDuePeriodi_AffiancaIBilanciRettificatiDeiPeriodi()
+        ' The extra exports are on in the configuration; the balances are prepared for the
+        ' consolidation of holding 1: this year's (23, generated here) and last year's (24, whose
+        ' adjusted balance has no adjustments).
+        Prg.Esegui(Programma.Catalogo, "UPDATE Configurazione SET EsportazioneExtra = 'T' WHERE CodApp = 27",
+                   "DELETE FROM Periodi WHERE Codice = 2", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (2, 0, 12, 2022, '2022-12-31')")
+        Rettificato.Crea(Prg, Db, 24)
+        Prg.Esegui(Db, "UPDATE BilanciTeste SET Periodo = 2 WHERE Codice = 24",
+                   "INSERT INTO BilanciRigheRettificate (BilancioID, Conto, Sottoconto, Importo, ImportoSD, Percentuale) SELECT BilancioID, Conto, Sottoconto, Importo, ImportoSD, 0 FROM BilanciRighe WHERE BilancioID = 24")
+        Rettificato.Crea(Prg, Db, 23)
+        Prg.Esegui(Db, "UPDATE BilanciTeste SET CodHolding = 1, PerConsolidare = 'T' WHERE Codice IN (23, 24)")
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Env.EnvPeriodi.SetPeriodo(1, 2)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Env, Main, 23)
+        Rettificato.Genera(f)
+        Dim File As String = Nuovo(Prg, "DuePeriodi23.xls")
+
+        Assert.True(CType(Membro(f, "MenuItem9"), MenuItem).Visible)
+        Clicca(Membro(f, "MenuItem9"))
+        Dim p As ParametriExpRett2Periodi = Application.OpenForms.OfType(Of ParametriExpRett2Periodi).Single
+        ' Balance sheet: this year against last year; income statement: this year twice.
+        Scrivi(Membro(p, "AnnoSP2"), CShort(2022))
+        Scrivi(Membro(p, "AnnoCE1"), CShort(2023))
+        Scrivi(Membro(p, "MeseCE1"), CShort(12))
+        Scrivi(Membro(p, "AnnoCE2"), CShort(2023))
+        Scrivi(Membro(p, "EsportaSP"), True)
+        Scrivi(Membro(p, "EsportaCE"), True)
+        Scrivi(Membro(p, "OutFile"), File)
+        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
+        CType(Membro(p, "btnEsporta"), Button).PerformClick()
+        Attendi()
+
+        Assert.Contains("completata", Messaggio.ToString)
+        ' Conto, Sottoconto, Descrizione, SP this year, SP last year, CE, CE: an account of the
+        ' balance sheet has no income statement amounts, and the other way round.
+        Assert.Equal("10 001 Crediti verso clienti 110.4 100.4 0 0", RigaExcel(File, "Crediti verso clienti"))
+        Assert.Equal("50 001 Vendite 0 0 80.75 80.75", RigaExcel(File, "Vendite"))
+        p.Close()
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

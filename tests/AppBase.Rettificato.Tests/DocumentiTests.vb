@@ -1,0 +1,67 @@
+Imports System.IO.Compression
+
+''' <summary>
+''' The Word documents: a print layout of the balance's structure filled with the adjusted
+''' balance (Stampe of the Bilancio Rettificato screen), the notes of the companies' default
+''' balances (Generazione Documenti). Word is its stand-in, which writes the files.
+''' </summary>
+<Collection("Programma")>
+Public Class DocumentiTests
+    Private ReadOnly Prg As Programma
+    Private ReadOnly Db As String = Programma.Database(Programma.Azienda)
+
+    Public Sub New(ByVal Prg As Programma)
+        Me.Prg = Prg
+    End Sub
+
+    ''' <summary>The text of a .docx file, its paragraphs joined by "|", page breaks as "^".</summary>
+    Private Shared Function Testo(ByVal File As String) As String
+        Dim Xml As String
+        Using Zip As ZipArchive = ZipFile.OpenRead(File)
+            Using Lettore As New StreamReader(Zip.GetEntry("word/document.xml").Open)
+                Xml = Lettore.ReadToEnd
+            End Using
+        End Using
+        Xml = Text.RegularExpressions.Regex.Replace(Xml, "<w:br [^>]*page[^>]*>", "^").Replace("</w:p>", "|")
+        Return Text.RegularExpressions.Regex.Replace(Xml, "<[^>]*>", "").Trim("|"c)
+    End Function
+
+    ''' <summary>A file of the program's folder, written as RTF (the Word templates of the companies, the notes).</summary>
+    Private Sub Scrivi(ByVal Nome As String, ByVal Rtf As String)
+        Dim File As String = Path.Combine(Prg.Cartella, Nome.TrimStart("\"c).Replace("\"c, Path.DirectorySeparatorChar))
+        Directory.CreateDirectory(Path.GetDirectoryName(File))
+        IO.File.WriteAllText(File, Rtf)
+    End Sub
+
+    <Fact>
+    Public Sub Stampe_DocumentoWordDalLayoutConIlBilancioRettificato()
+        Rettificato.Crea(Prg, Db, 31)
+        ' A print layout of structure 1 and the company's Word template.
+        Prg.Esegui(Programma.Catalogo, "DELETE FROM Nota WHERE Codice = 931",
+                   "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (931, 'Relazione', 1, '\Documenti\Layout\Relazione931.rtf', 2)")
+        Scrivi("\Documenti\Layout\Relazione931.rtf", "{\rtf1\ansi Relazione sulla gestione\par Crediti: < Formula : Valuta;CONTO('10') >\par < Interruzione di Pagina >\par Fine\par}")
+        Scrivi("\Documenti\A781\Layout.Dotx", "{\rtf1\ansi Alfa Spa\par}")
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 31)
+        Rettificato.Genera(f)
+        Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A781", "2023 12", "Bilancio 31 (31).Docx")
+        If File.Exists(Documento) Then File.Delete(Documento)
+
+        Dim Messaggio As Text.StringBuilder = Nothing
+        QuandoAperta(Of AppWindows.ZoomForm)(Sub(z)
+                                                  QuandoAperta(Of ParametriLayout)(Sub(p) CType(Membro(p, "Button1"), Button).PerformClick())
+                                                  Messaggio = RispondiAlMessaggio(DialogResult.OK)
+                                                  DoppioClic(z.ZoomGrid, 0)
+                                              End Sub)
+        Clicca(Membro(f, "MenuItem1"))
+        For i As Integer = 1 To 20
+            Attendi()
+        Next
+
+        Assert.Contains("è stato generato", Messaggio.ToString)
+        ' The template, then the layout with its formula valued on the adjusted balance.
+        Assert.Equal("Alfa Spa|Relazione sulla gestione|Crediti: " & Format(310.8D, Prg.NuovoAppEnv(Programma.Azienda).FormatoValuta) & "|^|Fine", Testo(Documento))
+        f.Close()
+        Main.Close()
+    End Sub
+End Class
