@@ -64,4 +64,40 @@ Public Class DocumentiTests
         f.Close()
         Main.Close()
     End Sub
+    <Fact>
+    Public Sub GenerazioneDocumenti_NotaDelBilancioPredefinitoDiOgniSocieta()
+        ' Company 782 has structure 1 and type 1 as its defaults; its default balance 41 of the
+        ' period has a note of two chapters.
+        Dim Db782 As String = Programma.Database(Programma.AltraAzienda)
+        Rettificato.Crea(Prg, Db782, 41, Programma.AltraAzienda)
+        Prg.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = 1, Tipo = 1 WHERE Codice = 782")
+        Prg.Esegui(Db782, "DELETE FROM Nota WHERE Codice = 951", "DELETE FROM NotaCapitoli WHERE NotaID = 951",
+                   "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (951, 'Nota integrativa', 41, '\Documenti\A782\Note\Nota951.rtf', 1, 1, 1)",
+                   "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (951, '1', 'Premessa')",
+                   "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (951, '2', 'Criteri')")
+        Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi < Inizio Sezione : Premessa >\par La societa opera nel commercio.\par < Inizio Sezione : Criteri >\par Criteri di valutazione.\par}")
+        Scrivi("\Documenti\A782\Nota.Dotx", "{\rtf1\ansi Beta Srl\par}")
+        Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Nota integrativa (951).Docx")
+        If File.Exists(Documento) Then File.Delete(Documento)
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Dim Main As Form = FinestraPrincipale()
+
+        ' What F25 of the main window does.
+        Dim f As New StampaWord
+        f.MdiParent = Main
+        f.AppEnv = Env
+        f.Show()
+        Attendi()
+        Dim Righe As DataTable = CType(Membro(f, "prvParametriImportazione"), DEImportazioneTabelle).GetDataTable
+        Assert.Equal({"A782 41 951 True"}, Righe.Select("Selezione = True").Select(Function(r) r("CodAzienda") & " " & r("BilancioID") & " " & r("NotaID") & " " & r("Selezione")).ToArray)
+        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
+        CType(Membro(f, "Avanti"), Button).PerformClick()
+        Attendi()
+
+        Assert.Contains("Fine generazione", Messaggio.ToString)
+        ' The company's template, then the note with its chapter headings taken off.
+        Assert.Equal("Beta Srl|La societa opera nel commercio.|Criteri di valutazione.", Testo(Documento))
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

@@ -35,9 +35,9 @@ Friend Module Rettificato
     ''' Balance Codice with its figures generated as the balance screen's Genera button does, and
     ''' adjustment 1 (type 0, enabled): 10 on the receivables 10/001 against the payables 20/001.
     ''' </summary>
-    Public Sub Crea(ByVal Prg As Programma, ByVal Db As String, ByVal Codice As Integer)
+    Public Sub Crea(ByVal Prg As Programma, ByVal Db As String, ByVal Codice As Integer, Optional ByVal Azienda As Integer = Programma.Azienda)
         Bilancio.Crea(Prg, Db, Codice, TipoArrotondamento.Su_Conto, 2, "EUR")
-        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Azienda)
         Dim Teste As New AppDBBaseClass.BilanciTeste(Env.EnvConnLocal.Conn, "BilanciTeste")
         Teste.WhereString = "Codice = " & Codice
         Teste.GetTable()
