@@ -94,4 +94,55 @@ Public Class GestioneRettificatoTests
         f.Close()
         Main.Close()
     End Sub
+    <Fact>
+    Public Sub Dettaglio_ElencaLeRettificheDelConto()
+        Rettificato.Crea(Prg, Db, 15)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 15)
+        Rettificato.Genera(f)
+
+        Dim Elenco As New List(Of String)
+        QuandoAperta(Of DettaglioRettificato)(Sub(d)
+                                                   ' The first account, 10, is the focused row.
+                                                   Premi(d, "CmdToolBar", Membro(d, "btnRettifiche"))
+                                                   Dim z As AppWindows.ZoomForm = Application.OpenForms.OfType(Of AppWindows.ZoomForm).Single
+                                                   ' The list is grouped by type: group rows have no data row.
+                                                   For i As Integer = 0 To z.ZoomGrid.GridView2.RowCount - 1
+                                                       Dim r As DataRow = z.ZoomGrid.GridView2.GetDataRow(i)
+                                                       If r IsNot Nothing Then Elenco.Add(r("Numero") & " " & r("Descrizione") & " " & r("Conto") & "/" & r("Sottoconto") & " " & CDec(r("Dare")).ToString("0.00", Globalization.CultureInfo.InvariantCulture))
+                                                   Next
+                                                   z.Close()
+                                                   d.Close()
+                                               End Sub)
+        Premi(f, "CmdToolBar", Membro(f, "btnDettaglio"))
+
+        Assert.Equal({"1 Fattura da ricevere 10/001 10.00"}, Elenco)
+        f.Close()
+        Main.Close()
+    End Sub
+    <Fact>
+    Public Sub Stampe_ReportDelBilancioTrascodificatoConLeRettifiche()
+        Rettificato.Crea(Prg, Db, 16)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 16)
+
+        ' The viewer reads the report file from the Report folder of the running program, which
+        ' under the test runner has none: the data and the file name handed to it are checked.
+        Dim Report As String = "", Righe As New List(Of String)
+        RispondiAlMessaggio(DialogResult.OK)
+        QuandoAperta(Of frmReportView)(Sub(r)
+                                           Report = r.rptName
+                                           For Each Riga As DataRow In r.rptTable.Rows
+                                               Righe.Add(Riga("Conto") & "/" & Riga("SottoConto") & " " & Riga("CodConto") & " " & Riga("Descrizione"))
+                                           Next
+                                       End Sub)
+        Clicca(Membro(f, "MenuItem3"))
+
+        Assert.Equal("rptRettificheBT.rpt", Report)
+        ' The source figures transcoded on the sub-account and the adjustment entries on it.
+        Assert.Contains("10/001 C101 Dato C101", Righe)
+        Assert.Contains(Righe, Function(r) r.StartsWith("10/001") And r.EndsWith("Fattura da ricevere"))
+        f.Close()
+        Main.Close()
+    End Sub
 End Class
