@@ -111,4 +111,49 @@ Public Class EsportazioniTests
         f.Close()
         Main.Close()
     End Sub
+    <Fact>
+    Public Sub EsportaXBRL_IstanzaConIFattiDelBilancioRettificato()
+        ' Structure 2 with its balance taxonomy 60 and the master data taxonomy 61 of the same
+        ' version; the receivables from customers are a fact of the taxonomy, and so is the
+        ' company's name among its master data. The euro has no symbol: its unit is named eur.
+        Prg.Esegui(Programma.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 2", "DELETE FROM XBRLTassonomieTeste WHERE Codice IN (60, 61)",
+                   "DELETE FROM XBRLTassonomieRighe WHERE Codice IN (60, 61)", "DELETE FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 61",
+                   "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale, CodTassonomia) VALUES (2, 'XB', 'Schema XBRL', 1, 'T', 60)",
+                   "INSERT INTO XBRLTassonomieTeste (Codice, Descrizione, Versione, Tipo, TipoDati, Tassonomia, NameSpace, DataRilascio, Unit, NomeFileSchema) VALUES (60, 'Bilancio', 'v1', 'ese', 1, 'itcc-ci', 'http://www.infocamere.it/itnn/fr/itcc/ci/', '2018-11-04', 'iso4217', 'itcc-ci-ese-2018-11-04.xsd')",
+                   "INSERT INTO XBRLTassonomieTeste (Codice, Descrizione, Versione, TipoDati) VALUES (61, 'Dati anagrafici', 'v1', 2)",
+                   "INSERT INTO XBRLTassonomieRighe (Codice, TassonomiaID, TipoContenuto, TipoPeriodo) VALUES (60, 'itcc-ci_CreditiVersoClienti', 'M', 'i')",
+                   "INSERT INTO XBRLTassonomieRighe (Codice, TassonomiaID, TipoContenuto, TipoPeriodo) VALUES (61, 'itcc-ci_DatiAnagraficiDenominazione', 'A', 'i')",
+                   "INSERT INTO XBRLTassonomieDatiAnagrafici (AziendaID, Codice, TassonomiaID, TipoContenuto, Valore) VALUES (781, 61, 'itcc-ci_DatiAnagraficiDenominazione', 'A', 'Alfa Spa')",
+                   "UPDATE Aziende SET Stato = '01234567890' WHERE Codice = 781", "UPDATE Divise SET Simbolo = NULL WHERE Codice = 'EUR'",
+                   "DELETE FROM Periodi WHERE Codice = 2", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (2, 0, 12, 2022, '2022-12-31')")
+        Rettificato.Crea(Prg, Db, 25)
+        Prg.Esegui(Db, "UPDATE BilanciTeste SET CodStruttura = 2 WHERE Codice = 25",
+                   "UPDATE BilanciRighe SET ContoEsterno = 'itcc-ci_CreditiVersoClienti' WHERE BilancioID = 25 AND Conto = '10' AND Sottoconto = '000'")
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Env.EnvPeriodi.SetPeriodo(1, 2)
+        Env.MenuID = 1
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Env, Main, 25)
+        Rettificato.Genera(f)
+        Dim Istanza As String = Nuovo(Prg, "Bilancio25.xbrl")
+
+        Assert.True(CType(Membro(f, "MenuItem7"), MenuItem).Enabled)
+        QuandoFileDialog(Istanza)
+        ' First currency, no notes; no balance of last year: go on without it.
+        Dim Messaggi As List(Of String) = RispondiAiMessaggi(DialogResult.No, DialogResult.No, DialogResult.Yes)
+        Clicca(Membro(f, "MenuItem7"))
+
+        Assert.Equal(3, Messaggi.Count)
+        Dim Xml As New Xml.XmlDocument
+        Xml.Load(Istanza)
+        Dim Ns As New Xml.XmlNamespaceManager(Xml.NameTable)
+        Ns.AddNamespace("x", "http://www.xbrl.org/2003/instance")
+        Ns.AddNamespace("itcc-ci", "http://www.infocamere.it/itnn/fr/itcc/ci/2018-11-04")
+        Dim Crediti As Xml.XmlElement = Xml.SelectSingleNode("/x:xbrl/itcc-ci:CreditiVersoClienti", Ns)
+        Assert.Equal("310.8000 i_31-12-2023 eur", Crediti.InnerText & " " & Crediti.GetAttribute("contextRef") & " " & Crediti.GetAttribute("unitRef"))
+        Assert.Equal("Alfa Spa", Xml.SelectSingleNode("/x:xbrl/itcc-ci:DatiAnagraficiDenominazione", Ns).InnerText)
+        Assert.Equal("2023-01-01 2023-12-31", Xml.SelectSingleNode("//x:context[@id='d_31-12-2023']/x:period/x:startDate", Ns).InnerText & " " & Xml.SelectSingleNode("//x:context[@id='d_31-12-2023']/x:period/x:endDate", Ns).InnerText)
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

@@ -80,6 +80,29 @@ Friend Module Schermo
         Return Testo
     End Function
 
+    ''' <summary>Answers the next message boxes the code shows, one answer each in turn, and keeps their texts.</summary>
+    Public Function RispondiAiMessaggi(ByVal ParamArray Risposte() As DialogResult) As List(Of String)
+        Dim Testi As New List(Of String)
+        Dim Timer As New Timer With {.Interval = 50}
+        Dim Ultima As Form = Nothing
+        AddHandler Timer.Tick, Sub()
+                                   For Each F As Form In New ArrayList(Application.OpenForms)
+                                       If F.Modal AndAlso F.GetType.Name.Contains("MessageBox") AndAlso F IsNot Ultima Then
+                                           Ultima = F
+                                           Dim Testo As New Text.StringBuilder
+                                           For Each Campo As Reflection.FieldInfo In F.GetType.GetFields(Tutti)
+                                               If Campo.FieldType Is GetType(String) Then Testo.Append(Campo.GetValue(F)).Append(" ")
+                                           Next
+                                           Testi.Add(Testo.ToString)
+                                           F.DialogResult = Risposte(Testi.Count - 1)
+                                           If Testi.Count = Risposte.Length Then Timer.Stop()
+                                       End If
+                                   Next
+                               End Sub
+        Timer.Start()
+        Return Testi
+    End Function
+
     ''' <summary>The MDI main window the program's screens open in.</summary>
     Public Function FinestraPrincipale() As Form
         Dim Main As New Form With {.IsMdiContainer = True, .Width = 1100, .Height = 760}
