@@ -145,4 +145,25 @@ Public Class GestioneRettificatoTests
         f.Close()
         Main.Close()
     End Sub
+    <Fact>
+    Public Sub Genera_RettificheIntercompanySulleVociVersoLaSocieta()
+        ' Intercompany adjustment 2 (type 100): 30 more receivables and 20 more payables towards
+        ' company 782, which already has 50 of receivables from this company's figures.
+        Rettificato.Crea(Prg, Db, 17)
+        Prg.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (17, 2, 100, 'Partite verso Beta', 'T')",
+                   "INSERT INTO RettificheRighe (BilancioID, Numero, Codice, Conto, Sottoconto, TipoConto, Dare, Avere, CodAziendaA) VALUES (17, 2, 1703, '10', '001', 'A', 30, 0, 782)",
+                   "INSERT INTO RettificheRighe (BilancioID, Numero, Codice, Conto, Sottoconto, TipoConto, Dare, Avere, CodAziendaA) VALUES (17, 2, 1704, '20', '001', 'P', 0, 20, 782)",
+                   "INSERT INTO Intercompany (BilancioID, Conto, Sottoconto, TipoConto, AziendaSrcID, AziendaDestID, TipoIntercompany, Origine, DiArea, Escludi, Importo, ImportoSD, PercCompetenza, RettificaImporto) VALUES (17, '10', '001', 'A', 781, 782, 0, 0, 'F', 'F', 50, 0, 1, 0)")
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 17)
+        Rettificato.Genera(f)
+
+        ' The adjusted copy of the intercompany figures: Dare - Avere added on an asset,
+        ' Avere - Dare on a liability. The original figures stay.
+        Assert.Equal({"0 10 50.00", "1 10 80.00", "1 20 20.00"}, Prg.Righe(Db, "SELECT TipoIntercompany, Conto, CAST(Importo AS DECIMAL(19,2)) FROM Intercompany WHERE BilancioID = 17 ORDER BY TipoIntercompany, Conto"))
+        ' Intercompany adjustments leave the balance's amounts alone.
+        Assert.Equal("110.40", Prg.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 17 AND Conto = '10' AND Sottoconto = '001'")(0))
+        f.Close()
+        Main.Close()
+    End Sub
 End Class
