@@ -156,4 +156,42 @@ Public Class EsportazioniTests
         f.Close()
         Main.Close()
     End Sub
+    <Fact>
+    Public Sub EsportaTrePeriodi_AffiancaIBilanciScelti()
+        ' This year's balance 26 (generated here) and last year's 27 (no adjustments).
+        Prg.Esegui(Programma.Catalogo, "UPDATE Configurazione SET EsportazioneExtra = 'T' WHERE CodApp = 27",
+                   "DELETE FROM Periodi WHERE Codice = 2", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (2, 0, 12, 2022, '2022-12-31')")
+        Rettificato.Crea(Prg, Db, 27)
+        Prg.Esegui(Db, "UPDATE BilanciTeste SET Periodo = 2 WHERE Codice = 27",
+                   "INSERT INTO BilanciRigheRettificate (BilancioID, Conto, Sottoconto, Importo, ImportoSD, Percentuale) SELECT BilancioID, Conto, Sottoconto, Importo, ImportoSD, 0 FROM BilanciRighe WHERE BilancioID = 27")
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Generato(Main, 26)
+        Dim File As String = Nuovo(Prg, "TrePeriodi26.xls")
+
+        Clicca(Membro(f, "MenuItem10"))
+        Dim p As ParametriExpRett3Periodi = Application.OpenForms.OfType(Of ParametriExpRett3Periodi).Single
+        ' The balance sheet of this year, last year and this year again; no income statement.
+        For Each Scelta As Object() In New Object() {New Object() {"ButtonEdit1", 1, 26}, New Object() {"ButtonEdit2", 2, 27}, New Object() {"ButtonEdit3", 1, 26}}
+            Dim Periodo As Integer = Scelta(1), Codice As Integer = Scelta(2)
+            QuandoAperta(Of SelezionaBilancio)(Sub(s)
+                                                   Dim Aziende As DevExpress.XtraGrid.Views.Grid.GridView = CType(Membro(s, "AppGrid1"), AppComponents.AppGrid).GridView2
+                                                   Dim Periodi As DevExpress.XtraGrid.Views.Grid.GridView = Espandi(Aziende, "Codice", 781)
+                                                   Dim Bilanci As DevExpress.XtraGrid.Views.Grid.GridView = Espandi(Periodi, "Codice", Periodo)
+                                                   DoppioClicRiga(Bilanci, "Codice", Codice)
+                                               End Sub)
+            PremiPulsante(Membro(p, Scelta(0)))
+        Next
+        Scrivi(Membro(p, "EsportaCE"), False)
+        Scrivi(Membro(p, "OutFile"), File)
+        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
+        CType(Membro(p, "btnEsporta"), Button).PerformClick()
+        Attendi()
+
+        Assert.Contains("completata", Messaggio.ToString)
+        Assert.Equal("Bilancio 26", CType(Membro(p, "ButtonEdit1"), Control).Text)
+        Assert.Equal("10 001 Crediti verso clienti 110.4 100.4 110.4", RigaExcel(File, "Crediti verso clienti"))
+        p.Close()
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

@@ -103,6 +103,36 @@ Friend Module Schermo
         Return Testi
     End Function
 
+    ''' <summary>Presses the first button of a button editor, as a click on it does.</summary>
+    Public Sub PremiPulsante(ByVal Editor As DorleMex.XtraEditors.ButtonEdit)
+        GetType(DorleMex.XtraEditors.ButtonEdit).GetMethod("RaiseButtonClick", Tutti).Invoke(Editor, New Object() {0, 0, 0})
+        Attendi()
+    End Sub
+
+    ''' <summary>
+    ''' In a master-detail grid, opens the detail of the row whose Campo is Valore in view Vista and
+    ''' returns the detail view it shows.
+    ''' </summary>
+    Public Function Espandi(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal Campo As String, ByVal Valore As Object) As DevExpress.XtraGrid.Views.Grid.GridView
+        For i As Integer = 0 To Vista.RowCount - 1
+            If Vista.GetDataRow(i)(Campo).Equals(Valore) Then
+                Vista.SetMasterRowExpanded(i, True)
+                Attendi()
+                Return Membro(Vista, "expandedDetail")
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Focuses the row whose Campo is Valore and double-clicks it.</summary>
+    Public Sub DoppioClicRiga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal Campo As String, ByVal Valore As Object)
+        For i As Integer = 0 To Vista.RowCount - 1
+            If Vista.GetDataRow(i)(Campo).Equals(Valore) Then Vista.FocusedRowHandle = i
+        Next
+        GetType(DevExpress.XtraGrid.Views.Grid.GridView).GetMethod("RaiseDoubleClick", Tutti).Invoke(Vista, Nothing)
+        Attendi()
+    End Sub
+
     ''' <summary>The MDI main window the program's screens open in.</summary>
     Public Function FinestraPrincipale() As Form
         Dim Main As New Form With {.IsMdiContainer = True, .Width = 1100, .Height = 760}
