@@ -10,7 +10,7 @@ Public Class XBRLTests
     Public Sub New(ByVal Amb As Ambiente)
         Me.Amb = Amb
         Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM XBRLNotaRighe", "DELETE FROM XBRLTabelleCelle", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContNum", "DELETE FROM TabelleCelleContTesto")
-        Amb.Esegui(Ambiente.Azienda, "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1)")
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)")
     End Sub
 
     ''' <summary>
@@ -40,7 +40,6 @@ Public Class XBRLTests
                                          Controlli(Of Button)(f).Find(Function(b) b.Text = "OK").PerformClick()
                                      End Sub)
             Campo(Of Button)(Finestra, "btnNuova").PerformClick()
-            Fotografa("note-xbrl.png")
         End Using
 
         Dim Codice As String = Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
@@ -49,6 +48,24 @@ Public Class XBRLTests
                      Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Colonna, TipoTassonomia, LinkTabella FROM XBRLNotaRighe WHERE NotaID = " & Codice & " ORDER BY ID"))
         Assert.Equal({"TERRENI IMMXBRL 1 2", "FABBRICATI IMMXBRL 2 2"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, CodInterno, PosRiga, PosCol FROM XBRLTabelleCelle WHERE NotaID = " & Codice & " ORDER BY PosRiga"))
         Assert.Equal({"IMMXBRL 11 1 6"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno, CodEntitaColl, Tipo, Natura FROM TabelleTesta"))
+    End Sub
+
+    ''' <summary>
+    ''' Deleting an XBRL note takes its rows and its cell links with it; the balance's tables stay.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaXBRLEliminata_ConRigheECelle()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Finestra.NuovaNota("Nota XBRL 2024")
+            Rispondi(DialogResult.Yes)
+            Campo(Of Button)(Finestra, "btnElimina").PerformClick()
+        End Using
+
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota WHERE Tipo = 3"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLNotaRighe"))
+        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLTabelleCelle"))
+        Assert.Equal({"IMMXBRL"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno FROM TabelleTesta"))
     End Sub
 
     ''' <summary>
@@ -71,7 +88,6 @@ Public Class XBRLTests
             Clicca(Righe, "Modifica")
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Righe, "meContenuto"), "<p>Costi & ricavi per competenza</p>")
             Clicca(Righe, "Conferma")
-            Fotografa("note-xbrl-righe.png")
 
             Vista.FocusedRowHandle = Riga(Vista, "PROSP")
             Clicca(Righe, "Prospetto")
@@ -83,16 +99,90 @@ Public Class XBRLTests
             Celle.Select("TassonomiaID = 'FABBRICATI'")(0)("Contenuto") = "2300"
             Campo(Of Button)(Prospetto, "btnSalva").PerformClick()
             Dim Html As String = Prospetto.TabellaHTML()
-            Fotografa("note-xbrl-prospetto.png")
             Prospetto.Close()
             Righe.Close()
 
-            Assert.Contains("1500", Html)
-            Assert.Contains("2300", Html)
+            Assert.Contains(Format(1500, "#,##0"), Html)
+            Assert.Contains(Format(2300, "#,##0"), Html)
         End Using
 
         Assert.Equal({"<p>Costi &amp; ricavi per competenza</p>"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'"))
         Assert.Equal({"TERRENI 1500", "FABBRICATI 2300"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TipoTassonomia = 'Cella' ORDER BY ID"))
+    End Sub
+
+    ''' <summary>
+    ''' The texts marked for manual values in another XBRL note of the company, picked from the list of its
+    ''' notes, replace those of the note whose rows are open.
+    ''' </summary>
+    <Fact>
+    Public Sub ValoriManuali_CopiatiDaUnAltraNota()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Precedente, Corrente As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Precedente = Finestra.NuovaNota("Nota XBRL 2023")
+            Corrente = Finestra.NuovaNota("Nota XBRL 2024")
+            Finestra.Close()
+        End Using
+        Amb.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<p>Criteri invariati</p>', UsaValoriManuali = 'T' WHERE NotaID = " & Precedente & " AND TassonomiaID = 'CRITERI'")
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Campo(Of AppComponents.AppGrid)(Finestra, "AppGrid1").GridView2.FocusedRowHandle = 1
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            AllaProssima("SelezionaNota", Sub(f)
+                                              Dim Griglia As AppComponents.AppGrid = Campo(Of AppComponents.AppGrid)(f, "AppGrid1")
+                                              Griglia.GridView2.FocusedRowHandle = 0
+                                              Rispondi(DialogResult.Yes, DialogResult.OK)
+                                              DoppioClic(Griglia)
+                                          End Sub)
+            Voce(Of MenuItem)(Righe, "MenuItem12").PerformClick()
+            Righe.Close()
+        End Using
+
+        Assert.Equal({"<p>Criteri invariati</p> T"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto, UsaValoriManuali FROM XBRLNotaRighe WHERE NotaID = " & Corrente & " AND TassonomiaID = 'CRITERI'"))
+    End Sub
+
+    ''' <summary>
+    ''' Valorizza fills the schedule's cells from the balance's table and the texts from the tagged parts of
+    ''' the linked balance note.
+    ''' </summary>
+    <Fact>
+    Public Sub Valorizza_CelleDallaTabellaETestiDallaNota()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), _
+            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Premessa.\par <CRITERI>Valutazione al costo.</CRITERI>\par}")
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.Yes, DialogResult.OK)
+            Clicca(Righe, "Valorizza")
+            Righe.Close()
+        End Using
+
+        Assert.Equal({"PROSP Prospetto valorizzato.", "TERRENI 1500", "FABBRICATI 2300"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID IN ('PROSP', 'TERRENI', 'FABBRICATI') ORDER BY ID"))
+        Assert.Contains("Valutazione al costo.", Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")(0))
+    End Sub
+
+    ''' <summary>
+    ''' The HTML of a note is written in the company's documents of the period, with the texts of its rows.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaHTML_ScrittaNeiDocumenti()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Amb.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<b>Criteri costanti</b>' WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.OK)
+            Clicca(Righe, "HTML")
+            Righe.Close()
+        End Using
+
+        Dim Documento As String = Path.Combine(Amb.Cartella, "Documenti", "NT1", "2024 12", "Nota XBRL 2024 (" & Codice & ").html")
+        Assert.Contains("font-weight:bold"">Criteri costanti<", File.ReadAllText(Documento))
     End Sub
 
     ''' <summary>
