@@ -1,0 +1,65 @@
+Imports StruttureTeste = AppBase.StruttureTeste
+Imports StruttureRighe = AppBase.StruttureRighe
+
+<Collection("Programma")>
+Public Class StruttureTests
+    Private ReadOnly Prg As Programma
+
+    Public Sub New(ByVal Prg As Programma)
+        Me.Prg = Prg
+        Inattesi.Clear()
+        ' One structure with a line, its translation and its formula.
+        Prg.Dati("DELETE FROM StruttureTeste", "DELETE FROM StruttureRighe", "DELETE FROM StruttureRigheTrad", "DELETE FROM StruttureRigheForm", _
+                 "UPDATE Contatori SET Valore = 40 WHERE ID = 2", _
+                 "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'BASE', 'Struttura base', 0, 1, 'T', 'T', 0)", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '01', '000', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '01', '000', 1, 'Crediti')", _
+                 "INSERT INTO StruttureRigheForm (Codice, Conto, SottoConto, Tipo, Formula) VALUES (1, '01', '000', 1, '[02]')")
+    End Sub
+
+    ''' <summary>
+    ''' The window as the menu's Strutture_Bilancio (AppMain.F11) opens it.
+    ''' </summary>
+    Private Function ApriStrutture() As StruttureTeste
+        Dim f As New StruttureTeste()
+        f.MdiParent = Prg.Principale
+        f.AppEnv = Prg.Env
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' A new structure takes its code from the Strutture counter and is saved with its
+    ''' description and default translation; a change of it is saved; a structure deleted takes its
+    ''' lines, their translations and formulas along.
+    ''' </summary>
+    <Fact>
+    Public Sub StrutturaCreataModificataEliminata()
+        Dim f As StruttureTeste = ApriStrutture()
+        Try
+            Clicca(f, "Inserisci")
+            Scrivi(f, "CodStruttura", "CEE")
+            Scrivi(f, "DescStruttura", "Bilancio CEE")
+            Scrivi(f, "CodTradDef", 1)
+            Clicca(f, "Conferma")
+            Assert.Equal({"1 BASE Struttura base 1 0 T", "41 CEE Bilancio CEE 1 0 T"}, Prg.Righe("SELECT Codice, CodStruttura, DescStruttura, CodTradDef, TipoStruttura, EntitaLocale FROM StruttureTeste ORDER BY Codice"))
+
+            Clicca(f, "Modifica")
+            Scrivi(f, "DescStruttura", "Bilancio CEE abbreviato")
+            Clicca(f, "Conferma")
+            Assert.Equal({"Bilancio CEE abbreviato"}, Prg.Righe("SELECT DescStruttura FROM StruttureTeste WHERE Codice = 41"))
+
+            f.ListGrid.GridView2.FocusedRowHandle = 0
+            Application.DoEvents()
+            Rispondi(DialogResult.Yes)
+            Clicca(f, "Elimina")
+            Assert.Equal({"41"}, Prg.Righe("SELECT Codice FROM StruttureTeste"))
+            Assert.Equal({"0 0 0"}, Prg.Righe("SELECT (SELECT COUNT(*) FROM StruttureRighe), (SELECT COUNT(*) FROM StruttureRigheTrad), (SELECT COUNT(*) FROM StruttureRigheForm)"))
+            Assert.Empty(Inattesi)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+End Class
