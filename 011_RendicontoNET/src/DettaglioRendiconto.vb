@@ -8,7 +8,7 @@ Public Class DettaglioRendiconto
     Private ResourceMgr As Resources.ResourceManager = New Resources.ResourceManager(GetType(LangDesc))
 
     Public Sub New()
-        MyBase.New()
+        MyBase.New(Nothing)
     End Sub
 
     Private Sub DettaglioRendiconto_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -7,7 +7,6 @@ Imports System.Data.OleDb.OleDbType
 Imports AppBase
 Imports AppObject
 Imports AppWindows
-Imports AppDbCommon
 Imports AppComponents
 
 Public Class DettaglioRettificatoRend

@@ -3,7 +3,6 @@ Imports System.Data.SqlTypes
 Imports AppBase
 Imports AppWindows
 Imports AppComponents
-Imports AppDbCommon
 Imports AppDb
 
 Public Class GestioneRendiconto
@@ -110,12 +109,13 @@ End Sub
 	End Sub
 
 	''' <summary>
-	''' The menu item was renamed "Movimenti Quote" at load. It opens adjustments in the
-	''' MovimentiQuote group, while the toolbar adjustments button uses AltraOperazione.
+	''' The menu item was renamed "Movimenti Quote" at load. It opens the adjustments of the
+	''' group that the base screen keeps for this item (ContiOrdine), while the toolbar
+	''' adjustments button uses the Società group.
 	''' </summary>
 	Protected Overrides Sub MICOrdine_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 		Dim prvRettifiche As New RettificheRend
-		Me.OpenFormRettifiche(prvRettifiche, DERettificheTeste.GruppiRettifiche.MovimentiQuote)
+		Me.OpenFormRettifiche(prvRettifiche, DERettificheTeste.GruppiRettifiche.ContiOrdine)
 	End Sub
 
 	''' <summary>
@@ -190,7 +190,7 @@ End Sub
 
 			Case e.Button.Equals(btnRettifiche)
 				Dim prvRettifiche As New RettificheRend
-				Me.OpenFormRettifiche(prvRettifiche, DERettificheTeste.GruppiRettifiche.AltraOperazione)
+				Me.OpenFormRettifiche(prvRettifiche, DERettificheTeste.GruppiRettifiche.Società)
 
 			Case Else
 				MyBase.GestioneBilancioForm_CustomButtonClick(sender, e)

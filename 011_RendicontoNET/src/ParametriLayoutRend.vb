@@ -1,9 +1,7 @@
 Imports System.Data.OleDb
 
 Imports AppBase
-Imports AppDbCommon
 Imports AppComponents
-Imports DbBase
 
 Public Class ParametriLayoutRend
 	Inherits ParametriLayout

@@ -2,9 +2,7 @@ Imports System.Data.OleDb
 
 Imports AppBase
 Imports AppObject
-Imports AppDbCommon
 Imports AppComponents
-Imports DbBase
 
 Public Class QuadraturaLayoutRend
     Inherits QuadraturaLayout

@@ -54,7 +54,7 @@ Partial Public Class RettificheRend
 
     Private Sub RettificheRend_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The caption changes only for this adjustment group. The others keep the default title.
-        If Me.GruppoRettifiche = DERettificheTeste.GruppiRettifiche.UscitaRendVariazionePatrimonioNetto Then Me.Text = "Rettifiche Movimenti quote"
+        If Me.GruppoRettifiche = DERettificheTeste.GruppiRettifiche.ContiOrdine Then Me.Text = "Rettifiche Movimenti quote"
     End Sub
 #End Region
 
