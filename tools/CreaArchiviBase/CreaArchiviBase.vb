@@ -17,11 +17,11 @@ Module CreaArchiviBase
             Return 1
         End If
         Dim Catalogo As String = Args(0)
-        Dim Server As String = IIf(Args.Length > 1, Args(1), "127.0.0.1")
-        Dim Utente As String = IIf(Args.Length > 2, Args(2), "sa")
-        Dim Password As String = IIf(Args.Length > 3, Args(3), "sa")
+        Dim Server As String = If(Args.Length > 1, Args(1), "127.0.0.1")
+        Dim Utente As String = If(Args.Length > 2, Args(2), "sa")
+        Dim Password As String = If(Args.Length > 3, Args(3), "sa")
         Dim Cartella As String = AppDomain.CurrentDomain.BaseDirectory
-        Dim Script As String = IIf(Args.Length > 4, Args(4), IO.Path.Combine(Cartella, "ScriptMSSQL.Sql"))
+        Dim Script As String = If(Args.Length > 4, Args(4), IO.Path.Combine(Cartella, "ScriptMSSQL.Sql"))
         Dim Base As String = "Data Source=" & Server & ";User ID=" & Utente & ";Password=" & Password
 
         If ArchiviPresenti(Base & ";Initial Catalog=" & Catalogo) Then
