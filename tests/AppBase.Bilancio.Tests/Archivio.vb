@@ -103,6 +103,8 @@ Public Class Archivio
     ''' global connection, the first company current with its database open, the working period set.
     ''' </summary>
     Public Function NuovoAppEnv() As AppEnv
+        ' Each test may run on another thread of the runner: its culture is set here too.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
         Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
         Env.Path = Cartella
         ' The catalog is named here too, as the settings are shared with every program on this machine.

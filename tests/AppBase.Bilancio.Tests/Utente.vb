@@ -58,8 +58,12 @@ Friend Module Utente
         Public ReadOnly Testi As New List(Of String)
         Private ReadOnly Elenco As New Queue(Of DialogResult)
         Private ReadOnly Orologio As New Timer With {.Interval = 50}
+        ' Only the last test's answerer answers: one left running by a failed test would take the next one's boxes.
+        Private Shared Corrente As Risposte
 
         Public Sub New(ByVal ParamArray Risposte() As DialogResult)
+            If Corrente IsNot Nothing Then Corrente.Stop()
+            Corrente = Me
             For Each Risposta As DialogResult In Risposte
                 Elenco.Enqueue(Risposta)
             Next
