@@ -14,6 +14,8 @@ Public Class Archivio
     Public Const AltraAzienda As Integer = 902
     Public Const Periodo As Integer = 1
     Public Const Tracciato As Integer = 901
+    ''' <summary>The layout of the balance data of many companies, each row under the company's external code.</summary>
+    Public Const TracciatoGruppo As Integer = 902
     Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
 
     Private ReadOnly Sezioni() As String = {"Connessione", "Settings"}
@@ -82,7 +84,13 @@ Public Class Archivio
             "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Riga', 1, NULL, 'CodInterno', 1, 'T')", _
             "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Conto', 2, NULL, 'CodConto', 10, 'F')", _
             "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Descr', 3, NULL, 'Descrizione', 10, 'F')", _
-            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Saldo', 4, NULL, 'Importo', 1, 'F')")
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (901, 1, 'Saldo', 4, NULL, 'Importo', 1, 'F')", _
+            "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) " & _
+            "VALUES (902, 1, 'Saldi di gruppo', 'DatiBilancio', 0, ';', ',', '.', 'F', 'F')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (902, 1, 'Campo1', 1, NULL, 'CodExt', 10, 'T')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (902, 1, 'Campo2', 2, NULL, 'CodConto', 10, 'F')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (902, 1, 'Campo3', 3, NULL, 'Descrizione', 10, 'F')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (902, 1, 'Campo4', 4, NULL, 'Importo', 1, 'F')")
         ' The structure: two accounts, each with its total row (sub-account 000) and two sub-accounts.
         For Each Riga As String() In New String()() {New String() {"10", "000", "Crediti"}, New String() {"10", "001", "Crediti verso clienti"}, New String() {"10", "002", "Crediti verso altri"}, _
                                                      New String() {"20", "000", "Debiti"}, New String() {"20", "001", "Debiti verso fornitori"}, New String() {"20", "002", "Debiti tributari"}}
@@ -102,10 +110,20 @@ Public Class Archivio
     ''' A session as the main window leaves it for the Bilancio Società screen: Bilancio.NET with its
     ''' global connection, the first company current with its database open, the working period set.
     ''' </summary>
+    ''' <summary>The companies' databases without the balances and data the tests made.</summary>
+    Public Sub Svuota()
+        For Each CodAzienda As Integer In New Integer() {Azienda, AltraAzienda}
+            Dati(Db(CodAzienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM BilanciFormule", "DELETE FROM Trascodifica", _
+                 "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp")
+        Next
+    End Sub
+
     Public Function NuovoAppEnv() As AppEnv
-        ' Each test may run on another thread of the runner: its culture is set here too.
+        ' Each test may run on another thread of the runner: its culture is set here too, and the
+        ' screens' language as the main window sets it when it starts.
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
         Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo(Env.EnvLanguage, False)
         Env.Path = Cartella
         ' The catalog is named here too, as the settings are shared with every program on this machine.
         Env.EnvConnGlobal.EnvConnOpen(Catalogo)

@@ -9,10 +9,7 @@ Public Class GestioneBilancioTests
 
     Public Sub New(ByVal Arc As Archivio)
         Me.Arc = Arc
-        For Each Azienda As Integer In New Integer() {Archivio.Azienda, Archivio.AltraAzienda}
-            Arc.Dati(Archivio.Db(Azienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM BilanciFormule", "DELETE FROM Trascodifica", _
-                     "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp")
-        Next
+        Arc.Svuota()
         Env = Arc.NuovoAppEnv()
     End Sub
 
@@ -166,6 +163,67 @@ Public Class GestioneBilancioTests
         End Using
         Messaggi.Stop()
         Assert.Empty(Messaggi.Testi)
+    End Sub
+
+    ''' <summary>
+    ''' Genera calculates the balance from its imported data through the transcoding: each
+    ''' sub-account takes the signed sum of the accounts mapped on it (the accounts' rows take their
+    ''' formulas, none here); the balance's detail then opens on the figures.
+    ''' </summary>
+    <Fact>
+    Public Sub GeneraDaiDatiTrascodificati()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D}, New Object() {"C02", "Clienti estero", 300D}, New Object() {"F01", "Fornitori", -900D})
+        Arc.Dati(Societa, _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')", _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C02', '10', '002', 'F', 1, 0, 'T')", _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'F01', '20', '001', 'F', -1, 0, 'T')")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Clicca(f, "btnGenera")
+            Dim Dettaglio As DettaglioBilancio = Finestra(Of DettaglioBilancio)()
+            Dettaglio.Close()
+        End Using
+        Messaggi.Stop()
+
+        Assert.Equal("10 001 1500.50|10 002 300.00|20 001 900.00|20 002 0.00", _
+                     Arc.Righe(Societa, "SELECT Conto, SottoConto, CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID=100 AND SottoConto<>'000' ORDER BY Conto, SottoConto"))
+        Assert.Empty(Messaggi.Testi)
+    End Sub
+
+    ''' <summary>
+    ''' Aggiorna da struttura shows in a preview the rows the structure added or removed since the
+    ''' balance was made; accepted and confirmed, the balance takes them, with their translations.
+    ''' </summary>
+    <Fact>
+    Public Sub AggiornatoDallaStruttura()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Dati(Archivio.Catalogo, _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) " & _
+                 "VALUES (1, '20', '003', 'P', 'S', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '20', '003', 1, 'Debiti verso banche')")
+        Try
+            Dim Anteprima As New List(Of String)
+            Dim Messaggi As New Risposte(DialogResult.Yes)
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                QuandoAperta(Of AppWindows.PreviewForm)(Sub(p)
+                                                            Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = p.ZoomGrid.GridView2
+                                                            For i As Integer = 0 To Vista.RowCount - 1
+                                                                Dim Riga As DataRow = Vista.GetDataRow(i)
+                                                                Anteprima.Add(Riga("Conto") & " " & Riga("Sottoconto") & " " & Riga("StatoAggiornamento").ToString)
+                                                            Next
+                                                        End Sub, DialogResult.OK)
+                Menu(f, "MIAggiornaStruttura")
+            End Using
+            Messaggi.Stop()
+
+            Assert.Equal({"10 000 0", "10 001 0", "10 002 0", "20 000 0", "20 001 0", "20 002 0", "20 003 " & CInt(AggiornaBilancio.StatoAggiornamento.Nuovo)}, Anteprima.ToArray)
+            Assert.Equal(1, Messaggi.Testi.Count)
+            Assert.Equal("20 003 Debiti verso banche", Arc.Righe(Societa, "SELECT r.Conto, r.SottoConto, t.Descrizione FROM BilanciRighe r INNER JOIN BilanciTraduzioni t ON t.BilancioID = r.BilancioID AND t.Conto = r.Conto AND t.SottoConto = r.SottoConto WHERE r.BilancioID=100 AND r.Conto='20' AND r.SottoConto='003'"))
+            Assert.Equal(7, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=100")))
+        Finally
+            Arc.Dati(Archivio.Catalogo, "DELETE FROM StruttureRigheTrad WHERE Codice=1 AND Conto='20' AND SottoConto='003'", "DELETE FROM StruttureRighe WHERE Codice=1 AND Conto='20' AND Sottoconto='003'")
+        End Try
     End Sub
 
     ''' <summary>
