@@ -114,7 +114,7 @@ Public Class Archivio
     Public Sub Svuota()
         For Each CodAzienda As Integer In New Integer() {Azienda, AltraAzienda}
             Dati(Db(CodAzienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM BilanciFormule", "DELETE FROM Trascodifica", _
-                 "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp")
+                 "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp", "DELETE FROM RegoleAggregazione")
         Next
     End Sub
 
@@ -140,10 +140,10 @@ Public Class Archivio
     ''' A balance of the working period in the company's database, with the structure's rows as
     ''' the program copies them.
     ''' </summary>
-    Public Sub Bilancio(ByVal CodAzienda As Integer, ByVal Codice As Integer, ByVal Descrizione As String, ByVal Predefinito As String)
+    Public Sub Bilancio(ByVal CodAzienda As Integer, ByVal Codice As Integer, ByVal Descrizione As String, ByVal Predefinito As String, Optional ByVal Origine As Integer = 0)
         Dati(Db(CodAzienda), "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, TipoCE, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, " & _
              "CodSecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, DivisaPercRif, DecimaliPerc, Intercompany, SommaIntercompany, Predefinito, Origine, Ambito, PerConsolidare, BloccaBilancio) " & _
-             "VALUES (" & Codice & ", '" & Descrizione & "', 1, 0, 1, 1, 1, 'EUR', 1, 2, 2, 'EUR', 1, 2, 2, 1, 2, 'F', 'F', '" & Predefinito & "', 0, 0, 'F', 'F')")
+             "VALUES (" & Codice & ", '" & Descrizione & "', 1, 0, 1, 1, 1, 'EUR', 1, 2, 2, 'EUR', 1, 2, 2, 1, 2, 'F', 'F', '" & Predefinito & "', " & Origine & ", 0, 'F', 'F')")
         Dim Globale As AppDbConnection = Apri(Catalogo)
         Dim Locale As AppDbConnection = Apri(Db(CodAzienda))
         Dim Teste As New AppDBBaseClass.BilanciTeste(Locale, "BilanciTeste")

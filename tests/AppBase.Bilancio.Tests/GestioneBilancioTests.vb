@@ -227,6 +227,41 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' Aggregato on an aggregated balance: the balances of the companies that make it up are
+    ''' chosen, and OK adds their amounts into it; Genera later aggregates again by the saved rules.
+    ''' </summary>
+    <Fact>
+    Public Sub BilancioAggregatoDaDueSocieta()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
+        Arc.Bilancio(Archivio.Azienda, 300, "Aggregato 2025", "F", CInt(Origine.Bilancio_Composto))
+        Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'")
+        Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 25 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Seleziona(f, 300)
+            Clicca(f, "btnAggregato")
+            Dim Parametri As ParametriAggregatore = Finestra(Of ParametriAggregatore)()
+            CType(Campo(Parametri, "btnAggiungi"), Button).PerformClick()
+            Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
+            Scegli(Selettore, Arc.RigaBilancio(Archivio.Azienda, 100))
+            Scegli(Selettore, Arc.RigaBilancio(Archivio.AltraAzienda, 200))
+            Selettore.Close()
+            CType(Campo(Parametri, "chkPrimaColonna"), CheckBox).Checked = True
+            CType(Campo(Parametri, "btnOK"), Button).PerformClick()
+
+            Assert.Equal("300 901 100 1|300 902 200 1", Arc.Righe(Societa, "SELECT BilancioID, CodAzienda, CodBilancio, CAST(Fattore AS int) FROM RegoleAggregazione ORDER BY CodAzienda"))
+            Assert.Equal("125.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'"))
+
+            Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 40 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
+            Clicca(f, "btnGenera")
+            Assert.Equal("140.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'"))
+        End Using
+        Messaggi.Stop()
+        Assert.Equal("Aggregazione completata.", Messaggi.Testi(0))
+    End Sub
+
+    ''' <summary>
     ''' The transcoding of another balance, of another company, is copied over the balance's own;
     ''' Cancella trascodifica then deletes it.
     ''' </summary>

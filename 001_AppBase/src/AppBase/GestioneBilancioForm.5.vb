@@ -223,7 +223,9 @@ Partial Public Class GestioneBilancioForm
 		End If
 		BilAggregato.CodAzienda = AppEnv.EnvAziende.AziendaCorrente
 		BilAggregato.BilancioAggregato = prvTesteBilancio.GetCurrentRow
-		BilAggregato.RiduzioneCifreImporti = 1
+		' No digits are dropped: the aggregated amounts are the weighted sums themselves (1 would
+		' divide every amount by ten).
+		BilAggregato.RiduzioneCifreImporti = 0
 		frmParametriAggregatore.Aggregatore = BilAggregato
 		frmParametriAggregatore.Show()
 	End Sub
