@@ -262,6 +262,53 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' Nuovo with the reclassified kind chosen makes, from the selected balance, a balance of the
+    ''' destination structure of the chosen reclassification, with its mappings; Genera then fills
+    ''' it from the source balance's amounts.
+    ''' </summary>
+    <Fact>
+    Public Sub BilancioRiclassificatoGenerato()
+        Arc.Dati(Archivio.Catalogo, _
+                 "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, StruttCompatibile, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'RIC', 'Schema sintetico', 0, 1, 0, 'T', 'T', 0)", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, 'A', '000', 'P', 'C', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, 'A', '001', 'P', 'S', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (2, 'A', '000', 1, 'Attivo')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (2, 'A', '001', 1, 'Crediti')", _
+                 "INSERT INTO StruttureRiclassificheTeste (Codice, Descrizione, StrutturaSrc, StrutturaDest, UsaSecondaDivisa) VALUES (1, 'CEE in sintetico', 1, 2, 'F')", _
+                 "INSERT INTO StruttureRiclassifiche (Codice, ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno, Regola, AppRegolaSuSottoConto) VALUES (1, '10', '001', 'A', '001', 1, 0, 'T')", _
+                 "INSERT INTO StruttureRiclassifiche (Codice, ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno, Regola, AppRegolaSuSottoConto) VALUES (1, '10', '002', 'A', '001', 1, 0, 'T')")
+        Try
+            Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+            Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
+                     "UPDATE BilanciRighe SET Importo = 30 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '002'")
+            Dim Messaggi As New Risposte()
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                Seleziona(f, 100)
+                Menu(f, "MIFlagBilRicl")
+                Clicca(f, "btnNuovo")
+                Dim Zoom As AppWindows.ZoomForm = CType(Campo(f, "currZoomRiclassifiche"), AppWindows.ZoomForm)
+                Application.DoEvents()
+                Assert.Equal(1, Zoom.ZoomGrid.GridView2.RowCount)
+                Scegli(Zoom, 0)
+
+                Dim Codice As Integer = CInt(Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Origine = 2"))
+                Assert.Equal("Bilancio 2025 (CEE - RIC) 2 100 1 T", Arc.Righe(Societa, "SELECT DescBilancio, CodStruttura, RiclassificaBilSrc, CodRiclassifica, Predefinito FROM BilanciTeste WHERE Codice = " & Codice))
+                Assert.Equal("A 000|A 001", Arc.Righe(Societa, "SELECT Conto, SottoConto FROM BilanciRighe WHERE BilancioID = " & Codice & " ORDER BY Conto, SottoConto"))
+                Assert.Equal("10 001 A 001|10 002 A 001", Arc.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
+
+                Seleziona(f, Codice)
+                Clicca(f, "btnGenera")
+                Assert.Equal("130.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = " & Codice & " AND Conto = 'A' AND Sottoconto = '001'"))
+            End Using
+            Messaggi.Stop()
+            ' The source balance was never adjusted: its own amounts are reclassified.
+            Assert.Equal({"Il bilancio di origine non ha il bilancio rettificato: la riclassifica usa gli importi del bilancio."}, Messaggi.Testi.ToArray)
+        Finally
+            Arc.Dati(Archivio.Catalogo, "DELETE FROM StruttureRiclassifiche", "DELETE FROM StruttureRiclassificheTeste", "DELETE FROM StruttureRigheTrad WHERE Codice = 2", "DELETE FROM StruttureRighe WHERE Codice = 2", "DELETE FROM StruttureTeste WHERE Codice = 2")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The transcoding of another balance, of another company, is copied over the balance's own;
     ''' Cancella trascodifica then deletes it.
     ''' </summary>

@@ -128,6 +128,12 @@ Friend Module Utente
         Gestore.DynamicInvoke(Riga, Nothing)
     End Sub
 
+    ''' <summary>A double click on a row of a zoom window: the row is handed to its opener and the zoom closes.</summary>
+    Public Sub Scegli(ByVal Zoom As AppWindows.ZoomForm, ByVal Riga As Integer)
+        Zoom.ZoomGrid.GridView2.FocusedRowHandle = Riga
+        GetType(AppWindows.ZoomForm).GetMethod("SelectFocusedRow", Tutti).Invoke(Zoom, Nothing)
+    End Sub
+
     ''' <summary>
     ''' Reads the next modal window of the given type once shown (the text of a report, the rows of
     ''' a preview...) through Leggi, then closes it with the given result.
