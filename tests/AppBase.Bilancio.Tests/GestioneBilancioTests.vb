@@ -262,12 +262,10 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
-    ''' Nuovo with the reclassified kind chosen makes, from the selected balance, a balance of the
-    ''' destination structure of the chosen reclassification, with its mappings; Genera then fills
-    ''' it from the source balance's amounts.
+    ''' A second, synthetic structure (A: receivables) and the reclassification of the test
+    ''' structure into it: both sub-accounts of 10 go into A/001.
     ''' </summary>
-    <Fact>
-    Public Sub BilancioRiclassificatoGenerato()
+    Private Sub StrutturaRiclassificata()
         Arc.Dati(Archivio.Catalogo, _
                  "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, StruttCompatibile, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'RIC', 'Schema sintetico', 0, 1, 0, 'T', 'T', 0)", _
                  "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, 'A', '000', 'P', 'C', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
@@ -277,21 +275,42 @@ Public Class GestioneBilancioTests
                  "INSERT INTO StruttureRiclassificheTeste (Codice, Descrizione, StrutturaSrc, StrutturaDest, UsaSecondaDivisa) VALUES (1, 'CEE in sintetico', 1, 2, 'F')", _
                  "INSERT INTO StruttureRiclassifiche (Codice, ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno, Regola, AppRegolaSuSottoConto) VALUES (1, '10', '001', 'A', '001', 1, 0, 'T')", _
                  "INSERT INTO StruttureRiclassifiche (Codice, ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno, Regola, AppRegolaSuSottoConto) VALUES (1, '10', '002', 'A', '001', 1, 0, 'T')")
+    End Sub
+
+    Private Sub TogliStrutturaRiclassificata()
+        Arc.Dati(Archivio.Catalogo, "DELETE FROM StruttureRiclassifiche", "DELETE FROM StruttureRiclassificheTeste", "DELETE FROM StruttureRigheTrad WHERE Codice = 2", "DELETE FROM StruttureRighe WHERE Codice = 2", "DELETE FROM StruttureTeste WHERE Codice = 2")
+    End Sub
+
+    ''' <summary>
+    ''' Nuovo, with the reclassified kind chosen, on the selected balance: the only
+    ''' reclassification is chosen in its zoom; returns the new balance's code.
+    ''' </summary>
+    Private Function NuovoRiclassificato(ByVal f As GestioneBilancioForm, ByVal Origine As Integer) As Integer
+        Seleziona(f, Origine)
+        Menu(f, "MIFlagBilRicl")
+        Clicca(f, "btnNuovo")
+        Dim Zoom As AppWindows.ZoomForm = CType(Campo(f, "currZoomRiclassifiche"), AppWindows.ZoomForm)
+        Application.DoEvents()
+        Assert.Equal(1, Zoom.ZoomGrid.GridView2.RowCount)
+        Scegli(Zoom, 0)
+        Return CInt(Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Origine = 2"))
+    End Function
+
+    ''' <summary>
+    ''' Nuovo with the reclassified kind chosen makes, from the selected balance, a balance of the
+    ''' destination structure of the chosen reclassification, with its mappings; Genera then fills
+    ''' it from the source balance's amounts.
+    ''' </summary>
+    <Fact>
+    Public Sub BilancioRiclassificatoGenerato()
+        StrutturaRiclassificata()
         Try
             Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
             Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
                      "UPDATE BilanciRighe SET Importo = 30 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '002'")
             Dim Messaggi As New Risposte()
             Using f As GestioneBilancioForm = ApriBilancioSocieta()
-                Seleziona(f, 100)
-                Menu(f, "MIFlagBilRicl")
-                Clicca(f, "btnNuovo")
-                Dim Zoom As AppWindows.ZoomForm = CType(Campo(f, "currZoomRiclassifiche"), AppWindows.ZoomForm)
-                Application.DoEvents()
-                Assert.Equal(1, Zoom.ZoomGrid.GridView2.RowCount)
-                Scegli(Zoom, 0)
-
-                Dim Codice As Integer = CInt(Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Origine = 2"))
+                Dim Codice As Integer = NuovoRiclassificato(f, 100)
                 Assert.Equal("Bilancio 2025 (CEE - RIC) 2 100 1 T", Arc.Righe(Societa, "SELECT DescBilancio, CodStruttura, RiclassificaBilSrc, CodRiclassifica, Predefinito FROM BilanciTeste WHERE Codice = " & Codice))
                 Assert.Equal("A 000|A 001", Arc.Righe(Societa, "SELECT Conto, SottoConto FROM BilanciRighe WHERE BilancioID = " & Codice & " ORDER BY Conto, SottoConto"))
                 Assert.Equal("10 001 A 001|10 002 A 001", Arc.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
@@ -304,8 +323,76 @@ Public Class GestioneBilancioTests
             ' The source balance was never adjusted: its own amounts are reclassified.
             Assert.Equal({"Il bilancio di origine non ha il bilancio rettificato: la riclassifica usa gli importi del bilancio."}, Messaggi.Testi.ToArray)
         Finally
-            Arc.Dati(Archivio.Catalogo, "DELETE FROM StruttureRiclassifiche", "DELETE FROM StruttureRiclassificheTeste", "DELETE FROM StruttureRigheTrad WHERE Codice = 2", "DELETE FROM StruttureRighe WHERE Codice = 2", "DELETE FROM StruttureTeste WHERE Codice = 2")
+            TogliStrutturaRiclassificata()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Riclassifica on a reclassified balance: a source sub-account is linked to a destination one
+    ''' with its sign, a rule removed, and Salva keeps the balance's own mappings so.
+    ''' </summary>
+    <Fact>
+    Public Sub RegoleDelRiclassificatoModificate()
+        StrutturaRiclassificata()
+        Try
+            Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+            Dim Messaggi As New Risposte()
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                Dim Codice As Integer = NuovoRiclassificato(f, 100)
+                Seleziona(f, Codice)
+                Clicca(f, "btnRiclassifica")
+                Dim r As Riclassifica = Finestra(Of Riclassifica)()
+                Dim Origine As AppComponents.AppGrid = CType(Campo(r, "GridOrigine"), AppComponents.AppGrid)
+                Dim Destinazione As AppComponents.AppGrid = CType(Campo(r, "GridDestinazione"), AppComponents.AppGrid)
+                Dim Regole As AppComponents.AppGrid = CType(Campo(r, "AppGrid1"), AppComponents.AppGrid)
+                Assert.Equal({"10 001 1", "10 002 1", "20 001 0", "20 002 0"}, Righe(Origine, "Conto", "Sottoconto", "NumContiRicl"))
+                Assert.Equal({"A 001"}, Righe(Destinazione, "Conto", "Sottoconto"))
+
+                Vai(Origine, "Sottoconto", "001", "Conto", "20")
+                Vai(Destinazione, "Sottoconto", "001")
+                Scrivi(Campo(r, "LookUpSegno"), CShort(-1))
+                CType(Campo(r, "btnCollega"), Button).PerformClick()
+                Vai(Regole, "SottocontoSrc", "002")
+                CType(Campo(r, "btnRimuovi"), Button).PerformClick()
+                CType(Campo(r, "btnSalva"), Button).PerformClick()
+
+                Assert.Equal("10 001 A 001 1|20 001 A 001 -1", Arc.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
+                Assert.Equal({"10 001 1", "10 002 0", "20 001 1", "20 002 0"}, Righe(Origine, "Conto", "Sottoconto", "NumContiRicl"))
+                r.Close()
+            End Using
+            Messaggi.Stop()
+            Assert.Empty(Messaggi.Testi)
+        Finally
+            TogliStrutturaRiclassificata()
+        End Try
+    End Sub
+
+    ''' <summary>The rows a grid shows, each as the given columns' values joined by spaces.</summary>
+    Private Shared Function Righe(ByVal Griglia As AppComponents.AppGrid, ByVal ParamArray Colonne() As String) As String()
+        Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = CType(Griglia.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        Dim Elenco As New List(Of String)
+        For i As Integer = 0 To Vista.RowCount - 1
+            Dim Riga As DataRow = Vista.GetDataRow(i)
+            Elenco.Add(String.Join(" ", (From c In Colonne Select Valore = Riga(c).ToString).ToArray))
+        Next
+        Return Elenco.ToArray
+    End Function
+
+    ''' <summary>Focuses the first row of a grid with the given values (column, value pairs).</summary>
+    Private Shared Sub Vai(ByVal Griglia As AppComponents.AppGrid, ByVal ParamArray Valori() As String)
+        Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = CType(Griglia.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        For i As Integer = 0 To Vista.RowCount - 1
+            Dim Riga As DataRow = Vista.GetDataRow(i)
+            Dim Trovata As Boolean = True
+            For j As Integer = 0 To Valori.Length - 1 Step 2
+                If Riga(Valori(j)).ToString <> Valori(j + 1) Then Trovata = False
+            Next
+            If Trovata Then
+                Vista.FocusedRowHandle = i
+                Return
+            End If
+        Next
+        Throw New ArgumentException(String.Join(" ", Valori))
     End Sub
 
     ''' <summary>
