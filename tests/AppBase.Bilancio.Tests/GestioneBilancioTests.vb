@@ -251,7 +251,7 @@ Public Class GestioneBilancioTests
             CType(Campo(Parametri, "btnOK"), Button).PerformClick()
 
             Assert.Equal("300 901 100 1|300 902 200 1", Arc.Righe(Societa, "SELECT BilancioID, CodAzienda, CodBilancio, CAST(Fattore AS int) FROM RegoleAggregazione ORDER BY CodAzienda"))
-            Assert.Equal("125.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'"))
+            Assert.Equal("125.00#Aggregazione completata.", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'") & "#" & String.Join("|", Messaggi.Testi.ToArray))
 
             Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 40 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
             Clicca(f, "btnGenera")
@@ -521,6 +521,87 @@ Public Class GestioneBilancioTests
             Assert.Contains("Conto / sottoconto  : 10 / 001", Stampa)
             Assert.Contains("Importo             : 1.500,50", Stampa)
         End Using
+    End Sub
+
+    ''' <summary>The report a viewer was given, as the viewer shows it from the report files the build puts beside the program.</summary>
+    Private Function Stampa(ByVal Viewer As frmReportView) As String
+        Using Mostra As New frmReportView
+            Mostra.rptPath = AppDomain.CurrentDomain.BaseDirectory & "\Report"
+            Mostra.rptName = Viewer.rptName
+            Mostra.rptTable = Viewer.rptTable
+            Mostra.rptParameters = Viewer.rptParameters
+            Mostra.Show()
+            Return CType(Campo(Campo(Mostra, "CrystalReportViewer1"), "pageView"), TextBox).Text
+        End Using
+    End Function
+
+    ''' <summary>The report a menu item of Stampe opens, answered as the given messages.</summary>
+    Private Function StampaDelMenu(ByVal f As GestioneBilancioForm, ByVal Voce As String, ByVal NomeReport As String) As String
+        Dim Viewer As frmReportView = Nothing
+        QuandoAperta(Of frmReportView)(Sub(r) Viewer = r, DialogResult.OK)
+        Menu(f, Voce)
+        Assert.Equal(NomeReport, Viewer.rptName)
+        Return Stampa(Viewer)
+    End Function
+
+    ''' <summary>
+    ''' The other reports of Stampe: the transcoded balance (after its options), the adjustments
+    ''' (all of them, then the intercompany ones), the adjustments by account, and the data on
+    ''' accounts no longer in the balance; each shows its rows through its report file.
+    ''' </summary>
+    <Fact>
+    Public Sub StampeDelBilancio()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D}, New Object() {"X99", "Conto chiuso", 70D})
+        Arc.Dati(Societa, _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')", _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'X99', '30', '001', 'F', 1, 0, 'T')", _
+                 "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, EffettoSuPN, EffettoSuU, Abilita) VALUES (100, 1, 0, 'Svalutazione crediti', -200, -200, 'T')", _
+                 "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi, CodAziendaDa) VALUES (1, 100, 1, '10', '001', 'S', 0, 200, 'F', 901)", _
+                 "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, EffettoSuPN, EffettoSuU, Abilita) VALUES (100, 2, 100, 'Elisione crediti verso Società Due', 0, 0, 'T')", _
+                 "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi, CodAziendaDa, CodAziendaA) VALUES (2, 100, 2, '10', '002', 'S', 0, 50, 'F', 901, 902)")
+        Try
+            Dim Messaggi As New Risposte(DialogResult.No, DialogResult.No)
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                QuandoAperta(Of ParametriReportTrascodifica)(Sub(p)
+                                                             End Sub, DialogResult.OK)
+                Dim Testo As String = StampaDelMenu(f, "MIBT", "rptBilancioTrascodifica.rpt")
+                Assert.Contains("BILANCIO TRASCODIFICATO - Società Uno", Testo)
+                Assert.Contains("Conto / sottoconto  : 10 / 001  Crediti verso clienti", Testo)
+                Assert.Contains("Conto dati bilancio : C01  Clienti Italia", Testo)
+                Assert.Contains("Importo             : 1.500,50", Testo)
+
+                Testo = StampaDelMenu(f, "MIR", "rptRettifiche.rpt")
+                Assert.Contains("RETTIFICHE - Società Uno - Bilancio 2025", Testo)
+                Assert.Contains("Rettifica 1  Svalutazione crediti   Società: S901", Testo)
+                Assert.Contains("Conto / sottoconto  : 10 / 001  Crediti verso clienti", Testo)
+                Assert.Contains("Dare                : 0,00   Avere: 200,00", Testo)
+                Assert.DoesNotContain("Elisione", Testo)
+
+                Testo = StampaDelMenu(f, "MIRI", "rptRettificheI.rpt")
+                Assert.Contains("RETTIFICHE INTERCOMPANY - Società Uno - Bilancio 2025", Testo)
+                Assert.Contains("Rettifica 2  Elisione crediti verso Società Due   Società: S902", Testo)
+                Assert.Contains("Conto / sottoconto  : 10 / 002  Crediti verso altri", Testo)
+                Assert.DoesNotContain("Svalutazione", Testo)
+
+                Testo = StampaDelMenu(f, "MIRC", "rptRettifichePerConto.rpt")
+                Assert.Contains("RETTIFICHE PER CONTO - Società Uno - Bilancio 2025", Testo)
+                Assert.Contains("Conto               : 10  Crediti", Testo)
+                Assert.Contains("Rettifica 1  Svalutazione crediti   Società: S901", Testo)
+
+                Testo = StampaDelMenu(f, "MIDBCE", "rptDatiBilancioContiEliminati.rpt")
+                Assert.Contains("DATI DI BILANCIO SU CONTI NON PRESENTI NEL BILANCIO - Società Uno", Testo)
+                Assert.Contains("Conto dati bilancio : X99  Conto chiuso", Testo)
+                Assert.Contains("Conto / sottoconto  : 30 / 001", Testo)
+                Assert.DoesNotContain("C01", Testo)
+            End Using
+            Messaggi.Stop()
+            ' The viewers the screen opens look in the test runner's folder, where no report is.
+            Assert.Equal({"Stampare solo le rettifiche abilitate?", "Stampare solo le rettifiche abilitate?"}, _
+                         (From t In Messaggi.Testi Where Not t.StartsWith("Report non trovato")).ToArray)
+        Finally
+            Arc.Dati(Societa, "DELETE FROM RettificheRighe", "DELETE FROM RettificheTeste", "DELETE FROM Aziende")
+        End Try
     End Sub
 
 End Class

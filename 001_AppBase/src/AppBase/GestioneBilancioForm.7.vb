@@ -359,12 +359,21 @@ Partial Public Class GestioneBilancioForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' The adjustment reports read the companies of the lines (Aziende) in the company database:
+    ''' its copy is refreshed from the central one when that changed since the session started.
+    ''' </summary>
+    Private Sub AggiornaAziendeLocali()
+        If AppEnv.EnvTabManager.chkLoadTab(AppObject.TabManager.TabID.Aziende) Then AppEnv.EnvTabManager.CopyTab(AppObject.TabManager.TabID.Aziende)
+    End Sub
+
     Private Sub MIR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIR.Click
         'Rettifiche
         Dim CRRettifiche As CRRettifiche
         Dim arrParameters As New ArrayList
         Dim OnlyRifer As Boolean = False
 
+        AggiornaAziendeLocali()
         arrParameters.Add(New ValueDescriptionItem(Me.AppEnv.EnvAziende.RagioneSociale, "RagioneSociale"))
         arrParameters.Add(New ValueDescriptionItem(prvTesteBilancio.Item("DescBilancio"), "DescBilancio"))
         OnlyRifer = (MsgBox(CStr(ResourceMgr.GetObject("InfoMsg_3")), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes)
@@ -393,6 +402,7 @@ Partial Public Class GestioneBilancioForm
         Dim arrParameters As New ArrayList
         Dim OnlyRifer As Boolean = False
 
+        AggiornaAziendeLocali()
         arrParameters.Add(New ValueDescriptionItem(Me.AppEnv.EnvAziende.RagioneSociale, "RagioneSociale"))
         arrParameters.Add(New ValueDescriptionItem(prvTesteBilancio.Item("DescBilancio"), "DescBilancio"))
         OnlyRifer = (MsgBox(CStr(ResourceMgr.GetObject("InfoMsg_3")), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes)
@@ -445,6 +455,7 @@ Partial Public Class GestioneBilancioForm
         Dim CRRettifichePerConto As CRRettifichePerConto
         Dim arrParameters As New ArrayList
 
+        AggiornaAziendeLocali()
         arrParameters.Add(New ValueDescriptionItem(Me.AppEnv.EnvAziende.RagioneSociale, "RagioneSociale"))
         arrParameters.Add(New ValueDescriptionItem(prvTesteBilancio.Item("DescBilancio"), "DescBilancio"))
 
