@@ -114,7 +114,7 @@ Public Class Archivio
     Public Sub Svuota()
         For Each CodAzienda As Integer In New Integer() {Azienda, AltraAzienda}
             Dati(Db(CodAzienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM BilanciFormule", "DELETE FROM Trascodifica", _
-                 "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp", "DELETE FROM RegoleAggregazione", "DELETE FROM BilanciRiclassifiche", "DELETE FROM DatiExtra", "DELETE FROM BilanciDatiTabelle")
+                 "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp", "DELETE FROM RegoleAggregazione", "DELETE FROM BilanciRiclassifiche", "DELETE FROM DatiExtra", "DELETE FROM BilanciDatiTabelle", "DELETE FROM BilanciDatiExtra", "DELETE FROM DatiEsterni", "DELETE FROM BilanciDatiEsterni", "DELETE FROM DatiEsterniErroriImp")
         Next
     End Sub
 

@@ -88,4 +88,69 @@ Public Class ImportazioneTests
             Arc.Dati(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 9301", "DELETE FROM Tracciati_Righe WHERE Codice = 903", "DELETE FROM Tracciati_Teste WHERE Codice = 903")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The import window opened on a balance for another kind of data (as the adjusted balance's
+    ''' screen opens it): extra-accounting data or external data, through a layout of its table.
+    ''' </summary>
+    Private Function ImportaNelBilancio(ByVal Tipo As ImportaDatiExt.Tipo, ByVal Tracciato As Integer, ByVal Righe() As String) As Integer
+        Dim NomeFile As String = Path.Combine(Arc.Cartella, "Dati" & CInt(Tipo) & ".csv")
+        File.WriteAllLines(NomeFile, Righe)
+        Using f As New ImportaDatiExt
+            f.AppEnv = Env
+            f.CodiceBilancio = 100
+            f.TipoImportazione = Tipo
+            f.Show()
+            Application.DoEvents()
+            Scrivi(Campo(f, "LookUpTracciato"), Tracciato)
+            Scrivi(Campo(f, "ButtonEditFile"), NomeFile)
+            Scrivi(Campo(f, "txtDescrizione"), "Dati di prova")
+            CType(Campo(f, "btnImporta"), Button).PerformClick()
+            Dim Elenco As AppComponents.AppGrid = CType(Campo(f, "AppGrid1"), AppComponents.AppGrid)
+            Assert.Equal(1, Elenco.GridView2.RowCount)
+            Assert.Equal(Righe.Length, CInt(Elenco.GridView2.GetDataRow(0)("TotData")))
+            Return CInt(Elenco.GridView2.GetDataRow(0)("Codice"))
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Extra-accounting data and external data are imported into the balance as data sets of
+    ''' their kind, each linked to the balance and listed with its row count.
+    ''' </summary>
+    <Fact>
+    Public Sub DatiExtraEDatiEsterniDelBilancio()
+        Dim Globale As String = Archivio.Catalogo
+        Arc.Dati(Globale, _
+                 "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) VALUES (904, 1, 'Dati extracontabili', 'DatiExtra', 0, ';', ',', '.', 'F', 'T')", _
+                 "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (904, 1, 'CodDefinizione', '0')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Riga', 1, NULL, 'CodInterno', 1, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Codice', 2, NULL, 'Codice', 10, 'F')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Descr', 3, NULL, 'Descrizione', 10, 'F')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Valore', 4, NULL, 'Valore', 1, 'F')", _
+                 "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) VALUES (905, 1, 'Dati esterni', 'DatiEsterni', 0, ';', ',', '.', 'F', 'T')", _
+                 "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (905, 1, 'CodDefinizione', '0')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (905, 1, 'Tabella', 1, NULL, 'CodTabella', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (905, 1, 'Riga', 2, NULL, 'PosRiga', 1, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (905, 1, 'Colonna', 3, NULL, 'Colonna', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (905, 1, 'Valore', 4, NULL, 'Valore', 1, 'F')")
+        Try
+            Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+            Dim Societa As String = Archivio.Db(Archivio.Azienda)
+            Dim Messaggi As New Risposte()
+
+            Dim Extra As Integer = ImportaNelBilancio(ImportaDatiExt.Tipo.DATI_EXTRA, 904, {"1;DIP;Dipendenti;12", "2;MQ;Superficie;1.250,5"})
+            Assert.Equal("Dati di prova E 904", Arc.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato FROM DefinizioneDatiExt WHERE Codice=" & Extra))
+            Assert.Equal("100", Arc.Righe(Societa, "SELECT BilancioID FROM BilanciDatiExtra WHERE DatiExtraID=" & Extra))
+            Assert.Equal("DIP Dipendenti 12.00000|MQ Superficie 1250.50000", Arc.Righe(Societa, "SELECT Codice, Descrizione, Valore FROM DatiExtra WHERE CodDefinizione=" & Extra & " ORDER BY Codice"))
+
+            Dim Esterni As Integer = ImportaNelBilancio(ImportaDatiExt.Tipo.DATI_ESTERNI, 905, {"PERS;1;A;10", "PERS;1;B;20", "PERS;2;A;30"})
+            Assert.Equal("Dati di prova S 905", Arc.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato FROM DefinizioneDatiExt WHERE Codice=" & Esterni))
+            Assert.Equal("100", Arc.Righe(Societa, "SELECT BilancioID FROM BilanciDatiEsterni WHERE DatiEsterniID=" & Esterni))
+            Assert.Equal("PERS 1 A 10.00000|PERS 1 B 20.00000|PERS 2 A 30.00000", Arc.Righe(Societa, "SELECT CodTabella, PosRiga, Colonna, Valore FROM DatiEsterni WHERE CodDefinizione=" & Esterni & " ORDER BY PosRiga, Colonna"))
+            Messaggi.Stop()
+            Assert.Equal({"Importazione completata: 2 righe lette, 0 errori.", "Importazione completata: 3 righe lette, 0 errori."}, Messaggi.Testi.ToArray)
+        Finally
+            Arc.Dati(Globale, "DELETE FROM Tracciati_Righe WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Teste WHERE Codice IN (904, 905)")
+        End Try
+    End Sub
 End Class
