@@ -39,7 +39,16 @@ Public Class DocumentiTests
         ' A print layout of structure 1 and the company's Word template.
         Prg.Esegui(Programma.Catalogo, "DELETE FROM Nota WHERE Codice = 931",
                    "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (931, 'Relazione', 1, '\Documenti\Layout\Relazione931.rtf', 2)")
-        Scrivi("\Documenti\Layout\Relazione931.rtf", "{\rtf1\ansi Relazione sulla gestione\par Crediti: < Formula : Valuta;CONTO('10') >\par < Interruzione di Pagina >\par Fine\par}")
+        Scrivi("\Documenti\Layout\Relazione931.rtf", "{\rtf1\ansi Relazione sulla gestione\par Crediti: < Formula : Valuta;CONTO('10') >\par < Interruzione di Pagina >\par < Tabella : TCR >\par Fine\par}")
+        ' The balance's note table TCR (Tipo 1, as the tables of a note copied from the standard
+        ' note are), calculated on the adjusted balance: the receivables by formula.
+        Prg.Esegui(Db, "DELETE FROM TabelleTesta WHERE Codice = 9310", "DELETE FROM TabelleCelle WHERE Codice = 9310",
+                   "DELETE FROM TabelleCelleContTesto WHERE Codice = 9310", "DELETE FROM TabelleCelleContNum WHERE Codice = 9310", "DELETE FROM TabelleCelleForm WHERE Codice = 9310",
+                   "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (9310, 'TCR', 31, 'Crediti', 1, 1, 2, 2, 0, 1, 2)",
+                   "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (9310, 1, 1, 1, -1, 'T', 0), (9310, 1, 2, 1, -1, 'T', 0), (9310, 2, 1, 1, -1, 'T', 0), (9310, 2, 2, 3, 2, 'T', 0)",
+                   "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9310, 1, 1, 1, 'Voce'), (9310, 1, 2, 1, 'Importo'), (9310, 2, 1, 1, 'Crediti')",
+                   "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (9310, 2, 2, 310.8, 310.8)",
+                   "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (9310, 2, 2, 1, 'CONTO(''10'')')")
         Scrivi("\Documenti\A781\Layout.Dotx", "{\rtf1\ansi Alfa Spa\par}")
         Dim Main As Form = FinestraPrincipale()
         Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 31)
@@ -59,8 +68,8 @@ Public Class DocumentiTests
         Next
 
         Assert.Contains("è stato generato", Messaggio.ToString)
-        ' The template, then the layout with its formula valued on the adjusted balance.
-        Assert.Equal("Alfa Spa|Relazione sulla gestione|Crediti: " & Format(310.8D, Prg.NuovoAppEnv(Programma.Azienda).FormatoValuta) & "|^|Fine", Testo(Documento))
+        ' The template, then the layout with its formula valued on the adjusted balance and its table.
+        Assert.Equal("Alfa Spa|Relazione sulla gestione|Crediti: " & Format(310.8D, Prg.NuovoAppEnv(Programma.Azienda).FormatoValuta) & "|^|Voce|Importo|Crediti|" & Format(310.8D, "#,##0.00") & "||Fine", Testo(Documento))
         f.Close()
         Main.Close()
     End Sub
