@@ -9,10 +9,7 @@ Public Class GestioneBilancioTests
 
     Public Sub New(ByVal Arc As Archivio)
         Me.Arc = Arc
-        For Each Azienda As Integer In New Integer() {Archivio.Azienda, Archivio.AltraAzienda}
-            Arc.Dati(Archivio.Db(Azienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM BilanciFormule", "DELETE FROM Trascodifica", _
-                     "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp")
-        Next
+        Arc.Svuota()
         Env = Arc.NuovoAppEnv()
     End Sub
 
@@ -169,6 +166,236 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' Genera calculates the balance from its imported data through the transcoding: each
+    ''' sub-account takes the signed sum of the accounts mapped on it (the accounts' rows take their
+    ''' formulas, none here); the balance's detail then opens on the figures.
+    ''' </summary>
+    <Fact>
+    Public Sub GeneraDaiDatiTrascodificati()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D}, New Object() {"C02", "Clienti estero", 300D}, New Object() {"F01", "Fornitori", -900D})
+        Arc.Dati(Societa, _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')", _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C02', '10', '002', 'F', 1, 0, 'T')", _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'F01', '20', '001', 'F', -1, 0, 'T')")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Clicca(f, "btnGenera")
+            Dim Dettaglio As DettaglioBilancio = Finestra(Of DettaglioBilancio)()
+            Dettaglio.Close()
+        End Using
+        Messaggi.Stop()
+
+        Assert.Equal("10 001 1500.50|10 002 300.00|20 001 900.00|20 002 0.00", _
+                     Arc.Righe(Societa, "SELECT Conto, SottoConto, CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID=100 AND SottoConto<>'000' ORDER BY Conto, SottoConto"))
+        Assert.Empty(Messaggi.Testi)
+    End Sub
+
+    ''' <summary>
+    ''' Aggiorna da struttura shows in a preview the rows the structure added or removed since the
+    ''' balance was made; accepted and confirmed, the balance takes them, with their translations.
+    ''' </summary>
+    <Fact>
+    Public Sub AggiornatoDallaStruttura()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Dati(Archivio.Catalogo, _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) " & _
+                 "VALUES (1, '20', '003', 'P', 'S', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '20', '003', 1, 'Debiti verso banche')")
+        Try
+            Dim Anteprima As New List(Of String)
+            Dim Messaggi As New Risposte(DialogResult.Yes)
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                QuandoAperta(Of AppWindows.PreviewForm)(Sub(p)
+                                                            Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = p.ZoomGrid.GridView2
+                                                            For i As Integer = 0 To Vista.RowCount - 1
+                                                                Dim Riga As DataRow = Vista.GetDataRow(i)
+                                                                Anteprima.Add(Riga("Conto") & " " & Riga("Sottoconto") & " " & Riga("StatoAggiornamento").ToString)
+                                                            Next
+                                                        End Sub, DialogResult.OK)
+                Menu(f, "MIAggiornaStruttura")
+            End Using
+            Messaggi.Stop()
+
+            Assert.Equal({"10 000 0", "10 001 0", "10 002 0", "20 000 0", "20 001 0", "20 002 0", "20 003 " & CInt(AggiornaBilancio.StatoAggiornamento.Nuovo)}, Anteprima.ToArray)
+            Assert.Equal(1, Messaggi.Testi.Count)
+            Assert.Equal("20 003 Debiti verso banche", Arc.Righe(Societa, "SELECT r.Conto, r.SottoConto, t.Descrizione FROM BilanciRighe r INNER JOIN BilanciTraduzioni t ON t.BilancioID = r.BilancioID AND t.Conto = r.Conto AND t.SottoConto = r.SottoConto WHERE r.BilancioID=100 AND r.Conto='20' AND r.SottoConto='003'"))
+            Assert.Equal(7, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=100")))
+        Finally
+            Arc.Dati(Archivio.Catalogo, "DELETE FROM StruttureRigheTrad WHERE Codice=1 AND Conto='20' AND SottoConto='003'", "DELETE FROM StruttureRighe WHERE Codice=1 AND Conto='20' AND Sottoconto='003'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Aggregato on an aggregated balance: the balances of the companies that make it up are
+    ''' chosen, and OK adds their amounts into it; Genera later aggregates again by the saved rules.
+    ''' </summary>
+    <Fact>
+    Public Sub BilancioAggregatoDaDueSocieta()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
+        Arc.Bilancio(Archivio.Azienda, 300, "Aggregato 2025", "F", CInt(Origine.Bilancio_Composto))
+        Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'")
+        Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 25 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Seleziona(f, 300)
+            Clicca(f, "btnAggregato")
+            Dim Parametri As ParametriAggregatore = Finestra(Of ParametriAggregatore)()
+            CType(Campo(Parametri, "btnAggiungi"), Button).PerformClick()
+            Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
+            Scegli(Selettore, Arc.RigaBilancio(Archivio.Azienda, 100))
+            Scegli(Selettore, Arc.RigaBilancio(Archivio.AltraAzienda, 200))
+            Selettore.Close()
+            CType(Campo(Parametri, "chkPrimaColonna"), CheckBox).Checked = True
+            CType(Campo(Parametri, "btnOK"), Button).PerformClick()
+
+            Assert.Equal("300 901 100 1|300 902 200 1", Arc.Righe(Societa, "SELECT BilancioID, CodAzienda, CodBilancio, CAST(Fattore AS int) FROM RegoleAggregazione ORDER BY CodAzienda"))
+            Assert.Equal("125.00#Aggregazione completata.", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'") & "#" & String.Join("|", Messaggi.Testi.ToArray))
+
+            Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 40 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
+            Clicca(f, "btnGenera")
+            Assert.Equal("140.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'"))
+        End Using
+        Messaggi.Stop()
+        Assert.Equal("Aggregazione completata.", Messaggi.Testi(0))
+    End Sub
+
+    ''' <summary>
+    ''' A second, synthetic structure (A: receivables) and the reclassification of the test
+    ''' structure into it: both sub-accounts of 10 go into A/001.
+    ''' </summary>
+    Private Sub StrutturaRiclassificata()
+        Arc.Dati(Archivio.Catalogo, _
+                 "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, StruttCompatibile, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'RIC', 'Schema sintetico', 0, 1, 0, 'T', 'T', 0)", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, 'A', '000', 'P', 'C', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, 'A', '001', 'P', 'S', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (2, 'A', '000', 1, 'Attivo')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (2, 'A', '001', 1, 'Crediti')", _
+                 "INSERT INTO StruttureRiclassificheTeste (Codice, Descrizione, StrutturaSrc, StrutturaDest, UsaSecondaDivisa) VALUES (1, 'CEE in sintetico', 1, 2, 'F')", _
+                 "INSERT INTO StruttureRiclassifiche (Codice, ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno, Regola, AppRegolaSuSottoConto) VALUES (1, '10', '001', 'A', '001', 1, 0, 'T')", _
+                 "INSERT INTO StruttureRiclassifiche (Codice, ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno, Regola, AppRegolaSuSottoConto) VALUES (1, '10', '002', 'A', '001', 1, 0, 'T')")
+    End Sub
+
+    Private Sub TogliStrutturaRiclassificata()
+        Arc.Dati(Archivio.Catalogo, "DELETE FROM StruttureRiclassifiche", "DELETE FROM StruttureRiclassificheTeste", "DELETE FROM StruttureRigheTrad WHERE Codice = 2", "DELETE FROM StruttureRighe WHERE Codice = 2", "DELETE FROM StruttureTeste WHERE Codice = 2")
+    End Sub
+
+    ''' <summary>
+    ''' Nuovo, with the reclassified kind chosen, on the selected balance: the only
+    ''' reclassification is chosen in its zoom; returns the new balance's code.
+    ''' </summary>
+    Private Function NuovoRiclassificato(ByVal f As GestioneBilancioForm, ByVal Origine As Integer) As Integer
+        Seleziona(f, Origine)
+        Menu(f, "MIFlagBilRicl")
+        Clicca(f, "btnNuovo")
+        Dim Zoom As AppWindows.ZoomForm = CType(Campo(f, "currZoomRiclassifiche"), AppWindows.ZoomForm)
+        Application.DoEvents()
+        Assert.Equal(1, Zoom.ZoomGrid.GridView2.RowCount)
+        Scegli(Zoom, 0)
+        Return CInt(Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Origine = 2"))
+    End Function
+
+    ''' <summary>
+    ''' Nuovo with the reclassified kind chosen makes, from the selected balance, a balance of the
+    ''' destination structure of the chosen reclassification, with its mappings; Genera then fills
+    ''' it from the source balance's amounts.
+    ''' </summary>
+    <Fact>
+    Public Sub BilancioRiclassificatoGenerato()
+        StrutturaRiclassificata()
+        Try
+            Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+            Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
+                     "UPDATE BilanciRighe SET Importo = 30 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '002'")
+            Dim Messaggi As New Risposte()
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                Dim Codice As Integer = NuovoRiclassificato(f, 100)
+                Assert.Equal("Bilancio 2025 (CEE - RIC) 2 100 1 T", Arc.Righe(Societa, "SELECT DescBilancio, CodStruttura, RiclassificaBilSrc, CodRiclassifica, Predefinito FROM BilanciTeste WHERE Codice = " & Codice))
+                Assert.Equal("A 000|A 001", Arc.Righe(Societa, "SELECT Conto, SottoConto FROM BilanciRighe WHERE BilancioID = " & Codice & " ORDER BY Conto, SottoConto"))
+                Assert.Equal("10 001 A 001|10 002 A 001", Arc.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
+
+                Seleziona(f, Codice)
+                Clicca(f, "btnGenera")
+                Assert.Equal("130.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = " & Codice & " AND Conto = 'A' AND Sottoconto = '001'"))
+            End Using
+            Messaggi.Stop()
+            ' The source balance was never adjusted: its own amounts are reclassified.
+            Assert.Equal({"Il bilancio di origine non ha il bilancio rettificato: la riclassifica usa gli importi del bilancio."}, Messaggi.Testi.ToArray)
+        Finally
+            TogliStrutturaRiclassificata()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Riclassifica on a reclassified balance: a source sub-account is linked to a destination one
+    ''' with its sign, a rule removed, and Salva keeps the balance's own mappings so.
+    ''' </summary>
+    <Fact>
+    Public Sub RegoleDelRiclassificatoModificate()
+        StrutturaRiclassificata()
+        Try
+            Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+            Dim Messaggi As New Risposte()
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                Dim Codice As Integer = NuovoRiclassificato(f, 100)
+                Seleziona(f, Codice)
+                Clicca(f, "btnRiclassifica")
+                Dim r As Riclassifica = Finestra(Of Riclassifica)()
+                Dim Origine As AppComponents.AppGrid = CType(Campo(r, "GridOrigine"), AppComponents.AppGrid)
+                Dim Destinazione As AppComponents.AppGrid = CType(Campo(r, "GridDestinazione"), AppComponents.AppGrid)
+                Dim Regole As AppComponents.AppGrid = CType(Campo(r, "AppGrid1"), AppComponents.AppGrid)
+                Assert.Equal({"10 001 1", "10 002 1", "20 001 0", "20 002 0"}, Righe(Origine, "Conto", "Sottoconto", "NumContiRicl"))
+                Assert.Equal({"A 001"}, Righe(Destinazione, "Conto", "Sottoconto"))
+
+                Vai(Origine, "Sottoconto", "001", "Conto", "20")
+                Vai(Destinazione, "Sottoconto", "001")
+                Scrivi(Campo(r, "LookUpSegno"), CShort(-1))
+                CType(Campo(r, "btnCollega"), Button).PerformClick()
+                Vai(Regole, "SottocontoSrc", "002")
+                CType(Campo(r, "btnRimuovi"), Button).PerformClick()
+                CType(Campo(r, "btnSalva"), Button).PerformClick()
+
+                Assert.Equal("10 001 A 001 1|20 001 A 001 -1", Arc.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
+                Assert.Equal({"10 001 1", "10 002 0", "20 001 1", "20 002 0"}, Righe(Origine, "Conto", "Sottoconto", "NumContiRicl"))
+                r.Close()
+            End Using
+            Messaggi.Stop()
+            Assert.Empty(Messaggi.Testi)
+        Finally
+            TogliStrutturaRiclassificata()
+        End Try
+    End Sub
+
+    ''' <summary>The rows a grid shows, each as the given columns' values joined by spaces.</summary>
+    Private Shared Function Righe(ByVal Griglia As AppComponents.AppGrid, ByVal ParamArray Colonne() As String) As String()
+        Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = CType(Griglia.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        Dim Elenco As New List(Of String)
+        For i As Integer = 0 To Vista.RowCount - 1
+            Dim Riga As DataRow = Vista.GetDataRow(i)
+            Elenco.Add(String.Join(" ", (From c In Colonne Select Valore = Riga(c).ToString).ToArray))
+        Next
+        Return Elenco.ToArray
+    End Function
+
+    ''' <summary>Focuses the first row of a grid with the given values (column, value pairs).</summary>
+    Private Shared Sub Vai(ByVal Griglia As AppComponents.AppGrid, ByVal ParamArray Valori() As String)
+        Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = CType(Griglia.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        For i As Integer = 0 To Vista.RowCount - 1
+            Dim Riga As DataRow = Vista.GetDataRow(i)
+            Dim Trovata As Boolean = True
+            For j As Integer = 0 To Valori.Length - 1 Step 2
+                If Riga(Valori(j)).ToString <> Valori(j + 1) Then Trovata = False
+            Next
+            If Trovata Then
+                Vista.FocusedRowHandle = i
+                Return
+            End If
+        Next
+        Throw New ArgumentException(String.Join(" ", Valori))
+    End Sub
+
+    ''' <summary>
     ''' The transcoding of another balance, of another company, is copied over the balance's own;
     ''' Cancella trascodifica then deletes it.
     ''' </summary>
@@ -294,6 +521,87 @@ Public Class GestioneBilancioTests
             Assert.Contains("Conto / sottoconto  : 10 / 001", Stampa)
             Assert.Contains("Importo             : 1.500,50", Stampa)
         End Using
+    End Sub
+
+    ''' <summary>The report a viewer was given, as the viewer shows it from the report files the build puts beside the program.</summary>
+    Private Function Stampa(ByVal Viewer As frmReportView) As String
+        Using Mostra As New frmReportView
+            Mostra.rptPath = AppDomain.CurrentDomain.BaseDirectory & "\Report"
+            Mostra.rptName = Viewer.rptName
+            Mostra.rptTable = Viewer.rptTable
+            Mostra.rptParameters = Viewer.rptParameters
+            Mostra.Show()
+            Return CType(Campo(Campo(Mostra, "CrystalReportViewer1"), "pageView"), TextBox).Text
+        End Using
+    End Function
+
+    ''' <summary>The report a menu item of Stampe opens, answered as the given messages.</summary>
+    Private Function StampaDelMenu(ByVal f As GestioneBilancioForm, ByVal Voce As String, ByVal NomeReport As String) As String
+        Dim Viewer As frmReportView = Nothing
+        QuandoAperta(Of frmReportView)(Sub(r) Viewer = r, DialogResult.OK)
+        Menu(f, Voce)
+        Assert.Equal(NomeReport, Viewer.rptName)
+        Return Stampa(Viewer)
+    End Function
+
+    ''' <summary>
+    ''' The other reports of Stampe: the transcoded balance (after its options), the adjustments
+    ''' (all of them, then the intercompany ones), the adjustments by account, and the data on
+    ''' accounts no longer in the balance; each shows its rows through its report file.
+    ''' </summary>
+    <Fact>
+    Public Sub StampeDelBilancio()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D}, New Object() {"X99", "Conto chiuso", 70D})
+        Arc.Dati(Societa, _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')", _
+                 "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'X99', '30', '001', 'F', 1, 0, 'T')", _
+                 "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, EffettoSuPN, EffettoSuU, Abilita) VALUES (100, 1, 0, 'Svalutazione crediti', -200, -200, 'T')", _
+                 "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi, CodAziendaDa) VALUES (1, 100, 1, '10', '001', 'S', 0, 200, 'F', 901)", _
+                 "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, EffettoSuPN, EffettoSuU, Abilita) VALUES (100, 2, 100, 'Elisione crediti verso Società Due', 0, 0, 'T')", _
+                 "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi, CodAziendaDa, CodAziendaA) VALUES (2, 100, 2, '10', '002', 'S', 0, 50, 'F', 901, 902)")
+        Try
+            Dim Messaggi As New Risposte(DialogResult.No, DialogResult.No)
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                QuandoAperta(Of ParametriReportTrascodifica)(Sub(p)
+                                                             End Sub, DialogResult.OK)
+                Dim Testo As String = StampaDelMenu(f, "MIBT", "rptBilancioTrascodifica.rpt")
+                Assert.Contains("BILANCIO TRASCODIFICATO - Società Uno", Testo)
+                Assert.Contains("Conto / sottoconto  : 10 / 001  Crediti verso clienti", Testo)
+                Assert.Contains("Conto dati bilancio : C01  Clienti Italia", Testo)
+                Assert.Contains("Importo             : 1.500,50", Testo)
+
+                Testo = StampaDelMenu(f, "MIR", "rptRettifiche.rpt")
+                Assert.Contains("RETTIFICHE - Società Uno - Bilancio 2025", Testo)
+                Assert.Contains("Rettifica 1  Svalutazione crediti   Società: S901", Testo)
+                Assert.Contains("Conto / sottoconto  : 10 / 001  Crediti verso clienti", Testo)
+                Assert.Contains("Dare                : 0,00   Avere: 200,00", Testo)
+                Assert.DoesNotContain("Elisione", Testo)
+
+                Testo = StampaDelMenu(f, "MIRI", "rptRettificheI.rpt")
+                Assert.Contains("RETTIFICHE INTERCOMPANY - Società Uno - Bilancio 2025", Testo)
+                Assert.Contains("Rettifica 2  Elisione crediti verso Società Due   Società: S902", Testo)
+                Assert.Contains("Conto / sottoconto  : 10 / 002  Crediti verso altri", Testo)
+                Assert.DoesNotContain("Svalutazione", Testo)
+
+                Testo = StampaDelMenu(f, "MIRC", "rptRettifichePerConto.rpt")
+                Assert.Contains("RETTIFICHE PER CONTO - Società Uno - Bilancio 2025", Testo)
+                Assert.Contains("Conto               : 10  Crediti", Testo)
+                Assert.Contains("Rettifica 1  Svalutazione crediti   Società: S901", Testo)
+
+                Testo = StampaDelMenu(f, "MIDBCE", "rptDatiBilancioContiEliminati.rpt")
+                Assert.Contains("DATI DI BILANCIO SU CONTI NON PRESENTI NEL BILANCIO - Società Uno", Testo)
+                Assert.Contains("Conto dati bilancio : X99  Conto chiuso", Testo)
+                Assert.Contains("Conto / sottoconto  : 30 / 001", Testo)
+                Assert.DoesNotContain("C01", Testo)
+            End Using
+            Messaggi.Stop()
+            ' The viewers the screen opens look in the test runner's folder, where no report is.
+            Assert.Equal({"Stampare solo le rettifiche abilitate?", "Stampare solo le rettifiche abilitate?"}, _
+                         (From t In Messaggi.Testi Where Not t.StartsWith("Report non trovato")).ToArray)
+        Finally
+            Arc.Dati(Societa, "DELETE FROM RettificheRighe", "DELETE FROM RettificheTeste", "DELETE FROM Aziende")
+        End Try
     End Sub
 
 End Class

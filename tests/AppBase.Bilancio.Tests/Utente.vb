@@ -58,8 +58,12 @@ Friend Module Utente
         Public ReadOnly Testi As New List(Of String)
         Private ReadOnly Elenco As New Queue(Of DialogResult)
         Private ReadOnly Orologio As New Timer With {.Interval = 50}
+        ' Only the last test's answerer answers: one left running by a failed test would take the next one's boxes.
+        Private Shared Corrente As Risposte
 
         Public Sub New(ByVal ParamArray Risposte() As DialogResult)
+            If Corrente IsNot Nothing Then Corrente.Stop()
+            Corrente = Me
             For Each Risposta As DialogResult In Risposte
                 Elenco.Enqueue(Risposta)
             Next
@@ -122,6 +126,12 @@ Friend Module Utente
     Public Sub Scegli(ByVal Selettore As SelezionaBilancio, ByVal Riga As DataRow)
         Dim Gestore As [Delegate] = CType(Campo(Selettore, "SelectedRowEvent"), [Delegate])
         Gestore.DynamicInvoke(Riga, Nothing)
+    End Sub
+
+    ''' <summary>A double click on a row of a zoom window: the row is handed to its opener and the zoom closes.</summary>
+    Public Sub Scegli(ByVal Zoom As AppWindows.ZoomForm, ByVal Riga As Integer)
+        Zoom.ZoomGrid.GridView2.FocusedRowHandle = Riga
+        GetType(AppWindows.ZoomForm).GetMethod("SelectFocusedRow", Tutti).Invoke(Zoom, Nothing)
     End Sub
 
     ''' <summary>
