@@ -244,8 +244,9 @@ Public Class AppBindingManager
 
 		' Validating is asked before uncheckedMoveTo, so it still sees the row being left;
 		' moving first would check the newly selected row instead. A change that stays on the
-		' table's current row leaves none (Mono's AddNew raises one more on the new row).
-		If IsValidationActive AndAlso Not (prvBindingManager.Position > -1 AndAlso CType(prvBindingManager.Current, DataRowView).Row Is prvAppDbTableObj.GetCurrentRow) AndAlso Not prvAppDbTableObj.Validating Then
+		' table's current row leaves none (Mono's AddNew raises one more on the new row), and so
+		' does one while the table has no current row yet (Mono raises one on an empty list).
+		If IsValidationActive AndAlso Not prvAppDbTableObj.GetCurrentRow Is Nothing AndAlso Not (prvBindingManager.Position > -1 AndAlso CType(prvBindingManager.Current, DataRowView).Row Is prvAppDbTableObj.GetCurrentRow) AndAlso Not prvAppDbTableObj.Validating Then
 			prvValidationError = True
 			Dim Ex As New AppDbValidatingErrorEventArgs(prvAppDbTableObj)
 			RaiseEvent RowValidatingError(Ex)

@@ -31,6 +31,17 @@ Friend Module Finestre
     End Sub
 
     ''' <summary>
+    ''' Lets the windows work (paint, timers) for a while.
+    ''' </summary>
+    Public Sub Attendi(ByVal Millisecondi As Integer)
+        Dim Fine As Date = Now.AddMilliseconds(Millisecondi)
+        Do While Now < Fine
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>
     ''' A field of the window or of one of its base classes, whatever its access.
     ''' </summary>
     Public Function Campo(ByVal Oggetto As Object, ByVal Nome As String) As Object
@@ -98,10 +109,13 @@ Friend Module Finestre
     ''' for a user; each one's text is kept.
     ''' </summary>
     Public ReadOnly Inattesi As New List(Of String)
+    Public ReadOnly Eccezioni As New List(Of Exception)
     Private Sorvegliante As Timer
     Private ReadOnly Visti As New Dictionary(Of Form, Integer)
 
     Public Sub Sorveglia()
+        Eccezioni.Clear()
+        AddHandler Application.ThreadException, AddressOf Eccezione
         Sorvegliante = New Timer With {.Interval = 1000}
         AddHandler Sorvegliante.Tick, Sub()
                                           For Each f As Form In New ArrayList(Application.OpenForms)
@@ -116,6 +130,16 @@ Friend Module Finestre
                                           Next
                                       End Sub
         Sorvegliante.Start()
+    End Sub
+
+    Private Sub Eccezione(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Eccezioni.Add(e.Exception)
+    End Sub
+
+    Public Sub FineSorveglianza()
+        RemoveHandler Application.ThreadException, AddressOf Eccezione
+        Sorvegliante.Stop()
+        Visti.Clear()
     End Sub
 
     ''' <summary>

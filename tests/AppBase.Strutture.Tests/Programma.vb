@@ -1,8 +1,7 @@
 ''' <summary>
 ''' The program as the tests start it: the Connessione settings of Bilancio.NET pointing at the SQL
 ''' Server stand-in, the global database made by the program's own script (the sections that
-''' "Creazione Archivi Base" runs) and a session logged in as the script's administrator, with a
-''' main window to hold the screens as AppMain does. The settings found before are put back at the end.
+''' "Creazione Archivi Base" runs) and a session logged in as the script's administrator. The settings found before are put back at the end.
 ''' </summary>
 Public Class Programma
     Implements IDisposable
@@ -19,7 +18,6 @@ Public Class Programma
     Public ReadOnly Cartella As String
     Private ReadOnly CartellaPrecedente As String
     Public ReadOnly Env As AppEnv
-    Public ReadOnly Principale As Form
 
     Public Sub New()
         For Each Sezione As String In Sezioni
@@ -52,9 +50,6 @@ Public Class Programma
         Env.EnvLogin.UserName = "admin"
         Env.EnvLogin.Password = "admin"
         Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
-        Principale = New Form With {.IsMdiContainer = True, .Size = New Size(1200, 900), .Text = "Bilancio.NET"}
-        Principale.Show()
-        Sorveglia()
     End Sub
 
     ''' <summary>
@@ -101,7 +96,6 @@ Public Class Programma
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Principale.Close()
         Environment.CurrentDirectory = CartellaPrecedente
         For Each Sezione As String In Sezioni
             Try
@@ -121,4 +115,31 @@ End Class
 <CollectionDefinition("Programma")>
 Public Class ProgrammaCollection
     Implements ICollectionFixture(Of Programma)
+End Class
+
+''' <summary>
+''' A test of the screens: the main window that holds them as AppMain does, made on the thread of
+''' the test (the windows of a thread live on its message loop), and the guard on the message boxes.
+''' </summary>
+Public MustInherit Class Prova
+    Implements IDisposable
+
+    Protected ReadOnly Prg As Programma
+    Protected ReadOnly Principale As Form
+
+    Protected Sub New(ByVal Prg As Programma)
+        Me.Prg = Prg
+        Inattesi.Clear()
+        Principale = New Form With {.IsMdiContainer = True, .Size = New Size(1200, 900), .Text = "Bilancio.NET"}
+        Principale.Show()
+        Sorveglia()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Principale.MdiChildren
+            f.Close()
+        Next
+        Principale.Close()
+        FineSorveglianza()
+    End Sub
 End Class

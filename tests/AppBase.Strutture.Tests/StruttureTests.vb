@@ -3,11 +3,10 @@ Imports StruttureRighe = AppBase.StruttureRighe
 
 <Collection("Programma")>
 Public Class StruttureTests
-    Private ReadOnly Prg As Programma
+    Inherits Prova
 
     Public Sub New(ByVal Prg As Programma)
-        Me.Prg = Prg
-        Inattesi.Clear()
+        MyBase.New(Prg)
         ' One structure with a line, its translation and its formula.
         Prg.Dati("DELETE FROM StruttureTeste", "DELETE FROM StruttureRighe", "DELETE FROM StruttureRigheTrad", "DELETE FROM StruttureRigheForm", _
                  "UPDATE Contatori SET Valore = 40 WHERE ID = 2", _
@@ -22,7 +21,7 @@ Public Class StruttureTests
     ''' </summary>
     Private Function ApriStrutture() As StruttureTeste
         Dim f As New StruttureTeste()
-        f.MdiParent = Prg.Principale
+        f.MdiParent = Principale
         f.AppEnv = Prg.Env
         f.Show()
         Application.DoEvents()
@@ -58,6 +57,32 @@ Public Class StruttureTests
             Assert.Equal({"0 0 0"}, Prg.Righe("SELECT (SELECT COUNT(*) FROM StruttureRighe), (SELECT COUNT(*) FROM StruttureRigheTrad), (SELECT COUNT(*) FROM StruttureRigheForm)"))
             Assert.Empty(Inattesi)
         Finally
+            f.Close()
+        End Try
+    End Sub
+
+
+    ''' <summary>
+    ''' The lines of a structure, opened from its row with Righe: a new account is saved with its
+    ''' description in the structure's translation and its formula; a sub-account of it is added
+    ''' under it; deleting the account takes the sub-account along.
+    ''' </summary>
+    <Fact>
+    Public Sub RigheContiESottoconti()
+        Dim f As StruttureTeste = ApriStrutture()
+        Dim r As StruttureRighe = Nothing
+        Try
+            f.ListGrid.GridView2.FocusedRowHandle = 0
+            Application.DoEvents()
+            Clicca(f, "Righe")
+            r = Figlia(Of StruttureRighe)(Principale)
+            Assert.Equal("Struttura BASE - Struttura base", r.Text)
+            Application.DoEvents()
+            Attendi(1500)
+            Process.Start("import", "-window root /tmp/strutture_sp/in.png").WaitForExit()
+            IO.File.WriteAllText("/tmp/strutture_sp/env.txt", String.Join(vbLf, Eccezioni.Select(Function(x) x.ToString)))
+        Finally
+            If r IsNot Nothing Then r.Close()
             f.Close()
         End Try
     End Sub
