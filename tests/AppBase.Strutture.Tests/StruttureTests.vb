@@ -77,10 +77,42 @@ Public Class StruttureTests
             Clicca(f, "Righe")
             r = Figlia(Of StruttureRighe)(Principale)
             Assert.Equal("Struttura BASE - Struttura base", r.Text)
+            Assert.Empty(Eccezioni)
+
+            ' An account: Inserisci on an account row asks whether a sub-account is meant.
+            Rispondi(DialogResult.No)
+            Clicca(r, "Inserisci")
+            Scrivi(r, "Conto", "02")
+            Scrivi(r, "Descrizione", "Disponibilità liquide")
+            Scrivi(r, "TipoConto", "A")
+            Scrivi(r, "Formula", "[01]")
+            Clicca(r, "Conferma")
+            Assert.Equal({"1 02 000 A C +"}, Prg.Righe("SELECT Codice, Conto, Sottoconto, TipoConto, NaturaConto, Somma FROM StruttureRighe WHERE Conto = '02'"))
+            Assert.Equal({"1 02 000 1 Disponibilità liquide"}, Prg.Righe("SELECT Codice, Conto, SottoConto, CodTraduzione, Descrizione FROM StruttureRigheTrad WHERE Conto = '02'"))
+            Assert.Equal({"1 02 000 1 [01]"}, Prg.Righe("SELECT Codice, Conto, SottoConto, Tipo, Formula FROM StruttureRigheForm WHERE Conto = '02'"))
+
+            ' A sub-account of it.
+            r.ListGrid.GridView2.FocusedRowHandle = 1
             Application.DoEvents()
-            Attendi(1500)
-            Process.Start("import", "-window root /tmp/strutture_sp/in.png").WaitForExit()
-            IO.File.WriteAllText("/tmp/strutture_sp/env.txt", String.Join(vbLf, Eccezioni.Select(Function(x) x.ToString)))
+            Rispondi(DialogResult.Yes)
+            Clicca(r, "Inserisci")
+            Scrivi(r, "SSottoConto", "001")
+            Scrivi(r, "SDescrizione", "Cassa")
+            Scrivi(r, "STipoConto", "A")
+            Clicca(r, "Conferma")
+            Assert.Equal({"1 02 001 A", "1 02 001 Cassa"}, _
+                         Prg.Righe("SELECT Codice, Conto, Sottoconto, TipoConto FROM StruttureRighe WHERE Sottoconto = '001' " & _
+                                   "UNION ALL SELECT Codice, Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto = '001'"))
+
+            ' The account deleted with its sub-account.
+            r.ListGrid.GridView2.FocusedRowHandle = 1
+            Application.DoEvents()
+            Rispondi(DialogResult.Yes)
+            Clicca(r, "Elimina")
+            Assert.Equal({"01 000"}, Prg.Righe("SELECT Conto, Sottoconto FROM StruttureRighe"))
+            Assert.Equal({"1 1"}, Prg.Righe("SELECT (SELECT COUNT(*) FROM StruttureRigheTrad), (SELECT COUNT(*) FROM StruttureRigheForm)"))
+            Assert.Empty(Inattesi)
+            Assert.Empty(Eccezioni)
         Finally
             If r IsNot Nothing Then r.Close()
             f.Close()

@@ -339,10 +339,10 @@ Public Class DEStruttureRighe
         Next
     End Function
     Public Overrides Function Validating()
-        ' OrElse stops before Item is read, so a deleted or detached row never has its current
+        ' OrElse stops before Item is read, so a missing, deleted or detached row never has its current
         ' Sottoconto read, which ADO.NET would refuse for a deleted row. With ContiDataTable
         ' False, a live row is rejected with ErrorCode 1 only when Sottoconto is exactly "000".
-        If (ContiDataTable OrElse GetCurrentRow.RowState = DataRowState.Deleted OrElse GetCurrentRow.RowState = DataRowState.Detached) OrElse
+        If (ContiDataTable OrElse GetCurrentRow Is Nothing OrElse GetCurrentRow.RowState = DataRowState.Deleted OrElse GetCurrentRow.RowState = DataRowState.Detached) OrElse
            Item("Sottoconto") <> "000" Then
             Validating = True
             ErrorCode = 0

@@ -80,140 +80,140 @@ Namespace AppBase
             '
             'LStrutturaBilancio
             '
-            Me.LStrutturaBilancio.Location = New System.Drawing.Point(16, 49)
+            Me.LStrutturaBilancio.Location = New System.Drawing.Point(16, 45)
             Me.LStrutturaBilancio.Name = "LStrutturaBilancio"
             Me.LStrutturaBilancio.Size = New System.Drawing.Size(150, 16)
             Me.LStrutturaBilancio.Text = "Struttura di bilancio"
             '
             'StrutturaBilancio
             '
-            Me.StrutturaBilancio.Location = New System.Drawing.Point(174, 46)
+            Me.StrutturaBilancio.Location = New System.Drawing.Point(174, 42)
             Me.StrutturaBilancio.Name = "StrutturaBilancio"
             Me.StrutturaBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.StrutturaBilancio.Size = New System.Drawing.Size(260, 21)
             '
             'LPrimaDivisa
             '
-            Me.LPrimaDivisa.Location = New System.Drawing.Point(16, 79)
+            Me.LPrimaDivisa.Location = New System.Drawing.Point(16, 71)
             Me.LPrimaDivisa.Name = "LPrimaDivisa"
             Me.LPrimaDivisa.Size = New System.Drawing.Size(150, 16)
             Me.LPrimaDivisa.Text = "Prima divisa"
             '
             'PrimaDivisa
             '
-            Me.PrimaDivisa.Location = New System.Drawing.Point(174, 76)
+            Me.PrimaDivisa.Location = New System.Drawing.Point(174, 68)
             Me.PrimaDivisa.Name = "PrimaDivisa"
             Me.PrimaDivisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.PrimaDivisa.Size = New System.Drawing.Size(260, 21)
             '
             'LArrotondaPD
             '
-            Me.LArrotondaPD.Location = New System.Drawing.Point(16, 109)
+            Me.LArrotondaPD.Location = New System.Drawing.Point(16, 97)
             Me.LArrotondaPD.Name = "LArrotondaPD"
             Me.LArrotondaPD.Size = New System.Drawing.Size(150, 16)
             Me.LArrotondaPD.Text = "Arrotondamento"
             '
             'ArrotondaPD
             '
-            Me.ArrotondaPD.Location = New System.Drawing.Point(174, 106)
+            Me.ArrotondaPD.Location = New System.Drawing.Point(174, 94)
             Me.ArrotondaPD.Name = "ArrotondaPD"
             Me.ArrotondaPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.ArrotondaPD.Size = New System.Drawing.Size(260, 21)
             '
             'LDecimaliContoPD
             '
-            Me.LDecimaliContoPD.Location = New System.Drawing.Point(16, 139)
+            Me.LDecimaliContoPD.Location = New System.Drawing.Point(16, 123)
             Me.LDecimaliContoPD.Name = "LDecimaliContoPD"
             Me.LDecimaliContoPD.Size = New System.Drawing.Size(150, 16)
             Me.LDecimaliContoPD.Text = "Decimali conti"
             '
             'DecimaliContoPD
             '
-            Me.DecimaliContoPD.Location = New System.Drawing.Point(174, 136)
+            Me.DecimaliContoPD.Location = New System.Drawing.Point(174, 120)
             Me.DecimaliContoPD.Name = "DecimaliContoPD"
             Me.DecimaliContoPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.DecimaliContoPD.Size = New System.Drawing.Size(260, 21)
             '
             'LDecimaliSottocontoPD
             '
-            Me.LDecimaliSottocontoPD.Location = New System.Drawing.Point(16, 169)
+            Me.LDecimaliSottocontoPD.Location = New System.Drawing.Point(16, 149)
             Me.LDecimaliSottocontoPD.Name = "LDecimaliSottocontoPD"
             Me.LDecimaliSottocontoPD.Size = New System.Drawing.Size(150, 16)
             Me.LDecimaliSottocontoPD.Text = "Decimali sottoconti"
             '
             'DecimaliSottocontoPD
             '
-            Me.DecimaliSottocontoPD.Location = New System.Drawing.Point(174, 166)
+            Me.DecimaliSottocontoPD.Location = New System.Drawing.Point(174, 146)
             Me.DecimaliSottocontoPD.Name = "DecimaliSottocontoPD"
             Me.DecimaliSottocontoPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.DecimaliSottocontoPD.Size = New System.Drawing.Size(260, 21)
             '
             'LSecondaDivisa
             '
-            Me.LSecondaDivisa.Location = New System.Drawing.Point(16, 199)
+            Me.LSecondaDivisa.Location = New System.Drawing.Point(16, 175)
             Me.LSecondaDivisa.Name = "LSecondaDivisa"
             Me.LSecondaDivisa.Size = New System.Drawing.Size(150, 16)
             Me.LSecondaDivisa.Text = "Seconda divisa"
             '
             'SecondaDivisa
             '
-            Me.SecondaDivisa.Location = New System.Drawing.Point(174, 196)
+            Me.SecondaDivisa.Location = New System.Drawing.Point(174, 172)
             Me.SecondaDivisa.Name = "SecondaDivisa"
             Me.SecondaDivisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.SecondaDivisa.Size = New System.Drawing.Size(260, 21)
             '
             'LArrotondaSD
             '
-            Me.LArrotondaSD.Location = New System.Drawing.Point(16, 229)
+            Me.LArrotondaSD.Location = New System.Drawing.Point(16, 201)
             Me.LArrotondaSD.Name = "LArrotondaSD"
             Me.LArrotondaSD.Size = New System.Drawing.Size(150, 16)
             Me.LArrotondaSD.Text = "Arrotondamento"
             '
             'ArrotondaSD
             '
-            Me.ArrotondaSD.Location = New System.Drawing.Point(174, 226)
+            Me.ArrotondaSD.Location = New System.Drawing.Point(174, 198)
             Me.ArrotondaSD.Name = "ArrotondaSD"
             Me.ArrotondaSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.ArrotondaSD.Size = New System.Drawing.Size(260, 21)
             '
             'LDecimaliContoSD
             '
-            Me.LDecimaliContoSD.Location = New System.Drawing.Point(16, 259)
+            Me.LDecimaliContoSD.Location = New System.Drawing.Point(16, 227)
             Me.LDecimaliContoSD.Name = "LDecimaliContoSD"
             Me.LDecimaliContoSD.Size = New System.Drawing.Size(150, 16)
             Me.LDecimaliContoSD.Text = "Decimali conti"
             '
             'DecimaliContoSD
             '
-            Me.DecimaliContoSD.Location = New System.Drawing.Point(174, 256)
+            Me.DecimaliContoSD.Location = New System.Drawing.Point(174, 224)
             Me.DecimaliContoSD.Name = "DecimaliContoSD"
             Me.DecimaliContoSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.DecimaliContoSD.Size = New System.Drawing.Size(260, 21)
             '
             'LDecimaliSottocontoSD
             '
-            Me.LDecimaliSottocontoSD.Location = New System.Drawing.Point(16, 289)
+            Me.LDecimaliSottocontoSD.Location = New System.Drawing.Point(16, 253)
             Me.LDecimaliSottocontoSD.Name = "LDecimaliSottocontoSD"
             Me.LDecimaliSottocontoSD.Size = New System.Drawing.Size(150, 16)
             Me.LDecimaliSottocontoSD.Text = "Decimali sottoconti"
             '
             'DecimaliSottocontoSD
             '
-            Me.DecimaliSottocontoSD.Location = New System.Drawing.Point(174, 286)
+            Me.DecimaliSottocontoSD.Location = New System.Drawing.Point(174, 250)
             Me.DecimaliSottocontoSD.Name = "DecimaliSottocontoSD"
             Me.DecimaliSottocontoSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.DecimaliSottocontoSD.Size = New System.Drawing.Size(260, 21)
             '
             'LIntercompany
             '
-            Me.LIntercompany.Location = New System.Drawing.Point(16, 319)
+            Me.LIntercompany.Location = New System.Drawing.Point(16, 279)
             Me.LIntercompany.Name = "LIntercompany"
             Me.LIntercompany.Size = New System.Drawing.Size(150, 16)
             Me.LIntercompany.Text = "Intercompany"
             '
             'Intercompany
             '
-            Me.Intercompany.Location = New System.Drawing.Point(174, 316)
+            Me.Intercompany.Location = New System.Drawing.Point(174, 276)
             Me.Intercompany.Name = "Intercompany"
             Me.Intercompany.Properties.Caption = ""
             Me.Intercompany.Properties.ValueChecked = "T"
@@ -222,14 +222,14 @@ Namespace AppBase
             '
             'LSommaIntercompany
             '
-            Me.LSommaIntercompany.Location = New System.Drawing.Point(16, 349)
+            Me.LSommaIntercompany.Location = New System.Drawing.Point(16, 305)
             Me.LSommaIntercompany.Name = "LSommaIntercompany"
             Me.LSommaIntercompany.Size = New System.Drawing.Size(150, 16)
             Me.LSommaIntercompany.Text = "Somma intercompany"
             '
             'SommaIntercompany
             '
-            Me.SommaIntercompany.Location = New System.Drawing.Point(174, 346)
+            Me.SommaIntercompany.Location = New System.Drawing.Point(174, 302)
             Me.SommaIntercompany.Name = "SommaIntercompany"
             Me.SommaIntercompany.Properties.Caption = ""
             Me.SommaIntercompany.Properties.ValueChecked = "T"
@@ -239,7 +239,7 @@ Namespace AppBase
             'ParametriBilancio
             '
             Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.LDescrizione, Me.Descrizione, Me.LStrutturaBilancio, Me.StrutturaBilancio, Me.LPrimaDivisa, Me.PrimaDivisa, Me.LArrotondaPD, Me.ArrotondaPD, Me.LDecimaliContoPD, Me.DecimaliContoPD, Me.LDecimaliSottocontoPD, Me.DecimaliSottocontoPD, Me.LSecondaDivisa, Me.SecondaDivisa, Me.LArrotondaSD, Me.ArrotondaSD, Me.LDecimaliContoSD, Me.DecimaliContoSD, Me.LDecimaliSottocontoSD, Me.DecimaliSottocontoSD, Me.LIntercompany, Me.Intercompany, Me.LSommaIntercompany, Me.SommaIntercompany})
-            Me.ClientSize = New System.Drawing.Size(760, 480)
+            Me.ClientSize = New System.Drawing.Size(784, 414)
             Me.Name = "ParametriBilancio"
             Me.Text = "Parametri di Bilancio"
             Me.ResumeLayout(False)

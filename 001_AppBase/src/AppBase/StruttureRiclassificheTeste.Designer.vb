@@ -48,42 +48,42 @@ Namespace AppBase
             '
             'LStrutturaSrc
             '
-            Me.LStrutturaSrc.Location = New System.Drawing.Point(16, 49)
+            Me.LStrutturaSrc.Location = New System.Drawing.Point(16, 45)
             Me.LStrutturaSrc.Name = "LStrutturaSrc"
             Me.LStrutturaSrc.Size = New System.Drawing.Size(150, 16)
             Me.LStrutturaSrc.Text = "Struttura di origine"
             '
             'StrutturaSrc
             '
-            Me.StrutturaSrc.Location = New System.Drawing.Point(174, 46)
+            Me.StrutturaSrc.Location = New System.Drawing.Point(174, 42)
             Me.StrutturaSrc.Name = "StrutturaSrc"
             Me.StrutturaSrc.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.StrutturaSrc.Size = New System.Drawing.Size(260, 21)
             '
             'LStrutturaDest
             '
-            Me.LStrutturaDest.Location = New System.Drawing.Point(16, 79)
+            Me.LStrutturaDest.Location = New System.Drawing.Point(16, 71)
             Me.LStrutturaDest.Name = "LStrutturaDest"
             Me.LStrutturaDest.Size = New System.Drawing.Size(150, 16)
             Me.LStrutturaDest.Text = "Struttura di destinazione"
             '
             'StrutturaDest
             '
-            Me.StrutturaDest.Location = New System.Drawing.Point(174, 76)
+            Me.StrutturaDest.Location = New System.Drawing.Point(174, 68)
             Me.StrutturaDest.Name = "StrutturaDest"
             Me.StrutturaDest.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.StrutturaDest.Size = New System.Drawing.Size(260, 21)
             '
             'LUsaSecondaDivisa
             '
-            Me.LUsaSecondaDivisa.Location = New System.Drawing.Point(16, 109)
+            Me.LUsaSecondaDivisa.Location = New System.Drawing.Point(16, 97)
             Me.LUsaSecondaDivisa.Name = "LUsaSecondaDivisa"
             Me.LUsaSecondaDivisa.Size = New System.Drawing.Size(150, 16)
             Me.LUsaSecondaDivisa.Text = "Usa la seconda divisa"
             '
             'UsaSecondaDivisa
             '
-            Me.UsaSecondaDivisa.Location = New System.Drawing.Point(174, 106)
+            Me.UsaSecondaDivisa.Location = New System.Drawing.Point(174, 94)
             Me.UsaSecondaDivisa.Name = "UsaSecondaDivisa"
             Me.UsaSecondaDivisa.Properties.Caption = ""
             Me.UsaSecondaDivisa.Properties.ValueChecked = "T"
@@ -93,7 +93,7 @@ Namespace AppBase
             'StruttureRiclassificheTeste
             '
             Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.LDescrizione, Me.Descrizione, Me.LStrutturaSrc, Me.StrutturaSrc, Me.LStrutturaDest, Me.StrutturaDest, Me.LUsaSecondaDivisa, Me.UsaSecondaDivisa})
-            Me.ClientSize = New System.Drawing.Size(720, 460)
+            Me.ClientSize = New System.Drawing.Size(784, 414)
             Me.Name = "StruttureRiclassificheTeste"
             Me.Text = "Strutture di riclassifica"
             Me.ResumeLayout(False)

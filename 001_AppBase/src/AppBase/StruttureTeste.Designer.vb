@@ -64,97 +64,97 @@ Namespace AppBase
             '
             'LDescStruttura
             '
-            Me.LDescStruttura.Location = New System.Drawing.Point(16, 49)
+            Me.LDescStruttura.Location = New System.Drawing.Point(16, 45)
             Me.LDescStruttura.Name = "LDescStruttura"
             Me.LDescStruttura.Size = New System.Drawing.Size(150, 16)
             Me.LDescStruttura.Text = "Descrizione"
             '
             'DescStruttura
             '
-            Me.DescStruttura.Location = New System.Drawing.Point(174, 46)
+            Me.DescStruttura.Location = New System.Drawing.Point(174, 42)
             Me.DescStruttura.Name = "DescStruttura"
             Me.DescStruttura.Size = New System.Drawing.Size(260, 21)
             '
             'LTipoCE
             '
-            Me.LTipoCE.Location = New System.Drawing.Point(16, 79)
+            Me.LTipoCE.Location = New System.Drawing.Point(16, 71)
             Me.LTipoCE.Name = "LTipoCE"
             Me.LTipoCE.Size = New System.Drawing.Size(150, 16)
             Me.LTipoCE.Text = "Tipo conto economico"
             '
             'TipoCE
             '
-            Me.TipoCE.Location = New System.Drawing.Point(174, 76)
+            Me.TipoCE.Location = New System.Drawing.Point(174, 68)
             Me.TipoCE.Name = "TipoCE"
             Me.TipoCE.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.TipoCE.Size = New System.Drawing.Size(260, 21)
             '
             'LCodTradDef
             '
-            Me.LCodTradDef.Location = New System.Drawing.Point(16, 109)
+            Me.LCodTradDef.Location = New System.Drawing.Point(16, 97)
             Me.LCodTradDef.Name = "LCodTradDef"
             Me.LCodTradDef.Size = New System.Drawing.Size(150, 16)
             Me.LCodTradDef.Text = "Lingua predefinita"
             '
             'CodTradDef
             '
-            Me.CodTradDef.Location = New System.Drawing.Point(174, 106)
+            Me.CodTradDef.Location = New System.Drawing.Point(174, 94)
             Me.CodTradDef.Name = "CodTradDef"
             Me.CodTradDef.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.CodTradDef.Size = New System.Drawing.Size(260, 21)
             '
             'LStruttCompatibile
             '
-            Me.LStruttCompatibile.Location = New System.Drawing.Point(16, 139)
+            Me.LStruttCompatibile.Location = New System.Drawing.Point(16, 123)
             Me.LStruttCompatibile.Name = "LStruttCompatibile"
             Me.LStruttCompatibile.Size = New System.Drawing.Size(150, 16)
             Me.LStruttCompatibile.Text = "Struttura compatibile"
             '
             'StruttCompatibile
             '
-            Me.StruttCompatibile.Location = New System.Drawing.Point(174, 136)
+            Me.StruttCompatibile.Location = New System.Drawing.Point(174, 120)
             Me.StruttCompatibile.Name = "StruttCompatibile"
             Me.StruttCompatibile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.StruttCompatibile.Size = New System.Drawing.Size(260, 21)
             '
             'LTipoStruttura
             '
-            Me.LTipoStruttura.Location = New System.Drawing.Point(16, 169)
+            Me.LTipoStruttura.Location = New System.Drawing.Point(16, 149)
             Me.LTipoStruttura.Name = "LTipoStruttura"
             Me.LTipoStruttura.Size = New System.Drawing.Size(150, 16)
             Me.LTipoStruttura.Text = "Tipo struttura"
             '
             'TipoStruttura
             '
-            Me.TipoStruttura.Location = New System.Drawing.Point(174, 166)
+            Me.TipoStruttura.Location = New System.Drawing.Point(174, 146)
             Me.TipoStruttura.Name = "TipoStruttura"
             Me.TipoStruttura.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.TipoStruttura.Size = New System.Drawing.Size(260, 21)
             '
             'LCodTassonomia
             '
-            Me.LCodTassonomia.Location = New System.Drawing.Point(16, 199)
+            Me.LCodTassonomia.Location = New System.Drawing.Point(16, 175)
             Me.LCodTassonomia.Name = "LCodTassonomia"
             Me.LCodTassonomia.Size = New System.Drawing.Size(150, 16)
             Me.LCodTassonomia.Text = "Tassonomia XBRL"
             '
             'CodTassonomia
             '
-            Me.CodTassonomia.Location = New System.Drawing.Point(174, 196)
+            Me.CodTassonomia.Location = New System.Drawing.Point(174, 172)
             Me.CodTassonomia.Name = "CodTassonomia"
             Me.CodTassonomia.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.CodTassonomia.Size = New System.Drawing.Size(260, 21)
             '
             'LEntitaLocale
             '
-            Me.LEntitaLocale.Location = New System.Drawing.Point(16, 229)
+            Me.LEntitaLocale.Location = New System.Drawing.Point(16, 201)
             Me.LEntitaLocale.Name = "LEntitaLocale"
             Me.LEntitaLocale.Size = New System.Drawing.Size(150, 16)
             Me.LEntitaLocale.Text = "Entità locale"
             '
             'EntitaLocale
             '
-            Me.EntitaLocale.Location = New System.Drawing.Point(174, 226)
+            Me.EntitaLocale.Location = New System.Drawing.Point(174, 198)
             Me.EntitaLocale.Name = "EntitaLocale"
             Me.EntitaLocale.Properties.Caption = ""
             Me.EntitaLocale.Properties.ValueChecked = "T"
@@ -164,7 +164,7 @@ Namespace AppBase
             'StruttureTeste
             '
             Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.LCodStruttura, Me.CodStruttura, Me.LDescStruttura, Me.DescStruttura, Me.LTipoCE, Me.TipoCE, Me.LCodTradDef, Me.CodTradDef, Me.LStruttCompatibile, Me.StruttCompatibile, Me.LTipoStruttura, Me.TipoStruttura, Me.LCodTassonomia, Me.CodTassonomia, Me.LEntitaLocale, Me.EntitaLocale})
-            Me.ClientSize = New System.Drawing.Size(720, 460)
+            Me.ClientSize = New System.Drawing.Size(784, 414)
             Me.Name = "StruttureTeste"
             Me.Text = "Strutture di Bilancio"
             Me.ResumeLayout(False)

@@ -48,40 +48,40 @@ Namespace AppBase
             '
             'LVersione
             '
-            Me.LVersione.Location = New System.Drawing.Point(16, 49)
+            Me.LVersione.Location = New System.Drawing.Point(16, 45)
             Me.LVersione.Name = "LVersione"
             Me.LVersione.Size = New System.Drawing.Size(150, 16)
             Me.LVersione.Text = "Versione"
             '
             'Versione
             '
-            Me.Versione.Location = New System.Drawing.Point(174, 46)
+            Me.Versione.Location = New System.Drawing.Point(174, 42)
             Me.Versione.Name = "Versione"
             Me.Versione.Size = New System.Drawing.Size(260, 21)
             '
             'LTipo
             '
-            Me.LTipo.Location = New System.Drawing.Point(16, 79)
+            Me.LTipo.Location = New System.Drawing.Point(16, 71)
             Me.LTipo.Name = "LTipo"
             Me.LTipo.Size = New System.Drawing.Size(150, 16)
             Me.LTipo.Text = "Tipo"
             '
             'Tipo
             '
-            Me.Tipo.Location = New System.Drawing.Point(174, 76)
+            Me.Tipo.Location = New System.Drawing.Point(174, 68)
             Me.Tipo.Name = "Tipo"
             Me.Tipo.Size = New System.Drawing.Size(260, 21)
             '
             'LCodTradDef
             '
-            Me.LCodTradDef.Location = New System.Drawing.Point(16, 109)
+            Me.LCodTradDef.Location = New System.Drawing.Point(16, 97)
             Me.LCodTradDef.Name = "LCodTradDef"
             Me.LCodTradDef.Size = New System.Drawing.Size(150, 16)
             Me.LCodTradDef.Text = "Lingua predefinita"
             '
             'CodTradDef
             '
-            Me.CodTradDef.Location = New System.Drawing.Point(174, 106)
+            Me.CodTradDef.Location = New System.Drawing.Point(174, 94)
             Me.CodTradDef.Name = "CodTradDef"
             Me.CodTradDef.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.CodTradDef.Size = New System.Drawing.Size(260, 21)
@@ -89,7 +89,7 @@ Namespace AppBase
             'XBRLTassonomieTeste
             '
             Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.LDescTassonomia, Me.DescTassonomia, Me.LVersione, Me.Versione, Me.LTipo, Me.Tipo, Me.LCodTradDef, Me.CodTradDef})
-            Me.ClientSize = New System.Drawing.Size(720, 460)
+            Me.ClientSize = New System.Drawing.Size(784, 414)
             Me.Name = "XBRLTassonomieTeste"
             Me.Text = "Tassonomie XBRL"
             Me.ResumeLayout(False)
