@@ -42,6 +42,23 @@ Friend Module Finestre
     End Sub
 
     ''' <summary>
+    ''' Runs a handler of the window as its event does (a button of an editor, an item of a menu).
+    ''' </summary>
+    Public Sub Invoca(ByVal Finestra As Form, ByVal Gestore As String, ByVal ParamArray Argomenti() As Object)
+        Dim Tipo As Type = Finestra.GetType
+        Do While Tipo IsNot Nothing
+            Dim Metodo As MethodInfo = Tipo.GetMethod(Gestore, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+            If Metodo IsNot Nothing Then
+                Metodo.Invoke(Finestra, Argomenti)
+                Application.DoEvents()
+                Return
+            End If
+            Tipo = Tipo.BaseType
+        Loop
+        Throw New ArgumentException("Nessun metodo " & Gestore)
+    End Sub
+
+    ''' <summary>
     ''' A field of the window or of one of its base classes, whatever its access.
     ''' </summary>
     Public Function Campo(ByVal Oggetto As Object, ByVal Nome As String) As Object
@@ -140,6 +157,28 @@ Friend Module Finestre
         RemoveHandler Application.ThreadException, AddressOf Eccezione
         Sorvegliante.Stop()
         Visti.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next message boxes in turn with the answers given, keeping their texts.
+    ''' </summary>
+    Public Sub RispondiInOrdine(ByVal Testi As List(Of String), ByVal ParamArray Risposte() As DialogResult)
+        Dim Prossima As Integer = 0
+        Dim Gestite As New List(Of Form)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In New ArrayList(Application.OpenForms)
+                                   If f.Modal AndAlso f.Visible AndAlso f.GetType.Name.Contains("MessageBox") AndAlso Not Gestite.Contains(f) Then
+                                       Gestite.Add(f)
+                                       Testi.Add(TestoDi(f))
+                                       f.DialogResult = Risposte(Prossima)
+                                       Prossima += 1
+                                       If Prossima = Risposte.Length Then t.Stop()
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
     End Sub
 
     ''' <summary>

@@ -29,6 +29,17 @@ Public Class StruttureTests
     End Function
 
     ''' <summary>
+    ''' The lines of a structure (the first one, BASE, unless told), opened from its row with Righe.
+    ''' </summary>
+    Private Function ApriRighe(Optional ByVal Riga As Integer = 0) As StruttureRighe
+        Dim f As StruttureTeste = ApriStrutture()
+        f.ListGrid.GridView2.FocusedRowHandle = Riga
+        Application.DoEvents()
+        Clicca(f, "Righe")
+        Return Figlia(Of StruttureRighe)(Principale)
+    End Function
+
+    ''' <summary>
     ''' A new structure takes its code from the Strutture counter and is saved with its
     ''' description and default translation; a change of it is saved; a structure deleted takes its
     ''' lines, their translations and formulas along.
@@ -117,6 +128,101 @@ Public Class StruttureTests
             If r IsNot Nothing Then r.Close()
             f.Close()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The first button of an account's description opens its translations: one in English is
+    ''' saved beside the description in the structure's own language.
+    ''' </summary>
+    <Fact>
+    Public Sub TraduzioneDiUnConto()
+        Dim r As StruttureRighe = ApriRighe()
+        Clicca(r, "Modifica")
+        Invoca(r, "Descrizione_ButtonClick", r, New DorleMex.XtraEditors.Controls.ButtonClickEventArgs(0, 0, 0))
+        Dim t As AppBase.StruttureRigheTrad = Campo(r, "righeTrad")
+        Assert.Equal("Definizione traduzioni", t.Text)
+        Clicca(t, "Inserisci")
+        Scrivi(t, "CodTraduzione", 2)
+        Scrivi(t, "Descrizione", "Receivables")
+        Clicca(t, "Conferma")
+        Assert.Equal({"1 Crediti", "2 Receivables"}, Prg.Righe("SELECT CodTraduzione, Descrizione FROM StruttureRigheTrad WHERE Codice = 1 AND Conto = '01' ORDER BY CodTraduzione"))
+        t.Close()
+        Clicca(r, "Annulla")
+        Assert.Empty(Inattesi)
+        Assert.Empty(Eccezioni)
+    End Sub
+
+    ''' <summary>
+    ''' The squaring parameter of an account is chosen among those of its category and saved;
+    ''' Stampe, Parametri delle voci di conto prints the lines of the structure that carry one.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametroDiQuadraturaEStampa()
+        Prg.Dati("DELETE FROM ParametriVociConto", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')")
+        Dim r As StruttureRighe = ApriRighe()
+        Clicca(r, "Modifica")
+        Scrivi(r, "Categoria", 10)
+        Invoca(r, "Categoria_CloseUp", r, Nothing)
+        Scrivi(r, "Quadratura", 101)
+        Clicca(r, "Conferma")
+        Assert.Equal({"101 10"}, Prg.Righe("SELECT SR.Parametro, PVC.Categoria FROM StruttureRighe SR INNER JOIN ParametriVociConto PVC ON PVC.Tipo = 1 AND PVC.CodiceDb = SR.Parametro WHERE SR.Conto = '01'"))
+
+        Dim Viewer As AppBase.frmReportView = Nothing
+        Rispondi(DialogResult.OK)
+        AlProssimo("frmReportView", Sub(v As Form)
+                                        Viewer = v
+                                        v.DialogResult = DialogResult.OK
+                                    End Sub)
+        Invoca(r, "MenuItem2_Click", r, EventArgs.Empty)
+        Assert.Equal("rptParametriVociConto.rpt", Viewer.rptName)
+        Using Mostra As New AppBase.frmReportView
+            Mostra.rptPath = AppDomain.CurrentDomain.BaseDirectory & "\Report"
+            Mostra.rptName = Viewer.rptName
+            Mostra.rptTable = Viewer.rptTable
+            Mostra.rptParameters = Viewer.rptParameters
+            Mostra.Show()
+            Dim Stampa As String = CType(Campo(Campo(Mostra, "CrystalReportViewer1"), "pageView"), TextBox).Text
+            Assert.Contains("PARAMETRI DELLE VOCI DI CONTO - Struttura BASE - Struttura base", Stampa)
+            Assert.Contains("Conto / sottoconto  : 01 / 000  Crediti", Stampa)
+            Assert.Contains("Parametro           : 101  Totale crediti   Categoria: 10", Stampa)
+        End Using
+        Assert.Empty(Eccezioni)
+    End Sub
+
+    ''' <summary>
+    ''' Copia parametri: the squaring parameters of the structure picked in the list replace those
+    ''' of this structure, line by line; the lines it lacks are counted as not copied.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametriCopiatiDaUnAltraStruttura()
+        Prg.Dati("DELETE FROM ParametriVociConto", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 102, 'Totale debiti', 10, 'T', 'T')", _
+                 "UPDATE StruttureRighe SET Parametro = 101 WHERE Codice = 1", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '05', '000', 'C', 'P', 102, 'F', 'F', '+', 0, -1, -1, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '05', '000', 1, 'Debiti')", _
+                 "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'COPIA', 'Struttura copia', 0, 1, 'T', 'T', 0)", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, '01', '000', 'C', 'A', 102, 'F', 'F', '+', 0, -1, -1, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (2, '01', '000', 1, 'Crediti')")
+        Dim r As StruttureRighe = ApriRighe(1)
+        Assert.Equal("Struttura COPIA - Struttura copia", r.Text)
+        Dim Scelta As String = ""
+        AlProssimo("SelezionaStruttureXBRL", Sub(d As Form)
+                                                 Dim Lista As AppComponents.AppGrid = Campo(d, "ZoomGrid")
+                                                 Lista.GridView2.FocusedRowHandle = 0
+                                                 Scelta = Lista.GridView2.GetDataRow(0)("CodStruttura")
+                                                 d.DialogResult = DialogResult.OK
+                                             End Sub)
+        Dim Testi As New List(Of String)
+        RispondiInOrdine(Testi, DialogResult.Yes, DialogResult.OK)
+        Invoca(r, "MICopiaParametri_Click", r, EventArgs.Empty)
+        Assert.Equal("BASE", Scelta)
+        Assert.Equal({"I parametri esistenti verranno cancellati." & vbLf & "Copiare i parametri di bilancio?", "Parametri copiati 1 di 2."}, Testi.ToArray)
+        Assert.Equal({"2 01 101"}, Prg.Righe("SELECT Codice, Conto, Parametro FROM StruttureRighe WHERE Codice = 2"))
+        Assert.Empty(Eccezioni)
     End Sub
 
 End Class

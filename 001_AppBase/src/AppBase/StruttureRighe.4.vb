@@ -9,7 +9,7 @@ Namespace AppBase
 Partial Public Class StruttureRighe
     Inherits AppWindows.MultiplePageForm
 
-    Private Sub DatiConto_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DatiConto_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DatiConto.VisibleChanged
         Dim Visible As Boolean = sender.visible
         If Visible Then
             ElencoQuadratura.Param(0) = Categoria.EditValue
@@ -36,7 +36,7 @@ Partial Public Class StruttureRighe
 
     End Sub
 
-    Private Sub DatiSottoConto_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DatiSottoConto_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DatiSottoConto.VisibleChanged
         Dim Visible As Boolean = sender.visible
 
         If Visible Then
