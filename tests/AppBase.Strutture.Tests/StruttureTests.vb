@@ -225,4 +225,41 @@ Public Class StruttureTests
         Assert.Empty(Eccezioni)
     End Sub
 
+    ''' <summary>
+    ''' Layout opens the print layouts of the structure for the account's type; the one picked
+    ''' opens its columns for the account, and a column entered there is saved with its content,
+    ''' period, currency, style, alignment and borders.
+    ''' </summary>
+    <Fact>
+    Public Sub ColonneDiUnLayoutPerUnConto()
+        Prg.Dati("DELETE FROM StampaTemplateTeste", "DELETE FROM StampaTemplateColonne", _
+                 "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, Descrizione, TipoConto) VALUES (7, 'L1', 1, 'Layout stato patrimoniale', 'A,P')", _
+                 "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, Descrizione, TipoConto) VALUES (8, 'L2', 1, 'Layout conto economico', 'C,R')")
+        Dim r As StruttureRighe = ApriRighe()
+        Clicca(r, "Layout")
+        Dim Zoom As AppWindows.ZoomForm = Figlia(Of AppWindows.ZoomForm)(Principale)
+        Assert.Equal(1, Zoom.ZoomGrid.GridView2.RowCount)
+        Zoom.ZoomGrid.GridView2.FocusedRowHandle = 0
+        Invoca(Zoom, "SelectFocusedRow")
+        Dim c As AppBase.TemplateColonne = Figlia(Of AppBase.TemplateColonne)(Principale)
+        Assert.Equal(" Layout: L1 - Layout stato patrimoniale", c.FormStatusBar.Panels(0).Text)
+        Assert.Equal("01 000 - Crediti", CType(Campo(c, "LSDescConto"), Label).Text)
+
+        Clicca(c, "Inserisci")
+        Scrivi(c, "Posizione", 1)
+        Scrivi(c, "TipoContenuto", CInt(TemplateTipoContenuto.Importo))
+        Scrivi(c, "Periodo", "B")
+        Scrivi(c, "Divisa", 2)
+        Scrivi(c, "Stile", -1)
+        Scrivi(c, "Allineamento", 2S)
+        Scrivi(c, "BordoLatoUp", "T")
+        Invoca(c, "BordoLatoUp_Validated", c, EventArgs.Empty)
+        Scrivi(c, "BordoLatoDx", "F")
+        Invoca(c, "BordoLatoDx_Validated", c, EventArgs.Empty)
+        Clicca(c, "Conferma")
+        Assert.Equal({"7 01 000 1 1 F 1 2 B -1 2 36865"}, Prg.Righe("SELECT Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, TipoBilancio, Divisa, Periodo, Stile, Allineamento, Bordo FROM StampaTemplateColonne"))
+        Assert.Empty(Inattesi)
+        Assert.Empty(Eccezioni)
+    End Sub
+
 End Class
