@@ -31,6 +31,34 @@ Friend Module Finestre
     End Sub
 
     ''' <summary>
+    ''' Lets the windows work (paint, timers) for a while.
+    ''' </summary>
+    Public Sub Attendi(ByVal Millisecondi As Integer)
+        Dim Fine As Date = Now.AddMilliseconds(Millisecondi)
+        Do While Now < Fine
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Runs a handler of the window as its event does (a button of an editor, an item of a menu).
+    ''' </summary>
+    Public Sub Invoca(ByVal Finestra As Form, ByVal Gestore As String, ByVal ParamArray Argomenti() As Object)
+        Dim Tipo As Type = Finestra.GetType
+        Do While Tipo IsNot Nothing
+            Dim Metodo As MethodInfo = Tipo.GetMethod(Gestore, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+            If Metodo IsNot Nothing Then
+                Metodo.Invoke(Finestra, Argomenti)
+                Application.DoEvents()
+                Return
+            End If
+            Tipo = Tipo.BaseType
+        Loop
+        Throw New ArgumentException("Nessun metodo " & Gestore)
+    End Sub
+
+    ''' <summary>
     ''' A field of the window or of one of its base classes, whatever its access.
     ''' </summary>
     Public Function Campo(ByVal Oggetto As Object, ByVal Nome As String) As Object
@@ -98,10 +126,13 @@ Friend Module Finestre
     ''' for a user; each one's text is kept.
     ''' </summary>
     Public ReadOnly Inattesi As New List(Of String)
+    Public ReadOnly Eccezioni As New List(Of Exception)
     Private Sorvegliante As Timer
     Private ReadOnly Visti As New Dictionary(Of Form, Integer)
 
     Public Sub Sorveglia()
+        Eccezioni.Clear()
+        AddHandler Application.ThreadException, AddressOf Eccezione
         Sorvegliante = New Timer With {.Interval = 1000}
         AddHandler Sorvegliante.Tick, Sub()
                                           For Each f As Form In New ArrayList(Application.OpenForms)
@@ -116,6 +147,38 @@ Friend Module Finestre
                                           Next
                                       End Sub
         Sorvegliante.Start()
+    End Sub
+
+    Private Sub Eccezione(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Eccezioni.Add(e.Exception)
+    End Sub
+
+    Public Sub FineSorveglianza()
+        RemoveHandler Application.ThreadException, AddressOf Eccezione
+        Sorvegliante.Stop()
+        Visti.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next message boxes in turn with the answers given, keeping their texts.
+    ''' </summary>
+    Public Sub RispondiInOrdine(ByVal Testi As List(Of String), ByVal ParamArray Risposte() As DialogResult)
+        Dim Prossima As Integer = 0
+        Dim Gestite As New List(Of Form)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In New ArrayList(Application.OpenForms)
+                                   If f.Modal AndAlso f.Visible AndAlso f.GetType.Name.Contains("MessageBox") AndAlso Not Gestite.Contains(f) Then
+                                       Gestite.Add(f)
+                                       Testi.Add(TestoDi(f))
+                                       f.DialogResult = Risposte(Prossima)
+                                       Prossima += 1
+                                       If Prossima = Risposte.Length Then t.Stop()
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
     End Sub
 
     ''' <summary>
