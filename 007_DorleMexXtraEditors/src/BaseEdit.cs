@@ -305,7 +305,9 @@ namespace DorleMex.XtraEditors {
 			}
 		}
 		protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified) {
-			if(viewInfo != null && CheckResize()) {
+			// Only on the editor's own thread: Mono lays out a form again from the finalizer thread
+			// when a message box it owned is finalized, and the fonts may be gone by then.
+			if(viewInfo != null && CheckResize() && !InvokeRequired) {
 				int h = CalcAutoHeight();
 				if(h > 0) height = h;
 			}
