@@ -14,7 +14,7 @@ Public Class LoginNotaNeutro
     End Sub
 
     Private Sub LoginNotaNeutro_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Logo.Image = Image.FromFile(My.Application.Info.DirectoryPath.ToString & "\Logo_Small.png")
+        Logo.Image = Image.FromFile(IO.Path.Combine(My.Application.Info.DirectoryPath, "Logo_Small.png"))
     End Sub
 
 End Class
