@@ -3,11 +3,10 @@ Imports StruttureRighe = AppBase.StruttureRighe
 
 <Collection("Programma")>
 Public Class StruttureTests
-    Private ReadOnly Prg As Programma
+    Inherits Prova
 
     Public Sub New(ByVal Prg As Programma)
-        Me.Prg = Prg
-        Inattesi.Clear()
+        MyBase.New(Prg)
         ' One structure with a line, its translation and its formula.
         Prg.Dati("DELETE FROM StruttureTeste", "DELETE FROM StruttureRighe", "DELETE FROM StruttureRigheTrad", "DELETE FROM StruttureRigheForm", _
                  "UPDATE Contatori SET Valore = 40 WHERE ID = 2", _
@@ -22,11 +21,22 @@ Public Class StruttureTests
     ''' </summary>
     Private Function ApriStrutture() As StruttureTeste
         Dim f As New StruttureTeste()
-        f.MdiParent = Prg.Principale
+        f.MdiParent = Principale
         f.AppEnv = Prg.Env
         f.Show()
         Application.DoEvents()
         Return f
+    End Function
+
+    ''' <summary>
+    ''' The lines of a structure (the first one, BASE, unless told), opened from its row with Righe.
+    ''' </summary>
+    Private Function ApriRighe(Optional ByVal Riga As Integer = 0) As StruttureRighe
+        Dim f As StruttureTeste = ApriStrutture()
+        f.ListGrid.GridView2.FocusedRowHandle = Riga
+        Application.DoEvents()
+        Clicca(f, "Righe")
+        Return Figlia(Of StruttureRighe)(Principale)
     End Function
 
     ''' <summary>
@@ -60,6 +70,196 @@ Public Class StruttureTests
         Finally
             f.Close()
         End Try
+    End Sub
+
+
+    ''' <summary>
+    ''' The lines of a structure, opened from its row with Righe: a new account is saved with its
+    ''' description in the structure's translation and its formula; a sub-account of it is added
+    ''' under it; deleting the account takes the sub-account along.
+    ''' </summary>
+    <Fact>
+    Public Sub RigheContiESottoconti()
+        Dim f As StruttureTeste = ApriStrutture()
+        Dim r As StruttureRighe = Nothing
+        Try
+            f.ListGrid.GridView2.FocusedRowHandle = 0
+            Application.DoEvents()
+            Clicca(f, "Righe")
+            r = Figlia(Of StruttureRighe)(Principale)
+            Assert.Equal("Struttura BASE - Struttura base", r.Text)
+            Assert.Empty(Eccezioni)
+
+            ' An account: Inserisci on an account row asks whether a sub-account is meant.
+            Rispondi(DialogResult.No)
+            Clicca(r, "Inserisci")
+            Scrivi(r, "Conto", "02")
+            Scrivi(r, "Descrizione", "Disponibilità liquide")
+            Scrivi(r, "TipoConto", "A")
+            Scrivi(r, "Formula", "[01]")
+            Clicca(r, "Conferma")
+            Assert.Equal({"1 02 000 A C +"}, Prg.Righe("SELECT Codice, Conto, Sottoconto, TipoConto, NaturaConto, Somma FROM StruttureRighe WHERE Conto = '02'"))
+            Assert.Equal({"1 02 000 1 Disponibilità liquide"}, Prg.Righe("SELECT Codice, Conto, SottoConto, CodTraduzione, Descrizione FROM StruttureRigheTrad WHERE Conto = '02'"))
+            Assert.Equal({"1 02 000 1 [01]"}, Prg.Righe("SELECT Codice, Conto, SottoConto, Tipo, Formula FROM StruttureRigheForm WHERE Conto = '02'"))
+
+            ' A sub-account of it.
+            r.ListGrid.GridView2.FocusedRowHandle = 1
+            Application.DoEvents()
+            Rispondi(DialogResult.Yes)
+            Clicca(r, "Inserisci")
+            Scrivi(r, "SSottoConto", "001")
+            Scrivi(r, "SDescrizione", "Cassa")
+            Scrivi(r, "STipoConto", "A")
+            Clicca(r, "Conferma")
+            Assert.Equal({"1 02 001 A", "1 02 001 Cassa"}, _
+                         Prg.Righe("SELECT Codice, Conto, Sottoconto, TipoConto FROM StruttureRighe WHERE Sottoconto = '001' " & _
+                                   "UNION ALL SELECT Codice, Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto = '001'"))
+
+            ' The account deleted with its sub-account.
+            r.ListGrid.GridView2.FocusedRowHandle = 1
+            Application.DoEvents()
+            Rispondi(DialogResult.Yes)
+            Clicca(r, "Elimina")
+            Assert.Equal({"01 000"}, Prg.Righe("SELECT Conto, Sottoconto FROM StruttureRighe"))
+            Assert.Equal({"1 1"}, Prg.Righe("SELECT (SELECT COUNT(*) FROM StruttureRigheTrad), (SELECT COUNT(*) FROM StruttureRigheForm)"))
+            Assert.Empty(Inattesi)
+            Assert.Empty(Eccezioni)
+        Finally
+            If r IsNot Nothing Then r.Close()
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The first button of an account's description opens its translations: one in English is
+    ''' saved beside the description in the structure's own language.
+    ''' </summary>
+    <Fact>
+    Public Sub TraduzioneDiUnConto()
+        Dim r As StruttureRighe = ApriRighe()
+        Clicca(r, "Modifica")
+        Invoca(r, "Descrizione_ButtonClick", r, New DorleMex.XtraEditors.Controls.ButtonClickEventArgs(0, 0, 0))
+        Dim t As AppBase.StruttureRigheTrad = Campo(r, "righeTrad")
+        Assert.Equal("Definizione traduzioni", t.Text)
+        Clicca(t, "Inserisci")
+        Scrivi(t, "CodTraduzione", 2)
+        Scrivi(t, "Descrizione", "Receivables")
+        Clicca(t, "Conferma")
+        Assert.Equal({"1 Crediti", "2 Receivables"}, Prg.Righe("SELECT CodTraduzione, Descrizione FROM StruttureRigheTrad WHERE Codice = 1 AND Conto = '01' ORDER BY CodTraduzione"))
+        t.Close()
+        Clicca(r, "Annulla")
+        Assert.Empty(Inattesi)
+        Assert.Empty(Eccezioni)
+    End Sub
+
+    ''' <summary>
+    ''' The squaring parameter of an account is chosen among those of its category and saved;
+    ''' Stampe, Parametri delle voci di conto prints the lines of the structure that carry one.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametroDiQuadraturaEStampa()
+        Prg.Dati("DELETE FROM ParametriVociConto", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')")
+        Dim r As StruttureRighe = ApriRighe()
+        Clicca(r, "Modifica")
+        Scrivi(r, "Categoria", 10)
+        Invoca(r, "Categoria_CloseUp", r, Nothing)
+        Scrivi(r, "Quadratura", 101)
+        Clicca(r, "Conferma")
+        Assert.Equal({"101 10"}, Prg.Righe("SELECT SR.Parametro, PVC.Categoria FROM StruttureRighe SR INNER JOIN ParametriVociConto PVC ON PVC.Tipo = 1 AND PVC.CodiceDb = SR.Parametro WHERE SR.Conto = '01'"))
+
+        Dim Viewer As AppBase.frmReportView = Nothing
+        Rispondi(DialogResult.OK)
+        AlProssimo("frmReportView", Sub(v As Form)
+                                        Viewer = v
+                                        v.DialogResult = DialogResult.OK
+                                    End Sub)
+        Invoca(r, "MenuItem2_Click", r, EventArgs.Empty)
+        Assert.Equal("rptParametriVociConto.rpt", Viewer.rptName)
+        Using Mostra As New AppBase.frmReportView
+            Mostra.rptPath = AppDomain.CurrentDomain.BaseDirectory & "\Report"
+            Mostra.rptName = Viewer.rptName
+            Mostra.rptTable = Viewer.rptTable
+            Mostra.rptParameters = Viewer.rptParameters
+            Mostra.Show()
+            Dim Stampa As String = CType(Campo(Campo(Mostra, "CrystalReportViewer1"), "pageView"), TextBox).Text
+            Assert.Contains("PARAMETRI DELLE VOCI DI CONTO - Struttura BASE - Struttura base", Stampa)
+            Assert.Contains("Conto / sottoconto  : 01 / 000  Crediti", Stampa)
+            Assert.Contains("Parametro           : 101  Totale crediti   Categoria: 10", Stampa)
+        End Using
+        Assert.Empty(Eccezioni)
+    End Sub
+
+    ''' <summary>
+    ''' Copia parametri: the squaring parameters of the structure picked in the list replace those
+    ''' of this structure, line by line; the lines it lacks are counted as not copied.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametriCopiatiDaUnAltraStruttura()
+        Prg.Dati("DELETE FROM ParametriVociConto", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 102, 'Totale debiti', 10, 'T', 'T')", _
+                 "UPDATE StruttureRighe SET Parametro = 101 WHERE Codice = 1", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '05', '000', 'C', 'P', 102, 'F', 'F', '+', 0, -1, -1, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '05', '000', 1, 'Debiti')", _
+                 "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'COPIA', 'Struttura copia', 0, 1, 'T', 'T', 0)", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, '01', '000', 'C', 'A', 102, 'F', 'F', '+', 0, -1, -1, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (2, '01', '000', 1, 'Crediti')")
+        Dim r As StruttureRighe = ApriRighe(1)
+        Assert.Equal("Struttura COPIA - Struttura copia", r.Text)
+        Dim Scelta As String = ""
+        AlProssimo("SelezionaStruttureXBRL", Sub(d As Form)
+                                                 Dim Lista As AppComponents.AppGrid = Campo(d, "ZoomGrid")
+                                                 Lista.GridView2.FocusedRowHandle = 0
+                                                 Scelta = Lista.GridView2.GetDataRow(0)("CodStruttura")
+                                                 d.DialogResult = DialogResult.OK
+                                             End Sub)
+        Dim Testi As New List(Of String)
+        RispondiInOrdine(Testi, DialogResult.Yes, DialogResult.OK)
+        Invoca(r, "MICopiaParametri_Click", r, EventArgs.Empty)
+        Assert.Equal("BASE", Scelta)
+        Assert.Equal({"I parametri esistenti verranno cancellati." & vbLf & "Copiare i parametri di bilancio?", "Parametri copiati 1 di 2."}, Testi.ToArray)
+        Assert.Equal({"2 01 101"}, Prg.Righe("SELECT Codice, Conto, Parametro FROM StruttureRighe WHERE Codice = 2"))
+        Assert.Empty(Eccezioni)
+    End Sub
+
+    ''' <summary>
+    ''' Layout opens the print layouts of the structure for the account's type; the one picked
+    ''' opens its columns for the account, and a column entered there is saved with its content,
+    ''' period, currency, style, alignment and borders.
+    ''' </summary>
+    <Fact>
+    Public Sub ColonneDiUnLayoutPerUnConto()
+        Prg.Dati("DELETE FROM StampaTemplateTeste", "DELETE FROM StampaTemplateColonne", _
+                 "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, Descrizione, TipoConto) VALUES (7, 'L1', 1, 'Layout stato patrimoniale', 'A,P')", _
+                 "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, Descrizione, TipoConto) VALUES (8, 'L2', 1, 'Layout conto economico', 'C,R')")
+        Dim r As StruttureRighe = ApriRighe()
+        Clicca(r, "Layout")
+        Dim Zoom As AppWindows.ZoomForm = Figlia(Of AppWindows.ZoomForm)(Principale)
+        Assert.Equal(1, Zoom.ZoomGrid.GridView2.RowCount)
+        Zoom.ZoomGrid.GridView2.FocusedRowHandle = 0
+        Invoca(Zoom, "SelectFocusedRow")
+        Dim c As AppBase.TemplateColonne = Figlia(Of AppBase.TemplateColonne)(Principale)
+        Assert.Equal(" Layout: L1 - Layout stato patrimoniale", c.FormStatusBar.Panels(0).Text)
+        Assert.Equal("01 000 - Crediti", CType(Campo(c, "LSDescConto"), Label).Text)
+
+        Clicca(c, "Inserisci")
+        Scrivi(c, "Posizione", 1)
+        Scrivi(c, "TipoContenuto", CInt(TemplateTipoContenuto.Importo))
+        Scrivi(c, "Periodo", "B")
+        Scrivi(c, "Divisa", 2)
+        Scrivi(c, "Stile", -1)
+        Scrivi(c, "Allineamento", 2S)
+        Scrivi(c, "BordoLatoUp", "T")
+        Invoca(c, "BordoLatoUp_Validated", c, EventArgs.Empty)
+        Scrivi(c, "BordoLatoDx", "F")
+        Invoca(c, "BordoLatoDx_Validated", c, EventArgs.Empty)
+        Clicca(c, "Conferma")
+        Assert.Equal({"7 01 000 1 1 F 1 2 B -1 2 36865"}, Prg.Righe("SELECT Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, TipoBilancio, Divisa, Periodo, Stile, Allineamento, Bordo FROM StampaTemplateColonne"))
+        Assert.Empty(Inattesi)
+        Assert.Empty(Eccezioni)
     End Sub
 
 End Class
