@@ -228,7 +228,8 @@ Public Class GestioneBilancioTests
 
     ''' <summary>
     ''' Aggregato on an aggregated balance: the balances of the companies that make it up are
-    ''' chosen, and OK adds their amounts into it; Genera later aggregates again by the saved rules.
+    ''' chosen, and OK adds their amounts into it, one digit dropped (RiduzioneCifreImporti 1); Genera
+    ''' later aggregates again by the saved rules.
     ''' </summary>
     <Fact>
     Public Sub BilancioAggregatoDaDueSocieta()
@@ -251,11 +252,11 @@ Public Class GestioneBilancioTests
             CType(Campo(Parametri, "btnOK"), Button).PerformClick()
 
             Assert.Equal("300 901 100 1|300 902 200 1", Arc.Righe(Societa, "SELECT BilancioID, CodAzienda, CodBilancio, CAST(Fattore AS int) FROM RegoleAggregazione ORDER BY CodAzienda"))
-            Assert.Equal("125.00#Aggregazione completata.", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'") & "#" & String.Join("|", Messaggi.Testi.ToArray))
+            Assert.Equal("12.50#Aggregazione completata.", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'") & "#" & String.Join("|", Messaggi.Testi.ToArray))
 
             Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 40 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
             Clicca(f, "btnGenera")
-            Assert.Equal("140.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'"))
+            Assert.Equal("14.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'"))
         End Using
         Messaggi.Stop()
         Assert.Equal("Aggregazione completata.", Messaggi.Testi(0))

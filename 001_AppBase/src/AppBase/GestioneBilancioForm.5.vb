@@ -223,9 +223,7 @@ Partial Public Class GestioneBilancioForm
 		End If
 		BilAggregato.CodAzienda = AppEnv.EnvAziende.AziendaCorrente
 		BilAggregato.BilancioAggregato = prvTesteBilancio.GetCurrentRow
-		' No digits are dropped: the aggregated amounts are the weighted sums themselves (1 would
-		' divide every amount by ten).
-		BilAggregato.RiduzioneCifreImporti = 0
+		BilAggregato.RiduzioneCifreImporti = 1
 		frmParametriAggregatore.Aggregatore = BilAggregato
 		frmParametriAggregatore.Show()
 	End Sub

@@ -193,8 +193,7 @@ Partial Public Class GestioneBilancioForm
                         If BilAggregato Is Nothing Then BilAggregato = New AggregatoreBilanci(AppEnv)
                         BilAggregato.CodAzienda = AppEnv.EnvAziende.AziendaCorrente
                         BilAggregato.BilancioAggregato = prvTesteBilancio.GetCurrentRow
-                        ' As in the parameters window, no digits are dropped from the amounts.
-                        BilAggregato.RiduzioneCifreImporti = 0
+                        BilAggregato.RiduzioneCifreImporti = 1
 
                         ' Leggiamo le singole regole di aggregazione
                         RegoleAggr = New AppDBBaseClass.RegoleAggregazione(AppEnv.EnvConnLocal.Conn, "RegoleAggregazione")
