@@ -142,4 +142,50 @@ Public Class AvvioTests
                                     End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Rendiconto.NET behind the licence check: a new statement of the fund takes the fund's
+    ''' default parameters; its adjusted statement, once generated, opens in the funds' detail,
+    ''' whose squaring is the funds' layout.
+    ''' </summary>
+    <Fact>
+    Public Sub Rendiconto_NuovoRendicontoERettificato()
+        Programma.Esegui("Rendiconto", "Rendiconto.NET.exe", GetType(AvvioTests), "RendicontoRettificato")
+    End Sub
+
+    Public Shared Sub RendicontoRettificato()
+        Programma.Impostazioni("Rendiconto.NET")
+        Guida.Quando("LoginRend", Sub(Accesso)
+                                     Guida.Sessione.NumeroDBGestiti = 1
+                                     Guida.Accedi(Accesso, "admin", "admin")
+                                 End Sub)
+        Guida.Quando("AppMainRend", Sub(Principale As Object)
+                                        Guida.Scegli(Principale._AppMenu.GetBarItem("Rendiconto_Societa"))
+                                        Dim Gestione As Object = Principale.ActiveMdiChild
+                                        Guida.Premi(Gestione, "btnNuovo")
+                                        Assert.Equal("Rendiconto annuale", Gestione.ButtonEditDesc.EditValue)
+                                        Gestione.ActiveControl = Gestione.chkPredefinito
+                                        Gestione.chkPredefinito.EditValue = "T"
+                                        Guida.Premi(Gestione, "Conferma")
+                                        Assert.Empty(Guida.Messaggi)
+                                        Guida.Scegli(Principale._AppMenu.GetBarItem("Rendiconto_Rettificato"))
+                                        Dim Rettificato As Object = Principale.ActiveMdiChild
+                                        Assert.Equal("GestioneRettificatoRend", Rettificato.GetType.Name)
+                                        Assert.Equal("Rendiconto Rettificato", Rettificato.Text)
+                                        Assert.Equal(1, Rettificato.ListGrid.GridView2.RowCount)
+                                        Rettificato.ListGrid.GridView2.FocusedRowHandle = 0
+                                        Guida.Dopo(Rettificato, Sub() Guida.Premi(Rettificato, "btnGenera"))
+                                    End Sub)
+        Guida.Quando("SelezionaRettifiche", Sub(Scelta) Guida.Dopo(Scelta, Sub() Guida.Premi(Scelta, "Conferma")))
+        Guida.Quando("DettaglioRettificato", Sub(Dettaglio)
+                                                Assert.Equal("DettaglioRettificatoRend", Dettaglio.GetType.Name)
+                                                Guida.Dopo(Dettaglio, Sub() Guida.Premi(Dettaglio, "btnQuadratura"))
+                                            End Sub)
+        Guida.Quando("QuadraturaLayout", Sub(Quadratura)
+                                            Assert.Equal("QuadraturaLayoutRend", Quadratura.GetType.Name)
+                                            Quadratura.Close()
+                                        End Sub)
+        Guida.Quando("DettaglioRettificato", Sub(Dettaglio) Dettaglio.Close())
+        Guida.Quando("AppMainRend", Sub(Principale) Principale.Close())
+    End Sub
+
 End Class

@@ -4,8 +4,7 @@ Imports System.Reflection
 ''' What the user does in a program that Avvio started: the steps of the scenario, each taken when
 ''' the window it waits for shows, in turn; the message boxes the program shows are answered (OK /
 ''' Yes) as they come and their texts kept. Runs in the program's domain, on its thread. A failing
-''' step is written to the error output and given to Avvio, and every window is closed so that the
-''' program's main returns.
+''' step is written to the error output and ends the process.
 ''' </summary>
 Public Class Guida
 
@@ -20,7 +19,7 @@ Public Class Guida
     Private Shared Occupata As Boolean
 
     ''' <summary>
-    ''' Once the window named Finestra shows (and the steps before have been taken), Azione is done on it.
+    ''' Once the window named Finestra (or of that class or a class derived from it) shows (and the steps before have been taken), Azione is done on it.
     ''' </summary>
     Public Shared Sub Quando(ByVal Finestra As String, ByVal Azione As Action(Of Form))
         Passi.Add(New Passo With {.Finestra = Finestra, .Azione = Azione})
@@ -42,7 +41,7 @@ Public Class Guida
         Next
         If Occupata OrElse Passi.Count = 0 Then Return
         For Each Finestra As Form In Aperte()
-            If Finestra.Name = Passi(0).Finestra AndAlso Finestra.Visible Then
+            If Finestra.Visible AndAlso Chiamata(Finestra, Passi(0).Finestra) Then
                 Dim Azione As Action(Of Form) = Passi(0).Azione
                 Dim Scelta As Form = Finestra
                 Passi.RemoveAt(0)
@@ -61,15 +60,24 @@ Public Class Guida
             If Passi.Count = 0 Then AppDomain.CurrentDomain.SetData("Esito", "OK")
         Catch ex As Exception
             Console.Error.WriteLine(ex.ToString)
-            AppDomain.CurrentDomain.SetData("Errore", ex.ToString)
-            Passi.Clear()
-            For Each Aperta As Form In Aperte()
-                Aperta.Close()
-            Next
+            Environment.Exit(1)
         Finally
             Occupata = False
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Whether the window has that name, or its class or one of its bases.
+    ''' </summary>
+    Private Shared Function Chiamata(ByVal Finestra As Form, ByVal Nome As String) As Boolean
+        If Finestra.Name = Nome Then Return True
+        Dim Tipo As Type = Finestra.GetType
+        While Tipo IsNot Nothing
+            If Tipo.Name = Nome Then Return True
+            Tipo = Tipo.BaseType
+        End While
+        Return False
+    End Function
 
     Private Shared Function Aperte() As Form()
         Dim Elenco As New List(Of Form)
@@ -118,6 +126,31 @@ Public Class Guida
     Public Shared Sub Scegli(ByVal Voce As DorleMex.XtraBars.BarItem)
         Dim Collegamento As DorleMex.XtraBars.BarItemLink = Voce.Links(0)
         GetType(DorleMex.XtraBars.BarItemLink).GetMethod("OnLinkClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Collegamento, Nothing)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Does Azione after this step, for a command whose window is modal: the steps that follow
+    ''' are taken on that window.
+    ''' </summary>
+    Public Shared Sub Dopo(ByVal Finestra As Form, ByVal Azione As Action)
+        Finestra.BeginInvoke(New MethodInvoker(Sub() Azione()))
+    End Sub
+
+    ''' <summary>
+    ''' Presses a toolbar button of the window (a field of the window's class or its bases) as a
+    ''' click on it does.
+    ''' </summary>
+    Public Shared Sub Premi(ByVal Finestra As Form, ByVal Bottone As String)
+        Dim Tipo As Type = Finestra.GetType
+        Dim Campo As FieldInfo = Nothing
+        While Campo Is Nothing
+            Campo = Tipo.GetField(Bottone, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            If Campo Is Nothing Then Campo = Tipo.GetField("_" & Bottone, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            Tipo = Tipo.BaseType
+        End While
+        Dim Pulsante As ToolBarButton = Campo.GetValue(Finestra)
+        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Pulsante.Parent, New Object() {New ToolBarButtonClickEventArgs(Pulsante)})
         Application.DoEvents()
     End Sub
 

@@ -4,7 +4,8 @@
 ''' domain in which the scenario is made ready first and the program's entry point (its StartUp
 ''' module's main) then runs, so that the program is the entry assembly and its folder the start-up
 ''' path. Arguments: program file, scenario type, scenario method. Prints ESITO OK and returns 0
-''' when the scenario reaches its end; returns 1 with the failure on the error output otherwise.
+''' when the scenario reaches its end (a failing step ends the process with 1 and the failure on
+''' the error output).
 ''' </summary>
 Module Avvio
 
@@ -15,12 +16,11 @@ Module Avvio
         Dominio.SetData("Scenario", Args(1) & " " & Args(2))
         Dominio.DoCallBack(AddressOf Prepara)
         Dominio.ExecuteAssembly(System.IO.Path.GetFullPath(Args(0)))
-        Dim Errore As Object = Dominio.GetData("Errore")
-        If Errore Is Nothing AndAlso CStr(Dominio.GetData("Esito")) = "OK" Then
+        If CStr(Dominio.GetData("Esito")) = "OK" Then
             System.Console.WriteLine("ESITO OK")
             Return 0
         End If
-        System.Console.Error.WriteLine(IIf(Errore Is Nothing, "Lo scenario non è arrivato alla fine.", Errore))
+        System.Console.Error.WriteLine("Lo scenario non è arrivato alla fine.")
         Return 1
     End Function
 
