@@ -2,7 +2,7 @@
 ''' The two programs as a user starts them, on the SQL Server stand-in (at the port SQLSERVER_PORT
 ''' names): each program's build folder copied to a folder of its own (Documenti and the log are
 ''' written there), the global database ProgrammiTests made by the sections of the program's
-''' ScriptMSSQL.Sql that Creazione Archivi Base runs, with the fund 951 and its database Merger951,
+''' ScriptMSSQL.Sql that Creazione Archivi Base runs, with the fund 971 and its database Merger971,
 ''' a statement structure and the fund's default statement parameters on it.
 ''' Esegui runs a scenario with Avvio in a process of its own, whose home folder (where mono keeps
 ''' the programs' settings) is the scenario's own, empty at its start.
@@ -11,7 +11,7 @@ Public Class Programma
     Implements IDisposable
 
     Public Const Catalogo As String = "ProgrammiTests"
-    Public Const Fondo As String = "Merger951"
+    Public Const Fondo As String = "Merger971"
     Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "", "", "," & Environ("SQLSERVER_PORT"))
     Private Shared ReadOnly Radice As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Programma).Assembly.Location), "../../../.."))
     Private Shared ReadOnly Cartella As String = Path.Combine(Path.GetTempPath, "Programmi.Tests")
@@ -35,17 +35,17 @@ Public Class Programma
             Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
         Next
         Conn.Close()
-        Dati(Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (951, '951', 'Fondo Prova')", _
+        Dati(Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (971, '971', 'Fondo Prova')", _
              "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (501, 0, 12, 2023, '2023-12-31')", _
-             "UPDATE UtentiConfigurazioni SET AziendaID = 951, PeriodoA = 501, MeseA = 12, EsercizioA = 2023 WHERE CodApp = 3 AND UserID = 1", _
+             "UPDATE UtentiConfigurazioni SET AziendaID = 971, PeriodoA = 501, MeseA = 12, EsercizioA = 2023 WHERE CodApp = 3 AND UserID = 1", _
              "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, StruttCompatibile, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'REND', 'Rendiconto fondi', 0, 1, 0, 'T', 'T', 0)", _
              "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '10', '000', 'P', 'C', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
              "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '10', '001', 'P', 'S', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
              "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '10', '000', 1, 'Quote')", _
              "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '10', '001', 1, 'Quote emesse')", _
              "INSERT INTO ParametriBilancio (Codice, AziendaID, Descrizione, StrutturaBilancio, PrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, SecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, Intercompany, SommaIntercompany, TabellaGlobale) " & _
-             "VALUES (1, 951, 'Rendiconto annuale', 1, 'EUR', 1, 2, 2, 'EUR', 1, 2, 2, 'F', 'F', 'T')", _
-             "INSERT INTO Aziende_ParametriBilancio (AziendaID, ParametroID, Predefinito) VALUES (951, 1, 'T')")
+             "VALUES (1, 971, 'Rendiconto annuale', 1, 'EUR', 1, 2, 2, 'EUR', 1, 2, 2, 'F', 'F', 'T')", _
+             "INSERT INTO Aziende_ParametriBilancio (AziendaID, ParametroID, Predefinito) VALUES (971, 1, 'T')")
     End Sub
 
     ''' <summary>
