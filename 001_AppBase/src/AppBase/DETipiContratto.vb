@@ -241,7 +241,8 @@ Public Class DETassonomieTeste
 
         MyBase.FromString = "(XBRLTassonomieTeste XBRL_TT LEFT OUTER JOIN Traduzioni T ON XBRL_TT.CodTradDef = T.Codice)"
         KeyFieldsList = "Codice"
-        FieldsNameList = "XBRL_TT.Codice AS Codice,XBRL_TT.DescTassonomia AS DescTassonomia,XBRL_TT.Versione AS Versione,XBRL_TT.Tipo AS Tipo,XBRL_TT.CodTradDef AS CodTradDef,Descrizione"
+        ' Descrizione is the language of the taxonomy: the taxonomy table has a Descrizione of its own.
+        FieldsNameList = "XBRL_TT.Codice AS Codice,XBRL_TT.DescTassonomia AS DescTassonomia,XBRL_TT.Versione AS Versione,XBRL_TT.Tipo AS Tipo,XBRL_TT.CodTradDef AS CodTradDef,T.Descrizione AS Descrizione"
         _XBRLTassonomieTeste = New AppDBBaseClass.XBRLTassonomieTeste(DataAdapterConn, "XBRLTassonomieTeste_DE")
     End Sub
 

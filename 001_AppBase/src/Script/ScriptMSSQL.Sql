@@ -1157,10 +1157,10 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieRighe (
 
 CREATE TABLE [<Database Name>].dbo.XBRLTassonomieRigheTrad (
 	Codice int NOT NULL,
-	ID int NOT NULL,
 	TassonomiaID nvarchar(255) NOT NULL,
 	CodTraduzione int NOT NULL,
 	Descrizione nvarchar(1000) NULL,
+	ID int NOT NULL,
 	CONSTRAINT PK_XBRLTassonomieRigheTrad PRIMARY KEY (Codice, ID, TassonomiaID, CodTraduzione)
 )
 
