@@ -449,7 +449,7 @@ CREATE TABLE [<Database Name>].dbo.StampaTemplateColonne (
 	Posizione int NOT NULL,
 	TipoContenuto int NULL,
 	NoContenuto char(1) NULL,
-	TipoBilancio int NULL,
+	TipoBilancio smallint NULL,
 	Divisa int NULL,
 	Periodo nvarchar(5) NULL,
 	Bordo int NULL,
