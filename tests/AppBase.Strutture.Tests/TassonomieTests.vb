@@ -1,0 +1,91 @@
+Imports XBRLTassonomieTeste = AppBase.XBRLTassonomieTeste
+Imports XBRLTassonomieDatiAnagrafici = AppBase.XBRLTassonomieDatiAnagrafici
+Imports TassonomieDatiAnagraficiAziende = AppBase.TassonomieDatiAnagraficiAziende
+
+<Collection("Programma")>
+Public Class TassonomieTests
+    Inherits Prova
+
+    Public Sub New(ByVal Prg As Programma)
+        MyBase.New(Prg)
+        ' Two taxonomies of master data: the current one and an older one whose line codes have no
+        ' prefix, with the values of one company.
+        Prg.Dati("DELETE FROM XBRLTassonomieTeste", "DELETE FROM XBRLTassonomieRighe", "DELETE FROM XBRLTassonomieRigheTrad", "DELETE FROM XBRLTassonomieDatiAnagrafici", "DELETE FROM Aziende", _
+                 "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale, EntitaLocale) VALUES (5, 'S1', 'Società Uno', 'T', 'T')", _
+                 "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale, EntitaLocale) VALUES (6, 'S2', 'Società Due', 'T', 'T')", _
+                 "INSERT INTO XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, Tipo, TipoDati, CodTradDef) VALUES (3, 'Informazioni', 'Informazioni 2018', 'itcc-ci-2018-11-04', 'info', 1, 1)", _
+                 "INSERT INTO XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, Tipo, TipoDati, CodTradDef) VALUES (4, 'Informazioni', 'Informazioni 2011', 'itcc-ci-2011-01-04', 'info', 1, 1)", _
+                 "INSERT INTO XBRLTassonomieRighe (Codice, TassonomiaID, Ordine, TipoDati, TipoContenuto) VALUES (4, 'DatiAnagraficiDenominazione', 1, 2, 'S')", _
+                 "INSERT INTO XBRLTassonomieDatiAnagrafici (AziendaID, Codice, TassonomiaID, TipoContenuto, Valore) VALUES (5, 4, 'DatiAnagraficiDenominazione', 'S', 'Società Uno S.p.A.')")
+    End Sub
+
+    ''' <summary>
+    ''' The window as the menu's Tassonomie_XBRL (AppMain.F27) opens it.
+    ''' </summary>
+    Private Function ApriTassonomie() As XBRLTassonomieTeste
+        Dim f As New XBRLTassonomieTeste
+        f.MdiParent = Principale
+        f.AppEnv = Prg.Env
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' A taxonomy's header is changed; its master data lines, opened with Dati anagrafici, get a
+    ''' new line with its description in the taxonomy's language; Dettaglio, Aggiorna gives every
+    ''' company a value for each line, a value entered for a company is saved, and Copia takes the
+    ''' values of another taxonomy.
+    ''' </summary>
+    <Fact>
+    Public Sub DatiAnagraficiDiUnaTassonomiaPerSocieta()
+        Dim f As XBRLTassonomieTeste = ApriTassonomie()
+        ' The taxonomies are read as the archives list them: the current one first.
+        f.ListGrid.GridView2.FocusedRowHandle = 0
+        Application.DoEvents()
+        Clicca(f, "Modifica")
+        Scrivi(f, "DescTassonomia", "Informazioni generali")
+        Clicca(f, "Conferma")
+        Assert.Equal({"3 Informazioni generali itcc-ci-2018-11-04 info"}, Prg.Righe("SELECT Codice, DescTassonomia, Versione, Tipo FROM XBRLTassonomieTeste WHERE Codice = 3"))
+
+        Clicca(f, "Dati anagrafici")
+        Dim d As XBRLTassonomieDatiAnagrafici = Figlia(Of XBRLTassonomieDatiAnagrafici)(Principale)
+        Assert.Equal(3, d.Codice)
+        Clicca(d, "Inserisci")
+        Scrivi(d, "txtTassonomia", "itcc-ci_DatiAnagraficiDenominazione")
+        Scrivi(d, "txtDescrizione", "Denominazione")
+        Scrivi(d, "SEOrdine", 1)
+        Scrivi(d, "LETipoContenuto", "S")
+        Clicca(d, "Conferma")
+        Assert.Equal({"3 itcc-ci_DatiAnagraficiDenominazione 2 S 1"}, Prg.Righe("SELECT Codice, TassonomiaID, TipoDati, TipoContenuto, Ordine FROM XBRLTassonomieRighe WHERE Codice = 3"))
+        Assert.Equal({"3 itcc-ci_DatiAnagraficiDenominazione 1 Denominazione"}, Prg.Righe("SELECT Codice, TassonomiaID, CodTraduzione, Descrizione FROM XBRLTassonomieRigheTrad"))
+
+        Clicca(d, "Dettaglio")
+        Dim a As TassonomieDatiAnagraficiAziende = Figlia(Of TassonomieDatiAnagraficiAziende)(Principale)
+        Clicca(a, "Aggiorna")
+        Assert.Equal({"5 3 itcc-ci_DatiAnagraficiDenominazione S ", "6 3 itcc-ci_DatiAnagraficiDenominazione S "}, Prg.Righe("SELECT AziendaID, Codice, TassonomiaID, TipoContenuto, Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 ORDER BY AziendaID"))
+
+        Clicca(a, "Modifica")
+        Dim Tabella As DataTable = CType(Campo(a, "XBRLDatiAnagrafici"), AppDb.AppDbTable).GetDefaultView.Table
+        Tabella.Select("AziendaID = 6")(0)("Valore") = "Società Due S.r.l."
+        Clicca(a, "Conferma")
+        Assert.Equal({"Società Due S.r.l."}, Prg.Righe("SELECT Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 AND AziendaID = 6"))
+        ' Copia: the values of another taxonomy of master data replace them all, the older
+        ' taxonomy's lines being found without the prefix of the newer ones.
+        Dim Offerte As String = ""
+        AlProssimo("SelezionaAnagraficaXBRL", Sub(z As Form)
+                                                  Dim Lista As AppComponents.AppGrid = Campo(z, "ZoomGrid")
+                                                  Offerte = String.Join(",", From i In Enumerable.Range(0, Lista.GridView2.RowCount) Select CStr(Lista.GridView2.GetDataRow(i)("Descrizione")))
+                                                  Lista.GridView2.FocusedRowHandle = 0
+                                                  Invoca(z, "SelectFocusedRow")
+                                              End Sub)
+        Dim Testi As New List(Of String)
+        RispondiInOrdine(Testi, DialogResult.Yes)
+        Clicca(a, "Copia")
+        Attendi(300)
+        Assert.Equal("Informazioni 2011", Offerte)
+        Assert.Equal({"5 Società Uno S.p.A.", "6 "}, Prg.Righe("SELECT AziendaID, Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 ORDER BY AziendaID"))
+        Assert.Empty(Inattesi)
+        Assert.Empty(Eccezioni)
+    End Sub
+End Class
