@@ -89,7 +89,6 @@ Namespace AppBase
             '
             Me.StrutturaBilancio.Location = New System.Drawing.Point(174, 42)
             Me.StrutturaBilancio.Name = "StrutturaBilancio"
-            Me.StrutturaBilancio.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.StrutturaBilancio.Size = New System.Drawing.Size(260, 21)
             '
             'LPrimaDivisa
@@ -103,7 +102,6 @@ Namespace AppBase
             '
             Me.PrimaDivisa.Location = New System.Drawing.Point(174, 68)
             Me.PrimaDivisa.Name = "PrimaDivisa"
-            Me.PrimaDivisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.PrimaDivisa.Size = New System.Drawing.Size(260, 21)
             '
             'LArrotondaPD
@@ -117,7 +115,6 @@ Namespace AppBase
             '
             Me.ArrotondaPD.Location = New System.Drawing.Point(174, 94)
             Me.ArrotondaPD.Name = "ArrotondaPD"
-            Me.ArrotondaPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.ArrotondaPD.Size = New System.Drawing.Size(260, 21)
             '
             'LDecimaliContoPD
@@ -131,7 +128,6 @@ Namespace AppBase
             '
             Me.DecimaliContoPD.Location = New System.Drawing.Point(174, 120)
             Me.DecimaliContoPD.Name = "DecimaliContoPD"
-            Me.DecimaliContoPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.DecimaliContoPD.Size = New System.Drawing.Size(260, 21)
             '
             'LDecimaliSottocontoPD
@@ -145,7 +141,6 @@ Namespace AppBase
             '
             Me.DecimaliSottocontoPD.Location = New System.Drawing.Point(174, 146)
             Me.DecimaliSottocontoPD.Name = "DecimaliSottocontoPD"
-            Me.DecimaliSottocontoPD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.DecimaliSottocontoPD.Size = New System.Drawing.Size(260, 21)
             '
             'LSecondaDivisa
@@ -159,7 +154,6 @@ Namespace AppBase
             '
             Me.SecondaDivisa.Location = New System.Drawing.Point(174, 172)
             Me.SecondaDivisa.Name = "SecondaDivisa"
-            Me.SecondaDivisa.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.SecondaDivisa.Size = New System.Drawing.Size(260, 21)
             '
             'LArrotondaSD
@@ -173,7 +167,6 @@ Namespace AppBase
             '
             Me.ArrotondaSD.Location = New System.Drawing.Point(174, 198)
             Me.ArrotondaSD.Name = "ArrotondaSD"
-            Me.ArrotondaSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.ArrotondaSD.Size = New System.Drawing.Size(260, 21)
             '
             'LDecimaliContoSD
@@ -187,7 +180,6 @@ Namespace AppBase
             '
             Me.DecimaliContoSD.Location = New System.Drawing.Point(174, 224)
             Me.DecimaliContoSD.Name = "DecimaliContoSD"
-            Me.DecimaliContoSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.DecimaliContoSD.Size = New System.Drawing.Size(260, 21)
             '
             'LDecimaliSottocontoSD
@@ -201,7 +193,6 @@ Namespace AppBase
             '
             Me.DecimaliSottocontoSD.Location = New System.Drawing.Point(174, 250)
             Me.DecimaliSottocontoSD.Name = "DecimaliSottocontoSD"
-            Me.DecimaliSottocontoSD.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.DecimaliSottocontoSD.Size = New System.Drawing.Size(260, 21)
             '
             'LIntercompany

@@ -57,7 +57,6 @@ Namespace AppBase
             '
             Me.StrutturaSrc.Location = New System.Drawing.Point(174, 42)
             Me.StrutturaSrc.Name = "StrutturaSrc"
-            Me.StrutturaSrc.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.StrutturaSrc.Size = New System.Drawing.Size(260, 21)
             '
             'LStrutturaDest
@@ -71,7 +70,6 @@ Namespace AppBase
             '
             Me.StrutturaDest.Location = New System.Drawing.Point(174, 68)
             Me.StrutturaDest.Name = "StrutturaDest"
-            Me.StrutturaDest.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.StrutturaDest.Size = New System.Drawing.Size(260, 21)
             '
             'LUsaSecondaDivisa

@@ -86,7 +86,6 @@ Namespace AppBase
             '
             Me.TipoCE.Location = New System.Drawing.Point(174, 68)
             Me.TipoCE.Name = "TipoCE"
-            Me.TipoCE.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton)
             Me.TipoCE.Size = New System.Drawing.Size(260, 21)
             '
             'LCodTradDef
@@ -100,7 +99,6 @@ Namespace AppBase
             '
             Me.CodTradDef.Location = New System.Drawing.Point(174, 94)
             Me.CodTradDef.Name = "CodTradDef"
-            Me.CodTradDef.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.CodTradDef.Size = New System.Drawing.Size(260, 21)
             '
             'LStruttCompatibile
@@ -114,7 +112,6 @@ Namespace AppBase
             '
             Me.StruttCompatibile.Location = New System.Drawing.Point(174, 120)
             Me.StruttCompatibile.Name = "StruttCompatibile"
-            Me.StruttCompatibile.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.StruttCompatibile.Size = New System.Drawing.Size(260, 21)
             '
             'LTipoStruttura
@@ -128,7 +125,6 @@ Namespace AppBase
             '
             Me.TipoStruttura.Location = New System.Drawing.Point(174, 146)
             Me.TipoStruttura.Name = "TipoStruttura"
-            Me.TipoStruttura.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.TipoStruttura.Size = New System.Drawing.Size(260, 21)
             '
             'LCodTassonomia
@@ -142,7 +138,6 @@ Namespace AppBase
             '
             Me.CodTassonomia.Location = New System.Drawing.Point(174, 172)
             Me.CodTassonomia.Name = "CodTassonomia"
-            Me.CodTassonomia.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.CodTassonomia.Size = New System.Drawing.Size(260, 21)
             '
             'LEntitaLocale

@@ -83,7 +83,6 @@ Namespace AppBase
             '
             Me.CodTradDef.Location = New System.Drawing.Point(174, 94)
             Me.CodTradDef.Name = "CodTradDef"
-            Me.CodTradDef.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.CodTradDef.Size = New System.Drawing.Size(260, 21)
             '
             'XBRLTassonomieTeste
