@@ -154,7 +154,8 @@ Public Class StruttureTests
 
     ''' <summary>
     ''' The squaring parameter of an account is chosen among those of its category and saved;
-    ''' Stampe, Parametri delle voci di conto prints the lines of the structure that carry one.
+    ''' Stampe, Parametri delle voci di conto prints the lines of the structure that carry one, and
+    ''' Formule delle voci di conto their formulas.
     ''' </summary>
     <Fact>
     Public Sub ParametroDiQuadraturaEStampa()
@@ -187,6 +188,25 @@ Public Class StruttureTests
             Assert.Contains("PARAMETRI DELLE VOCI DI CONTO - Struttura BASE - Struttura base", Stampa)
             Assert.Contains("Conto / sottoconto  : 01 / 000  Crediti", Stampa)
             Assert.Contains("Parametro           : 101  Totale crediti   Categoria: 10", Stampa)
+        End Using
+
+        ' Formule delle voci di conto.
+        Rispondi(DialogResult.OK)
+        AlProssimo("frmReportView", Sub(v As Form)
+                                        Viewer = v
+                                        v.DialogResult = DialogResult.OK
+                                    End Sub)
+        Invoca(r, "MenuItem5_Click", r, EventArgs.Empty)
+        Assert.Equal("rptFormuleVociConto.rpt", Viewer.rptName)
+        Using Mostra As New AppBase.frmReportView
+            Mostra.rptPath = AppDomain.CurrentDomain.BaseDirectory & "\Report"
+            Mostra.rptName = Viewer.rptName
+            Mostra.rptTable = Viewer.rptTable
+            Mostra.rptParameters = Viewer.rptParameters
+            Mostra.Show()
+            Dim Stampa As String = CType(Campo(Campo(Mostra, "CrystalReportViewer1"), "pageView"), TextBox).Text
+            Assert.Contains("FORMULE DELLE VOCI DI CONTO - Struttura BASE - Struttura base", Stampa)
+            Assert.Contains("Formula (tipo 1) : [02]", Stampa)
         End Using
         Assert.Empty(Eccezioni)
     End Sub
@@ -259,6 +279,62 @@ Public Class StruttureTests
         Clicca(c, "Conferma")
         Assert.Equal({"7 01 000 1 1 F 1 2 B -1 2 36865"}, Prg.Righe("SELECT Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, TipoBilancio, Divisa, Periodo, Stile, Allineamento, Bordo FROM StampaTemplateColonne"))
         Assert.Empty(Inattesi)
+        Assert.Empty(Eccezioni)
+    End Sub
+
+    ''' <summary>
+    ''' The lines of an XBRL structure come from its taxonomy: Inserisci is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub StrutturaXBRLSenzaNuoveRighe()
+        Prg.Dati("UPDATE StruttureTeste SET TipoStruttura = 1 WHERE Codice = 1")
+        Dim r As StruttureRighe = ApriRighe()
+        Dim Testi As New List(Of String)
+        RispondiInOrdine(Testi, DialogResult.OK)
+        Clicca(r, "Inserisci")
+        Attendi(300)
+        Assert.Equal({"Nelle strutture XBRL non è possibile inserire conti o sottoconti."}, Testi.ToArray)
+        Assert.Equal({"1"}, Prg.Righe("SELECT COUNT(*) FROM StruttureRighe"))
+        Assert.Empty(Eccezioni)
+    End Sub
+
+    ''' <summary>
+    ''' A squaring parameter already held by another line cannot be chosen, and a sub-account
+    ''' cannot have a type other than its account's.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametroGiaUsatoETipoContoDiverso()
+        Prg.Dati("DELETE FROM ParametriVociConto", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '05', '000', 'C', 'A', 101, 'F', 'F', '+', 0, -1, -1, 'F')")
+        Dim r As StruttureRighe = ApriRighe()
+        Dim Testi As New List(Of String)
+        Clicca(r, "Modifica")
+        Scrivi(r, "Categoria", 10)
+        Invoca(r, "Categoria_CloseUp", r, Nothing)
+        Scrivi(r, "Quadratura", 101)
+        Dim Chiusura As New System.ComponentModel.CancelEventArgs
+        RispondiInOrdine(Testi, DialogResult.OK)
+        Invoca(r, "Quadratura_QueryCloseUp", r, Chiusura)
+        Attendi(300)
+        Assert.True(Chiusura.Cancel)
+        Assert.Equal({"Il parametro di quadratura Totale crediti è già assegnato a 05."}, Testi.ToArray)
+        Clicca(r, "Annulla")
+
+        Testi.Clear()
+        r.ListGrid.GridView2.FocusedRowHandle = 0
+        Application.DoEvents()
+        RispondiInOrdine(Testi, DialogResult.Yes, DialogResult.OK)
+        Clicca(r, "Inserisci")
+        Scrivi(r, "SSottoConto", "001")
+        Scrivi(r, "SDescrizione", "Crediti verso clienti")
+        Scrivi(r, "STipoConto", "P")
+        Clicca(r, "Conferma")
+        Attendi(300)
+        Assert.Equal({"Inserire un sottoconto del conto selezionato?", "Attenzione, tipo conto diverso da quello del conto."}, Testi.ToArray)
+        Assert.Equal({"0"}, Prg.Righe("SELECT COUNT(*) FROM StruttureRighe WHERE Sottoconto = '001'"))
+        Clicca(r, "Annulla")
         Assert.Empty(Eccezioni)
     End Sub
 
