@@ -12,36 +12,19 @@ Public Class EnhRichTextBox
    Private Const BookMarkTag As String = "< SegnaLibro >"
 
    ''' <summary>
-   ''' Kinds of tag the export recognises in a document.
+   ''' Kinds of tag the export recognises in a document, in the order of its list of tag texts.
    ''' </summary>
    Public Enum TipoTag
       PageBreak
-      ColumnBreak
-      ColBreak
-      ElencoTabelle
-      ElencoTabelleBilancio
       Tabella
-      Table
-      TabeBilancio
-      TableBilancio
-      TabeBilancioTraslato
-      TableMergerSocieta
-      TableMerger
-      TabellaGenerica
       TabellaDuplicaOpen
       TabellaDuplicaClose
-      SetPrintStart
-      SetPrintStop
-      Tabella_Html
-      Immagine
-      Capitolo
-      Sezione
-      TitoloForm
-      ElementoNota
-      Formule
-      Tassonomia_Doc
-      Schema
-      DataSource
+      TabeBilancio
+      TabeBilancioTraslato
+      ColumnBreak
+      ElencoTabelle
+      ElencoTabelleBilancio
+      TabellaGenerica
    End Enum
 
    Public Sub New()
@@ -58,6 +41,23 @@ Public Class EnhRichTextBox
       End If
       Return MyBase.CanPaste(clipFormat)
    End Function
+
+   ''' <summary>
+   ''' The font of the selection, Nothing when the selection has no single font, as in RichTextBox;
+   ''' Mono's RichTextBox throws instead where no piece of text follows the caret.
+   ''' </summary>
+   Public Shadows Property SelectionFont() As Font
+      Get
+         Try
+            Return MyBase.SelectionFont
+         Catch ex As NullReferenceException
+            Return Nothing
+         End Try
+      End Get
+      Set(ByVal Value As Font)
+         MyBase.SelectionFont = Value
+      End Set
+   End Property
 
    ''' <summary>
    ''' Searches the text as RichTextBox.Find does and selects the text found, which Mono's

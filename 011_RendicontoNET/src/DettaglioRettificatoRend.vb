@@ -7,7 +7,6 @@ Imports System.Data.OleDb.OleDbType
 Imports AppBase
 Imports AppObject
 Imports AppWindows
-Imports AppDbCommon
 Imports AppComponents
 
 Public Class DettaglioRettificatoRend
@@ -15,7 +14,7 @@ Public Class DettaglioRettificatoRend
 
 #Region "Form Style"
 Public Sub New()
-    MyBase.New()
+    MyBase.New(Nothing)
 
     'This call is required by the Windows Form Designer.
     InitializeComponent()

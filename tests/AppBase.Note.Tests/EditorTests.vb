@@ -41,14 +41,12 @@ Public Class EditorTests
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "SaltoPagina"))
 
             AllaProssima("SelezionaCapitoli", Sub(f)
-                                                  Fotografa("note-capitoli.png")
                                                   Campo(Of ListBox)(f, "lstCapitoli").SelectedIndex = 1
                                                   Campo(Of Button)(f, "btnOK").PerformClick()
                                               End Sub)
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Sezione"))
 
             AllaProssima("SelezionaTabella", Sub(f)
-                                                 Fotografa("note-tabella.png")
                                                  DoppioClic(Voce(Of AppComponents.AppGrid)(f, "ZoomGrid"))
                                              End Sub)
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Tabella"))
@@ -57,13 +55,11 @@ Public Class EditorTests
             Dim Sostituisci As frmReplace = Application.OpenForms.OfType(Of frmReplace).Single
             Campo(Of TextBox)(Sostituisci, "txtTrova").Text = "bilancio"
             Campo(Of TextBox)(Sostituisci, "txtSostituisci").Text = "rendiconto"
-            Fotografa("note-sostituisci.png")
             Rispondi(DialogResult.OK)
             Campo(Of Button)(Sostituisci, "btnSostituisciTutto").PerformClick()
             Sostituisci.Close()
 
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "iSave"))
-            Fotografa("note-editor.png")
             Editor.Close()
         End Using
 
@@ -90,7 +86,6 @@ Public Class EditorTests
             Assert.Equal("3", Campo(Of DorleMex.XtraEditors.BaseEdit)(Sezioni, "Capitolo").Text)
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Sezioni, "Descrizione"), "Fatti successivi")
             Clicca(Sezioni, "Conferma")
-            Fotografa("note-sezioni.png")
             Sezioni.Close()
             Dim Elenco As DataTable = Voce(Of DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit)(Editor, "RepositoryItemLookUpEdit1").Properties.LookUpData.DataSource
             Assert.Equal(3, Elenco.Rows.Count)
@@ -98,6 +93,149 @@ Public Class EditorTests
         End Using
 
         Assert.Equal({"1 Premessa", "2 Criteri", "3 Fatti successivi"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = 700 ORDER BY Capitolo"))
+    End Sub
+
+    ''' <summary>
+    ''' A formula written in the formula window of the balance goes in as a formula tag at the caret.
+    ''' </summary>
+    <Fact>
+    Public Sub Formula_TagInserito()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(Editor.rtPad.TextLength, 0)
+            AllaProssima("FormulaSintassi", Sub(f)
+                                                Voce(Of DorleMex.XtraEditors.MemoEdit)(f, "MemoEdit2").Text = "Saldo('10')"
+                                                f.Close()
+                                            End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Formula"))
+            Assert.EndsWith("< Formula : Saldo('10') >", Editor.rtPad.Text)
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Find goes on from the caret, starts again from the top past the last match and tells when the
+    ''' text is not there.
+    ''' </summary>
+    <Fact>
+    Public Sub Trova_RiprendeDallInizio()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Messaggio As String = ""
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(20, 0)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "iFind"))
+            Dim Trova As frmFind = Application.OpenForms.OfType(Of frmFind).Single
+            Campo(Of TextBox)(Trova, "txtTrova").Text = "bilancio"
+            Campo(Of Button)(Trova, "btnTrova").PerformClick()
+            Assert.Equal({32, 8}, {Editor.rtPad.SelectionStart, Editor.rtPad.SelectionLength})
+            Campo(Of Button)(Trova, "btnTrova").PerformClick()
+            Assert.Equal({3, 8}, {Editor.rtPad.SelectionStart, Editor.rtPad.SelectionLength})
+
+            Campo(Of TextBox)(Trova, "txtTrova").Text = "perdita"
+            AllaProssima("MessageBox", Sub(f)
+                                           Messaggio = TestoMessaggio(f)
+                                           f.DialogResult = DialogResult.OK
+                                       End Sub)
+            Campo(Of Button)(Trova, "btnTrova").PerformClick()
+            Trova.Close()
+            Editor.Close()
+        End Using
+        Assert.Equal("Testo non trovato: perdita", Messaggio)
+    End Sub
+
+    ''' <summary>
+    ''' Bookmarks: the first one is found from the top, the next one from the selection on, and all of
+    ''' them go at once.
+    ''' </summary>
+    <Fact>
+    Public Sub Segnalibri_TrovatiERimossi()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Dim Testo As AppComponents.EnhRichTextBox = Editor.rtPad
+            Testo.Select(3, 0)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Segnalibro"))
+            Testo.Select(Testo.TextLength, 0)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Segnalibro"))
+
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "VaiSegnalibro"))
+            Assert.Equal(3, Testo.SelectionStart)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "SegnalibroSuccessivo"))
+            Assert.Equal(Testo.Text.LastIndexOf("< SegnaLibro >"), Testo.SelectionStart)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "RimuoviSegnalibri"))
+            Assert.Equal("Il bilancio chiude in utile. Il bilancio e' redatto in euro.", Testo.Text.TrimEnd(ControlChars.Lf))
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' In Bilancio.NET the editor of a balance note offers the text items of the note taxonomy of the XBRL
+    ''' balances reclassified from it (balance 11); the item chosen goes in as its opening or closing tag.
+    ''' </summary>
+    <Fact>
+    Public Sub TassonomiaXBRL_TagInserito()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(0, 0)
+            AllaProssima("SelezionaTassonomiaXBRL", Sub(f)
+                                                        Dim Griglia As AppComponents.AppGrid = Voce(Of AppComponents.AppGrid)(f, "ZoomGrid")
+                                                        Griglia.GridView2.FocusedRowHandle = 1
+                                                        DoppioClic(Griglia)
+                                                    End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "TassonomieXBRL"))
+            Editor.rtPad.Select(Editor.rtPad.TextLength, 0)
+            AllaProssima("SelezionaTassonomiaXBRL", Sub(f)
+                                                        Dim Griglia As AppComponents.AppGrid = Voce(Of AppComponents.AppGrid)(f, "ZoomGrid")
+                                                        Campo(Of CheckBox)(f, "CheckBox1").Checked = True
+                                                        Griglia.GridView2.FocusedRowHandle = 1
+                                                        DoppioClic(Griglia)
+                                                    End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "TassonomieXBRL"))
+
+            Assert.Equal("<CRITERI>Il bilancio chiude in utile. Il bilancio e' redatto in euro." & vbLf & "</CRITERI>", Editor.rtPad.Text)
+            Editor.rtPad.Select(0, 9)
+            Assert.Equal(Color.Brown.ToArgb, Editor.rtPad.SelectionColor.ToArgb)
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The picker of a table of any company's balance that the editor opens outside Bilancio.NET (Tabella
+    ''' Generica): company, period, balance, table; the table chosen comes with its company's connection.
+    ''' </summary>
+    <Fact>
+    Public Sub TabellaGenerica_SceltaTraSocietaPeriodiEBilanci()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Scelta As DataRow = Nothing
+        Amb.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
+        Using Tabelle As New SelezionaTabelleNota
+            Tabelle.AppEnv = Env
+            Tabelle.CodEntitaColl = Ambiente.Bilancio
+            Tabelle.CodiceStruttura = -1
+            Tabelle.LinkTabella = True
+            AddHandler Tabelle.SelectedRow, Sub(ByRef Row As DataRow, ByRef SrcConn As EnvConn, ByVal OrientamentoStampa As Boolean, ByVal AutoFitWindow As Boolean) Scelta = Row
+            AllaProssima("SelezionaTabelleNota", Sub(f)
+                                                     Dim Griglia As AppComponents.AppGrid = Campo(Of AppComponents.AppGrid)(f, "AppGrid1")
+                                                     Griglia.GridView2.SetMasterRowExpanded(0, True)
+                                                     Griglia.ChildView("AziendePeriodi").SetMasterRowExpanded(0, True)
+                                                     Griglia.ChildView("PeriodiBilanci").SetMasterRowExpanded(0, True)
+                                                     DoppioClic(Griglia, 3)
+                                                 End Sub)
+            Tabelle.ShowDialog()
+            Assert.Equal("Bilancio 2024 12/2024", Tabelle.Descrizione_Bilancio & " " & Tabelle.Descrizione_Periodo)
+        End Using
+
+        Assert.Equal("CRED 873 10", Scelta("CodInterno") & " " & Scelta("CodAzienda") & " " & Scelta("BilancioID"))
     End Sub
 
 End Class

@@ -40,11 +40,11 @@ Friend Module Utente
     ''' Runs Azione on the next modal window once it shows: a dialog whose type name holds NomeTipo
     ''' (a message box's holds "MessageBox") or whose title begins with it (an input box).
     ''' </summary>
-    Public Sub AllaProssima(ByVal NomeTipo As String, ByVal Azione As Action(Of Form))
+    Public Sub AllaProssima(ByVal NomeTipo As String, ByVal Azione As Action(Of Form), Optional ByVal Escludi As Form = Nothing)
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each f As Form In New ArrayList(Application.OpenForms)
-                                   If f.Visible AndAlso f.Modal AndAlso (f.GetType.Name.Contains(NomeTipo) OrElse f.Text.StartsWith(NomeTipo)) Then
+                                   If f IsNot Escludi AndAlso f.Visible AndAlso f.Modal AndAlso (f.GetType.Name.Contains(NomeTipo) OrElse f.Text.StartsWith(NomeTipo)) Then
                                        t.Stop()
                                        Azione(f)
                                        Return
@@ -54,8 +54,30 @@ Friend Module Utente
         t.Start()
     End Sub
 
-    Public Sub Rispondi(ByVal Risposta As DialogResult)
-        AllaProssima("MessageBox", Sub(f) f.DialogResult = Risposta)
+    ''' <summary>
+    ''' The text a message box shows (Mono's message box paints it, in its field msgbox_text).
+    ''' </summary>
+    Public Function TestoMessaggio(ByVal Messaggio As Form) As String
+        Dim Campo As Reflection.FieldInfo = Messaggio.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If Campo Is Nothing Then Return ""
+        Return CStr(Campo.GetValue(Messaggio))
+    End Function
+
+    ''' <summary>
+    ''' Answers the next message boxes the code shows, one answer each, in turn.
+    ''' </summary>
+    Public Sub Rispondi(ByVal ParamArray Risposte() As DialogResult)
+        Rispondi(Nothing, Risposte)
+    End Sub
+
+    Private Sub Rispondi(ByVal Precedente As Form, ByVal Risposte() As DialogResult)
+        If Risposte.Length = 0 Then Return
+        AllaProssima("MessageBox", Sub(f)
+                                       Dim Altre(Risposte.Length - 2) As DialogResult
+                                       Array.Copy(Risposte, 1, Altre, 0, Altre.Length)
+                                       f.DialogResult = Risposte(0)
+                                       Rispondi(f, Altre)
+                                   End Sub, Precedente)
     End Sub
 
     ''' <summary>
@@ -90,10 +112,11 @@ Friend Module Utente
     End Function
 
     ''' <summary>
-    ''' Double-clicks the first row of the grid, as a user picks a line of a list.
+    ''' Double-clicks the focused row of a view of the grid (the main view, or the detail view of that
+    ''' level), as a user picks a line of a list.
     ''' </summary>
-    Public Sub DoppioClic(ByVal Griglia As AppComponents.AppGrid)
-        Dim Vista As DataGridView = Controlli(Of DataGridView)(Griglia)(0)
+    Public Sub DoppioClic(ByVal Griglia As AppComponents.AppGrid, Optional ByVal Livello As Integer = 0)
+        Dim Vista As DataGridView = Controlli(Of DataGridView)(Griglia)(Livello)
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Vista, {EventArgs.Empty})
     End Sub
 
@@ -104,16 +127,5 @@ Friend Module Utente
         For i As Integer = 1 To 5
             Application.DoEvents()
         Next
-    End Sub
-
-    ''' <summary>
-    ''' Saves a picture of the screen to the file Nome in the temporary folder (needs ImageMagick's import).
-    ''' </summary>
-    Public Sub Fotografa(ByVal Nome As String)
-        Attendi()
-        Try
-            Process.Start("import", "-window root " & Path.Combine(Path.GetTempPath, Nome)).WaitForExit()
-        Catch
-        End Try
     End Sub
 End Module

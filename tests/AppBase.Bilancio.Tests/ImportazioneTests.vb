@@ -1,0 +1,156 @@
+''' <summary>
+''' Importazione Dati, as the main window opens it (F17): one file with the balance data of many
+''' companies, each under its external code.
+''' </summary>
+<Collection("Archivio")>
+Public Class ImportazioneTests
+    Private ReadOnly Arc As Archivio
+    Private ReadOnly Env As AppEnv
+
+    Public Sub New(ByVal Arc As Archivio)
+        Me.Arc = Arc
+        Arc.Svuota()
+        Env = Arc.NuovoAppEnv()
+    End Sub
+
+    ''' <summary>
+    ''' The data of a company go, as a new data set, to its default balance of the working period
+    ''' with the structure and type of the company's import parameters; a company with no such
+    ''' balance is listed as skipped.
+    ''' </summary>
+    <Fact>
+    Public Sub DatiDiPiuSocietaNeiLoroBilanci()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Dim NomeFile As String = Path.Combine(Arc.Cartella, "Gruppo.csv")
+        File.WriteAllLines(NomeFile, {"EXT901;C01;Clienti Italia;1.500,50", "EXT901;F01;Fornitori;-900", "EXT902;C01;Clienti;10"})
+        Dim Messaggi As New Risposte()
+        Using f As New ImportazioneDati
+            f.AppEnv = Env
+            f.Show()
+            Application.DoEvents()
+            Scrivi(Campo(f, "LookUpTracciato"), Archivio.TracciatoGruppo)
+            CType(Campo(f, "ButtonEditFile"), DorleMex.XtraEditors.ButtonEdit).Text = NomeFile
+            CType(Campo(f, "btnImporta"), Button).PerformClick()
+
+            Dim Esito As DataTable = CType(CType(Campo(f, "AppGrid1"), AppComponents.AppGrid).DataSource, DataTable)
+            Dim Definizione As Object = Arc.Valore(Archivio.Db(Archivio.Azienda), "SELECT DatiBilancioID FROM BilanciDatiBilancio WHERE BilancioID=100")
+            Assert.Equal({"EXT901 Bilancio 2025 " & Definizione.ToString & " 2 righe importate", _
+                          "EXT902   Nessun bilancio predefinito del periodo con la struttura e il tipo dei parametri di importazione"}, _
+                         (From r As DataRow In Esito.Rows Select r("Societa") & " " & r("Bilancio").ToString & " " & r("Dati").ToString & " " & r("Esito")).ToArray)
+            Assert.Equal("Gruppo B 902 Gruppo.csv 1", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT Descrizione, Tipo, CodTracciato, NomeFile, Periodo FROM DefinizioneDatiExt WHERE Codice=" & Definizione.ToString))
+            Assert.Equal("C01 Clienti Italia 1500.50000|F01 Fornitori -900.00000", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodConto, Descrizione, Importo FROM DatiBilancio WHERE CodDefinizione=" & Definizione.ToString & " ORDER BY CodConto"))
+            Assert.Equal(0, CInt(Arc.Valore(Archivio.Db(Archivio.AltraAzienda), "SELECT COUNT(*) FROM DatiBilancio")))
+        End Using
+        Messaggi.Stop()
+        Assert.Equal({"Importazione completata: 2 società trovate nel file."}, Messaggi.Testi.ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' Importazione Tabelle (F1): the rows of a structure's table with an import layout, under a
+    ''' company's external code and the table's external code, go to the company's default balance
+    ''' as a new table data set linked under the table's internal code.
+    ''' </summary>
+    <Fact>
+    Public Sub TabellaDiUnaSocietaNelSuoBilancio()
+        Arc.Dati(Archivio.Catalogo, _
+                 "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, CodEsterno, TracciatoID) " & _
+                 "VALUES (9301, 'CRED', 1, 'Crediti per scadenza', -2, 1, 2, 1, 0, 1, 'TAB1', 903)", _
+                 "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) " & _
+                 "VALUES (903, 1, 'Tabelle di gruppo', 'TabelleFisse', 0, ';', ',', '.', 'F', 'F')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (903, 1, 'Campo1', 1, NULL, 'CodLocDB', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (903, 1, 'Campo2', 2, NULL, 'CodTabella', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (903, 1, 'Campo3', 3, NULL, 'PosRiga', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (903, 1, 'Campo4', 4, NULL, 'Descrizione', 10, 'F')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (903, 1, 'Campo5', 5, NULL, 'Valore', 1, 'F')")
+        Try
+            Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+            Dim NomeFile As String = Path.Combine(Arc.Cartella, "Tabelle.csv")
+            File.WriteAllLines(NomeFile, {"EXT901;TAB1;1;Entro l'esercizio;1.000,00", "EXT901;TAB1;2;Oltre l'esercizio;250"})
+            Dim Messaggi As New Risposte()
+            Using f As New ImportazioneTabelle
+                f.AppEnv = Env
+                f.Show()
+                Application.DoEvents()
+                CType(Campo(f, "ButtonEditFile"), DorleMex.XtraEditors.ButtonEdit).Text = NomeFile
+                CType(Campo(f, "btnImporta"), Button).PerformClick()
+
+                Dim Definizione As Object = Arc.Valore(Archivio.Db(Archivio.Azienda), "SELECT DatiTabelleID FROM BilanciDatiTabelle WHERE BilancioID=100 AND CodInternoTab='CRED'")
+                Dim Esito As DataTable = CType(CType(Campo(f, "AppGrid1"), AppComponents.AppGrid).DataSource, DataTable)
+                Assert.Equal({"EXT901 Crediti per scadenza Bilancio 2025 " & Definizione.ToString & " 2 righe importate"}, _
+                             (From r As DataRow In Esito.Rows Select r("Societa") & " " & r("Tabella") & " " & r("Bilancio").ToString & " " & r("Dati").ToString & " " & r("Esito")).ToArray)
+                Assert.Equal("Crediti per scadenza T 903 Tabelle.csv", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT Descrizione, Tipo, CodTracciato, NomeFile FROM DefinizioneDatiExt WHERE Codice=" & Definizione.ToString))
+                Assert.Equal("TAB1_1_1 Entro l'esercizio 1000.00000|TAB1_2_1 Oltre l'esercizio 250.00000", _
+                             Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT Codice, Descrizione, Valore FROM DatiExtra WHERE CodDefinizione=" & Definizione.ToString & " ORDER BY Codice"))
+            End Using
+            Messaggi.Stop()
+            Assert.Equal({"Importazione completata: 1 tabelle trovate nel file."}, Messaggi.Testi.ToArray)
+        Finally
+            Arc.Dati(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 9301", "DELETE FROM Tracciati_Righe WHERE Codice = 903", "DELETE FROM Tracciati_Teste WHERE Codice = 903")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The import window opened on a balance for another kind of data (as the adjusted balance's
+    ''' screen opens it): extra-accounting data or external data, through a layout of its table.
+    ''' </summary>
+    Private Function ImportaNelBilancio(ByVal Tipo As ImportaDatiExt.Tipo, ByVal Tracciato As Integer, ByVal Righe() As String) As Integer
+        Dim NomeFile As String = Path.Combine(Arc.Cartella, "Dati" & CInt(Tipo) & ".csv")
+        File.WriteAllLines(NomeFile, Righe)
+        Using f As New ImportaDatiExt
+            f.AppEnv = Env
+            f.CodiceBilancio = 100
+            f.TipoImportazione = Tipo
+            f.Show()
+            Application.DoEvents()
+            Scrivi(Campo(f, "LookUpTracciato"), Tracciato)
+            Scrivi(Campo(f, "ButtonEditFile"), NomeFile)
+            Scrivi(Campo(f, "txtDescrizione"), "Dati di prova")
+            CType(Campo(f, "btnImporta"), Button).PerformClick()
+            Dim Elenco As AppComponents.AppGrid = CType(Campo(f, "AppGrid1"), AppComponents.AppGrid)
+            Assert.Equal(1, Elenco.GridView2.RowCount)
+            Assert.Equal(Righe.Length, CInt(Elenco.GridView2.GetDataRow(0)("TotData")))
+            Return CInt(Elenco.GridView2.GetDataRow(0)("Codice"))
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Extra-accounting data and external data are imported into the balance as data sets of
+    ''' their kind, each linked to the balance and listed with its row count.
+    ''' </summary>
+    <Fact>
+    Public Sub DatiExtraEDatiEsterniDelBilancio()
+        Dim Globale As String = Archivio.Catalogo
+        Arc.Dati(Globale, _
+                 "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) VALUES (904, 1, 'Dati extracontabili', 'DatiExtra', 0, ';', ',', '.', 'F', 'T')", _
+                 "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (904, 1, 'CodDefinizione', '0')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Riga', 1, NULL, 'CodInterno', 1, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Codice', 2, NULL, 'Codice', 10, 'F')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Descr', 3, NULL, 'Descrizione', 10, 'F')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Valore', 4, NULL, 'Valore', 1, 'F')", _
+                 "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) VALUES (905, 1, 'Dati esterni', 'DatiEsterni', 0, ';', ',', '.', 'F', 'T')", _
+                 "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (905, 1, 'CodDefinizione', '0')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (905, 1, 'Tabella', 1, NULL, 'CodTabella', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (905, 1, 'Riga', 2, NULL, 'PosRiga', 1, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (905, 1, 'Colonna', 3, NULL, 'Colonna', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (905, 1, 'Valore', 4, NULL, 'Valore', 1, 'F')")
+        Try
+            Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+            Dim Societa As String = Archivio.Db(Archivio.Azienda)
+            Dim Messaggi As New Risposte()
+
+            Dim Extra As Integer = ImportaNelBilancio(ImportaDatiExt.Tipo.DATI_EXTRA, 904, {"1;DIP;Dipendenti;12", "2;MQ;Superficie;1.250,5"})
+            Assert.Equal("Dati di prova E 904", Arc.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato FROM DefinizioneDatiExt WHERE Codice=" & Extra))
+            Assert.Equal("100", Arc.Righe(Societa, "SELECT BilancioID FROM BilanciDatiExtra WHERE DatiExtraID=" & Extra))
+            Assert.Equal("DIP Dipendenti 12.00000|MQ Superficie 1250.50000", Arc.Righe(Societa, "SELECT Codice, Descrizione, Valore FROM DatiExtra WHERE CodDefinizione=" & Extra & " ORDER BY Codice"))
+
+            Dim Esterni As Integer = ImportaNelBilancio(ImportaDatiExt.Tipo.DATI_ESTERNI, 905, {"PERS;1;A;10", "PERS;1;B;20", "PERS;2;A;30"})
+            Assert.Equal("Dati di prova S 905", Arc.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato FROM DefinizioneDatiExt WHERE Codice=" & Esterni))
+            Assert.Equal("100", Arc.Righe(Societa, "SELECT BilancioID FROM BilanciDatiEsterni WHERE DatiEsterniID=" & Esterni))
+            Assert.Equal("PERS 1 A 10.00000|PERS 1 B 20.00000|PERS 2 A 30.00000", Arc.Righe(Societa, "SELECT CodTabella, PosRiga, Colonna, Valore FROM DatiEsterni WHERE CodDefinizione=" & Esterni & " ORDER BY PosRiga, Colonna"))
+            Messaggi.Stop()
+            Assert.Equal({"Importazione completata: 2 righe lette, 0 errori.", "Importazione completata: 3 righe lette, 0 errori."}, Messaggi.Testi.ToArray)
+        Finally
+            Arc.Dati(Globale, "DELETE FROM Tracciati_Righe WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Teste WHERE Codice IN (904, 905)")
+        End Try
+    End Sub
+End Class
