@@ -25,8 +25,10 @@ Public Class Programma
         Next
         Cartella = Path.Combine(Path.GetTempPath, "AppBase.Strutture.Tests")
         Directory.CreateDirectory(Cartella)
-        ' The session reads the version of the program file in the current folder.
+        ' The session reads the version of the program file in the current folder, the main window
+        ' its icon.
         File.Copy(GetType(Programma).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
+        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Programma).Assembly.Location), "Logo.ico"), Path.Combine(Cartella, "Logo.ico"), True)
         CartellaPrecedente = Environment.CurrentDirectory
         Environment.CurrentDirectory = Cartella
         SaveSetting(Applicazione, "Connessione", "Provider", "1")
@@ -118,20 +120,23 @@ Public Class ProgrammaCollection
 End Class
 
 ''' <summary>
-''' A test of the screens: the main window that holds them as AppMain does, made on the thread of
+''' A test of the screens: the main window whose menu commands open them, made on the thread of
 ''' the test (the windows of a thread live on its message loop), and the guard on the message boxes.
 ''' </summary>
 Public MustInherit Class Prova
     Implements IDisposable
 
     Protected ReadOnly Prg As Programma
-    Protected ReadOnly Principale As Form
+    Protected ReadOnly Principale As Principale
 
     Protected Sub New(ByVal Prg As Programma)
         Me.Prg = Prg
         Inattesi.Clear()
-        Principale = New Form With {.IsMdiContainer = True, .Size = New Size(1200, 900), .Text = "Bilancio.NET"}
+        Principale = New Principale
+        Prg.Env.ApplContainer = Principale
+        Principale.AppEnv = Prg.Env
         Principale.Show()
+        Application.DoEvents()
         Sorveglia()
     End Sub
 

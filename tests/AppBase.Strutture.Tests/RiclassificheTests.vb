@@ -18,17 +18,14 @@ Public Class RiclassificheTests
     End Sub
 
     ''' <summary>
-    ''' The reclassification structures as the menu's Riclassifiche (AppMain.F19) opens them: a new
+    ''' The reclassification structures of the menu's Riclassifiche (AppMain.F19): a new
     ''' one takes its code from the Riclassifiche counter; Regole opens its rules on the lines of
     ''' its two structures, each in its own translation.
     ''' </summary>
     <Fact>
     Public Sub StrutturaDiRiclassificaERegole()
-        Dim f As New StruttureRiclassificheTeste
-        f.MdiParent = Principale
-        f.MyEnv = Prg.Env
-        f.Show()
-        Application.DoEvents()
+        Principale.Comando(19)
+        Dim f As StruttureRiclassificheTeste = Figlia(Of StruttureRiclassificheTeste)(Principale)
 
         Clicca(f, "Inserisci")
         Scrivi(f, "Descrizione", "Da civilistico a gruppo")
@@ -47,15 +44,11 @@ Public Class RiclassificheTests
     End Sub
 
     ''' <summary>
-    ''' The window as the menu's Parametri_Bilancio (AppMain.F3) opens it.
+    ''' The window of the menu's Parametri_Bilancio (AppMain.F3).
     ''' </summary>
     Private Function ApriParametri() As ParametriBilancio
-        Dim f As New ParametriBilancio
-        f.MdiParent = Principale
-        f.AppEnv = Prg.Env
-        f.Show()
-        Application.DoEvents()
-        Return f
+        Principale.Comando(3)
+        Return Figlia(Of ParametriBilancio)(Principale)
     End Function
 
     ''' <summary>

@@ -17,15 +17,11 @@ Public Class StruttureTests
     End Sub
 
     ''' <summary>
-    ''' The window as the menu's Strutture_Bilancio (AppMain.F11) opens it.
+    ''' The window of the menu's Strutture_Bilancio (AppMain.F11).
     ''' </summary>
     Private Function ApriStrutture() As StruttureTeste
-        Dim f As New StruttureTeste()
-        f.MdiParent = Principale
-        f.AppEnv = Prg.Env
-        f.Show()
-        Application.DoEvents()
-        Return f
+        Principale.Comando(11)
+        Return Figlia(Of StruttureTeste)(Principale)
     End Function
 
     ''' <summary>

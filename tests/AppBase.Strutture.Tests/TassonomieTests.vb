@@ -20,15 +20,11 @@ Public Class TassonomieTests
     End Sub
 
     ''' <summary>
-    ''' The window as the menu's Tassonomie_XBRL (AppMain.F27) opens it.
+    ''' The window of the menu's Tassonomie_XBRL (AppMain.F27).
     ''' </summary>
     Private Function ApriTassonomie() As XBRLTassonomieTeste
-        Dim f As New XBRLTassonomieTeste
-        f.MdiParent = Principale
-        f.AppEnv = Prg.Env
-        f.Show()
-        Application.DoEvents()
-        Return f
+        Principale.Comando(27)
+        Return Figlia(Of XBRLTassonomieTeste)(Principale)
     End Function
 
     ''' <summary>
