@@ -450,7 +450,7 @@ CREATE TABLE [<Database Name>].dbo.StampaTemplateColonne (
 	Posizione int NOT NULL,
 	TipoContenuto int NULL,
 	NoContenuto char(1) NULL,
-	TipoBilancio int NULL,
+	TipoBilancio smallint NULL,
 	Divisa int NULL,
 	Periodo nvarchar(5) NULL,
 	Bordo int NULL,
@@ -1158,10 +1158,10 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieRighe (
 
 CREATE TABLE [<Database Name>].dbo.XBRLTassonomieRigheTrad (
 	Codice int NOT NULL,
-	ID int NOT NULL,
 	TassonomiaID nvarchar(255) NOT NULL,
 	CodTraduzione int NOT NULL,
 	Descrizione nvarchar(1000) NULL,
+	ID int NOT NULL,
 	CONSTRAINT PK_XBRLTassonomieRigheTrad PRIMARY KEY (Codice, ID, TassonomiaID, CodTraduzione)
 )
 
