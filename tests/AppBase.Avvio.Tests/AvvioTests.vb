@@ -146,7 +146,7 @@ Public Class AvvioTests
     ''' </summary>
     <Fact>
     Public Sub Periodi_MeseEAnnoDelPeriodoA()
-        Programma.Dati("DELETE FROM Periodi WHERE Codice = 501", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Periodi WHERE Codice = 501", _
                        "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (501, 0, 12, 2023, '2023-12-31')")
         Using Risposte As New Schermo
             Dim Env As AppEnv = Programma.Accedi("admin", "admin")

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' The program as the tests start it: its folder as the current directory (with the program file
 ''' NotaUE.NET.exe, whose version AppEnv reads, and Logo.ico), the Connessione settings of
@@ -8,50 +6,18 @@ Imports System.Reflection
 ''' get the codes from 951 on. The settings found before are put back at the end.
 ''' </summary>
 Public Class Programma
-    Implements IDisposable
+    Inherits ProgrammaInProva
 
-    Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "" OrElse Environ("SQLSERVER_PORT") = "1433", "", "," & Environ("SQLSERVER_PORT"))
     Public Const Catalogo As String = "AppBaseTests"
-    Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
     Public Shared ReadOnly Aziende() As String = {"Merger951", "Merger952"}
-
-    Private ReadOnly Sezioni() As String = {"Connessione", "Settings", "Utente"}
-    Private ReadOnly Salvate As New Hashtable
-    Private ReadOnly CartellaPrecedente As String
-    Public Shared ReadOnly Cartella As String = Path.Combine(Path.GetTempPath, "AppBase.Tests")
+    Public Shared Shadows ReadOnly Cartella As String = Path.Combine(Path.GetTempPath, "AppBase.Tests")
 
     Public Sub New()
-        For Each Sezione As String In Sezioni
-            Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
-        Next
-        Dim Origine As String = Path.GetDirectoryName(GetType(Programma).Assembly.Location)
-        If Directory.Exists(Cartella) Then Directory.Delete(Cartella, True)
-        Directory.CreateDirectory(Cartella)
-        File.Copy(GetType(Programma).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
+        MyBase.New(Cartella, Catalogo, "Connessione", "Settings", "Utente")
         File.Copy(Path.Combine(Origine, "Logo.ico"), Path.Combine(Cartella, "Logo.ico"), True)
-        CartellaPrecedente = Environment.CurrentDirectory
-        Environment.CurrentDirectory = Cartella
-
-        SaveSetting(Applicazione, "Connessione", "Provider", "1")
-        SaveSetting(Applicazione, "Connessione", "Data Source", Server)
-        SaveSetting(Applicazione, "Connessione", "User ID", "sa")
-        SaveSetting(Applicazione, "Connessione", "Password", "sa")
-        SaveSetting(Applicazione, "Connessione", "Initial Catalog", Catalogo)
-        SaveSetting(Applicazione, "Settings", "EncryptedPwd", "0")
-
-        Dim Script As String = Path.Combine(Origine, "ScriptMSSQL.Sql")
-        Dim Conn As AppDbConnection = Apri("")
-        Dim Esecutore As New ScriptSQL(Cartella)
-        For Each Db As String In Aziende
-            Esecutore.ParamSQL(0, 1) = Db
-            Esecutore.ExecuteScriptSQL(Conn, Script, "Drop DB Azienda")
-        Next
-        Esecutore.ParamSQL(0, 1) = Catalogo
-        For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}
-            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-        Next
-        Conn.Close()
-        Dati("UPDATE Contatori SET Valore = 950 WHERE ID = 4", _
+        Crea(New String() {"Drop DB Azienda"}, Aziende)
+        Crea(New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}, Catalogo)
+        Esegui(Catalogo, "UPDATE Contatori SET Valore = 950 WHERE ID = 4", _
              "INSERT INTO Utenti (UserID, UserName, Password, EntitaLocale) VALUES (7, 'rossi', 'segreta', 'T')", _
              "INSERT INTO Utenti_ACL (CodApp, UserId, GruppoID, Area) VALUES (27, 7, 1, 'F')", _
              "INSERT INTO UtentiAziende (UserID, AziendaID) VALUES (7, 951)", _
@@ -79,45 +45,11 @@ Public Class Programma
     End Function
 
     ''' <summary>
-    ''' Runs the statements on the global database.
-    ''' </summary>
-    Public Shared Sub Dati(ByVal ParamArray Sql() As String)
-        Dim Conn As AppDbConnection = Apri(Catalogo)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Cmd.Connection = Conn
-        For Each Testo As String In Sql
-            Cmd.CommandText = Testo
-            Cmd.ExecuteNonQuery()
-        Next
-        Conn.Close()
-    End Sub
-
-    ''' <summary>
-    ''' The first value the query returns on the database Db.
-    ''' </summary>
-    Public Shared Function Valore(ByVal Db As String, ByVal Sql As String) As Object
-        Dim Conn As AppDbConnection = Apri(Db)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Cmd.Connection = Conn
-        Cmd.CommandText = Sql
-        Valore = Cmd.ExecuteScalar
-        Conn.Close()
-    End Function
-
-    Private Shared Function Apri(ByVal Db As String) As AppDbConnection
-        Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
-        Conn.ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Db = "", "", ";Initial Catalog=" & Db)
-        Conn.Open()
-        Return Conn
-    End Function
-
-    ''' <summary>
     ''' Runs the shared method Scenario of the test class Classe in a process of its own whose
     ''' program folder is this assembly's (see Ospite); fails with what it wrote when it fails.
     ''' </summary>
     Public Shared Sub InProprioProcesso(ByVal Classe As Type, ByVal Scenario As String)
-        Dim Bin As String = Path.GetDirectoryName(GetType(Programma).Assembly.Location)
-        Dim Avvio As New Diagnostics.ProcessStartInfo("mono", """" & Path.Combine(Bin, "AppBase.Tests.Ospite.exe") & """ """ & _
+        Dim Avvio As New Diagnostics.ProcessStartInfo("mono", """" & Path.Combine(Origine, "AppBase.Tests.Ospite.exe") & """ """ & _
             GetType(Programma).Assembly.Location & """ " & Classe.FullName & " " & Scenario & " """ & Cartella & """")
         Avvio.UseShellExecute = False
         Avvio.RedirectStandardError = True
@@ -125,22 +57,6 @@ Public Class Programma
         Dim Errori As String = Processo.StandardError.ReadToEnd
         Processo.WaitForExit()
         Assert.True(Processo.ExitCode = 0, Errori)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.CurrentDirectory = CartellaPrecedente
-        For Each Sezione As String In Sezioni
-            Try
-                DeleteSetting(Applicazione, Sezione)
-            Catch
-            End Try
-            Dim Valori(,) As String = Salvate(Sezione)
-            If Valori IsNot Nothing Then
-                For i As Integer = 0 To Valori.GetUpperBound(0)
-                    SaveSetting(Applicazione, Sezione, Valori(i, 0), Valori(i, 1))
-                Next
-            End If
-        Next
     End Sub
 End Class
 

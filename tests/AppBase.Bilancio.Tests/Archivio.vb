@@ -6,9 +6,8 @@
 ''' before are put back and the databases dropped at the end.
 ''' </summary>
 Public Class Archivio
-    Implements IDisposable
+    Inherits ProgrammaInProva
 
-    Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "" OrElse Environ("SQLSERVER_PORT") = "1433", "", "," & Environ("SQLSERVER_PORT"))
     Public Const Catalogo As String = "BilancioSocietaTests"
     Public Const Azienda As Integer = 901
     Public Const AltraAzienda As Integer = 902
@@ -16,12 +15,7 @@ Public Class Archivio
     Public Const Tracciato As Integer = 901
     ''' <summary>The layout of the balance data of many companies, each row under the company's external code.</summary>
     Public Const TracciatoGruppo As Integer = 902
-    Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
 
-    Private ReadOnly Sezioni() As String = {"Connessione", "Settings"}
-    Private ReadOnly Salvate As New Hashtable
-    Private ReadOnly CartellaPrecedente As String
-    Public ReadOnly Cartella As String
     Public ReadOnly Contenitore As Form
 
     Public Shared Function Db(ByVal CodAzienda As Integer) As String
@@ -29,47 +23,16 @@ Public Class Archivio
     End Function
 
     Public Sub New()
+        MyBase.New(Path.Combine(Path.GetTempPath, "AppBase.Bilancio.Tests"), Catalogo, "Connessione", "Settings")
         ' The program runs on Italian machines: under Mono the numbers are read with the culture
         ' that Application.CurrentCulture gives (the screens' language), so the threads' culture is
         ' the same.
         Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("it-IT")
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
-        For Each Sezione As String In Sezioni
-            Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
-        Next
-        Cartella = Path.Combine(Path.GetTempPath, "AppBase.Bilancio.Tests")
-        If Directory.Exists(Cartella) Then Directory.Delete(Cartella, True)
-        Directory.CreateDirectory(Cartella)
-        ' The program's folder with its program file, whose version AppEnv reads.
-        File.Copy(GetType(Archivio).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
-        CartellaPrecedente = Environment.CurrentDirectory
-        Environment.CurrentDirectory = Cartella
+        Crea(New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche"}, Catalogo, Db(Azienda), Db(AltraAzienda))
+        Crea(New String() {"Crea Tabelle Archivi Base", "Record Archivi Base"}, Catalogo)
 
-        SaveSetting(Applicazione, "Connessione", "Provider", "1")
-        SaveSetting(Applicazione, "Connessione", "Data Source", Server)
-        SaveSetting(Applicazione, "Connessione", "User ID", "sa")
-        SaveSetting(Applicazione, "Connessione", "Password", "sa")
-        SaveSetting(Applicazione, "Connessione", "Initial Catalog", Catalogo)
-        SaveSetting(Applicazione, "Settings", "EncryptedPwd", "0")
-
-        ' The databases are made as the program makes them: the global one by the sections that
-        ' "Creazione Archivi Base" runs, the company ones by those that a new company runs.
-        Dim Script As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ScriptMSSQL.Sql")
-        Dim Conn As AppDbConnection = Apri("")
-        Dim Esecutore As New ScriptSQL(Cartella)
-        For Each Nome As String In New String() {Catalogo, Db(Azienda), Db(AltraAzienda)}
-            Esecutore.ParamSQL(0, 1) = Nome
-            For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche"}
-                Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-            Next
-        Next
-        Esecutore.ParamSQL(0, 1) = Catalogo
-        For Each Sezione As String In New String() {"Crea Tabelle Archivi Base", "Record Archivi Base"}
-            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-        Next
-        Conn.Close()
-
-        Dati(Catalogo, _
+        Esegui(Catalogo, _
             "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, CodiceEsterno, TabellaGlobale, StrutturaID, Tipo) VALUES (901, 'S901', 'Società Uno', 'EXT901', 'T', 1, 1)", _
             "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, CodiceEsterno, TabellaGlobale, StrutturaID, Tipo) VALUES (902, 'S902', 'Società Due', 'EXT902', 'T', 1, 1)", _
             "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, StruttCompatibile, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'CEE', 'Schema CEE', 0, 1, 0, 'T', 'T', 0)", _
@@ -94,7 +57,7 @@ Public Class Archivio
         ' The structure: two accounts, each with its total row (sub-account 000) and two sub-accounts.
         For Each Riga As String() In New String()() {New String() {"10", "000", "Crediti"}, New String() {"10", "001", "Crediti verso clienti"}, New String() {"10", "002", "Crediti verso altri"}, _
                                                      New String() {"20", "000", "Debiti"}, New String() {"20", "001", "Debiti verso fornitori"}, New String() {"20", "002", "Debiti tributari"}}
-            Dati(Catalogo, _
+            Esegui(Catalogo, _
                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) " & _
                 "VALUES (1, '" & Riga(0) & "', '" & Riga(1) & "', 'P', '" & IIf(Riga(1) = "000", "C", "S") & "', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '" & Riga(0) & "', '" & Riga(1) & "', 1, '" & Riga(2) & "')")
@@ -113,7 +76,7 @@ Public Class Archivio
     ''' <summary>The companies' databases without the balances and data the tests made.</summary>
     Public Sub Svuota()
         For Each CodAzienda As Integer In New Integer() {Azienda, AltraAzienda}
-            Dati(Db(CodAzienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM BilanciFormule", "DELETE FROM Trascodifica", _
+            Esegui(Db(CodAzienda), "DELETE FROM BilanciTeste", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTraduzioni", "DELETE FROM BilanciFormule", "DELETE FROM Trascodifica", _
                  "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciDatiBilancio", "DELETE FROM DatiBilancio", "DELETE FROM DatiExtErroriImp", "DELETE FROM RegoleAggregazione", "DELETE FROM BilanciRiclassifiche", "DELETE FROM DatiExtra", "DELETE FROM BilanciDatiTabelle", "DELETE FROM BilanciDatiExtra", "DELETE FROM DatiEsterni", "DELETE FROM BilanciDatiEsterni", "DELETE FROM DatiEsterniErroriImp")
         Next
     End Sub
@@ -141,7 +104,7 @@ Public Class Archivio
     ''' the program copies them.
     ''' </summary>
     Public Sub Bilancio(ByVal CodAzienda As Integer, ByVal Codice As Integer, ByVal Descrizione As String, ByVal Predefinito As String, Optional ByVal Origine As Integer = 0)
-        Dati(Db(CodAzienda), "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, TipoCE, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, " & _
+        Esegui(Db(CodAzienda), "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, TipoCE, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, " & _
              "CodSecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, DivisaPercRif, DecimaliPerc, Intercompany, SommaIntercompany, Predefinito, Origine, Ambito, PerConsolidare, BloccaBilancio) " & _
              "VALUES (" & Codice & ", '" & Descrizione & "', 1, 0, 1, 1, 1, 'EUR', 1, 2, 2, 'EUR', 1, 2, 2, 1, 2, 'F', 'F', '" & Predefinito & "', " & Origine & ", 0, 'F', 'F')")
         Dim Globale As AppDbConnection = Apri(Catalogo)
@@ -157,10 +120,10 @@ Public Class Archivio
     ''' (account, description, amount).
     ''' </summary>
     Public Sub DatiBilancio(ByVal CodAzienda As Integer, ByVal Bilancio As Integer, ByVal Definizione As Integer, ByVal ParamArray Righe()() As Object)
-        Dati(Db(CodAzienda), "INSERT INTO DefinizioneDatiExt (Codice, Descrizione, Tipo, Periodo, Manuale) VALUES (" & Definizione & ", 'Saldi', 'B', 1, 'F')", _
+        Esegui(Db(CodAzienda), "INSERT INTO DefinizioneDatiExt (Codice, Descrizione, Tipo, Periodo, Manuale) VALUES (" & Definizione & ", 'Saldi', 'B', 1, 'F')", _
              "INSERT INTO BilanciDatiBilancio (BilancioID, DatiBilancioID) VALUES (" & Bilancio & ", " & Definizione & ")")
         For i As Integer = 0 To Righe.GetUpperBound(0)
-            Dati(Db(CodAzienda), "INSERT INTO DatiBilancio (CodDefinizione, CodInterno, CodConto, Descrizione, Importo) VALUES (" & Definizione & ", " & i + 1 & ", '" & Righe(i)(0) & "', '" & Righe(i)(1) & "', " & _
+            Esegui(Db(CodAzienda), "INSERT INTO DatiBilancio (CodDefinizione, CodInterno, CodConto, Descrizione, Importo) VALUES (" & Definizione & ", " & i + 1 & ", '" & Righe(i)(0) & "', '" & Righe(i)(1) & "', " & _
                  Convert.ToString(Righe(i)(2), Globalization.CultureInfo.InvariantCulture) & ")")
         Next
     End Sub
@@ -178,72 +141,15 @@ Public Class Archivio
         Return Tabella.Rows(0)
     End Function
 
-    ''' <summary>Runs the statements on the database Nome.</summary>
-    Public Sub Dati(ByVal Nome As String, ByVal ParamArray Sql() As String)
-        Dim Conn As AppDbConnection = Apri(Nome)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Cmd.Connection = Conn
-        For Each Testo As String In Sql
-            Cmd.CommandText = Testo
-            Cmd.ExecuteNonQuery()
-        Next
-        Conn.Close()
-    End Sub
-
-    ''' <summary>The first value the query returns on the database Nome.</summary>
-    Public Function Valore(ByVal Nome As String, ByVal Sql As String) As Object
-        Dim Conn As AppDbConnection = Apri(Nome)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Cmd.Connection = Conn
-        Cmd.CommandText = Sql
-        Valore = Cmd.ExecuteScalar
-        Conn.Close()
-    End Function
-
     ''' <summary>The rows of the query on the database Nome, each as its values joined by spaces, joined by "|".</summary>
-    Public Function Righe(ByVal Nome As String, ByVal Sql As String) As String
-        Dim Conn As AppDbConnection = Apri(Nome)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Dim Lettore As IDataReader
-        Dim Elenco As New List(Of String)
-        Cmd.Connection = Conn
-        Cmd.CommandText = Sql
-        Lettore = Cmd.ExecuteReader
-        While Lettore.Read
-            Dim Valori(Lettore.FieldCount - 1) As String
-            For i As Integer = 0 To Lettore.FieldCount - 1
-                Valori(i) = Convert.ToString(Lettore(i), Globalization.CultureInfo.InvariantCulture)
-            Next
-            Elenco.Add(Join(Valori, " "))
-        End While
-        Lettore.Close()
-        Conn.Close()
-        Return Join(Elenco.ToArray, "|")
+    Public Shared Shadows Function Righe(ByVal Nome As String, ByVal Sql As String) As String
+        Return Join(ProgrammaInProva.Righe(Nome, Sql), "|")
     End Function
 
-    Private Function Apri(ByVal Nome As String) As AppDbConnection
-        Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
-        Conn.ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Nome = "", "", ";Initial Catalog=" & Nome)
-        Conn.Open()
-        Return Conn
-    End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         Contenitore.Close()
-        Environment.CurrentDirectory = CartellaPrecedente
-        Dati("", "DROP DATABASE [" & Catalogo & "]", "DROP DATABASE [" & Db(Azienda) & "]", "DROP DATABASE [" & Db(AltraAzienda) & "]")
-        For Each Sezione As String In Sezioni
-            Try
-                DeleteSetting(Applicazione, Sezione)
-            Catch
-            End Try
-            Dim Valori(,) As String = Salvate(Sezione)
-            If Valori IsNot Nothing Then
-                For i As Integer = 0 To Valori.GetUpperBound(0)
-                    SaveSetting(Applicazione, Sezione, Valori(i, 0), Valori(i, 1))
-                Next
-            End If
-        Next
+        Esegui("", "DROP DATABASE [" & Catalogo & "]", "DROP DATABASE [" & Db(Azienda) & "]", "DROP DATABASE [" & Db(AltraAzienda) & "]")
+        MyBase.Dispose()
     End Sub
 End Class
 

@@ -38,10 +38,10 @@ Public Class GestioneBilancioTests
             Scrivi(Campo(f, "chkPredefinito"), "T")
             Conferma(f)
 
-            Dim Codice As Object = Arc.Valore(Archivio.Db(Archivio.Azienda), "SELECT Codice FROM BilanciTeste")
-            Assert.Equal("Bilancio 2025 1 1 EUR T 0 1", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT DescBilancio, CodStruttura, Periodo, CodPrimaDivisa, Predefinito, Origine, CodTradDef FROM BilanciTeste"))
-            Assert.Equal(6, CInt(Arc.Valore(Archivio.Db(Archivio.Azienda), "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=" & Codice)))
-            Assert.Equal("10 001 Crediti verso clienti", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT Conto, SottoConto, Descrizione FROM BilanciTraduzioni WHERE Conto='10' AND SottoConto='001'"))
+            Dim Codice As Object = Archivio.Valore(Archivio.Db(Archivio.Azienda), "SELECT Codice FROM BilanciTeste")
+            Assert.Equal("Bilancio 2025 1 1 EUR T 0 1", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT DescBilancio, CodStruttura, Periodo, CodPrimaDivisa, Predefinito, Origine, CodTradDef FROM BilanciTeste"))
+            Assert.Equal(6, CInt(Archivio.Valore(Archivio.Db(Archivio.Azienda), "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=" & Codice)))
+            Assert.Equal("10 001 Crediti verso clienti", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT Conto, SottoConto, Descrizione FROM BilanciTraduzioni WHERE Conto='10' AND SottoConto='001'"))
         End Using
     End Sub
 
@@ -67,7 +67,7 @@ Public Class GestioneBilancioTests
     Public Sub ModificaEdEliminaBilancio()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Arc.Bilancio(Archivio.Azienda, 101, "Bilancio 2025 bis", "F")
-        Arc.Dati(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (101, 'C01', '10', '001', 'F', 1, 0, 'T')")
+        Archivio.Esegui(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (101, 'C01', '10', '001', 'F', 1, 0, 'T')")
         Dim Messaggi As New Risposte(DialogResult.Yes, DialogResult.Yes)
         Using f As GestioneBilancioForm = ApriBilancioSocieta()
             Seleziona(f, 100)
@@ -79,9 +79,9 @@ Public Class GestioneBilancioTests
         End Using
         Messaggi.Stop()
 
-        Assert.Equal("100 Bilancio 2025 definitivo T", Arc.Righe(Societa, "SELECT Codice, DescBilancio, Predefinito FROM BilanciTeste"))
-        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=101")))
-        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM Trascodifica")))
+        Assert.Equal("100 Bilancio 2025 definitivo T", Archivio.Righe(Societa, "SELECT Codice, DescBilancio, Predefinito FROM BilanciTeste"))
+        Assert.Equal(0, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=101")))
+        Assert.Equal(0, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM Trascodifica")))
         Assert.Equal(2, Messaggi.Testi.Count)
     End Sub
 
@@ -100,7 +100,7 @@ Public Class GestioneBilancioTests
         End Using
         Messaggi.Stop()
 
-        Assert.Equal(2, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciTeste")))
+        Assert.Equal(2, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM BilanciTeste")))
         Assert.Equal({"Il bilancio predefinito non può essere cancellato finché esistono altri bilanci con la stessa struttura e lo stesso tipo."}, Messaggi.Testi.ToArray)
     End Sub
 
@@ -122,9 +122,9 @@ Public Class GestioneBilancioTests
             Scrivi(Campo(Importa, "txtDescrizione"), "Saldi di dicembre")
             CType(Campo(Importa, "btnImporta"), Button).PerformClick()
 
-            Dim Definizione As Object = Arc.Valore(Societa, "SELECT DatiBilancioID FROM BilanciDatiBilancio WHERE BilancioID=100")
-            Assert.Equal("Saldi di dicembre B 901 Saldi.csv 1", Arc.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato, NomeFile, Periodo FROM DefinizioneDatiExt WHERE Codice=" & Definizione))
-            Assert.Equal("C01 1500.50000|C02 300.00000|F01 -900.00000", Arc.Righe(Societa, "SELECT CodConto, Importo FROM DatiBilancio WHERE CodDefinizione=" & Definizione & " ORDER BY CodConto"))
+            Dim Definizione As Object = Archivio.Valore(Societa, "SELECT DatiBilancioID FROM BilanciDatiBilancio WHERE BilancioID=100")
+            Assert.Equal("Saldi di dicembre B 901 Saldi.csv 1", Archivio.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato, NomeFile, Periodo FROM DefinizioneDatiExt WHERE Codice=" & Definizione))
+            Assert.Equal("C01 1500.50000|C02 300.00000|F01 -900.00000", Archivio.Righe(Societa, "SELECT CodConto, Importo FROM DatiBilancio WHERE CodDefinizione=" & Definizione & " ORDER BY CodConto"))
             Assert.Equal(1, CType(Campo(Importa, "AppGrid1"), AppComponents.AppGrid).GridView2.RowCount)
 
             CType(Campo(Importa, "btnElimina"), Button).PerformClick()
@@ -132,9 +132,9 @@ Public Class GestioneBilancioTests
         End Using
         Messaggi.Stop()
 
-        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM DatiBilancio")))
-        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciDatiBilancio")))
-        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM DefinizioneDatiExt")))
+        Assert.Equal(0, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM DatiBilancio")))
+        Assert.Equal(0, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM BilanciDatiBilancio")))
+        Assert.Equal(0, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM DefinizioneDatiExt")))
     End Sub
 
     ''' <summary>
@@ -157,7 +157,7 @@ Public Class GestioneBilancioTests
             Scrivi(Campo(t, "LookUpRegola"), CShort(0))
             Conferma(t)
 
-            Assert.Equal("100 C01 10 001 F -1 0 T", Arc.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto FROM Trascodifica"))
+            Assert.Equal("100 C01 10 001 F -1 0 T", Archivio.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto FROM Trascodifica"))
             Assert.Equal(-1500.5D, CDec(t.ListGrid.GridView2.GetDataRow(0)("Importo")))
             t.Close()
         End Using
@@ -174,7 +174,7 @@ Public Class GestioneBilancioTests
     Public Sub GeneraDaiDatiTrascodificati()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D}, New Object() {"C02", "Clienti estero", 300D}, New Object() {"F01", "Fornitori", -900D})
-        Arc.Dati(Societa, _
+        Archivio.Esegui(Societa, _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')", _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C02', '10', '002', 'F', 1, 0, 'T')", _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'F01', '20', '001', 'F', -1, 0, 'T')")
@@ -187,7 +187,7 @@ Public Class GestioneBilancioTests
         Messaggi.Stop()
 
         Assert.Equal("10 001 1500.50|10 002 300.00|20 001 900.00|20 002 0.00", _
-                     Arc.Righe(Societa, "SELECT Conto, SottoConto, CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID=100 AND SottoConto<>'000' ORDER BY Conto, SottoConto"))
+                     Archivio.Righe(Societa, "SELECT Conto, SottoConto, CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID=100 AND SottoConto<>'000' ORDER BY Conto, SottoConto"))
         Assert.Empty(Messaggi.Testi)
     End Sub
 
@@ -198,7 +198,7 @@ Public Class GestioneBilancioTests
     <Fact>
     Public Sub AggiornatoDallaStruttura()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
-        Arc.Dati(Archivio.Catalogo, _
+        Archivio.Esegui(Archivio.Catalogo, _
                  "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) " & _
                  "VALUES (1, '20', '003', 'P', 'S', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
                  "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '20', '003', 1, 'Debiti verso banche')")
@@ -219,10 +219,10 @@ Public Class GestioneBilancioTests
 
             Assert.Equal({"10 000 0", "10 001 0", "10 002 0", "20 000 0", "20 001 0", "20 002 0", "20 003 " & CInt(AggiornaBilancio.StatoAggiornamento.Nuovo)}, Anteprima.ToArray)
             Assert.Equal(1, Messaggi.Testi.Count)
-            Assert.Equal("20 003 Debiti verso banche", Arc.Righe(Societa, "SELECT r.Conto, r.SottoConto, t.Descrizione FROM BilanciRighe r INNER JOIN BilanciTraduzioni t ON t.BilancioID = r.BilancioID AND t.Conto = r.Conto AND t.SottoConto = r.SottoConto WHERE r.BilancioID=100 AND r.Conto='20' AND r.SottoConto='003'"))
-            Assert.Equal(7, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=100")))
+            Assert.Equal("20 003 Debiti verso banche", Archivio.Righe(Societa, "SELECT r.Conto, r.SottoConto, t.Descrizione FROM BilanciRighe r INNER JOIN BilanciTraduzioni t ON t.BilancioID = r.BilancioID AND t.Conto = r.Conto AND t.SottoConto = r.SottoConto WHERE r.BilancioID=100 AND r.Conto='20' AND r.SottoConto='003'"))
+            Assert.Equal(7, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM BilanciRighe WHERE BilancioID=100")))
         Finally
-            Arc.Dati(Archivio.Catalogo, "DELETE FROM StruttureRigheTrad WHERE Codice=1 AND Conto='20' AND SottoConto='003'", "DELETE FROM StruttureRighe WHERE Codice=1 AND Conto='20' AND Sottoconto='003'")
+            Archivio.Esegui(Archivio.Catalogo, "DELETE FROM StruttureRigheTrad WHERE Codice=1 AND Conto='20' AND SottoConto='003'", "DELETE FROM StruttureRighe WHERE Codice=1 AND Conto='20' AND Sottoconto='003'")
         End Try
     End Sub
 
@@ -236,8 +236,8 @@ Public Class GestioneBilancioTests
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
         Arc.Bilancio(Archivio.Azienda, 300, "Aggregato 2025", "F", CInt(Origine.Bilancio_Composto))
-        Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'")
-        Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 25 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
+        Archivio.Esegui(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'")
+        Archivio.Esegui(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 25 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
         Dim Messaggi As New Risposte()
         Using f As GestioneBilancioForm = ApriBilancioSocieta()
             Seleziona(f, 300)
@@ -251,12 +251,12 @@ Public Class GestioneBilancioTests
             CType(Campo(Parametri, "chkPrimaColonna"), CheckBox).Checked = True
             CType(Campo(Parametri, "btnOK"), Button).PerformClick()
 
-            Assert.Equal("300 901 100 1|300 902 200 1", Arc.Righe(Societa, "SELECT BilancioID, CodAzienda, CodBilancio, CAST(Fattore AS int) FROM RegoleAggregazione ORDER BY CodAzienda"))
-            Assert.Equal("12.50#Aggregazione completata.", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'") & "#" & String.Join("|", Messaggi.Testi.ToArray))
+            Assert.Equal("300 901 100 1|300 902 200 1", Archivio.Righe(Societa, "SELECT BilancioID, CodAzienda, CodBilancio, CAST(Fattore AS int) FROM RegoleAggregazione ORDER BY CodAzienda"))
+            Assert.Equal("12.50#Aggregazione completata.", Archivio.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'") & "#" & String.Join("|", Messaggi.Testi.ToArray))
 
-            Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 40 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
+            Archivio.Esegui(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 40 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
             Clicca(f, "btnGenera")
-            Assert.Equal("14.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'"))
+            Assert.Equal("14.00", Archivio.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = 300 AND Conto = '10' AND Sottoconto = '001'"))
         End Using
         Messaggi.Stop()
         Assert.Equal("Aggregazione completata.", Messaggi.Testi(0))
@@ -267,7 +267,7 @@ Public Class GestioneBilancioTests
     ''' structure into it: both sub-accounts of 10 go into A/001.
     ''' </summary>
     Private Sub StrutturaRiclassificata()
-        Arc.Dati(Archivio.Catalogo, _
+        Archivio.Esegui(Archivio.Catalogo, _
                  "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, StruttCompatibile, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'RIC', 'Schema sintetico', 0, 1, 0, 'T', 'T', 0)", _
                  "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, 'A', '000', 'P', 'C', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
                  "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, 'A', '001', 'P', 'S', 0, 'F', 'T', 'T', 0, 2, 2, 'F')", _
@@ -279,7 +279,7 @@ Public Class GestioneBilancioTests
     End Sub
 
     Private Sub TogliStrutturaRiclassificata()
-        Arc.Dati(Archivio.Catalogo, "DELETE FROM StruttureRiclassifiche", "DELETE FROM StruttureRiclassificheTeste", "DELETE FROM StruttureRigheTrad WHERE Codice = 2", "DELETE FROM StruttureRighe WHERE Codice = 2", "DELETE FROM StruttureTeste WHERE Codice = 2")
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM StruttureRiclassifiche", "DELETE FROM StruttureRiclassificheTeste", "DELETE FROM StruttureRigheTrad WHERE Codice = 2", "DELETE FROM StruttureRighe WHERE Codice = 2", "DELETE FROM StruttureTeste WHERE Codice = 2")
     End Sub
 
     ''' <summary>
@@ -294,7 +294,7 @@ Public Class GestioneBilancioTests
         Application.DoEvents()
         Assert.Equal(1, Zoom.ZoomGrid.GridView2.RowCount)
         Scegli(Zoom, 0)
-        Return CInt(Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Origine = 2"))
+        Return CInt(Archivio.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Origine = 2"))
     End Function
 
     ''' <summary>
@@ -307,18 +307,18 @@ Public Class GestioneBilancioTests
         StrutturaRiclassificata()
         Try
             Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
-            Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
+            Archivio.Esegui(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
                      "UPDATE BilanciRighe SET Importo = 30 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '002'")
             Dim Messaggi As New Risposte()
             Using f As GestioneBilancioForm = ApriBilancioSocieta()
                 Dim Codice As Integer = NuovoRiclassificato(f, 100)
-                Assert.Equal("Bilancio 2025 (CEE - RIC) 2 100 1 T", Arc.Righe(Societa, "SELECT DescBilancio, CodStruttura, RiclassificaBilSrc, CodRiclassifica, Predefinito FROM BilanciTeste WHERE Codice = " & Codice))
-                Assert.Equal("A 000|A 001", Arc.Righe(Societa, "SELECT Conto, SottoConto FROM BilanciRighe WHERE BilancioID = " & Codice & " ORDER BY Conto, SottoConto"))
-                Assert.Equal("10 001 A 001|10 002 A 001", Arc.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
+                Assert.Equal("Bilancio 2025 (CEE - RIC) 2 100 1 T", Archivio.Righe(Societa, "SELECT DescBilancio, CodStruttura, RiclassificaBilSrc, CodRiclassifica, Predefinito FROM BilanciTeste WHERE Codice = " & Codice))
+                Assert.Equal("A 000|A 001", Archivio.Righe(Societa, "SELECT Conto, SottoConto FROM BilanciRighe WHERE BilancioID = " & Codice & " ORDER BY Conto, SottoConto"))
+                Assert.Equal("10 001 A 001|10 002 A 001", Archivio.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
 
                 Seleziona(f, Codice)
                 Clicca(f, "btnGenera")
-                Assert.Equal("130.00", Arc.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = " & Codice & " AND Conto = 'A' AND Sottoconto = '001'"))
+                Assert.Equal("130.00", Archivio.Righe(Societa, "SELECT CAST(Importo AS decimal(18,2)) FROM BilanciRighe WHERE BilancioID = " & Codice & " AND Conto = 'A' AND Sottoconto = '001'"))
             End Using
             Messaggi.Stop()
             ' The source balance was never adjusted: its own amounts are reclassified.
@@ -357,7 +357,7 @@ Public Class GestioneBilancioTests
                 CType(Campo(r, "btnRimuovi"), Button).PerformClick()
                 CType(Campo(r, "btnSalva"), Button).PerformClick()
 
-                Assert.Equal("10 001 A 001 1|20 001 A 001 -1", Arc.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
+                Assert.Equal("10 001 A 001 1|20 001 A 001 -1", Archivio.Righe(Societa, "SELECT ContoSrc, SottocontoSrc, ContoDest, SottocontoDest, Segno FROM BilanciRiclassifiche WHERE Codice = " & Codice & " ORDER BY ContoSrc, SottocontoSrc"))
                 Assert.Equal({"10 001 1", "10 002 0", "20 001 1", "20 002 0"}, Righe(Origine, "Conto", "Sottoconto", "NumContiRicl"))
                 r.Close()
             End Using
@@ -404,8 +404,8 @@ Public Class GestioneBilancioTests
     Public Sub TrascodificaCopiataECancellata()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
-        Arc.Dati(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'X99', '20', '002', 'F', 1, 0, 'T')")
-        Arc.Dati(Archivio.Db(Archivio.AltraAzienda), _
+        Archivio.Esegui(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'X99', '20', '002', 'F', 1, 0, 'T')")
+        Archivio.Esegui(Archivio.Db(Archivio.AltraAzienda), _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (200, 'C01', '10', '001', 'F', 1, 0, 'T')", _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (200, 'F', '20', '001', 'T', -1, 1, 'T')")
         Dim Messaggi As New Risposte(DialogResult.Yes)
@@ -414,13 +414,13 @@ Public Class GestioneBilancioTests
             Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
             Scegli(Selettore, Arc.RigaBilancio(Archivio.AltraAzienda, 200))
             Selettore.Close()
-            Assert.Equal("100 C01 10 001 F 1 0|100 F 20 001 T -1 1", Arc.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola FROM Trascodifica ORDER BY ContoDatiBil"))
+            Assert.Equal("100 C01 10 001 F 1 0|100 F 20 001 T -1 1", Archivio.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola FROM Trascodifica ORDER BY ContoDatiBil"))
 
             Menu(f, "MICancellaTrascodifica")
         End Using
         Messaggi.Stop()
 
-        Assert.Equal(0, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM Trascodifica")))
+        Assert.Equal(0, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM Trascodifica")))
         Assert.Equal({"Cancellare la trascodifica del bilancio?"}, Messaggi.Testi.ToArray)
     End Sub
 
@@ -431,7 +431,7 @@ Public Class GestioneBilancioTests
     <Fact>
     Public Sub BilancioCopiatoDaUnAltraSocieta()
         Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
-        Arc.Dati(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 125 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
+        Archivio.Esegui(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 125 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
         Dim Messaggi As New Risposte()
         Using f As GestioneBilancioForm = ApriBilancioSocieta()
             Menu(f, "MICopiaBilancio")
@@ -442,11 +442,11 @@ Public Class GestioneBilancioTests
         End Using
         Messaggi.Stop()
 
-        Dim Codice As Object = Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste")
-        Assert.StartsWith("Bilancio Due", CStr(Arc.Valore(Societa, "SELECT DescBilancio FROM BilanciTeste")))
-        Assert.Equal("1 T 1", Arc.Righe(Societa, "SELECT Periodo, Predefinito, CodStruttura FROM BilanciTeste"))
-        Assert.Equal("125.00000", Arc.Righe(Societa, "SELECT Importo FROM BilanciRighe WHERE BilancioID=" & Codice & " AND Conto='10' AND Sottoconto='001'"))
-        Assert.Equal(6, CInt(Arc.Valore(Societa, "SELECT COUNT(*) FROM BilanciTraduzioni WHERE BilancioID=" & Codice)))
+        Dim Codice As Object = Archivio.Valore(Societa, "SELECT Codice FROM BilanciTeste")
+        Assert.StartsWith("Bilancio Due", CStr(Archivio.Valore(Societa, "SELECT DescBilancio FROM BilanciTeste")))
+        Assert.Equal("1 T 1", Archivio.Righe(Societa, "SELECT Periodo, Predefinito, CodStruttura FROM BilanciTeste"))
+        Assert.Equal("125.00000", Archivio.Righe(Societa, "SELECT Importo FROM BilanciRighe WHERE BilancioID=" & Codice & " AND Conto='10' AND Sottoconto='001'"))
+        Assert.Equal(6, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM BilanciTraduzioni WHERE BilancioID=" & Codice)))
     End Sub
 
     ''' <summary>
@@ -457,7 +457,7 @@ Public Class GestioneBilancioTests
     <Fact>
     Public Sub BilancioEsportatoEReimportato()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
-        Arc.Dati(Societa, "UPDATE BilanciRighe SET Importo = 1234.5, ImportoSD = 1234.5 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
+        Archivio.Esegui(Societa, "UPDATE BilanciRighe SET Importo = 1234.5, ImportoSD = 1234.5 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')")
         Dim Testo As String = Path.Combine(Arc.Cartella, "Bilancio.txt")
         Dim Excel As String = Path.Combine(Arc.Cartella, "Bilancio.xls")
@@ -482,11 +482,11 @@ Public Class GestioneBilancioTests
         Assert.Equal(6, Righe.Length)
         Assert.Equal("".PadRight(20) & " 10     001 " & "Crediti verso clienti".PadRight(100) & " " & "1234,50000".PadLeft(20) & " " & "1234,50000".PadLeft(20), Righe(1))
         Assert.True(New FileInfo(Excel).Length > 0)
-        Dim Nuovo As Object = Arc.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Codice <> 100")
-        Assert.Equal("Bilancio 2025 0 T", Arc.Righe(Societa, "SELECT DescBilancio, Origine, Predefinito FROM BilanciTeste WHERE Codice=" & Nuovo))
-        Assert.Equal("F", Arc.Valore(Societa, "SELECT Predefinito FROM BilanciTeste WHERE Codice=100"))
-        Assert.Equal("1234.50000", Arc.Righe(Societa, "SELECT Importo FROM BilanciRighe WHERE BilancioID=" & Nuovo & " AND Conto='10' AND Sottoconto='001'"))
-        Assert.Equal("C01 10 001", Arc.Righe(Societa, "SELECT ContoDatiBil, Conto, SottoConto FROM Trascodifica WHERE CodiceBilancio=" & Nuovo))
+        Dim Nuovo As Object = Archivio.Valore(Societa, "SELECT Codice FROM BilanciTeste WHERE Codice <> 100")
+        Assert.Equal("Bilancio 2025 0 T", Archivio.Righe(Societa, "SELECT DescBilancio, Origine, Predefinito FROM BilanciTeste WHERE Codice=" & Nuovo))
+        Assert.Equal("F", Archivio.Valore(Societa, "SELECT Predefinito FROM BilanciTeste WHERE Codice=100"))
+        Assert.Equal("1234.50000", Archivio.Righe(Societa, "SELECT Importo FROM BilanciRighe WHERE BilancioID=" & Nuovo & " AND Conto='10' AND Sottoconto='001'"))
+        Assert.Equal("C01 10 001", Archivio.Righe(Societa, "SELECT ContoDatiBil, Conto, SottoConto FROM Trascodifica WHERE CodiceBilancio=" & Nuovo))
         Assert.Equal({"Esportazione completata.", "Esportazione completata.", Messaggi.Testi(2), "Esportazione completata.", "Importazione del bilancio completata."}, Messaggi.Testi.ToArray)
     End Sub
 
@@ -498,7 +498,7 @@ Public Class GestioneBilancioTests
     Public Sub StampaDellaTrascodifica()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D})
-        Arc.Dati(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')")
+        Archivio.Esegui(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')")
         Dim Viewer As frmReportView = Nothing
         ' The viewer reads the folder of the program, here the test runner's: the report is shown
         ' again from the folder the build puts beside the program.
@@ -554,7 +554,7 @@ Public Class GestioneBilancioTests
     Public Sub StampeDelBilancio()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D}, New Object() {"X99", "Conto chiuso", 70D})
-        Arc.Dati(Societa, _
+        Archivio.Esegui(Societa, _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')", _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'X99', '30', '001', 'F', 1, 0, 'T')", _
                  "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, EffettoSuPN, EffettoSuU, Abilita) VALUES (100, 1, 0, 'Svalutazione crediti', -200, -200, 'T')", _
@@ -601,7 +601,7 @@ Public Class GestioneBilancioTests
             Assert.Equal({"Stampare solo le rettifiche abilitate?", "Stampare solo le rettifiche abilitate?"}, _
                          (From t In Messaggi.Testi Where Not t.StartsWith("Report non trovato")).ToArray)
         Finally
-            Arc.Dati(Societa, "DELETE FROM RettificheRighe", "DELETE FROM RettificheTeste", "DELETE FROM Aziende")
+            Archivio.Esegui(Societa, "DELETE FROM RettificheRighe", "DELETE FROM RettificheTeste", "DELETE FROM Aziende")
         End Try
     End Sub
 

@@ -33,13 +33,13 @@ Public Class ImportazioneTests
             CType(Campo(f, "btnImporta"), Button).PerformClick()
 
             Dim Esito As DataTable = CType(CType(Campo(f, "AppGrid1"), AppComponents.AppGrid).DataSource, DataTable)
-            Dim Definizione As Object = Arc.Valore(Archivio.Db(Archivio.Azienda), "SELECT DatiBilancioID FROM BilanciDatiBilancio WHERE BilancioID=100")
+            Dim Definizione As Object = Archivio.Valore(Archivio.Db(Archivio.Azienda), "SELECT DatiBilancioID FROM BilanciDatiBilancio WHERE BilancioID=100")
             Assert.Equal({"EXT901 Bilancio 2025 " & Definizione.ToString & " 2 righe importate", _
                           "EXT902   Nessun bilancio predefinito del periodo con la struttura e il tipo dei parametri di importazione"}, _
                          (From r As DataRow In Esito.Rows Select r("Societa") & " " & r("Bilancio").ToString & " " & r("Dati").ToString & " " & r("Esito")).ToArray)
-            Assert.Equal("Gruppo B 902 Gruppo.csv 1", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT Descrizione, Tipo, CodTracciato, NomeFile, Periodo FROM DefinizioneDatiExt WHERE Codice=" & Definizione.ToString))
-            Assert.Equal("C01 Clienti Italia 1500.50000|F01 Fornitori -900.00000", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodConto, Descrizione, Importo FROM DatiBilancio WHERE CodDefinizione=" & Definizione.ToString & " ORDER BY CodConto"))
-            Assert.Equal(0, CInt(Arc.Valore(Archivio.Db(Archivio.AltraAzienda), "SELECT COUNT(*) FROM DatiBilancio")))
+            Assert.Equal("Gruppo B 902 Gruppo.csv 1", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT Descrizione, Tipo, CodTracciato, NomeFile, Periodo FROM DefinizioneDatiExt WHERE Codice=" & Definizione.ToString))
+            Assert.Equal("C01 Clienti Italia 1500.50000|F01 Fornitori -900.00000", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodConto, Descrizione, Importo FROM DatiBilancio WHERE CodDefinizione=" & Definizione.ToString & " ORDER BY CodConto"))
+            Assert.Equal(0, CInt(Archivio.Valore(Archivio.Db(Archivio.AltraAzienda), "SELECT COUNT(*) FROM DatiBilancio")))
         End Using
         Messaggi.Stop()
         Assert.Equal({"Importazione completata: 2 società trovate nel file."}, Messaggi.Testi.ToArray)
@@ -52,7 +52,7 @@ Public Class ImportazioneTests
     ''' </summary>
     <Fact>
     Public Sub TabellaDiUnaSocietaNelSuoBilancio()
-        Arc.Dati(Archivio.Catalogo, _
+        Archivio.Esegui(Archivio.Catalogo, _
                  "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, CodEsterno, TracciatoID) " & _
                  "VALUES (9301, 'CRED', 1, 'Crediti per scadenza', -2, 1, 2, 1, 0, 1, 'TAB1', 903)", _
                  "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) " & _
@@ -74,18 +74,18 @@ Public Class ImportazioneTests
                 CType(Campo(f, "ButtonEditFile"), DorleMex.XtraEditors.ButtonEdit).Text = NomeFile
                 CType(Campo(f, "btnImporta"), Button).PerformClick()
 
-                Dim Definizione As Object = Arc.Valore(Archivio.Db(Archivio.Azienda), "SELECT DatiTabelleID FROM BilanciDatiTabelle WHERE BilancioID=100 AND CodInternoTab='CRED'")
+                Dim Definizione As Object = Archivio.Valore(Archivio.Db(Archivio.Azienda), "SELECT DatiTabelleID FROM BilanciDatiTabelle WHERE BilancioID=100 AND CodInternoTab='CRED'")
                 Dim Esito As DataTable = CType(CType(Campo(f, "AppGrid1"), AppComponents.AppGrid).DataSource, DataTable)
                 Assert.Equal({"EXT901 Crediti per scadenza Bilancio 2025 " & Definizione.ToString & " 2 righe importate"}, _
                              (From r As DataRow In Esito.Rows Select r("Societa") & " " & r("Tabella") & " " & r("Bilancio").ToString & " " & r("Dati").ToString & " " & r("Esito")).ToArray)
-                Assert.Equal("Crediti per scadenza T 903 Tabelle.csv", Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT Descrizione, Tipo, CodTracciato, NomeFile FROM DefinizioneDatiExt WHERE Codice=" & Definizione.ToString))
+                Assert.Equal("Crediti per scadenza T 903 Tabelle.csv", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT Descrizione, Tipo, CodTracciato, NomeFile FROM DefinizioneDatiExt WHERE Codice=" & Definizione.ToString))
                 Assert.Equal("TAB1_1_1 Entro l'esercizio 1000.00000|TAB1_2_1 Oltre l'esercizio 250.00000", _
-                             Arc.Righe(Archivio.Db(Archivio.Azienda), "SELECT Codice, Descrizione, Valore FROM DatiExtra WHERE CodDefinizione=" & Definizione.ToString & " ORDER BY Codice"))
+                             Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT Codice, Descrizione, Valore FROM DatiExtra WHERE CodDefinizione=" & Definizione.ToString & " ORDER BY Codice"))
             End Using
             Messaggi.Stop()
             Assert.Equal({"Importazione completata: 1 tabelle trovate nel file."}, Messaggi.Testi.ToArray)
         Finally
-            Arc.Dati(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 9301", "DELETE FROM Tracciati_Righe WHERE Codice = 903", "DELETE FROM Tracciati_Teste WHERE Codice = 903")
+            Archivio.Esegui(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 9301", "DELETE FROM Tracciati_Righe WHERE Codice = 903", "DELETE FROM Tracciati_Teste WHERE Codice = 903")
         End Try
     End Sub
 
@@ -120,7 +120,7 @@ Public Class ImportazioneTests
     <Fact>
     Public Sub DatiExtraEDatiEsterniDelBilancio()
         Dim Globale As String = Archivio.Catalogo
-        Arc.Dati(Globale, _
+        Archivio.Esegui(Globale, _
                  "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) VALUES (904, 1, 'Dati extracontabili', 'DatiExtra', 0, ';', ',', '.', 'F', 'T')", _
                  "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (904, 1, 'CodDefinizione', '0')", _
                  "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (904, 1, 'Riga', 1, NULL, 'CodInterno', 1, 'T')", _
@@ -139,18 +139,18 @@ Public Class ImportazioneTests
             Dim Messaggi As New Risposte()
 
             Dim Extra As Integer = ImportaNelBilancio(ImportaDatiExt.Tipo.DATI_EXTRA, 904, {"1;DIP;Dipendenti;12", "2;MQ;Superficie;1.250,5"})
-            Assert.Equal("Dati di prova E 904", Arc.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato FROM DefinizioneDatiExt WHERE Codice=" & Extra))
-            Assert.Equal("100", Arc.Righe(Societa, "SELECT BilancioID FROM BilanciDatiExtra WHERE DatiExtraID=" & Extra))
-            Assert.Equal("DIP Dipendenti 12.00000|MQ Superficie 1250.50000", Arc.Righe(Societa, "SELECT Codice, Descrizione, Valore FROM DatiExtra WHERE CodDefinizione=" & Extra & " ORDER BY Codice"))
+            Assert.Equal("Dati di prova E 904", Archivio.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato FROM DefinizioneDatiExt WHERE Codice=" & Extra))
+            Assert.Equal("100", Archivio.Righe(Societa, "SELECT BilancioID FROM BilanciDatiExtra WHERE DatiExtraID=" & Extra))
+            Assert.Equal("DIP Dipendenti 12.00000|MQ Superficie 1250.50000", Archivio.Righe(Societa, "SELECT Codice, Descrizione, Valore FROM DatiExtra WHERE CodDefinizione=" & Extra & " ORDER BY Codice"))
 
             Dim Esterni As Integer = ImportaNelBilancio(ImportaDatiExt.Tipo.DATI_ESTERNI, 905, {"PERS;1;A;10", "PERS;1;B;20", "PERS;2;A;30"})
-            Assert.Equal("Dati di prova S 905", Arc.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato FROM DefinizioneDatiExt WHERE Codice=" & Esterni))
-            Assert.Equal("100", Arc.Righe(Societa, "SELECT BilancioID FROM BilanciDatiEsterni WHERE DatiEsterniID=" & Esterni))
-            Assert.Equal("PERS 1 A 10.00000|PERS 1 B 20.00000|PERS 2 A 30.00000", Arc.Righe(Societa, "SELECT CodTabella, PosRiga, Colonna, Valore FROM DatiEsterni WHERE CodDefinizione=" & Esterni & " ORDER BY PosRiga, Colonna"))
+            Assert.Equal("Dati di prova S 905", Archivio.Righe(Societa, "SELECT Descrizione, Tipo, CodTracciato FROM DefinizioneDatiExt WHERE Codice=" & Esterni))
+            Assert.Equal("100", Archivio.Righe(Societa, "SELECT BilancioID FROM BilanciDatiEsterni WHERE DatiEsterniID=" & Esterni))
+            Assert.Equal("PERS 1 A 10.00000|PERS 1 B 20.00000|PERS 2 A 30.00000", Archivio.Righe(Societa, "SELECT CodTabella, PosRiga, Colonna, Valore FROM DatiEsterni WHERE CodDefinizione=" & Esterni & " ORDER BY PosRiga, Colonna"))
             Messaggi.Stop()
             Assert.Equal({"Importazione completata: 2 righe lette, 0 errori.", "Importazione completata: 3 righe lette, 0 errori."}, Messaggi.Testi.ToArray)
         Finally
-            Arc.Dati(Globale, "DELETE FROM Tracciati_Righe WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Teste WHERE Codice IN (904, 905)")
+            Archivio.Esegui(Globale, "DELETE FROM Tracciati_Righe WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Teste WHERE Codice IN (904, 905)")
         End Try
     End Sub
 End Class

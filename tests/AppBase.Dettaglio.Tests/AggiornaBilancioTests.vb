@@ -14,7 +14,7 @@ Public Class AggiornaBilancioTests
     <Fact>
     Public Sub AggiornaStruttura_NuoveRigheVuoteCancellateSoloSeAZero()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 27, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 27, TipoArrotondamento.Su_Conto, 0, "EUR")
         ' Structure 27: the balance's lines without 10 002 and 45 001, with a new 10 003.
         Dim Sql As New List(Of String) From {"DELETE FROM StruttureRighe WHERE Codice = 27", "DELETE FROM StruttureRigheTrad WHERE Codice = 27", "DELETE FROM StruttureRigheForm WHERE Codice = 27"}
         For i As Integer = 0 To Bilancio.Righe.GetUpperBound(0)
@@ -29,7 +29,7 @@ Public Class AggiornaBilancioTests
         For i As Integer = 0 To Bilancio.Formule.GetUpperBound(0)
             Sql.Add("INSERT INTO StruttureRigheForm (Codice, Conto, SottoConto, Tipo, Formula) VALUES (27, '" & Bilancio.Formule(i, 0) & "', '000', 1, '" & Bilancio.Formule(i, 1).Replace("'", "''") & "')")
         Next
-        Prg.Esegui(Programma.Catalogo, Sql.ToArray)
+        Programma.Esegui(Programma.Catalogo, Sql.ToArray)
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         GeneraBilancioTests.Genera(Env, 27)
 
@@ -46,9 +46,9 @@ Public Class AggiornaBilancioTests
         Aggiorna.ExecuteUpdate()
 
         Assert.Equal({"10 000 300.00", "10 001 100.00", "10 002 200.00", "10 003 0.00"},
-                     Prg.Righe(Db, "SELECT Conto, Sottoconto, CAST(Importo AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 27 AND Conto = '10' ORDER BY Sottoconto"))
-        Assert.Empty(Prg.Righe(Db, "SELECT Conto FROM BilanciRighe WHERE BilancioID = 27 AND Conto = '45' AND Sottoconto = '001'"))
-        Assert.Equal({"Crediti verso controllate"}, Prg.Righe(Db, "SELECT Descrizione FROM BilanciTraduzioni WHERE BilancioID = 27 AND Conto = '10' AND SottoConto = '003'"))
-        Assert.Equal(Bilancio.Formule.GetLength(0), Prg.Righe(Db, "SELECT Conto FROM BilanciFormule WHERE BilancioID = 27").Length)
+                     Programma.Righe(Db, "SELECT Conto, Sottoconto, CAST(Importo AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 27 AND Conto = '10' ORDER BY Sottoconto"))
+        Assert.Empty(Programma.Righe(Db, "SELECT Conto FROM BilanciRighe WHERE BilancioID = 27 AND Conto = '45' AND Sottoconto = '001'"))
+        Assert.Equal({"Crediti verso controllate"}, Programma.Righe(Db, "SELECT Descrizione FROM BilanciTraduzioni WHERE BilancioID = 27 AND Conto = '10' AND SottoConto = '003'"))
+        Assert.Equal(Bilancio.Formule.GetLength(0), Programma.Righe(Db, "SELECT Conto FROM BilanciFormule WHERE BilancioID = 27").Length)
     End Sub
 End Class

@@ -31,15 +31,15 @@ Public Class AggregazioneTests
     Private Function Prepara(ByVal SecondaDivisaAltra As String) As AppEnv
         Dim Db As String = Programma.Database(Programma.Azienda)
         Dim Altro As String = Programma.Database(Programma.AltraAzienda)
-        Bilancio.Crea(Prg, Db, 20, TipoArrotondamento.Su_Conto, 0, "EUR")
-        Prg.Esegui(Db, "UPDATE BilanciTeste SET Origine = 1 WHERE Codice = 20")
-        Bilancio.Crea(Prg, Db, 21, TipoArrotondamento.Su_Conto, 0, "EUR")
-        Bilancio.Crea(Prg, Altro, 22, TipoArrotondamento.Su_Conto, 0, SecondaDivisaAltra)
+        Bilancio.Crea(Db, 20, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET Origine = 1 WHERE Codice = 20")
+        Bilancio.Crea(Db, 21, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Altro, 22, TipoArrotondamento.Su_Conto, 0, SecondaDivisaAltra)
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         GeneraBilancioTests.Genera(Env, 21)
         Dim AltroEnv As AppEnv = Prg.NuovoAppEnv(Programma.AltraAzienda)
         GeneraBilancioTests.Genera(AltroEnv, 22)
-        Prg.Esegui(Db, "DELETE FROM RegoleAggregazione WHERE BilancioID = 20",
+        Programma.Esegui(Db, "DELETE FROM RegoleAggregazione WHERE BilancioID = 20",
                    "INSERT INTO RegoleAggregazione (BilancioID, CodAzienda, CodBilancio, TipoFiltro, Filtro, Fattore) VALUES (20, 771, 21, 0, NULL, 1)",
                    "INSERT INTO RegoleAggregazione (BilancioID, CodAzienda, CodBilancio, TipoFiltro, Filtro, Fattore) VALUES (20, 772, 22, 0, NULL, 0.5)")
         Return Env
@@ -55,14 +55,14 @@ Public Class AggregazioneTests
 
         Dim Db As String = Programma.Database(Programma.Azienda)
         ' 100 + 100 * 0.5 on the sub-account, 300 + 300 * 0.5 on the account.
-        Assert.Equal("150.00 0.00", Bilancio.Importi(Prg, Db, 20, "10", "001"))
-        Assert.Equal("450.00 0.00", Bilancio.Importi(Prg, Db, 20, "10", "000"))
-        Assert.Equal("-1.50 0.00", Bilancio.Importi(Prg, Db, 20, "55", "001"))
+        Assert.Equal("150.00 0.00", Bilancio.Importi(Db, 20, "10", "001"))
+        Assert.Equal("450.00 0.00", Bilancio.Importi(Db, 20, "10", "000"))
+        Assert.Equal("-1.50 0.00", Bilancio.Importi(Db, 20, "55", "001"))
 
         ' Three digits less: thousands.
         Aggr.RiduzioneCifreImporti = 3
         Aggr.AggregaBilanci(True, False, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda, False)
-        Assert.Equal("0.45 0.00", Bilancio.Importi(Prg, Db, 20, "10", "000"))
+        Assert.Equal("0.45 0.00", Bilancio.Importi(Db, 20, "10", "000"))
     End Sub
 
     <Fact>

@@ -35,18 +35,18 @@ Public Class ArrotondamentoTests
         Dim Db As String = Programma.Database(Programma.Azienda)
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
 
-        Bilancio.Crea(Prg, Db, 30, TipoArrotondamento.Nessuno, 0, "EUR")
+        Bilancio.Crea(Db, 30, TipoArrotondamento.Nessuno, 0, "EUR")
         GeneraBilancioTests.Genera(Env, 30)
-        Assert.Equal("100.40 0.00", Bilancio.Importi(Prg, Db, 30, "10", "001"))
-        Assert.Equal("300.80 0.00", Bilancio.Importi(Prg, Db, 30, "10", "000"))
-        Assert.Equal("301.00 0.00", Bilancio.Importi(Prg, Db, 30, "91", "000"))
-        Assert.Equal("0.00 0.00", Bilancio.Importi(Prg, Db, 30, "15", "001"))
+        Assert.Equal("100.40 0.00", Bilancio.Importi(Db, 30, "10", "001"))
+        Assert.Equal("300.80 0.00", Bilancio.Importi(Db, 30, "10", "000"))
+        Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 30, "91", "000"))
+        Assert.Equal("0.00 0.00", Bilancio.Importi(Db, 30, "15", "001"))
 
-        Bilancio.Crea(Prg, Db, 31, TipoArrotondamento.Su_Sottoconto, 0, "EUR")
+        Bilancio.Crea(Db, 31, TipoArrotondamento.Su_Sottoconto, 0, "EUR")
         GeneraBilancioTests.Genera(Env, 31)
-        Assert.Equal("100.00 0.00", Bilancio.Importi(Prg, Db, 31, "10", "001"))
-        Assert.Equal("0.00 0.00", Bilancio.Importi(Prg, Db, 31, "15", "001"))
-        Assert.Equal("300.00 0.00", Bilancio.Importi(Prg, Db, 31, "91", "000"))
-        Assert.Equal("301.00 0.00", Bilancio.Importi(Prg, Db, 31, "92", "000"))
+        Assert.Equal("100.00 0.00", Bilancio.Importi(Db, 31, "10", "001"))
+        Assert.Equal("0.00 0.00", Bilancio.Importi(Db, 31, "15", "001"))
+        Assert.Equal("300.00 0.00", Bilancio.Importi(Db, 31, "91", "000"))
+        Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 31, "92", "000"))
     End Sub
 End Class

@@ -51,8 +51,8 @@ Public Class BilancioSocietaTests
     <Fact>
     Public Sub Genera_ScriveGliImportiEApreIlDettaglio_Rettifiche_ApreLeRettificheDelBilancio()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 31, TipoArrotondamento.Su_Conto, 0, "EUR")
-        Bilancio.Crea(Prg, Db, 32, TipoArrotondamento.Nessuno, 2, "EUR")
+        Bilancio.Crea(Db, 31, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 32, TipoArrotondamento.Nessuno, 2, "EUR")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Dim Main As Form = FinestraPrincipale()
         Try
@@ -61,9 +61,9 @@ Public Class BilancioSocietaTests
             Premi(f, "CmdToolBar", Membro(f, "btnGenera"))
 
             ' No rounding on balance 32: the figures as transcoded, the rounding rows untouched.
-            Assert.Equal("100.40 0.00", Bilancio.Importi(Prg, Db, 32, "10", "001"))
-            Assert.Equal("0.00 0.00", Bilancio.Importi(Prg, Db, 32, "15", "001"))
-            Assert.Equal("0.00 0.00", Bilancio.Importi(Prg, Db, 31, "10", "001"))
+            Assert.Equal("100.40 0.00", Bilancio.Importi(Db, 32, "10", "001"))
+            Assert.Equal("0.00 0.00", Bilancio.Importi(Db, 32, "15", "001"))
+            Assert.Equal("0.00 0.00", Bilancio.Importi(Db, 31, "10", "001"))
             Dim Dettagli As List(Of DettaglioBilancio) = Aperte(Of DettaglioBilancio)(Main)
             Assert.Single(Dettagli)
             Assert.Equal(32, CInt(Dettagli(0).BilancioID))
@@ -71,9 +71,9 @@ Public Class BilancioSocietaTests
 
             ScegliBilancio(f, 31)
             Premi(f, "CmdToolBar", Membro(f, "btnGenera"))
-            Assert.Equal("100.00 0.00", Bilancio.Importi(Prg, Db, 31, "10", "001"))
-            Assert.Equal("1.00 0.00", Bilancio.Importi(Prg, Db, 31, "15", "001"))
-            Assert.Equal("301.00 0.00", Bilancio.Importi(Prg, Db, 31, "91", "000"))
+            Assert.Equal("100.00 0.00", Bilancio.Importi(Db, 31, "10", "001"))
+            Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 31, "15", "001"))
+            Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 31, "91", "000"))
             Dettagli = Aperte(Of DettaglioBilancio)(Main)
             Assert.Single(Dettagli)
             Assert.Equal(31, CInt(Dettagli(0).BilancioID))

@@ -15,7 +15,7 @@ Public Class ConsolidatoTests
     <Fact>
     Public Sub GeneraPD_ArrotondamentiDellAggregato()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 32, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 32, TipoArrotondamento.Su_Conto, 0, "EUR")
         Dim Sql As New List(Of String)
         For Each Riga As String() In {New String() {"17", "000", "A", "0"}, New String() {"17", "001", "A", "28"}, New String() {"57", "000", "R", "0"}, New String() {"57", "001", "R", "27"}}
             Sql.Add("INSERT INTO BilanciRighe (BilancioID, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Importo, ImportoSD, Cambio, Decimali, DecimaliSD, Percentuale, Escludi, Rettifiche, Somma, CodStile, RettificaImporto, RettificaImportoSD) VALUES (32, '" &
@@ -29,7 +29,7 @@ Public Class ConsolidatoTests
                                           New String() {"30", "002", "20.50"}, New String() {"40", "001", "60.60"}, New String() {"50", "001", "81.20"}}
             Sql.Add("UPDATE BilanciRighe SET Importo = " & Importo(2) & " WHERE BilancioID = 32 AND Conto = '" & Importo(0) & "' AND Sottoconto = '" & Importo(1) & "'")
         Next
-        Prg.Esegui(Db, Sql.ToArray)
+        Programma.Esegui(Db, Sql.ToArray)
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Dim SottoConti As New DEBilanciSottoconti(Env.EnvConnLocal.Conn, "SottoConti", 32, 1)
         SottoConti.GetTable()
@@ -56,13 +56,13 @@ Public Class ConsolidatoTests
         Conti.UpdateFieldsList("Importo")
 
         ' The result of the unrounded amounts is 20.60, that is 21; the rounded ones give 81 - 61 = 20.
-        Assert.Equal("61.00 0.00", Bilancio.Importi(Prg, Db, 32, "40", "000"))
-        Assert.Equal("1.00 0.00", Bilancio.Importi(Prg, Db, 32, "57", "001"))
-        Assert.Equal("21.00 0.00", Bilancio.Importi(Prg, Db, 32, "93", "000"))
-        Assert.Equal("21.00 0.00", Bilancio.Importi(Prg, Db, 32, "30", "002"))
+        Assert.Equal("61.00 0.00", Bilancio.Importi(Db, 32, "40", "000"))
+        Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 32, "57", "001"))
+        Assert.Equal("21.00 0.00", Bilancio.Importi(Db, 32, "93", "000"))
+        Assert.Equal("21.00 0.00", Bilancio.Importi(Db, 32, "30", "002"))
         ' Assets 300 against 301: the aggregate's debit rounding row of the balance sheet takes 1.
-        Assert.Equal("1.00 0.00", Bilancio.Importi(Prg, Db, 32, "17", "001"))
-        Assert.Equal("301.00 0.00", Bilancio.Importi(Prg, Db, 32, "91", "000"))
-        Assert.Equal("301.00 0.00", Bilancio.Importi(Prg, Db, 32, "92", "000"))
+        Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 32, "17", "001"))
+        Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 32, "91", "000"))
+        Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 32, "92", "000"))
     End Sub
 End Class

@@ -44,7 +44,7 @@ Public Class DettaglioBilancioTests
     <Fact>
     Public Sub Quadratura_GeneraLaSecondaDivisaEMostraLaVerifica()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 2, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 2, TipoArrotondamento.Su_Conto, 0, "EUR")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         GeneraBilancioTests.Genera(Env, 2)
         Dim Main As Form = FinestraPrincipale()
@@ -60,7 +60,7 @@ Public Class DettaglioBilancioTests
 
         Assert.Equal("301 301 301 False", Totali)
         ' Same currency and rounding in both columns: the second one is a copy of the first.
-        Assert.Equal("301.00 301.00", Bilancio.Importi(Prg, Db, 2, "91", "000"))
+        Assert.Equal("301.00 301.00", Bilancio.Importi(Db, 2, "91", "000"))
         f.Close()
         Main.Close()
     End Sub
@@ -68,9 +68,9 @@ Public Class DettaglioBilancioTests
     <Fact>
     Public Sub Percentuali_CalcolateConLeFormuleDelBilancio()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 6, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 6, TipoArrotondamento.Su_Conto, 0, "EUR")
         ' Costs as a percentage of revenues.
-        Prg.Esegui(Db, "INSERT INTO BilanciFormule (BilancioID, Conto, SottoConto, Tipo, Formula) VALUES (6, '40', '000', 2, 'CONTO(''40'')/CONTO(''50'')*100')")
+        Programma.Esegui(Db, "INSERT INTO BilanciFormule (BilancioID, Conto, SottoConto, Tipo, Formula) VALUES (6, '40', '000', 2, 'CONTO(''40'')/CONTO(''50'')*100')")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         GeneraBilancioTests.Genera(Env, 6)
         Dim Main As Form = FinestraPrincipale()
@@ -83,7 +83,7 @@ Public Class DettaglioBilancioTests
         Premi(f, "CmdToolBar", Membro(f, "btnPercentuale"))
 
         ' 60 / 81 * 100, rounded to the two decimals chosen.
-        Assert.Equal({"74.07"}, Prg.Righe(Db, "SELECT CAST(Percentuale AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 6 AND Conto = '40' AND Sottoconto = '000'"))
+        Assert.Equal({"74.07"}, Programma.Righe(Db, "SELECT CAST(Percentuale AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 6 AND Conto = '40' AND Sottoconto = '000'"))
         f.Close()
         Main.Close()
     End Sub
@@ -95,7 +95,7 @@ Public Class DettaglioBilancioTests
     <Fact>
     Public Sub VariazioneConto_EntraNellaQuadratura()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 7, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 7, TipoArrotondamento.Su_Conto, 0, "EUR")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         GeneraBilancioTests.Genera(Env, 7)
         Dim Main As Form = FinestraPrincipale()
@@ -110,12 +110,12 @@ Public Class DettaglioBilancioTests
         Conti.Rows(0)("RettificaImporto") = 181
         CType(Membro(v, "btnSalva"), Button).PerformClick()
         v.Close()
-        Assert.Equal({"181.00"}, Prg.Righe(Db, "SELECT CAST(RettificaImporto AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 7 AND Conto = '20' AND Sottoconto = '000'"))
+        Assert.Equal({"181.00"}, Programma.Righe(Db, "SELECT CAST(RettificaImporto AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 7 AND Conto = '20' AND Sottoconto = '000'"))
 
         QuandoAperta(Of QuadraturaLayout)(Sub(q) Return)
         Premi(f, "CmdToolBar", Membro(f, "btnQuadratura"))
-        Assert.Equal("181.00 181.00", Bilancio.Importi(Prg, Db, 7, "20", "000"))
-        Assert.Equal("302.00 302.00", Bilancio.Importi(Prg, Db, 7, "92", "000"))
+        Assert.Equal("181.00 181.00", Bilancio.Importi(Db, 7, "20", "000"))
+        Assert.Equal("302.00 302.00", Bilancio.Importi(Db, 7, "92", "000"))
         f.Close()
         Main.Close()
     End Sub

@@ -32,22 +32,22 @@ Public Class GeneraBilancioTests
     <Fact>
     Public Sub GeneraPD_ArrotondaSulContoEPareggiaLoStatoPatrimoniale()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 1, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 1, TipoArrotondamento.Su_Conto, 0, "EUR")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
 
         Genera(Env, 1)
 
         ' Sub-accounts rounded to units (half up), accounts as the signed sum of their sub-accounts.
-        Assert.Equal("100.00 0.00", Bilancio.Importi(Prg, Db, 1, "10", "001"))
-        Assert.Equal("300.00 0.00", Bilancio.Importi(Prg, Db, 1, "10", "000"))
-        Assert.Equal("21.00 0.00", Bilancio.Importi(Prg, Db, 1, "30", "002"))
+        Assert.Equal("100.00 0.00", Bilancio.Importi(Db, 1, "10", "001"))
+        Assert.Equal("300.00 0.00", Bilancio.Importi(Db, 1, "10", "000"))
+        Assert.Equal("21.00 0.00", Bilancio.Importi(Db, 1, "30", "002"))
         ' Assets 300 against liabilities 301: the difference of the roundings goes to the debit
         ' rounding row of the balance sheet, the one of the income statement to its credit row.
-        Assert.Equal("1.00 0.00", Bilancio.Importi(Prg, Db, 1, "15", "001"))
-        Assert.Equal("-1.00 0.00", Bilancio.Importi(Prg, Db, 1, "55", "001"))
-        Assert.Equal("301.00 0.00", Bilancio.Importi(Prg, Db, 1, "91", "000"))
-        Assert.Equal("301.00 0.00", Bilancio.Importi(Prg, Db, 1, "92", "000"))
-        Assert.Equal("20.00 0.00", Bilancio.Importi(Prg, Db, 1, "93", "000"))
+        Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 1, "15", "001"))
+        Assert.Equal("-1.00 0.00", Bilancio.Importi(Db, 1, "55", "001"))
+        Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 1, "91", "000"))
+        Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 1, "92", "000"))
+        Assert.Equal("20.00 0.00", Bilancio.Importi(Db, 1, "93", "000"))
     End Sub
 
     ''' <summary>
@@ -59,14 +59,14 @@ Public Class GeneraBilancioTests
         Dim Db As String = Programma.Database(Programma.Azienda)
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         For Each Somma As String In New String() {"F", "T"}
-            Bilancio.Crea(Prg, Db, 9, TipoArrotondamento.Su_Conto, 0, "EUR")
-            Prg.Esegui(Db, "UPDATE BilanciTeste SET Intercompany = 'T', SommaIntercompany = '" & Somma & "' WHERE Codice = 9",
+            Bilancio.Crea(Db, 9, TipoArrotondamento.Su_Conto, 0, "EUR")
+            Programma.Esegui(Db, "UPDATE BilanciTeste SET Intercompany = 'T', SommaIntercompany = '" & Somma & "' WHERE Codice = 9",
                        "UPDATE Trascodifica SET CodSocietaPoste = 772 WHERE CodiceBilancio = 9 AND ContoDatiBil = 'C101'")
             Genera(Env, 9)
             Genera(Env, 9)
 
-            Assert.Equal({"10 001 771 772 0 100.40 1"}, Prg.Righe(Db, "SELECT Conto, Sottoconto, AziendaSrcID, AziendaDestID, TipoIntercompany, CAST(Importo AS DECIMAL(19,2)), Origine FROM Intercompany WHERE BilancioID = 9"))
-            Assert.Equal(IIf(Somma = "T", "100.00 0.00", "0.00 0.00"), Bilancio.Importi(Prg, Db, 9, "10", "001"))
+            Assert.Equal({"10 001 771 772 0 100.40 1"}, Programma.Righe(Db, "SELECT Conto, Sottoconto, AziendaSrcID, AziendaDestID, TipoIntercompany, CAST(Importo AS DECIMAL(19,2)), Origine FROM Intercompany WHERE BilancioID = 9"))
+            Assert.Equal(IIf(Somma = "T", "100.00 0.00", "0.00 0.00"), Bilancio.Importi(Db, 9, "10", "001"))
         Next
     End Sub
 End Class

@@ -31,7 +31,7 @@ Public Class IntercompanyTests
     <Fact>
     Public Sub PostaVersoAltraSocieta_NonOltreIlSottoconto()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 5, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 5, TipoArrotondamento.Su_Conto, 0, "EUR")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Dim Main As Form = FinestraPrincipale()
         Dim f As Intercompany = Apri(Env, Main, 5)
@@ -40,7 +40,7 @@ Public Class IntercompanyTests
         Scrivi(Membro(f, "LookUpAziende"), Programma.AltraAzienda)
         Scrivi(Membro(f, "txtImporto"), 40D)
         Premi(f, "ConfToolBar", Membro(f, "Conferma"))
-        Assert.Equal({"10 001 A 771 772 0 40.00 F"}, Prg.Righe(Db, "SELECT Conto, Sottoconto, TipoConto, AziendaSrcID, AziendaDestID, TipoIntercompany, CAST(Importo AS DECIMAL(19,2)), DiArea FROM Intercompany WHERE BilancioID = 5"))
+        Assert.Equal({"10 001 A 771 772 0 40.00 F"}, Programma.Righe(Db, "SELECT Conto, Sottoconto, TipoConto, AziendaSrcID, AziendaDestID, TipoIntercompany, CAST(Importo AS DECIMAL(19,2)), DiArea FROM Intercompany WHERE BilancioID = 5"))
 
         ' 150 of the 100 of the sub-account: the save is refused and the form stays in edit mode.
         Premi(f, "CmdToolBar", Membro(f, "Modifica"))
@@ -50,7 +50,7 @@ Public Class IntercompanyTests
         Assert.Contains("supera", Messaggio.ToString)
         Assert.True(CType(Membro(f, "ConfToolBar"), ToolBar).Visible)
         Premi(f, "ConfToolBar", Membro(f, "Annulla"))
-        Assert.Equal({"40.00"}, Prg.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM Intercompany WHERE BilancioID = 5"))
+        Assert.Equal({"40.00"}, Programma.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM Intercompany WHERE BilancioID = 5"))
         f.Close()
         Main.Close()
     End Sub

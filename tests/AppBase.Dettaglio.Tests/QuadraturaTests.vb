@@ -43,8 +43,8 @@ Public Class QuadraturaTests
     <Fact>
     Public Sub GeneraSD_CambiPerTipoContoEDifferenzeCambio()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 8, TipoArrotondamento.Su_Conto, 0, "USD")
-        Prg.Esegui(Programma.Catalogo, "DELETE FROM Cambi WHERE PeriodoID = 1",
+        Bilancio.Crea(Db, 8, TipoArrotondamento.Su_Conto, 0, "USD")
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Cambi WHERE PeriodoID = 1",
                    "INSERT INTO Cambi (PeriodoID, DivisaID1, DivisaID2, Operatore, CambioAP, CambioN, CambioE, CambioO) VALUES (1, 'EUR', 'USD', '*', 1.1, 1, 1.2, 1)")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         GeneraBilancioTests.Genera(Env, 8)
@@ -54,19 +54,19 @@ Public Class QuadraturaTests
 
         Assert.Equal(1, q.EsitoGeneraSD)
         ' Assets and liabilities at 1.1, equity at 1, income and costs at 1.2.
-        Assert.Equal("300.00 330.00", Bilancio.Importi(Prg, Db, 8, "10", "000"))
-        Assert.Equal("180.00 198.00", Bilancio.Importi(Prg, Db, 8, "20", "000"))
-        Assert.Equal("60.00 72.00", Bilancio.Importi(Prg, Db, 8, "40", "000"))
+        Assert.Equal("300.00 330.00", Bilancio.Importi(Db, 8, "10", "000"))
+        Assert.Equal("180.00 198.00", Bilancio.Importi(Db, 8, "20", "000"))
+        Assert.Equal("60.00 72.00", Bilancio.Importi(Db, 8, "40", "000"))
         ' The result at 1.2 is 24 against 97 - 72 - 1 of the converted rows: 1 goes to the debit
         ' exchange difference of the income statement, and 24 to the profit in equity.
-        Assert.Equal("0.00 1.00", Bilancio.Importi(Prg, Db, 8, "46", "001"))
-        Assert.Equal("20.00 24.00", Bilancio.Importi(Prg, Db, 8, "93", "000"))
-        Assert.Equal("21.00 24.00", Bilancio.Importi(Prg, Db, 8, "30", "002"))
+        Assert.Equal("0.00 1.00", Bilancio.Importi(Db, 8, "46", "001"))
+        Assert.Equal("20.00 24.00", Bilancio.Importi(Db, 8, "93", "000"))
+        Assert.Equal("21.00 24.00", Bilancio.Importi(Db, 8, "30", "002"))
         ' The rounding rows count nothing in the second currency; the balance sheet is evened out
         ' on the credit exchange difference row: 330 against 322.
-        Assert.Equal("1.00 0.00", Bilancio.Importi(Prg, Db, 8, "15", "001"))
-        Assert.Equal("0.00 8.00", Bilancio.Importi(Prg, Db, 8, "26", "001"))
-        Assert.Equal("301.00 330.00", Bilancio.Importi(Prg, Db, 8, "91", "000"))
-        Assert.Equal("301.00 330.00", Bilancio.Importi(Prg, Db, 8, "92", "000"))
+        Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 8, "15", "001"))
+        Assert.Equal("0.00 8.00", Bilancio.Importi(Db, 8, "26", "001"))
+        Assert.Equal("301.00 330.00", Bilancio.Importi(Db, 8, "91", "000"))
+        Assert.Equal("301.00 330.00", Bilancio.Importi(Db, 8, "92", "000"))
     End Sub
 End Class

@@ -40,7 +40,7 @@ Public Class RettificheTests
     <Fact>
     Public Sub NuovaRettifica_TestataERigheSalvate()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 4, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Bilancio.Crea(Db, 4, TipoArrotondamento.Su_Conto, 0, "EUR")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Dim Main As Form = FinestraPrincipale()
         Dim f As Rettifiche = Apri(Env, Main, 4, DERettificheTeste.GruppiRettifiche.Società)
@@ -49,7 +49,7 @@ Public Class RettificheTests
         Premi(f, "CmdToolBar", Membro(f, "Inserisci"))
         Scrivi(Membro(f, "txtDescrizione"), "Storno crediti")
         Premi(f, "ConfToolBar", Membro(f, "Conferma"))
-        Assert.Equal({"4 1 0 Storno crediti T"}, Prg.Righe(Db, "SELECT BilancioID, Numero, Tipo, Descrizione, Abilita FROM RettificheTeste WHERE BilancioID = 4"))
+        Assert.Equal({"4 1 0 Storno crediti T"}, Programma.Righe(Db, "SELECT BilancioID, Numero, Tipo, Descrizione, Abilita FROM RettificheTeste WHERE BilancioID = 4"))
 
         ' Two rows in it: the insert on the header asks whether rows are meant, then the rows come
         ' from the account picker and take their amounts in the grid.
@@ -66,7 +66,7 @@ Public Class RettificheTests
         Premi(f, "ConfToolBar", Membro(f, "Conferma"))
 
         Assert.Equal({"10 001 A 50.00 0.00", "20 001 P 0.00 50.00"},
-                     Prg.Righe(Db, "SELECT Conto, Sottoconto, TipoConto, CAST(Dare AS DECIMAL(19,2)), CAST(Avere AS DECIMAL(19,2)) FROM RettificheRighe WHERE BilancioID = 4 AND Numero = 1 ORDER BY Codice"))
+                     Programma.Righe(Db, "SELECT Conto, Sottoconto, TipoConto, CAST(Dare AS DECIMAL(19,2)), CAST(Avere AS DECIMAL(19,2)) FROM RettificheRighe WHERE BilancioID = 4 AND Numero = 1 ORDER BY Codice"))
         f.Close()
         Main.Close()
     End Sub
@@ -80,12 +80,12 @@ Public Class RettificheTests
     Public Sub CopiaDaAltroBilancio_TestataERigheConNuovoNumero()
         Dim Db As String = Programma.Database(Programma.Azienda)
         Dim Altro As String = Programma.Database(Programma.AltraAzienda)
-        Bilancio.Crea(Prg, Altro, 24, TipoArrotondamento.Su_Conto, 0, "EUR")
-        Prg.Esegui(Altro, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, TotaleDare, TotaleAvere, EffettoSuPN, EffettoSuU, EffettoSuPNTotale, EffettoSuUTotale, Abilita) VALUES (24, 1, 3, 'Riclassifica crediti', 30, 30, 0, 0, 0, 0, 'T')",
+        Bilancio.Crea(Altro, 24, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Programma.Esegui(Altro, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, TotaleDare, TotaleAvere, EffettoSuPN, EffettoSuU, EffettoSuPNTotale, EffettoSuUTotale, Abilita) VALUES (24, 1, 3, 'Riclassifica crediti', 30, 30, 0, 0, 0, 0, 'T')",
                    "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi) VALUES (9001, 24, 1, '10', '001', 'A', 30, 0, 'F')",
                    "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi) VALUES (9002, 24, 1, '10', '002', 'A', 0, 30, 'F')")
-        Bilancio.Crea(Prg, Db, 25, TipoArrotondamento.Su_Conto, 0, "EUR")
-        Prg.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (25, 1, 0, 'Giro scorte', 'T')")
+        Bilancio.Crea(Db, 25, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Programma.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (25, 1, 0, 'Giro scorte', 'T')")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Dim Main As Form = FinestraPrincipale()
         Dim f As Rettifiche = Apri(Env, Main, 25, DERettificheTeste.GruppiRettifiche.Società)
@@ -111,9 +111,9 @@ Public Class RettificheTests
                                             End Sub)
         Clicca(Membro(f, "MenuItem2"))
 
-        Assert.Equal({"1 0 Giro scorte", "2 3 Riclassifica crediti"}, Prg.Righe(Db, "SELECT Numero, Tipo, Descrizione FROM RettificheTeste WHERE BilancioID = 25 ORDER BY Numero"))
+        Assert.Equal({"1 0 Giro scorte", "2 3 Riclassifica crediti"}, Programma.Righe(Db, "SELECT Numero, Tipo, Descrizione FROM RettificheTeste WHERE BilancioID = 25 ORDER BY Numero"))
         Assert.Equal({"2 10 001 30.00 0.00", "2 10 002 0.00 30.00"},
-                     Prg.Righe(Db, "SELECT Numero, Conto, Sottoconto, CAST(Dare AS DECIMAL(19,2)), CAST(Avere AS DECIMAL(19,2)) FROM RettificheRighe WHERE BilancioID = 25 ORDER BY Codice"))
+                     Programma.Righe(Db, "SELECT Numero, Conto, Sottoconto, CAST(Dare AS DECIMAL(19,2)), CAST(Avere AS DECIMAL(19,2)) FROM RettificheRighe WHERE BilancioID = 25 ORDER BY Codice"))
         f.Close()
         Main.Close()
     End Sub
@@ -125,8 +125,8 @@ Public Class RettificheTests
     <Fact>
     Public Sub ScelteRettificheDelRettificato_SalvaEChiedeLaGenerazione()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Bilancio.Crea(Prg, Db, 26, TipoArrotondamento.Su_Conto, 0, "EUR")
-        Prg.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (26, 1, 0, 'Giro scorte', 'T')",
+        Bilancio.Crea(Db, 26, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Programma.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (26, 1, 0, 'Giro scorte', 'T')",
                    "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (26, 2, 1, 'Rettifica fondi', 'T')")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Dim Richieste As New List(Of Boolean)
@@ -149,6 +149,6 @@ Public Class RettificheTests
         Next
 
         Assert.Equal({True, False}, Richieste)
-        Assert.Equal({"1 F", "2 T"}, Prg.Righe(Db, "SELECT Numero, Abilita FROM RettificheTeste WHERE BilancioID = 26 ORDER BY Numero"))
+        Assert.Equal({"1 F", "2 T"}, Programma.Righe(Db, "SELECT Numero, Abilita FROM RettificheTeste WHERE BilancioID = 26 ORDER BY Numero"))
     End Sub
 End Class

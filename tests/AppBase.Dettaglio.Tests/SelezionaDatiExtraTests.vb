@@ -13,7 +13,7 @@ Public Class SelezionaDatiExtraTests
     <Fact>
     Public Sub DoppioClicSuUnDato_LoRestituisce()
         Dim Db As String = Programma.Database(Programma.Azienda)
-        Prg.Esegui(Db, "DELETE FROM DefinizioneDatiExt WHERE Codice = 41", "DELETE FROM DatiExtra WHERE CodDefinizione = 41", "DELETE FROM BilanciDatiExtra WHERE BilancioID = 40",
+        Programma.Esegui(Db, "DELETE FROM DefinizioneDatiExt WHERE Codice = 41", "DELETE FROM DatiExtra WHERE CodDefinizione = 41", "DELETE FROM BilanciDatiExtra WHERE BilancioID = 40",
                    "INSERT INTO DefinizioneDatiExt (Codice, Descrizione, Tipo) VALUES (41, 'Dipendenti', 1)",
                    "INSERT INTO DatiExtra (CodDefinizione, CodInterno, Codice, Descrizione, Valore) VALUES (41, 1, 'DIP', 'Numero dipendenti', 12)",
                    "INSERT INTO DatiExtra (CodDefinizione, CodInterno, Codice, Descrizione, Valore) VALUES (41, 2, 'ORE', 'Ore lavorate', 20000)",

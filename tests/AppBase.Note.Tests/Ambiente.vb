@@ -8,9 +8,8 @@
 ''' the XBRL balance 11 reclassified from it. The settings found before are put back at the end.
 ''' </summary>
 Public Class Ambiente
-    Implements IDisposable
+    Inherits ProgrammaInProva
 
-    Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "" OrElse Environ("SQLSERVER_PORT") = "1433", "", "," & Environ("SQLSERVER_PORT"))
     Public Const Catalogo As String = "AppBaseNoteTests"
     Public Const CodiceAzienda As Integer = 873
     Public Const Azienda As String = "Merger873"
@@ -18,46 +17,13 @@ Public Class Ambiente
     Public Const Struttura As Integer = 1
     Public Const Bilancio As Integer = 10
     Public Const NotaStandard As Integer = 5001
-    Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
-
-    Private ReadOnly Sezioni() As String = {"Connessione", "Settings"}
-    Private ReadOnly Salvate As New Hashtable
-    Private ReadOnly CartellaPrecedente As String
-    Public ReadOnly Cartella As String
 
     Public Sub New()
-        For Each Sezione As String In Sezioni
-            Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
-        Next
-        Cartella = Path.Combine(Path.GetTempPath, "AppBase.Note.Tests")
-        If Directory.Exists(Cartella) Then Directory.Delete(Cartella, True)
+        MyBase.New(Path.Combine(Path.GetTempPath, "AppBase.Note.Tests"), Catalogo, "Connessione", "Settings")
         Directory.CreateDirectory(Path.Combine(Cartella, "Strutture Base", "Nota", Sigla))
         Directory.CreateDirectory(Path.Combine(Cartella, "Strutture Base", "Strutture Nota"))
-        File.Copy(GetType(Ambiente).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
-        CartellaPrecedente = Environment.CurrentDirectory
-        Environment.CurrentDirectory = Cartella
-
-        SaveSetting(Applicazione, "Connessione", "Provider", "1")
-        SaveSetting(Applicazione, "Connessione", "Data Source", Server)
-        SaveSetting(Applicazione, "Connessione", "User ID", "sa")
-        SaveSetting(Applicazione, "Connessione", "Password", "sa")
-        SaveSetting(Applicazione, "Connessione", "Initial Catalog", Catalogo)
-        SaveSetting(Applicazione, "Settings", "EncryptedPwd", "0")
-
-        Dim Script As String = Path.Combine(Path.GetDirectoryName(GetType(Ambiente).Assembly.Location), "ScriptMSSQL.Sql")
-        Dim Conn As AppDbConnection = Apri("")
-        Dim Esecutore As New ScriptSQL(Cartella)
-        For Each Db As String In New String() {Catalogo, Azienda}
-            Esecutore.ParamSQL(0, 1) = Db
-            For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle"}
-                Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-            Next
-        Next
-        Esecutore.ParamSQL(0, 1) = Catalogo
-        For Each Sezione As String In New String() {"Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}
-            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-        Next
-        Conn.Close()
+        Crea(New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle"}, Catalogo, Azienda)
+        Crea(New String() {"Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}, Catalogo)
 
         Esegui(Catalogo, _
             "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (873, 'NT1', 'Note Test', 'T')", _
@@ -134,66 +100,6 @@ Public Class Ambiente
         Teste.GetTable()
         Return Teste.SelectRow("Codice = " & Codice.ToString)(0)
     End Function
-
-    Public Sub Esegui(ByVal Db As String, ByVal ParamArray Sql() As String)
-        Using Conn As System.Data.SqlClient.SqlConnection = Connessione(Db)
-            For Each Testo As String In Sql
-                Using Cmd As New System.Data.SqlClient.SqlCommand(Testo, Conn)
-                    Cmd.ExecuteNonQuery()
-                End Using
-            Next
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' The rows the query returns on the database Db, each as its values joined by blanks.
-    ''' </summary>
-    Public Function Righe(ByVal Db As String, ByVal Sql As String) As String()
-        Dim Elenco As New List(Of String)
-        Using Conn As System.Data.SqlClient.SqlConnection = Connessione(Db)
-            Using Cmd As New System.Data.SqlClient.SqlCommand(Sql, Conn)
-                Using Lettore As System.Data.SqlClient.SqlDataReader = Cmd.ExecuteReader()
-                    While Lettore.Read()
-                        Dim Valori(Lettore.FieldCount - 1) As String
-                        For i As Integer = 0 To Lettore.FieldCount - 1
-                            Valori(i) = Lettore(i).ToString
-                        Next
-                        Elenco.Add(Join(Valori, " "))
-                    End While
-                End Using
-            End Using
-        End Using
-        Return Elenco.ToArray
-    End Function
-
-    Private Function Connessione(ByVal Db As String) As System.Data.SqlClient.SqlConnection
-        Dim Conn As New System.Data.SqlClient.SqlConnection("Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Db = "", "", ";Initial Catalog=" & Db))
-        Conn.Open()
-        Return Conn
-    End Function
-
-    Private Function Apri(ByVal Db As String) As AppDbConnection
-        Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
-        Conn.ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Db = "", "", ";Initial Catalog=" & Db)
-        Conn.Open()
-        Return Conn
-    End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.CurrentDirectory = CartellaPrecedente
-        For Each Sezione As String In Sezioni
-            Try
-                DeleteSetting(Applicazione, Sezione)
-            Catch
-            End Try
-            Dim Valori(,) As String = Salvate(Sezione)
-            If Valori IsNot Nothing Then
-                For i As Integer = 0 To Valori.GetUpperBound(0)
-                    SaveSetting(Applicazione, Sezione, Valori(i, 0), Valori(i, 1))
-                Next
-            End If
-        Next
-    End Sub
 End Class
 
 <CollectionDefinition("Ambiente")>

@@ -7,8 +7,8 @@ Public Class EditorTests
 
     Public Sub New(ByVal Amb As Ambiente)
         Me.Amb = Amb
-        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
-        Amb.Esegui(Ambiente.Azienda, _
+        Ambiente.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
+        Ambiente.Esegui(Ambiente.Azienda, _
             "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (700, '1', 'Premessa')", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (700, '2', 'Criteri')")
@@ -32,7 +32,7 @@ Public Class EditorTests
     <Fact>
     Public Sub Testo_ApertoModificatoESalvato()
         Dim Env As AppEnv = Amb.NuovoAppEnv()
-        Amb.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
+        Ambiente.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
         Using Note As Nota = ApriNote(Env)
             Clicca(Note, "Testo")
             Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
@@ -92,7 +92,7 @@ Public Class EditorTests
             Editor.Close()
         End Using
 
-        Assert.Equal({"1 Premessa", "2 Criteri", "3 Fatti successivi"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = 700 ORDER BY Capitolo"))
+        Assert.Equal({"1 Premessa", "2 Criteri", "3 Fatti successivi"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = 700 ORDER BY Capitolo"))
     End Sub
 
     ''' <summary>
@@ -217,7 +217,7 @@ Public Class EditorTests
     Public Sub TabellaGenerica_SceltaTraSocietaPeriodiEBilanci()
         Dim Env As AppEnv = Amb.NuovoAppEnv()
         Dim Scelta As DataRow = Nothing
-        Amb.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
+        Ambiente.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
         Using Tabelle As New SelezionaTabelleNota
             Tabelle.AppEnv = Env
             Tabelle.CodEntitaColl = Ambiente.Bilancio

@@ -9,7 +9,7 @@ Public Class NotaTests
 
     Public Sub New(ByVal Amb As Ambiente)
         Me.Amb = Amb
-        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
+        Ambiente.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
     End Sub
 
     ''' <summary>
@@ -80,12 +80,12 @@ Public Class NotaTests
             Clicca(Finestra, "Conferma")
         End Using
 
-        Dim Codice As Integer = CInt(Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0))
+        Dim Codice As Integer = CInt(Ambiente.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0))
         Assert.Equal({Codice & " Nota integrativa 2024 10 \Strutture Base\Nota\NT1\BN" & Codice & ".rtf 1 2 5001"}, _
-                     Amb.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, CodNotaColl FROM Nota"))
+                     Ambiente.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, CodNotaColl FROM Nota"))
         Assert.Contains("Criteri di valutazione del bilancio.", File.ReadAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Codice & ".rtf")))
-        Assert.Equal({"1 Criteri di valutazione", "2 Movimenti delle immobilizzazioni"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = " & Codice & " ORDER BY Capitolo"))
-        Assert.Equal({"IMM 10 1 Terreni"}, Amb.Righe(Ambiente.Azienda, "SELECT T.CodInterno, T.CodEntitaColl, T.Tipo, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice"))
+        Assert.Equal({"1 Criteri di valutazione", "2 Movimenti delle immobilizzazioni"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = " & Codice & " ORDER BY Capitolo"))
+        Assert.Equal({"IMM 10 1 Terreni"}, Ambiente.Righe(Ambiente.Azienda, "SELECT T.CodInterno, T.CodEntitaColl, T.Tipo, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice"))
     End Sub
 
     ''' <summary>
@@ -100,12 +100,12 @@ Public Class NotaTests
             Clicca(Finestra, "Conferma")
         End Using
 
-        Dim Codice As String = Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota")(0)
+        Dim Codice As String = Ambiente.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota")(0)
         Dim Testo As New AppComponents.EnhRichTextBox
         Testo.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Codice & ".rtf"))
         Assert.Equal("", Testo.Text.Trim)
-        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli"))
-        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM TabelleTesta"))
+        Assert.Empty(Ambiente.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli"))
+        Assert.Empty(Ambiente.Righe(Ambiente.Azienda, "SELECT Codice FROM TabelleTesta"))
     End Sub
 
     ''' <summary>
@@ -114,7 +114,7 @@ Public Class NotaTests
     <Fact>
     Public Sub NuovaNota_TabelleGiaPresentiNonRicopiate()
         Dim Env As AppEnv = Amb.NuovoAppEnv()
-        Amb.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9301, 'IMM', 10, 'Immobilizzazioni', 1, 1, 2, 2)")
+        Ambiente.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9301, 'IMM', 10, 'Immobilizzazioni', 1, 1, 2, 2)")
         Using Finestra As Nota = ApriNote(Env)
             Clicca(Finestra, "Inserisci")
             Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "txtDescrizione"), "Seconda nota")
@@ -122,8 +122,8 @@ Public Class NotaTests
             Clicca(Finestra, "Conferma")
         End Using
 
-        Assert.Equal({"9301 IMM"}, Amb.Righe(Ambiente.Azienda, "SELECT Codice, CodInterno FROM TabelleTesta"))
-        Assert.Equal(2, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli").Length)
+        Assert.Equal({"9301 IMM"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Codice, CodInterno FROM TabelleTesta"))
+        Assert.Equal(2, Ambiente.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli").Length)
     End Sub
 
     ''' <summary>
@@ -150,7 +150,7 @@ Public Class NotaTests
     ''' Note 700 of balance 10 with its two chapters, its table and its file.
     ''' </summary>
     Private Sub NotaEsistente()
-        Amb.Esegui(Ambiente.Azienda, _
+        Ambiente.Esegui(Ambiente.Azienda, _
             "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (700, '1', 'Premessa')", _
             "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (700, '2', 'Criteri')", _
@@ -169,10 +169,10 @@ Public Class NotaTests
             Clicca(Finestra, "Elimina")
         End Using
 
-        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota"))
-        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli"))
+        Assert.Empty(Ambiente.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota"))
+        Assert.Empty(Ambiente.Righe(Ambiente.Azienda, "SELECT Capitolo FROM NotaCapitoli"))
         Assert.False(File.Exists(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf")))
-        Assert.Equal({"CRED"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno FROM TabelleTesta"))
+        Assert.Equal({"CRED"}, Ambiente.Righe(Ambiente.Azienda, "SELECT CodInterno FROM TabelleTesta"))
     End Sub
 
     ''' <summary>
@@ -187,16 +187,16 @@ Public Class NotaTests
         Using Finestra As Nota = ApriNote(Env)
             Finestra.Esporta(FileNota)
         End Using
-        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
+        Ambiente.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM NotaCapitoli", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContTesto")
         Using Finestra As Nota = ApriNote(Env)
             Finestra.Importa(FileNota)
             Assert.Equal(1, Finestra.ListGrid.GridView2.RowCount)
         End Using
 
-        Dim Codice As String = Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
-        Assert.Equal({Codice & " Nota 2024 10 \Strutture Base\Nota\NT1\BN" & Codice & ".rtf"}, Amb.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, NomeFile FROM Nota"))
-        Assert.Equal({"1 Premessa", "2 Criteri"}, Amb.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = " & Codice & " ORDER BY Capitolo"))
-        Assert.Equal({"CRED 10 Clienti"}, Amb.Righe(Ambiente.Azienda, "SELECT T.CodInterno, T.CodEntitaColl, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice"))
+        Dim Codice As String = Ambiente.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
+        Assert.Equal({Codice & " Nota 2024 10 \Strutture Base\Nota\NT1\BN" & Codice & ".rtf"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, NomeFile FROM Nota"))
+        Assert.Equal({"1 Premessa", "2 Criteri"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = " & Codice & " ORDER BY Capitolo"))
+        Assert.Equal({"CRED 10 Clienti"}, Ambiente.Righe(Ambiente.Azienda, "SELECT T.CodInterno, T.CodEntitaColl, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice"))
         Dim Testo As New AppComponents.EnhRichTextBox
         Testo.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Codice & ".rtf"))
         Assert.Equal("Il bilancio chiude in utile." & vbLf & "< Tabella : CRED >", Testo.Text.TrimEnd(ControlChars.Lf))

@@ -9,8 +9,8 @@ Public Class XBRLTests
 
     Public Sub New(ByVal Amb As Ambiente)
         Me.Amb = Amb
-        Amb.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM XBRLNotaRighe", "DELETE FROM XBRLTabelleCelle", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContNum", "DELETE FROM TabelleCelleContTesto")
-        Amb.Esegui(Ambiente.Azienda, "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)")
+        Ambiente.Esegui(Ambiente.Azienda, "DELETE FROM Nota", "DELETE FROM XBRLNotaRighe", "DELETE FROM XBRLTabelleCelle", "DELETE FROM TabelleTesta", "DELETE FROM TabelleCelleContNum", "DELETE FROM TabelleCelleContTesto")
+        Ambiente.Esegui(Ambiente.Azienda, "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (700, 'Nota 2024', 10, '\Strutture Base\Nota\NT1\BN700.rtf', 1, 1, 1)")
     End Sub
 
     ''' <summary>
@@ -42,12 +42,12 @@ Public Class XBRLTests
             Campo(Of Button)(Finestra, "btnNuova").PerformClick()
         End Using
 
-        Dim Codice As String = Amb.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
-        Assert.Equal({Codice & " Nota XBRL 2024 11 3 700"}, Amb.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, Tipo, CodNotaColl FROM Nota WHERE Tipo = 3"))
+        Dim Codice As String = Ambiente.Righe(Ambiente.Catalogo, "SELECT Valore FROM Contatori WHERE ID = 10")(0)
+        Assert.Equal({Codice & " Nota XBRL 2024 11 3 700"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Codice, Descrizione, CodEntitaColl, Tipo, CodNotaColl FROM Nota WHERE Tipo = 3"))
         Assert.Equal({"INTRO 0 Introduzione ", "CRITERI 0 Commento ", "PROSP 0 Prospetto IMMXBRL", "COLVAL 1 Colonna ", "TERRENI 1 Cella ", "FABBRICATI 1 Cella "}, _
-                     Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Colonna, TipoTassonomia, LinkTabella FROM XBRLNotaRighe WHERE NotaID = " & Codice & " ORDER BY ID"))
-        Assert.Equal({"TERRENI IMMXBRL 1 2", "FABBRICATI IMMXBRL 2 2"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, CodInterno, PosRiga, PosCol FROM XBRLTabelleCelle WHERE NotaID = " & Codice & " ORDER BY PosRiga"))
-        Assert.Equal({"IMMXBRL 11 1 6"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno, CodEntitaColl, Tipo, Natura FROM TabelleTesta"))
+                     Ambiente.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Colonna, TipoTassonomia, LinkTabella FROM XBRLNotaRighe WHERE NotaID = " & Codice & " ORDER BY ID"))
+        Assert.Equal({"TERRENI IMMXBRL 1 2", "FABBRICATI IMMXBRL 2 2"}, Ambiente.Righe(Ambiente.Azienda, "SELECT TassonomiaID, CodInterno, PosRiga, PosCol FROM XBRLTabelleCelle WHERE NotaID = " & Codice & " ORDER BY PosRiga"))
+        Assert.Equal({"IMMXBRL 11 1 6"}, Ambiente.Righe(Ambiente.Azienda, "SELECT CodInterno, CodEntitaColl, Tipo, Natura FROM TabelleTesta"))
     End Sub
 
     ''' <summary>
@@ -62,10 +62,10 @@ Public Class XBRLTests
             Campo(Of Button)(Finestra, "btnElimina").PerformClick()
         End Using
 
-        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota WHERE Tipo = 3"))
-        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLNotaRighe"))
-        Assert.Empty(Amb.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLTabelleCelle"))
-        Assert.Equal({"IMMXBRL"}, Amb.Righe(Ambiente.Azienda, "SELECT CodInterno FROM TabelleTesta"))
+        Assert.Empty(Ambiente.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota WHERE Tipo = 3"))
+        Assert.Empty(Ambiente.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLNotaRighe"))
+        Assert.Empty(Ambiente.Righe(Ambiente.Azienda, "SELECT NotaID FROM XBRLTabelleCelle"))
+        Assert.Equal({"IMMXBRL"}, Ambiente.Righe(Ambiente.Azienda, "SELECT CodInterno FROM TabelleTesta"))
     End Sub
 
     ''' <summary>
@@ -106,8 +106,8 @@ Public Class XBRLTests
             Assert.Contains(Format(2300, "#,##0"), Html)
         End Using
 
-        Assert.Equal({"<p>Costi &amp; ricavi per competenza</p>"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'"))
-        Assert.Equal({"TERRENI 1500", "FABBRICATI 2300"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TipoTassonomia = 'Cella' ORDER BY ID"))
+        Assert.Equal({"<p>Costi &amp; ricavi per competenza</p>"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'"))
+        Assert.Equal({"TERRENI 1500", "FABBRICATI 2300"}, Ambiente.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TipoTassonomia = 'Cella' ORDER BY ID"))
     End Sub
 
     ''' <summary>
@@ -123,7 +123,7 @@ Public Class XBRLTests
             Corrente = Finestra.NuovaNota("Nota XBRL 2024")
             Finestra.Close()
         End Using
-        Amb.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<p>Criteri invariati</p>', UsaValoriManuali = 'T' WHERE NotaID = " & Precedente & " AND TassonomiaID = 'CRITERI'")
+        Ambiente.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<p>Criteri invariati</p>', UsaValoriManuali = 'T' WHERE NotaID = " & Precedente & " AND TassonomiaID = 'CRITERI'")
         Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
             Campo(Of AppComponents.AppGrid)(Finestra, "AppGrid1").GridView2.FocusedRowHandle = 1
             Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
@@ -138,7 +138,7 @@ Public Class XBRLTests
             Righe.Close()
         End Using
 
-        Assert.Equal({"<p>Criteri invariati</p> T"}, Amb.Righe(Ambiente.Azienda, "SELECT Contenuto, UsaValoriManuali FROM XBRLNotaRighe WHERE NotaID = " & Corrente & " AND TassonomiaID = 'CRITERI'"))
+        Assert.Equal({"<p>Criteri invariati</p> T"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Contenuto, UsaValoriManuali FROM XBRLNotaRighe WHERE NotaID = " & Corrente & " AND TassonomiaID = 'CRITERI'"))
     End Sub
 
     ''' <summary>
@@ -160,8 +160,8 @@ Public Class XBRLTests
             Righe.Close()
         End Using
 
-        Assert.Equal({"PROSP Prospetto valorizzato.", "TERRENI 1500", "FABBRICATI 2300"}, Amb.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID IN ('PROSP', 'TERRENI', 'FABBRICATI') ORDER BY ID"))
-        Assert.Contains("Valutazione al costo.", Amb.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")(0))
+        Assert.Equal({"PROSP Prospetto valorizzato.", "TERRENI 1500", "FABBRICATI 2300"}, Ambiente.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID IN ('PROSP', 'TERRENI', 'FABBRICATI') ORDER BY ID"))
+        Assert.Contains("Valutazione al costo.", Ambiente.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")(0))
     End Sub
 
     ''' <summary>
@@ -173,7 +173,7 @@ Public Class XBRLTests
         Dim Codice As Integer
         Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
             Codice = Finestra.NuovaNota("Nota XBRL 2024")
-            Amb.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<b>Criteri costanti</b>' WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")
+            Ambiente.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<b>Criteri costanti</b>' WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")
             Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
             Attendi()
             Rispondi(DialogResult.OK)

@@ -37,12 +37,12 @@ Public Class DocumentiTests
     Public Sub Stampe_DocumentoWordDalLayoutConIlBilancioRettificato()
         Rettificato.Crea(Prg, Db, 31)
         ' A print layout of structure 1 and the company's Word template.
-        Prg.Esegui(Programma.Catalogo, "DELETE FROM Nota WHERE Codice = 931",
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Nota WHERE Codice = 931",
                    "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo) VALUES (931, 'Relazione', 1, '\Documenti\Layout\Relazione931.rtf', 2)")
         Scrivi("\Documenti\Layout\Relazione931.rtf", "{\rtf1\ansi Relazione sulla gestione\par Crediti: < Formula : Valuta;CONTO('10') >\par < Interruzione di Pagina >\par < Tabella : TCR >\par Fine\par}")
         ' The balance's note table TCR (Tipo 1, as the tables of a note copied from the standard
         ' note are), calculated on the adjusted balance: the receivables by formula.
-        Prg.Esegui(Db, "DELETE FROM TabelleTesta WHERE Codice = 9310", "DELETE FROM TabelleCelle WHERE Codice = 9310",
+        Programma.Esegui(Db, "DELETE FROM TabelleTesta WHERE Codice = 9310", "DELETE FROM TabelleCelle WHERE Codice = 9310",
                    "DELETE FROM TabelleCelleContTesto WHERE Codice = 9310", "DELETE FROM TabelleCelleContNum WHERE Codice = 9310", "DELETE FROM TabelleCelleForm WHERE Codice = 9310",
                    "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (9310, 'TCR', 31, 'Crediti', 1, 1, 2, 2, 0, 1, 2)",
                    "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (9310, 1, 1, 1, -1, 'T', 0), (9310, 1, 2, 1, -1, 'T', 0), (9310, 2, 1, 1, -1, 'T', 0), (9310, 2, 2, 3, 2, 'T', 0)",
@@ -79,8 +79,8 @@ Public Class DocumentiTests
         ' period has a note of two chapters.
         Dim Db782 As String = Programma.Database(Programma.AltraAzienda)
         Rettificato.Crea(Prg, Db782, 41, Programma.AltraAzienda)
-        Prg.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = 1, Tipo = 1 WHERE Codice = 782")
-        Prg.Esegui(Db782, "DELETE FROM Nota WHERE Codice = 951", "DELETE FROM NotaCapitoli WHERE NotaID = 951",
+        Programma.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = 1, Tipo = 1 WHERE Codice = 782")
+        Programma.Esegui(Db782, "DELETE FROM Nota WHERE Codice = 951", "DELETE FROM NotaCapitoli WHERE NotaID = 951",
                    "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (951, 'Nota integrativa', 41, '\Documenti\A782\Note\Nota951.rtf', 1, 1, 1)",
                    "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (951, '1', 'Premessa')",
                    "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (951, '2', 'Criteri')")

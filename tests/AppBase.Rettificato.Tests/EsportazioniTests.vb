@@ -73,13 +73,13 @@ Public Class EsportazioniTests
         ' The extra exports are on in the configuration; the balances are prepared for the
         ' consolidation of holding 1: this year's (23, generated here) and last year's (24, whose
         ' adjusted balance has no adjustments).
-        Prg.Esegui(Programma.Catalogo, "UPDATE Configurazione SET EsportazioneExtra = 'T' WHERE CodApp = 27",
+        Programma.Esegui(Programma.Catalogo, "UPDATE Configurazione SET EsportazioneExtra = 'T' WHERE CodApp = 27",
                    "DELETE FROM Periodi WHERE Codice = 2", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (2, 0, 12, 2022, '2022-12-31')")
         Rettificato.Crea(Prg, Db, 24)
-        Prg.Esegui(Db, "UPDATE BilanciTeste SET Periodo = 2 WHERE Codice = 24",
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET Periodo = 2 WHERE Codice = 24",
                    "INSERT INTO BilanciRigheRettificate (BilancioID, Conto, Sottoconto, Importo, ImportoSD, Percentuale) SELECT BilancioID, Conto, Sottoconto, Importo, ImportoSD, 0 FROM BilanciRighe WHERE BilancioID = 24")
         Rettificato.Crea(Prg, Db, 23)
-        Prg.Esegui(Db, "UPDATE BilanciTeste SET CodHolding = 1, PerConsolidare = 'T' WHERE Codice IN (23, 24)")
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET CodHolding = 1, PerConsolidare = 'T' WHERE Codice IN (23, 24)")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Env.EnvPeriodi.SetPeriodo(1, 2)
         Dim Main As Form = FinestraPrincipale()
@@ -116,7 +116,7 @@ Public Class EsportazioniTests
         ' Structure 2 with its balance taxonomy 60 and the master data taxonomy 61 of the same
         ' version; the receivables from customers are a fact of the taxonomy, and so is the
         ' company's name among its master data. The euro has no symbol: its unit is named eur.
-        Prg.Esegui(Programma.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 2", "DELETE FROM XBRLTassonomieTeste WHERE Codice IN (60, 61)",
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 2", "DELETE FROM XBRLTassonomieTeste WHERE Codice IN (60, 61)",
                    "DELETE FROM XBRLTassonomieRighe WHERE Codice IN (60, 61)", "DELETE FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 61",
                    "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale, CodTassonomia) VALUES (2, 'XB', 'Schema XBRL', 1, 'T', 60)",
                    "INSERT INTO XBRLTassonomieTeste (Codice, Descrizione, Versione, Tipo, TipoDati, Tassonomia, NameSpace, DataRilascio, Unit, NomeFileSchema) VALUES (60, 'Bilancio', 'v1', 'ese', 1, 'itcc-ci', 'http://www.infocamere.it/itnn/fr/itcc/ci/', '2018-11-04', 'iso4217', 'itcc-ci-ese-2018-11-04.xsd')",
@@ -127,7 +127,7 @@ Public Class EsportazioniTests
                    "UPDATE Aziende SET Stato = '01234567890' WHERE Codice = 781", "UPDATE Divise SET Simbolo = NULL WHERE Codice = 'EUR'",
                    "DELETE FROM Periodi WHERE Codice = 2", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (2, 0, 12, 2022, '2022-12-31')")
         Rettificato.Crea(Prg, Db, 25)
-        Prg.Esegui(Db, "UPDATE BilanciTeste SET CodStruttura = 2 WHERE Codice = 25",
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET CodStruttura = 2 WHERE Codice = 25",
                    "UPDATE BilanciRighe SET ContoEsterno = 'itcc-ci_CreditiVersoClienti' WHERE BilancioID = 25 AND Conto = '10' AND Sottoconto = '000'")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Env.EnvPeriodi.SetPeriodo(1, 2)
@@ -159,10 +159,10 @@ Public Class EsportazioniTests
     <Fact>
     Public Sub EsportaTrePeriodi_AffiancaIBilanciScelti()
         ' This year's balance 26 (generated here) and last year's 27 (no adjustments).
-        Prg.Esegui(Programma.Catalogo, "UPDATE Configurazione SET EsportazioneExtra = 'T' WHERE CodApp = 27",
+        Programma.Esegui(Programma.Catalogo, "UPDATE Configurazione SET EsportazioneExtra = 'T' WHERE CodApp = 27",
                    "DELETE FROM Periodi WHERE Codice = 2", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (2, 0, 12, 2022, '2022-12-31')")
         Rettificato.Crea(Prg, Db, 27)
-        Prg.Esegui(Db, "UPDATE BilanciTeste SET Periodo = 2 WHERE Codice = 27",
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET Periodo = 2 WHERE Codice = 27",
                    "INSERT INTO BilanciRigheRettificate (BilancioID, Conto, Sottoconto, Importo, ImportoSD, Percentuale) SELECT BilancioID, Conto, Sottoconto, Importo, ImportoSD, 0 FROM BilanciRighe WHERE BilancioID = 27")
         Dim Main As Form = FinestraPrincipale()
         Dim f As GestioneRettificato = Generato(Main, 26)

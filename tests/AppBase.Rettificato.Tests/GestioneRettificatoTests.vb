@@ -12,7 +12,7 @@ Public Class GestioneRettificatoTests
     End Sub
 
     Private Function Righe(ByVal Codice As Integer) As Integer
-        Return CInt(Prg.Righe(Db, "SELECT COUNT(*) FROM BilanciRigheRettificate WHERE BilancioID = " & Codice)(0))
+        Return CInt(Programma.Righe(Db, "SELECT COUNT(*) FROM BilanciRigheRettificate WHERE BilancioID = " & Codice)(0))
     End Function
 
     <Fact>
@@ -31,8 +31,8 @@ Public Class GestioneRettificatoTests
 
         Assert.Equal(Bilancio.Conti, Conti)
         ' 10 more on the receivables (A, Dare) and on the payables (P, Avere).
-        Assert.Equal({"110.40", "190.30"}, Prg.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 11 AND Conto IN ('10', '20') AND Sottoconto = '001' ORDER BY Conto"))
-        Assert.Equal("310.80", Prg.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 11 AND Conto = '91'")(0))
+        Assert.Equal({"110.40", "190.30"}, Programma.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 11 AND Conto IN ('10', '20') AND Sottoconto = '001' ORDER BY Conto"))
+        Assert.Equal("310.80", Programma.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 11 AND Conto = '91'")(0))
         f.Close()
         Main.Close()
     End Sub
@@ -50,7 +50,7 @@ Public Class GestioneRettificatoTests
 
         Assert.Equal(0, Righe(12))
         ' The balance itself stays.
-        Assert.Single(Prg.Righe(Db, "SELECT Codice FROM BilanciTeste WHERE Codice = 12"))
+        Assert.Single(Programma.Righe(Db, "SELECT Codice FROM BilanciTeste WHERE Codice = 12"))
         f.Close()
         Main.Close()
     End Sub
@@ -79,7 +79,7 @@ Public Class GestioneRettificatoTests
     <Fact>
     Public Sub NoteDiBilancio_SalvaEdEliminaLaNota()
         Rettificato.Crea(Prg, Db, 14)
-        Prg.Esegui(Db, "DELETE FROM BilanciMemo WHERE Codice = 14")
+        Programma.Esegui(Db, "DELETE FROM BilanciMemo WHERE Codice = 14")
         Dim Main As Form = FinestraPrincipale()
         Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 14)
 
@@ -89,7 +89,7 @@ Public Class GestioneRettificatoTests
                                                  CType(Membro(n, "btnSalva"), Button).PerformClick()
                                              End Sub)
             Clicca(Membro(f, "miNoteDiBilancio"))
-            Assert.Equal(IIf(Testo = "", New String() {}, {Testo}), Prg.Righe(Db, "SELECT Contenuto FROM BilanciMemo WHERE Codice = 14"))
+            Assert.Equal(IIf(Testo = "", New String() {}, {Testo}), Programma.Righe(Db, "SELECT Contenuto FROM BilanciMemo WHERE Codice = 14"))
         Next
         f.Close()
         Main.Close()
@@ -150,7 +150,7 @@ Public Class GestioneRettificatoTests
         ' Intercompany adjustment 2 (type 100): 30 more receivables and 20 more payables towards
         ' company 782, which already has 50 of receivables from this company's figures.
         Rettificato.Crea(Prg, Db, 17)
-        Prg.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (17, 2, 100, 'Partite verso Beta', 'T')",
+        Programma.Esegui(Db, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita) VALUES (17, 2, 100, 'Partite verso Beta', 'T')",
                    "INSERT INTO RettificheRighe (BilancioID, Numero, Codice, Conto, Sottoconto, TipoConto, Dare, Avere, CodAziendaA) VALUES (17, 2, 1703, '10', '001', 'A', 30, 0, 782)",
                    "INSERT INTO RettificheRighe (BilancioID, Numero, Codice, Conto, Sottoconto, TipoConto, Dare, Avere, CodAziendaA) VALUES (17, 2, 1704, '20', '001', 'P', 0, 20, 782)",
                    "INSERT INTO Intercompany (BilancioID, Conto, Sottoconto, TipoConto, AziendaSrcID, AziendaDestID, TipoIntercompany, Origine, DiArea, Escludi, Importo, ImportoSD, PercCompetenza, RettificaImporto) VALUES (17, '10', '001', 'A', 781, 782, 0, 0, 'F', 'F', 50, 0, 1, 0)")
@@ -160,9 +160,9 @@ Public Class GestioneRettificatoTests
 
         ' The adjusted copy of the intercompany figures: Dare - Avere added on an asset,
         ' Avere - Dare on a liability. The original figures stay.
-        Assert.Equal({"0 10 50.00", "1 10 80.00", "1 20 20.00"}, Prg.Righe(Db, "SELECT TipoIntercompany, Conto, CAST(Importo AS DECIMAL(19,2)) FROM Intercompany WHERE BilancioID = 17 ORDER BY TipoIntercompany, Conto"))
+        Assert.Equal({"0 10 50.00", "1 10 80.00", "1 20 20.00"}, Programma.Righe(Db, "SELECT TipoIntercompany, Conto, CAST(Importo AS DECIMAL(19,2)) FROM Intercompany WHERE BilancioID = 17 ORDER BY TipoIntercompany, Conto"))
         ' Intercompany adjustments leave the balance's amounts alone.
-        Assert.Equal("110.40", Prg.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 17 AND Conto = '10' AND Sottoconto = '001'")(0))
+        Assert.Equal("110.40", Programma.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 17 AND Conto = '10' AND Sottoconto = '001'")(0))
         f.Close()
         Main.Close()
     End Sub

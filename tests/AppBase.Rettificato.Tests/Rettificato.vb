@@ -36,7 +36,7 @@ Friend Module Rettificato
     ''' adjustment 1 (type 0, enabled): 10 on the receivables 10/001 against the payables 20/001.
     ''' </summary>
     Public Sub Crea(ByVal Prg As Programma, ByVal Db As String, ByVal Codice As Integer, Optional ByVal Azienda As Integer = Programma.Azienda)
-        Bilancio.Crea(Prg, Db, Codice, TipoArrotondamento.Su_Conto, 2, "EUR")
+        Bilancio.Crea(Db, Codice, TipoArrotondamento.Su_Conto, 2, "EUR")
         Dim Env As AppEnv = Prg.NuovoAppEnv(Azienda)
         Dim Teste As New AppDBBaseClass.BilanciTeste(Env.EnvConnLocal.Conn, "BilanciTeste")
         Teste.WhereString = "Codice = " & Codice
@@ -51,7 +51,7 @@ Friend Module Rettificato
         BilSocieta.GeneraPD()
         Dim C As String = Codice.ToString
         ' PerConsolidare "F" as the balance screen gives a new balance.
-        Prg.Esegui(Db, "UPDATE BilanciTeste SET PerConsolidare = 'F', Predefinito = 'T' WHERE Codice = " & C,
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET PerConsolidare = 'F', Predefinito = 'T' WHERE Codice = " & C,
                    "DELETE FROM BilanciRigheRettificate WHERE BilancioID = " & C,
                    "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, Abilita, TotaleDare, TotaleAvere, EffettoSuPN, EffettoSuU) VALUES (" & C & ", 1, 0, 'Fattura da ricevere', 'T', 10, 10, 0, 0)",
                    "INSERT INTO RettificheRighe (BilancioID, Numero, Codice, Conto, Sottoconto, TipoConto, Dare, Avere) VALUES (" & C & ", 1, " & C & "01, '10', '001', 'A', 10, 0)",

@@ -7,7 +7,7 @@ Public Class RiclassificheTests
 
     Public Sub New(ByVal Prg As Programma)
         MyBase.New(Prg)
-        Prg.Dati("DELETE FROM StruttureTeste", "DELETE FROM StruttureRiclassificheTeste", "DELETE FROM ParametriBilancio", "DELETE FROM Aziende_ParametriBilancio", "DELETE FROM Aziende", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM StruttureTeste", "DELETE FROM StruttureRiclassificheTeste", "DELETE FROM ParametriBilancio", "DELETE FROM Aziende_ParametriBilancio", "DELETE FROM Aziende", _
                  "UPDATE Contatori SET Valore = 20 WHERE ID = 16", "UPDATE Contatori SET Valore = 30 WHERE ID = 3", _
                  "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'CIV', 'Bilancio civilistico', 0, 1, 'T', 'T', 0)", _
                  "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'GRP', 'Bilancio di gruppo', 0, 2, 'T', 'T', 0)", _
@@ -33,7 +33,7 @@ Public Class RiclassificheTests
         Scrivi(f, "StrutturaDest", 2)
         Scrivi(f, "UsaSecondaDivisa", "T")
         Clicca(f, "Conferma")
-        Assert.Equal({"21 Da civilistico a gruppo 1 2 T"}, Prg.Righe("SELECT Codice, Descrizione, StrutturaSrc, StrutturaDest, UsaSecondaDivisa FROM StruttureRiclassificheTeste"))
+        Assert.Equal({"21 Da civilistico a gruppo 1 2 T"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, Descrizione, StrutturaSrc, StrutturaDest, UsaSecondaDivisa FROM StruttureRiclassificheTeste"))
 
         Clicca(f, "Regole")
         Dim Regole As AppBase.Riclassifica = Figlia(Of AppBase.Riclassifica)(Principale)
@@ -69,14 +69,14 @@ Public Class RiclassificheTests
         Scrivi(f, "SecondaDivisa", "USD")
         Scrivi(f, "DecimaliContoPD", 2)
         Clicca(f, "Conferma")
-        Assert.Equal({"31 5 Società Uno 1 EUR 1 2 0 USD 1 0 0 F F T"}, Prg.Righe("SELECT Codice, AziendaID, Descrizione, StrutturaBilancio, PrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, SecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, Intercompany, SommaIntercompany, TabellaGlobale FROM ParametriBilancio"))
-        Assert.Equal({"5 31 T"}, Prg.Righe("SELECT AziendaID, ParametroID, Predefinito FROM Aziende_ParametriBilancio"))
+        Assert.Equal({"31 5 Società Uno 1 EUR 1 2 0 USD 1 0 0 F F T"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, AziendaID, Descrizione, StrutturaBilancio, PrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, SecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, Intercompany, SommaIntercompany, TabellaGlobale FROM ParametriBilancio"))
+        Assert.Equal({"5 31 T"}, Programma.Righe(Programma.Catalogo, "SELECT AziendaID, ParametroID, Predefinito FROM Aziende_ParametriBilancio"))
 
         Clicca(f, "Modifica")
         Scrivi(f, "ArrotondaPD", CShort(TipoArrotondamento.Su_Sottoconto))
         Clicca(f, "Conferma")
-        Assert.Equal({"31 3"}, Prg.Righe("SELECT Codice, ArrotondaPD FROM ParametriBilancio"))
-        Assert.Equal({"1"}, Prg.Righe("SELECT COUNT(*) FROM Aziende_ParametriBilancio"))
+        Assert.Equal({"31 3"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, ArrotondaPD FROM ParametriBilancio"))
+        Assert.Equal({"1"}, Programma.Righe(Programma.Catalogo, "SELECT COUNT(*) FROM Aziende_ParametriBilancio"))
         Assert.Empty(Inattesi)
         Assert.Empty(Eccezioni)
     End Sub
@@ -101,7 +101,7 @@ Public Class RiclassificheTests
         Clicca(f, "Conferma")
         Attendi(300)
         Assert.Equal({"La struttura di bilancio e le due divise sono obbligatorie.", "Il numero di decimali deve essere compreso tra 0 e 5."}, Testi.ToArray)
-        Assert.Equal({"0"}, Prg.Righe("SELECT COUNT(*) FROM ParametriBilancio"))
+        Assert.Equal({"0"}, Programma.Righe(Programma.Catalogo, "SELECT COUNT(*) FROM ParametriBilancio"))
         Clicca(f, "Annulla")
         Assert.Empty(Eccezioni)
     End Sub

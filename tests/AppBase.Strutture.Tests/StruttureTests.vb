@@ -8,7 +8,7 @@ Public Class StruttureTests
     Public Sub New(ByVal Prg As Programma)
         MyBase.New(Prg)
         ' One structure with a line, its translation and its formula.
-        Prg.Dati("DELETE FROM StruttureTeste", "DELETE FROM StruttureRighe", "DELETE FROM StruttureRigheTrad", "DELETE FROM StruttureRigheForm", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM StruttureTeste", "DELETE FROM StruttureRighe", "DELETE FROM StruttureRigheTrad", "DELETE FROM StruttureRigheForm", _
                  "UPDATE Contatori SET Valore = 40 WHERE ID = 2", _
                  "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'BASE', 'Struttura base', 0, 1, 'T', 'T', 0)", _
                  "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '01', '000', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')", _
@@ -49,19 +49,19 @@ Public Class StruttureTests
             Scrivi(f, "DescStruttura", "Bilancio CEE")
             Scrivi(f, "CodTradDef", 1)
             Clicca(f, "Conferma")
-            Assert.Equal({"1 BASE Struttura base 1 0 T", "41 CEE Bilancio CEE 1 0 T"}, Prg.Righe("SELECT Codice, CodStruttura, DescStruttura, CodTradDef, TipoStruttura, EntitaLocale FROM StruttureTeste ORDER BY Codice"))
+            Assert.Equal({"1 BASE Struttura base 1 0 T", "41 CEE Bilancio CEE 1 0 T"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, CodStruttura, DescStruttura, CodTradDef, TipoStruttura, EntitaLocale FROM StruttureTeste ORDER BY Codice"))
 
             Clicca(f, "Modifica")
             Scrivi(f, "DescStruttura", "Bilancio CEE abbreviato")
             Clicca(f, "Conferma")
-            Assert.Equal({"Bilancio CEE abbreviato"}, Prg.Righe("SELECT DescStruttura FROM StruttureTeste WHERE Codice = 41"))
+            Assert.Equal({"Bilancio CEE abbreviato"}, Programma.Righe(Programma.Catalogo, "SELECT DescStruttura FROM StruttureTeste WHERE Codice = 41"))
 
             f.ListGrid.GridView2.FocusedRowHandle = 0
             Application.DoEvents()
             Rispondi(DialogResult.Yes)
             Clicca(f, "Elimina")
-            Assert.Equal({"41"}, Prg.Righe("SELECT Codice FROM StruttureTeste"))
-            Assert.Equal({"0 0 0"}, Prg.Righe("SELECT (SELECT COUNT(*) FROM StruttureRighe), (SELECT COUNT(*) FROM StruttureRigheTrad), (SELECT COUNT(*) FROM StruttureRigheForm)"))
+            Assert.Equal({"41"}, Programma.Righe(Programma.Catalogo, "SELECT Codice FROM StruttureTeste"))
+            Assert.Equal({"0 0 0"}, Programma.Righe(Programma.Catalogo, "SELECT (SELECT COUNT(*) FROM StruttureRighe), (SELECT COUNT(*) FROM StruttureRigheTrad), (SELECT COUNT(*) FROM StruttureRigheForm)"))
             Assert.Empty(Inattesi)
         Finally
             f.Close()
@@ -94,9 +94,9 @@ Public Class StruttureTests
             Scrivi(r, "TipoConto", "A")
             Scrivi(r, "Formula", "[01]")
             Clicca(r, "Conferma")
-            Assert.Equal({"1 02 000 A C +"}, Prg.Righe("SELECT Codice, Conto, Sottoconto, TipoConto, NaturaConto, Somma FROM StruttureRighe WHERE Conto = '02'"))
-            Assert.Equal({"1 02 000 1 Disponibilità liquide"}, Prg.Righe("SELECT Codice, Conto, SottoConto, CodTraduzione, Descrizione FROM StruttureRigheTrad WHERE Conto = '02'"))
-            Assert.Equal({"1 02 000 1 [01]"}, Prg.Righe("SELECT Codice, Conto, SottoConto, Tipo, Formula FROM StruttureRigheForm WHERE Conto = '02'"))
+            Assert.Equal({"1 02 000 A C +"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, Conto, Sottoconto, TipoConto, NaturaConto, Somma FROM StruttureRighe WHERE Conto = '02'"))
+            Assert.Equal({"1 02 000 1 Disponibilità liquide"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, Conto, SottoConto, CodTraduzione, Descrizione FROM StruttureRigheTrad WHERE Conto = '02'"))
+            Assert.Equal({"1 02 000 1 [01]"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, Conto, SottoConto, Tipo, Formula FROM StruttureRigheForm WHERE Conto = '02'"))
 
             ' A sub-account of it.
             r.ListGrid.GridView2.FocusedRowHandle = 1
@@ -108,7 +108,7 @@ Public Class StruttureTests
             Scrivi(r, "STipoConto", "A")
             Clicca(r, "Conferma")
             Assert.Equal({"1 02 001 A", "1 02 001 Cassa"}, _
-                         Prg.Righe("SELECT Codice, Conto, Sottoconto, TipoConto FROM StruttureRighe WHERE Sottoconto = '001' " & _
+                         Programma.Righe(Programma.Catalogo, "SELECT Codice, Conto, Sottoconto, TipoConto FROM StruttureRighe WHERE Sottoconto = '001' " & _
                                    "UNION ALL SELECT Codice, Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto = '001'"))
 
             ' The account deleted with its sub-account.
@@ -116,8 +116,8 @@ Public Class StruttureTests
             Application.DoEvents()
             Rispondi(DialogResult.Yes)
             Clicca(r, "Elimina")
-            Assert.Equal({"01 000"}, Prg.Righe("SELECT Conto, Sottoconto FROM StruttureRighe"))
-            Assert.Equal({"1 1"}, Prg.Righe("SELECT (SELECT COUNT(*) FROM StruttureRigheTrad), (SELECT COUNT(*) FROM StruttureRigheForm)"))
+            Assert.Equal({"01 000"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, Sottoconto FROM StruttureRighe"))
+            Assert.Equal({"1 1"}, Programma.Righe(Programma.Catalogo, "SELECT (SELECT COUNT(*) FROM StruttureRigheTrad), (SELECT COUNT(*) FROM StruttureRigheForm)"))
             Assert.Empty(Inattesi)
             Assert.Empty(Eccezioni)
         Finally
@@ -141,7 +141,7 @@ Public Class StruttureTests
         Scrivi(t, "CodTraduzione", 2)
         Scrivi(t, "Descrizione", "Receivables")
         Clicca(t, "Conferma")
-        Assert.Equal({"1 Crediti", "2 Receivables"}, Prg.Righe("SELECT CodTraduzione, Descrizione FROM StruttureRigheTrad WHERE Codice = 1 AND Conto = '01' ORDER BY CodTraduzione"))
+        Assert.Equal({"1 Crediti", "2 Receivables"}, Programma.Righe(Programma.Catalogo, "SELECT CodTraduzione, Descrizione FROM StruttureRigheTrad WHERE Codice = 1 AND Conto = '01' ORDER BY CodTraduzione"))
         t.Close()
         Clicca(r, "Annulla")
         Assert.Empty(Inattesi)
@@ -155,7 +155,7 @@ Public Class StruttureTests
     ''' </summary>
     <Fact>
     Public Sub ParametroDiQuadraturaEStampa()
-        Prg.Dati("DELETE FROM ParametriVociConto", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM ParametriVociConto", _
                  "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
                  "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')")
         Dim r As StruttureRighe = ApriRighe()
@@ -164,7 +164,7 @@ Public Class StruttureTests
         Invoca(r, "Categoria_CloseUp", r, Nothing)
         Scrivi(r, "Quadratura", 101)
         Clicca(r, "Conferma")
-        Assert.Equal({"101 10"}, Prg.Righe("SELECT SR.Parametro, PVC.Categoria FROM StruttureRighe SR INNER JOIN ParametriVociConto PVC ON PVC.Tipo = 1 AND PVC.CodiceDb = SR.Parametro WHERE SR.Conto = '01'"))
+        Assert.Equal({"101 10"}, Programma.Righe(Programma.Catalogo, "SELECT SR.Parametro, PVC.Categoria FROM StruttureRighe SR INNER JOIN ParametriVociConto PVC ON PVC.Tipo = 1 AND PVC.CodiceDb = SR.Parametro WHERE SR.Conto = '01'"))
 
         Dim Viewer As AppBase.frmReportView = Nothing
         Rispondi(DialogResult.OK)
@@ -213,7 +213,7 @@ Public Class StruttureTests
     ''' </summary>
     <Fact>
     Public Sub ParametriCopiatiDaUnAltraStruttura()
-        Prg.Dati("DELETE FROM ParametriVociConto", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM ParametriVociConto", _
                  "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
                  "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')", _
                  "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 102, 'Totale debiti', 10, 'T', 'T')", _
@@ -237,7 +237,7 @@ Public Class StruttureTests
         Invoca(r, "MICopiaParametri_Click", r, EventArgs.Empty)
         Assert.Equal("BASE", Scelta)
         Assert.Equal({"I parametri esistenti verranno cancellati." & vbLf & "Copiare i parametri di bilancio?", "Parametri copiati 1 di 2."}, Testi.ToArray)
-        Assert.Equal({"2 01 101"}, Prg.Righe("SELECT Codice, Conto, Parametro FROM StruttureRighe WHERE Codice = 2"))
+        Assert.Equal({"2 01 101"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, Conto, Parametro FROM StruttureRighe WHERE Codice = 2"))
         Assert.Empty(Eccezioni)
     End Sub
 
@@ -248,7 +248,7 @@ Public Class StruttureTests
     ''' </summary>
     <Fact>
     Public Sub ColonneDiUnLayoutPerUnConto()
-        Prg.Dati("DELETE FROM StampaTemplateTeste", "DELETE FROM StampaTemplateColonne", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM StampaTemplateTeste", "DELETE FROM StampaTemplateColonne", _
                  "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, Descrizione, TipoConto) VALUES (7, 'L1', 1, 'Layout stato patrimoniale', 'A,P')", _
                  "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, Descrizione, TipoConto) VALUES (8, 'L2', 1, 'Layout conto economico', 'C,R')")
         Dim r As StruttureRighe = ApriRighe()
@@ -273,7 +273,7 @@ Public Class StruttureTests
         Scrivi(c, "BordoLatoDx", "F")
         Invoca(c, "BordoLatoDx_Validated", c, EventArgs.Empty)
         Clicca(c, "Conferma")
-        Assert.Equal({"7 01 000 1 1 F 1 2 B -1 2 36865"}, Prg.Righe("SELECT Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, TipoBilancio, Divisa, Periodo, Stile, Allineamento, Bordo FROM StampaTemplateColonne"))
+        Assert.Equal({"7 01 000 1 1 F 1 2 B -1 2 36865"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, TipoBilancio, Divisa, Periodo, Stile, Allineamento, Bordo FROM StampaTemplateColonne"))
         Assert.Empty(Inattesi)
         Assert.Empty(Eccezioni)
     End Sub
@@ -283,14 +283,14 @@ Public Class StruttureTests
     ''' </summary>
     <Fact>
     Public Sub StrutturaXBRLSenzaNuoveRighe()
-        Prg.Dati("UPDATE StruttureTeste SET TipoStruttura = 1 WHERE Codice = 1")
+        Programma.Esegui(Programma.Catalogo, "UPDATE StruttureTeste SET TipoStruttura = 1 WHERE Codice = 1")
         Dim r As StruttureRighe = ApriRighe()
         Dim Testi As New List(Of String)
         RispondiInOrdine(Testi, DialogResult.OK)
         Clicca(r, "Inserisci")
         Attendi(300)
         Assert.Equal({"Nelle strutture XBRL non è possibile inserire conti o sottoconti."}, Testi.ToArray)
-        Assert.Equal({"1"}, Prg.Righe("SELECT COUNT(*) FROM StruttureRighe"))
+        Assert.Equal({"1"}, Programma.Righe(Programma.Catalogo, "SELECT COUNT(*) FROM StruttureRighe"))
         Assert.Empty(Eccezioni)
     End Sub
 
@@ -300,7 +300,7 @@ Public Class StruttureTests
     ''' </summary>
     <Fact>
     Public Sub ParametroGiaUsatoETipoContoDiverso()
-        Prg.Dati("DELETE FROM ParametriVociConto", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM ParametriVociConto", _
                  "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
                  "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')", _
                  "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '05', '000', 'C', 'A', 101, 'F', 'F', '+', 0, -1, -1, 'F')")
@@ -329,7 +329,7 @@ Public Class StruttureTests
         Clicca(r, "Conferma")
         Attendi(300)
         Assert.Equal({"Inserire un sottoconto del conto selezionato?", "Attenzione, tipo conto diverso da quello del conto."}, Testi.ToArray)
-        Assert.Equal({"0"}, Prg.Righe("SELECT COUNT(*) FROM StruttureRighe WHERE Sottoconto = '001'"))
+        Assert.Equal({"0"}, Programma.Righe(Programma.Catalogo, "SELECT COUNT(*) FROM StruttureRighe WHERE Sottoconto = '001'"))
         Clicca(r, "Annulla")
         Assert.Empty(Eccezioni)
     End Sub

@@ -10,7 +10,7 @@ Public Class TassonomieTests
         MyBase.New(Prg)
         ' Two taxonomies of master data: the current one and an older one whose line codes have no
         ' prefix, with the values of one company.
-        Prg.Dati("DELETE FROM XBRLTassonomieTeste", "DELETE FROM XBRLTassonomieRighe", "DELETE FROM XBRLTassonomieRigheTrad", "DELETE FROM XBRLTassonomieDatiAnagrafici", "DELETE FROM Aziende", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM XBRLTassonomieTeste", "DELETE FROM XBRLTassonomieRighe", "DELETE FROM XBRLTassonomieRigheTrad", "DELETE FROM XBRLTassonomieDatiAnagrafici", "DELETE FROM Aziende", _
                  "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale, EntitaLocale) VALUES (5, 'S1', 'Società Uno', 'T', 'T')", _
                  "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale, EntitaLocale) VALUES (6, 'S2', 'Società Due', 'T', 'T')", _
                  "INSERT INTO XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, Tipo, TipoDati, CodTradDef) VALUES (3, 'Informazioni', 'Informazioni 2018', 'itcc-ci-2018-11-04', 'info', 1, 1)", _
@@ -42,7 +42,7 @@ Public Class TassonomieTests
         Clicca(f, "Modifica")
         Scrivi(f, "DescTassonomia", "Informazioni generali")
         Clicca(f, "Conferma")
-        Assert.Equal({"3 Informazioni generali itcc-ci-2018-11-04 info"}, Prg.Righe("SELECT Codice, DescTassonomia, Versione, Tipo FROM XBRLTassonomieTeste WHERE Codice = 3"))
+        Assert.Equal({"3 Informazioni generali itcc-ci-2018-11-04 info"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, DescTassonomia, Versione, Tipo FROM XBRLTassonomieTeste WHERE Codice = 3"))
 
         Clicca(f, "Dati anagrafici")
         Dim d As XBRLTassonomieDatiAnagrafici = Figlia(Of XBRLTassonomieDatiAnagrafici)(Principale)
@@ -53,19 +53,19 @@ Public Class TassonomieTests
         Scrivi(d, "SEOrdine", 1)
         Scrivi(d, "LETipoContenuto", "S")
         Clicca(d, "Conferma")
-        Assert.Equal({"3 itcc-ci_DatiAnagraficiDenominazione 2 S 1"}, Prg.Righe("SELECT Codice, TassonomiaID, TipoDati, TipoContenuto, Ordine FROM XBRLTassonomieRighe WHERE Codice = 3"))
-        Assert.Equal({"3 itcc-ci_DatiAnagraficiDenominazione 1 Denominazione"}, Prg.Righe("SELECT Codice, TassonomiaID, CodTraduzione, Descrizione FROM XBRLTassonomieRigheTrad"))
+        Assert.Equal({"3 itcc-ci_DatiAnagraficiDenominazione 2 S 1"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, TassonomiaID, TipoDati, TipoContenuto, Ordine FROM XBRLTassonomieRighe WHERE Codice = 3"))
+        Assert.Equal({"3 itcc-ci_DatiAnagraficiDenominazione 1 Denominazione"}, Programma.Righe(Programma.Catalogo, "SELECT Codice, TassonomiaID, CodTraduzione, Descrizione FROM XBRLTassonomieRigheTrad"))
 
         Clicca(d, "Dettaglio")
         Dim a As TassonomieDatiAnagraficiAziende = Figlia(Of TassonomieDatiAnagraficiAziende)(Principale)
         Clicca(a, "Aggiorna")
-        Assert.Equal({"5 3 itcc-ci_DatiAnagraficiDenominazione S ", "6 3 itcc-ci_DatiAnagraficiDenominazione S "}, Prg.Righe("SELECT AziendaID, Codice, TassonomiaID, TipoContenuto, Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 ORDER BY AziendaID"))
+        Assert.Equal({"5 3 itcc-ci_DatiAnagraficiDenominazione S ", "6 3 itcc-ci_DatiAnagraficiDenominazione S "}, Programma.Righe(Programma.Catalogo, "SELECT AziendaID, Codice, TassonomiaID, TipoContenuto, Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 ORDER BY AziendaID"))
 
         Clicca(a, "Modifica")
         Dim Tabella As DataTable = CType(Campo(a, "XBRLDatiAnagrafici"), AppDb.AppDbTable).GetDefaultView.Table
         Tabella.Select("AziendaID = 6")(0)("Valore") = "Società Due S.r.l."
         Clicca(a, "Conferma")
-        Assert.Equal({"Società Due S.r.l."}, Prg.Righe("SELECT Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 AND AziendaID = 6"))
+        Assert.Equal({"Società Due S.r.l."}, Programma.Righe(Programma.Catalogo, "SELECT Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 AND AziendaID = 6"))
         ' Copia: the values of another taxonomy of master data replace them all, the older
         ' taxonomy's lines being found without the prefix of the newer ones.
         Dim Offerte As String = ""
@@ -80,7 +80,7 @@ Public Class TassonomieTests
         Clicca(a, "Copia")
         Attendi(300)
         Assert.Equal("Informazioni 2011", Offerte)
-        Assert.Equal({"5 Società Uno S.p.A.", "6 "}, Prg.Righe("SELECT AziendaID, Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 ORDER BY AziendaID"))
+        Assert.Equal({"5 Società Uno S.p.A.", "6 "}, Programma.Righe(Programma.Catalogo, "SELECT AziendaID, Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 3 ORDER BY AziendaID"))
         Assert.Empty(Inattesi)
         Assert.Empty(Eccezioni)
     End Sub

@@ -18,10 +18,10 @@ Public Class AggregazioneTests
     ''' </summary>
     Private Shared Sub TabellaAgg(ByVal Db As String, ByVal Codice As Integer, ByVal Bilancio As Integer, ByVal Tipo As Integer, ByVal Natura As Integer, ByVal NumRighe As Integer, ByVal ParamArray Celle()() As Object)
         Dim C As String = Codice.ToString
-        Archivio.Dati(Db, "DELETE FROM TabelleTesta WHERE Codice = " & C, "DELETE FROM TabelleCelle WHERE Codice = " & C, "DELETE FROM TabelleCelleContNum WHERE Codice = " & C, _
+        Archivio.Esegui(Db, "DELETE FROM TabelleTesta WHERE Codice = " & C, "DELETE FROM TabelleCelle WHERE Codice = " & C, "DELETE FROM TabelleCelleContNum WHERE Codice = " & C, _
             "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (" & C & ", 'AGG', " & Bilancio & ", 'Aggregata', " & Tipo & ", " & Natura & ", " & NumRighe & ", 2, 0, 1, 1)")
         For Each Cella() As Object In Celle
-            Archivio.Dati(Db, "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (" & C & ", " & Cella(0) & ", " & Cella(1) & ", " & Cella(2) & ", -1, 'T', 0)", _
+            Archivio.Esegui(Db, "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (" & C & ", " & Cella(0) & ", " & Cella(1) & ", " & Cella(2) & ", -1, 'T', 0)", _
                 "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (" & C & ", " & Cella(0) & ", " & Cella(1) & ", " & Cella(3) & ", " & Cella(4) & ")")
         Next
     End Sub
@@ -53,7 +53,7 @@ Public Class AggregazioneTests
     ''' </summary>
     <Fact>
     Public Sub AggregaTabelle_SommaPerRegoleEFattori()
-        Archivio.Dati(Archivio.Azienda, "DELETE FROM BilanciTeste WHERE Codice = 2", "DELETE FROM RegoleAggregazione WHERE BilancioID = 2", _
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM BilanciTeste WHERE Codice = 2", "DELETE FROM RegoleAggregazione WHERE BilancioID = 2", _
             "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Predefinito, Origine, Ambito, PerConsolidare) VALUES (2, 'Aggregato 2023', 5, 1, 1, 601, 'F', 1, 0, 'F')", _
             "INSERT INTO RegoleAggregazione (BilancioID, CodAzienda, CodBilancio, Fattore) VALUES (2, 961, 1, 1), (2, 962, 1, 0.5)")
         TabellaAgg(Archivio.Azienda, 920, 2, 4, 4, 2, New Object() {1, 1, 3, 99, 99}, New Object() {1, 2, 2, 99, 99}, New Object() {2, 1, 3, 0, 0})
@@ -79,7 +79,7 @@ Public Class AggregazioneTests
     ''' </summary>
     <Fact>
     Public Sub AggregaTabelle_TabellaIncompatibileEsclusa()
-        Archivio.Dati(Archivio.Azienda, "DELETE FROM BilanciTeste WHERE Codice = 2", "DELETE FROM RegoleAggregazione WHERE BilancioID = 2", _
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM BilanciTeste WHERE Codice = 2", "DELETE FROM RegoleAggregazione WHERE BilancioID = 2", _
             "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, Predefinito, Origine, Ambito, PerConsolidare) VALUES (2, 'Aggregato 2023', 5, 1, 1, 601, 'F', 1, 0, 'F')", _
             "INSERT INTO RegoleAggregazione (BilancioID, CodAzienda, CodBilancio, Fattore) VALUES (2, 961, 1, 1), (2, 962, 1, 1)")
         TabellaAgg(Archivio.Azienda, 920, 2, 4, 4, 2, New Object() {1, 1, 3, 99, 99})

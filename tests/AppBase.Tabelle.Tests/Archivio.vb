@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' The program as the tests start it: its folder (with the program file NotaUE.NET.exe, whose
 ''' version AppEnv reads, and Logo.ico) as the current directory, the Connessione settings of
@@ -10,56 +8,22 @@ Imports System.Reflection
 ''' found before are put back at the end.
 ''' </summary>
 Public Class Archivio
-    Implements IDisposable
+    Inherits ProgrammaInProva
 
-    Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "" OrElse Environ("SQLSERVER_PORT") = "1433", "", "," & Environ("SQLSERVER_PORT"))
     Public Const Catalogo As String = "TabelleTests"
     Public Const Azienda As String = "Merger961"
     Public Const SecondaAzienda As String = "Merger962"
-    Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
-    Public Shared ReadOnly Cartella As String = Path.Combine(Path.GetTempPath, "AppBase.Tabelle.Tests")
-
-    Private ReadOnly Sezioni() As String = {"Connessione", "Settings", "Utente"}
-    Private ReadOnly Salvate As New Hashtable
-    Private ReadOnly CartellaPrecedente As String
+    Public Shared Shadows ReadOnly Cartella As String = Path.Combine(Path.GetTempPath, "AppBase.Tabelle.Tests")
 
     Public Sub New()
-        For Each Sezione As String In Sezioni
-            Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
-        Next
-        Dim Origine As String = Path.GetDirectoryName(GetType(Archivio).Assembly.Location)
-        If Directory.Exists(Cartella) Then Directory.Delete(Cartella, True)
-        Directory.CreateDirectory(Cartella)
-        File.Copy(GetType(Archivio).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
+        MyBase.New(Cartella, Catalogo, "Connessione", "Settings", "Utente")
         File.Copy(Path.Combine(Origine, "Logo.ico"), Path.Combine(Cartella, "Logo.ico"), True)
-        CartellaPrecedente = Environment.CurrentDirectory
-        Environment.CurrentDirectory = Cartella
-
-        SaveSetting(Applicazione, "Connessione", "Provider", "1")
-        SaveSetting(Applicazione, "Connessione", "Data Source", Server)
-        SaveSetting(Applicazione, "Connessione", "User ID", "sa")
-        SaveSetting(Applicazione, "Connessione", "Password", "sa")
-        SaveSetting(Applicazione, "Connessione", "Initial Catalog", Catalogo)
-        SaveSetting(Applicazione, "Settings", "EncryptedPwd", "0")
-
-        Dim Script As String = Path.Combine(Origine, "ScriptMSSQL.Sql")
-        Dim Conn As AppDbConnection = Apri("")
-        Dim Esecutore As New ScriptSQL(Cartella)
-        Esecutore.ParamSQL(0, 1) = Catalogo
-        For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}
-            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-        Next
-        For Each Db As String In New String() {Azienda, SecondaAzienda}
-            Esecutore.ParamSQL(0, 1) = Db
-            For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche"}
-                Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-            Next
-        Next
-        Conn.Close()
-        Dati(Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (961, '961', 'Tabelle S.p.A.', 'F')", _
+        Crea(New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}, Catalogo)
+        Crea(New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle", "Record Rettifiche"}, Azienda, SecondaAzienda)
+        Esegui(Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (961, '961', 'Tabelle S.p.A.', 'F')", _
              "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (962, '962', 'Controllata S.r.l.', 'F')", _
              "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (601, 0, 12, 2023, '2023-12-31')")
-        Dati(Azienda, "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, DecimaliPerc, Predefinito, Origine, Ambito, PerConsolidare) " & _
+        Esegui(Azienda, "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, DecimaliPerc, Predefinito, Origine, Ambito, PerConsolidare) " & _
                       "VALUES (1, 'Bilancio 2023', 5, 1, 1, 601, 'EUR', 1, 2, 2, 2, 'T', 0, 0, 'F')", _
              "INSERT INTO BilanciRighe (BilancioID, Conto, Sottoconto, NaturaConto, TipoConto, Importo, ImportoSD, Percentuale) VALUES (1, '100', '000', 'A', 'A', 1000, 1000, 80)", _
              "INSERT INTO BilanciRighe (BilancioID, Conto, Sottoconto, NaturaConto, TipoConto, Importo, ImportoSD, Percentuale) VALUES (1, '200', '000', 'A', 'A', 250.5, 250.5, 20)")
@@ -93,55 +57,6 @@ Public Class Archivio
         Env.EnvConnLocal.EnvConnOpen(Azienda)
         Return Env
     End Function
-
-    ''' <summary>
-    ''' Runs the statements on the database Db.
-    ''' </summary>
-    Public Shared Sub Dati(ByVal Db As String, ByVal ParamArray Sql() As String)
-        Dim Conn As AppDbConnection = Apri(Db)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Cmd.Connection = Conn
-        For Each Testo As String In Sql
-            Cmd.CommandText = Testo
-            Cmd.ExecuteNonQuery()
-        Next
-        Conn.Close()
-    End Sub
-
-    ''' <summary>
-    ''' The first value the query returns on the database Db.
-    ''' </summary>
-    Public Shared Function Valore(ByVal Db As String, ByVal Sql As String) As Object
-        Dim Conn As AppDbConnection = Apri(Db)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Cmd.Connection = Conn
-        Cmd.CommandText = Sql
-        Valore = Cmd.ExecuteScalar
-        Conn.Close()
-    End Function
-
-    Private Shared Function Apri(ByVal Db As String) As AppDbConnection
-        Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
-        Conn.ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=sa;Pooling=false" & IIf(Db = "", "", ";Initial Catalog=" & Db)
-        Conn.Open()
-        Return Conn
-    End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.CurrentDirectory = CartellaPrecedente
-        For Each Sezione As String In Sezioni
-            Try
-                DeleteSetting(Applicazione, Sezione)
-            Catch
-            End Try
-            Dim Valori(,) As String = Salvate(Sezione)
-            If Valori IsNot Nothing Then
-                For i As Integer = 0 To Valori.GetUpperBound(0)
-                    SaveSetting(Applicazione, Sezione, Valori(i, 0), Valori(i, 1))
-                Next
-            End If
-        Next
-    End Sub
 End Class
 
 <CollectionDefinition("Archivio")>

@@ -20,7 +20,7 @@ Public Class CelleTests
     ''' </summary>
     Friend Shared Sub Tabella(ByVal Codice As Integer)
         Dim C As String = Codice.ToString
-        Archivio.Dati(Archivio.Azienda, _
+        Archivio.Esegui(Archivio.Azienda, _
           "DELETE FROM TabelleTesta WHERE Codice = " & C, "DELETE FROM TabelleCelle WHERE Codice = " & C, _
           "DELETE FROM TabelleCelleContTesto WHERE Codice = " & C, "DELETE FROM TabelleCelleContNum WHERE Codice = " & C, _
           "DELETE FROM TabelleCelleForm WHERE Codice = " & C, "DELETE FROM TabelleCelleUnione WHERE Codice = " & C, _
@@ -291,10 +291,10 @@ Public Class CelleTests
     <Fact>
     Public Sub TassonomieXBRL_CelleCollegateEvidenziate()
         Tabella(908)
-        Archivio.Dati(Archivio.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 5", "DELETE FROM XBRLTassonomieRighe WHERE Codice = 7", _
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 5", "DELETE FROM XBRLTassonomieRighe WHERE Codice = 7", _
           "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTassonomia) VALUES (5, 'S5', 'Struttura XBRL', 7)", _
           "INSERT INTO XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine) VALUES (7, 'itcc-ci_Crediti', 'Crediti', 1)")
-        Archivio.Dati(Archivio.Azienda, "DELETE FROM Nota WHERE Codice = 50", "DELETE FROM XBRLTabelleCelle WHERE NotaID = 50", _
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM Nota WHERE Codice = 50", "DELETE FROM XBRLTabelleCelle WHERE NotaID = 50", _
           "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, Tipo) VALUES (50, 'Nota XBRL', 1, 3)", _
           "INSERT INTO XBRLTabelleCelle (NotaID, CodTassonomia, ID, TassonomiaID, CodInterno, PosRiga, PosCol) VALUES (50, 7, 1, 'itcc-ci_Crediti', 'T908', 2, 2)")
         Using Risposte As New Schermo

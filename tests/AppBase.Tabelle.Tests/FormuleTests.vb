@@ -16,7 +16,7 @@ Public Class FormuleTests
     ''' </summary>
     Private Shared Sub Tabella(ByVal Codice As Integer, Optional ByVal RiduzioneCifre As Integer = 0)
         Dim C As String = Codice.ToString
-        Archivio.Dati(Archivio.Azienda, "DELETE FROM TabelleTesta WHERE Codice = " & C, "DELETE FROM TabelleCelle WHERE Codice = " & C, _
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM TabelleTesta WHERE Codice = " & C, "DELETE FROM TabelleCelle WHERE Codice = " & C, _
             "DELETE FROM TabelleCelleContTesto WHERE Codice = " & C, "DELETE FROM TabelleCelleContNum WHERE Codice = " & C, "DELETE FROM TabelleCelleForm WHERE Codice = " & C, _
             "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (" & C & ", 'T" & C & "', 1, 'Regole', 2, 1, 3, 3, " & RiduzioneCifre & ", 1, 1)")
     End Sub
@@ -28,14 +28,14 @@ Public Class FormuleTests
     Private Shared Sub Cella(ByVal Codice As Integer, ByVal Riga As Integer, ByVal Colonna As Integer, ByVal Tipo As Integer, ByVal Valore As Object, _
                              Optional ByVal Formula As String = Nothing, Optional ByVal Decimali As Integer = -1, Optional ByVal FormulaCambio As String = Nothing)
         Dim Chiave As String = Codice & ", " & Riga & ", " & Colonna
-        Archivio.Dati(Archivio.Azienda, "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (" & Chiave & ", " & Tipo & ", " & Decimali & ", 'T', 0)")
+        Archivio.Esegui(Archivio.Azienda, "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (" & Chiave & ", " & Tipo & ", " & Decimali & ", 'T', 0)")
         If Tipo = 1 Then
-            Archivio.Dati(Archivio.Azienda, "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (" & Chiave & ", 1, '" & Valore & "')")
+            Archivio.Esegui(Archivio.Azienda, "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (" & Chiave & ", 1, '" & Valore & "')")
         Else
-            Archivio.Dati(Archivio.Azienda, "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (" & Chiave & ", " & Valore & ", " & Valore & ")")
+            Archivio.Esegui(Archivio.Azienda, "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (" & Chiave & ", " & Valore & ", " & Valore & ")")
         End If
-        If Formula IsNot Nothing Then Archivio.Dati(Archivio.Azienda, "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (" & Chiave & ", 1, '" & Formula.Replace("'", "''") & "')")
-        If FormulaCambio IsNot Nothing Then Archivio.Dati(Archivio.Azienda, "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (" & Chiave & ", 3, '" & FormulaCambio.Replace("'", "''") & "')")
+        If Formula IsNot Nothing Then Archivio.Esegui(Archivio.Azienda, "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (" & Chiave & ", 1, '" & Formula.Replace("'", "''") & "')")
+        If FormulaCambio IsNot Nothing Then Archivio.Esegui(Archivio.Azienda, "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (" & Chiave & ", 3, '" & FormulaCambio.Replace("'", "''") & "')")
     End Sub
 
     ''' <summary>

@@ -74,14 +74,14 @@ Public Class TabelleTests
     ''' </summary>
     <Fact>
     Public Sub TabelleGenerateDallaStruttura()
-        Archivio.Dati(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 7001", "DELETE FROM TabelleCelle WHERE Codice = 7001", _
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 7001", "DELETE FROM TabelleCelle WHERE Codice = 7001", _
             "DELETE FROM TabelleCelleContTesto WHERE Codice = 7001", "DELETE FROM TabelleCelleForm WHERE Codice = 7001", "DELETE FROM TabelleCelleContNum WHERE Codice = 7001", _
             "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (7001, 'STR1', 5, 'Crediti da struttura', -2, 1, 1, 2, 0, 1, 1)", _
             "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (7001, 1, 1, 1, -1, 'T', 0), (7001, 1, 2, 3, -1, 'T', 0)", _
             "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (7001, 1, 1, 1, 'Crediti')", _
             "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (7001, 1, 2, 0, 0)", _
             "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (7001, 1, 2, 1, 'CONTO(''100'')')")
-        Archivio.Dati(Archivio.Azienda, "DELETE FROM TabelleTesta WHERE CodInterno = 'STR1'")
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM TabelleTesta WHERE CodInterno = 'STR1'")
         Using Risposte As New Schermo
             Dim Env As AppEnv = Archivio.Accedi()
             AppObject.ObjCopy.CopiaTab(Env, Env.EnvConnGlobal.Conn, 1, 5, AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO, AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD)

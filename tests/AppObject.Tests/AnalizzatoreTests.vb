@@ -48,7 +48,7 @@ Public Class AnalizzatoreTests
 
     <Fact>
     Public Sub Funzioni()
-        Prg.Dati("DELETE FROM Periodi", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio) VALUES (102, 0, 12, 2024)")
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Periodi", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio) VALUES (102, 0, 12, 2024)")
         Env.EnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoA, 12, 2024)
 
         Assert.Equal(5D, CDec(Calcola("SOMMA(2;3)")))

@@ -35,7 +35,7 @@ Public Class ConnessioneTests
         Cmd.Connection = Locale.Conn
         Cmd.CommandText = "CREATE TABLE SoloAzienda (Codice int NOT NULL)"
         Cmd.ExecuteNonQuery()
-        Assert.Equal(0, CInt(Prg.Valore(Programma.Azienda, "SELECT COUNT(*) FROM SoloAzienda")))
+        Assert.Equal(0, CInt(Programma.Valore(Programma.Azienda, "SELECT COUNT(*) FROM SoloAzienda")))
         Globale.Conn.Close()
         Locale.Conn.Close()
     End Sub

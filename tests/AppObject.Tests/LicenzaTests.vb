@@ -12,7 +12,7 @@ Public Class LicenzaTests
     ''' </summary>
     <Fact>
     Public Sub LicenzaSenzaDatabase_ElencoAziendeVuoto()
-        Prg.Dati("DELETE FROM Aziende", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Aziende", _
                  "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (1, 'A1', 'Alfa')", _
                  "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (2, 'B2', 'Beta')")
         Dim Licenza As New AppCore.AppCore

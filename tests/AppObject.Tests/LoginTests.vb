@@ -13,7 +13,7 @@ Public Class LoginTests
     ''' </summary>
     <Fact>
     Public Sub AccessoConcessoERifiutato()
-        Prg.Dati("DELETE FROM Utenti", "DELETE FROM Utenti_ACL", "DELETE FROM GruppiMenu", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Utenti", "DELETE FROM Utenti_ACL", "DELETE FROM GruppiMenu", _
                  "INSERT INTO Utenti (UserID, UserName, Password, EntitaLocale) VALUES (7, 'rossi', 'segreta', 'T')", _
                  "INSERT INTO Utenti (UserID, UserName, Password, EntitaLocale) VALUES (8, 'bianchi', 'altra', 'T')", _
                  "INSERT INTO Utenti_ACL (CodApp, UserId, GruppoID, Area) VALUES (27, 7, 2, 'T')", _

@@ -19,7 +19,7 @@ Public Class MenuTests
     ''' </summary>
     <Fact>
     Public Sub RigheDelMenu_VociDellaBarraEClic()
-        Prg.Dati("DELETE FROM Menu", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Menu", _
                  "INSERT INTO Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 20, -1, 0, 'Menu_Modifica', 'Modifica', 4, 'T', 'F')", _
                  "INSERT INTO Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 10, -1, 0, 'Menu_File', 'File', 1, 'T', 'F')", _
                  "INSERT INTO Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 17, 10, 1, 'Uscita', 'Uscita', 3, 'T', 'T')", _

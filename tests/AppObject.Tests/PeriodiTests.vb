@@ -12,7 +12,7 @@ Public Class PeriodiTests
     ''' </summary>
     <Fact>
     Public Sub PeriodiImpostatiERiletti()
-        Prg.Dati("DELETE FROM Periodi", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Periodi", _
                  "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio) VALUES (101, 0, 12, 2023)", _
                  "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio) VALUES (102, 0, 12, 2024)")
         Dim Periodi As EnvPeriodi = Prg.NuovoAppEnv().EnvPeriodi
@@ -40,14 +40,14 @@ Public Class PeriodiTests
     ''' </summary>
     <Fact>
     Public Sub NuovoPeriodo_CodiceDalContatoreEFineMese()
-        Prg.Dati("DELETE FROM Periodi", "DELETE FROM Contatori", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Periodi", "DELETE FROM Contatori", _
                  "INSERT INTO Contatori (ID, Valore, Descrizione) VALUES (5, 200, 'Periodi')")
         Dim Periodi As EnvPeriodi = Prg.NuovoAppEnv().EnvPeriodi
 
         Assert.Equal(201, Periodi.CreatePeriodo(EnvPeriodo.PeriodoD, 2, 2024))
         Assert.Equal(201, Periodi("D"))
-        Assert.Equal(New Date(2024, 2, 29), CDate(Prg.Valore(Programma.Catalogo, "SELECT DataFine FROM Periodi WHERE Codice = 201")))
+        Assert.Equal(New Date(2024, 2, 29), CDate(Programma.Valore(Programma.Catalogo, "SELECT DataFine FROM Periodi WHERE Codice = 201")))
         Assert.Equal(-1, Periodi.CreatePeriodo(EnvPeriodo.PeriodoE, 2, 2024))
-        Assert.Equal(1, CInt(Prg.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM Periodi")))
+        Assert.Equal(1, CInt(Programma.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM Periodi")))
     End Sub
 End Class

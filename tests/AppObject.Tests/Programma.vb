@@ -5,54 +5,15 @@
 ''' program's own script. The settings found before are put back at the end.
 ''' </summary>
 Public Class Programma
-    Implements IDisposable
+    Inherits ProgrammaInProva
 
-    ''' <summary>
-    ''' The SQL Server stand-in on this machine, at the port its setting SQLSERVER_PORT names.
-    ''' </summary>
-    Public Shared ReadOnly Server As String = "127.0.0.1" & IIf(Environ("SQLSERVER_PORT") = "" OrElse Environ("SQLSERVER_PORT") = "1433", "", "," & Environ("SQLSERVER_PORT"))
     Public Const Catalogo As String = "AppObjectTests"
     Public Const Azienda As String = "Merger404"
-    Public Shared ReadOnly Applicazione As String = AppEnv.GetAppName(EnvCodApp.APP_BILANCIO)
-
-    Private ReadOnly Sezioni() As String = {"Connessione", "Settings"}
-    Private ReadOnly Salvate As New Hashtable
-    Private ReadOnly CartellaPrecedente As String
-    Public ReadOnly Cartella As String
 
     Public Sub New()
-        For Each Sezione As String In Sezioni
-            Salvate(Sezione) = GetAllSettings(Applicazione, Sezione)
-        Next
-        Cartella = Path.Combine(Path.GetTempPath, "AppObject.Tests")
-        Directory.CreateDirectory(Cartella)
-        File.Copy(GetType(Programma).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
-        CartellaPrecedente = Environment.CurrentDirectory
-        Environment.CurrentDirectory = Cartella
-
-        SaveSetting(Applicazione, "Connessione", "Provider", "1")
-        SaveSetting(Applicazione, "Connessione", "Data Source", Server)
-        SaveSetting(Applicazione, "Connessione", "User ID", "sa")
-        SaveSetting(Applicazione, "Connessione", "Password", "sa")
-        SaveSetting(Applicazione, "Connessione", "Initial Catalog", Catalogo)
-        SaveSetting(Applicazione, "Settings", "EncryptedPwd", "0")
-
-        ' The databases are made as the program makes them: the global one by the sections that
-        ' "Creazione Archivi Base" runs, the company one by those that a new company runs.
-        Dim Script As String = Path.Combine(Path.GetDirectoryName(GetType(Programma).Assembly.Location), "ScriptMSSQL.Sql")
-        Dim Conn As AppDbConnection = Apri("")
-        Dim Esecutore As New ScriptSQL(Cartella)
-        For Each Db As String In New String() {Catalogo, Azienda}
-            Esecutore.ParamSQL(0, 1) = Db
-            For Each Sezione As String In New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle"}
-                Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-            Next
-        Next
-        Esecutore.ParamSQL(0, 1) = Catalogo
-        For Each Sezione As String In New String() {"Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}
-            Esecutore.ExecuteScriptSQL(Conn, Script, Sezione)
-        Next
-        Conn.Close()
+        MyBase.New(Path.Combine(Path.GetTempPath, "AppObject.Tests"), Catalogo, "Connessione", "Settings")
+        Crea(New String() {"Drop DB Azienda", "Crea DB Azienda", "Crea Tabelle"}, Catalogo, Azienda)
+        Crea(New String() {"Record Rettifiche", "Crea Tabelle Archivi Base", "Record Archivi Base"}, Catalogo)
     End Sub
 
     ''' <summary>
@@ -63,59 +24,6 @@ Public Class Programma
         Env.EnvConnGlobal.EnvConnOpen()
         Return Env
     End Function
-
-    ''' <summary>
-    ''' Runs the statements on the global database.
-    ''' </summary>
-    Public Sub Dati(ByVal ParamArray Sql() As String)
-        Dim Conn As AppDbConnection = Apri(Catalogo)
-        Esegui(Conn, Sql)
-        Conn.Close()
-    End Sub
-
-    ''' <summary>
-    ''' The first value the query returns on the database Db.
-    ''' </summary>
-    Public Function Valore(ByVal Db As String, ByVal Sql As String) As Object
-        Dim Conn As AppDbConnection = Apri(Db)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Cmd.Connection = Conn
-        Cmd.CommandText = Sql
-        Valore = Cmd.ExecuteScalar
-        Conn.Close()
-    End Function
-
-    Private Function Apri(ByVal Db As String) As AppDbConnection
-        Dim Conn As New AppDbConnection(ProviderSupported.MSSQL)
-        Conn.ConnectionString = "Data Source=" & Server & ";User ID=sa;Password=sa" & IIf(Db = "", "", ";Initial Catalog=" & Db)
-        Conn.Open()
-        Return Conn
-    End Function
-
-    Private Sub Esegui(ByVal Conn As AppDbConnection, ByVal ParamArray Sql() As String)
-        Dim Cmd As New AppDbCommand(Conn.ProviderType)
-        Cmd.Connection = Conn
-        For Each Testo As String In Sql
-            Cmd.CommandText = Testo
-            Cmd.ExecuteNonQuery()
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.CurrentDirectory = CartellaPrecedente
-        For Each Sezione As String In Sezioni
-            Try
-                DeleteSetting(Applicazione, Sezione)
-            Catch
-            End Try
-            Dim Valori(,) As String = Salvate(Sezione)
-            If Valori IsNot Nothing Then
-                For i As Integer = 0 To Valori.GetUpperBound(0)
-                    SaveSetting(Applicazione, Sezione, Valori(i, 0), Valori(i, 1))
-                Next
-            End If
-        Next
-    End Sub
 End Class
 
 <CollectionDefinition("Programma")>

@@ -53,7 +53,7 @@ Public Class ScriptSQLTests
         Dim Esecutore As New ScriptSQL(Log)
         Esecutore.ParamSQL(0, 1) = Programma.Azienda
         Esecutore.ExecuteScriptSQL(Env.EnvConnGlobal.Conn, File, "Crea")
-        Assert.Equal(1, CInt(Prg.Valore(Programma.Azienda, "SELECT COUNT(*) FROM Prova")))
+        Assert.Equal(1, CInt(Programma.Valore(Programma.Azienda, "SELECT COUNT(*) FROM Prova")))
         Esecutore.ExecuteScriptSQL(Env.EnvConnGlobal.Conn, File, "Dati")
         Assert.Equal("1,5,7", Codici())
 
@@ -65,7 +65,7 @@ Public Class ScriptSQLTests
     Private Function Codici() As String
         Dim Lista As New ArrayList
         For Each Codice As Integer In New Integer() {1, 3, 5, 6, 7}
-            If CInt(Prg.Valore(Programma.Azienda, "SELECT COUNT(*) FROM Prova WHERE Codice = " & Codice)) = 1 Then Lista.Add(Codice)
+            If CInt(Programma.Valore(Programma.Azienda, "SELECT COUNT(*) FROM Prova WHERE Codice = " & Codice)) = 1 Then Lista.Add(Codice)
         Next
         Return Join(Lista.ToArray, ",")
     End Function

@@ -13,7 +13,7 @@ Public Class UtenteTests
     ''' </summary>
     <Fact>
     Public Sub ConfigurazioneSalvataERiletta()
-        Prg.Dati("DELETE FROM Periodi", "DELETE FROM UtentiConfigurazioni", _
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Periodi", "DELETE FROM UtentiConfigurazioni", _
                  "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio) VALUES (101, 0, 12, 2023)", _
                  "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio) VALUES (102, 0, 6, 2024)", _
                  "INSERT INTO UtentiConfigurazioni (CodApp, UserID, AziendaID) VALUES (27, 7, 0)")
@@ -42,6 +42,6 @@ Public Class UtenteTests
         Assert.Equal(-1, Seguente.EnvAziende.AziendaCorrente)
         Assert.Equal(-1, Seguente.EnvPeriodi("A"))
         Assert.Equal(-1, Seguente.EnvUser.MeseConfig("C"))
-        Assert.Equal(0, CInt(Prg.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM UtentiConfigurazioni WHERE UserID = 8")))
+        Assert.Equal(0, CInt(Programma.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM UtentiConfigurazioni WHERE UserID = 8")))
     End Sub
 End Class

@@ -63,7 +63,7 @@ Public Class Bilancio
     ''' Writes balance Codice of the company database Db: rounding ArrotondaPD on DecimaliPD
     ''' decimals in the first currency, the same settings in the second currency SecondaDivisa.
     ''' </summary>
-    Public Shared Sub Crea(ByVal Prg As Programma, ByVal Db As String, ByVal Codice As Integer, ByVal ArrotondaPD As Integer, ByVal DecimaliPD As Integer, ByVal SecondaDivisa As String)
+    Public Shared Sub Crea(ByVal Db As String, ByVal Codice As Integer, ByVal ArrotondaPD As Integer, ByVal DecimaliPD As Integer, ByVal SecondaDivisa As String)
         Dim Sql As New ArrayList
         Dim C As String = Codice.ToString
         Sql.Add("DELETE FROM BilanciTeste WHERE Codice = " & C)
@@ -88,7 +88,7 @@ Public Class Bilancio
             Sql.Add("INSERT INTO DatiBilancio (CodDefinizione, CodInterno, CodConto, Descrizione, Importo) VALUES (" & C & ", " & (i + 1) & ", '" & Dati(i, 0) & "', 'Dato " & Dati(i, 0) & "', " & Dati(i, 1) & ")")
             Sql.Add("INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (" & C & ", '" & Dati(i, 0) & "', '" & Dati(i, 2) & "', '" & Dati(i, 3) & "', 'F', 1, 0, 'T')")
         Next
-        Prg.Esegui(Db, CType(Sql.ToArray(GetType(String)), String()))
+        Programma.Esegui(Db, CType(Sql.ToArray(GetType(String)), String()))
     End Sub
 
     ''' <summary>The number of accounts (rows of sub-account 000).</summary>
@@ -101,7 +101,7 @@ Public Class Bilancio
     End Function
 
     ''' <summary>Importo and ImportoSD of one row, as "Importo ImportoSD" with two decimals.</summary>
-    Public Shared Function Importi(ByVal Prg As Programma, ByVal Db As String, ByVal Codice As Integer, ByVal Conto As String, ByVal Sottoconto As String) As String
-        Return Prg.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)), CAST(ImportoSD AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = " & Codice & " AND Conto = '" & Conto & "' AND Sottoconto = '" & Sottoconto & "'")(0)
+    Public Shared Function Importi(ByVal Db As String, ByVal Codice As Integer, ByVal Conto As String, ByVal Sottoconto As String) As String
+        Return Programma.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)), CAST(ImportoSD AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = " & Codice & " AND Conto = '" & Conto & "' AND Sottoconto = '" & Sottoconto & "'")(0)
     End Function
 End Class

@@ -152,7 +152,7 @@ Friend Module Schermo
         Attendi()
     End Sub
 
-    Private Function Vista(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer) As Control
+    Public Function Vista(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer) As Control
         Dim Viste As New List(Of Control)
         Dim Trova As Action(Of Control) = Sub(c As Control)
                                               If TypeOf c Is DataGridView Then Viste.Add(c)
@@ -198,5 +198,12 @@ Friend Module Schermo
                                    Next
                                End Sub
         Timer.Start()
+    End Sub
+
+    ''' <summary>Clicks a cell of a view of the grid: a check cell is ticked or cleared by the click.</summary>
+    Public Sub ClicCella(ByVal Griglia As AppComponents.AppGrid, ByVal Livello As Integer, ByVal Riga As Integer, ByVal Campo As String)
+        Dim Dgv As DataGridView = Vista(Griglia, Livello)
+        GetType(DataGridView).GetMethod("OnCellClick", Tutti).Invoke(Dgv, {New DataGridViewCellEventArgs(Dgv.Columns(Campo).Index, Riga)})
+        Attendi()
     End Sub
 End Module
