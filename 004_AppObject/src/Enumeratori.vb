@@ -30,9 +30,9 @@ Public Enum UserGroup
 End Enum
 
 Public Enum EnvTypeApp
-    ' What TipoApplicazione returns outside the consolidated application: a company's own
-    ' application.
-    Azienda = -1
+    ' A company's application without reclassified balances, a type that TipoApplicazione
+    ' never returns: Bilancio.NET and Rendiconto.NET offer reclassifications.
+    Azienda = 2187
     APP_CONSOLIDATO = 9
     APP_CONSOLIDATO_BILANCIO = 81
     APP_CONSOLIDATO_SITO = 243

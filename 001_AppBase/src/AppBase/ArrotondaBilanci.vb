@@ -32,8 +32,8 @@ Public Class ArrotondaBilanci
         Dim Calcolo As String
         Dim strParametriRigheBilancio(,) As String = ParametriRigheBilancio.GetParametri
         Dim arDatitmp(1) As Object
-        ' The four special sub-accounts (Arrotondamenti_Dare_SP, Arrotondamenti_Avere_SP, Arrotondamenti_Dare_CE,
-        ' Arrotondamenti_Avere_CE) are saved and set to 0 before rounding. This keeps them out of the sums and
+        ' The four special sub-accounts (Arrotondamenti_Dare_SP, Arrotondamenti_Avere_SP, Arrotondamenti_Avere_CE,
+        ' Arrotondamenti_Dare_CE) are saved and set to 0 before rounding. This keeps them out of the sums and
         ' differences below. They are written back at the end only when both decimal counts are
         ' equal.
         If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Or TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
@@ -53,16 +53,16 @@ Public Class ArrotondaBilanci
                 RigheSottoConti("Importo") = 0
             End If
 
-            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
-            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
+            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
+            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
             RigheSottoConti.SeekRow(arDatitmp)
             If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                 TotaleRepPassivaPA = RigheSottoConti("Importo")
                 RigheSottoConti("Importo") = 0
             End If
 
-            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
-            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
+            arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
+            arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
             RigheSottoConti.SeekRow(arDatitmp)
             If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                 TotaleRepPassivaPP = RigheSottoConti("Importo")
@@ -75,10 +75,8 @@ Public Class ArrotondaBilanci
         Do While Not RigheSottoConti.NoMoreRows
             Select Case TipoArrotondamento
                 Case AppObject.TipoArrotondamento.Nessuno
-                Case AppObject.TipoArrotondamento.Su_Sottoconto
+                Case AppObject.TipoArrotondamento.Su_Sottoconto, AppObject.TipoArrotondamento.Su_Conto
                     ' A null or negative Decimali on the row falls back to CifreDecimaliSC.
-                    RigheSottoConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheSottoConti("Importo"), IIf(IsDBNull(RigheSottoConti("Decimali")) OrElse RigheSottoConti("Decimali") < 0, CifreDecimaliSC, RigheSottoConti("Decimali")))
-                Case AppObject.TipoArrotondamento.Su_Conto
                     RigheSottoConti("Scarto") = RigheSottoConti("Importo")
                     RigheSottoConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheSottoConti("Importo"), IIf(IsDBNull(RigheSottoConti("Decimali")) OrElse RigheSottoConti("Decimali") < 0, CifreDecimaliSC, RigheSottoConti("Decimali")))
                     ' Scarto is the amount lost by rounding, signed by Somma. For example, 10.456
@@ -108,17 +106,18 @@ Public Class ArrotondaBilanci
             End If
             Select Case TipoArrotondamento
                 Case AppObject.TipoArrotondamento.Nessuno
-                Case AppObject.TipoArrotondamento.Su_Sottoconto
-                    '16/10/2014
-                    RigheConti.Item("Scarto") = RigheConti.Item("Importo")
-                    RigheConti.Item("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti.Item("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
-                    RigheConti.Item("Scarto") = RigheConti.Item("Scarto") - RigheConti.Item("Importo")
-                Case AppObject.TipoArrotondamento.Su_Conto
-                    ' Under Su_Conto the account difference is the sum of its sub-accounts'
-                    ' signed differences, not a new rounding of the account.
+                Case AppObject.TipoArrotondamento.Su_Sottoconto, AppObject.TipoArrotondamento.Su_Conto
+                    ' The account difference is the sum of its sub-accounts' signed differences;
+                    ' Su_Conto also rounds the account and adds what that rounding takes away.
                     RigheConti.Item("Scarto") = RigheSottoConti.Compute("SUM(Scarto)", "Conto = '" & RigheConti("Conto") & "'")
                     If RigheConti.Item("Scarto") Is DBNull.Value Then
                         RigheConti.Item("Scarto") = 0
+                    End If
+                    If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
+                        '16/10/2014
+                        RigheConti.Item("Scarto") = RigheConti.Item("Scarto") + RigheConti.Item("Importo")
+                        RigheConti.Item("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti.Item("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
+                        RigheConti.Item("Scarto") = RigheConti.Item("Scarto") - RigheConti.Item("Importo")
                     End If
             End Select
             RigheConti.GetNextRow
@@ -209,9 +208,9 @@ Public Class ArrotondaBilanci
                             If RigheConti("Importo") Is DBNull.Value Then
                                 RigheConti("Importo") = 0
                             Else
-                                ' Only Su_Sottoconto rounds the recomputed account again.
-                                ' Su_Conto leaves it at the plain sum.
-                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
+                                ' Only Su_Conto rounds the recomputed account again.
+                                ' Su_Sottoconto leaves it at the plain sum.
+                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
                                     RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                                 End If
                             End If
@@ -230,7 +229,7 @@ Public Class ArrotondaBilanci
                             If RigheConti("Importo") Is DBNull.Value Then
                                 RigheConti("Importo") = 0
                             Else
-                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
+                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
                                     RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                                 End If
                             End If
@@ -238,8 +237,8 @@ Public Class ArrotondaBilanci
                     End If
 
                     If TotaleRepPassivaPA <> 0 Then
-                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
-                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
+                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
+                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
                         RigheSottoConti.SeekRow(arDatitmp)
                         If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                             RigheSottoConti("Importo") = TotaleRepPassivaPA
@@ -249,7 +248,7 @@ Public Class ArrotondaBilanci
                             If RigheConti("Importo") Is DBNull.Value Then
                                 RigheConti("Importo") = 0
                             Else
-                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
+                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
                                     RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                                 End If
                             End If
@@ -257,8 +256,8 @@ Public Class ArrotondaBilanci
                     End If
 
                     If TotaleRepPassivaPP <> 0 Then
-                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
-                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
+                        arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
+                        arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
                         RigheSottoConti.SeekRow(arDatitmp)
                         If Not RigheSottoConti.GetCurrentRow Is Nothing Then
                             RigheSottoConti("Importo") = TotaleRepPassivaPP
@@ -268,7 +267,7 @@ Public Class ArrotondaBilanci
                             If RigheConti("Importo") Is DBNull.Value Then
                                 RigheConti("Importo") = 0
                             Else
-                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
+                                If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
                                     RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                                 End If
                             End If
@@ -317,17 +316,17 @@ Public Class ArrotondaBilanci
                     If RigheConti("Importo") Is DBNull.Value Then
                         RigheConti("Importo") = 0
                     Else
-                        If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
+                        If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
                             RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                         End If
                     End If
                 End If
                 ' This is the income-statement result from the row set by
-                ' ParametriRigheBilancio_UtilePerditaCE. A positive value goes to Arrotondamenti_Dare_CE; zero
-                ' or negative goes to Arrotondamenti_Avere_CE. An "R" row adds it and a "C" row subtracts it.
+                ' ParametriRigheBilancio_UtilePerditaCE. A positive value goes to Arrotondamenti_Avere_CE; zero
+                ' or negative goes to Arrotondamenti_Dare_CE. An "R" row adds it and a "C" row subtracts it.
                 If TotaleAttivo > 0 Then
-                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
-                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
+                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
+                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
                     RigheSottoConti.SeekRow(arDatitmp)
                     If Not RigheSottoConti.GetCurrentRow Is Nothing Then
 
@@ -340,8 +339,8 @@ Public Class ArrotondaBilanci
                     End If
                 Else
                     '16/10/2014
-                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 0)
-                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Avere_CE + OffsetIndiceParametro), 1)
+                    arDatitmp(0) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 0)
+                    arDatitmp(1) = strParametriRigheBilancio((ParametriRigheBilancio.IndiceParametro.Arrotondamenti_Dare_CE + OffsetIndiceParametro), 1)
                     RigheSottoConti.SeekRow(arDatitmp)
                     If Not RigheSottoConti.GetCurrentRow Is Nothing Then
 
@@ -361,7 +360,7 @@ Public Class ArrotondaBilanci
                     If RigheConti("Importo") Is DBNull.Value Then
                         RigheConti("Importo") = 0
                     Else
-                        If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Sottoconto Then
+                        If TipoArrotondamento = AppObject.TipoArrotondamento.Su_Conto Then
                             RigheConti("Importo") = Arrotonda(AppEnv.EnvCriterioArrotondamento, RigheConti("Importo"), IIf(IsDBNull(RigheConti("Decimali")) OrElse RigheConti("Decimali") < 0, CifreDecimaliC, RigheConti("Decimali")))
                         End If
                     End If

@@ -360,6 +360,41 @@ Partial Public Class GestioneBilancioForm
     End Sub
 
     ''' <summary>
+    ''' The reclassification of a reclassified balance: each line of its source balance with the
+    ''' account of the balance it goes to.
+    ''' </summary>
+    Private Sub MIRiclassifica_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIRiclassifica.Click
+        Dim CRRiclass As CRRiclassifica
+        Dim rptForm As frmReportView
+        Dim arrParameters As New ArrayList
+
+        arrParameters.Add(New ValueDescriptionItem(Me.AppEnv.EnvAziende.RagioneSociale, "RagioneSociale"))
+        arrParameters.Add(New ValueDescriptionItem(prvTesteBilancio.Item("DescBilancio"), "DescBilancio"))
+
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+
+        CRRiclass = New CRRiclassifica(AppEnv.EnvConnLocal.Conn, "rptRiclassifica", CInt(prvTesteBilancio.Item("RiclassificaBilSrc")),
+                                       CInt(prvTesteBilancio.Item("Codice")), CInt(prvTesteBilancio.Item("CodTradDef")))
+        CRRiclass.GetTable()
+
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+
+        rptForm = New frmReportView
+        rptForm.rptPath = Application.StartupPath & "\Report"
+        rptForm.rptName = "rptRiclassifica.rpt"
+        rptForm.rptTable = CRRiclass.GetDataTable
+        rptForm.rptParameters = arrParameters
+        rptForm.ShowDialog()
+    End Sub
+
+    Private Sub miNoteDiBilancio_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miNoteDiBilancio.Click
+        Dim f As New NoteDiBilancio
+        f.AppEnv = AppEnv
+        f.BilancioID = prvTesteBilancio("Codice")
+        f.ShowDialog()
+    End Sub
+
+    ''' <summary>
     ''' The adjustment reports read the companies of the lines (Aziende) in the company database:
     ''' its copy is refreshed from the central one when that changed since the session started.
     ''' </summary>

@@ -311,6 +311,112 @@ Partial Public Class GestioneBilancioForm
     End Function
 
     ''' <summary>
+    ''' The balance as an XBRL instance, as the adjusted balance exports it: its accounts and those
+    ''' of the default balance of its structure and type in the previous period, on the taxonomy of
+    ''' its structure, with the company's master data and, if chosen, its XBRL notes.
+    ''' </summary>
+    Private Sub MIBilancioXBRL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIBilancioXBRL.Click
+        Dim fileDialog As New SaveFileDialog
+        fileDialog.Filter = "Formato XBRL (*.xbrl)|*.xbrl"
+        fileDialog.InitialDirectory = AppEnv.Path & "\Documenti\" & AppEnv.EnvAziende.CodAzienda & "\" & AppEnv.EnvPeriodi.Esercizio.ToString & " " & AppEnv.EnvPeriodi.Mese.ToString.PadLeft(2, "0")
+        fileDialog.RestoreDirectory = True
+        If fileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+
+        Dim Att_Att As New xbrl()
+        Att_Att.SecondaDivisa = MessageBox.Show("Esportare il bilancio nella seconda divisa?", "Esportazione XBRL", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes
+        Att_Att.NotaIntegrtiva = MessageBox.Show("Esportare la nota integrativa?", "Esportazione XBRL", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes
+
+        Dim RigheBil As New DEBilanciConti(AppEnv.EnvConnLocal.Conn, "Conti", prvTesteBilancio("Codice"), prvTesteBilancio("CodTradDef"), Nothing)
+        RigheBil.GetTable()
+
+        ' The previous period's default balance of the same scope, structure and type; without it
+        ' the user may go on with no figures of that year.
+        Dim TestaBilPrec As New AppDBBaseClass.BilanciTeste(AppEnv.EnvConnLocal.Conn, "BilanciTestePrec", AppEnv.EnvPeriodi.PeriodoID("B"))
+        TestaBilPrec.Ambito = prvTesteBilancio("Ambito")
+        TestaBilPrec.GetTable()
+        Dim Rows() As DataRow = TestaBilPrec.GetDataTable.Select(AppObject.Analizzatore.DeterminaFiltroBilancio(CInt(prvTesteBilancio("Ambito")), prvTesteBilancio("PerConsolidare") & "", prvTesteBilancio("CodHolding")) _
+                                & " And CodStruttura=" & prvTesteBilancio("CodStruttura") & " And Tipo='" & prvTesteBilancio("Tipo") & "' And Predefinito = 'T'")
+        Dim ConPrecRow As DEBilanciConti
+        If Rows.Length > 0 Then
+            ConPrecRow = New DEBilanciConti(AppEnv.EnvConnLocal.Conn, "Conti", Rows(0)("Codice"), Rows(0)("CodTradDef"), Nothing)
+        Else
+            If MessageBox.Show("Attenzione, bilancio periodo precedente non trovato. Continuare?", "Esportazione XBRL", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
+            ConPrecRow = New DEBilanciConti(AppEnv.EnvConnLocal.Conn, "Conti", -1, -1, Nothing)
+        End If
+        ConPrecRow.GetTable()
+
+        Dim currPeriodo As New AppDBBaseClass.Periodi(AppEnv.EnvConnGlobal.Conn, "periodi", CInt(prvTesteBilancio("Periodo")), 0)
+        currPeriodo.GetTable()
+        Att_Att.period_A = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
+        Att_Att.AData_A = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
+        Att_Att.DaData_A = DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1).ToString("yyyy-MM-dd")
+        currPeriodo.Param(0) = AppEnv.EnvPeriodi.PeriodoID("B")
+        currPeriodo.GetTable()
+        Att_Att.period_B = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
+        Att_Att.AData_B = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
+        Att_Att.DaData_B = DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1).ToString("yyyy-MM-dd")
+
+        Dim currAzienda As New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "AziendeXBRL")
+        currAzienda.WhereString = "Codice = ?"
+        currAzienda.Param(0) = AppEnv.EnvAziende.AziendaCorrente
+        currAzienda.GetTable()
+
+        ' The taxonomy of the structure, then the master data taxonomy of its version.
+        prvStrutture.SeekRow(New Object() {prvTesteBilancio("CodStruttura")})
+        Dim CodTassonomia As Object = prvStrutture("CodTassonomia")
+        Dim currTassonomia As New AppDBBaseClass.XBRLTassonomieTeste(AppEnv.EnvConnGlobal.Conn, "TassonomieTeste")
+        currTassonomia.WhereString = "Codice = ?"
+        currTassonomia.Param(0) = CodTassonomia
+        currTassonomia.GetTable()
+        Att_Att.ns_itcc_bilancio = currTassonomia("NameSpace").ToString & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
+        Att_Att.ns_itcc_bilancio_tipo = currTassonomia("NameSpace").ToString & currTassonomia("Tipo").ToString & "/" & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
+        Att_Att.ns_unit = "http://www.xbrl.org/2003/" & currTassonomia("Unit").ToString
+        Att_Att.xsd_FileName = currTassonomia("NomeFileSchema")
+        Att_Att.TassonomiaBilancio = currTassonomia("Tassonomia")
+        Att_Att.TassonomiaBilancioTipo = currTassonomia("Tassonomia").ToString & "-" & currTassonomia("Tipo").ToString
+        Att_Att.TassonomiaUnit = currTassonomia("Unit")
+        currTassonomia.WhereString = "Versione = ? AND TipoDati = ?"
+        currTassonomia.Param(0) = currTassonomia("Versione")
+        currTassonomia.Param(1) = AppDBBaseClass.XBRLTassonomieTeste.TipoDati.Dati_Anagrafici
+        currTassonomia.GetTable()
+
+        Dim currDatiAnagrafici As New AppDBBaseClass.XBRLTassonomieDatiAnagrafici(AppEnv.EnvConnGlobal.Conn, "TassonomieDatiAnagrafici", CType(currTassonomia("Codice"), Integer))
+        currDatiAnagrafici.GetTable()
+        Dim currTassonomieRighe As New AppDBBaseClass.XBRLTassonomieRighe(AppEnv.EnvConnGlobal.Conn, "TassonomieRighe")
+        currTassonomieRighe.WhereString = "Codice = ? or Codice = ?"
+        currTassonomieRighe.Param(0) = CodTassonomia
+        currTassonomieRighe.Param(1) = currTassonomia("Codice")
+        currTassonomieRighe.GetTable()
+
+        ' The XBRL notes of the balance on the notes taxonomy of its structure.
+        Dim CodTassonomiaNI As Integer = AppDBBaseClass.StruttureTeste.GetCodTassonomiaNI(AppEnv.EnvConnGlobal.Conn, prvTesteBilancio("CodStruttura"))
+        Dim currTassonomieRigheNI As New AppDBBaseClass.XBRLTassonomieRigheNI(AppEnv.EnvConnGlobal.Conn, "TassonomieRigheNI")
+        currTassonomieRigheNI.WhereString = "Codice = ?"
+        currTassonomieRigheNI.Param(0) = CodTassonomiaNI
+        currTassonomieRigheNI.GetTable()
+        Dim currXBRLRigheNI As New AppDBBaseClass.XBRLNotaRighe(AppEnv.EnvConnLocal.Conn, "XBRLNotaRighe", AppEnv.EnvConnGlobal.Conn)
+        currXBRLRigheNI.WhereString = "NotaID = ? AND CodTassonomia = ? AND TipoTassonomia IN ('Introduzione', 'Commento', 'Cella') AND NOT Contenuto IS NULL AND Contenuto <> ''"
+        currXBRLRigheNI.Param(0) = AppDBBaseClass.Nota.GetCodNotaXBRL(AppEnv.EnvConnLocal.Conn, prvTesteBilancio("Codice"))
+        currXBRLRigheNI.Param(1) = CodTassonomiaNI
+        currXBRLRigheNI.GetTable()
+
+        Att_Att.RigheConti_A = RigheBil.GetDataTable
+        Att_Att.RigheConti_B = ConPrecRow.GetDataTable
+        Att_Att.TassonomieRighe = currTassonomieRighe.GetDataTable
+        Att_Att.AziendaId = currAzienda("Stato").ToString
+        Att_Att.DatiAnagrafici = currDatiAnagrafici.GetDatiAzienda(AppEnv.EnvAziende.AziendaCorrente)
+        Att_Att.TassonomieRigheNI = currTassonomieRigheNI.GetDataTable
+        Att_Att.RigheNI = currXBRLRigheNI.GetDataTable
+
+        ' The unit is the symbol of the exported currency, "eur" when it has none.
+        Dim Simbolo As Object = prvDivise.SelectRow("Codice = '" & prvTesteBilancio(IIf(Att_Att.SecondaDivisa, "CodSecondaDivisa", "CodPrimaDivisa")) & "'")(0)("Simbolo")
+        Att_Att.UnitId = IIf(CStr(Simbolo & "") <> "", Simbolo & "", "eur")
+        Att_Att.Decimali = CInt(IIf(Att_Att.SecondaDivisa, prvTesteBilancio("DecimaliContoSD"), prvTesteBilancio("DecimaliContoPD")))
+
+        Att_Att.createXBRL(fileDialog.FileName)
+    End Sub
+
+    ''' <summary>
     ''' A DBNull Origine is treated as 0, a plain statement. Values other than 0 to 3 leave the
     ''' buttons as they were.
     ''' </summary>
@@ -318,6 +424,8 @@ Partial Public Class GestioneBilancioForm
         If Value Is DBNull.Value Then
             Value = 0
         End If
+        ' Only a reclassified balance has a reclassification to print.
+        Me.MIRiclassifica.Enabled = (Value = Origine.Bilancio_Riclassificato)
         Select Case Value
             Case 0
                 'Bilancio

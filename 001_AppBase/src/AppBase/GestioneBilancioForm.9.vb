@@ -61,6 +61,13 @@ Partial Public Class GestioneBilancioForm
         CopyRiclassifica(SorgenteConn, DestinazioneConn, RiclassificaID, Codice)
     End Sub
 
+    ''' <summary>
+    ''' The reclassified balance takes again the rules of its reclassification in place of its own.
+    ''' </summary>
+    Private Sub miAggiornaRiclassifica_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miAggiornaRiclassifica.Click
+        UpdateRiclassifica(AppEnv.EnvConnGlobal.Conn, AppEnv.EnvConnLocal.Conn, prvTesteBilancio.Item("CodRiclassifica"), prvTesteBilancio.Item("Codice"))
+    End Sub
+
 #End Region
 
 #Region " Toolbar Buttons Handler "

@@ -109,6 +109,27 @@ Partial Public Class TabelleCelle
     End Sub
 
     ''' <summary>
+    ''' After a cell is saved or deleted the formulas that read it are calculated again and the
+    ''' view shows the table as it now is, a deleted cell emptied. A cell written in the view is
+    ''' shown again by the view's own editor handlers.
+    ''' </summary>
+    Private Sub TabelleCelle_AfterExecDataEntryCommand() Handles Me.AfterExecDataEntryCommand
+        Select Case OperationSelected
+            Case MultiplePageForm.Operation.SAVE_RECORD
+                prvVistaTab.PopTempCellValue(prvCelle("PosRiga"), prvCelle("PosCol"))
+            Case MultiplePageForm.Operation.DELETE_RECORD
+                prvVistaTab.PopTempCellValue(DelRiga, DelCol)
+                prvVistaTab.AggiornaValoreCella(DelRiga, DelCol)
+            Case Else
+                Exit Sub
+        End Select
+        If prvEditorStatus = 1 Then Exit Sub
+        AggiornaVista()
+        VistaCellInfo = prvVistaTab.LeggiInfoCella()
+        prvVistaTabView.Invalidate()
+    End Sub
+
+    ''' <summary>
     ''' Each button opens a fresh window. Assigning it to the WithEvents field detaches the handlers
     ''' from any window opened earlier.
     ''' </summary>

@@ -264,6 +264,14 @@ Partial Public Class TabelleCelle
         prvVistaTabView.Invalidate()
         PosizionaCella()
     End Sub
+
+    ''' <summary>
+    ''' On the property panel the fields are those of the current cell's content type.
+    ''' </summary>
+    Private Sub TabellaCelle_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabellaCelle.VisibleChanged
+        If prvCelle Is Nothing OrElse Not TabellaCelle.Visible Then Exit Sub
+        MostraCampoPerTipo()
+    End Sub
 #Region " Windows Form Designer generated code "
 
 #End Region

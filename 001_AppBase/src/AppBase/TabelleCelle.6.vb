@@ -578,7 +578,7 @@ End_Label:
         Valore2.Visible = Tipo = 3
     End Sub
 
-    Private Sub TipoContenuto_EditValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TipoContenuto.EditValueChanged
+    Private Sub TipoContenuto_EditValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TipoContenuto.EditValueChanged, TipoContenuto.CloseUp, TipoContenuto.Validated
         MostraCampoPerTipo()
     End Sub
 

@@ -1044,13 +1044,13 @@ Public Class VistaTabella
         ' The cache is cleared first so no result from an earlier run is reused.
         prvAnaTab.ClearCache()
         For Each Row In Tabella.GetDataTable().Rows
-            ' Assigning Contenuto to itself still raises the DataTable's column-change events, so
-            ' any handler attached to them runs for each Numero cell with a formula.
+            ' A text cell's formula result is the Contenuto the view's calculation wrote and
+            ' accepted: assigning it to itself marks the row changed, so Update stores the text.
             If Row("TipoContenuto") = DETabellaCelle.TipiContenuto.Testo And Row("Formula") & "" <> "" Then
                 Row("Contenuto") = Row("Contenuto")
             End If
-            ' Types above Numero have PValore1 and PValore2 copied into Valore1 and Valore2 before
-            ' Update writes the table.
+            ' Number and currency cells (the types above Testo) have the amounts the view calculated,
+            ' PValore1 and PValore2, copied into Valore1 and Valore2 before Update writes the table.
             If Row("TipoContenuto") > DETabellaCelle.TipiContenuto.Testo Then
                 Row("Valore1") = Row("PValore1")
                 Row("Valore2") = Row("PValore2")
