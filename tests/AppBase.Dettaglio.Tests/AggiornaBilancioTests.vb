@@ -15,11 +15,11 @@ Public Class AggiornaBilancioTests
     Public Sub AggiornaStruttura_NuoveRigheVuoteCancellateSoloSeAZero()
         Dim Db As String = Programma.Database(Programma.Azienda)
         Bilancio.Crea(Db, 27, TipoArrotondamento.Su_Conto, 0, "EUR")
-        ' Structure 27: the balance's lines without 10 002 and 45 001, with a new 10 003.
+        ' Structure 27: the balance's lines without 10 002 and 55 001, with a new 10 003.
         Dim Sql As New List(Of String) From {"DELETE FROM StruttureRighe WHERE Codice = 27", "DELETE FROM StruttureRigheTrad WHERE Codice = 27", "DELETE FROM StruttureRigheForm WHERE Codice = 27"}
         For i As Integer = 0 To Bilancio.Righe.GetUpperBound(0)
             Dim Riga As String = Bilancio.Righe(i, 0) & " " & Bilancio.Righe(i, 1)
-            If Riga = "10 002" OrElse Riga = "45 001" Then Continue For
+            If Riga = "10 002" OrElse Riga = "55 001" Then Continue For
             Sql.Add("INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (27, '" &
                     Bilancio.Righe(i, 0) & "', '" & Bilancio.Righe(i, 1) & "', 'S', '" & Bilancio.Righe(i, 2) & "', " & Bilancio.Righe(i, 3) & ", 'F', 'F', '" & Bilancio.Righe(i, 4) & "', 0, -1, -1, 'F')")
             Sql.Add("INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (27, '" & Bilancio.Righe(i, 0) & "', '" & Bilancio.Righe(i, 1) & "', 1, '" & Bilancio.Righe(i, 5).Replace("'", "''") & "')")
@@ -47,7 +47,7 @@ Public Class AggiornaBilancioTests
 
         Assert.Equal({"10 000 300.00", "10 001 100.00", "10 002 200.00", "10 003 0.00"},
                      Programma.Righe(Db, "SELECT Conto, Sottoconto, CAST(Importo AS DECIMAL(19,2)) FROM BilanciRighe WHERE BilancioID = 27 AND Conto = '10' ORDER BY Sottoconto"))
-        Assert.Empty(Programma.Righe(Db, "SELECT Conto FROM BilanciRighe WHERE BilancioID = 27 AND Conto = '45' AND Sottoconto = '001'"))
+        Assert.Empty(Programma.Righe(Db, "SELECT Conto FROM BilanciRighe WHERE BilancioID = 27 AND Conto = '55' AND Sottoconto = '001'"))
         Assert.Equal({"Crediti verso controllate"}, Programma.Righe(Db, "SELECT Descrizione FROM BilanciTraduzioni WHERE BilancioID = 27 AND Conto = '10' AND SottoConto = '003'"))
         Assert.Equal(Bilancio.Formule.GetLength(0), Programma.Righe(Db, "SELECT Conto FROM BilanciFormule WHERE BilancioID = 27").Length)
     End Sub

@@ -57,7 +57,7 @@ Public Class AggregazioneTests
         ' 100 + 100 * 0.5 on the sub-account, 300 + 300 * 0.5 on the account.
         Assert.Equal("150.00 0.00", Bilancio.Importi(Db, 20, "10", "001"))
         Assert.Equal("450.00 0.00", Bilancio.Importi(Db, 20, "10", "000"))
-        Assert.Equal("-1.50 0.00", Bilancio.Importi(Db, 20, "55", "001"))
+        Assert.Equal("1.50 0.00", Bilancio.Importi(Db, 20, "45", "001"))
 
         ' Three digits less: thousands.
         Aggr.RiduzioneCifreImporti = 3

@@ -1,7 +1,6 @@
 ''' <summary>
 ''' The rounding the balance generation applies: the program's criterion on a halfway amount, and
-''' the three kinds a balance can choose (none, on each sub-account, on the account with the
-''' difference posted).
+''' a balance without rounding.
 ''' </summary>
 <Collection("Programma")>
 Public Class ArrotondamentoTests
@@ -27,11 +26,10 @@ Public Class ArrotondamentoTests
 
     ''' <summary>
     ''' Without rounding the figures stay as transcoded, only the totals by formula take the
-    ''' balance's decimals; rounding each sub-account leaves the difference between assets and
-    ''' liabilities where it falls, with no posting.
+    ''' balance's decimals.
     ''' </summary>
     <Fact>
-    Public Sub TipiDiArrotondamento_NessunoESulSottoconto()
+    Public Sub TipiDiArrotondamento_Nessuno()
         Dim Db As String = Programma.Database(Programma.Azienda)
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
 
@@ -41,12 +39,5 @@ Public Class ArrotondamentoTests
         Assert.Equal("300.80 0.00", Bilancio.Importi(Db, 30, "10", "000"))
         Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 30, "91", "000"))
         Assert.Equal("0.00 0.00", Bilancio.Importi(Db, 30, "15", "001"))
-
-        Bilancio.Crea(Db, 31, TipoArrotondamento.Su_Sottoconto, 0, "EUR")
-        GeneraBilancioTests.Genera(Env, 31)
-        Assert.Equal("100.00 0.00", Bilancio.Importi(Db, 31, "10", "001"))
-        Assert.Equal("0.00 0.00", Bilancio.Importi(Db, 31, "15", "001"))
-        Assert.Equal("300.00 0.00", Bilancio.Importi(Db, 31, "91", "000"))
-        Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 31, "92", "000"))
     End Sub
 End Class

@@ -42,9 +42,10 @@ Public Class GeneraBilancioTests
         Assert.Equal("300.00 0.00", Bilancio.Importi(Db, 1, "10", "000"))
         Assert.Equal("21.00 0.00", Bilancio.Importi(Db, 1, "30", "002"))
         ' Assets 300 against liabilities 301: the difference of the roundings goes to the debit
-        ' rounding row of the balance sheet, the one of the income statement to its credit row.
+        ' rounding row of the balance sheet, the one of the income statement (a result 1 too high)
+        ' to its debit (cost) row.
         Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 1, "15", "001"))
-        Assert.Equal("-1.00 0.00", Bilancio.Importi(Db, 1, "55", "001"))
+        Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 1, "45", "001"))
         Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 1, "91", "000"))
         Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 1, "92", "000"))
         Assert.Equal("20.00 0.00", Bilancio.Importi(Db, 1, "93", "000"))
