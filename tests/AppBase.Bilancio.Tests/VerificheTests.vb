@@ -42,4 +42,29 @@ Public Class VerificheTests
         End Using
         Messaggi.Stop()
     End Sub
+
+    ''' <summary>
+    ''' The first balance of a period not yet in the archive: saving it creates the period, and the
+    ''' list shows the balance with its commands on.
+    ''' </summary>
+    <Fact>
+    Public Sub PrimoBilancioDiUnNuovoPeriodoNellElenco()
+        Env.EnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoA, 12, 2026)
+        Dim Messaggi As New Risposte()
+        Try
+            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+                Clicca(f, "btnNuovo")
+                Scrivi(Campo(f, "chkPredefinito"), "T")
+                Conferma(f)
+
+                Assert.Equal("2026", Archivio.Righe(Archivio.Catalogo, "SELECT p.Esercizio FROM Periodi p INNER JOIN [" & Archivio.Db(Archivio.Azienda) & "].dbo.BilanciTeste b ON b.Periodo = p.Codice"))
+                Assert.Equal(1, f.ListGrid.GridView2.RowCount)
+                Assert.True(CType(Campo(f, "btnDettaglio"), Object).Enabled)
+            End Using
+            Assert.Empty(Messaggi.Testi)
+        Finally
+            Messaggi.Stop()
+            Archivio.Esegui(Archivio.Catalogo, "DELETE FROM Periodi WHERE Esercizio = 2026", "UPDATE Contatori SET Valore = 1 WHERE ID = 5")
+        End Try
+    End Sub
 End Class

@@ -89,6 +89,8 @@ Partial Public Class GestioneBilancioForm
                         prvTesteBilancio.Item("Periodo") = AppEnv.EnvPeriodi.PeriodoID
                     Else
                         prvTesteBilancio.Item("Periodo") = AppEnv.EnvPeriodi.CreatePeriodo
+                        ' The list, read with no period, is read again with the new one.
+                        prvTesteBilancio.Param(0) = prvTesteBilancio.Item("Periodo")
                     End If
                     Key(0) = LookUpStrBilancio.EditValue
                     prvStrutture.SeekRow(Key)
