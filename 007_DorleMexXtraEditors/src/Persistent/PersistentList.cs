@@ -225,24 +225,38 @@ namespace DorleMex.XtraEditors.Persistent {
 			if(pdd != null) {
 				for(int i = indexFrom; i < data.Count; i++) {
 					object val = data[i];
-					if(obj.Equals(pdd.GetValue(val))) return i;
+					if(SameValue(obj, pdd.GetValue(val))) return i;
 				}
 			}
 			else {
 				if(ple.GetNotInListValueExists) {
 					for(int i = indexFrom; i < data.Count; i++) {
 						object ne = ple.InternalGetNotInListValue(propName, i);
-						if(obj.Equals(ne)) return i;
+						if(SameValue(obj, ne)) return i;
 					}
 				}
 				else  
 					for(int i = indexFrom; i < data.Count; i++) {
 						object val = data[i];
-						if(obj.Equals(val)) return i;
+						if(SameValue(obj, val)) return i;
 					}
 			}
 
 			return -1;
+		}
+
+		/// <summary>
+		/// Equal values; a number also equals the same number of another numeric type (an Integer
+		/// key finds the Short of its row).
+		/// </summary>
+		static bool SameValue(object obj, object val) {
+			if(obj.Equals(val)) return true;
+			return IsNumber(obj) && IsNumber(val) && Convert.ToDecimal(obj) == Convert.ToDecimal(val);
+		}
+
+		static bool IsNumber(object obj) {
+			TypeCode code = Convert.GetTypeCode(obj);
+			return code >= TypeCode.SByte && code <= TypeCode.Decimal;
 		}
 
 		internal static object GetValueByIndex(PersistentLookUpEdit ple, string dispFieldName, int index) {
