@@ -101,7 +101,10 @@ Public Class BilanciTeste
         ' exactly 1. Only a group with no default is rejected; two defaults in one group still
         ' pass.
         If _Ambito = 0 Then
-            For Each Row In GetIntDataTable.Rows
+            Dim Righe As New ArrayList(GetIntDataTable.Rows)
+            ' A new statement joins the table only once it is saved, so it is checked as well.
+            If Not GetCurrentRow() Is Nothing AndAlso GetCurrentRow.RowState = DataRowState.Detached AndAlso GetCurrentRow.HasVersion(DataRowVersion.Proposed) Then Righe.Add(GetCurrentRow)
+            For Each Row In Righe
                 ' OrElse skips the "F" comparison when the value is DBNull.
                 If Row("PerConsolidare") Is System.DBNull.Value OrElse Row("PerConsolidare") = "F" Then
                     ' A row outside consolidation fails only when no other default exists for

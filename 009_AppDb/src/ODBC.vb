@@ -193,25 +193,24 @@ Public Class AppBindingManager
 	End Function
 
 	Public Function Update()
-		Try
-			' Pushes values still held in controls into the row before it is checked and written.
-			' Mono's EndCurrentEdit does not pull them from the controls first, as .NET's does; a
-			' new row joins the table only when its edit ends.
-			For Each Legame As Binding In prvBindingManager.Bindings
-				If Not prvMostrati.Contains(Legame) OrElse Testo(Legame.Control.GetType.GetProperty(Legame.PropertyName).GetValue(Legame.Control, Nothing)) <> prvMostrati(Legame) Then Legame.WriteValue()
-			Next
-			prvBindingManager.EndCurrentEdit()
-			If Not prvAppDbTableObj.Validating Then
-				Dim e As New AppDbValidatingErrorEventArgs(prvAppDbTableObj)
-				RaiseEvent RowValidatingError(e)
-			Else
+		' Pushes values still held in controls into the row before it is checked and written.
+		' Mono's EndCurrentEdit does not pull them from the controls first, as .NET's does.
+		For Each Legame As Binding In prvBindingManager.Bindings
+			If Not prvMostrati.Contains(Legame) OrElse Testo(Legame.Control.GetType.GetProperty(Legame.PropertyName).GetValue(Legame.Control, Nothing)) <> prvMostrati(Legame) Then Legame.WriteValue()
+		Next
+		If Not prvAppDbTableObj.Validating Then
+			Dim e As New AppDbValidatingErrorEventArgs(prvAppDbTableObj)
+			RaiseEvent RowValidatingError(e)
+		Else
+			Try
+				prvBindingManager.EndCurrentEdit()
 				prvAppDbTableObj.Update()
-			End If
-		Catch cex As System.Data.ConstraintException
-			Throw New AppDbViolatedIndex(cex, prvAppDbTableObj.TableName)
-		Catch nonall As System.Data.NoNullAllowedException
-			Throw New AppDbNoNullAllowedException(nonall, prvAppDbTableObj.TableName)
-		End Try
+			Catch cex As System.Data.ConstraintException
+				Throw New AppDbViolatedIndex(cex, prvAppDbTableObj.TableName)
+			Catch nonall As System.Data.NoNullAllowedException
+				Throw New AppDbNoNullAllowedException(nonall, prvAppDbTableObj.TableName)
+			End Try
+		End If
 	End Function
 
 	Public Function GetNewRow()
