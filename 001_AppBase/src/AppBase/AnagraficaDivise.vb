@@ -23,5 +23,13 @@ Namespace AppBase
             Me.BindComponent(txtNumeroDecimali, "EditValue", "NumeroDecimali")
         End Sub
 
+        Private Sub AnagraficaDivise_RowValidatingError(ByVal e As AppDb.AppDbValidatingErrorEventArgs) Handles MyBase.RowValidatingError
+            If e.ErrorCode = 1 Then MsgBox("Il numero di decimali non può essere maggiore di 5.", MsgBoxStyle.Critical)
+        End Sub
+
+        Private Sub AnagraficaDivise_RowIndexViolatedError() Handles MyBase.RowIndexViolatedError
+            MsgBox("Codice divisa già esistente.", MsgBoxStyle.Critical)
+        End Sub
+
     End Class
 End Namespace

@@ -53,6 +53,10 @@ Namespace AppBase
             HideListGridColumnList("TabellaGlobale")
         End Sub
 
+        Private Sub Cambi_RowValidatingError(ByVal e As AppDb.AppDbValidatingErrorEventArgs) Handles MyBase.RowValidatingError
+            If e.ErrorCode = 1 Then MsgBox("Le due divise sono obbligatorie.", MsgBoxStyle.Critical)
+        End Sub
+
         Private Sub Elenco(ByVal Editor As DorleMex.XtraEditors.LookUpEdit, ByVal Tabella As DataTable, ByVal Descrizione As String, ByVal Chiave As String)
             Editor.Properties.LookUpData.DataSource = Tabella
             Editor.Properties.PopulateColumns()

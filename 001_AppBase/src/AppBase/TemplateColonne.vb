@@ -169,6 +169,10 @@ Partial Public Class TemplateColonne
         ImpostaBordo(False)
     End Sub
 
+    Private Sub TemplateColonne_RowIndexViolatedError() Handles MyBase.RowIndexViolatedError
+        MsgBox("Esiste già una colonna in questa posizione.", MsgBoxStyle.Critical)
+    End Sub
+
     Private Sub TemplateColonne_AfterExecDataEntryCommand() Handles MyBase.AfterExecDataEntryCommand
         ImpostaBordo(DataEntryStatus = AppWindows.SinglePageForm.Operation.NEW_RECORD Or DataEntryStatus = AppWindows.SinglePageForm.Operation.MODIFY_RECORD)
     End Sub
