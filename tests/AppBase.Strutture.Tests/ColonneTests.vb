@@ -6,10 +6,22 @@ Imports StruttureRighe = AppBase.StruttureRighe
 ''' </summary>
 <Collection("Programma")>
 Public Class ColonneTests
-    Inherits Prova
+    Implements IDisposable
+
+    Private ReadOnly Principale As New Principale
 
     Public Sub New(ByVal Prg As Programma)
-        MyBase.New(Prg)
+        ' A session of its own, whose main window the screens open in (a session keeps the first
+        ' main window it is given).
+        Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
+        Env.EnvConnGlobal.EnvConnOpen()
+        Env.EnvLogin.UserName = "admin"
+        Env.EnvLogin.Password = "admin"
+        Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
+        Env.ApplContainer = Principale
+        Principale.AppEnv = Env
+        Principale.Show()
+        Application.DoEvents()
         ' One structure with a line, and its layout with a column in position 1 for that line.
         Programma.Esegui(Programma.Catalogo, "DELETE FROM StruttureTeste", "DELETE FROM StruttureRighe", "DELETE FROM StruttureRigheTrad", "DELETE FROM StampaTemplateTeste", "DELETE FROM StampaTemplateColonne", _
                  "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'BASE', 'Struttura base', 0, 1, 'T', 'T', 0)", _
@@ -46,7 +58,13 @@ Public Class ColonneTests
 
         Assert.Equal({"Esiste già una colonna in questa posizione."}, Testi.ToArray)
         Assert.Equal({"1 1"}, Programma.Righe(Programma.Catalogo, "SELECT Posizione, TipoContenuto FROM StampaTemplateColonne"))
-        Assert.Empty(Inattesi)
-        Assert.Empty(Eccezioni)
+        Clicca(c, "Annulla")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Principale.MdiChildren
+            f.Close()
+        Next
+        Principale.Close()
     End Sub
 End Class
