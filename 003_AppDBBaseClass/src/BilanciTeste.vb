@@ -36,6 +36,8 @@ Public Class BilanciTeste
         Me.DefaultValues("DivisaPercRif") = CShort(1)
         Me.DefaultValues("DecimaliPerc") = 2
         Me.DefaultValues("BloccaBilancio") = "F"
+        ' -1: a balance that no holding made.
+        Me.DefaultValues("CodHolding") = -1
     End Sub
     Public Sub New(ByRef DataAdapterConn As AppDbConnection, ByVal Name As String, ByVal PeriodoID As Integer)
         Me.New(DataAdapterConn, Name)

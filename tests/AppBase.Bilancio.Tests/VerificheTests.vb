@@ -67,4 +67,32 @@ Public Class VerificheTests
             Archivio.Esegui(Archivio.Catalogo, "DELETE FROM Periodi WHERE Esercizio = 2026", "UPDATE Contatori SET Valore = 1 WHERE ID = 5")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' A balance made on the screen is no holding's: Tabelle of the Bilancio Rettificato screen
+    ''' generates its tables and opens them.
+    ''' </summary>
+    <Fact>
+    Public Sub TabelleDelRettificatoDiUnBilancioNuovo()
+        Dim Messaggi As New Risposte(DialogResult.Yes)
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Clicca(f, "btnNuovo")
+            Scrivi(Campo(f, "chkPredefinito"), "T")
+            Conferma(f)
+        End Using
+        Dim r As New GestioneRettificato(Env.EnvLanguage)
+        r.MdiParent = Env.ApplContainer
+        r.AppEnv = Env
+        r.Show()
+        Application.DoEvents()
+        Try
+            Clicca(r, "btnTabelle")
+            Assert.NotNull(Finestra(Of TabelleTesta)())
+            Assert.Equal({"Generare Tabelle al Bilancio?"}, Messaggi.Testi.ToArray)
+        Finally
+            Messaggi.Stop()
+            If Finestra(Of TabelleTesta)() IsNot Nothing Then Finestra(Of TabelleTesta)().Close()
+            r.Close()
+        End Try
+    End Sub
 End Class
