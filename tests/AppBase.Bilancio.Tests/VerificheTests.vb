@@ -95,4 +95,31 @@ Public Class VerificheTests
             r.Close()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The balance picker of Copia bilancio lists the balances of two companies in the same
+    ''' period, each company under its own.
+    ''' </summary>
+    <Fact>
+    Public Sub SelettoreConDueSocietaNelloStessoPeriodo()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio Uno", "T")
+        Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Menu(f, "MICopiaBilancio")
+            Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
+            Try
+                Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = CType(Campo(Selettore, "AppGrid1"), AppComponents.AppGrid).GridView2
+                For i As Integer = 0 To Vista.RowCount - 1
+                    Vista.SetMasterRowExpanded(i, True)
+                Next
+                Dim Periodi As DataTable = CType(Campo(Selettore, "prvPeriodi"), DETabellePeriodi).GetDataTable
+                Assert.Equal("1 901|1 902", String.Join("|", (From r As DataRow In Periodi.Rows Order By r("CodAzienda") Select r("Codice") & " " & r("CodAzienda")).ToArray))
+            Finally
+                Selettore.Close()
+            End Try
+        End Using
+        Messaggi.Stop()
+        Assert.Empty(Messaggi.Testi)
+    End Sub
 End Class

@@ -17,12 +17,13 @@ Namespace AppBase
             prvConn = DataAdapterConn
             prvBilanci = Bilanci
             MyBase.FromString = "Periodi"
-            MyBase.KeyFieldsList = "Codice"
+            MyBase.KeyFieldsList = "Codice,CodAzienda"
             MyBase.FieldsNameList = "Codice,Esercizio,Mese,DataFine"
             MyBase.WhereString = "Codice IS NULL"
             GetTableSchema()
             FieldAzienda = New DataColumn("CodAzienda", GetType(System.Int32))
             GetIntDataTable.Columns.Add(FieldAzienda)
+            GetIntDataTable.PrimaryKey = New DataColumn() {GetIntDataTable.Columns("Codice"), FieldAzienda}
         End Sub
 
         ''' <summary>
