@@ -193,16 +193,16 @@ Public Class AppBindingManager
 	End Function
 
 	Public Function Update()
+		' Pushes values still held in controls into the row before it is checked and written.
+		' Mono's EndCurrentEdit does not pull them from the controls first, as .NET's does.
+		For Each Legame As Binding In prvBindingManager.Bindings
+			If Not prvMostrati.Contains(Legame) OrElse Testo(Legame.Control.GetType.GetProperty(Legame.PropertyName).GetValue(Legame.Control, Nothing)) <> prvMostrati(Legame) Then Legame.WriteValue()
+		Next
 		If Not prvAppDbTableObj.Validating Then
 			Dim e As New AppDbValidatingErrorEventArgs(prvAppDbTableObj)
 			RaiseEvent RowValidatingError(e)
 		Else
 			Try
-				' Pushes values still held in controls into the row before it is written. Mono's
-				' EndCurrentEdit does not pull them from the controls first, as .NET's does.
-				For Each Legame As Binding In prvBindingManager.Bindings
-					If Not prvMostrati.Contains(Legame) OrElse Testo(Legame.Control.GetType.GetProperty(Legame.PropertyName).GetValue(Legame.Control, Nothing)) <> prvMostrati(Legame) Then Legame.WriteValue()
-				Next
 				prvBindingManager.EndCurrentEdit()
 				prvAppDbTableObj.Update()
 			Catch cex As System.Data.ConstraintException
