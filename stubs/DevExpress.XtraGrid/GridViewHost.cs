@@ -68,7 +68,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			grid.CurrentCellChanged += OnCurrentCellChanged;
 			grid.CellMouseDown += OnCellMouseDown;
 			grid.CellClick += OnCellClick;
-			grid.MouseDown += (s, e) => view.RaiseMouseDown(e);
+			grid.MouseDown += OnMouseDown;
 			grid.MouseUp += OnMouseUp;
 			grid.DoubleClick += OnDoubleClick;
 			grid.KeyDown += (s, e) => view.RaiseKeyDown(e);
@@ -179,7 +179,9 @@ namespace DevExpress.XtraGrid.Views.Grid {
 						int h = baseHeight;
 						if(vr.Group == null) {
 							if(preview) h += grid.Font.Height + 2;
-							h = view.RaiseCalcRowHeight(vr.Handle, h);
+							// the handler deals in the height of the row's text; a DataGridView cell shows its text only with the frame of its template row around it
+							int frame = baseHeight - grid.Font.Height;
+							h = view.RaiseCalcRowHeight(vr.Handle, h - frame) + frame;
 						}
 						if(grid.Rows[i].Height != h) grid.Rows[i].Height = Math.Max(h, 2);
 					}
@@ -439,10 +441,17 @@ namespace DevExpress.XtraGrid.Views.Grid {
 				int x = (e.ColumnIndex < 0 ? row.X : cell.X) + e.X;
 				int glyph = (grid.RowHeadersVisible ? grid.RowHeadersWidth : 0) - grid.HorizontalScrollingOffset + vr.Group.Level * GroupIndent;
 				if(x >= glyph && x < glyph + GroupIndent) view.SetGroupExpanded(vr.Group, !vr.Group.Expanded);
-			} else if(e.ColumnIndex < 0 && view.HasDetail(vr.Handle)) {
-				view.FocusedRowHandle = vr.Handle;
-				view.SetMasterRowExpanded(vr.Handle, !view.GetMasterRowExpanded(vr.Handle));
 			}
+		}
+
+		/// <summary>A click on a master row's indicator opens or closes its detail (Mono raises no CellMouseDown for a row header).</summary>
+		void OnMouseDown(object sender, MouseEventArgs e) {
+			view.RaiseMouseDown(e);
+			DataGridView.HitTestInfo hi = grid.HitTest(e.X, e.Y);
+			GridView.VisualRow vr = hi.Type == DataGridViewHitTestType.RowHeader ? view.VisualAt(hi.RowIndex) : null;
+			if(e.Button != MouseButtons.Left || vr == null || vr.Group != null || !view.HasDetail(vr.Handle)) return;
+			view.FocusedRowHandle = vr.Handle;
+			view.SetMasterRowExpanded(vr.Handle, !view.GetMasterRowExpanded(vr.Handle));
 		}
 
 		void OnCellClick(object sender, DataGridViewCellEventArgs e) {
