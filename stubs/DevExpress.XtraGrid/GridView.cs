@@ -667,7 +667,9 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			}
 			RevealRow(handle);
 			if(host != null) host.ShowFocus();
-			if(FocusedRowChanged != null) FocusedRowChanged(this, new FocusedRowChangedEventArgs(prev, handle));
+			// the row the list's AddNew is adding is focused without the event: the form fills it in, and
+			// a handler that sends the focus back to the previous row (ValidateRow) would end it blank
+			if(FocusedRowChanged != null && !IsNewItem(GetRowItem(handle))) FocusedRowChanged(this, new FocusedRowChangedEventArgs(prev, handle));
 		}
 
 		/// <summary>Ends the edit of the row the view wrote into, raising InvalidRowException when the row refuses it.</summary>
