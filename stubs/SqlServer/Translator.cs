@@ -122,6 +122,7 @@ namespace SqlServerStandIn
             int f = FirstSig(nodes);
             if (f < 0) return "";
             MultiPartNames(nodes);
+            InformationSchemaColumns(nodes);
             tables = null;
             root = nodes;
             var first = nodes[f];
@@ -165,6 +166,27 @@ namespace SqlServerStandIn
                 {
                     l.RemoveRange(i, 2);
                 }
+            }
+        }
+
+        // INFORMATION_SCHEMA.COLUMNS as SQL Server has it: the columns of the current database, which
+        // TABLE_CATALOG names (MariaDB has "def" there and lists every database), in schema dbo.
+        void InformationSchemaColumns(List<Node> l)
+        {
+            for (int i = 0; i < l.Count; i++)
+            {
+                if (l[i].IsGroup) { InformationSchemaColumns(l[i].Kids); continue; }
+                if (i + 2 >= l.Count || !l[i].IsIdent || !string.Equals(l[i].Tok.Value, "information_schema", StringComparison.OrdinalIgnoreCase)
+                    || !l[i + 1].IsKind(Tk.Dot) || !l[i + 2].IsIdent || !string.Equals(l[i + 2].Tok.Value, "columns", StringComparison.OrdinalIgnoreCase)) continue;
+                int n = NextSig(l, i + 2);
+                bool alias = n >= 0 && (l[n].Is("AS") || (l[n].IsIdent && !Keywords.Contains(l[n].Tok.Value)));
+                l.RemoveRange(i, 3);
+                l.InsertRange(i, new[] {
+                    Node.Raw("(SELECT "), new Node { Tok = new Token(Tk.Str, "'" + currentDb + "'", currentDb ?? "") },
+                    Node.Raw(" AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, COLUMN_DEFAULT, IS_NULLABLE, DATA_TYPE, "
+                           + "CHARACTER_MAXIMUM_LENGTH, CHARACTER_OCTET_LENGTH, NUMERIC_PRECISION FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE())"
+                           + (alias ? "" : " AS COLUMNS")) });
+                i += 2;
             }
         }
 

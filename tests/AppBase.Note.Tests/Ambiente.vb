@@ -39,7 +39,8 @@ Public Class Ambiente
         ' The XBRL structure 2 with the balance taxonomy 40 and the note taxonomy 41 of its version: an
         ' introduction, a comment and the schedule PROSP, whose column COLVAL holds the cells TERRENI
         ' and FABBRICATI, taken from the structure table IMMXBRL.
-        Esegui(Catalogo, _
+        ' The taxonomies and sections of the script's first data make way for these.
+        Esegui(Catalogo, "DELETE FROM XBRLTassonomieTeste", "DELETE FROM XBRLTassonomieSezioni", _
             "INSERT INTO XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, TipoDati, CodTradDef) VALUES (40, 'Bilancio', 'Bilancio', 'itcc-ci-2018-11-04', 1, 1)", _
             "INSERT INTO XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, TipoDati, CodTradDef) VALUES (41, 'Nota integrativa', 'Nota integrativa', 'itcc-ci-2018-11-04', 3, 1)", _
             "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale, CodTassonomia) VALUES (2, 'XB', 'Struttura XBRL', 1, 'T', 40)", _

@@ -14,18 +14,27 @@ namespace AppBase.Web.Tests
 {
     /// <summary>
     /// A copy of the site (001_AppBase/src/Web) served by the host on a free port, on its own
-    /// database PlatFormWebTests, made from App_Data/PlatFormV1.0.sql on the SQL Server stand-in.
+    /// database PlatFormWebTests, made from App_Data/PlatFormV1.0.sql on the SQL Server stand-in
+    /// (at the port SQLSERVER_PORT names).
     /// </summary>
-    public sealed class WebSite : IDisposable
+    public class WebSite : IDisposable
     {
         public const string Catalog = "PlatFormWebTests";
-        const string Server = "Data Source=127.0.0.1;User ID=sa;Password=sa;Pooling=false";
+        static readonly string DataSource = "127.0.0.1" + (string.IsNullOrEmpty(Environment.GetEnvironmentVariable("SQLSERVER_PORT")) ? "" : "," + Environment.GetEnvironmentVariable("SQLSERVER_PORT"));
+        static readonly string Server = "Data Source=" + DataSource + ";User ID=sa;Password=sa;Pooling=false";
 
         readonly string dir;
         readonly Process host;
+        readonly string catalog;
 
-        public WebSite()
+        public WebSite() : this(Catalog)
         {
+        }
+
+        /// <summary>The site on the database of that name.</summary>
+        protected WebSite(string catalog)
+        {
+            this.catalog = catalog;
             string root = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(typeof(WebSite).Assembly.Location), "..", "..", "..", ".."));
             string source = Path.Combine(root, "001_AppBase", "src", "Web");
             dir = Path.Combine(Path.GetTempPath(), "appbase-web-" + Guid.NewGuid().ToString("N"));
@@ -35,7 +44,9 @@ namespace AppBase.Web.Tests
             BaseUrl = "http://127.0.0.1:" + port + "/";
             Edit("bin/WebHost.exe.config", s => s.Replace("key=\"port\" value=\"8090\"", "key=\"port\" value=\"" + port + "\""));
             Edit("config/signon.config", s => s.Replace("http://127.0.0.1:8090/", BaseUrl));
-            Edit("Web.config", s => s.Replace("Initial Catalog=PlatFormV1.0", "Initial Catalog=" + Catalog));
+            const string connection = "Data Source=127.0.0.1;User ID=sa;Password=sa;Initial Catalog=PlatFormV1.0";
+            Assert.Contains(connection, File.ReadAllText(Path.Combine(dir, "Web.config")));
+            File.WriteAllText(Path.Combine(dir, "Web.config"), File.ReadAllText(Path.Combine(dir, "Web.config")).Replace(connection, "Data Source=" + DataSource + ";User ID=sa;Password=sa;Initial Catalog=" + catalog));
             CreateDatabase(File.ReadAllText(Path.Combine(dir, "App_Data", "PlatFormV1.0.sql")));
 
             host = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(dir, "bin", "WebHost.exe") + "\"")
@@ -56,21 +67,21 @@ namespace AppBase.Web.Tests
         /// <summary>The application's database (for rows no page of the application writes).</summary>
         public SqlConnection Open()
         {
-            var c = new SqlConnection(Server + ";Initial Catalog=" + Catalog);
+            var c = new SqlConnection(Server + ";Initial Catalog=" + catalog);
             c.Open();
             return c;
         }
 
-        static void CreateDatabase(string script)
+        void CreateDatabase(string script)
         {
             using (var c = new SqlConnection(Server + ";Initial Catalog=master"))
             {
                 c.Open();
-                try { new SqlCommand("DROP DATABASE [" + Catalog + "]", c).ExecuteNonQuery(); }
+                try { new SqlCommand("DROP DATABASE [" + catalog + "]", c).ExecuteNonQuery(); }
                 catch (SqlException) { }
-                new SqlCommand("CREATE DATABASE [" + Catalog + "]", c).ExecuteNonQuery();
+                new SqlCommand("CREATE DATABASE [" + catalog + "]", c).ExecuteNonQuery();
             }
-            using (var c = new SqlConnection(Server + ";Initial Catalog=" + Catalog))
+            using (var c = new SqlConnection(Server + ";Initial Catalog=" + catalog))
             {
                 c.Open();
                 foreach (string batch in Regex.Split(script, @"^\s*GO\s*$", RegexOptions.Multiline))

@@ -61,6 +61,10 @@ Public Class Programma
     Private Shared Sub Copia(ByVal Parte As String, ByVal Nome As String)
         Dim Origine As String = Path.Combine(Radice, Parte & "/src/bin/Debug")
         Dim Destinazione As String = Path.Combine(Cartella, Nome)
+        ' The folders too, with those that hold no file (Documenti, Strutture Base\Nota).
+        For Each Sottocartella As String In Directory.GetDirectories(Origine, "*", SearchOption.AllDirectories)
+            Directory.CreateDirectory(Path.Combine(Destinazione, Sottocartella.Substring(Origine.Length + 1)))
+        Next
         For Each Sorgente As String In Directory.GetFiles(Origine, "*", SearchOption.AllDirectories)
             Dim Copia As String = Path.Combine(Destinazione, Sorgente.Substring(Origine.Length + 1))
             Directory.CreateDirectory(Path.GetDirectoryName(Copia))

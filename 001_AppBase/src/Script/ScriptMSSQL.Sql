@@ -1177,6 +1177,7 @@ CREATE TABLE [<Database Name>].dbo.XBRLTassonomieRigheNI (
 	TipoPeriodo nvarchar(20) NULL,
 	PeriodoRiferimento nvarchar(20) NULL,
 	Sequenza int NULL,
+	TipoContenuto char(1) NULL,
 	CONSTRAINT PK_XBRLTassonomieRigheNI PRIMARY KEY (Codice, ID, TassonomiaID)
 )
 
@@ -1491,13 +1492,13 @@ INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (12
 
 INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (13, 0, 'Stile')
 
-INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (14, 0, 'Template')
+INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (14, 1, 'Template')
 
 INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (16, 0, 'Riclassifiche')
 
 INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (17, 0, 'Attributi')
 
-INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (18, 0, 'XBRL Tassonomie')
+INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (18, 3, 'XBRL Tassonomie')
 
 INSERT INTO [<Database Name>].dbo.Contatori (ID, Valore, Descrizione) VALUES (19, 0, 'Cambio Storico')
 
@@ -1558,6 +1559,88 @@ INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grass
 INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (-11, 'Nuovo', NULL, NULL, 'F', 'F', 'F', 'F', NULL, '0,128,0', 'T', 'T')
 
 INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (-12, 'Modificato', NULL, NULL, 'F', 'F', 'F', 'F', NULL, '0,0,192', 'T', 'T')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, Tipo, TipoDati, CodTradDef, Tassonomia, NameSpace, DataRilascio, Unit, NomeFileSchema) VALUES (1, 'Bilancio', 'Bilancio d''esercizio', 'itcc-ci-2018-11-04', 'ese', 1, 1, 'itcc-ci', 'http://www.infocamere.it/itnn/fr/itcc/ci/', '20181104', 'iso4217', 'itcc-ci-ese-2018-11-04.xsd')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, Tipo, TipoDati, CodTradDef, Tassonomia, NameSpace, DataRilascio, Unit, NomeFileSchema) VALUES (2, 'Nota integrativa', 'Nota integrativa', 'itcc-ci-2018-11-04', 'ese', 3, 1, 'itcc-ci', 'http://www.infocamere.it/itnn/fr/itcc/ci/', '20181104', 'iso4217', 'itcc-ci-ese-2018-11-04.xsd')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieTeste (Codice, DescTassonomia, Descrizione, Versione, Tipo, TipoDati, CodTradDef, Tassonomia, NameSpace, DataRilascio, Unit, NomeFileSchema) VALUES (3, 'Informazioni', 'Dati anagrafici', 'itcc-ci-2018-11-04', 'info', 2, 1, 'itcc-ci', 'http://www.infocamere.it/itnn/fr/itcc/ci/', '20181104', 'iso4217', 'itcc-ci-ese-2018-11-04.xsd')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (1, 'itcc-ci_CreditiVersoClienti', 'Crediti verso clienti', 1, 1, 'M', 'A', 'i', NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (1, 'itcc-ci_DisponibilitaLiquide', 'Disponibilità liquide', 2, 1, 'M', 'A', 'i', NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (1, 'itcc-ci_Capitale', 'Capitale', 3, 1, 'M', 'N', 'i', NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (1, 'itcc-ci_DebitiVersoFornitori', 'Debiti verso fornitori', 4, 1, 'M', 'P', 'i', NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (1, 'itcc-ci_RicaviVenditePrestazioni', 'Ricavi delle vendite e delle prestazioni', 5, 1, 'M', 'R', 'd', NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (1, 'itcc-ci_UtilePerditaEsercizio', 'Utile (perdita) dell''esercizio', 6, 1, 'M', 'N', 'd', NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiDenominazione', 'Denominazione', 1, 2, 'A', NULL, 'i', 'RagioneSociale')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiSede', 'Sede', 2, 2, 'A', NULL, 'i', 'Citta')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiPartitaIva', 'Partita IVA', 3, 2, 'A', NULL, 'i', 'PartitaIva')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiCapitaleSociale', 'Capitale sociale', 4, 2, 'M', NULL, 'i', 'CapitaleSociale')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (1, 'itcc-ci_CreditiVersoClienti', 1, 'Crediti verso clienti', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (1, 'itcc-ci_DisponibilitaLiquide', 1, 'Disponibilità liquide', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (1, 'itcc-ci_Capitale', 1, 'Capitale', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (1, 'itcc-ci_DebitiVersoFornitori', 1, 'Debiti verso fornitori', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (1, 'itcc-ci_RicaviVenditePrestazioni', 1, 'Ricavi delle vendite e delle prestazioni', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (1, 'itcc-ci_UtilePerditaEsercizio', 1, 'Utile (perdita) dell''esercizio', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (3, 'itcc-ci_DatiAnagraficiDenominazione', 1, 'Denominazione', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (3, 'itcc-ci_DatiAnagraficiSede', 1, 'Sede', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (3, 'itcc-ci_DatiAnagraficiPartitaIva', 1, 'Partita IVA', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (3, 'itcc-ci_DatiAnagraficiCapitaleSociale', 1, 'Capitale sociale', 0)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieSezioni (SezioneID, Ordine, Descrizione) VALUES (1, 1, 'Parte iniziale')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieSezioni (SezioneID, Ordine, Descrizione) VALUES (2, 2, 'Attivo')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieSezioni (SezioneID, Ordine, Descrizione) VALUES (3, 3, 'Parte finale')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, TipoPeriodo, PeriodoRiferimento, Sequenza, TipoContenuto) VALUES (2, 1, 'itcc-ci_NotaIntegrativaParteIniziale', 1, 'Introduzione', '', NULL, NULL, 'd', '0', 1, NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, TipoPeriodo, PeriodoRiferimento, Sequenza, TipoContenuto) VALUES (2, 2, 'itcc-ci_CriteriValutazione', 1, 'Commento', '', NULL, NULL, 'd', '0', 2, NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, TipoPeriodo, PeriodoRiferimento, Sequenza, TipoContenuto) VALUES (2, 3, 'itcc-ci_ImmobilizzazioniMateriali', 2, 'Prospetto', '', '', 'itcc-ci_ImmobilizzazioniMateriali', 'd', '0', 3, NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, TipoPeriodo, PeriodoRiferimento, Sequenza, TipoContenuto) VALUES (2, 4, 'itcc-ci_ImmobilizzazioniMaterialiValoreBilancio', 2, 'Colonna', 'itcc-ci_ImmobilizzazioniMateriali', NULL, NULL, 'i', '0', 4, NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, TipoPeriodo, PeriodoRiferimento, Sequenza, TipoContenuto) VALUES (2, 5, 'itcc-ci_TerreniFabbricati', 2, 'Cella', 'itcc-ci_ImmobilizzazioniMaterialiValoreBilancio', NULL, NULL, 'i', '0', 5, 'M')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, TipoPeriodo, PeriodoRiferimento, Sequenza, TipoContenuto) VALUES (2, 6, 'itcc-ci_ImpiantiMacchinario', 2, 'Cella', 'itcc-ci_ImmobilizzazioniMaterialiValoreBilancio', NULL, NULL, 'i', '0', 6, 'M')
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, Sezione, Tipo, Link, TipoProspetto, CodiceProspetto, TipoPeriodo, PeriodoRiferimento, Sequenza, TipoContenuto) VALUES (2, 7, 'itcc-ci_NotaIntegrativaParteFinale', 3, 'Commento', '', NULL, NULL, 'd', '0', 7, NULL)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (2, 'itcc-ci_NotaIntegrativaParteIniziale', 1, 'Parte iniziale', 1)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (2, 'itcc-ci_CriteriValutazione', 1, 'Criteri di valutazione', 2)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (2, 'itcc-ci_ImmobilizzazioniMateriali', 1, 'Immobilizzazioni materiali', 3)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (2, 'itcc-ci_ImmobilizzazioniMaterialiValoreBilancio', 1, 'Valore di bilancio', 4)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (2, 'itcc-ci_TerreniFabbricati', 1, 'Terreni e fabbricati', 5)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (2, 'itcc-ci_ImpiantiMacchinario', 1, 'Impianti e macchinario', 6)
+
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (2, 'itcc-ci_NotaIntegrativaParteFinale', 1, 'Parte finale', 7)
+
+INSERT INTO [<Database Name>].dbo.StampaTemplateTeste (Codice, CodInterno, CodStruttura, Descrizione, TipoConto) VALUES (1, 'STD', 1, 'Layout di colonna', 'A,P,N,C,R,O')
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 10, -1, 0, 'Menu_File', 'File', 1, 'T', 'F')
 
