@@ -1578,11 +1578,11 @@ INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Des
 
 INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (1, 'itcc-ci_UtilePerditaEsercizio', 'Utile (perdita) dell''esercizio', 6, 1, 'M', 'N', 'd', NULL)
 
-INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiDenominazione', 'Denominazione', 1, 2, 'A', NULL, 'i', 'RagioneSociale')
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiDenominazione', 'Denominazione', 1, 2, 'S', NULL, 'i', 'RagioneSociale')
 
-INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiSede', 'Sede', 2, 2, 'A', NULL, 'i', 'Citta')
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiSede', 'Sede', 2, 2, 'S', NULL, 'i', 'Citta')
 
-INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiPartitaIva', 'Partita IVA', 3, 2, 'A', NULL, 'i', 'PartitaIva')
+INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiPartitaIva', 'Partita IVA', 3, 2, 'S', NULL, 'i', 'PartitaIva')
 
 INSERT INTO [<Database Name>].dbo.XBRLTassonomieRighe (Codice, TassonomiaID, Descrizione, Ordine, TipoDati, TipoContenuto, TipoConto, TipoPeriodo, AnagraficaAssociata) VALUES (3, 'itcc-ci_DatiAnagraficiCapitaleSociale', 'Capitale sociale', 4, 2, 'M', NULL, 'i', 'CapitaleSociale')
 
