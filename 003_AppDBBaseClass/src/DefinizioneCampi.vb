@@ -46,7 +46,7 @@ Public Class DefinizioneCampi
                 If Not IsDBNull(Riga("Codice")) Then
                     Esegui("INSERT INTO Tracciati_Righe (Codice,Sequenza,NomeCampoExt,CampoExtDa,CampoExtA,NomeCampoInt,TipoCampoInt,Chiave,ValoriNull,ValoreDefault,TabellaGlobale) " & _
                            "VALUES (?,?,?,?,?,?,?,?,?,?,?)", Riga("Codice"), Riga("Sequenza"), Riga("NomeCampoExt"), Riga("CampoExtDa"), Riga("CampoExtA"), _
-                           Riga("Nome"), Riga("TipoCampoInt"), Riga("ChiaveDef"), Riga("ValoriNullDef"), Riga("ValoreDefault"), "T")
+                           Riga("Nome"), IIf(IsDBNull(Riga("TipoCampoInt")), Riga("Tipo"), Riga("TipoCampoInt")), Riga("ChiaveDef"), Riga("ValoriNullDef"), Riga("ValoreDefault"), "T")
                 End If
             ElseIf IsDBNull(Riga("Codice")) Then
                 Esegui("DELETE FROM Tracciati_Righe WHERE Codice=? AND Sequenza=? AND NomeCampoExt=?", Riga("tempCodice"), prvSequenza, Riga("NomeCampoExtGlb"))

@@ -21,6 +21,9 @@ Public Class TracciatoTeste : Inherits AppDbLGTable
         'Setto la tabella globale che legge sempre i dati comuni a tutto il gruppo
         MyBase.DefaultValues("TabellaGlobale") = "T"
         MyBase.DefaultValues("Utilizzabile") = "F"
+        ' The tables a layout fills are in the company's database; rows with errors are imported.
+        MyBase.DefaultValues("TabellaLocale") = "T"
+        MyBase.DefaultValues("NonImportareRigaSeErrore") = "F"
 
     End Sub
 

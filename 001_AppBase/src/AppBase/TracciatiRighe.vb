@@ -287,6 +287,8 @@ Public Class TracciatiRighe
             prvDef("Sequenza") = Sequenza
             If EspandiTracciato And IsDBNull(prvDef("NomeCampoExtDef")) Then
                 prvDef("NomeCampoExt") = CStr(CInt(TrovaMax(prvDef.GetDataTable.Select("NOT NomeCampoExt IS NULL"))) + 1)
+            Else
+                prvDef("NomeCampoExt") = CStr(prvDef("NomeCampoExtDef")).PadLeft(2, "0")
             End If
         End If
     End Sub

@@ -714,7 +714,7 @@ Partial Public Class TracciatiTeste
         Me.NonImportareRigaSeErrore.Location = CType(resources.GetObject("NonImportareRigaSeErrore.Location"), System.Drawing.Point)
         Me.NonImportareRigaSeErrore.Name = "NonImportareRigaSeErrore"
         Me.NonImportareRigaSeErrore.Properties.AllowFocused = CType(resources.GetObject("resource.AllowFocused8"), Boolean)
-        Me.NonImportareRigaSeErrore.Properties.AllowGrayed = True
+        Me.NonImportareRigaSeErrore.Properties.AllowGrayed = False
         Me.NonImportareRigaSeErrore.Properties.AutoHeight = CType(resources.GetObject("resource.AutoHeight8"), Boolean)
         Me.NonImportareRigaSeErrore.Properties.Border3D = CType(resources.GetObject("resource.Border3D"), Boolean)
         Me.NonImportareRigaSeErrore.Properties.BorderSides = CType(resources.GetObject("resource.BorderSides8"), DorleMex.XtraEditors.Controls.BorderSide)

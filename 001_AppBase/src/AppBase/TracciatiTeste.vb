@@ -30,6 +30,8 @@ Partial Public Class TracciatiTeste
     Dim ContTrac As AppDBBaseClass.Contatore
 
     Dim prvCodTabDef As Integer
+    ''' <summary>The sample file of each layout shown in this window, by its code.</summary>
+    Dim ElencoFileEsempio As New Hashtable
 
     Dim currDettaglioCampi As New TracciatiRighe(Nothing)
     ''' <summary>
@@ -123,6 +125,10 @@ Partial Public Class TracciatiTeste
         NomeTabella.Properties.LookUpData.DisplayField = "Descrizione"
         NomeTabella.Properties.LookUpData.KeyField = "Nome"
         NomeTabella.Properties.LookUpData.ListFields("Codice").Visible = False
+        prvTraccDefParam = New TracciatiDefParam(appenv.EnvConnGlobal.Conn, "TracciatiDefParam")
+        prvTraccDefParam.WhereString = "Codice=?"
+        prvTracciatiParam = New TracciatoParametri(appenv.EnvConnGlobal.Conn, "Tracciati_Righe_Parametri")
+        prvTracciatiParam.WhereString = "Codice=? AND Sequenza=?"
 
         ' The kinds of source and of text flow that the import engines read
         ' (ImpExpData.ExternalSourceType, ImpExpData.ExtSrcTxt.TypeIE).
@@ -135,6 +141,9 @@ Partial Public Class TracciatiTeste
         ElencoDelimCampo.Add(New ValueDescriptionItem(",", ","))
         ElencoDelimCampo.Add(New ValueDescriptionItem(Chr(9), ResourceMgr.GetString("Tabulazione")))
         ElencoDelimCampo.Add(New ValueDescriptionItem("|", "|"))
+        ElencoDelimRiga.Add(New ValueDescriptionItem(vbCrLf, "CR+LF"))
+        ElencoDelimRiga.Add(New ValueDescriptionItem(vbLf, "LF"))
+        ElencoDelimRiga.Add(New ValueDescriptionItem(vbCr, "CR"))
         ElencoDelimStringa.Add(New ValueDescriptionItem(System.DBNull.Value, ResourceMgr.GetString("Nessuno")))
         ElencoDelimStringa.Add(New ValueDescriptionItem("""", """"))
         ElencoDelimStringa.Add(New ValueDescriptionItem("'", "'"))
@@ -148,6 +157,7 @@ Partial Public Class TracciatiTeste
         ImpostaElenco(TipoFileExt, ElencoTipoFileExt)
         ImpostaElenco(TipoFlusso, ElencoTipoFlusso)
         ImpostaElenco(SeparatoreCampo, ElencoDelimCampo)
+        ImpostaElenco(SeparatoreRiga, ElencoDelimRiga)
         ImpostaElenco(DelimitStringa, ElencoDelimStringa)
         ImpostaElenco(SeparatoreDecimali, ElencoSepDecimali)
         ImpostaElenco(SeparatoreMigliaia, ElencoSepMigliaia)
@@ -188,6 +198,60 @@ Partial Public Class TracciatiTeste
         End If
     End Sub
 
+    ''' <summary>
+    ''' A saved head keeps its sample file and gets the parameters of its table's definition
+    ''' (TracciatiDefParam) that it lacks, whose values the import sets (Tracciati_Righe_Parametri).
+    ''' </summary>
+    Private Sub TracciatiTeste_AfterUpdate() Handles MyBase.AfterUpdate
+        ElencoFileEsempio(prvTracciatiTeste("Codice")) = NomeFilePredef.Text
+        prvTraccDefParam.Param(0) = ElencoDefTab.GetCodeFromName(prvTracciatiTeste("NomeTabella") & "")
+        prvTraccDefParam.GetTable()
+        prvTracciatiParam.Param(0) = prvTracciatiTeste("Codice")
+        prvTracciatiParam.Param(1) = prvTracciatiTeste("Sequenza")
+        prvTracciatiParam.GetTable()
+        For Each Parametro As DataRow In prvTraccDefParam.GetDataTable.Rows
+            If prvTracciatiParam.SelectRow("NomeCampoInt='" & Parametro("Nome") & "'").Length = 0 Then
+                prvTracciatiParam.GetNewRow()
+                prvTracciatiParam("Codice") = prvTracciatiTeste("Codice")
+                prvTracciatiParam("Sequenza") = prvTracciatiTeste("Sequenza")
+                prvTracciatiParam("NomeCampoInt") = Parametro("Nome")
+                prvTracciatiParam.Insert()
+            End If
+        Next
+        prvTracciatiParam.Update()
+    End Sub
+
+    ''' <summary>
+    ''' The head shown brings its own sample file and the separators its flow uses.
+    ''' </summary>
+    Private Sub TracciatiTeste_RowChanged(ByRef sender As Object, ByVal rowtype As AppWindows.SinglePageForm.RowType) Handles MyBase.RowChanged
+        If prvTracciatiTeste.GetCurrentRow Is Nothing Then Exit Sub
+        NomeFilePredef.Text = ElencoFileEsempio(prvTracciatiTeste("Codice")) & ""
+        AbilitaSeparatori(prvTracciatiTeste("TipoFlusso"))
+    End Sub
+
+    Private Sub TipoFlusso_CloseUp(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.CloseUpEventArgs) Handles TipoFlusso.CloseUp
+        AbilitaSeparatori(e.Value)
+    End Sub
+
+    ''' <summary>
+    ''' A fixed-width flow has no field separator, text delimiter or row separator.
+    ''' </summary>
+    Private Sub AbilitaSeparatori(ByVal Flusso As Object)
+        Dim Separatori As Boolean = IsDBNull(Flusso) OrElse Flusso Is Nothing OrElse CInt(Flusso) <> ImpExpData.ExtSrcTxt.TypeIE.Fixed
+        SeparatoreCampo.Enabled = Separatori
+        DelimitStringa.Enabled = Separatori
+        SeparatoreRiga.Enabled = Separatori
+    End Sub
+
+    ''' <summary>
+    ''' A separator or delimiter typed by hand joins the list of its editor, which then keeps it.
+    ''' </summary>
+    Private Sub Separatore_ProcessNewValue(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ProcessNewValueEventArgs) Handles DelimitStringa.ProcessNewValue, SeparatoreCampo.ProcessNewValue, SeparatoreDecimali.ProcessNewValue, SeparatoreMigliaia.ProcessNewValue, SeparatoreRiga.ProcessNewValue
+        CType(sender.LookUpData.DataSource, ArrayList).Add(New ValueDescriptionItem(e.DisplayValue, e.DisplayValue))
+        e.Handled = True
+    End Sub
+
     Private Sub TracciatiTeste_RowValidatingError(ByVal e As AppDb.AppDbValidatingErrorEventArgs) Handles MyBase.RowValidatingError
         Select Case e.ErrorCode
             Case 1 To 4
@@ -226,6 +290,7 @@ Partial Public Class TracciatiTeste
     ''' </summary>
     Private Sub NomeFilePredef_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles NomeFilePredef.ButtonClick
         If OpenFileDialog1.ShowDialog() = DialogResult.OK Then NomeFilePredef.Text = OpenFileDialog1.FileName
+        If prvTracciatiTeste.GetCurrentRow IsNot Nothing Then ElencoFileEsempio(prvTracciatiTeste("Codice")) = NomeFilePredef.Text
     End Sub
 
 End Class

@@ -1559,6 +1559,72 @@ INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grass
 
 INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (-12, 'Modificato', NULL, NULL, 'F', 'F', 'F', 'F', NULL, '0,0,192', 'T', 'T')
 
+INSERT INTO [<Database Name>].dbo.TracciatiDefTabelle (Codice, Nome, Descrizione) VALUES (1, 'DatiBilancio', 'Dati di bilancio')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefTabelle (Codice, Nome, Descrizione) VALUES (2, 'DatiExtra', 'Dati extracontabili')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefTabelle (Codice, Nome, Descrizione) VALUES (3, 'DatiEsterni', 'Dati esterni')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefTabelle (Codice, Nome, Descrizione) VALUES (4, 'TabelleFisse', 'Tabelle a struttura fissa')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefTabelle (Codice, Nome, Descrizione) VALUES (5, 'TabelleVariabili', 'Tabelle a struttura variabile')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefParam (Codice, Nome, Descrizione, Tipo, Necessario) VALUES (1, 'CodDefinizione', 'Codice dei dati importati', 1, 'T')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefParam (Codice, Nome, Descrizione, Tipo, Necessario) VALUES (2, 'CodDefinizione', 'Codice dei dati importati', 1, 'T')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefParam (Codice, Nome, Descrizione, Tipo, Necessario) VALUES (3, 'CodDefinizione', 'Codice dei dati importati', 1, 'T')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodExt', 'Codice esterno della società', 10, 'F', 'F', 'F', '1')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodInterno', 'Numero di riga', 1, 'F', 'T', 'F', '1')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodConto', 'Conto', 10, 'T', 'F', 'T', '2')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'Descrizione', 'Descrizione', 10, 'T', 'F', 'T', '3')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'Importo', 'Importo', 1, 'T', 'F', 'T', '4')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'SocietaExt', 'Società esterna', 10, 'F', 'F', 'T', '5')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (2, 'CodInterno', 'Numero di riga', 1, 'T', 'T', 'F', '1')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (2, 'Codice', 'Codice', 10, 'T', 'F', 'T', '2')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (2, 'Descrizione', 'Descrizione', 10, 'T', 'F', 'T', '3')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (2, 'Valore', 'Valore', 1, 'F', 'F', 'T', '4')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (2, 'Testo', 'Testo', 10, 'F', 'F', 'T', '5')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (3, 'CodTabella', 'Codice della tabella', 10, 'T', 'T', 'F', '1')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (3, 'PosRiga', 'Riga', 1, 'T', 'T', 'F', '2')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (3, 'Colonna', 'Colonna', 10, 'T', 'T', 'F', '3')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (3, 'Valore', 'Valore', 1, 'F', 'F', 'T', '4')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (3, 'Testo', 'Testo', 10, 'F', 'F', 'T', '5')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (4, 'CodLocDB', 'Codice esterno della società', 10, 'T', 'T', 'F', '1')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (4, 'CodTabella', 'Codice esterno della tabella', 10, 'T', 'T', 'F', '2')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (4, 'PosRiga', 'Riga', 10, 'T', 'T', 'F', '3')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (4, 'Descrizione', 'Descrizione della riga', 10, 'T', 'F', 'T', '4')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (4, 'Valore', 'Valore', 1, 'T', 'F', 'T', '5')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (5, 'CodLocDB', 'Codice esterno della società', 10, 'T', 'T', 'F', '1')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (5, 'CodTabella', 'Codice esterno della tabella', 10, 'T', 'T', 'F', '2')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (5, 'PosRiga', 'Riga', 10, 'T', 'T', 'F', '3')
+
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (5, 'Valore', 'Valore', 1, 'T', 'F', 'T', '4')
+
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 10, -1, 0, 'Menu_File', 'File', 1, 'T', 'F')
 
 INSERT INTO [<Database Name>].dbo.Menu (MenuID, MenuItem, ItemParent, ItemType, Name, MenuCaption, MenuItemOrder, Enabled, BeginGroup) VALUES (1, 11, 10, 1, 'Configurazione', 'Configurazione', 2, 'T', 'F')

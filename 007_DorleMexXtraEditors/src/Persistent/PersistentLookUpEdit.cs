@@ -31,6 +31,9 @@ namespace DorleMex.XtraEditors.Persistent {
 		protected override void InitializeComponent() {
 			base.InitializeComponent();
 			ClassNameCore = "LookUpEdit";
+			// A lookup keeps no text editor unless its TextEditStyle asks for one; with one, text
+			// typed that is in no row goes to ProcessNewValue.
+			LockTextEditStyle = false;
 			lookUpData = new LookUpDataInfo();
 			lookUpData.ListFields.persistent = this;
 			lookUpData.iChanged += new LookUpDataInfo.PropertyChangedHandler(OnLookUpDataChanged);
