@@ -1,0 +1,185 @@
+''' <summary>
+''' Import layouts made on the Tracciati screen (F9) with their fields associated in Campi, and the
+''' balance data loaded through them by File › Importa Dati and Dati Bilancio › Importa.
+''' </summary>
+<Collection("Archivio")>
+Public Class TracciatiTests
+    Implements IDisposable
+
+    Private ReadOnly Arc As Archivio
+    Private ReadOnly Env As AppEnv
+
+    Public Sub New(ByVal Arc As Archivio)
+        Me.Arc = Arc
+        Arc.Svuota()
+        Env = Arc.NuovoAppEnv()
+        ' The archive's layouts are written without a file type, which the screen always gives.
+        Archivio.Esegui(Archivio.Catalogo, "UPDATE Tracciati_Teste SET TipoFileExt = 0 WHERE TipoFileExt IS NULL")
+    End Sub
+
+    Private Function ApriTracciati() As TracciatiTeste
+        Dim f As New TracciatiTeste(Env.EnvLanguage)
+        f.appenv = Env
+        f.MdiParent = Env.ApplContainer
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>A choice in the list of a lookup, as a click on a row of its popup makes it.</summary>
+    Private Shared Sub Scegli(ByVal Editor As DorleMex.XtraEditors.LookUpEdit, ByVal Valore As Object)
+        Editor.FindForm.ActiveControl = Editor
+        Editor.DoPopup()
+        Editor.EditValue = Valore
+        Editor.DoCloseUp()
+    End Sub
+
+    ''' <summary>Text typed in an editor that takes text, left for the next editor.</summary>
+    Private Shared Sub Digita(ByVal Editor As DorleMex.XtraEditors.TextEdit, ByVal Testo As String, ByVal Seguente As Control)
+        Editor.FindForm.ActiveControl = Editor
+        CType(Campo(Editor, "textBoxEditor"), Control).Text = Testo
+        Editor.FindForm.ActiveControl = Seguente
+    End Sub
+
+    ''' <summary>
+    ''' A new layout head of the balance data, with the file's flow and separators; Conferma saves it.
+    ''' </summary>
+    Private Sub NuovoTracciato(ByVal f As TracciatiTeste, ByVal Descrizione As String, ByVal Flusso As Integer, ByVal Separatore As String)
+        Clicca(f, "Inserisci")
+        Scrivi(Campo(f, "Descrizione"), Descrizione)
+        Scegli(Campo(f, "NomeTabella"), "DatiBilancio")
+        Scegli(Campo(f, "TipoFileExt"), 0)
+        Scegli(Campo(f, "TipoFlusso"), Flusso)
+        If Separatore IsNot Nothing Then Scegli(Campo(f, "SeparatoreCampo"), Separatore)
+        Scegli(Campo(f, "SeparatoreDecimali"), ",")
+        Scegli(Campo(f, "SeparatoreMigliaia"), ".")
+        Conferma(f)
+    End Sub
+
+    ''' <summary>
+    ''' Campi of the current layout: each field (by name) associated with its columns of the file,
+    ''' from and to; the window is then closed.
+    ''' </summary>
+    Private Sub Associa(ByVal f As TracciatiTeste, ByVal ParamArray Campi()() As Object)
+        QuandoAperta(Of TracciatiRighe)(Sub(Righe)
+                                            Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = CType(Campo(Righe, "ListGrid"), AppComponents.AppGrid).GridView2
+                                            For Each Voce() As Object In Campi
+                                                For i As Integer = 0 To Vista.RowCount - 1
+                                                    If Vista.GetDataRow(i)("Nome") = Voce(0) Then Vista.FocusedRowHandle = i
+                                                Next
+                                                Application.DoEvents()
+                                                Clicca(Righe, "Modifica")
+                                                Digita(Campo(Righe, "CampoExtDa"), Voce(1), Campo(Righe, "ValoreDefault"))
+                                                If Voce.Length > 2 Then Digita(Campo(Righe, "CampoExtA"), Voce(2), Campo(Righe, "ValoreDefault"))
+                                                Conferma(Righe)
+                                            Next
+                                        End Sub, DialogResult.OK)
+        Clicca(f, CType(Campo(f, "btnDettaglio"), ToolBarButton))
+    End Sub
+
+    ''' <summary>
+    ''' The handlers of the head: a separator typed by hand is kept and saved, "A lunghezza fissa"
+    ''' turns the separators off, each layout keeps its sample file when moving between rows, the
+    ''' check box is saved as T/F, and a saved head has the parameter its table's import sets.
+    ''' </summary>
+    <Fact>
+    Public Sub TestataConSeparatoreDigitatoEFileDiEsempio()
+        Using f As TracciatiTeste = ApriTracciati()
+            Clicca(f, "Inserisci")
+            Scrivi(Campo(f, "Descrizione"), "Saldi a cancelletto")
+            Scegli(Campo(f, "NomeTabella"), "DatiBilancio")
+            Scegli(Campo(f, "TipoFileExt"), 0)
+            Scegli(Campo(f, "TipoFlusso"), 1)
+            Assert.False(CType(Campo(f, "SeparatoreCampo"), Control).Enabled)
+            Scegli(Campo(f, "TipoFlusso"), 0)
+            Assert.True(CType(Campo(f, "SeparatoreCampo"), Control).Enabled)
+            Digita(Campo(f, "SeparatoreCampo"), "#", Campo(f, "SeparatoreDecimali"))
+            CType(Campo(f, "NonImportareRigaSeErrore"), DorleMex.XtraEditors.CheckEdit).CheckState = CheckState.Checked
+            CType(Campo(f, "NomeFilePredef"), Control).Text = "/dati/saldi.txt"
+            Conferma(f)
+            NuovoTracciato(f, "Saldi a posizioni fisse", 1, Nothing)
+            Assert.False(CType(Campo(f, "SeparatoreCampo"), Control).Enabled)
+            Assert.Equal("", CType(Campo(f, "NomeFilePredef"), Control).Text)
+
+            Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = f.ListGrid.GridView2
+            For i As Integer = 0 To Vista.RowCount - 1
+                If Vista.GetDataRow(i)("Descrizione") = "Saldi a cancelletto" Then Vista.FocusedRowHandle = i
+            Next
+            Application.DoEvents()
+            Assert.Equal("/dati/saldi.txt", CType(Campo(f, "NomeFilePredef"), Control).Text)
+            Assert.True(CType(Campo(f, "SeparatoreCampo"), Control).Enabled)
+        End Using
+
+        Assert.Equal("# T T|(null) F T", Archivio.Righe(Archivio.Catalogo, "SELECT COALESCE(SeparatoreCampo, '(null)'), NonImportareRigaSeErrore, TabellaLocale FROM Tracciati_Teste WHERE Codice < 900 ORDER BY Codice"))
+        Assert.Equal("CodDefinizione|CodDefinizione", Archivio.Righe(Archivio.Catalogo, "SELECT NomeCampoInt FROM Tracciati_Righe_Parametri WHERE Codice < 900 ORDER BY Codice"))
+    End Sub
+
+    ''' <summary>
+    ''' A delimited layout made on screen, its fields associated by column: File › Importa Dati loads
+    ''' the rows of the company's external code into its default balance with exact amounts.
+    ''' </summary>
+    <Fact>
+    Public Sub TracciatoDelimitatoPerImportaDati()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Using f As TracciatiTeste = ApriTracciati()
+            NuovoTracciato(f, "Saldi di gruppo CSV", 0, ";")
+            Associa(f, New Object() {"CodConto", 2}, New Object() {"CodExt", 1}, New Object() {"Descrizione", 3}, New Object() {"Importo", 4})
+        End Using
+        Dim Codice As Object = Archivio.Valore(Archivio.Catalogo, "SELECT Codice FROM Tracciati_Teste WHERE Descrizione = 'Saldi di gruppo CSV'")
+        Assert.Equal("T", Archivio.Valore(Archivio.Catalogo, "SELECT Utilizzabile FROM Tracciati_Teste WHERE Codice = " & Codice))
+
+        Dim NomeFile As String = Path.Combine(Arc.Cartella, "Gruppo.csv")
+        File.WriteAllLines(NomeFile, {"EXT901;C01;Clienti;1.000,40", "EXT901;F01;Fornitori;200,60"})
+        Dim Messaggi As New Risposte()
+        Using f As New ImportazioneDati
+            f.AppEnv = Env
+            f.Show()
+            Application.DoEvents()
+            Scrivi(Campo(f, "LookUpTracciato"), Codice)
+            CType(Campo(f, "ButtonEditFile"), DorleMex.XtraEditors.ButtonEdit).Text = NomeFile
+            CType(Campo(f, "btnImporta"), Button).PerformClick()
+        End Using
+        Messaggi.Stop()
+        Assert.Equal({"Importazione completata: 1 società trovate nel file."}, Messaggi.Testi.ToArray)
+        Assert.Equal("C01 Clienti 1000.40000|F01 Fornitori 200.60000", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodConto, Descrizione, Importo FROM DatiBilancio ORDER BY CodConto"))
+    End Sub
+
+    ''' <summary>
+    ''' A fixed-width layout made on screen, its fields associated by their columns from and to:
+    ''' Dati Bilancio › Importa of the balance loads the file with exact amounts.
+    ''' </summary>
+    <Fact>
+    Public Sub TracciatoAPosizioniFissePerDatiBilancio()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Using f As TracciatiTeste = ApriTracciati()
+            NuovoTracciato(f, "Saldi a posizioni fisse", 1, Nothing)
+            Associa(f, New Object() {"CodInterno", 1, 4}, New Object() {"CodConto", 5, 10}, New Object() {"Descrizione", 11, 22}, New Object() {"Importo", 23, 32})
+        End Using
+        Dim Codice As Object = Archivio.Valore(Archivio.Catalogo, "SELECT Codice FROM Tracciati_Teste WHERE Descrizione = 'Saldi a posizioni fisse'")
+
+        Dim NomeFile As String = Path.Combine(Arc.Cartella, "Saldi.txt")
+        File.WriteAllLines(NomeFile, {"0001B100  Fornitori     1.000,40", "0002B200  Clienti         200,60"})
+        Dim Messaggi As New Risposte()
+        Using f As New GestioneBilancioForm(Env.EnvLanguage)
+            f.MdiParent = Env.ApplContainer
+            f.AppEnv = Env
+            f.Show()
+            Application.DoEvents()
+            Clicca(f, "btnDatiBilancio")
+            Dim Importa As ImportaDatiExt = Finestra(Of ImportaDatiExt)()
+            Scrivi(Campo(Importa, "LookUpTracciato"), Codice)
+            Scrivi(Campo(Importa, "ButtonEditFile"), NomeFile)
+            Scrivi(Campo(Importa, "txtDescrizione"), "Saldi")
+            CType(Campo(Importa, "btnImporta"), Button).PerformClick()
+            Importa.Close()
+        End Using
+        Messaggi.Stop()
+        Assert.Equal({"Importazione completata: 2 righe lette, 0 errori."}, Messaggi.Testi.ToArray)
+        Assert.Equal("1 B100 Fornitori 1000.40000|2 B200 Clienti 200.60000", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodInterno, CodConto, Descrizione, Importo FROM DatiBilancio ORDER BY CodInterno"))
+    End Sub
+
+    ''' <summary>The layouts the tests made go, with their fields and parameters.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM Tracciati_Righe WHERE Codice < 900", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice < 900", "DELETE FROM Tracciati_Teste WHERE Codice < 900")
+    End Sub
+End Class
