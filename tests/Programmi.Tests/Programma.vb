@@ -74,7 +74,8 @@ Public Class Programma
 
     ''' <summary>
     ''' Starts the program (Bilancio: NotaUE.NET.exe, Rendiconto: Rendiconto.NET.exe) from its folder
-    ''' for the scenario Metodo of Tipo; fails with what it wrote when the scenario does not reach its end.
+    ''' for the scenario Metodo of Tipo, with the environment its start script gives it (MONO_IOMAP, the
+    ''' Italian locale); fails with what it wrote when the scenario does not reach its end.
     ''' </summary>
     Public Shared Sub Esegui(ByVal Nome As String, ByVal Programma As String, ByVal Tipo As Type, ByVal Metodo As String)
         Dim Base As String = Path.Combine(Cartella, Nome)
@@ -88,6 +89,7 @@ Public Class Programma
         Directory.CreateDirectory(Casa)
         Avvio.EnvironmentVariables("HOME") = Casa
         Avvio.EnvironmentVariables("MONO_IOMAP") = "all"
+        Avvio.EnvironmentVariables("LC_ALL") = "it_IT.UTF-8"
         Avvio.EnvironmentVariables("PROGRAMMI_SERVER") = Server
         Dim Processo As Diagnostics.Process = Diagnostics.Process.Start(Avvio)
         Dim Errori As Threading.Tasks.Task(Of String) = Processo.StandardError.ReadToEndAsync
