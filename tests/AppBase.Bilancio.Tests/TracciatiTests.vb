@@ -42,12 +42,13 @@ Public Class TracciatiTests
     End Sub
 
     ''' <summary>
-    ''' A new layout head of the balance data, with the file's flow and separators; Conferma saves it.
+    ''' A new layout head of the table (balance data unless given), with the file's flow and
+    ''' separators; Conferma saves it.
     ''' </summary>
-    Private Sub NuovoTracciato(ByVal f As TracciatiTeste, ByVal Descrizione As String, ByVal Flusso As Integer, ByVal Separatore As String)
+    Private Sub NuovoTracciato(ByVal f As TracciatiTeste, ByVal Descrizione As String, ByVal Flusso As Integer, ByVal Separatore As String, Optional ByVal Tabella As String = "DatiBilancio")
         Clicca(f, "Inserisci")
         Scrivi(Campo(f, "Descrizione"), Descrizione)
-        Scegli(Campo(f, "NomeTabella"), "DatiBilancio")
+        Scegli(Campo(f, "NomeTabella"), Tabella)
         Scegli(Campo(f, "TipoFileExt"), 0)
         Scegli(Campo(f, "TipoFlusso"), Flusso)
         If Separatore IsNot Nothing Then Scegli(Campo(f, "SeparatoreCampo"), Separatore)
@@ -178,8 +179,56 @@ Public Class TracciatiTests
         Assert.Equal("1 B100 Fornitori 1000.40000|2 B200 Clienti 200.60000", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodInterno, CodConto, Descrizione, Importo FROM DatiBilancio ORDER BY CodInterno"))
     End Sub
 
-    ''' <summary>The layouts the tests made go, with their fields and parameters.</summary>
+    ''' <summary>
+    ''' A layout of fixed tables made on screen, and a table of fixed structure made on the
+    ''' structure's tables (Strutture › Tabelle) with that layout and an external code: File ›
+    ''' Importa Tabelle finds it and fills its rows into the company's balance.
+    ''' </summary>
+    <Fact>
+    Public Sub TabellaDellaStrutturaPerImportaTabelle()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Using f As TracciatiTeste = ApriTracciati()
+            NuovoTracciato(f, "Tabelle di gruppo", 0, ";", "TabelleFisse")
+            Associa(f, New Object() {"CodLocDB", 1}, New Object() {"CodTabella", 2}, New Object() {"Descrizione", 4}, New Object() {"PosRiga", 3}, New Object() {"Valore", 5})
+        End Using
+        Dim Codice As Object = Archivio.Valore(Archivio.Catalogo, "SELECT Codice FROM Tracciati_Teste WHERE Descrizione = 'Tabelle di gruppo'")
+        Using s As New StruttureTeste
+            s.AppEnv = Env
+            s.MdiParent = Env.ApplContainer
+            s.Show()
+            Application.DoEvents()
+            Clicca(s, CType(Campo(s, "btnTabelle"), ToolBarButton))
+            Using t As TabelleTesta = Finestra(Of TabelleTesta)()
+                Clicca(t, "Inserisci")
+                Scrivi(Campo(t, "txtCodInterno"), "CRED")
+                Scrivi(Campo(t, "txtDescrizione"), "Crediti per scadenza")
+                Scrivi(Campo(t, "lueNatura"), CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STRUTTURA_FISSA))
+                Scrivi(Campo(t, "txtCodEsterno"), "TAB1")
+                Scrivi(Campo(t, "lueTracciatoID"), Codice)
+                Conferma(t)
+            End Using
+        End Using
+        Assert.Equal("CRED 1 -2 TAB1 " & Codice.ToString, Archivio.Righe(Archivio.Catalogo, "SELECT CodInterno, CodEntitaColl, Tipo, CodEsterno, TracciatoID FROM TabelleTesta"))
+
+        Dim NomeFile As String = Path.Combine(Arc.Cartella, "Tabelle.csv")
+        File.WriteAllLines(NomeFile, {"EXT901;TAB1;1;Entro l'esercizio;1.000,40", "EXT901;TAB1;2;Oltre l'esercizio;200,60"})
+        Dim Messaggi As New Risposte()
+        Using f As New ImportazioneTabelle
+            f.AppEnv = Env
+            f.Show()
+            Application.DoEvents()
+            CType(Campo(f, "ButtonEditFile"), DorleMex.XtraEditors.ButtonEdit).Text = NomeFile
+            CType(Campo(f, "btnImporta"), Button).PerformClick()
+        End Using
+        Messaggi.Stop()
+        Assert.Equal({"Importazione completata: 1 tabelle trovate nel file."}, Messaggi.Testi.ToArray)
+        Assert.Equal("CRED|TAB1_1_1 Entro l'esercizio 1000.40000|TAB1_2_1 Oltre l'esercizio 200.60000", _
+                     Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodInternoTab FROM BilanciDatiTabelle WHERE BilancioID = 100") & "|" & _
+                     Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT Codice, Descrizione, Valore FROM DatiExtra ORDER BY Codice"))
+    End Sub
+
+    ''' <summary>The layouts and structure tables the tests made go, with their fields and parameters.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM Tracciati_Righe WHERE Codice < 900", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice < 900", "DELETE FROM Tracciati_Teste WHERE Codice < 900")
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Tipo = -2 AND CodInterno = 'CRED'", "DELETE FROM Tracciati_Righe WHERE Codice < 900", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice < 900", "DELETE FROM Tracciati_Teste WHERE Codice < 900")
     End Sub
 End Class

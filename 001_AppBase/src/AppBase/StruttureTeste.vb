@@ -2,7 +2,7 @@ Namespace AppBase
     ''' <summary>
     ''' Balance structures (StruttureTeste through DEStruttureTeste): code, description, income
     ''' statement type, default translation, compatible structure, kind and XBRL taxonomy. The
-    ''' Righe button opens StruttureRighe on the lines of the selected structure.
+    ''' Righe button opens StruttureRighe on the lines of the selected structure, Tabelle its tables.
     ''' </summary>
     Public Class StruttureTeste
 
@@ -15,6 +15,7 @@ Namespace AppBase
         Private prvContatore As AppDBBaseClass.Contatore
         Private ElencoTipoStruttura As New ArrayList
         Private btnRighe As System.Windows.Forms.ToolBarButton
+        Private btnTabelle As System.Windows.Forms.ToolBarButton
 
         Public Sub New()
             MyBase.New()
@@ -94,6 +95,7 @@ Namespace AppBase
 
             AddToolBarButton(ToolBarButtonStyle.Separator, "", Nothing)
             btnRighe = AddToolBarButton(ToolBarButtonStyle.PushButton, "Righe", Nothing)
+            btnTabelle = AddToolBarButton(ToolBarButtonStyle.PushButton, "Tabelle", Nothing)
 
         End Sub
 
@@ -122,6 +124,9 @@ Namespace AppBase
             If e.Button.Equals(btnRighe) Then
                 If prvStrutture.RecordCount = 0 OrElse prvStrutture.GetCurrentRow Is Nothing Then Exit Sub
                 ApriRighe()
+            ElseIf e.Button.Equals(btnTabelle) Then
+                If prvStrutture.RecordCount = 0 OrElse prvStrutture.GetCurrentRow Is Nothing Then Exit Sub
+                ApriTabelle()
             End If
         End Sub
 
@@ -140,6 +145,24 @@ Namespace AppBase
             frmRighe.MdiParent = Me.MdiParent
             frmRighe.Show()
             Return frmRighe
+        End Function
+
+        ''' <summary>
+        ''' Opens the tables of the current structure, which its balances copy (Tabelle of the
+        ''' adjusted balance) and File › Importa Tabelle fills.
+        ''' </summary>
+        Protected Function ApriTabelle() As TabelleTesta
+            Dim frmTabelle As New TabelleTesta
+            frmTabelle.ElencoTipoBilRif.Add(New AppObject.ValueDescriptionItem(1S, "Bilancio"))
+            frmTabelle.ElencoTipoBilRif.Add(New AppObject.ValueDescriptionItem(2S, "Bilancio Rettificato"))
+            frmTabelle.AppEnv = AppEnv
+            frmTabelle.CodiceEntitaColl = prvStrutture.Item("Codice")
+            frmTabelle.TipoTabelle = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO
+            frmTabelle.InfoEntitaColl = prvStrutture.GetCurrentRow
+            frmTabelle.Text = "Tabelle della struttura " & prvStrutture.Item("CodStruttura") & " - " & prvStrutture.Item("DescStruttura")
+            frmTabelle.MdiParent = Me.MdiParent
+            frmTabelle.Show()
+            Return frmTabelle
         End Function
 
     End Class

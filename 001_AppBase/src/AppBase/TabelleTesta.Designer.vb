@@ -30,6 +30,10 @@ Namespace AppBase
         Friend WithEvents lueTraduzioneDefault As DorleMex.XtraEditors.LookUpEdit
         Friend WithEvents lblTipoBilRif As System.Windows.Forms.Label
         Friend WithEvents lueTipoBilRif As DorleMex.XtraEditors.LookUpEdit
+        Friend WithEvents lblCodEsterno As System.Windows.Forms.Label
+        Friend WithEvents txtCodEsterno As DorleMex.XtraEditors.TextEdit
+        Friend WithEvents lblTracciatoID As System.Windows.Forms.Label
+        Friend WithEvents lueTracciatoID As DorleMex.XtraEditors.LookUpEdit
 
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
             Me.lblCodice = New System.Windows.Forms.Label
@@ -50,6 +54,10 @@ Namespace AppBase
             Me.lueTraduzioneDefault = New DorleMex.XtraEditors.LookUpEdit
             Me.lblTipoBilRif = New System.Windows.Forms.Label
             Me.lueTipoBilRif = New DorleMex.XtraEditors.LookUpEdit
+            Me.lblCodEsterno = New System.Windows.Forms.Label
+            Me.txtCodEsterno = New DorleMex.XtraEditors.TextEdit
+            Me.lblTracciatoID = New System.Windows.Forms.Label
+            Me.lueTracciatoID = New DorleMex.XtraEditors.LookUpEdit
             Me.SuspendLayout()
             '
             'lblCodice
@@ -172,9 +180,36 @@ Namespace AppBase
             Me.lueTipoBilRif.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
             Me.lueTipoBilRif.Size = New System.Drawing.Size(260, 21)
             '
+            'lblCodEsterno
+            '
+            Me.lblCodEsterno.Location = New System.Drawing.Point(16, 289)
+            Me.lblCodEsterno.Name = "lblCodEsterno"
+            Me.lblCodEsterno.Size = New System.Drawing.Size(150, 16)
+            Me.lblCodEsterno.Text = "Codice esterno"
+            '
+            'txtCodEsterno
+            '
+            Me.txtCodEsterno.Location = New System.Drawing.Point(174, 286)
+            Me.txtCodEsterno.Name = "txtCodEsterno"
+            Me.txtCodEsterno.Size = New System.Drawing.Size(260, 21)
+            '
+            'lblTracciatoID
+            '
+            Me.lblTracciatoID.Location = New System.Drawing.Point(16, 319)
+            Me.lblTracciatoID.Name = "lblTracciatoID"
+            Me.lblTracciatoID.Size = New System.Drawing.Size(150, 16)
+            Me.lblTracciatoID.Text = "Tracciato di importazione"
+            '
+            'lueTracciatoID
+            '
+            Me.lueTracciatoID.Location = New System.Drawing.Point(174, 316)
+            Me.lueTracciatoID.Name = "lueTracciatoID"
+            Me.lueTracciatoID.Properties.Buttons.Add(New DorleMex.XtraEditors.Controls.EditorButton(DorleMex.XtraEditors.Controls.ButtonPredefines.Combo))
+            Me.lueTracciatoID.Size = New System.Drawing.Size(260, 21)
+            '
             'TabelleTesta
             '
-            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblCodInterno, Me.txtCodInterno, Me.lblDescrizione, Me.txtDescrizione, Me.lblNatura, Me.lueNatura, Me.lblNumRighe, Me.txtNumRighe, Me.lblNumColonne, Me.txtNumColonne, Me.lblRiduzioneCifre, Me.txtRiduzioneCifre, Me.lblTraduzioneDefault, Me.lueTraduzioneDefault, Me.lblTipoBilRif, Me.lueTipoBilRif})
+            Me.DataEntryPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblCodice, Me.txtCodice, Me.lblCodInterno, Me.txtCodInterno, Me.lblDescrizione, Me.txtDescrizione, Me.lblNatura, Me.lueNatura, Me.lblNumRighe, Me.txtNumRighe, Me.lblNumColonne, Me.txtNumColonne, Me.lblRiduzioneCifre, Me.txtRiduzioneCifre, Me.lblTraduzioneDefault, Me.lueTraduzioneDefault, Me.lblTipoBilRif, Me.lueTipoBilRif, Me.lblCodEsterno, Me.txtCodEsterno, Me.lblTracciatoID, Me.lueTracciatoID})
             Me.ClientSize = New System.Drawing.Size(760, 440)
             Me.Name = "TabelleTesta"
             Me.Text = "Tabelle"

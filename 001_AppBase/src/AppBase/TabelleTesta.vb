@@ -14,6 +14,7 @@ Namespace AppBase
         Private prvTabella As AppDBBaseClass.TabelleTeste
         Private prvContatore As AppDBBaseClass.Contatore
         Private prvTraduzioni As AppDBBaseClass.Traduzioni
+        Private prvTracciati As ImportazioneDati.Elenco
         Private ElencoNatura As New ArrayList
         Private btnCelle As System.Windows.Forms.ToolBarButton
 
@@ -59,6 +60,8 @@ Namespace AppBase
             BindComponent(txtRiduzioneCifre, "EditValue", "RiduzioneCifre")
             BindComponent(lueTraduzioneDefault, "EditValue", "TraduzioneDefault")
             BindComponent(lueTipoBilRif, "EditValue", "TipoBilRif")
+            BindComponent(txtCodEsterno, "EditValue", "CodEsterno")
+            BindComponent(lueTracciatoID, "EditValue", "TracciatoID")
 
             ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD), "Standard"))
             ElencoNatura.Add(New AppObject.ValueDescriptionItem(CInt(AppDBBaseClass.TabelleTeste.NaturaTabella.STRUTTURA_FISSA), "Struttura fissa"))
@@ -72,6 +75,17 @@ Namespace AppBase
             prvTraduzioni = New AppDBBaseClass.Traduzioni(AppEnv.EnvConnGlobal.Conn, "TabelleTesta_Traduzioni")
             prvTraduzioni.GetTable()
             ImpostaElenco(lueTraduzioneDefault, prvTraduzioni.GetDataTable, "Codice", "Descrizione")
+
+            ' A table of fixed or variable structure is filled by File › Importa Tabelle through an
+            ' import layout of its kind, under its external code.
+            prvTracciati = New ImportazioneDati.Elenco(AppEnv.EnvConnGlobal.Conn, "TabelleTesta_Tracciati")
+            prvTracciati.FromString = "Tracciati_Teste"
+            prvTracciati.FieldsNameList = "Codice,Descrizione"
+            prvTracciati.WhereString = "NomeTabella=? OR NomeTabella=?"
+            prvTracciati.Param(0) = "TabelleFisse"
+            prvTracciati.Param(1) = "TabelleVariabili"
+            prvTracciati.GetTable()
+            ImpostaElenco(lueTracciatoID, prvTracciati.GetDataTable, "Codice", "Descrizione")
 
             HideListGridColumnList("Codice,CodEntitaColl,Tipo,Natura,NumRighe,NumColonne,Larghezza,Stile,RiduzioneCifre,TraduzioneDefault,CodEsterno,TracciatoID,Sequenza,TipoVisibilita,TipoBilRif,AltezzaRighe,RuotaInStampa,EtichettaMax")
             ListGrid.ColumnCaptionList = "CodInterno;Codice interno;Descrizione;Descrizione"
