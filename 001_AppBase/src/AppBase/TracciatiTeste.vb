@@ -222,9 +222,10 @@ Partial Public Class TracciatiTeste
     End Sub
 
     ''' <summary>
-    ''' The head shown brings its own sample file and the separators its flow uses.
+    ''' The head shown brings its own sample file and the separators its flow uses; a new head,
+    ''' which the list focuses without a row change, none.
     ''' </summary>
-    Private Sub TracciatiTeste_RowChanged(ByRef sender As Object, ByVal rowtype As AppWindows.SinglePageForm.RowType) Handles MyBase.RowChanged
+    Private Sub TracciatiTeste_RowChanged() Handles MyBase.RowChanged, MyBase.AfterExecDataEntryCommand
         If prvTracciatiTeste.GetCurrentRow Is Nothing Then Exit Sub
         NomeFilePredef.Text = ElencoFileEsempio(prvTracciatiTeste("Codice")) & ""
         AbilitaSeparatori(prvTracciatiTeste("TipoFlusso"))
