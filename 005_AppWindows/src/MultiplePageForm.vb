@@ -648,6 +648,11 @@ Public Class MultiplePageForm
 
 #Region " Gestione del Validating "
 
+    ''' <summary>As in SinglePageForm: a window that closes validates only its active control, as in .NET.</summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate()
+    End Function
+
     Private Sub ValidateRow(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs)
         ' As in SinglePageForm: a row that fails validation while edited takes the focus back.
         If Me.ValidatingError Then

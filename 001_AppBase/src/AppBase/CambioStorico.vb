@@ -70,9 +70,10 @@ Namespace AppBase
             Next
         End Sub
 
-        ''' <summary>A new header takes its code from the Cambio_Storico counter.</summary>
+        ''' <summary>A new header takes its code from the Cambio_Storico counter, and the listed company code from the chosen company.</summary>
         Private Sub CambioStorico_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
             If IsDBNull(prvTabella("Codice")) Then prvTabella("Codice") = prvContatore.GetCounterValue(1)
+            prvTabella("CodiceAzienda") = prvTabella("AziendaID")
         End Sub
 
         Private Sub CambioStorico_RowValidatingError(ByVal e As AppDb.AppDbValidatingErrorEventArgs) Handles MyBase.RowValidatingError
