@@ -37,4 +37,37 @@ Public Class UsoOrdinarioTests
         End Try
         Assert.Empty(Eccezioni)
     End Sub
+
+    ''' <summary>
+    ''' Trascodifica maps an account of the imported data on an account of the balance that has no
+    ''' sub-accounts: the mapping is saved on the account's own row, sub-account 000.
+    ''' </summary>
+    <Fact>
+    Public Sub TrascodificaDiUnContoSenzaSottoconti()
+        Dim Societa As String = Archivio.Db(Archivio.Azienda)
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Archivio.Esegui(Societa, "INSERT INTO BilanciRighe (BilancioID, Conto, SottoConto, NaturaConto, TipoConto) VALUES (100, '30', '000', 'P', 'C')", _
+                        "INSERT INTO BilanciTraduzioni (BilancioID, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (100, '30', '000', 1, 'Patrimonio netto')")
+        Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"P01", "Capitale sociale", 1000D})
+        Dim Messaggi As New Risposte()
+        Dim f As New GestioneBilancioForm(Env.EnvLanguage)
+        f.MdiParent = Env.ApplContainer
+        f.AppEnv = Env
+        f.Show()
+        Application.DoEvents()
+        Try
+            Clicca(f, "btnTrascodifica")
+            Dim t As Trascodifica = Finestra(Of Trascodifica)()
+            Clicca(t, "Inserisci")
+            Scrivi(Campo(t, "txtContoDatiBil"), "P01")
+            Scrivi(Campo(t, "LookUpConto"), "30")
+            Conferma(t)
+            Assert.Equal("100 P01 30 000", Archivio.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil, Conto, SottoConto FROM Trascodifica"))
+            t.Close()
+        Finally
+            f.Close()
+            Messaggi.Stop()
+        End Try
+        Assert.Empty(Messaggi.Testi)
+    End Sub
 End Class

@@ -12,7 +12,7 @@ Public NotInheritable Class AbautBox
         Dim vConnection() As String
 
         If (System.IO.File.Exists(My.Application.Info.DirectoryPath.ToString & "\Logo_Small.png")) Then
-            Me.PictureBox1.BackgroundImage = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath.ToString & "\Logo_Small.png")
+            Me.PictureBox1.BackgroundImage = System.Drawing.Image.FromFile(IO.Path.Combine(My.Application.Info.DirectoryPath, "Logo_Small.png"))
             Me.PictureBox1.BackgroundImageLayout = ImageLayout.None
             Me.LabelCompanyName.Visible = False
             Me.LabelCompanyDescription.Visible = False

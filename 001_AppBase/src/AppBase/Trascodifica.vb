@@ -155,6 +155,8 @@ Namespace AppBase
         End Sub
 
         Private Sub Trascodifica_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
+            ' A mapping with no sub-account is on the account's own row, sub-account 000 (the sub-accounts' list holds none).
+            If IsDBNull(prvTabella("SottoConto")) Then prvTabella("SottoConto") = "000"
             If DataEntryStatus = Operation.NEW_RECORD Then
                 prvTabella.ContrContoTras(txtContoDatiBil.EditValue & "", CShort(LookUpRegola.EditValue))
             End If
