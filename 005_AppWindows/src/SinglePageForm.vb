@@ -553,15 +553,14 @@ Public Class SinglePageForm
 #Region " Gestione Dati DataEntry "
     ''' <summary>
     ''' Writes the values the bound editors hold into the row, as their validation does when the
-    ''' focus leaves them for a toolbar (Leggi False; a locked editor takes no input and is left
-    ''' out), or shows in them the values the handlers of
+    ''' focus leaves them for a toolbar (Leggi False), or shows in them the values the handlers of
     ''' the commands have written into the row (Leggi True). Mono validates neither the composite
     ''' editors on that focus change nor updates bound controls when the row changes.
     ''' </summary>
     Private Sub AllineaControlli(ByVal Leggi As Boolean)
         For Each Controllo As Control In Me.BindComponents
             For Each Legame As Binding In Controllo.DataBindings
-                If Leggi Then Legame.ReadValue() Else If (Controllo.Tag And 1) = 0 Then Legame.WriteValue()
+                If Leggi Then Legame.ReadValue() Else Legame.WriteValue()
             Next
         Next
     End Sub

@@ -70,9 +70,18 @@ Namespace AppBase
             Next
         End Sub
 
-        ''' <summary>A new header takes its code from the Cambio_Storico counter, and the listed company code from the chosen company.</summary>
+        ''' <summary>
+        ''' A new header takes its code from the Cambio_Storico counter when it starts, so the
+        ''' (locked) code editor shows it and writes back a valid number on saving.
+        ''' </summary>
+        Private Sub CambioStorico_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
+            If DataEntryStatus = AppWindows.SinglePageForm.Operation.NEW_RECORD And OperationSelected = AppWindows.SinglePageForm.Operation.NEW_RECORD Then
+                prvTabella.DefaultValues("Codice") = prvContatore.GetCounterValue(1)
+            End If
+        End Sub
+
+        ''' <summary>The listed company code is the chosen company's.</summary>
         Private Sub CambioStorico_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
-            If IsDBNull(prvTabella("Codice")) Then prvTabella("Codice") = prvContatore.GetCounterValue(1)
             prvTabella("CodiceAzienda") = prvTabella("AziendaID")
         End Sub
 
