@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Ordinary input on the screens of Impostazioni and Modifica that once ended the program: a new
-''' style and its font, a historical-rate header, its detail closed with no row.
+''' style and its font, a historical-rate header, its detail with no row closed alone or with
+''' the main window.
 ''' </summary>
 <Collection("Programma")>
 Public Class UsoOrdinarioTests
@@ -102,20 +103,29 @@ Public Class UsoOrdinarioTests
     End Sub
 
     ''' <summary>
-    ''' The detail of a historical-rate header with no row yet, shown on its amounts' panel, closes.
+    ''' The detail of a historical-rate header with no row yet, shown on its amounts' panel, as
+    ''' Cambio Storico's Dettaglio opens it.
+    ''' </summary>
+    Private Shared Function DettaglioSenzaRighe(ByVal Principale As Principale) As Form
+        DatiCambioStorico("INSERT INTO CambioStoricoTeste (Codice, AziendaID, StrutturaBilancioID, PrimaDivisaID, SecondaDivisaID) VALUES (1, 958, 958, 'EUR', 'USD')")
+        Principale.Comando(28)
+        Dim Cambio As Form = Principale.Figlia("CambioStorico")
+        Dim Strumenti As ToolBar = Schermo.Controllo(Cambio, "CmdToolBar")
+        Schermo.Premi(Cambio, "CmdToolBar", Strumenti.Buttons.Count - 1)
+        Dim Dettaglio As Form = Principale.Figlia("CambioStoricoDettaglio")
+        DirectCast(Schermo.Controllo(Dettaglio, "DatiCambioStorico").Tag, Button).PerformClick()
+        Return Dettaglio
+    End Function
+
+    ''' <summary>
+    ''' The detail of a historical-rate header with no row yet closes.
     ''' </summary>
     <Fact>
     Public Sub CambioStorico_DettaglioSenzaRigheChiuso()
-        DatiCambioStorico("INSERT INTO CambioStoricoTeste (Codice, AziendaID, StrutturaBilancioID, PrimaDivisaID, SecondaDivisaID) VALUES (1, 958, 958, 'EUR', 'USD')")
         Using Risposte As New Schermo
             Dim Principale As Principale = FinestraPrincipale()
             Try
-                Principale.Comando(28)
-                Dim Cambio As Form = Principale.Figlia("CambioStorico")
-                Dim Strumenti As ToolBar = Schermo.Controllo(Cambio, "CmdToolBar")
-                Schermo.Premi(Cambio, "CmdToolBar", Strumenti.Buttons.Count - 1)
-                Dim Dettaglio As Form = Principale.Figlia("CambioStoricoDettaglio")
-                DirectCast(Schermo.Controllo(Dettaglio, "DatiCambioStorico").Tag, Button).PerformClick()
+                Dim Dettaglio As Form = DettaglioSenzaRighe(Principale)
                 AddHandler Application.ThreadException, AddressOf Eccezione
                 Dettaglio.Close()
                 Application.DoEvents()
@@ -125,6 +135,27 @@ Public Class UsoOrdinarioTests
                 Assert.Empty(Risposte.Messaggi)
             Finally
                 Principale.Close()
+                TogliCambioStorico()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The main window closes while that detail is open in it.
+    ''' </summary>
+    <Fact>
+    Public Sub Uscita_ConIlDettaglioSenzaRigheAperto()
+        Using Risposte As New Schermo
+            Dim Principale As Principale = FinestraPrincipale()
+            Try
+                DettaglioSenzaRighe(Principale)
+                AddHandler Application.ThreadException, AddressOf Eccezione
+                Principale.Close()
+                Application.DoEvents()
+                RemoveHandler Application.ThreadException, AddressOf Eccezione
+                Assert.Empty(Eccezioni)
+                Assert.True(Principale.IsDisposed)
+            Finally
                 TogliCambioStorico()
             End Try
         End Using

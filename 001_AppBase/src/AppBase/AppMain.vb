@@ -697,6 +697,14 @@ Public Class AppMain
         Azienda.EditValue = AppEnv.EnvAziende.AziendaCorrente
     End Sub
 #Region "Evento Validating e CloasUp"
+    ''' <summary>
+    ''' As in AppWindows.SinglePageForm: Mono's Form validates, when it closes, every editor of the
+    ''' windows inside it too; .NET validates only the active control.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate()
+    End Function
+
     Private Sub RepositoryAzienda_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles RepositoryAzienda.Validating
         ' While Flag is set, nested validations return at once; Flag is cleared only at the end of
         ' the method.
