@@ -655,6 +655,14 @@ Public Class SinglePageForm
 
 #Region " Gestione del Validating "
 
+    ''' <summary>
+    ''' Mono's Form validates every editor when it closes (WmClose calls ValidateChildren); .NET
+    ''' validates there only the active control, through Validate.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate()
+    End Function
+
     Private Sub ValidateRow(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs)
         Dim view As DevExpress.XtraGrid.Views.Grid.GridView
         If Me.ValidatingError Then
