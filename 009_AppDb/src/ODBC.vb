@@ -189,6 +189,8 @@ Public Class AppBindingManager
 		prvAppDbTableObj.Undo()
 		If prvBindingManager.Count > 0 Then
 			prvAppDbTableObj.uncheckedMoveTo(CType(prvBindingManager.Current, DataRowView).Row)
+		Else
+			prvAppDbTableObj.uncheckedMoveTo(Nothing)
 		End If
 	End Function
 

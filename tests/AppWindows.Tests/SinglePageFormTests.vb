@@ -86,6 +86,21 @@ Public Class SinglePageFormTests
     End Sub
 
     ''' <summary>
+    ''' An undone new row of an empty list leaves the table with no current row, as a delete of
+    ''' the last row does, not with the removed row.
+    ''' </summary>
+    <Fact>
+    Public Sub UndoneNewRowOfAnEmptyListLeavesNoCurrentRow()
+        Db.Attributi()
+        Using f As New AttributiForm(Db.Conn)
+            f.Show()
+            f.Command(Operation.NEW_RECORD)
+            f.Command(Operation.UNDO_RECORD)
+            Assert.Null(f.Attributi.GetCurrentRow)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The table's check refuses a row without a description (error code 1), and a second
     ''' attribute with the same internal code breaks its unique index: each raises its event, writes
     ''' nothing and leaves the form editing the row.
