@@ -81,6 +81,16 @@ Public Class Archivio
         Next
     End Sub
 
+    ''' <summary>Bilancio Società as the main window's menu opens it (F23), shown in the session's main window.</summary>
+    Public Shared Function ApriBilancioSocieta(ByVal Env As AppEnv) As GestioneBilancioForm
+        Dim f As New GestioneBilancioForm(Env.EnvLanguage)
+        f.MdiParent = Env.ApplContainer
+        f.AppEnv = Env
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
     Public Function NuovoAppEnv() As AppEnv
         ' Each test may run on another thread of the runner: its culture is set here too, and the
         ' screens' language as the main window sets it when it starts.

@@ -13,15 +13,6 @@ Public Class GestioneBilancioTests
         Env = Arc.NuovoAppEnv()
     End Sub
 
-    Private Function ApriBilancioSocieta() As GestioneBilancioForm
-        Dim f As New GestioneBilancioForm(Env.EnvLanguage)
-        f.MdiParent = Env.ApplContainer
-        f.AppEnv = Env
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
-
     ''' <summary>
     ''' Nuovo fills the header from the company's default balance parameters; Conferma saves it
     ''' under the next balance code, as the default of its structure and type, with the rows of
@@ -30,7 +21,7 @@ Public Class GestioneBilancioTests
     <Fact>
     Public Sub NuovoBilancioConLeRigheDellaStruttura()
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnNuovo")
             Assert.Empty(Messaggi.Testi)
             Assert.Equal("Bilancio d'esercizio", CType(Campo(f, "ButtonEditDesc"), DorleMex.XtraEditors.ButtonEdit).EditValue)
@@ -69,7 +60,7 @@ Public Class GestioneBilancioTests
         Arc.Bilancio(Archivio.Azienda, 101, "Bilancio 2025 bis", "F")
         Archivio.Esegui(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (101, 'C01', '10', '001', 'F', 1, 0, 'T')")
         Dim Messaggi As New Risposte(DialogResult.Yes, DialogResult.Yes)
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Seleziona(f, 100)
             Menu(f, "MIModifica")
             Scrivi(Campo(f, "ButtonEditDesc"), "Bilancio 2025 definitivo")
@@ -94,7 +85,7 @@ Public Class GestioneBilancioTests
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Arc.Bilancio(Archivio.Azienda, 101, "Bilancio 2025 bis", "F")
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Seleziona(f, 100)
             Menu(f, "MIElimina")
         End Using
@@ -114,7 +105,7 @@ Public Class GestioneBilancioTests
         Dim NomeFile As String = Path.Combine(Arc.Cartella, "Saldi.csv")
         File.WriteAllLines(NomeFile, {"1;C01;Clienti Italia;1.500,50", "2;C02;Clienti estero;300", "3;F01;Fornitori;-900"})
         Dim Messaggi As New Risposte(DialogResult.OK, DialogResult.Yes)
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnDatiBilancio")
             Dim Importa As ImportaDatiExt = Finestra(Of ImportaDatiExt)()
             Scrivi(Campo(Importa, "LookUpTracciato"), Archivio.Tracciato)
@@ -146,7 +137,7 @@ Public Class GestioneBilancioTests
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D}, New Object() {"C02", "Clienti estero", 300D})
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnTrascodifica")
             Dim t As Trascodifica = Finestra(Of Trascodifica)()
             Clicca(t, "Inserisci")
@@ -179,7 +170,7 @@ Public Class GestioneBilancioTests
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C02', '10', '002', 'F', 1, 0, 'T')", _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'F01', '20', '001', 'F', -1, 0, 'T')")
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnGenera")
             Dim Dettaglio As DettaglioBilancio = Finestra(Of DettaglioBilancio)()
             Dettaglio.Close()
@@ -205,7 +196,7 @@ Public Class GestioneBilancioTests
         Try
             Dim Anteprima As New List(Of String)
             Dim Messaggi As New Risposte(DialogResult.Yes)
-            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
                 QuandoAperta(Of AppWindows.PreviewForm)(Sub(p)
                                                             Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = p.ZoomGrid.GridView2
                                                             For i As Integer = 0 To Vista.RowCount - 1
@@ -239,7 +230,7 @@ Public Class GestioneBilancioTests
         Archivio.Esegui(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'")
         Archivio.Esegui(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 25 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Seleziona(f, 300)
             Clicca(f, "btnAggregato")
             Dim Parametri As ParametriAggregatore = Finestra(Of ParametriAggregatore)()
@@ -310,7 +301,7 @@ Public Class GestioneBilancioTests
             Archivio.Esegui(Societa, "UPDATE BilanciRighe SET Importo = 100 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '001'", _
                      "UPDATE BilanciRighe SET Importo = 30 WHERE BilancioID = 100 AND Conto = '10' AND Sottoconto = '002'")
             Dim Messaggi As New Risposte()
-            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
                 Dim Codice As Integer = NuovoRiclassificato(f, 100)
                 Assert.Equal("Bilancio 2025 (CEE - RIC) 2 100 1 T", Archivio.Righe(Societa, "SELECT DescBilancio, CodStruttura, RiclassificaBilSrc, CodRiclassifica, Predefinito FROM BilanciTeste WHERE Codice = " & Codice))
                 Assert.Equal("A 000|A 001", Archivio.Righe(Societa, "SELECT Conto, SottoConto FROM BilanciRighe WHERE BilancioID = " & Codice & " ORDER BY Conto, SottoConto"))
@@ -338,7 +329,7 @@ Public Class GestioneBilancioTests
         Try
             Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
             Dim Messaggi As New Risposte()
-            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
                 Dim Codice As Integer = NuovoRiclassificato(f, 100)
                 Seleziona(f, Codice)
                 Clicca(f, "btnRiclassifica")
@@ -409,7 +400,7 @@ Public Class GestioneBilancioTests
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (200, 'C01', '10', '001', 'F', 1, 0, 'T')", _
                  "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (200, 'F', '20', '001', 'T', -1, 1, 'T')")
         Dim Messaggi As New Risposte(DialogResult.Yes)
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Menu(f, "MICopiaTrascodifica")
             Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
             Scegli(Selettore, Arc.RigaBilancio(Archivio.AltraAzienda, 200))
@@ -433,7 +424,7 @@ Public Class GestioneBilancioTests
         Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
         Archivio.Esegui(Archivio.Db(Archivio.AltraAzienda), "UPDATE BilanciRighe SET Importo = 125 WHERE BilancioID = 200 AND Conto = '10' AND Sottoconto = '001'")
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Menu(f, "MICopiaBilancio")
             Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
             Scegli(Selettore, Arc.RigaBilancio(Archivio.AltraAzienda, 200))
@@ -463,7 +454,7 @@ Public Class GestioneBilancioTests
         Dim Excel As String = Path.Combine(Arc.Cartella, "Bilancio.xls")
         Dim Xml As String = Path.Combine(Arc.Cartella, "Bilancio.xml")
         Dim Messaggi As New Risposte(DialogResult.OK, DialogResult.OK, DialogResult.Yes, DialogResult.OK, DialogResult.OK)
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             RispondiFile(Testo, 1)
             Menu(f, "MIEsporta")
             RispondiFile(Excel, 2)
@@ -503,7 +494,7 @@ Public Class GestioneBilancioTests
         ' The viewer reads the folder of the program, here the test runner's: the report is shown
         ' again from the folder the build puts beside the program.
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             QuandoAperta(Of frmReportView)(Sub(r) Viewer = r, DialogResult.OK)
             Menu(f, "MITDB")
         End Using
@@ -563,7 +554,7 @@ Public Class GestioneBilancioTests
                  "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi, CodAziendaDa, CodAziendaA) VALUES (2, 100, 2, '10', '002', 'S', 0, 50, 'F', 901, 902)")
         Try
             Dim Messaggi As New Risposte(DialogResult.No, DialogResult.No)
-            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
                 QuandoAperta(Of ParametriReportTrascodifica)(Sub(p)
                                                              End Sub, DialogResult.OK)
                 Dim Testo As String = StampaDelMenu(f, "MIBT", "rptBilancioTrascodifica.rpt")

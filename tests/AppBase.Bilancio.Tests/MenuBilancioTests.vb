@@ -20,11 +20,7 @@ Public Class MenuBilancioTests
     End Property
 
     Private Function Apri(ByVal Codice As Integer) As GestioneBilancioForm
-        Dim f As New GestioneBilancioForm(Env.EnvLanguage)
-        f.MdiParent = Env.ApplContainer
-        f.AppEnv = Env
-        f.Show()
-        Application.DoEvents()
+        Dim f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
         Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = f.ListGrid.GridView2
         For i As Integer = 0 To Vista.RowCount - 1
             If CInt(Vista.GetDataRow(i)("Codice")) = Codice Then Vista.FocusedRowHandle = i

@@ -20,11 +20,7 @@ Public Class NuovoBilancioTests
     Public Sub NuovoConUnBilancio_ApreLaNuovaTestata()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2024", "F")
         Dim Messaggi As New Risposte()
-        Using f As New GestioneBilancioForm(Env.EnvLanguage)
-            f.MdiParent = Env.ApplContainer
-            f.AppEnv = Env
-            f.Show()
-            Application.DoEvents()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnNuovo")
             Assert.Equal("Bilancio d'esercizio", CType(Campo(f, "ButtonEditDesc"), DorleMex.XtraEditors.ButtonEdit).EditValue)
             Conferma(f, "Annulla")

@@ -161,11 +161,7 @@ Public Class TracciatiTests
         Dim NomeFile As String = Path.Combine(Arc.Cartella, "Saldi.txt")
         File.WriteAllLines(NomeFile, {"0001B100  Fornitori     1.000,40", "0002B200  Clienti         200,60"})
         Dim Messaggi As New Risposte()
-        Using f As New GestioneBilancioForm(Env.EnvLanguage)
-            f.MdiParent = Env.ApplContainer
-            f.AppEnv = Env
-            f.Show()
-            Application.DoEvents()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnDatiBilancio")
             Dim Importa As ImportaDatiExt = Finestra(Of ImportaDatiExt)()
             Scrivi(Campo(Importa, "LookUpTracciato"), Codice)

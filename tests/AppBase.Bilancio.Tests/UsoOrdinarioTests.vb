@@ -24,11 +24,7 @@ Public Class UsoOrdinarioTests
     Public Sub ChiusuraSenzaBilanci()
         AddHandler Application.ThreadException, AddressOf Eccezione
         Try
-            Dim f As New GestioneBilancioForm(Env.EnvLanguage)
-            f.MdiParent = Env.ApplContainer
-            f.AppEnv = Env
-            f.Show()
-            Application.DoEvents()
+            Dim f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             f.Close()
             Application.DoEvents()
             Assert.True(f.IsDisposed)
@@ -50,11 +46,7 @@ Public Class UsoOrdinarioTests
                         "INSERT INTO BilanciTraduzioni (BilancioID, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (100, '30', '000', 1, 'Patrimonio netto')")
         Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"P01", "Capitale sociale", 1000D})
         Dim Messaggi As New Risposte()
-        Dim f As New GestioneBilancioForm(Env.EnvLanguage)
-        f.MdiParent = Env.ApplContainer
-        f.AppEnv = Env
-        f.Show()
-        Application.DoEvents()
+        Dim f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
         Try
             Clicca(f, "btnTrascodifica")
             Dim t As Trascodifica = Finestra(Of Trascodifica)()

@@ -12,15 +12,6 @@ Public Class VerificheTests
         Env = Arc.NuovoAppEnv()
     End Sub
 
-    Private Function ApriBilancioSocieta() As GestioneBilancioForm
-        Dim f As New GestioneBilancioForm(Env.EnvLanguage)
-        f.MdiParent = Env.ApplContainer
-        f.AppEnv = Env
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
-
     ''' <summary>
     ''' A new balance left off as the default of its structure and type, with no other default,
     ''' is refused with its message: nothing is saved and the form stays in edit mode.
@@ -28,7 +19,7 @@ Public Class VerificheTests
     <Fact>
     Public Sub NuovoBilancioSenzaPredefinitoRifiutato()
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnNuovo")
             Scrivi(Campo(f, "ButtonEditDesc"), "Bilancio 2025")
             Scrivi(Campo(f, "chkPredefinito"), "F")
@@ -52,7 +43,7 @@ Public Class VerificheTests
         Env.EnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoA, 12, 2026)
         Dim Messaggi As New Risposte()
         Try
-            Using f As GestioneBilancioForm = ApriBilancioSocieta()
+            Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
                 Clicca(f, "btnNuovo")
                 Scrivi(Campo(f, "chkPredefinito"), "T")
                 Conferma(f)
@@ -75,7 +66,7 @@ Public Class VerificheTests
     <Fact>
     Public Sub TabelleDelRettificatoDiUnBilancioNuovo()
         Dim Messaggi As New Risposte(DialogResult.Yes)
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnNuovo")
             Scrivi(Campo(f, "chkPredefinito"), "T")
             Conferma(f)
@@ -105,7 +96,7 @@ Public Class VerificheTests
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio Uno", "T")
         Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
         Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = ApriBilancioSocieta()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Menu(f, "MICopiaBilancio")
             Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
             Try
