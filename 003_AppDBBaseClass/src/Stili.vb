@@ -10,7 +10,7 @@ Public Class Stili
         MyBase.FromString = "Stili"
         MyBase.KeyFieldsList = "Codice"
         MyBase.FieldsNameList = "Codice,Nome,NomeFont,SizeFont,Grassetto,Corsivo,Sottolineato,Barrato,BackColor,ForeColor,TabellaGlobale,EntitaLocale"
-        ' A new style starts as the default style (Codice 0): the screen reads its font, size, colour and flags.
+        ' A new style starts as the default style (Codice 0): the screen reads its font, size, colours and flags.
         LoadDefaultValue = True
         DefaultValues("NomeFont") = "Microsoft Sans Serif"
         DefaultValues("SizeFont") = 8.25
@@ -18,6 +18,7 @@ Public Class Stili
         DefaultValues("Corsivo") = "F"
         DefaultValues("Sottolineato") = "F"
         DefaultValues("Barrato") = "F"
+        DefaultValues("BackColor") = "255,255,255"
         DefaultValues("ForeColor") = "0,0,0"
     End Sub
 

@@ -26,7 +26,7 @@ Public Class UsoOrdinarioTests
     End Function
 
     ''' <summary>
-    ''' A new style takes the font, size and flags of the default style: its font button opens the
+    ''' A new style takes the font, size, flags and background of the default style: its font button opens the
     ''' font dialog on them, and the style is saved with them.
     ''' </summary>
     <Fact>
@@ -56,7 +56,7 @@ Public Class UsoOrdinarioTests
                 Assert.Equal(8.25F, Carattere.Size)
                 Schermo.Premi(Stili, "ConfToolBar", 0)
                 Assert.Empty(Risposte.Messaggi)
-                Assert.Equal("Titolo 8.25 F F F F", Join(Programma.Righe(Programma.Catalogo, "SELECT Nome, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato FROM Stili WHERE Codice > 0"), "|"))
+                Assert.Equal("Titolo 8.25 F F F F 255,255,255", Join(Programma.Righe(Programma.Catalogo, "SELECT Nome, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor FROM Stili WHERE Codice > 0"), "|"))
             Finally
                 Principale.Close()
                 Programma.Esegui(Programma.Catalogo, "DELETE FROM Stili WHERE Codice > 0")
