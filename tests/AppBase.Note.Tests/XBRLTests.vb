@@ -186,6 +186,37 @@ Public Class XBRLTests
     End Sub
 
     ''' <summary>
+    ''' A schedule row with no linked table (LinkTabella NULL, as a copied note leaves it) opens the schedule
+    ''' on its cells, and its HTML button answers that no table is linked.
+    ''' </summary>
+    <Fact>
+    Public Sub ProspettoSenzaTabella_CelleEMessaggio()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Messaggio As String = Nothing
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Dim Codice As Integer = Finestra.NuovaNota("Nota XBRL 2024")
+            Ambiente.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET LinkTabella = NULL WHERE NotaID = " & Codice)
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Righe.ListGrid.GridView2.FocusedRowHandle = Riga(Righe.ListGrid.GridView2, "PROSP")
+            Clicca(Righe, "Prospetto")
+            Dim Prospetto As frmNotaXBRLProspetto = Application.OpenForms.OfType(Of frmNotaXBRLProspetto).Single
+            Attendi()
+            Dim Celle As DataTable = Campo(Of AppComponents.AppGrid)(Prospetto, "AppGrid1").DataSource
+            Assert.Equal({"TERRENI", "FABBRICATI"}, Array.ConvertAll(Celle.Select("", "ID"), Function(r) r("TassonomiaID").ToString))
+            AllaProssima("MessageBox", Sub(f)
+                                           Messaggio = TestoMessaggio(f)
+                                           f.DialogResult = DialogResult.OK
+                                       End Sub)
+            Campo(Of Button)(Prospetto, "btnHTML").PerformClick()
+            Prospetto.Close()
+            Righe.Close()
+        End Using
+
+        Assert.Equal("Nessuna tabella  collegata al prospetto.", Messaggio)
+    End Sub
+
+    ''' <summary>
     ''' The handle of the grid row of the taxonomy item TassonomiaID.
     ''' </summary>
     Private Function Riga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal TassonomiaID As String) As Integer

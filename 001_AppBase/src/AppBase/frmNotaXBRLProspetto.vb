@@ -18,7 +18,7 @@ Namespace AppBase
         Public CodTraduzione As Integer
         Public ProspettoId As Integer
         Public CodProspetto As String
-        Public LinkTabella As String
+        Public LinkTabella As Object
         Public TipoProspetto As String
         Public DescProspetto As String
         Public CodStrutturaBil As Integer
@@ -63,7 +63,7 @@ Namespace AppBase
         ''' The schedule as the HTML table of the note, with the values of its cells; empty when the balance has no such table.
         ''' </summary>
         Public Function TabellaHTML() As String
-            Return DENotaRigheXBRL.StampaTabellaHTML(AppEnv, CodNota, CodTassonomia, CodStrutturaBil, ProspettoId, CodProspetto, LinkTabella, CodBilColl, "T")
+            Return DENotaRigheXBRL.StampaTabellaHTML(AppEnv, CodNota, CodTassonomia, CodStrutturaBil, ProspettoId, CodProspetto, LinkTabella & "", CodBilColl, "T")
         End Function
 
         Private Sub btnSalva_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSalva.Click
@@ -85,7 +85,7 @@ Namespace AppBase
         End Sub
 
         Private Sub btnColonna_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnColonna.Click
-            If AppDBBaseClass.XBRLNotaRighe.AggiungiColonnaTLine(AppEnv.EnvConnLocal.Conn, CodNota, CodTassonomia, CodProspetto, LinkTabella) Then
+            If AppDBBaseClass.XBRLNotaRighe.AggiungiColonnaTLine(AppEnv.EnvConnLocal.Conn, CodNota, CodTassonomia, CodProspetto, LinkTabella & "") Then
                 prvProspetto.GetTable()
                 AppGrid1.GridView2.ExpandAllGroups()
             Else
