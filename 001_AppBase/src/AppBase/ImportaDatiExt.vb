@@ -94,7 +94,7 @@ Namespace AppBase
             LookUpTabella.Visible = (TipoImportazione = Tipo.DATI_TABELLE)
             If TipoImportazione = Tipo.DATI_TABELLE Then
                 prvTabelle = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnGlobal.Conn, "TabelleStruttura")
-                prvTabelle.FieldsNameList = "CodInterno,Descrizione"
+                prvTabelle.FieldsNameList = "CodInterno,Descrizione,CodEntitaColl,Tipo"
                 prvTabelle.WhereString = "CodEntitaColl=? AND Tipo=?"
                 prvTabelle.Param(0) = CodiceEntitaColl
                 prvTabelle.Param(1) = CInt(AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO)
@@ -103,6 +103,8 @@ Namespace AppBase
                 LookUpTabella.Properties.PopulateColumns()
                 LookUpTabella.Properties.LookUpData.DisplayField = "Descrizione"
                 LookUpTabella.Properties.LookUpData.KeyField = "CodInterno"
+                LookUpTabella.Properties.LookUpData.ListFields("CodEntitaColl").Visible = False
+                LookUpTabella.Properties.LookUpData.ListFields("Tipo").Visible = False
             End If
 
             CaricaElenco()

@@ -1,0 +1,103 @@
+''' <summary>
+''' Dati Extra › Dati Tabelle of the adjusted statement, in both programs behind the licence check:
+''' the table data of a table of the statement's structure, imported through a layout of DatiExtra.
+''' </summary>
+<Collection("Programma")>
+Public Class DatiTabelleTests
+
+    Public Sub New(ByVal Prg As Programma)
+    End Sub
+
+    ''' <summary>
+    ''' Rendiconto Rettificato and Bilancio Rettificato, menu Dati Tabelle, then Dati Extra: the window
+    ''' opens with the structure's tables, refuses an import with no table with its message, imports
+    ''' the file into the chosen table and lists the data set under it.
+    ''' </summary>
+    <Fact>
+    Public Sub DatiTabelle_ImportatiNellaTabellaScelta()
+        Programma.Dati(Programma.Catalogo, _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault) VALUES (9711, 'TABF1', 1, 'Movimenti quote', -2, 1, 2, 1, 0, 1)", _
+            "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) VALUES (962, 1, 'Dati tabella', 'DatiExtra', 0, ';', ',', '.', 'F', 'T')", _
+            "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (962, 1, 'CodDefinizione', '0')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, NomeCampoInt, TipoCampoInt, Chiave) VALUES (962, 1, '01', 1, 'CodInterno', 1, 'T')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, NomeCampoInt, TipoCampoInt, Chiave) VALUES (962, 1, '02', 2, 'Codice', 10, 'F')", _
+            "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, NomeCampoInt, TipoCampoInt, Chiave) VALUES (962, 1, '03', 3, 'Valore', 1, 'F')", _
+            "UPDATE UtentiConfigurazioni SET AziendaID = 971, PeriodoA = 501, MeseA = 12, EsercizioA = 2023 WHERE CodApp = 27 AND UserID = 1")
+        Try
+            For Each Nome As String In New String() {"Rendiconto", "Bilancio"}
+                File.WriteAllLines(Programma.Percorso(Nome, "TABF1.csv"), {"1;R1;1.000,00", "2;R2;250"})
+                Try
+                    Programma.Esegui(Nome, IIf(Nome = "Bilancio", "NotaUE.NET.exe", "Rendiconto.NET.exe"), GetType(DatiTabelleTests), Nome)
+                Finally
+                    Programma.Dati(Programma.Fondo, "DELETE FROM DatiExtra", "DELETE FROM BilanciDatiTabelle", "DELETE FROM DefinizioneDatiExt", "DELETE FROM BilanciRighe", "DELETE FROM BilanciTeste")
+                End Try
+            Next
+        Finally
+            Programma.Dati(Programma.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 9711", "DELETE FROM Tracciati_Righe WHERE Codice = 962", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice = 962", "DELETE FROM Tracciati_Teste WHERE Codice = 962", _
+                           "UPDATE UtentiConfigurazioni SET AziendaID = -1, PeriodoA = -1, MeseA = -1, EsercizioA = -1 WHERE CodApp = 27 AND UserID = 1")
+        End Try
+    End Sub
+
+    Public Shared Sub Rendiconto()
+        Programma.Impostazioni("Rendiconto.NET")
+        Guida.Quando("LoginRend", Sub(Accesso)
+                                     Guida.Sessione.NumeroDBGestiti = 1
+                                     Guida.Accedi(Accesso, "admin", "admin")
+                                 End Sub)
+        Guida.Quando("AppMainRend", Sub(Principale As Object) DatiTabelle(Principale, Principale._AppMenu, "Rendiconto"))
+    End Sub
+
+    Public Shared Sub Bilancio()
+        Programma.Impostazioni("Merger.NET")
+        Guida.Quando("LoginNota", Sub(Accesso)
+                                     Guida.Sessione.NumeroDBGestiti = 1
+                                     Guida.Accedi(Accesso, "admin", "admin")
+                                 End Sub)
+        Guida.Quando("AppMainNota", Sub(Principale As Object) DatiTabelle(Principale, Principale.AppMenu, "Bilancio"))
+    End Sub
+
+    ''' <summary>
+    ''' A new default statement, then its adjusted statement's Dati Extra in the Dati Tabelle mode.
+    ''' </summary>
+    Private Shared Sub DatiTabelle(ByVal Principale As Object, ByVal Menu As Object, ByVal Voce As String)
+        Guida.Scegli(Menu.GetBarItem(Voce & "_Societa"))
+        Dim Gestione As Object = Principale.ActiveMdiChild
+        Guida.Premi(Gestione, "btnNuovo")
+        Gestione.ActiveControl = Gestione.chkPredefinito
+        Gestione.chkPredefinito.EditValue = "T"
+        Guida.Premi(Gestione, "Conferma")
+        Guida.Scegli(Menu.GetBarItem(Voce & "_Rettificato"))
+        Dim Rettificato As Object = Principale.ActiveMdiChild
+        Rettificato.ListGrid.GridView2.FocusedRowHandle = 0
+        Rettificato.MenuItem6.PerformClick()
+        Guida.Premi(Rettificato, "btnDatiExtra")
+
+        Dim Importa As Form = Principale.ActiveMdiChild
+        Assert.Equal("Importazione Dati Tabelle", Importa.Text)
+        Dim Tabella As DorleMex.XtraEditors.LookUpEdit = Guida.Controllo(Importa, "LookUpTabella")
+        Assert.Equal({"TABF1 Movimenti quote"}, (From r As DataRow In CType(Tabella.Properties.LookUpData.DataSource, DataTable).Rows Select r("CodInterno") & " " & r("Descrizione")).ToArray)
+        CType(Guida.Controllo(Importa, "LookUpTracciato"), DorleMex.XtraEditors.LookUpEdit).EditValue = 962
+        Guida.Controllo(Importa, "ButtonEditFile").Text = Path.Combine(Application.StartupPath, "TABF1.csv")
+        Guida.Controllo(Importa, "txtDescrizione").Text = "Quote 2023"
+        CType(Guida.Controllo(Importa, "btnImporta"), Button).PerformClick()
+        Tabella.EditValue = "TABF1"
+        CType(Guida.Controllo(Importa, "btnImporta"), Button).PerformClick()
+        Assert.Equal({"Scegliere la tabella dei dati.", "Importazione completata: 2 righe lette, 0 errori."}, Guida.Messaggi.ToArray)
+
+        Dim Griglia As Object = Guida.Controllo(Importa, "AppGrid1")
+        Dim Elenco As DataTable = Griglia.DataSource
+        Assert.Equal({"Quote 2023 TABF1.csv TABF1"}, (From r As DataRow In Elenco.Rows Select r("Descrizione") & " " & r("NomeFile") & " " & r("CodInternoTab")).ToArray)
+        Dim Cmd As New AppDbCommand(Guida.Sessione.EnvConnLocal.Conn.ProviderType)
+        Cmd.Connection = Guida.Sessione.EnvConnLocal.Conn
+        Cmd.CommandText = "SELECT Codice, Valore FROM DatiExtra WHERE CodDefinizione = " & Elenco.Rows(0)("Codice") & " ORDER BY Codice"
+        Dim Importati As New List(Of String)
+        Dim Lettore As IDataReader = Cmd.ExecuteReader
+        Do While Lettore.Read
+            Importati.Add(Lettore(0) & " " & Convert.ToString(Lettore(1), Globalization.CultureInfo.InvariantCulture))
+        Loop
+        Lettore.Close()
+        Assert.Equal({"R1 1000.00000", "R2 250.00000"}, Importati.ToArray)
+        Principale.Close()
+    End Sub
+
+End Class
