@@ -84,4 +84,30 @@ Public Class TassonomieTests
         Assert.Empty(Inattesi)
         Assert.Empty(Eccezioni)
     End Sub
+
+    ''' <summary>
+    ''' Dettaglio of the older taxonomy of master data: after Aggiorna, Modifica lets a company's
+    ''' value be typed in its cell (Enter opens the cell's editor) and Conferma saves it.
+    ''' </summary>
+    <Fact>
+    Public Sub DatiAnagraficiScrittiInModifica()
+        Dim f As XBRLTassonomieTeste = ApriTassonomie()
+        f.ListGrid.GridView2.FocusedRowHandle = 1
+        Application.DoEvents()
+        Clicca(f, "Dati anagrafici")
+        Clicca(Figlia(Of XBRLTassonomieDatiAnagrafici)(Principale), "Dettaglio")
+        Dim a As TassonomieDatiAnagraficiAziende = Figlia(Of TassonomieDatiAnagraficiAziende)(Principale)
+        Clicca(a, "Aggiorna")
+        Clicca(a, "Modifica")
+        Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = a.ListGrid.GridView2
+        Vista.FocusedRowHandle = Enumerable.Range(0, Vista.RowCount).First(Function(h) CInt(Vista.GetDataRow(h)("AziendaID")) = 6)
+        Vista.FocusedColumn = Vista.Columns("Valore")
+        Dim Griglia As DataGridView = Campo(Campo(Vista, "host"), "grid")
+        GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Griglia, {Keys.Enter})
+        Vista.ActiveEditor.EditValue = "Società Due S.r.l."
+        Clicca(a, "Conferma")
+        Assert.Equal({"5 Società Uno S.p.A.", "6 Società Due S.r.l."}, Programma.Righe(Programma.Catalogo, "SELECT AziendaID, Valore FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 4 ORDER BY AziendaID"))
+        Assert.Empty(Inattesi)
+        Assert.Empty(Eccezioni)
+    End Sub
 End Class

@@ -36,8 +36,8 @@ Public Class TassonomieDatiAnagraficiAziende
 
     Private Sub TassonomieDatiAnagraficiAziende_BeforeExecDataEntryCommand() Handles MyBase.BeforeExecDataEntryCommand
 
-        ' In add mode only the values become editable; the description lookup stays read-only.
-        If DataEntryStatus = Operation.NEW_RECORD Then
+        ' In edit mode (the screen offers no insert) only the values become editable; the description lookup stays read-only.
+        If DataEntryStatus = Operation.MODIFY_RECORD Then
             UnlockGrid()
             LookUpTassonomieTrad.Properties.ReadOnly = True
         End If
