@@ -36,7 +36,8 @@ Public Class UsoOrdinarioTests
 
     ''' <summary>
     ''' Trascodifica maps an account of the imported data on an account of the balance that has no
-    ''' sub-accounts: the mapping is saved on the account's own row, sub-account 000.
+    ''' sub-accounts: Conferma refuses the mapping with a message (Genera posts on sub-accounts) and
+    ''' saves nothing.
     ''' </summary>
     <Fact>
     Public Sub TrascodificaDiUnContoSenzaSottoconti()
@@ -54,12 +55,13 @@ Public Class UsoOrdinarioTests
             Scrivi(Campo(t, "txtContoDatiBil"), "P01")
             Scrivi(Campo(t, "LookUpConto"), "30")
             Conferma(t)
-            Assert.Equal("100 P01 30 000", Archivio.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil, Conto, SottoConto FROM Trascodifica"))
+            Assert.Equal(0, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM Trascodifica")))
+            Conferma(t, "Annulla")
             t.Close()
         Finally
             f.Close()
             Messaggi.Stop()
         End Try
-        Assert.Empty(Messaggi.Testi)
+        Assert.Equal({"Conto e sottoconto sono obbligatori."}, Messaggi.Testi)
     End Sub
 End Class

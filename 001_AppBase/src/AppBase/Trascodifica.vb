@@ -155,8 +155,12 @@ Namespace AppBase
         End Sub
 
         Private Sub Trascodifica_BeforeUpdate(ByRef Cancel As Boolean) Handles MyBase.BeforeUpdate
-            ' A mapping with no sub-account is on the account's own row, sub-account 000 (the sub-accounts' list holds none).
-            If IsDBNull(prvTabella("SottoConto")) Then prvTabella("SottoConto") = "000"
+            ' Genera posts a mapping on its sub-account: one without account or sub-account is refused.
+            If prvTabella("Conto") & "" = "" Or prvTabella("SottoConto") & "" = "" Then
+                MsgBox("Conto e sottoconto sono obbligatori.", MsgBoxStyle.Information)
+                Cancel = True
+                Exit Sub
+            End If
             If DataEntryStatus = Operation.NEW_RECORD Then
                 prvTabella.ContrContoTras(txtContoDatiBil.EditValue & "", CShort(LookUpRegola.EditValue))
             End If
