@@ -315,7 +315,10 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			try {
 				if(view.HasCustomDrawCell) {
 					RowCellCustomDrawEventArgs ce = new RowCellCustomDrawEventArgs(e.Graphics, e.CellBounds, vr.Handle, col, Convert.ToString(e.FormattedValue), view.ViewStyles["Row"]);
-					view.RaiseCustomDrawCell(ce);
+					// the handler gets the Graphics clipped to the cell, as the grid library hands it
+					System.Drawing.Drawing2D.GraphicsState state = e.Graphics.Save();
+					e.Graphics.SetClip(e.CellBounds);
+					try { view.RaiseCustomDrawCell(ce); } finally { e.Graphics.Restore(state); }
 					if(ce.Handled) { e.Handled = true; return; }
 				}
 				RepositoryItem item = view.GetCellEdit(vr.Handle, col);

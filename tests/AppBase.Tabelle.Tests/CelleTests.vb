@@ -347,4 +347,42 @@ Public Class CelleTests
             End Try
         End Using
     End Sub
+    ''' <summary>
+    ''' A stored merge of A2:A3 is drawn by the view over its cells: the text of A2 is painted inside
+    ''' the two cells, not in the band of the column headings above them.
+    ''' </summary>
+    <Fact>
+    Public Sub CelleUnite_TestoDisegnatoSulleCelle()
+        Tabella(910)
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM TabelleCelleContTesto WHERE Codice = 910 AND PosRiga = 3", _
+          "INSERT INTO TabelleCelleUnione (Codice, PosRiga, PosCol, Larghezza, Lunghezza) VALUES (910, 2, 1, 1, 2)")
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 910, Elenco)
+            Try
+                ' The focused cell is drawn by the grid itself: the focus goes to row 4.
+                Vista(Celle).FocusedRowHandle = 3
+                Application.DoEvents()
+                Dim Griglia As DataGridView = Griglie(Schermo.Controllo(Celle, "VistaTabGrid")).Single
+                Dim Unite As Rectangle = Rectangle.Union(Griglia.GetCellDisplayRectangle(0, 1, False), Griglia.GetCellDisplayRectangle(0, 2, False))
+                Dim Scuri As Integer = 0
+                Using Immagine As New Bitmap(Griglia.Width, Griglia.Height)
+                    Griglia.DrawToBitmap(Immagine, New Rectangle(0, 0, Griglia.Width, Griglia.Height))
+                    For x As Integer = Unite.Left + 3 To Unite.Right - 4
+                        For y As Integer = Unite.Top + 3 To Unite.Bottom - 4
+                            If Immagine.GetPixel(x, y).GetBrightness < 0.4 Then Scuri += 1
+                        Next
+                    Next
+                End Using
+                Assert.True(Scuri > 10, "A2:A3 shows no text")
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function Griglie(ByVal Contenitore As Control) As IEnumerable(Of DataGridView)
+        Return Contenitore.Controls.OfType(Of DataGridView).Concat(Contenitore.Controls.Cast(Of Control).SelectMany(AddressOf Griglie))
+    End Function
 End Class
