@@ -454,10 +454,10 @@ namespace DocumentManager
 
         public void SetCellInfo(TableCell cell, int rowIndex, int cellIndex, AutoFitBehaviorType autoFitBehaviorType)
         {
-            // A width from CellWidth is applied only when the table is fitted to its contents. Any
-            // other fit type ignores CellWidth.
+            // A width from CellWidth is applied unless the table is fitted to the window, which
+            // shares the page width out equally.
             if (CellWidth != null)
-                if (autoFitBehaviorType == AutoFitBehaviorType.AutoFitToContents)
+                if (autoFitBehaviorType != AutoFitBehaviorType.AutoFitToWindow)
                     SetCellWidth(cell, CellWidth[rowIndex, cellIndex]);
 
             if (CellData != null)

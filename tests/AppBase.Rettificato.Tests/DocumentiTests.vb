@@ -109,4 +109,46 @@ Public Class DocumentiTests
         f.Close()
         Main.Close()
     End Sub
+    ''' <summary>
+    ''' A table of the balance in the note (Tabella Bilancio) keeps in the .docx the width of its column A
+    ''' (4 cm, as Righe/Colonne stores it); column B takes the rest of the 16 cm between the margins.
+    ''' </summary>
+    <Fact>
+    Public Sub GenerazioneDocumenti_LarghezzaDiColonnaDellaTabella()
+        Dim Db782 As String = Programma.Database(Programma.AltraAzienda)
+        Rettificato.Crea(Prg, Db782, 41, Programma.AltraAzienda)
+        Programma.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = 1, Tipo = 1 WHERE Codice = 782")
+        Programma.Esegui(Db782, "DELETE FROM Nota WHERE Codice = 951", "DELETE FROM NotaCapitoli WHERE NotaID = 951",
+                   "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (951, 'Nota integrativa', 41, '\Documenti\A782\Note\Nota951.rtf', 1, 1, 1)",
+                   "DELETE FROM TabelleTesta WHERE Codice = 9510", "DELETE FROM TabelleCelle WHERE Codice = 9510", "DELETE FROM TabelleCelleContTesto WHERE Codice = 9510", "DELETE FROM TabelleRigheCol WHERE Codice = 9510",
+                   "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (9510, 'TAB1', 41, 'Prova', 2, 1, 2, 2, 0, 1, 1)",
+                   "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (9510, 1, 1, 1, -1, 'T', 0), (9510, 1, 2, 1, -1, 'T', 0), (9510, 2, 1, 1, -1, 'T', 0), (9510, 2, 2, 1, -1, 'T', 0)",
+                   "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9510, 1, 1, 1, 'Voce'), (9510, 1, 2, 1, 'Importo')",
+                   "INSERT INTO TabelleRigheCol (Codice, Tipo, Posizione, Dimensione, Bordo) VALUES (9510, 'C', 1, 4, 0)")
+        Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi Tabella\par < Tabella Bilancio : TAB1 >\par}")
+        Scrivi("\Documenti\A782\Nota.Dotx", "{\rtf1\ansi Beta Srl\par}")
+        Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Nota integrativa (951).Docx")
+        If File.Exists(Documento) Then File.Delete(Documento)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As New StampaWord
+        f.MdiParent = Main
+        f.AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        f.Show()
+        Attendi()
+        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
+        CType(Membro(f, "Avanti"), Button).PerformClick()
+        Attendi()
+
+        Assert.Contains("Fine generazione", Messaggio.ToString)
+        Dim Xml As String
+        Using Zip As ZipArchive = ZipFile.OpenRead(Documento)
+            Using Lettore As New StreamReader(Zip.GetEntry("word/document.xml").Open)
+                Xml = Lettore.ReadToEnd
+            End Using
+        End Using
+        ' 4 cm and 12 cm in twips.
+        Assert.Equal({"2268", "6803"}, Text.RegularExpressions.Regex.Matches(Xml, "<w:gridCol w:w=""(\d+)""").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToArray)
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

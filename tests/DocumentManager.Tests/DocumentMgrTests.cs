@@ -104,17 +104,18 @@ namespace DocumentManager.Tests
         }
 
         [Fact]
-        public void CellWidthsApplyOnlyWhenFittedToContent()
+        public void CellWidthsApplyUnlessFittedToWindow()
         {
             Table fitted = NoteWithTable(FitTableType.AutoFitContent).document.Tables[0];
             Assert.Equal(3f, DevExpress.XtraRichEdit.Utils.Units.DocumentsToCentimetersF(fitted.Rows[1].Cells[1].PreferredWidth), 2);
             Assert.Equal(6f, DevExpress.XtraRichEdit.Utils.Units.DocumentsToCentimetersF(fitted.Rows[1].Cells[0].PreferredWidth), 2);
 
-            DocumentMgr fixedMgr = NoteWithTable(FitTableType.FixedTable);
-            Table fixedTable = fixedMgr.document.Tables[0];
-            float third = fixedMgr.GetPreferredWidth() / 3f;
-            Assert.Equal(third, DevExpress.XtraRichEdit.Utils.Units.DocumentsToCentimetersF(fixedTable.Rows[1].Cells[0].PreferredWidth), 2);
-            Assert.Equal(third, DevExpress.XtraRichEdit.Utils.Units.DocumentsToCentimetersF(fixedTable.Rows[1].Cells[1].PreferredWidth), 2);
+            Table fixedTable = NoteWithTable(FitTableType.FixedTable).document.Tables[0];
+            Assert.Equal(6f, DevExpress.XtraRichEdit.Utils.Units.DocumentsToCentimetersF(fixedTable.Rows[1].Cells[0].PreferredWidth), 2);
+            Assert.Equal(3f, DevExpress.XtraRichEdit.Utils.Units.DocumentsToCentimetersF(fixedTable.Rows[1].Cells[1].PreferredWidth), 2);
+
+            Table window = NoteWithTable(FitTableType.WindowDivideEqualy).document.Tables[0];
+            Assert.Equal(WidthType.Auto, window.Rows[1].Cells[0].PreferredWidthType);
         }
 
         [Fact]
