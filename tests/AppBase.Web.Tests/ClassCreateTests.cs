@@ -1,3 +1,5 @@
+using System;
+using System.IO;
 using System.Text.RegularExpressions;
 using Xunit;
 
@@ -39,6 +41,21 @@ namespace AppBase.Web.Tests
                 Assert.Single(Regex.Matches(page, "<option value=\"Member\">Member</option>", RegexOptions.IgnoreCase));
                 Assert.Single(Regex.Matches(page, "<option value=\"Department\">Department</option>", RegexOptions.IgnoreCase));
             }
+        }
+
+        /// <summary>
+        /// The class made from a table is saved as TableInfo.cs in the folder typed on the page.
+        /// </summary>
+        [Fact]
+        public void ClassCreateSavesTheClassInTheFolderTyped()
+        {
+            string folder = Path.Combine(Path.GetTempPath(), "classcreate-" + Guid.NewGuid().ToString("N"), "Model");
+            using (var admin = Browser.SignedIn(site, "admin", "admin"))
+            {
+                admin.Post("galvanix/ClassCreate.aspx", "act", "true", "nms", "AppBase.Model", "tabnm", "Member", "path", folder);
+                Assert.Contains("public class MemberInfo", File.ReadAllText(Path.Combine(folder, "MemberInfo.cs")));
+            }
+            Directory.Delete(Path.GetDirectoryName(folder), true);
         }
     }
 }

@@ -50,7 +50,7 @@ namespace ";
                 try
                 {
                     if (!Directory.Exists(savepath)) Directory.CreateDirectory(savepath);
-                    string filepath = savepath + "\\" + tabnm + "Info.cs";
+                    string filepath = Path.Combine(savepath, tabnm + "Info.cs");
                     File.WriteAllText(filepath, file.ToString());
                     FileSavePath = "文件已经被保存，路径：" + filepath + "　请打开项目文件，添加现有项目。";
                 }
