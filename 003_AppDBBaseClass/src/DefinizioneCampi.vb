@@ -44,9 +44,10 @@ Public Class DefinizioneCampi
         For Each Riga As DataRow In MyBase.GetIntDataTable.Select("", "", DataViewRowState.Added Or DataViewRowState.ModifiedCurrent)
             If IsDBNull(Riga("tempCodice")) Then
                 If Not IsDBNull(Riga("Codice")) Then
+                    If IsDBNull(Riga("TipoCampoInt")) Then Riga("TipoCampoInt") = Riga("Tipo")
                     Esegui("INSERT INTO Tracciati_Righe (Codice,Sequenza,NomeCampoExt,CampoExtDa,CampoExtA,NomeCampoInt,TipoCampoInt,Chiave,ValoriNull,ValoreDefault,TabellaGlobale) " & _
                            "VALUES (?,?,?,?,?,?,?,?,?,?,?)", Riga("Codice"), Riga("Sequenza"), Riga("NomeCampoExt"), Riga("CampoExtDa"), Riga("CampoExtA"), _
-                           Riga("Nome"), IIf(IsDBNull(Riga("TipoCampoInt")), Riga("Tipo"), Riga("TipoCampoInt")), Riga("ChiaveDef"), Riga("ValoriNullDef"), Riga("ValoreDefault"), "T")
+                           Riga("Nome"), Riga("TipoCampoInt"), Riga("ChiaveDef"), Riga("ValoriNullDef"), Riga("ValoreDefault"), "T")
                 End If
             ElseIf IsDBNull(Riga("Codice")) Then
                 Esegui("DELETE FROM Tracciati_Righe WHERE Codice=? AND Sequenza=? AND NomeCampoExt=?", Riga("tempCodice"), prvSequenza, Riga("NomeCampoExtGlb"))

@@ -270,9 +270,9 @@ Public Class FlatMapExecutor
                         End If
 
                         If prvTipoFlusso = ExtSrcTxt.TypeIE.Fixed Then
-                            ' Field positions are 1-based. Fixed-width uses NomeCampoExt and
-                            ' delimited uses CampoExtDa, so CampoExtDa 3 reads Field(2).
-                            CampoExt = CInt(prvStructureRow.Item("NomeCampoExt") - 1)
+                            ' Fixed-width has one field per mapping row, in mapping row order.
+                            ' Delimited positions are 1-based, so CampoExtDa 3 reads Field(2).
+                            CampoExt = prvStructureRow.GetDataTable.Rows.IndexOf(prvStructureRow.GetCurrentRow)
                         Else
                             CampoExt = CInt(prvStructureRow.Item("CampoExtDa") - 1)
                         End If

@@ -223,6 +223,46 @@ Public Class TracciatiTests
                      Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT Codice, Descrizione, Valore FROM DatiExtra ORDER BY Codice"))
     End Sub
 
+    ''' <summary>
+    ''' A fixed-width layout with the company's external code and the row number among its fields
+    ''' (not the definition's first fields in order): each field is read from its own columns.
+    ''' </summary>
+    <Fact>
+    Public Sub TracciatoAPosizioniFisseConCodiceEsterno()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Using f As TracciatiTeste = ApriTracciati()
+            NuovoTracciato(f, "Saldi con codice esterno", 1, Nothing)
+            Associa(f, New Object() {"CodExt", 1, 6}, New Object() {"CodInterno", 7, 10}, New Object() {"CodConto", 11, 16}, New Object() {"Descrizione", 17, 28}, New Object() {"Importo", 29, 38})
+        End Using
+        Dim Codice As Object = Archivio.Valore(Archivio.Catalogo, "SELECT Codice FROM Tracciati_Teste WHERE Descrizione = 'Saldi con codice esterno'")
+
+        Dim NomeFile As String = Path.Combine(Arc.Cartella, "SaldiExt.txt")
+        File.WriteAllLines(NomeFile, {"EXT9010001B100  Fornitori     1.000,40", "EXT9010002B200  Clienti         200,60"})
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
+            Clicca(f, "btnDatiBilancio")
+            Dim Importa As ImportaDatiExt = Finestra(Of ImportaDatiExt)()
+            Scrivi(Campo(Importa, "LookUpTracciato"), Codice)
+            Scrivi(Campo(Importa, "ButtonEditFile"), NomeFile)
+            Scrivi(Campo(Importa, "txtDescrizione"), "Saldi")
+            CType(Campo(Importa, "btnImporta"), Button).PerformClick()
+            Importa.Close()
+        End Using
+        Messaggi.Stop()
+        Assert.Equal({"Importazione completata: 2 righe lette, 0 errori."}, Messaggi.Testi.ToArray)
+        Assert.Equal("1 B100 Fornitori 1000.40000|2 B200 Clienti 200.60000", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodInterno, CodConto, Descrizione, Importo FROM DatiBilancio ORDER BY CodInterno"))
+    End Sub
+
+    ''' <summary>An association edited again in the same Campi window keeps the definition's field type.</summary>
+    <Fact>
+    Public Sub AssociazioneModificataTieneIlTipo()
+        Using f As TracciatiTeste = ApriTracciati()
+            NuovoTracciato(f, "Saldi ritoccati", 0, ";")
+            Associa(f, New Object() {"CodConto", 2}, New Object() {"Descrizione", 3}, New Object() {"Importo", 9}, New Object() {"Importo", 4})
+        End Using
+        Assert.Equal("CodConto 2 10|Descrizione 3 10|Importo 4 1", Archivio.Righe(Archivio.Catalogo, "SELECT R.NomeCampoInt, R.CampoExtDa, R.TipoCampoInt FROM Tracciati_Righe R JOIN Tracciati_Teste T ON T.Codice = R.Codice WHERE T.Descrizione = 'Saldi ritoccati' ORDER BY R.NomeCampoInt"))
+    End Sub
+
     ''' <summary>The layouts and structure tables the tests made go, with their fields and parameters.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Archivio.Esegui(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Tipo = -2 AND CodInterno = 'CRED'", "DELETE FROM Tracciati_Righe WHERE Codice < 900", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice < 900", "DELETE FROM Tracciati_Teste WHERE Codice < 900")

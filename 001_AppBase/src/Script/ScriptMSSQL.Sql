@@ -1660,7 +1660,7 @@ INSERT INTO [<Database Name>].dbo.TracciatiDefParam (Codice, Nome, Descrizione, 
 
 INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodExt', 'Codice esterno della società', 10, 'F', 'F', 'F', '1')
 
-INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodInterno', 'Numero di riga', 1, 'F', 'T', 'F', '1')
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodInterno', 'Numero di riga', 1, 'F', 'T', 'F', '6')
 
 INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodConto', 'Conto', 10, 'T', 'F', 'T', '2')
 
