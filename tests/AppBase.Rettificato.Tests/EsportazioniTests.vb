@@ -115,7 +115,7 @@ Public Class EsportazioniTests
     Public Sub EsportaXBRL_IstanzaConIFattiDelBilancioRettificato()
         ' Structure 2 with its balance taxonomy 60 and the master data taxonomy 61 of the same
         ' version; the receivables from customers are a fact of the taxonomy, and so is the
-        ' company's name among its master data. The euro has no symbol: its unit is named eur.
+        ' company's name among its master data. The euro's unit is the one of the base archives.
         Programma.Esegui(Programma.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 2", "DELETE FROM XBRLTassonomieTeste WHERE Codice IN (60, 61)",
                    "DELETE FROM XBRLTassonomieRighe WHERE Codice IN (60, 61)", "DELETE FROM XBRLTassonomieDatiAnagrafici WHERE Codice = 61",
                    "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale, CodTassonomia) VALUES (2, 'XB', 'Schema XBRL', 1, 'T', 60)",
@@ -124,7 +124,7 @@ Public Class EsportazioniTests
                    "INSERT INTO XBRLTassonomieRighe (Codice, TassonomiaID, TipoContenuto, TipoPeriodo) VALUES (60, 'itcc-ci_CreditiVersoClienti', 'M', 'i')",
                    "INSERT INTO XBRLTassonomieRighe (Codice, TassonomiaID, TipoContenuto, TipoPeriodo) VALUES (61, 'itcc-ci_DatiAnagraficiDenominazione', 'A', 'i')",
                    "INSERT INTO XBRLTassonomieDatiAnagrafici (AziendaID, Codice, TassonomiaID, TipoContenuto, Valore) VALUES (781, 61, 'itcc-ci_DatiAnagraficiDenominazione', 'A', 'Alfa Spa')",
-                   "UPDATE Aziende SET Stato = '01234567890' WHERE Codice = 781", "UPDATE Divise SET Simbolo = NULL WHERE Codice = 'EUR'",
+                   "UPDATE Aziende SET Stato = '01234567890' WHERE Codice = 781",
                    "DELETE FROM Periodi WHERE Codice = 2", "INSERT INTO Periodi (Codice, TipoPeriodo, Mese, Esercizio, DataFine) VALUES (2, 0, 12, 2022, '2022-12-31')")
         Rettificato.Crea(Prg, Db, 25)
         Programma.Esegui(Db, "UPDATE BilanciTeste SET CodStruttura = 2 WHERE Codice = 25",
@@ -150,7 +150,8 @@ Public Class EsportazioniTests
         Ns.AddNamespace("x", "http://www.xbrl.org/2003/instance")
         Ns.AddNamespace("itcc-ci", "http://www.infocamere.it/itnn/fr/itcc/ci/2018-11-04")
         Dim Crediti As Xml.XmlElement = Xml.SelectSingleNode("/x:xbrl/itcc-ci:CreditiVersoClienti", Ns)
-        Assert.Equal("310.8000 i_31-12-2023 eur", Crediti.InnerText & " " & Crediti.GetAttribute("contextRef") & " " & Crediti.GetAttribute("unitRef"))
+        Assert.Equal("310.8000 i_31-12-2023 EUR", Crediti.InnerText & " " & Crediti.GetAttribute("contextRef") & " " & Crediti.GetAttribute("unitRef"))
+        Assert.Equal("iso4217:EUR", Xml.SelectSingleNode("//x:unit[@id='EUR']/x:measure", Ns).InnerText)
         Assert.Equal("Alfa Spa", Xml.SelectSingleNode("/x:xbrl/itcc-ci:DatiAnagraficiDenominazione", Ns).InnerText)
         Assert.Equal("2023-01-01 2023-12-31", Xml.SelectSingleNode("//x:context[@id='d_31-12-2023']/x:period/x:startDate", Ns).InnerText & " " & Xml.SelectSingleNode("//x:context[@id='d_31-12-2023']/x:period/x:endDate", Ns).InnerText)
         f.Close()

@@ -1540,7 +1540,7 @@ INSERT INTO [<Database Name>].dbo.TipoConto (TipoConto, Descrizione, Posizione) 
 
 INSERT INTO [<Database Name>].dbo.TipoConto (TipoConto, Descrizione, Posizione) VALUES ('O', 'Conti d''ordine', 6)
 
-INSERT INTO [<Database Name>].dbo.Divise (Codice, Descrizione, Simbolo, NumeroDecimali, TabellaGlobale, EntitaLocale) VALUES ('EUR', 'Euro', '€', 2, 'T', 'T')
+INSERT INTO [<Database Name>].dbo.Divise (Codice, Descrizione, Simbolo, NumeroDecimali, TabellaGlobale, EntitaLocale) VALUES ('EUR', 'Euro', 'EUR', 2, 'T', 'T')
 
 INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (0, 'Standard', 'Microsoft Sans Serif', 8.25, 'F', 'F', 'F', 'F', '255,255,255', '0,0,0', 'T', 'T')
 
