@@ -1540,7 +1540,7 @@ INSERT INTO [<Database Name>].dbo.TipoConto (TipoConto, Descrizione, Posizione) 
 
 INSERT INTO [<Database Name>].dbo.TipoConto (TipoConto, Descrizione, Posizione) VALUES ('O', 'Conti d''ordine', 6)
 
-INSERT INTO [<Database Name>].dbo.Divise (Codice, Descrizione, Simbolo, NumeroDecimali, TabellaGlobale, EntitaLocale) VALUES ('EUR', 'Euro', '€', 2, 'T', 'T')
+INSERT INTO [<Database Name>].dbo.Divise (Codice, Descrizione, Simbolo, NumeroDecimali, TabellaGlobale, EntitaLocale) VALUES ('EUR', 'Euro', 'EUR', 2, 'T', 'T')
 
 INSERT INTO [<Database Name>].dbo.Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor, TabellaGlobale, EntitaLocale) VALUES (0, 'Standard', 'Microsoft Sans Serif', 8.25, 'F', 'F', 'F', 'F', '255,255,255', '0,0,0', 'T', 'T')
 
@@ -1660,7 +1660,7 @@ INSERT INTO [<Database Name>].dbo.TracciatiDefParam (Codice, Nome, Descrizione, 
 
 INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodExt', 'Codice esterno della società', 10, 'F', 'F', 'F', '1')
 
-INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodInterno', 'Numero di riga', 1, 'F', 'T', 'F', '1')
+INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodInterno', 'Numero di riga', 1, 'F', 'T', 'F', '6')
 
 INSERT INTO [<Database Name>].dbo.TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (1, 'CodConto', 'Conto', 10, 'T', 'F', 'T', '2')
 
