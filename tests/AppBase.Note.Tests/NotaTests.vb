@@ -202,4 +202,46 @@ Public Class NotaTests
         Assert.Equal("Il bilancio chiude in utile." & vbLf & "< Tabella : CRED >", Testo.Text.TrimEnd(ControlChars.Lf))
     End Sub
 
+    ''' <summary>
+    ''' Strutture › Note standard: a standard note of structure 1 made in the global database, its text typed in
+    ''' the editor; a new note of balance 10 chosen with it gets that text.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaStandardDellaStruttura_TestoNellaNuovaNota()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Strutture As New StruttureTeste
+            Strutture.AppEnv = Env
+            Strutture.Show()
+            Attendi()
+            Strutture.ListGrid.GridView2.FocusedRowHandle = Riga(Strutture.ListGrid.GridView2, Ambiente.Struttura)
+            Clicca(Strutture, "Note standard")
+            Using Standard As Nota = Application.OpenForms.OfType(Of Nota).Single
+                Attendi()
+                Clicca(Standard, "Inserisci")
+                Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Standard, "txtDescrizione"), "Fatti di rilievo")
+                Clicca(Standard, "Conferma")
+                Clicca(Standard, "Testo")
+                Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+                Assert.Equal("Dettaglio Nota standard", Editor.Text)
+                Editor.rtPad.SelectedText = "Nessun fatto di rilievo dopo la chiusura."
+                Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "iSave"))
+                Editor.Close()
+            End Using
+        End Using
+        Dim Codice As Integer = CInt(Ambiente.Righe(Ambiente.Catalogo, "SELECT Codice FROM Nota WHERE Tipo = 4 AND CodEntitaColl = 1 AND Descrizione = 'Fatti di rilievo'")(0))
+
+        Using Finestra As Nota = ApriNote(Env)
+            Clicca(Finestra, "Inserisci")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "txtDescrizione"), "Nota con i fatti di rilievo")
+            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Finestra, "leNotaStandard"), Codice)
+            Clicca(Finestra, "Conferma")
+        End Using
+        Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM Nota WHERE Codice = " & Codice)
+
+        Dim Nuova As String = Ambiente.Righe(Ambiente.Azienda, "SELECT Codice FROM Nota")(0)
+        Dim Testo As New AppComponents.EnhRichTextBox
+        Testo.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN" & Nuova & ".rtf"))
+        Assert.Equal("Nessun fatto di rilievo dopo la chiusura.", Testo.Text.Trim)
+    End Sub
+
 End Class

@@ -4,6 +4,8 @@ Namespace AppBase
     ''' BilancioRif lists the balances a note can refer to (ValueDescriptionItem). A new note takes its code from the note counter and
     ''' its RTF file under Strutture Base\Nota\(company); when a standard note of the structure CodiceStruttura is chosen, that note's
     ''' file, chapters and tables are copied to it. Importa and Esporta read and write a note through ImportaEsportaNota.
+    ''' A structure's print layouts (Layout) and standard notes (Globale) are kept in the global database, their files under
+    ''' Strutture Base\Strutture Nota.
     ''' </summary>
     Public Class Nota
 
@@ -17,6 +19,7 @@ Namespace AppBase
 
         Private prvTabella As AppDBBaseClass.Nota
         Private prvNoteStandard As AppDBBaseClass.Nota
+        Private prvConn As AppDb.AppDbConnection
         Private ElencoDivise As New ArrayList
         ' Set by BeforeUpdate for a new note, so AfterUpdate writes its file once the row is saved.
         Private prvNuovaNota As Boolean
@@ -31,7 +34,8 @@ Namespace AppBase
         End Sub
 
         Private Sub Nota_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-            prvTabella = New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "Nota", TipoNota, CodEntitaColl)
+            If TipoNota = AppDBBaseClass.Nota.TipoNota.Layout OrElse TipoNota = AppDBBaseClass.Nota.TipoNota.Globale Then prvConn = AppEnv.EnvConnGlobal.Conn Else prvConn = AppEnv.EnvConnLocal.Conn
+            prvTabella = New AppDBBaseClass.Nota(prvConn, "Nota", TipoNota, CodEntitaColl)
             ' A new note refers to the first balance offered and takes its tables in the first currency.
             prvTabella.LoadDefaultValue = True
             If BilancioRif.Count > 0 Then prvTabella.DefaultValues("TipoBilRif") = CType(BilancioRif(0), AppObject.ValueDescriptionItem).StoreValue
@@ -89,7 +93,11 @@ Namespace AppBase
                 prvTabella("Codice") = Codice
                 prvTabella("Tipo") = CInt(TipoNota)
                 prvTabella("CodEntitaColl") = CodEntitaColl
-                prvTabella("NomeFile") = "\Strutture Base\Nota\" & AppEnv.EnvAziende.CodAzienda & "\BN" & Codice.ToString & ".rtf"
+                If prvConn Is AppEnv.EnvConnGlobal.Conn Then
+                    prvTabella("NomeFile") = "\Strutture Base\Strutture Nota\SN" & Codice.ToString & ".rtf"
+                Else
+                    prvTabella("NomeFile") = "\Strutture Base\Nota\" & AppEnv.EnvAziende.CodAzienda & "\BN" & Codice.ToString & ".rtf"
+                End If
             End If
         End Sub
 
@@ -150,7 +158,7 @@ Namespace AppBase
             Dim Capitoli As AppDBBaseClass.NotaCapitoli
 
             If DeleteQueryAnnswer Then
-                Capitoli = New AppDBBaseClass.NotaCapitoli(AppEnv.EnvConnLocal.Conn, "CapitoliNota", CInt(prvTabella("Codice")))
+                Capitoli = New AppDBBaseClass.NotaCapitoli(prvConn, "CapitoliNota", CInt(prvTabella("Codice")))
                 Capitoli.GetTable()
                 For Each Capitolo As DataRow In Capitoli.GetDataTable.Rows
                     Capitolo.Delete()

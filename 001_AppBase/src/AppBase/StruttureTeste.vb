@@ -2,7 +2,8 @@ Namespace AppBase
     ''' <summary>
     ''' Balance structures (StruttureTeste through DEStruttureTeste): code, description, income
     ''' statement type, default translation, compatible structure, kind and XBRL taxonomy. The
-    ''' Righe button opens StruttureRighe on the lines of the selected structure, Tabelle its tables.
+    ''' Righe button opens StruttureRighe on the lines of the selected structure, Tabelle its tables,
+    ''' Layout di stampa and Note standard its Word print layouts and standard notes.
     ''' </summary>
     Public Class StruttureTeste
 
@@ -16,6 +17,8 @@ Namespace AppBase
         Private ElencoTipoStruttura As New ArrayList
         Private btnRighe As System.Windows.Forms.ToolBarButton
         Private btnTabelle As System.Windows.Forms.ToolBarButton
+        Private btnLayout As System.Windows.Forms.ToolBarButton
+        Private btnNoteStandard As System.Windows.Forms.ToolBarButton
 
         Public Sub New()
             MyBase.New()
@@ -96,6 +99,8 @@ Namespace AppBase
             AddToolBarButton(ToolBarButtonStyle.Separator, "", Nothing)
             btnRighe = AddToolBarButton(ToolBarButtonStyle.PushButton, "Righe", Nothing)
             btnTabelle = AddToolBarButton(ToolBarButtonStyle.PushButton, "Tabelle", Nothing)
+            btnLayout = AddToolBarButton(ToolBarButtonStyle.PushButton, "Layout di stampa", Nothing)
+            btnNoteStandard = AddToolBarButton(ToolBarButtonStyle.PushButton, "Note standard", Nothing)
 
         End Sub
 
@@ -127,6 +132,9 @@ Namespace AppBase
             ElseIf e.Button.Equals(btnTabelle) Then
                 If prvStrutture.RecordCount = 0 OrElse prvStrutture.GetCurrentRow Is Nothing Then Exit Sub
                 ApriTabelle()
+            ElseIf e.Button.Equals(btnLayout) OrElse e.Button.Equals(btnNoteStandard) Then
+                If prvStrutture.RecordCount = 0 OrElse prvStrutture.GetCurrentRow Is Nothing Then Exit Sub
+                ApriNote(IIf(e.Button.Equals(btnLayout), AppDBBaseClass.Nota.TipoNota.Layout, AppDBBaseClass.Nota.TipoNota.Globale))
             End If
         End Sub
 
@@ -163,6 +171,22 @@ Namespace AppBase
             frmTabelle.MdiParent = Me.MdiParent
             frmTabelle.Show()
             Return frmTabelle
+        End Function
+
+        ''' <summary>
+        ''' Opens the Word print layouts (Layout) or the standard notes (Globale) of the current
+        ''' structure, kept in the global database: the balances of the structure print through its
+        ''' layouts (Stampe › Documento Word) and copy its standard notes into a new note.
+        ''' </summary>
+        Protected Function ApriNote(ByVal Tipo As AppDBBaseClass.Nota.TipoNota) As Nota
+            Dim frmNote As New Nota(AppEnv.EnvLanguage)
+            frmNote.AppEnv = AppEnv
+            frmNote.TipoNota = Tipo
+            frmNote.CodEntitaColl = prvStrutture.Item("Codice")
+            frmNote.Text = IIf(Tipo = AppDBBaseClass.Nota.TipoNota.Layout, "Layout di stampa", "Note standard") & " della struttura " & prvStrutture.Item("CodStruttura") & " - " & prvStrutture.Item("DescStruttura")
+            frmNote.MdiParent = Me.MdiParent
+            frmNote.Show()
+            Return frmNote
         End Function
 
     End Class
