@@ -17,7 +17,9 @@ Public Class LayoutStrutturaTests
     Public Sub Strutture_LayoutDiStampaFattoEStampatoDaDocumentoWord()
         Rettificato.Crea(Prg, Db, 32)
         Programma.Esegui(Programma.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 1",
-                   "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'BASE', 'Struttura base', 0, 1, 'T', 'T', 0)")
+                   "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'BASE', 'Struttura base', 0, 1, 'T', 'T', 0)",
+                   "DELETE FROM StruttureRighe WHERE Codice = 1",
+                   "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '10', '000', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')")
         ' The program's folders of the structures' notes and of the company's Word template.
         Directory.CreateDirectory(Path.Combine(Prg.Cartella, "Strutture Base", "Strutture Nota"))
         Directory.CreateDirectory(Path.Combine(Prg.Cartella, "Documenti", "A781"))
@@ -25,8 +27,13 @@ Public Class LayoutStrutturaTests
         Dim Main As Form = FinestraPrincipale()
         Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
         Env.ApplContainer = Main
+        ' The administrator, to whom the formula window offers every company.
+        Env.EnvLogin.UserName = "admin"
+        Env.EnvLogin.Password = "admin"
+        Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
 
-        ' Strutture › Layout di stampa: a new layout of structure 1, its text typed in the editor.
+        ' Strutture › Layout di stampa: a new layout of structure 1, its text typed in the editor, the
+        ' formula made in the formula window on the account 10 picked among the structure's.
         Dim s As New StruttureTeste With {.MdiParent = Main, .AppEnv = Env}
         s.Show()
         Attendi()
@@ -39,7 +46,25 @@ Public Class LayoutStrutturaTests
         Premi(l, "CmdToolBar", Membro(l, "btnTesto"))
         Dim Editor As frmNota = Main.MdiChildren.OfType(Of frmNota).Single
         Assert.Equal("Dettaglio Layout di stampa", Editor.Text)
-        Editor.rtPad.SelectedText = "Crediti: < Formula : Valuta;CONTO('10') >"
+        Editor.rtPad.SelectedText = "Crediti: "
+        QuandoAperta(Of FormulaSintassi)(Sub(fs)
+                                             Dim Funzioni As DevExpress.XtraGrid.Views.Grid.GridView = CType(Membro(fs, "ZoomGrid"), AppComponents.AppGrid).GridView2
+                                             For i As Integer = 0 To Funzioni.RowCount - 1
+                                                 If Funzioni.GetDataRow(i) IsNot Nothing AndAlso Funzioni.GetDataRow(i)("Sintassi") = "CONTO(Conto)" Then Funzioni.FocusedRowHandle = i
+                                             Next
+                                             QuandoAperta(Of SelezionaConto)(Sub(c)
+                                                                                 Focus(c.ListGrid, 0)
+                                                                                 DoppioClic(c.ListGrid, 0)
+                                                                             End Sub)
+                                             GetType(FormulaSintassi).GetMethod("RepositoryItemConto_ButtonPressed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(fs, {Nothing, Nothing})
+                                             CType(Membro(fs, "CheckEdit3"), DorleMex.XtraEditors.BaseEdit).EditValue = True
+                                             CType(Membro(fs, "Button1"), Button).PerformClick()
+                                             CType(Membro(fs, "Button3"), Button).PerformClick()
+                                         End Sub)
+        Dim Formula As Object = Membro(Editor, "Formula")
+        Dim Voce As Object = Formula.Links(0)
+        Voce.GetType.GetMethod("OnLinkClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Voce, Nothing)
+        Assert.Equal("Crediti: < Formula : Valuta;CONTO('10') >", Editor.rtPad.Text.Trim)
         ' Closed, its text saved at the question.
         RispondiAlMessaggio(DialogResult.Yes)
         Editor.Close()

@@ -759,6 +759,10 @@ Public Class frmNota
         Select Case TipoNota
             Case AppDBBaseClass.Nota.TipoNota.Globale, AppDBBaseClass.Nota.TipoNota.Layout
                 frmFormula = New FormulaSintassi(FormulaSintassi.DataEntryStatus.Strutture)
+                ' The accounts and the tables (Tabelle of the Strutture screen) of the structure CodEntitaColl.
+                frmFormula.CodiceStruttura = CodEntitaColl
+                frmFormula.TipoTabelle = TabelleTeste.TipoTabella.STRUTTURA_BILANCIO
+                frmFormula.CodiceEntitaColl = CodEntitaColl
             Case AppDBBaseClass.Nota.TipoNota.Locale, AppDBBaseClass.Nota.TipoNota.XBRL
                 frmFormula = New FormulaSintassi(FormulaSintassi.DataEntryStatus.Periodo)
                 ' Item(0) and Item(5) are read by position, so the column order of
