@@ -94,5 +94,7 @@ Public Class LayoutStrutturaTests
         Assert.Contains("Crediti: " & Format(310.8D, Env.FormatoValuta), Text.RegularExpressions.Regex.Replace(Xml, "<[^>]*>", ""))
         f.Close()
         Main.Close()
+        ' The structure's layouts are left as the other tests of Stampe find them.
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Nota WHERE Descrizione = 'Relazione della struttura'")
     End Sub
 End Class
