@@ -364,6 +364,9 @@ namespace DorleMex.XtraEditors {
 		protected override void OnKeyPress(KeyPressEventArgs e) {
 			if(textBoxEditor == null) EmulateTextBoxEditorKeyPress(e);
 			else {
+				// A character typed while the list is open closes it, so that the character
+				// reaches the text box (read-only while the list is open) and not the list.
+				if(IsPopupOpen && !Char.IsControl(e.KeyChar)) SwitchPopupActivity(false);
 				// Backspace over a selection extends the selection one character left and is
 				// marked handled, so the autocompleted tail and the last typed character are
 				// removed together.

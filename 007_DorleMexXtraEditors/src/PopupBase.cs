@@ -392,5 +392,10 @@ namespace DorleMex.XtraEditors {
 				} else SendKeyToPopup(0, e, null);
 			}
 		}
+		protected override void EditorKeyDown(object sender, KeyEventArgs e) {
+			// Escape on an open popup closes the popup only: the current binding edit stays.
+			if(e.KeyCode == Keys.Escape && IsPopupOpen) OnKeyDown(e);
+			else base.EditorKeyDown(sender, e);
+		}
 	}
 }

@@ -34,10 +34,16 @@ Public Class TracciatiTests
         Editor.DoCloseUp()
     End Sub
 
-    ''' <summary>Text typed in an editor that takes text, left for the next editor.</summary>
+    ''' <summary>
+    ''' Text typed in an editor that takes text, after a click on it (which opens the list of a
+    ''' lookup), left for the next editor.
+    ''' </summary>
     Private Shared Sub Digita(ByVal Editor As DorleMex.XtraEditors.TextEdit, ByVal Testo As String, ByVal Seguente As Control)
         Editor.FindForm.ActiveControl = Editor
-        CType(Campo(Editor, "textBoxEditor"), Control).Text = Testo
+        If TypeOf Editor Is DorleMex.XtraEditors.LookUpEdit Then CType(Editor, DorleMex.XtraEditors.LookUpEdit).DoPopup()
+        For Each Carattere As Char In Testo
+            Tasto(Carattere)
+        Next
         Editor.FindForm.ActiveControl = Seguente
     End Sub
 

@@ -51,6 +51,27 @@ Friend Module Utente
     End Sub
 
     ''' <summary>
+    ''' A key pressed on the keyboard: its message (WM_KEYDOWN for a key, WM_CHAR for a character)
+    ''' is posted to the window that has the focus and handled as the program's message loop does.
+    ''' </summary>
+    Public Sub Tasto(ByVal Tasto As Keys)
+        Posta(&H100, Tasto)
+    End Sub
+
+    Public Sub Tasto(ByVal Carattere As Char)
+        Posta(&H102, AscW(Carattere))
+    End Sub
+
+    Private Sub Posta(ByVal Messaggio As Integer, ByVal Valore As Integer)
+        Dim Statici As BindingFlags = BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim XplatUI As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim Msg As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim Fuoco As IntPtr = XplatUI.GetMethod("GetFocus", Statici).Invoke(Nothing, Nothing)
+        XplatUI.GetMethod("PostMessage", Statici, Nothing, {GetType(IntPtr), Msg, GetType(IntPtr), GetType(IntPtr)}, Nothing).Invoke(Nothing, {Fuoco, [Enum].ToObject(Msg, Messaggio), New IntPtr(Valore), IntPtr.Zero})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Answers the message boxes the code shows from now on with the given answers, in order; the
     ''' texts shown are kept in Testi. Stop ends it.
     ''' </summary>
