@@ -607,6 +607,9 @@ Public Class SinglePageForm
     End Sub
 
     Friend Shared Sub CheckDataType(ByVal sender As Object, ByVal e As System.Windows.Forms.ConvertEventArgs)
+        ' An editor left empty gives a column that takes nulls DBNull, as the tables' rules read a
+        ' missing value, not an empty string.
+        If TypeOf e.Value Is String AndAlso e.Value = "" AndAlso CType(sender, Binding).DataSource.Table.Columns(CType(sender, Binding).BindingMemberInfo.BindingField).AllowDBNull Then e.Value = DBNull.Value
         If Not e.DesiredType.Equals(e.Value.GetType) Then
             ' An empty string bound to a non-string column becomes DBNull before the conversion
             ' test.

@@ -1,0 +1,61 @@
+''' <summary>
+''' Modifica › Anagrafica Società with companies that have no external code.
+''' </summary>
+<Collection("Programma")>
+Public Class AnagraficaTests
+
+    Public Sub New(ByVal Prg As Programma)
+    End Sub
+
+    ''' <summary>
+    ''' With two companies that have no external code, one is changed and saved with no message, its
+    ''' external code left empty staying NULL; a name left empty gets the screen's message and is
+    ''' not saved.
+    ''' </summary>
+    <Fact>
+    Public Sub Aziende_CampiLasciatiVuoti()
+        Programma.Esegui(Programma.Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (961, '961', 'Alfa S.p.A.')", _
+                         "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (962, '962', 'Beta S.p.A.')", _
+                         "INSERT INTO UtentiAziende (UserID, AziendaID) VALUES (7, 961)", "INSERT INTO UtentiAziende (UserID, AziendaID) VALUES (7, 962)")
+        Try
+            Programma.InProprioProcesso(GetType(AnagraficaTests), "CampiVuoti")
+        Finally
+            Programma.Esegui(Programma.Catalogo, "DELETE FROM UtentiAziende WHERE AziendaID IN (961, 962)", "DELETE FROM Aziende WHERE Codice IN (961, 962)")
+        End Try
+    End Sub
+
+    Public Shared Sub CampiVuoti()
+        Using Risposte As New Schermo
+            Dim Env As AppEnv = Programma.Accedi("rossi", "segreta")
+            Dim Principale As New Principale
+            Env.ApplContainer = Principale
+            Principale.AppEnv = Env
+            Principale.Show()
+            Application.DoEvents()
+            Try
+                Principale.Comando(8)
+                Dim Anagrafica As Object = Principale.Figlia("Aziende")
+                Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Anagrafica.ListGrid.GridView2
+                For i As Integer = 0 To Vista.RowCount - 1
+                    If Vista.GetDataRow(i)("Codice") = 961 Then Vista.FocusedRowHandle = i
+                Next
+                Application.DoEvents()
+                Schermo.Premi(Anagrafica, "CmdToolBar", 1)
+                Schermo.Testo(Anagrafica, "txtIndirizzo") = "Via Roma 1"
+                Schermo.Premi(Anagrafica, "ConfToolBar", 0)
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal(1, CInt(Programma.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM Aziende WHERE Codice = 961 AND Indirizzo = 'Via Roma 1' AND CodiceEsterno IS NULL")))
+
+                Schermo.Premi(Anagrafica, "CmdToolBar", 1)
+                Schermo.Testo(Anagrafica, "txtRagioneSociale") = ""
+                Schermo.Premi(Anagrafica, "ConfToolBar", 0)
+                Assert.Equal("Codice e ragione sociale sono obbligatori.", Risposte.Messaggi.Single)
+                Assert.Equal("Alfa S.p.A.", Programma.Valore(Programma.Catalogo, "SELECT RagioneSociale FROM Aziende WHERE Codice = 961"))
+                Schermo.Premi(Anagrafica, "ConfToolBar", 1)
+            Finally
+                Principale.Close()
+            End Try
+        End Using
+    End Sub
+
+End Class
