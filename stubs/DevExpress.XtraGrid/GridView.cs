@@ -339,6 +339,10 @@ namespace DevExpress.XtraGrid.Views.Grid {
 				if(IsGroupHandle(focusedHandle) && GroupOf(focusedHandle) != null) newFocus = focusedHandle;
 				if(host != null) host.SyncRows();
 				rebuilding = false;
+				// the focused row that the sort only moved keeps the focus without FocusedRowChanged: the
+				// handle the event would give as the previous one is another row's now (ValidateRow sent
+				// the focus there)
+				if(newFocus != focusedHandle && focusedItem != null && newFocus >= 0 && itemAtIndex[dataRows[newFocus]] == focusedItem) { focusedHandle = newFocus; RevealRow(newFocus); }
 				if(newFocus != focusedHandle) SetFocusedHandle(newFocus, currency != null && newFocus >= 0);
 				else if(host != null) host.ShowFocus();
 			} finally {

@@ -8,9 +8,9 @@ Public Class AnagraficaTests
     End Sub
 
     ''' <summary>
-    ''' With two companies that have no external code, one is changed and saved with no message, its
-    ''' external code left empty staying NULL; a name left empty gets the screen's message and is
-    ''' not saved.
+    ''' Two companies without external code are changed in turn and saved with no message, their
+    ''' external code left empty staying NULL; a name left empty gets the screen's message once and
+    ''' is not saved.
     ''' </summary>
     <Fact>
     Public Sub Aziende_CampiLasciatiVuoti()
@@ -36,21 +36,23 @@ Public Class AnagraficaTests
                 Principale.Comando(8)
                 Dim Anagrafica As Object = Principale.Figlia("Aziende")
                 Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Anagrafica.ListGrid.GridView2
-                For i As Integer = 0 To Vista.RowCount - 1
-                    If Vista.GetDataRow(i)("Codice") = 961 Then Vista.FocusedRowHandle = i
+                For Each Codice As Integer In {961, 962}
+                    For i As Integer = 0 To Vista.RowCount - 1
+                        If Vista.GetDataRow(i)("Codice") = Codice Then Vista.FocusedRowHandle = i
+                    Next
+                    Application.DoEvents()
+                    Schermo.Premi(Anagrafica, "CmdToolBar", 1)
+                    Schermo.Testo(Anagrafica, "txtIndirizzo") = "Via Roma 1"
+                    Schermo.Premi(Anagrafica, "ConfToolBar", 0)
                 Next
-                Application.DoEvents()
-                Schermo.Premi(Anagrafica, "CmdToolBar", 1)
-                Schermo.Testo(Anagrafica, "txtIndirizzo") = "Via Roma 1"
-                Schermo.Premi(Anagrafica, "ConfToolBar", 0)
                 Assert.Empty(Risposte.Messaggi)
-                Assert.Equal(1, CInt(Programma.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM Aziende WHERE Codice = 961 AND Indirizzo = 'Via Roma 1' AND CodiceEsterno IS NULL")))
+                Assert.Equal(2, CInt(Programma.Valore(Programma.Catalogo, "SELECT COUNT(*) FROM Aziende WHERE Indirizzo = 'Via Roma 1' AND CodiceEsterno IS NULL")))
 
                 Schermo.Premi(Anagrafica, "CmdToolBar", 1)
                 Schermo.Testo(Anagrafica, "txtRagioneSociale") = ""
                 Schermo.Premi(Anagrafica, "ConfToolBar", 0)
                 Assert.Equal("Codice e ragione sociale sono obbligatori.", Risposte.Messaggi.Single)
-                Assert.Equal("Alfa S.p.A.", Programma.Valore(Programma.Catalogo, "SELECT RagioneSociale FROM Aziende WHERE Codice = 961"))
+                Assert.Equal("Beta S.p.A.", Programma.Valore(Programma.Catalogo, "SELECT RagioneSociale FROM Aziende WHERE Codice = 962"))
                 Schermo.Premi(Anagrafica, "ConfToolBar", 1)
             Finally
                 Principale.Close()
