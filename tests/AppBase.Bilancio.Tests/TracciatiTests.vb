@@ -35,11 +35,12 @@ Public Class TracciatiTests
     End Sub
 
     ''' <summary>
-    ''' Text typed in an editor that takes text, after a click on it (which opens the list of a
+    ''' Text typed over an editor's old text, after a click on it (which opens the list of a
     ''' lookup), left for the next editor.
     ''' </summary>
     Private Shared Sub Digita(ByVal Editor As DorleMex.XtraEditors.TextEdit, ByVal Testo As String, ByVal Seguente As Control)
         Editor.FindForm.ActiveControl = Editor
+        Editor.SelectAll()
         If TypeOf Editor Is DorleMex.XtraEditors.LookUpEdit Then CType(Editor, DorleMex.XtraEditors.LookUpEdit).DoPopup()
         For Each Carattere As Char In Testo
             Tasto(Carattere)
