@@ -120,10 +120,7 @@ Public Class AvvioTests
 
     Public Shared Sub Rendiconto()
         Programma.Impostazioni("Rendiconto.NET")
-        Guida.Quando("LoginRend", Sub(Accesso)
-                                     Guida.Sessione.NumeroDBGestiti = 1
-                                     Guida.Accedi(Accesso, "admin", "admin")
-                                 End Sub)
+        Guida.AccediComeAdmin("LoginRend")
         Guida.Quando("AppMainRend", Sub(Principale As Object)
                                         Dim Env As AppEnv = Principale.AppEnv
                                         Assert.Equal("Fondo ", Principale.Azienda.Caption)
@@ -154,10 +151,7 @@ Public Class AvvioTests
 
     Public Shared Sub RendicontoRettificato()
         Programma.Impostazioni("Rendiconto.NET")
-        Guida.Quando("LoginRend", Sub(Accesso)
-                                     Guida.Sessione.NumeroDBGestiti = 1
-                                     Guida.Accedi(Accesso, "admin", "admin")
-                                 End Sub)
+        Guida.AccediComeAdmin("LoginRend")
         Guida.Quando("AppMainRend", Sub(Principale As Object)
                                         Guida.Scegli(Principale._AppMenu.GetBarItem("Rendiconto_Societa"))
                                         Dim Gestione As Object = Principale.ActiveMdiChild

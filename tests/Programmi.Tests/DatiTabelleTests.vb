@@ -40,19 +40,13 @@ Public Class DatiTabelleTests
 
     Public Shared Sub Rendiconto()
         Programma.Impostazioni("Rendiconto.NET")
-        Guida.Quando("LoginRend", Sub(Accesso)
-                                     Guida.Sessione.NumeroDBGestiti = 1
-                                     Guida.Accedi(Accesso, "admin", "admin")
-                                 End Sub)
+        Guida.AccediComeAdmin("LoginRend")
         Guida.Quando("AppMainRend", Sub(Principale As Object) DatiTabelle(Principale, Principale._AppMenu, "Rendiconto"))
     End Sub
 
     Public Shared Sub Bilancio()
         Programma.Impostazioni("Merger.NET")
-        Guida.Quando("LoginNota", Sub(Accesso)
-                                     Guida.Sessione.NumeroDBGestiti = 1
-                                     Guida.Accedi(Accesso, "admin", "admin")
-                                 End Sub)
+        Guida.AccediComeAdmin("LoginNota")
         Guida.Quando("AppMainNota", Sub(Principale As Object) DatiTabelle(Principale, Principale.AppMenu, "Bilancio"))
     End Sub
 
@@ -60,12 +54,7 @@ Public Class DatiTabelleTests
     ''' A new default statement, then its adjusted statement's Dati Extra in the Dati Tabelle mode.
     ''' </summary>
     Private Shared Sub DatiTabelle(ByVal Principale As Object, ByVal Menu As Object, ByVal Voce As String)
-        Guida.Scegli(Menu.GetBarItem(Voce & "_Societa"))
-        Dim Gestione As Object = Principale.ActiveMdiChild
-        Guida.Premi(Gestione, "btnNuovo")
-        Gestione.ActiveControl = Gestione.chkPredefinito
-        Gestione.chkPredefinito.EditValue = "T"
-        Guida.Premi(Gestione, "Conferma")
+        Guida.NuovoPredefinito(Principale, Menu.GetBarItem(Voce & "_Societa"))
         Guida.Scegli(Menu.GetBarItem(Voce & "_Rettificato"))
         Dim Rettificato As Object = Principale.ActiveMdiChild
         Rettificato.ListGrid.GridView2.FocusedRowHandle = 0

@@ -109,6 +109,31 @@ Public Class Guida
     End Sub
 
     ''' <summary>
+    ''' In the login window of that name admin logs in, behind the licence check (the licence's
+    ''' answer set after it: one database).
+    ''' </summary>
+    Public Shared Sub AccediComeAdmin(ByVal Accesso As String)
+        Quando(Accesso, Sub(Finestra)
+                            Sessione.NumeroDBGestiti = 1
+                            Accedi(Finestra, "admin", "admin")
+                        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A new statement on the window of that menu item (Rendiconto Fondo, Bilancio Società), made
+    ''' the default one so that no message asks for one, and confirmed; the window is returned.
+    ''' </summary>
+    Public Shared Function NuovoPredefinito(ByVal Principale As Form, ByVal Voce As DorleMex.XtraBars.BarItem) As Object
+        Scegli(Voce)
+        Dim Gestione As Object = Principale.ActiveMdiChild
+        Premi(Gestione, "btnNuovo")
+        Gestione.ActiveControl = Gestione.chkPredefinito
+        Gestione.chkPredefinito.EditValue = "T"
+        Premi(Gestione, "Conferma")
+        Return Gestione
+    End Function
+
+    ''' <summary>
     ''' The captions of the main window's menu bar.
     ''' </summary>
     Public Shared Function Menu(ByVal Principale As Object) As String

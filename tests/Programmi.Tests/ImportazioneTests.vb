@@ -32,20 +32,12 @@ Public Class ImportazioneTests
 
     Public Shared Sub DatiBilancio()
         Programma.Impostazioni("Rendiconto.NET")
-        Guida.Quando("LoginRend", Sub(Accesso)
-                                     Guida.Sessione.NumeroDBGestiti = 1
-                                     Guida.Accedi(Accesso, "admin", "admin")
-                                 End Sub)
+        Guida.AccediComeAdmin("LoginRend")
         Guida.Quando("AppMainRend", Sub(Principale As Object)
                                         ' The layouts' screen, in the screens' language, as where the user made the layout.
                                         Guida.Scegli(Principale._AppMenu.GetBarItem("Tracciati"))
                                         Principale.ActiveMdiChild.Close()
-                                        Guida.Scegli(Principale._AppMenu.GetBarItem("Rendiconto_Societa"))
-                                        Dim Gestione As Object = Principale.ActiveMdiChild
-                                        Guida.Premi(Gestione, "btnNuovo")
-                                        Gestione.ActiveControl = Gestione.chkPredefinito
-                                        Gestione.chkPredefinito.EditValue = "T"
-                                        Guida.Premi(Gestione, "Conferma")
+                                        Dim Gestione As Object = Guida.NuovoPredefinito(Principale, Principale._AppMenu.GetBarItem("Rendiconto_Societa"))
                                         Guida.Premi(Gestione, "btnDatiBilancio")
                                         Dim Importa As Form = Principale.ActiveMdiChild
                                         Assert.Equal("ImportaDatiExtRend", Importa.GetType.Name)

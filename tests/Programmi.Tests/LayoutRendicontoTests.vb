@@ -23,10 +23,7 @@ Public Class LayoutRendicontoTests
 
     Public Shared Sub LayoutNelleStampe()
         Programma.Impostazioni("Rendiconto.NET")
-        Guida.Quando("LoginRend", Sub(Accesso)
-                                     Guida.Sessione.NumeroDBGestiti = 1
-                                     Guida.Accedi(Accesso, "admin", "admin")
-                                 End Sub)
+        Guida.AccediComeAdmin("LoginRend")
         Guida.Quando("AppMainRend", Sub(Principale As Object)
                                         Guida.Scegli(Principale._AppMenu.GetBarItem("Strutture_Rendiconto"))
                                         Guida.Premi(Principale.ActiveMdiChild, "btnLayout")

@@ -22,17 +22,9 @@ Public Class ModificaRendicontoTests
 
     Public Shared Sub Modifica()
         Programma.Impostazioni("Rendiconto.NET")
-        Guida.Quando("LoginRend", Sub(Accesso)
-                                     Guida.Sessione.NumeroDBGestiti = 1
-                                     Guida.Accedi(Accesso, "admin", "admin")
-                                 End Sub)
+        Guida.AccediComeAdmin("LoginRend")
         Guida.Quando("AppMainRend", Sub(Principale As Object)
-                                        Guida.Scegli(Principale._AppMenu.GetBarItem("Rendiconto_Societa"))
-                                        Dim Gestione As Object = Principale.ActiveMdiChild
-                                        Guida.Premi(Gestione, "btnNuovo")
-                                        Gestione.ActiveControl = Gestione.chkPredefinito
-                                        Gestione.chkPredefinito.EditValue = "T"
-                                        Guida.Premi(Gestione, "Conferma")
+                                        Dim Gestione As Object = Guida.NuovoPredefinito(Principale, Principale._AppMenu.GetBarItem("Rendiconto_Societa"))
                                         Guida.Premi(Gestione, "btnModifica")
                                         Gestione.ActiveControl = Gestione.ButtonEditDesc
                                         Gestione.ButtonEditDesc.EditValue = "Rendiconto rivisto"

@@ -23,18 +23,9 @@ Public Class TrascodificaTests
 
     Public Shared Sub SenzaConto()
         Programma.Impostazioni("Rendiconto.NET")
-        Guida.Quando("LoginRend", Sub(Accesso)
-                                     Guida.Sessione.NumeroDBGestiti = 1
-                                     Guida.Accedi(Accesso, "admin", "admin")
-                                 End Sub)
+        Guida.AccediComeAdmin("LoginRend")
         Guida.Quando("AppMainRend", Sub(Principale As Object)
-                                        Guida.Scegli(Principale._AppMenu.GetBarItem("Rendiconto_Societa"))
-                                        Dim Gestione As Object = Principale.ActiveMdiChild
-                                        Guida.Premi(Gestione, "btnNuovo")
-                                        ' The fund's default statement, so that no message asks for one.
-                                        Gestione.ActiveControl = Gestione.chkPredefinito
-                                        Gestione.chkPredefinito.EditValue = "T"
-                                        Guida.Premi(Gestione, "Conferma")
+                                        Dim Gestione As Object = Guida.NuovoPredefinito(Principale, Principale._AppMenu.GetBarItem("Rendiconto_Societa"))
                                         Guida.Premi(Gestione, "btnTrascodifica")
                                         Dim Trascodifica As Form = Principale.ActiveMdiChild
                                         Assert.Equal("TrascodificaRend", Trascodifica.GetType.Name)
