@@ -153,20 +153,22 @@ Public Class TracciatiTests
     End Sub
 
     ''' <summary>
-    ''' A fixed-width layout made on screen, its fields associated by their columns from and to:
-    ''' Dati Bilancio › Importa of the balance loads the file with exact amounts.
+    ''' A fixed-width layout made on screen, its fields associated by their columns from and to,
+    ''' the company's external code and the row number among them (not the definition's first
+    ''' fields in order): Dati Bilancio › Importa of the balance reads each field from its own
+    ''' columns and loads the file with exact amounts.
     ''' </summary>
     <Fact>
     Public Sub TracciatoAPosizioniFissePerDatiBilancio()
         Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
         Using f As TracciatiTeste = ApriTracciati()
             NuovoTracciato(f, "Saldi a posizioni fisse", 1, Nothing)
-            Associa(f, New Object() {"CodInterno", 1, 4}, New Object() {"CodConto", 5, 10}, New Object() {"Descrizione", 11, 22}, New Object() {"Importo", 23, 32})
+            Associa(f, New Object() {"CodExt", 1, 6}, New Object() {"CodInterno", 7, 10}, New Object() {"CodConto", 11, 16}, New Object() {"Descrizione", 17, 28}, New Object() {"Importo", 29, 38})
         End Using
         Dim Codice As Object = Archivio.Valore(Archivio.Catalogo, "SELECT Codice FROM Tracciati_Teste WHERE Descrizione = 'Saldi a posizioni fisse'")
 
         Dim NomeFile As String = Path.Combine(Arc.Cartella, "Saldi.txt")
-        File.WriteAllLines(NomeFile, {"0001B100  Fornitori     1.000,40", "0002B200  Clienti         200,60"})
+        File.WriteAllLines(NomeFile, {"EXT9010001B100  Fornitori     1.000,40", "EXT9010002B200  Clienti         200,60"})
         Dim Messaggi As New Risposte()
         Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
             Clicca(f, "btnDatiBilancio")
@@ -228,36 +230,6 @@ Public Class TracciatiTests
         Assert.Equal("CRED|TAB1_1_1 Entro l'esercizio 1000.40000|TAB1_2_1 Oltre l'esercizio 200.60000", _
                      Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodInternoTab FROM BilanciDatiTabelle WHERE BilancioID = 100") & "|" & _
                      Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT Codice, Descrizione, Valore FROM DatiExtra ORDER BY Codice"))
-    End Sub
-
-    ''' <summary>
-    ''' A fixed-width layout with the company's external code and the row number among its fields
-    ''' (not the definition's first fields in order): each field is read from its own columns.
-    ''' </summary>
-    <Fact>
-    Public Sub TracciatoAPosizioniFisseConCodiceEsterno()
-        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
-        Using f As TracciatiTeste = ApriTracciati()
-            NuovoTracciato(f, "Saldi con codice esterno", 1, Nothing)
-            Associa(f, New Object() {"CodExt", 1, 6}, New Object() {"CodInterno", 7, 10}, New Object() {"CodConto", 11, 16}, New Object() {"Descrizione", 17, 28}, New Object() {"Importo", 29, 38})
-        End Using
-        Dim Codice As Object = Archivio.Valore(Archivio.Catalogo, "SELECT Codice FROM Tracciati_Teste WHERE Descrizione = 'Saldi con codice esterno'")
-
-        Dim NomeFile As String = Path.Combine(Arc.Cartella, "SaldiExt.txt")
-        File.WriteAllLines(NomeFile, {"EXT9010001B100  Fornitori     1.000,40", "EXT9010002B200  Clienti         200,60"})
-        Dim Messaggi As New Risposte()
-        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
-            Clicca(f, "btnDatiBilancio")
-            Dim Importa As ImportaDatiExt = Finestra(Of ImportaDatiExt)()
-            Scrivi(Campo(Importa, "LookUpTracciato"), Codice)
-            Scrivi(Campo(Importa, "ButtonEditFile"), NomeFile)
-            Scrivi(Campo(Importa, "txtDescrizione"), "Saldi")
-            CType(Campo(Importa, "btnImporta"), Button).PerformClick()
-            Importa.Close()
-        End Using
-        Messaggi.Stop()
-        Assert.Equal({"Importazione completata: 2 righe lette, 0 errori."}, Messaggi.Testi.ToArray)
-        Assert.Equal("1 B100 Fornitori 1000.40000|2 B200 Clienti 200.60000", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodInterno, CodConto, Descrizione, Importo FROM DatiBilancio ORDER BY CodInterno"))
     End Sub
 
     ''' <summary>An association edited again in the same Campi window keeps the definition's field type.</summary>
