@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Net;
 using System.Security.Cryptography;
 using System.Text;
@@ -51,6 +52,21 @@ namespace AppBase.Web.Tests
             int id = MemberId(admin, dept, account);
             Assert.True(id > 0);
             return id;
+        }
+
+        /// <summary>The fields of the page's form as a browser posts it untouched: each input's value, each select's selected option (else its first).</summary>
+        static string[] FormAsShown(string page)
+        {
+            var fields = new List<string>();
+            string form = Regex.Match(page, "<form .*?</form>", RegexOptions.Singleline).Value;
+            foreach (Match m in Regex.Matches(form, "<input type=\"(?:hidden|text)\" name=\"(\\w+)\" value=\"([^\"]*)\"|<select name=\"(\\w+)\">(.*?)</select>", RegexOptions.Singleline))
+            {
+                Match o = Regex.Match(m.Groups[4].Value, "<option value=\"([^\"]*)\" selected");
+                if (!o.Success) o = Regex.Match(m.Groups[4].Value, "<option value=\"([^\"]*)\"");
+                fields.Add(m.Groups[1].Success ? m.Groups[1].Value : m.Groups[3].Value);
+                fields.Add(WebUtility.HtmlDecode(m.Groups[1].Success ? m.Groups[2].Value : o.Groups[1].Value));
+            }
+            return fields.ToArray();
         }
 
         static string Md5(string s)
@@ -238,6 +254,41 @@ namespace AppBase.Web.Tests
 
                 Assert.Contains("\"name\":\"王五\"", admin.Get("galvanix/ajax/DeptMember.ashx?deptid=" + officeId).Text);
                 using (var m = Browser.SignedIn(site, account, "oapw"))
+                    Assert.Contains("<b id=\"member\">王五</b>", m.Get("galvanix/Content.aspx").Text);
+            }
+        }
+
+        /// <summary>
+        /// A sub-department's edit form saved as the page shows it keeps the department under its parent:
+        /// the option lists still show it one level down.
+        /// </summary>
+        [Fact]
+        public void SubDepartmentSavedAsItsFormShowsKeepsItsLevel()
+        {
+            using (var admin = Browser.SignedIn(site, "admin", "admin"))
+            {
+                int top = AddDepartment(admin, 0, Unique("财务部"));
+                string name = Unique("会计组");
+                int child = AddDepartment(admin, top, name);
+                string page = admin.Get("galvanix/Department.aspx?id=" + child + "&dpid=" + top).Text;
+                Assert.Contains("保存成功", admin.Post("galvanix/Department.aspx?dpid=" + top, FormAsShown(page)).Text);
+                Assert.Contains("<option value=\"" + child + "\">├─" + name + "</option>", admin.Get("galvanix/Department.aspx").Text);
+            }
+        }
+
+        /// <summary>
+        /// An account typed with characters the login strips is saved as the login looks it up, and signs in.
+        /// </summary>
+        [Fact]
+        public void MemberAccountTypedWithSpacesSignsInAsTyped()
+        {
+            using (var admin = Browser.SignedIn(site, "admin", "admin"))
+            {
+                int dept = AddDepartment(admin, 0, Unique("部门"));
+                string account = Unique("wang wu!");
+                Assert.Contains("保存成功", admin.Post("galvanix/Member.aspx?dpid=" + dept, "act", "true", "Id", "0", "Account", account, "PassKey", "pw3",
+                    "Name", "王五", "Department", dept.ToString(), "Rolse", "0", "MgmtMenu", "").Text);
+                using (var m = Browser.SignedIn(site, account, "pw3"))
                     Assert.Contains("<b id=\"member\">王五</b>", m.Get("galvanix/Content.aspx").Text);
             }
         }

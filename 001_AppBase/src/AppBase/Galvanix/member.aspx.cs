@@ -74,7 +74,7 @@ namespace AppBase.Galvanix
             if (!Request.PostBoolean("act"))
                 return;
             int id = Request.PostInt("Id", 0);
-            string account = Request.PostString("Account", string.Empty).Filter(@"^[a-zA-Z0-9_\-]$", string.Empty, 32);
+            string account = Request.PostString("Account", string.Empty).Filter(@"[^\w_\-]", string.Empty, 32);
             if (string.IsNullOrEmpty(account))
                 return;
             string passkey = Request.PostString("PassKey", "000000");

@@ -14,7 +14,7 @@
     <input type="hidden" name="Id" value="<%= dept.Id %>" />
     <p><label>名称 <input type="text" name="Name" value="<%= HttpUtility.HtmlAttributeEncode(dept.Name) %>" /></label></p>
     <p><label>简介 <input type="text" name="Description" value="<%= HttpUtility.HtmlAttributeEncode(dept.Description) %>" /></label></p>
-    <p><label>上级部门 <select name="ParentId"><option value="0">顶级部门</option><%= IsMaster ? GetDeptOption(0) : GetAllDeptOption(memberdept.Id) %></select></label></p>
+    <p><label>上级部门 <select name="ParentId"><option value="0">顶级部门</option><%= (IsMaster ? GetDeptOption(0) : GetAllDeptOption(memberdept.Id)).Replace("value=\"" + dept.ParentId + "\">", "value=\"" + dept.ParentId + "\" selected=\"selected\">") %></select></label></p>
     <p><label>登录页 <input type="text" name="loginpage" value="<%= HttpUtility.HtmlAttributeEncode(dept.LoginPage) %>" /></label></p>
     <p><input type="submit" value="保存" /></p>
   </form>
