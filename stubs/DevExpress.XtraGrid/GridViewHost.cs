@@ -314,8 +314,8 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			if(view.FocusRectStyle == DrawFocusRectStyle.None) parts &= ~DataGridViewPaintParts.Focus;
 			try {
 				if(view.HasCustomDrawCell) {
-					RowCellCustomDrawEventArgs ce = new RowCellCustomDrawEventArgs(e.Graphics, e.CellBounds, vr.Handle, col, Convert.ToString(e.FormattedValue), view.ViewStyles["Row"]);
-					// the handler gets the Graphics clipped to the cell, as the grid library hands it
+					RowCellCustomDrawEventArgs ce = new RowCellCustomDrawEventArgs(e.Graphics, Rectangle.Inflate(e.CellBounds, -1, -1), vr.Handle, col, Convert.ToString(e.FormattedValue), view.ViewStyles["Row"]);
+					// the handler gets the cell's inside as Bounds and the Graphics clipped to the cell, one pixel around it for its grid lines, as the grid library hands it
 					System.Drawing.Drawing2D.GraphicsState state = e.Graphics.Save();
 					e.Graphics.SetClip(e.CellBounds);
 					try { view.RaiseCustomDrawCell(ce); } finally { e.Graphics.Restore(state); }

@@ -382,6 +382,34 @@ Public Class CelleTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A cell with a bottom border (Bordo) shows it as a black line under the cell, and its
+    ''' right side keeps the grey grid line of the view.
+    ''' </summary>
+    <Fact>
+    Public Sub BordoCella_DisegnatoNellaVista()
+        Tabella(913)
+        Archivio.Esegui(Archivio.Azienda, "UPDATE TabelleCelle SET Bordo = 16388 WHERE Codice = 913 AND PosRiga = 2 AND PosCol = 1")
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 913, Elenco)
+            Try
+                Vista(Celle).FocusedRowHandle = 3
+                Application.DoEvents()
+                Dim Griglia As DataGridView = Griglie(Schermo.Controllo(Celle, "VistaTabGrid")).Single
+                Dim A2 As Rectangle = Griglia.GetCellDisplayRectangle(0, 1, False)
+                Using Immagine As New Bitmap(Griglia.Width, Griglia.Height)
+                    Griglia.DrawToBitmap(Immagine, New Rectangle(0, 0, Griglia.Width, Griglia.Height))
+                    Assert.Equal(Color.Black.ToArgb, Immagine.GetPixel(A2.Left + A2.Width \ 2, A2.Bottom - 1).ToArgb)
+                    Assert.Equal(Color.LightGray.ToArgb, Immagine.GetPixel(A2.Right - 1, A2.Top + A2.Height \ 2).ToArgb)
+                End Using
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+
     Private Shared Function Griglie(ByVal Contenitore As Control) As IEnumerable(Of DataGridView)
         Return Contenitore.Controls.OfType(Of DataGridView).Concat(Contenitore.Controls.Cast(Of Control).SelectMany(AddressOf Griglie))
     End Function
