@@ -117,6 +117,24 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
+    ''' Genera Nota gives each of two formulas that stand side by side its own value, just past its tag.
+    ''' </summary>
+    <Fact>
+    Public Sub GeneraNota_DueFormuleAffiancate()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), _
+            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Totale: < Formula : Testo;2+3 >< Formula : Testo;200+15 >\par}")
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "GeneraNota"))
+            Assert.Equal("Totale: < Formula : Testo;2+3 ><5>< Formula : Testo;200+15 ><215>", Editor.rtPad.Text.TrimEnd(ControlChars.Lf))
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Find goes on from the caret, starts again from the top past the last match and tells when the
     ''' text is not there.
     ''' </summary>

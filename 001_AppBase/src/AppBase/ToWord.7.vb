@@ -423,10 +423,8 @@ Public Class NotaValorizzata
             startIndex = TagIndice + tmpTag.Length
 
             'seleziona il carattere che e dopo con una riga bianca
-            If GetTag(startIndex) & "" = "" Then
-                rtfDocument.SelectionStart = startIndex
-                rtfDocument.SelectionLength = 0
-            End If
+            rtfDocument.SelectionStart = startIndex
+            rtfDocument.SelectionLength = 0
 
             ' The value uses the captured font and colour, while the closing ">" is Verdana 10
             ' green. At position 0 the whole "<value>" is inserted with the current formatting.
