@@ -66,7 +66,7 @@ Public Class EditorTests
         Dim Salvato As New AppComponents.EnhRichTextBox
         Salvato.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"))
         Assert.Equal("Il rendiconto chiude in utile. Il rendiconto e' redatto in euro." & vbLf & _
-                     "< Interruzione di Pagina >" & vbLf & "< Inizio Sezione : 2 >" & vbLf & "< Tabella : CRED >", Salvato.Text.TrimEnd(ControlChars.Lf))
+                     "< Interruzione di Pagina >" & vbLf & "< Inizio Sezione : Criteri >" & vbLf & "< Tabella : CRED >", Salvato.Text.TrimEnd(ControlChars.Lf))
     End Sub
 
     ''' <summary>
@@ -93,6 +93,31 @@ Public Class EditorTests
         End Using
 
         Assert.Equal({"1 Premessa", "2 Criteri", "3 Fatti successivi"}, Ambiente.Righe(Ambiente.Azienda, "SELECT Capitolo, Descrizione FROM NotaCapitoli WHERE NotaID = 700 ORDER BY Capitolo"))
+    End Sub
+
+    ''' <summary>
+    ''' A section put in with Inserisci › Sezione is found by choosing it in the editor's Sezioni list.
+    ''' </summary>
+    <Fact>
+    Public Sub Sezioni_SceltaNellElencoPortaAllaSezione()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(Editor.rtPad.TextLength, 0)
+            AllaProssima("SelezionaCapitoli", Sub(f)
+                                                  Campo(Of ListBox)(f, "lstCapitoli").SelectedIndex = 1
+                                                  Campo(Of Button)(f, "btnOK").PerformClick()
+                                              End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Sezione"))
+            Editor.rtPad.Select(0, 0)
+            Dim Elenco As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit = Voce(Of DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit)(Editor, "RepositoryItemLookUpEdit1")
+            Voce(Of DorleMex.XtraBars.BarEditItem)(Editor, "ElencoCapitoli").EditValue = "2"
+            Elenco.Properties.RaiseCloseUp(Elenco, "2")
+            Assert.Equal(Editor.rtPad.Text.IndexOf("< Inizio Sezione :"), Editor.rtPad.SelectionStart)
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
     End Sub
 
     ''' <summary>

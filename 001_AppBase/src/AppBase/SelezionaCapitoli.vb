@@ -12,7 +12,7 @@ Namespace AppBase
             InitializeComponent()
         End Sub
 
-        ''' <summary>The chosen chapter's number; empty when nothing was chosen.</summary>
+        ''' <summary>The chosen chapter's description; empty when nothing was chosen.</summary>
         Public ReadOnly Property Capitolo() As String
             Get
                 If lstCapitoli.SelectedItem Is Nothing Then Return ""
@@ -30,7 +30,7 @@ Namespace AppBase
             Vista.Sort = "Capitolo"
             For Each RigaVista As DataRowView In Vista
                 Riga = RigaVista.Row
-                lstCapitoli.Items.Add(New AppObject.ValueDescriptionItem(Riga("Capitolo"), Riga("Capitolo").ToString & " - " & Riga("Descrizione").ToString))
+                lstCapitoli.Items.Add(New AppObject.ValueDescriptionItem(Riga("Descrizione"), Riga("Capitolo").ToString & " - " & Riga("Descrizione").ToString))
             Next
             lstCapitoli.DisplayMember = "Description"
             If lstCapitoli.Items.Count > 0 Then lstCapitoli.SelectedIndex = 0
