@@ -66,7 +66,7 @@ Public Class EditorTests
         Dim Salvato As New AppComponents.EnhRichTextBox
         Salvato.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"))
         Assert.Equal("Il rendiconto chiude in utile. Il rendiconto e' redatto in euro." & vbLf & _
-                     "< Interruzione di Pagina >" & vbLf & "< Inizio Sezione : 2 >" & vbLf & "< Tabella : CRED >", Salvato.Text.TrimEnd(ControlChars.Lf))
+                     "< Interruzione di Pagina >" & vbLf & "< Inizio Sezione : Criteri >" & vbLf & "< Tabella : CRED >", Salvato.Text.TrimEnd(ControlChars.Lf))
     End Sub
 
     ''' <summary>
@@ -96,6 +96,31 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
+    ''' A section put in with Inserisci › Sezione is found by choosing it in the editor's Sezioni list.
+    ''' </summary>
+    <Fact>
+    Public Sub Sezioni_SceltaNellElencoPortaAllaSezione()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(Editor.rtPad.TextLength, 0)
+            AllaProssima("SelezionaCapitoli", Sub(f)
+                                                  Campo(Of ListBox)(f, "lstCapitoli").SelectedIndex = 1
+                                                  Campo(Of Button)(f, "btnOK").PerformClick()
+                                              End Sub)
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Sezione"))
+            Editor.rtPad.Select(0, 0)
+            Dim Elenco As DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit = Voce(Of DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit)(Editor, "RepositoryItemLookUpEdit1")
+            Voce(Of DorleMex.XtraBars.BarEditItem)(Editor, "ElencoCapitoli").EditValue = "2"
+            Elenco.Properties.RaiseCloseUp(Elenco, "2")
+            Assert.Equal(Editor.rtPad.Text.IndexOf("< Inizio Sezione :"), Editor.rtPad.SelectionStart)
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' A formula written in the formula window of the balance goes in as a formula tag at the caret.
     ''' </summary>
     <Fact>
@@ -111,6 +136,24 @@ Public Class EditorTests
                                             End Sub)
             Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Formula"))
             Assert.EndsWith("< Formula : Saldo('10') >", Editor.rtPad.Text)
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Genera Nota gives each of two formulas that stand side by side its own value, just past its tag.
+    ''' </summary>
+    <Fact>
+    Public Sub GeneraNota_DueFormuleAffiancate()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), _
+            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Totale: < Formula : Testo;2+3 >< Formula : Testo;200+15 >\par}")
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "GeneraNota"))
+            Assert.Equal("Totale: < Formula : Testo;2+3 ><5>< Formula : Testo;200+15 ><215>", Editor.rtPad.Text.TrimEnd(ControlChars.Lf))
             Rispondi(DialogResult.No)
             Editor.Close()
         End Using
