@@ -100,6 +100,10 @@ Public Class Archivio
         Env.Path = Cartella
         ' The catalog is named here too, as the settings are shared with every program on this machine.
         Env.EnvConnGlobal.EnvConnOpen(Catalogo)
+        ' Logged in as the administrator, as the login form leaves the session.
+        Env.EnvLogin.UserName = "admin"
+        Env.EnvLogin.Password = "admin"
+        Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
         Env.EnvTabManager.InitializeTabManager()
         Env.EnvAziende.SetAzienda(Azienda, "Società Uno")
         Env.EnvAziende.CodAzienda = "S901"

@@ -596,4 +596,51 @@ Public Class GestioneBilancioTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Cancella trascodifica on a balance after a Copia trascodifica into another one: the balance
+    ''' selected then is emptied, and the other keeps its copy.
+    ''' </summary>
+    <Fact>
+    Public Sub CancellaLaTrascodificaDelBilancioSelezionato()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.Bilancio(Archivio.Azienda, 101, "Bilancio 2025 bis", "F")
+        Archivio.Esegui(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')")
+        Dim Messaggi As New Risposte(DialogResult.Yes)
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
+            Seleziona(f, 101)
+            Menu(f, "MICopiaTrascodifica")
+            Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
+            Scegli(Selettore, Arc.RigaBilancio(Archivio.Azienda, 100))
+            Selettore.Close()
+            Seleziona(f, 100)
+            Menu(f, "MICancellaTrascodifica")
+        End Using
+        Messaggi.Stop()
+
+        Assert.Equal("101 C01", Archivio.Righe(Societa, "SELECT CodiceBilancio, ContoDatiBil FROM Trascodifica"))
+    End Sub
+
+    ''' <summary>
+    ''' Copia bilancio: the balance picker shows, under a company's period, each balance with the
+    ''' description of its structure.
+    ''' </summary>
+    <Fact>
+    Public Sub IlSelettoreMostraLaStrutturaDelBilancio()
+        Arc.Bilancio(Archivio.AltraAzienda, 200, "Bilancio Due", "T")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
+            Menu(f, "MICopiaBilancio")
+            Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
+            Dim Griglia As AppComponents.AppGrid = CType(Campo(Selettore, "AppGrid1"), AppComponents.AppGrid)
+            Vai(Griglia, "Codice", CStr(Archivio.AltraAzienda))
+            Griglia.GridView2.SetMasterRowExpanded(Griglia.GridView2.FocusedRowHandle, True)
+            Griglia.ChildView("AziendePeriodi").SetMasterRowExpanded(0, True)
+            Dim Bilanci As DevExpress.XtraGrid.Views.Grid.GridView = Griglia.ChildView("PeriodiBilanci")
+            Assert.Equal("Schema CEE", Bilanci.GetRowCellDisplayText(0, Bilanci.Columns("CodStruttura")))
+            Selettore.Close()
+        End Using
+        Messaggi.Stop()
+        Assert.Empty(Messaggi.Testi)
+    End Sub
+
 End Class

@@ -334,4 +334,32 @@ Public Class StruttureTests
         Assert.Empty(Eccezioni)
     End Sub
 
+    ''' <summary>
+    ''' A user of the Users group sees on the Strutture screen only the structure given to him in
+    ''' Utenti › Strutture; the administrator sees every structure.
+    ''' </summary>
+    <Fact>
+    Public Sub UnUtenteVedeSoloLeSueStrutture()
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Utenti_ACL WHERE UserId = 9", "DELETE FROM Utenti WHERE UserID = 9", "DELETE FROM UtentiStrutture", _
+                 "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'CEE', 'Bilancio CEE', 0, 1, 'T', 'T', 0)", _
+                 "INSERT INTO Utenti (UserID, UserName, Password, EntitaLocale) VALUES (9, 'verdi', 'verdi', 'T')", _
+                 "INSERT INTO Utenti_ACL (CodApp, UserId, GruppoID, Area) VALUES (27, 9, 1, 'F')", _
+                 "INSERT INTO UtentiStrutture (UserID, StrutturaID) VALUES (9, 2)")
+        Dim f As StruttureTeste = ApriStrutture()
+        Assert.Equal(2, f.ListGrid.GridView2.RowCount)
+        f.Close()
+
+        Dim Utente As New AppEnv(EnvCodApp.APP_BILANCIO)
+        Utente.EnvConnGlobal.EnvConnOpen()
+        Utente.EnvLogin.UserName = "verdi"
+        Utente.EnvLogin.Password = "verdi"
+        Utente.EnvLogin.GetLogin(Utente.EnvConnGlobal.Conn, Utente.CodiceApplicazione)
+        Principale.AppEnv = Utente
+        f = ApriStrutture()
+        Assert.Equal(1, f.ListGrid.GridView2.RowCount)
+        Assert.Equal("CEE", f.ListGrid.GridView2.GetDataRow(0)("CodStruttura"))
+        f.Close()
+        Assert.Empty(Eccezioni)
+    End Sub
+
 End Class

@@ -109,11 +109,8 @@ Partial Public Class GestioneBilancioForm
         End If
         If MsgBox(ResourceMgr.GetObject("InfoMsg_4"), MsgBoxStyle.YesNo + MsgBoxStyle.Question, Nothing) = MsgBoxResult.Yes Then
 
-            ' The object is built on first use for the statement current at that moment, and is
-            ' then kept in prvTrascodifica.
-            If prvTrascodifica Is Nothing Then
-                prvTrascodifica = New TrascodificaValorizzata(AppEnv.EnvConnLocal.Conn, "CancellaTrascodifica", prvTesteBilancio.Item("Codice"))
-            End If
+            ' The object is built for the statement selected now, the one the question asks about.
+            prvTrascodifica = New TrascodificaValorizzata(AppEnv.EnvConnLocal.Conn, "CancellaTrascodifica", prvTesteBilancio.Item("Codice"))
             prvTrascodifica.Cancella()
         End If
     End Sub

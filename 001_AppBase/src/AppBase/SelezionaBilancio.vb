@@ -59,7 +59,7 @@ Namespace AppBase
             LookUpEdit.Properties.LookUpData.DataSource = prvStrutture.GetDataTable
             LookUpEdit.Properties.PopulateColumns()
             LookUpEdit.Properties.LookUpData.KeyField = "Codice"
-            LookUpEdit.Properties.LookUpData.DisplayField = "Descrizione"
+            LookUpEdit.Properties.LookUpData.DisplayField = "DescStruttura"
 
             VistaAziende = New AppDb.AppBindingManager(Me.BindingContext, prvAziende)
             VistaAziende.BindToComponent(AppGrid1)

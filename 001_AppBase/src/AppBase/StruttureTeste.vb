@@ -29,7 +29,12 @@ Namespace AppBase
             prvContatore = New AppDBBaseClass.Contatore(AppEnv.EnvConnGlobal.Conn, "Contatori")
             prvContatore.GetCounter(AppDBBaseClass.Contatore.Contatori.Strutture)
 
-            prvStrutture = New DEStruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
+            ' Administrators see every structure, the other users only their own.
+            If AppEnv.EnvUser.UserGroup = AppObject.UserGroup.Administrators Then
+                prvStrutture = New DEStruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
+            Else
+                prvStrutture = New DEStruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste", AppEnv.EnvUser.UserID)
+            End If
             ' A new structure is a balance structure of the group, editable by the local entity.
             prvStrutture.LoadDefaultValue = True
             prvStrutture.DefaultValues("TipoCE") = 0
