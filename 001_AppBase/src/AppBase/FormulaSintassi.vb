@@ -178,8 +178,10 @@ Public Class FormulaSintassi
         Me.RepositoryItemAzienda.Properties.PopulateColumns()
         Me.RepositoryItemAzienda.Properties.LookUpData.DisplayField = "StoreValue"
         Me.RepositoryItemAzienda.Properties.LookUpData.KeyField = "StoreValue"
-        Me.RepositoryItemAzienda.Properties.LookUpData.ListFields("StoreValue").Caption = "Codice"
-        Me.RepositoryItemAzienda.Properties.LookUpData.ListFields("Description").Caption = "Società"
+        If alistValDesc.Count > 0 Then
+            Me.RepositoryItemAzienda.Properties.LookUpData.ListFields("StoreValue").Caption = "Codice"
+            Me.RepositoryItemAzienda.Properties.LookUpData.ListFields("Description").Caption = "Società"
+        End If
 
         Dim alistAmbito As New ArrayList
         alistAmbito.Add(New AppObject.ValueDescriptionItem("0", "Società"))
