@@ -1,7 +1,31 @@
 ''' <summary>
 ''' The print layouts of a structure (Layout di stampa) on the base archives alone, before any company exists.
 ''' </summary>
-Partial Public Class StruttureTests
+<Collection("Programma")>
+Public Class LayoutTests
+    Implements IDisposable
+
+    Private ReadOnly Principale As New Principale
+
+    Public Sub New(ByVal Prg As Programma)
+        ' A session of its own, whose main window the screens open in (a session keeps the first
+        ' main window it is given), in the program's folder; one structure with an account, no company.
+        Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
+        Env.EnvConnGlobal.EnvConnOpen()
+        Env.EnvLogin.UserName = "admin"
+        Env.EnvLogin.Password = "admin"
+        Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
+        Env.ApplContainer = Principale
+        Env.Path = Prg.Cartella
+        Principale.AppEnv = Env
+        Principale.Show()
+        Application.DoEvents()
+        Directory.CreateDirectory(Path.Combine(Prg.Cartella, "Strutture Base", "Strutture Nota"))
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Aziende", "DELETE FROM StruttureTeste", "DELETE FROM StruttureRighe", "DELETE FROM StruttureRigheTrad", _
+                 "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (1, 'BASE', 'Struttura base', 0, 1, 'T', 'T', 0)", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '01', '000', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')")
+        Sorveglia()
+    End Sub
 
     ''' <summary>
     ''' A new layout's text: Inserisci › Formula opens the formula window, whose CONTO takes the
@@ -9,10 +33,8 @@ Partial Public Class StruttureTests
     ''' </summary>
     <Fact>
     Public Sub FormulaDiUnLayoutSenzaSocieta()
-        Assert.Equal({"0"}, Programma.Righe(Programma.Catalogo, "SELECT COUNT(*) FROM Aziende"))
-        Prg.Env.Path = Prg.Cartella
-        Directory.CreateDirectory(Path.Combine(Prg.Cartella, "Strutture Base", "Strutture Nota"))
-        Clicca(ApriStrutture(), "Layout di stampa")
+        Principale.Comando(11)
+        Clicca(Figlia(Of StruttureTeste)(Principale), "Layout di stampa")
         Dim l As AppBase.Nota = Figlia(Of AppBase.Nota)(Principale)
         Clicca(l, "Inserisci")
         Scrivi(l, "txtDescrizione", "Relazione")
@@ -35,5 +57,13 @@ Partial Public Class StruttureTests
         Assert.Empty(Eccezioni)
         Rispondi(DialogResult.No)
         Editor.Close()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Principale.MdiChildren
+            f.Close()
+        Next
+        Principale.Close()
+        FineSorveglianza()
     End Sub
 End Class
