@@ -3,7 +3,8 @@ Namespace AppBase
     ''' Notes (Nota) of one entity CodEntitaColl of the kind TipoNota, e.g. the notes of a balance; a note's text is edited in frmNota.
     ''' BilancioRif lists the balances a note can refer to (ValueDescriptionItem). A new note takes its code from the note counter and
     ''' its RTF file under Strutture Base\Nota\(company); when a standard note of the structure CodiceStruttura is chosen, that note's
-    ''' file, chapters and tables are copied to it. Importa and Esporta read and write a note through ImportaEsportaNota.
+    ''' file, chapters and tables are copied to it. Importa and Esporta read and write a note through ImportaEsportaNota,
+    ''' a layout or standard note of a structure through its structure variants.
     ''' A structure's print layouts (Layout) and standard notes (Globale) are kept in the global database, their files under
     ''' Strutture Base\Strutture Nota.
     ''' </summary>
@@ -217,7 +218,15 @@ Namespace AppBase
             Dim ImpExp As New ImportaEsportaNota(AppEnv)
 
             Cursor.Current = Cursors.WaitCursor
-            ImpExp.ImportaNota(NomeFile, CodEntitaColl)
+            If prvConn Is AppEnv.EnvConnGlobal.Conn Then
+                Dim Struttura As New AppDBBaseClass.StruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
+                Struttura.WhereString = "Codice = ?"
+                Struttura.Param(0) = CodEntitaColl
+                Struttura.GetTable()
+                ImpExp.ImportaStrutturaNota(NomeFile, CodEntitaColl, Struttura("CodStruttura"))
+            Else
+                ImpExp.ImportaNota(NomeFile, CodEntitaColl)
+            End If
             prvTabella.GetTable()
             RefreshWindowState()
             Cursor.Current = Cursors.Default
@@ -227,7 +236,11 @@ Namespace AppBase
             Dim ImpExp As New ImportaEsportaNota(AppEnv)
 
             Cursor.Current = Cursors.WaitCursor
-            ImpExp.EsportaNota(NomeFile, AppEnv.Path & prvTabella("NomeFile"), CInt(prvTabella("Codice")), CodEntitaColl)
+            If prvConn Is AppEnv.EnvConnGlobal.Conn Then
+                ImpExp.EsportaStrutturaNota(NomeFile, AppEnv.Path & prvTabella("NomeFile"), CInt(prvTabella("Codice")), CodEntitaColl)
+            Else
+                ImpExp.EsportaNota(NomeFile, AppEnv.Path & prvTabella("NomeFile"), CInt(prvTabella("Codice")), CodEntitaColl)
+            End If
             Cursor.Current = Cursors.Default
         End Sub
 

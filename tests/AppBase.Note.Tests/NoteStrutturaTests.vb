@@ -1,0 +1,107 @@
+''' <summary>
+''' The standard notes of a structure, as Impostazioni › Strutture opens them with Note standard.
+''' </summary>
+<Collection("Ambiente")>
+Public Class NoteStrutturaTests
+    Private ReadOnly Amb As Ambiente
+
+    Public Sub New(ByVal Amb As Ambiente)
+        Me.Amb = Amb
+    End Sub
+
+    ''' <summary>
+    ''' The list of the standard notes of structure Struttura, the note Codice focused.
+    ''' </summary>
+    Private Function ApriNoteStandard(ByVal Strutture As StruttureTeste, ByVal Struttura As Integer, ByVal Codice As Integer) As Nota
+        Strutture.ListGrid.GridView2.FocusedRowHandle = Riga(Strutture.ListGrid.GridView2, Struttura)
+        Clicca(Strutture, "Note standard")
+        Dim Standard As Nota = Application.OpenForms.OfType(Of Nota).Single
+        Attendi()
+        Standard.ListGrid.GridView2.FocusedRowHandle = Riga(Standard.ListGrid.GridView2, Codice)
+        Return Standard
+    End Function
+
+    Private Function Riga(ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal Codice As Integer) As Integer
+        For i As Integer = 0 To Vista.RowCount - 1
+            If CInt(Vista.GetDataRow(i)("Codice")) = Codice Then Return i
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' The standard note 5001 of structure 1 exported, then imported into structure 2 (Yes to the
+    ''' question on the other structure): it lands as a standard note of structure 2, with its text
+    ''' file, its chapters and its table.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaStandardEsportataEImportataInUnAltraStruttura()
+        Dim FileNota As String = Path.Combine(Amb.Cartella, "NotaStandard5001.xml")
+        Using Strutture As New StruttureTeste
+            Strutture.AppEnv = Amb.NuovoAppEnv()
+            Strutture.Show()
+            Attendi()
+            Using Standard As Nota = ApriNoteStandard(Strutture, Ambiente.Struttura, Ambiente.NotaStandard)
+                Standard.Esporta(FileNota)
+            End Using
+            Using Standard As Nota = ApriNoteStandard(Strutture, 2, 0)
+                Rispondi(DialogResult.Yes)
+                Standard.Importa(FileNota)
+                Assert.Equal(1, Standard.ListGrid.GridView2.RowCount)
+            End Using
+        End Using
+
+        Dim Codice As String = Ambiente.Righe(Ambiente.Catalogo, "SELECT Codice FROM Nota WHERE CodEntitaColl = 2")(0)
+        Try
+            Assert.Equal({"Nota standard 4 \Strutture Base\Strutture Nota\SN" & Codice & ".rtf"}, Ambiente.Righe(Ambiente.Catalogo, "SELECT Descrizione, Tipo, NomeFile FROM Nota WHERE CodEntitaColl = 2"))
+            Assert.Equal({"1", "2"}, Ambiente.Righe(Ambiente.Catalogo, "SELECT Capitolo FROM NotaCapitoli WHERE NotaID = " & Codice & " ORDER BY Capitolo"))
+            Assert.Equal({"IMM Terreni"}, Ambiente.Righe(Ambiente.Catalogo, "SELECT T.CodInterno, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice WHERE T.CodEntitaColl = 2 AND T.Tipo = 1 AND T.Codice <> 9201"))
+            Dim Testo As New AppComponents.EnhRichTextBox
+            Testo.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Strutture Nota", "SN" & Codice & ".rtf"))
+            Assert.Equal("Criteri di valutazione del bilancio." & vbLf & "< Tabella : IMM >", Testo.Text.TrimEnd(ControlChars.Lf))
+        Finally
+            Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM Nota WHERE CodEntitaColl = 2", "DELETE FROM NotaCapitoli WHERE NotaID = " & Codice, _
+                            "DELETE FROM TabelleCelleContTesto WHERE Codice IN (SELECT Codice FROM TabelleTesta WHERE CodEntitaColl = 2 AND Tipo = 1 AND Codice <> 9201)", _
+                            "DELETE FROM TabelleTesta WHERE CodEntitaColl = 2 AND Tipo = 1 AND Codice <> 9201")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The text of the standard note 5001: Inserisci › Formula › CONTO(Conto) › "…" lists the
+    ''' structure's accounts with their descriptions in its default translation.
+    ''' </summary>
+    <Fact>
+    Public Sub SelezioneContoDellaNotaStandard_ConLeDescrizioni()
+        Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM StruttureRighe WHERE Codice = 1", "DELETE FROM StruttureRigheTrad WHERE Codice = 1", _
+            "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '10', '000', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')", _
+            "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '10', '000', 1, 'Crediti')")
+        Dim Descrizioni As New List(Of String)
+        Using Strutture As New StruttureTeste
+            Strutture.AppEnv = Amb.NuovoAppEnv()
+            Strutture.Show()
+            Attendi()
+            Using Standard As Nota = ApriNoteStandard(Strutture, Ambiente.Struttura, Ambiente.NotaStandard)
+                Clicca(Standard, "Testo")
+                Using Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+                    AllaProssima("FormulaSintassi", Sub(fs)
+                                                        Dim Funzioni As DevExpress.XtraGrid.Views.Grid.GridView = Voce(Of AppComponents.AppGrid)(fs, "ZoomGrid").GridView2
+                                                        For i As Integer = 0 To Funzioni.RowCount - 1
+                                                            If Funzioni.GetDataRow(i)("Sintassi") = "CONTO(Conto)" Then Funzioni.FocusedRowHandle = i
+                                                        Next
+                                                        AllaProssima("SelezionaConto", Sub(c)
+                                                                                           Dim Conti As DevExpress.XtraGrid.Views.Grid.GridView = CType(c, SelezionaConto).ListGrid.GridView2
+                                                                                           For i As Integer = 0 To Conti.RowCount - 1
+                                                                                               Descrizioni.Add(Conti.GetDataRow(i)("Descrizione") & "")
+                                                                                           Next
+                                                                                           c.Close()
+                                                                                       End Sub)
+                                                        GetType(FormulaSintassi).GetMethod("RepositoryItemConto_ButtonPressed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(fs, {Nothing, Nothing})
+                                                        fs.Close()
+                                                    End Sub)
+                    Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Formula"))
+                End Using
+            End Using
+        End Using
+        Assert.Equal({"Crediti"}, Descrizioni)
+    End Sub
+
+End Class
