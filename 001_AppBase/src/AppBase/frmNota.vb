@@ -759,8 +759,13 @@ Public Class frmNota
         Select Case TipoNota
             Case AppDBBaseClass.Nota.TipoNota.Globale, AppDBBaseClass.Nota.TipoNota.Layout
                 frmFormula = New FormulaSintassi(FormulaSintassi.DataEntryStatus.Strutture)
-                ' The accounts and the tables (Tabelle of the Strutture screen) of the structure CodEntitaColl.
+                ' The accounts (in the structure's default translation) and the tables (Tabelle of the Strutture screen) of the structure CodEntitaColl.
                 frmFormula.CodiceStruttura = CodEntitaColl
+                Dim Struttura As New AppDBBaseClass.StruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
+                Struttura.WhereString = "Codice = ?"
+                Struttura.Param(0) = CodEntitaColl
+                Struttura.GetTable()
+                frmFormula.CodiceTraduzione = Struttura("CodTradDef")
                 frmFormula.TipoTabelle = TabelleTeste.TipoTabella.STRUTTURA_BILANCIO
                 frmFormula.CodiceEntitaColl = CodEntitaColl
             Case AppDBBaseClass.Nota.TipoNota.Locale, AppDBBaseClass.Nota.TipoNota.XBRL
