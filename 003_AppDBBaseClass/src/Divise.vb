@@ -35,9 +35,9 @@ Public Class Divise
     End Function
 
     Public Overrides Function Validating() As Object
-        ' Rows with no current row or a deleted row pass. NumeroDecimali up to 5 is accepted and 6
-        ' or more sets ErrorCode 1.
-        If GetCurrentRow() IsNot Nothing AndAlso GetCurrentRow.RowState <> DataRowState.Deleted AndAlso Item("NumeroDecimali") > 5 Then
+        ' Rows with no current row or a deleted row pass. NumeroDecimali empty (NULL, the default
+        ' number of decimals) or up to 5 is accepted and 6 or more sets ErrorCode 1.
+        If GetCurrentRow() IsNot Nothing AndAlso GetCurrentRow.RowState <> DataRowState.Deleted AndAlso Not IsDBNull(Item("NumeroDecimali")) AndAlso Item("NumeroDecimali") > 5 Then
             ErrorCode = 1
             Return False
         End If
