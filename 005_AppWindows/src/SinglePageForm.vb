@@ -555,11 +555,14 @@ Public Class SinglePageForm
     ''' Writes the values the bound editors hold into the row, as their validation does when the
     ''' focus leaves them for a toolbar (Leggi False), or shows in them the values the handlers of
     ''' the commands have written into the row (Leggi True). Mono validates neither the composite
-    ''' editors on that focus change nor updates bound controls when the row changes.
+    ''' editors on that focus change nor updates bound controls when the row changes. The values go
+    ''' into the row's edit, as a .NET binding writes them, so a repeated key is found when Update
+    ''' ends the edit.
     ''' </summary>
     Private Sub AllineaControlli(ByVal Leggi As Boolean)
         For Each Controllo As Control In Me.BindComponents
             For Each Legame As Binding In Controllo.DataBindings
+                If Not Leggi Then CType(Legame.BindingManagerBase.Current, System.ComponentModel.IEditableObject).BeginEdit()
                 If Leggi Then Legame.ReadValue() Else Legame.WriteValue()
             Next
         Next
@@ -607,9 +610,9 @@ Public Class SinglePageForm
     End Sub
 
     Friend Shared Sub CheckDataType(ByVal sender As Object, ByVal e As System.Windows.Forms.ConvertEventArgs)
-        ' An editor left empty gives a column that takes nulls DBNull, as the tables' rules read a
-        ' missing value, not an empty string.
-        If TypeOf e.Value Is String AndAlso e.Value = "" AndAlso CType(sender, Binding).DataSource.Table.Columns(CType(sender, Binding).BindingMemberInfo.BindingField).AllowDBNull Then e.Value = DBNull.Value
+        ' An editor left empty on a field that holds no value keeps it DBNull in a column that takes
+        ' nulls, as a field the user never touched; a text the user cleared is written as "".
+        If TypeOf e.Value Is String AndAlso e.Value = "" AndAlso CType(sender, Binding).DataSource.Table.Columns(CType(sender, Binding).BindingMemberInfo.BindingField).AllowDBNull AndAlso IsDBNull(CType(sender, Binding).BindingManagerBase.Current(CType(sender, Binding).BindingMemberInfo.BindingField)) Then e.Value = DBNull.Value
         If Not e.DesiredType.Equals(e.Value.GetType) Then
             ' An empty string bound to a non-string column becomes DBNull before the conversion
             ' test.
