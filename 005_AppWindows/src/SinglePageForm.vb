@@ -360,7 +360,7 @@ Public Class SinglePageForm
         ' Find then runs on a sorted list.
         If Me.prvBindingManager.SortFieldList = "" And Not Me.prvBindingManager.ApplyDefaultSort Then Me.prvBindingManager.ApplyDefaultSort = True
         Me.prvBindingManager.Find(Key)
-        RaiseEvent RowChanged(Me, RowType.MASTER_UNEXPANDABLE)
+        If Me.prvDataSource.RecordCount > 0 Then RaiseEvent RowChanged(Me, RowType.MASTER_UNEXPANDABLE)
     End Sub
 
     Private Sub SinglePageForm_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
