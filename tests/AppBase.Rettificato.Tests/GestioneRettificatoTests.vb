@@ -166,4 +166,27 @@ Public Class GestioneRettificatoTests
         f.Close()
         Main.Close()
     End Sub
+    <Fact>
+    Public Sub Tabelle_CopiaLeTabelleDellaStrutturaDelBilancio()
+        ' A company's own balance, as Nuovo makes it (no holding), on structure 1, which has one table.
+        Rettificato.Crea(Prg, Db, 18)
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET CodHolding = -1 WHERE Codice = 18")
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 9181", "DELETE FROM TabelleCelleContNum WHERE Codice = 9181",
+                         "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault) VALUES (9181, 'CRED18', 1, 'Crediti', -2, 1, 1, 1, 0, 1)",
+                         "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (9181, 1, 1, 42, 42)")
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 18)
+
+        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.Yes)
+        Premi(f, "CmdToolBar", Membro(f, "btnTabelle"))
+
+        Assert.Contains("Generare Tabelle al Bilancio?", Messaggio.ToString)
+        Assert.Equal({"CRED18 42.00"}, Programma.Righe(Db, "SELECT T.CodInterno, CAST(N.Valore1 AS DECIMAL(19,2)) FROM TabelleTesta T JOIN TabelleCelleContNum N ON N.Codice = T.Codice WHERE T.CodEntitaColl = 18 AND T.Tipo = 2"))
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM TabelleTesta WHERE Codice = 9181", "DELETE FROM TabelleCelleContNum WHERE Codice = 9181")
+        For Each t As TabelleTesta In Application.OpenForms.OfType(Of TabelleTesta).ToArray
+            t.Close()
+        Next
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

@@ -872,10 +872,11 @@ Public Class GestioneRettificato
                     cmd.Connection = AppEnv.EnvConnLocal.Conn
                     Dim StruttureHolding_StruttureHolding As New AppDBBaseClass.StruttureHolding(AppEnv.EnvConnGlobal.Conn, "StruttureHolding")
                     ' The tables are copied from the holding's consolidation structure for this
-                    ' period, found through Periodo and CodHolding, rather than from the balance's
-                    ' own CodStruttura.
+                    ' period, found through Periodo and CodHolding; where the holding has none (-1),
+                    ' from the balance's own CodStruttura.
                     Dim CodStrutturaBilConsolidamento As Integer = StruttureHolding_StruttureHolding.CodiceStrutturaBilConsolidamento(CType(prvTesteBilancio("Periodo"), Integer), _
                                                                                                   CType(prvTesteBilancio("CodHolding"), Integer))
+                    If CodStrutturaBilConsolidamento = -1 Then CodStrutturaBilConsolidamento = CType(prvTesteBilancio("CodStruttura"), Integer)
 
                     AppObject.ObjCopy.CopiaTab(AppEnv, AppEnv.EnvConnGlobal.Conn, CType(prvTesteBilancio("Codice"), Integer), CodStrutturaBilConsolidamento, AppDBBaseClass.TabelleTeste.TipoTabella.Bilancio, AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO, AppDBBaseClass.TabelleTeste.NaturaTabella.Standard)
 
