@@ -52,7 +52,7 @@ Namespace AppBase
             ' The tables of the structures that have an import layout.
             Tabelle = New ImportazioneDati.Elenco(AppEnv.EnvConnGlobal.Conn, "TabelleImportazione")
             Tabelle.FromString = "TabelleTesta"
-            Tabelle.FieldsNameList = "Codice,CodInterno,CodEntitaColl,Descrizione,CodEsterno,TracciatoID"
+            Tabelle.FieldsNameList = "Codice,CodInterno,CodEntitaColl,Descrizione,CodEsterno,TracciatoID,TraduzioneDefault"
             Tabelle.WhereString = "TracciatoID IS NOT NULL AND Tipo=?"
             Tabelle.Param(0) = CInt(AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_BILANCIO)
             Tabelle.GetTable()
@@ -95,6 +95,13 @@ Namespace AppBase
             Bilancio = ImportazioneDati.BilancioImportazione(AppEnv, Conn, InfoTabella.CodDBLoc, prvParametri)
             If Bilancio Is Nothing Then
                 Esito("Esito") = "Nessun bilancio predefinito del periodo con la struttura e il tipo dei parametri di importazione"
+                InfoTabella.SaltaImportazione = True
+                Exit Sub
+            End If
+            ' A variable table fills the balance's own table copied from the structure table (same CodInterno).
+            InfoTabella.CodTabella = ImportazioneDati.Conta(Conn, "SELECT Codice FROM TabelleTesta WHERE CodEntitaColl=? AND Tipo=? AND CodInterno=?", Bilancio("Codice"), CInt(AppDBBaseClass.TabelleTeste.TipoTabella.Bilancio), InfoTabella.CodIntTabella)
+            If InfoTabella.CodTabella = 0 AndAlso ImportazioneDati.Conta(AppEnv.EnvConnGlobal.Conn, "SELECT COUNT(*) FROM Tracciati_Teste WHERE Codice=? AND NomeTabella=?", InfoTabella.TestaStrutturaTabella("TracciatoID"), "TabelleVariabili") > 0 Then
+                Esito("Esito") = "Il bilancio predefinito non ha la tabella: generare le tabelle al bilancio"
                 InfoTabella.SaltaImportazione = True
                 Exit Sub
             End If
