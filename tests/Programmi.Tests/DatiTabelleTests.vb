@@ -108,6 +108,8 @@ Public Class DatiTabelleTests
             "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, NomeCampoInt, TipoCampoInt, Chiave) VALUES (963, 1, 'Campo5', 5, 'Valore', 1, 'F')", _
             "UPDATE Aziende SET CodiceEsterno = 'F971', StrutturaID = 1, Tipo = 1 WHERE Codice = 971", _
             "UPDATE UtentiConfigurazioni SET AziendaID = 971, PeriodoA = 501, MeseA = 12, EsercizioA = 2023 WHERE CodApp = 27 AND UserID = 1")
+        ' The import goes to the fund's default statement: the one made here, no other's.
+        Programma.Dati(Programma.Fondo, "DELETE FROM BilanciRighe", "DELETE FROM BilanciTeste")
         Try
             For Each Nome As String In New String() {"Rendiconto", "Bilancio"}
                 File.WriteAllLines(Programma.Percorso(Nome, "TV1.csv"), {"F971;TV1;1;Classe A;1.000,00", "F971;TV1;2;Classe B;250"})
