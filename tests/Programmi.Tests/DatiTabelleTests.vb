@@ -97,7 +97,7 @@ Public Class DatiTabelleTests
     <Fact>
     Public Sub ImportaTabelle_TabellaVariabileNelleCelleDelBilancio()
         Programma.Dati(Programma.Catalogo, _
-            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, CodEsterno, TracciatoID) VALUES (9721, 'TABV1', 1, 'Quote per classe', -2, 1, 1, 2, 0, 1, 'TV1', 963)", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, CodEsterno, TracciatoID, TipoBilRif) VALUES (9721, 'TABV1', 1, 'Quote per classe', -2, 1, 1, 2, 0, 1, 'TV1', 963, 1)", _
             "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto) VALUES (9721, 1, 1, 1)", _
             "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (9721, 1, 1, 1, 'IMPDATI()')", _
             "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) VALUES (963, 1, 'Tabelle variabili', 'TabelleVariabili', 0, ';', ',', '.', 'F', 'F')", _
