@@ -180,7 +180,7 @@ Public Class AnalizzatoreImportazione
             End If
             CellaLetta.Item("PosRiga") = -CurrCell.Item("PosRiga") + k
             ' Keyed by column: two template cells in the same column would make Add throw.
-            DatiToScrivere.Add(CShort(CellaLetta.Item("PosCol")), CellaLetta)
+            DatiToScrivere.Add(CellaLetta.Item("PosCol"), CellaLetta)
           Next
           'Scrivo solo i campi che mi servono facendo attenzione a mantenere il corretto ordite delle celle..
           'Devo trovare quali celle non hanno una corrispondente OldRiga da copiare..
@@ -192,7 +192,7 @@ Public Class AnalizzatoreImportazione
             OldRiga = CType(DatiToScrivere.Item(CShort(CurrCell.Item("PosCol") + i + Serve)), DataRow)
             Do While (Not OldRiga Is Nothing) AndAlso Not IsDBNull(OldRiga.Item("Formula")) AndAlso OldRiga.Item("Formula") <> ""
               Serve += 1
-              OldRiga = CType(DatiToScrivere.Item(CShort(CurrCell.Item("PosCol") + i + Serve)), DataRow)
+              OldRiga = CType(DatiToScrivere.Item(CurrCell.Item("PosCol") + i + Serve), DataRow)
             Loop
             If Not IsDBNull(Righe(k1).Item(OldColonna.ColumnName)) Then
               OldRiga = OttieniNuovaRiga(CShort(CurrCell.Item("PosCol") + i + Serve), CInt(-CurrCell.Item("PosRiga") + k), DatiToScrivere)
@@ -330,7 +330,7 @@ Public Class AnalizzatoreImportazione
       ppc.Item("AppCambioRidDec") = "F"
       ppc.Item("NumeroDecimali") = CInt(-1)
       ppc.Item("Bordo") = 0
-      Riga.Add(PosizioneCol, ppc)
+      Riga.Add(ppc.Item("PosCol"), ppc)
     Else
       ppc = CType(Riga.Item(PosizioneCol), DataRow)
     End If

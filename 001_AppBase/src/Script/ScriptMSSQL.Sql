@@ -994,7 +994,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleRigheCol (
 CREATE TABLE [<Database Name>].dbo.TabelleCelle (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	TipoContenuto smallint NULL,
 	CodStile int NULL,
 	NumeroDecimali int NULL,
@@ -1007,7 +1007,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelle (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleContNum (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	Valore1 decimal(19,5) NULL,
 	Valore2 decimal(19,5) NULL,
 	CONSTRAINT PK_TabelleCelleContNum PRIMARY KEY (Codice, PosRiga, PosCol)
@@ -1016,7 +1016,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleContNum (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleContTesto (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	CodTraduzione int NOT NULL,
 	Contenuto ntext NULL,
 	CONSTRAINT PK_TabelleCelleContTesto PRIMARY KEY (Codice, PosRiga, PosCol, CodTraduzione)
@@ -1025,7 +1025,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleContTesto (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleForm (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	TipoFormula int NOT NULL,
 	Formula ntext NULL,
 	CONSTRAINT PK_TabelleCelleForm PRIMARY KEY (Codice, PosRiga, PosCol, TipoFormula)
@@ -1034,7 +1034,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleForm (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleUnione (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	Larghezza int NULL,
 	Lunghezza int NULL,
 	CONSTRAINT PK_TabelleCelleUnione PRIMARY KEY (Codice, PosRiga, PosCol)
@@ -1043,7 +1043,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleUnione (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleEtichette (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	Etichetta nvarchar(50) NULL,
 	CONSTRAINT PK_TabelleCelleEtichette PRIMARY KEY (Codice, PosRiga, PosCol)
 )
@@ -1051,7 +1051,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleEtichette (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleContNumRettifiche (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	Numero int NOT NULL,
 	Valore1 decimal(19,5) NULL,
 	Valore2 decimal(19,5) NULL,
@@ -1061,7 +1061,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleContNumRettifiche (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleHolding (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	TipoEntitaRif int NOT NULL,
 	CodEntitaRif int NOT NULL,
 	Etichetta nvarchar(50) NULL,
@@ -1071,7 +1071,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleHolding (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleHoldingRettifiche (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	Numero int NOT NULL,
 	Valore1 decimal(19,5) NULL,
 	Valore2 decimal(19,5) NULL,
@@ -1081,7 +1081,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleHoldingRettifiche (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleFormHolding (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	TipoFormula int NOT NULL,
 	TipoEntitaRif int NOT NULL,
 	CodEntitaRif int NOT NULL,
@@ -1102,7 +1102,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleTassonomieNI (
 CREATE TABLE [<Database Name>].dbo.TabelleCelleTassonomieNI (
 	Codice int NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	CodTassonomia int NULL,
 	ID int NULL,
 	TassonomiaID nvarchar(255) NULL,
@@ -1114,7 +1114,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelleTassonomieNITrad (
 	ID int NOT NULL,
 	TassonomiaID nvarchar(255) NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	CodTraduzione int NOT NULL,
 	Descrizione nvarchar(255) NULL,
 	CONSTRAINT PK_TabelleCelleTassonomieNITrad PRIMARY KEY (CodTassonomia, ID, TassonomiaID, PosRiga, PosCol, CodTraduzione)
@@ -1232,7 +1232,7 @@ CREATE TABLE [<Database Name>].dbo.XBRLTabelleCelle (
 	TassonomiaID nvarchar(255) NOT NULL,
 	CodInterno nvarchar(50) NOT NULL,
 	PosRiga int NOT NULL,
-	PosCol int NOT NULL,
+	PosCol smallint NOT NULL,
 	CONSTRAINT PK_XBRLTabelleCelle PRIMARY KEY (NotaID, CodTassonomia, ID, TassonomiaID, CodInterno, PosRiga, PosCol)
 )
 
