@@ -610,9 +610,6 @@ Public Class SinglePageForm
     End Sub
 
     Friend Shared Sub CheckDataType(ByVal sender As Object, ByVal e As System.Windows.Forms.ConvertEventArgs)
-        ' An editor left empty on a field that holds no value keeps it DBNull in a column that takes
-        ' nulls, as a field the user never touched; a text the user cleared is written as "".
-        If TypeOf e.Value Is String AndAlso e.Value = "" AndAlso CType(sender, Binding).DataSource.Table.Columns(CType(sender, Binding).BindingMemberInfo.BindingField).AllowDBNull AndAlso IsDBNull(CType(sender, Binding).BindingManagerBase.Current(CType(sender, Binding).BindingMemberInfo.BindingField)) Then e.Value = DBNull.Value
         If Not e.DesiredType.Equals(e.Value.GetType) Then
             ' An empty string bound to a non-string column becomes DBNull before the conversion
             ' test.

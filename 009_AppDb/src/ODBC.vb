@@ -70,17 +70,32 @@ Public Class AppBindingManager
 	Public Function BindColumnToProperty(ByRef Component As Object, ByVal PropertyName As String, ByVal ColumnName As String)
 		Dim Legame As New Binding(PropertyName, prvTableDataView, ColumnName)
 		AddHandler Legame.Format, AddressOf Me.ValoreMostrato
+		AddHandler Legame.Parse, AddressOf Me.ValoreScritto
+		Dim Evento As System.Reflection.EventInfo = Component.GetType.GetEvent(PropertyName & "Changed")
+		If Not Evento Is Nothing Then Evento.AddEventHandler(Component, New EventHandler(Sub(s As Object, a As EventArgs) If Modificato(Legame) Then prvModificati(Legame) = True))
 		Component.DataBindings.Add(Legame)
 	End Function
 
-	' The value each bound control was last given by the row, as text. Update writes back only the
-	' controls changed since, as .NET pulls only modified bindings: a field the code set on the row
-	' is not overwritten by a control left as it was.
+	' The value each bound control was last given by the row, as text, and the controls changed
+	' since (a value set by the code or typed, even when set back). Only those are written into the
+	' row, as .NET pulls only modified bindings: a field the code set on the row is not overwritten by
+	' a control left as it was, and an untouched field keeps its NULL. Mono writes every control it
+	' validates: for the others the row's own value is written back.
 	Private prvMostrati As New Hashtable
+	Private prvModificati As New Hashtable
 
 	Private Sub ValoreMostrato(ByVal sender As Object, ByVal e As ConvertEventArgs)
 		prvMostrati(sender) = Testo(e.Value)
+		prvModificati.Remove(sender)
 	End Sub
+
+	Private Sub ValoreScritto(ByVal sender As Object, ByVal e As ConvertEventArgs)
+		If Not Modificato(sender) Then e.Value = sender.BindingManagerBase.Current(sender.BindingMemberInfo.BindingField)
+	End Sub
+
+	Private Function Modificato(ByVal Legame As Binding) As Boolean
+		Return prvModificati.Contains(Legame) OrElse Not prvMostrati.Contains(Legame) OrElse Testo(Legame.Control.GetType.GetProperty(Legame.PropertyName).GetValue(Legame.Control, Nothing)) <> prvMostrati(Legame)
+	End Function
 
 	Private Shared Function Testo(ByVal Valore As Object) As String
 		If Valore Is Nothing OrElse IsDBNull(Valore) Then Return ""
@@ -198,7 +213,7 @@ Public Class AppBindingManager
 		' Pushes values still held in controls into the row before it is checked and written.
 		' Mono's EndCurrentEdit does not pull them from the controls first, as .NET's does.
 		For Each Legame As Binding In prvBindingManager.Bindings
-			If Not prvMostrati.Contains(Legame) OrElse Testo(Legame.Control.GetType.GetProperty(Legame.PropertyName).GetValue(Legame.Control, Nothing)) <> prvMostrati(Legame) Then Legame.WriteValue()
+			If Modificato(Legame) Then Legame.WriteValue()
 		Next
 		If Not prvAppDbTableObj.Validating Then
 			Dim e As New AppDbValidatingErrorEventArgs(prvAppDbTableObj)

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Bilancio Società: a description cleared by Modifica.
+''' Bilancio Società: a description cleared by Modifica or after Nuovo.
 ''' </summary>
 <Collection("Archivio")>
 Public Class DescrizioneVuotaTests
@@ -31,6 +31,28 @@ Public Class DescrizioneVuotaTests
         End Using
         Messaggi.Stop()
         Assert.Equal("", Archivio.Valore(Archivio.Db(Archivio.Azienda), "SELECT DescBilancio FROM BilanciTeste"))
+        Assert.Empty(Messaggi.Testi)
+    End Sub
+
+    ''' <summary>
+    ''' Nuovo fills in the description; erased, it is saved empty and Dettaglio opens on the new
+    ''' balance. The optional fields nobody touched stay NULL.
+    ''' </summary>
+    <Fact>
+    Public Sub NuovoConDescrizioneCancellataEDettaglio()
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
+            Clicca(f, "btnNuovo")
+            Scrivi(Campo(f, "ButtonEditDesc"), "")
+            Scrivi(Campo(f, "chkPredefinito"), "T")
+            Conferma(f)
+            Clicca(f, "btnDettaglio")
+            Dim Dettaglio As DettaglioBilancio = Finestra(Of DettaglioBilancio)()
+            Assert.NotNull(Dettaglio)
+            Dettaglio.Close()
+        End Using
+        Messaggi.Stop()
+        Assert.Equal("", Archivio.Valore(Archivio.Db(Archivio.Azienda), "SELECT DescBilancio FROM BilanciTeste WHERE RiclassificaBilSrc IS NULL AND CodRiclassifica IS NULL AND ArrotondaDatiBilancio IS NULL"))
         Assert.Empty(Messaggi.Testi)
     End Sub
 End Class
