@@ -533,6 +533,7 @@ Public Class SinglePageForm
                 Me.prvOperationSelected = Operation.UNDO_RECORD
                 RaiseEvent BeforeExecDataEntryCommand()
                 Me.prvBindingManager.Undo()
+                Me.AllineaControlli(True)
 
         End Select
 
