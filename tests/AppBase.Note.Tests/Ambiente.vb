@@ -74,21 +74,26 @@ Public Class Ambiente
     ''' <summary>
     ''' A session as the program has it once the administrator has logged in and chosen the company
     ''' NT1 and the period 12/2024: AppEnv of Bilancio.NET with the global connection and the company connection open and
-    ''' the program folder as its Path.
+    ''' the program folder as its Path. Without Societa, as after start-up with no company chosen: company -1,
+    ''' the company connection never opened.
     ''' </summary>
-    Public Function NuovoAppEnv() As AppEnv
+    Public Function NuovoAppEnv(Optional ByVal Societa As Boolean = True) As AppEnv
         Dim Env As New AppEnv(EnvCodApp.APP_BILANCIO)
         Env.Path = Cartella
         Env.EnvConnGlobal.EnvConnOpen(Catalogo)
-        Env.EnvConnLocal.EnvConnOpen(Azienda)
+        If Societa Then Env.EnvConnLocal.EnvConnOpen(Azienda)
         Env.EnvLogin.UserName = "admin"
         Env.EnvLogin.Password = "admin"
         Env.EnvLogin.GetLogin(Env.EnvConnGlobal.Conn, Env.CodiceApplicazione)
         Env.EnvTabManager.InitializeTabManager()
         Env.EnvPeriodi.SetPeriodo(0, 12, 2024)
         Env.EnvPeriodi.GetPeriodo()
-        Env.EnvAziende.SetAzienda(CodiceAzienda, "Note Test")
-        Env.EnvAziende.CodAzienda = Sigla
+        If Societa Then
+            Env.EnvAziende.SetAzienda(CodiceAzienda, "Note Test")
+            Env.EnvAziende.CodAzienda = Sigla
+        Else
+            Env.EnvAziende.SetAzienda(-1)
+        End If
         Return Env
     End Function
 

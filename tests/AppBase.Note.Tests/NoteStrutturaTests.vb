@@ -59,10 +59,39 @@ Public Class NoteStrutturaTests
             Testo.LoadFile(Path.Combine(Amb.Cartella, "Strutture Base", "Strutture Nota", "SN" & Codice & ".rtf"))
             Assert.Equal("Criteri di valutazione del bilancio." & vbLf & "< Tabella : IMM >", Testo.Text.TrimEnd(ControlChars.Lf))
         Finally
-            Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM Nota WHERE CodEntitaColl = 2", "DELETE FROM NotaCapitoli WHERE NotaID = " & Codice, _
-                            "DELETE FROM TabelleCelleContTesto WHERE Codice IN (SELECT Codice FROM TabelleTesta WHERE CodEntitaColl = 2 AND Tipo = 1 AND Codice <> 9201)", _
-                            "DELETE FROM TabelleTesta WHERE CodEntitaColl = 2 AND Tipo = 1 AND Codice <> 9201")
+            TogliNoteStruttura2(Codice)
         End Try
+    End Sub
+
+    Private Sub TogliNoteStruttura2(ByVal Codice As String)
+        Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM Nota WHERE CodEntitaColl = 2", "DELETE FROM NotaCapitoli WHERE NotaID = " & Codice, _
+                        "DELETE FROM TabelleCelleContTesto WHERE Codice IN (SELECT Codice FROM TabelleTesta WHERE CodEntitaColl = 2 AND Tipo = 1 AND Codice <> 9201)", _
+                        "DELETE FROM TabelleTesta WHERE CodEntitaColl = 2 AND Tipo = 1 AND Codice <> 9201")
+    End Sub
+
+    ''' <summary>
+    ''' With no company open (as after start-up with none chosen), the standard note 5001 goes out with
+    ''' Esporta and comes into structure 2 with Importa, the file named in the program's file dialogs.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaStandardEsportataEImportata_SenzaSocietaAperta()
+        Dim FileNota As String = Path.Combine(Amb.Cartella, "SenzaSocieta.xml")
+        Using Strutture As New StruttureTeste
+            Strutture.AppEnv = Amb.NuovoAppEnv(False)
+            Strutture.Show()
+            Attendi()
+            Using Standard As Nota = ApriNoteStandard(Strutture, Ambiente.Struttura, Ambiente.NotaStandard)
+                ScegliFile(FileNota)
+                Clicca(Standard, "Esporta")
+            End Using
+            Using Standard As Nota = ApriNoteStandard(Strutture, 2, 0)
+                Rispondi(DialogResult.Yes)
+                ScegliFile(FileNota)
+                Clicca(Standard, "Importa")
+                Assert.Equal(1, Standard.ListGrid.GridView2.RowCount)
+            End Using
+        End Using
+        TogliNoteStruttura2(Ambiente.Righe(Ambiente.Catalogo, "SELECT Codice FROM Nota WHERE CodEntitaColl = 2")(0))
     End Sub
 
     ''' <summary>

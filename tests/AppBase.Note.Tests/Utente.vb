@@ -55,6 +55,16 @@ Friend Module Utente
     End Sub
 
     ''' <summary>
+    ''' Writes the file name Percorso in the next file dialog (Mono's) and presses its Salva or Apri button.
+    ''' </summary>
+    Public Sub ScegliFile(ByVal Percorso As String)
+        AllaProssima("DialogForm", Sub(f)
+                                       f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType Is GetType(ComboBox))(1).Text = Percorso
+                                       f.Controls.OfType(Of Button)()(1).PerformClick()
+                                   End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The text a message box shows (Mono's message box paints it, in its field msgbox_text).
     ''' </summary>
     Public Function TestoMessaggio(ByVal Messaggio As Form) As String

@@ -38,15 +38,21 @@ Public Class ImportaEsportaNota
 
     Public Sub New(ByRef CurrentEnvironment As AppEnv)
         MyEnv = CurrentEnvironment
+        LeggiCodiciStrutture()
+        LeggiCodiciTraduzioni()
+        LeggiCodiciDivise()
+        LeggiCodiciStili()
+    End Sub
+
+    ''' <summary>
+    ''' A note of the company: the global tables it refers to are copied into the company database first.
+    ''' </summary>
+    Private Sub CopiaTabelleAzienda()
         MyEnv.EnvTabManager.CopyTab(4)
         MyEnv.EnvTabManager.CopyTab(3)
         MyEnv.EnvTabManager.CopyTab(5)
         MyEnv.EnvTabManager.CopyTab(6)
         MyEnv.EnvTabManager.CopyTab(0)
-        LeggiCodiciStrutture()
-        LeggiCodiciTraduzioni()
-        LeggiCodiciDivise()
-        LeggiCodiciStili()
     End Sub
 
     ''' <summary>
@@ -262,6 +268,7 @@ Public Class ImportaEsportaNota
     ''' tables into one XML file. The schema is embedded so the file describes its own tables.
     ''' </summary>
     Public Sub EsportaNota(ByVal NomeFileExp As String, ByVal NomeFileRTF As String, ByVal CodiceNota As Integer, ByVal CodiceBilancio As Integer)
+        CopiaTabelleAzienda()
         CreaStrutTabelleNota(MyEnv.EnvConnLocal.Conn, "", False)
         CreaTabelleBilancio(CodiceBilancio)
         CreaTabelleNota(CodiceNota)
@@ -296,6 +303,7 @@ Public Class ImportaEsportaNota
     ''' ignores the rest of the file.
     ''' </summary>
     Public Sub ImportaNota(ByVal NomeFileImp As String, ByVal CodEntitaColl As Integer)
+        CopiaTabelleAzienda()
         CreaStrutTabelleNota(MyEnv.EnvConnLocal.Conn, "", True)
         Using Lettore As XmlReader = CreaLettoreXml(NomeFileImp)
             expds.ReadXml(Lettore, XmlReadMode.IgnoreSchema)
