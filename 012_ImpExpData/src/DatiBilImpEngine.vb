@@ -181,13 +181,17 @@ Public Class DatiBilImpEngine
                     ' 10:00:00.1234 gives 36000.1234 * 10000 = 360001234. The largest value is
                     ' 864000000, which fits in an Integer.
                     DatiBiImp.Item("CodInterno") = Int(Date.Now.Subtract(Date.Today).TotalSeconds * 10000)
+                    PosCampo = DettTracciato.CodContoPos - 1
                     DatiBiImp.Item("CodConto") = Me.LeggiValoreFile(DettTracciato.CodContoPos - 1, DettTracciato.StructureRowOrd(1))
+                    PosCampo = DettTracciato.DescrizionePos - 1
                     DatiBiImp.Item("Descrizione") = Me.LeggiValoreFile(DettTracciato.DescrizionePos - 1, DettTracciato.StructureRowOrd(2))
+                    PosCampo = DettTracciato.ImportoPos - 1
                     ' The raw amount is scaled by NumeroDecimali. For example, "12345" with 2
                     ' decimals becomes 123.45.
                     DatiBiImp.Item("Importo") = Me.LeggiValoreFile(DettTracciato.ImportoPos - 1, DettTracciato.StructureRowOrd(3)) / (10 ^ prvNumeroDecimali)
                     ' SocietaExt is read only when the layout defines five ordered fields.
                     If DettTracciato.StructureRowOrd.Count = 5 Then
+                        PosCampo = DettTracciato.SocietaExtPos - 1
                         DatiBiImp.Item("SocietaExt") = LeggiValoreFile(DettTracciato.SocietaExtPos - 1, DettTracciato.StructureRowOrd(4))
                     End If
                     ' A repeated CodConto within this batch is accepted only if its

@@ -124,7 +124,8 @@ Public Class TracciatiTests
 
     ''' <summary>
     ''' A delimited layout made on screen, its fields associated by column: File › Importa Dati loads
-    ''' the rows of the company's external code into its default balance with exact amounts.
+    ''' the rows of the company's external code into its default balance with exact amounts, and a
+    ''' row whose amount is not a number is logged with its own value.
     ''' </summary>
     <Fact>
     Public Sub TracciatoDelimitatoPerImportaDati()
@@ -137,7 +138,7 @@ Public Class TracciatiTests
         Assert.Equal("T", Archivio.Valore(Archivio.Catalogo, "SELECT Utilizzabile FROM Tracciati_Teste WHERE Codice = " & Codice))
 
         Dim NomeFile As String = Path.Combine(Arc.Cartella, "Gruppo.csv")
-        File.WriteAllLines(NomeFile, {"EXT901;C01;Clienti;1.000,40", "EXT901;F01;Fornitori;200,60"})
+        File.WriteAllLines(NomeFile, {"EXT901;C01;Clienti;1.000,40", "EXT901;X999;Errato;12x,50", "EXT901;F01;Fornitori;200,60"})
         Dim Messaggi As New Risposte()
         Using f As New ImportazioneDati
             f.AppEnv = Env
@@ -150,6 +151,7 @@ Public Class TracciatiTests
         Messaggi.Stop()
         Assert.Equal({"Importazione completata: 1 società trovate nel file."}, Messaggi.Testi.ToArray)
         Assert.Equal("C01 Clienti 1000.40000|F01 Fornitori 200.60000", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodConto, Descrizione, Importo FROM DatiBilancio ORDER BY CodConto"))
+        Assert.Equal("11 Dato non numerico in campo numerico!" & vbCrLf & "Codice: X999" & vbCrLf & "Valore: 12x,50", Archivio.Righe(Archivio.Db(Archivio.Azienda), "SELECT CodiceErrore, Descrizione FROM DatiExtErroriImp"))
     End Sub
 
     ''' <summary>
