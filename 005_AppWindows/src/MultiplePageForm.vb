@@ -540,6 +540,12 @@ Public Class MultiplePageForm
                 RaiseEvent BeforeExecDataEntryCommand()
                 For Level = 0 To Me.prvLevelTable.Length - 1
                     If Not Me.prvLevelTable(Level) Is Nothing Then Me.LevelBindManager(Level).Undo()
+                    ' As in SinglePageForm: under Mono no bound control follows the row by itself.
+                    For Each Controllo As Control In Me.BindComponents(Level)
+                        For Each Legame As Binding In Controllo.DataBindings
+                            Legame.ReadValue()
+                        Next
+                    Next
                 Next
 
         End Select

@@ -12,10 +12,10 @@ Public Class PannelloCelleTests
         Return CDec(Archivio.Valore(Archivio.Azienda, "SELECT Valore1 FROM TabelleCelleContNum WHERE Codice = " & Codice & " AND PosRiga = " & Riga & " AND PosCol = 2"))
     End Function
 
-    Private Shared Sub Vai(ByVal Celle As AppBase.TabelleCelle, ByVal Riga As Integer)
+    Private Shared Sub Vai(ByVal Celle As AppBase.TabelleCelle, ByVal Riga As Integer, Optional ByVal Colonna As Integer = 2)
         Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Schermo.Campo(Celle, "prvVistaTabView")
         Vista.FocusedRowHandle = Riga - 1
-        Vista.FocusedColumn = Vista.Columns(1)
+        Vista.FocusedColumn = Vista.Columns(Colonna - 1)
         Application.DoEvents()
     End Sub
 
@@ -38,6 +38,44 @@ Public Class PannelloCelleTests
                 Assert.Empty(Risposte.Messaggi)
                 Assert.Equal(3000D, Valore(911, 2))
                 Assert.Equal(3250.5D, Valore(911, 4))
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Annulla of a Modifica and of an Inserisci saves nothing, and the fields and the border boxes
+    ''' show the cell that the list shows, not the cancelled values.
+    ''' </summary>
+    <Fact>
+    Public Sub Annulla_CampiEBordiDellaCellaDellaLista()
+        CelleTests.Tabella(914)
+        Archivio.Esegui(Archivio.Azienda, "UPDATE TabelleCelle SET Bordo = 4096 WHERE Codice = 914 AND PosRiga = 3 AND PosCol = 1")
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = CelleTests.ApriCelle(Archivio.Accedi(), 914, Elenco)
+            Dim Lista As DevExpress.XtraGrid.Views.Grid.GridView = Celle.ListGrid.GridView2
+            Dim Sopra As DorleMex.XtraEditors.CheckEdit = Schermo.Controllo(Celle, "BordoLatoUp")
+            Dim Sinistra As DorleMex.XtraEditors.CheckEdit = Schermo.Controllo(Celle, "BordoLatoSx")
+            Try
+                Vai(Celle, 3, 1)
+                Schermo.Premi(Celle, "CmdToolBar", 1)
+                Schermo.Testo(Celle, "Contenuto") = "Da annullare"
+                Schermo.Scegli(Celle, "BordoLatoUp", "T")
+                Schermo.Premi(Celle, "ConfToolBar", 1)
+                Assert.Equal("Debiti F", Schermo.Testo(Celle, "Contenuto") & " " & Sopra.EditValue)
+
+                Vai(Celle, 3, 3)
+                Schermo.Premi(Celle, "CmdToolBar", 0)
+                Schermo.Testo(Celle, "Contenuto") = "Nuova"
+                Schermo.Scegli(Celle, "BordoLatoSx", "T")
+                Schermo.Premi(Celle, "ConfToolBar", 1)
+                Dim Riga As DataRow = Lista.GetDataRow(Lista.FocusedRowHandle)
+                Assert.Equal(Riga("PosRiga") & Riga("PosCol") & Riga("Contenuto").ToString & " True", Schermo.Testo(Celle, "PosRiga") & Schermo.Testo(Celle, "PosCol") & Schermo.Testo(Celle, "Contenuto") & " " & IsDBNull(Sinistra.EditValue))
+                Assert.Equal({"8 4096"}, Archivio.Righe(Archivio.Azienda, "SELECT COUNT(*), MAX(Bordo) FROM TabelleCelle WHERE Codice = 914"))
+                Assert.Empty(Risposte.Messaggi)
             Finally
                 Celle.Close()
                 Elenco.Close()

@@ -235,6 +235,7 @@ Partial Public Class TabelleCelle
         CmdToolBar.Buttons(1).Enabled = Celle.Length > 0
         CmdToolBar.Buttons(2).Enabled = Celle.Length > 0
         MostraCampoPerTipo()
+        MostraBordo()
     End Sub
 
     ''' <summary>

@@ -346,6 +346,20 @@ End_Label:
     End Sub
 
 
+    ''' <summary>
+    ''' The border boxes show the Bordo of the current cell, as the Validated handlers below write
+    ''' it: a side without its high bit (4096, 8192, 16384, 32768) is empty, else "T" with its low
+    ''' bit (1, 2, 4, 8) and "F" without.
+    ''' </summary>
+    Private Sub MostraBordo()
+        If prvCelle.GetCurrentRow Is Nothing OrElse prvCelle.GetCurrentRow.RowState = DataRowState.Deleted Then Exit Sub
+        Dim Bordo As Integer = IIf(IsDBNull(prvCelle.Item("Bordo")), 0, prvCelle.Item("Bordo"))
+        Dim Lati() As DorleMex.XtraEditors.CheckEdit = {BordoLatoUp, BordoLatoSx, BordoLatoDw, BordoLatoDx}
+        For i As Integer = 0 To 3
+            Lati(i).EditValue = IIf((Bordo And (4096 << i)) = 0, DBNull.Value, IIf((Bordo And (1 << i)) = 0, "F", "T"))
+        Next
+    End Sub
+
     'La checkbox deve reagire all'evento validate anzichè checkchange
     Private Sub BordoLatoUp_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles BordoLatoUp.Validated
         Dim Bordo As Integer
