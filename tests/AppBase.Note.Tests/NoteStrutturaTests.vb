@@ -63,6 +63,61 @@ Public Class NoteStrutturaTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' With no company open, the Tabelle button of the standard note 5001's text adds a table and Celle
+    ''' writes a cell of it, in the global database under the structure (Tipo 1), where the note's
+    ''' Inserisci › Tabella lists the table and Esporta carries it.
+    ''' </summary>
+    <Fact>
+    Public Sub TabellaDellaNotaStandard_SenzaSocietaAperta()
+        Dim Elenco As New List(Of String)
+        Using Strutture As New StruttureTeste
+            Strutture.AppEnv = Amb.NuovoAppEnv(False)
+            Strutture.Show()
+            Attendi()
+            Using Standard As Nota = ApriNoteStandard(Strutture, Ambiente.Struttura, Ambiente.NotaStandard)
+                Clicca(Standard, "Testo")
+                Using Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+                    Try
+                        Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "TabelleNota"))
+                        Using Tabelle As TabelleTesta = Application.OpenForms.OfType(Of TabelleTesta).Single
+                            Attendi()
+                            Clicca(Tabelle, "Inserisci")
+                            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Tabelle, "txtCodInterno"), "TNU")
+                            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Tabelle, "txtDescrizione"), "Nuova")
+                            Scrivi(Campo(Of DorleMex.XtraEditors.BaseEdit)(Tabelle, "txtNumColonne"), 2)
+                            Clicca(Tabelle, "Conferma")
+                            Clicca(Tabelle, "Celle")
+                            Using Celle As TabelleCelle = Application.OpenForms.OfType(Of TabelleCelle).Single
+                                Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Voce(Of DevExpress.XtraGrid.Views.Grid.GridView)(Celle, "prvVistaTabView")
+                                Vista.FocusedColumn = Vista.Columns(1)
+                                GetType(DevExpress.XtraGrid.Views.Grid.GridView).GetMethod("RaiseKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Vista, {New KeyEventArgs(Keys.F2)})
+                                DirectCast(Vista.ActiveEditor, DorleMex.XtraEditors.BaseEdit).EditValue = "Fabbricati"
+                                Vista.HideEditor()
+                                Attendi()
+                            End Using
+                        End Using
+                        AllaProssima("SelezionaTabella", Sub(z)
+                                                              Dim Righe As DevExpress.XtraGrid.Views.Grid.GridView = Voce(Of AppComponents.AppGrid)(z, "ZoomGrid").GridView2
+                                                              For i As Integer = 0 To Righe.RowCount - 1
+                                                                  Elenco.Add(Righe.GetDataRow(i)("CodInterno"))
+                                                              Next
+                                                              z.Close()
+                                                          End Sub)
+                        Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Tabella"))
+                        Assert.Contains("TNU", Elenco)
+                        Assert.Equal({"1 Fabbricati"}, Ambiente.Righe(Ambiente.Catalogo, "SELECT T.CodEntitaColl, C.Contenuto FROM TabelleTesta T INNER JOIN TabelleCelleContTesto C ON C.Codice = T.Codice WHERE T.CodInterno = 'TNU' AND T.Tipo = 1 AND C.PosRiga = 1 AND C.PosCol = 2"))
+                        Standard.Esporta(Path.Combine(Amb.Cartella, "ConTabella.xml"))
+                        Assert.Contains("TNU", File.ReadAllText(Path.Combine(Amb.Cartella, "ConTabella.xml")))
+                    Finally
+                        Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM TabelleCelleContTesto WHERE Codice IN (SELECT Codice FROM TabelleTesta WHERE CodInterno = 'TNU')", _
+                                        "DELETE FROM TabelleCelle WHERE Codice IN (SELECT Codice FROM TabelleTesta WHERE CodInterno = 'TNU')", "DELETE FROM TabelleTesta WHERE CodInterno = 'TNU'")
+                    End Try
+                End Using
+            End Using
+        End Using
+    End Sub
+
     Private Sub TogliNoteStruttura2(ByVal Codice As String)
         Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM Nota WHERE CodEntitaColl = 2", "DELETE FROM NotaCapitoli WHERE NotaID = " & Codice, _
                         "DELETE FROM TabelleCelleContTesto WHERE Codice IN (SELECT Codice FROM TabelleTesta WHERE CodEntitaColl = 2 AND Tipo = 1 AND Codice <> 9201)", _

@@ -251,11 +251,14 @@ Namespace AppBase
             AddHandler PrimaDivisa.ValueChanged, AddressOf PrimaDivisa_ValueChanged
             AddHandler SecondaDivisa.ValueChanged, AddressOf SecondaDivisa_ValueChanged
             AddHandler CalcoloAutomatico.ValueChanged, AddressOf CalcoloAutomatico_ValueChanged
-            ' Taxonomy links are read on the local connection. When NotaId is zero or negative,
-            ' they are filtered by this table's CodInterno and the linked entity code.
-            TabelleCelleTassonomie = New TabelleCelleTassonomie(AppEnv.EnvConnLocal.Conn, "TabelleCelleTassonomie", AppEnv.EnvConnGlobal.Conn, NotaId, TestaTabella("CodInterno"))
-            If NotaId <= 0 Then TabelleCelleTassonomie.WhereString = "XBRLTabelleCelle.CodInterno = '" + TestaTabella("CodInterno") + "'" + " AND BilanciTeste.Codice = " + CodiceEntitaColl.ToString()
-            TabelleCelleTassonomie.GetTable()
+            ' Taxonomy links are read on the local connection, for the cells kept there only (the
+            ' structure kinds hide the highlight, and need no company open). When NotaId is zero or
+            ' negative, they are filtered by this table's CodInterno and the linked entity code.
+            If prvConn Is AppEnv.EnvConnLocal.Conn Then
+                TabelleCelleTassonomie = New TabelleCelleTassonomie(AppEnv.EnvConnLocal.Conn, "TabelleCelleTassonomie", AppEnv.EnvConnGlobal.Conn, NotaId, TestaTabella("CodInterno"))
+                If NotaId <= 0 Then TabelleCelleTassonomie.WhereString = "XBRLTabelleCelle.CodInterno = '" + TestaTabella("CodInterno") + "'" + " AND BilanciTeste.Codice = " + CodiceEntitaColl.ToString()
+                TabelleCelleTassonomie.GetTable()
+            End If
             ' The "Tassonomie di bilancio" highlight option is offered only when XBRL handling is
             ' on. With the null entry, "Formule" is available either way.
             If AppEnv.GestioneXBRL Then

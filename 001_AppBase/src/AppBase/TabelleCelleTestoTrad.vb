@@ -45,16 +45,16 @@ Partial Public Class TabelleCelleTestoTrad
     Private Sub TabelleCelleTestoTrad_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Model lists and free tables read their translations through the global connection. Every
-        ' other table type uses the local one.
+        ' other table type uses the local one, with the company's copy of the languages brought up
+        ' to date first (the global kinds need no company open).
         If TipoTabella = TabelleTeste.TipoTabella.STRUTTURA_BILANCIO Or _
             TipoTabella = TabelleTeste.TipoTabella.STRUTTURA_NOTA Then
             prvTrad = New DETabelleCelleTestoTrad(AppEnv.EnvConnGlobal.Conn, "Tabelle_Traduzioni")
         Else
             prvTrad = New DETabelleCelleTestoTrad(AppEnv.EnvConnLocal.Conn, "Tabelle_Traduzioni")
-        End If
-
-        If AppEnv.EnvTabManager.chkLoadTab(5) Then
-            AppEnv.EnvTabManager.CopyTab(5)
+            If AppEnv.EnvTabManager.chkLoadTab(5) Then
+                AppEnv.EnvTabManager.CopyTab(5)
+            End If
         End If
 
         ' The four "?" placeholders are filled by position, so Param(0) to Param(3) must follow

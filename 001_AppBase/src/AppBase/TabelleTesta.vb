@@ -24,9 +24,10 @@ Namespace AppBase
         End Sub
 
         Private Sub TabelleTesta_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-            ' Structure tables (negative kinds) are kept in the global database, the others in the
+            ' Structure tables (negative kinds) and the tables of a standard note (kind NOTA with no
+            ' balance, under its structure) are kept in the global database, the others in the
             ' database of the company.
-            If TipoTabelle < 0 Then
+            If TipoTabelle < 0 OrElse (TipoTabelle = AppDBBaseClass.TabelleTeste.TipoTabella.NOTA AndAlso InfoEntitaColl Is Nothing) Then
                 prvTabella = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnGlobal.Conn, "TabelleTesta")
             Else
                 prvTabella = New AppDBBaseClass.TabelleTeste(AppEnv.EnvConnLocal.Conn, "TabelleTesta")
@@ -144,6 +145,8 @@ Namespace AppBase
                 frmCelle.CodTraduzione = IIf(IsDBNull(prvTabella("TraduzioneDefault")), 1, prvTabella("TraduzioneDefault"))
                 frmCelle.CodiceEntitaColl = CodiceEntitaColl
                 frmCelle.TipoTabella = TipoTabelle
+                ' The cells of a standard note's table are those of a structure note: global database, no balance.
+                If TipoTabelle = AppDBBaseClass.TabelleTeste.TipoTabella.NOTA AndAlso InfoEntitaColl Is Nothing Then frmCelle.TipoTabella = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_NOTA
                 frmCelle.NaturaTabella = IIf(IsDBNull(prvTabella("Natura")), AppDBBaseClass.TabelleTeste.NaturaTabella.STANDARD, prvTabella("Natura"))
                 frmCelle.InfoEntitaColl = InfoEntitaColl
                 frmCelle.MdiParent = MdiParent

@@ -92,10 +92,10 @@ Public Class VistaTabella
             prvTempTab.Rows.Add(prvTempTab.NewRow)
         Next
 
-        ' A negative Tipo marks a structure table. IsTabStruttCopy pins IsTabStrutt on, so the
-        ' calculate flag passed to VistaCella stays False and formula checks are skipped whatever
-        ' AutoCalc is set to.
-        If Tabella("Tipo") < 0 Then
+        ' A negative Tipo marks a structure table, and so does a table with no balance row (a
+        ' standard note's). IsTabStruttCopy pins IsTabStrutt on, so the calculate flag passed to
+        ' VistaCella stays False and formula checks are skipped whatever AutoCalc is set to.
+        If Tabella("Tipo") < 0 OrElse InfoEntitaColl Is Nothing Then
             IsTabStrutt = True
             IsTabStruttCopy = IsTabStrutt
         End If
@@ -104,9 +104,9 @@ Public Class VistaTabella
         ' Tipo must be one of the listed values; any other leaves prvAnaTab Nothing and the
         ' Parameter call after the Select throws. Types 2, 4 and 5 take the balance code from the
         ' table's CodEntitaColl and type 1 from InfoEntitaColl. Type 3 uses CodEntitaColl as the
-        ' print layout and sets no TipoBilRif or CodiceEsterno. Negative types get no balance
-        ' parameters.
-        Select Case CInt(Tabella("Tipo"))
+        ' print layout and sets no TipoBilRif or CodiceEsterno. Negative types, and a table with no
+        ' balance row, get no balance parameters.
+        Select Case CInt(IIf(InfoEntitaColl Is Nothing, -1, Tabella("Tipo")))
             Case 2, 4, 5
                 prvAnaTab = New AnalizzatoreTabelle(MyEnv)
                 prvAnaTab.TipoImporto = Analizzatore.TipiImporto.PRIMA_DIVISA
