@@ -540,6 +540,11 @@ Public Class MultiplePageForm
                 RaiseEvent BeforeExecDataEntryCommand()
                 For Level = 0 To Me.prvLevelTable.Length - 1
                     If Not Me.prvLevelTable(Level) Is Nothing Then Me.LevelBindManager(Level).Undo()
+                Next
+                ' The levels go back to the row the list shows focused, as the grid's RowChanged puts
+                ' them: an undone new detail row leaves its binding on the last row of the table.
+                Me.ListGrid.InvokeRowChanged()
+                For Level = 0 To Me.prvLevelTable.Length - 1
                     ' As in SinglePageForm: under Mono no bound control follows the row by itself.
                     For Each Controllo As Control In Me.BindComponents(Level)
                         For Each Legame As Binding In Controllo.DataBindings

@@ -127,6 +127,40 @@ Public Class StruttureTests
     End Sub
 
     ''' <summary>
+    ''' Annulla of a new sub-account leaves the editors on the sub-account focused in the list, and
+    ''' a Modifica after it changes that one, not the last sub-account of the structure.
+    ''' </summary>
+    <Fact>
+    Public Sub SottocontoAnnullatoPoiModificato()
+        Programma.Esegui(Programma.Catalogo, _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '01', '001', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F'), (1, '05', '000', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F'), (1, '05', '001', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')", _
+                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '01', '001', 1, 'Clienti'), (1, '05', '000', 1, 'Banche'), (1, '05', '001', 1, 'Banca uno')")
+        Dim r As StruttureRighe = ApriRighe()
+        Try
+            r.ListGrid.GridView2.FocusedRowHandle = 0
+            r.ListGrid.GridView2.SetMasterRowExpanded(0, True)
+            Application.DoEvents()
+            r.ListGrid.ChildView.FocusedRowHandle = 0
+            r.ActiveControl = Campo(Campo(r.ListGrid.ChildView, "host"), "grid")
+            Application.DoEvents()
+            Clicca(r, "Inserisci")
+            Scrivi(r, "SSottoConto", "002")
+            Scrivi(r, "SDescrizione", "Da annullare")
+            Clicca(r, "Annulla")
+            Assert.Equal("001 Clienti", CType(Campo(r, "SSottoConto"), Control).Text & " " & CType(Campo(r, "SDescrizione"), Control).Text)
+
+            Clicca(r, "Modifica")
+            Scrivi(r, "SDescrizione", "Clienti Italia")
+            Clicca(r, "Conferma")
+            Assert.Equal({"01 001 Clienti Italia", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto = '001' ORDER BY Conto"))
+            Assert.Empty(Inattesi)
+            Assert.Empty(Eccezioni)
+        Finally
+            r.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The first button of an account's description opens its translations: one in English is
     ''' saved beside the description in the structure's own language.
     ''' </summary>

@@ -410,7 +410,7 @@ Public Class CelleTests
         End Using
     End Sub
 
-    Private Shared Function Griglie(ByVal Contenitore As Control) As IEnumerable(Of DataGridView)
+    Friend Shared Function Griglie(ByVal Contenitore As Control) As IEnumerable(Of DataGridView)
         Return Contenitore.Controls.OfType(Of DataGridView).Concat(Contenitore.Controls.Cast(Of Control).SelectMany(AddressOf Griglie))
     End Function
 End Class

@@ -83,6 +83,59 @@ Public Class PannelloCelleTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A cell given its four borders on the panel is saved with them (the right one is the highest
+    ''' bit), shows them when Celle is opened again and draws them in the view; Inserisci of a cell
+    ''' shows its own empty boxes.
+    ''' </summary>
+    <Fact>
+    Public Sub QuattroBordi_SalvatiRiapertiEDisegnati()
+        CelleTests.Tabella(915)
+        Dim Lati() As String = {"BordoLatoUp", "BordoLatoSx", "BordoLatoDw", "BordoLatoDx"}
+        Dim Caselle As Func(Of Control, String) = Function(f) String.Join(",", From Lato In Lati Select Testo(CType(Schermo.Controllo(f, Lato), DorleMex.XtraEditors.BaseEdit).EditValue))
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = CelleTests.ApriCelle(Archivio.Accedi(), 915, Elenco)
+            Try
+                Vai(Celle, 2, 2)
+                Schermo.Premi(Celle, "CmdToolBar", 1)
+                For Each Lato As String In Lati
+                    Schermo.Scegli(Celle, Lato, "T")
+                Next
+                Schermo.Premi(Celle, "ConfToolBar", 0)
+                Assert.Equal({"61455"}, Archivio.Righe(Archivio.Azienda, "SELECT Bordo FROM TabelleCelle WHERE Codice = 915 AND PosRiga = 2 AND PosCol = 2"))
+                Vai(Celle, 2, 3)
+                Schermo.Premi(Celle, "CmdToolBar", 0)
+                Assert.Equal(",,,", Caselle(Celle))
+                Schermo.Premi(Celle, "ConfToolBar", 1)
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+            Celle = CelleTests.ApriCelle(Archivio.Accedi(), 915, Elenco)
+            Try
+                Vai(Celle, 2, 2)
+                Assert.Equal("T,T,T,T", Caselle(Celle))
+                Vai(Celle, 4, 3)
+                Dim Griglia As DataGridView = CelleTests.Griglie(Schermo.Controllo(Celle, "VistaTabGrid")).Single
+                Dim B2 As Rectangle = Griglia.GetCellDisplayRectangle(1, 1, False)
+                Using Immagine As New Bitmap(Griglia.Width, Griglia.Height)
+                    Griglia.DrawToBitmap(Immagine, New Rectangle(0, 0, Griglia.Width, Griglia.Height))
+                    Dim Punti() As Point = {New Point(B2.Left + B2.Width \ 2, B2.Top - 1), New Point(B2.Left - 1, B2.Top + B2.Height \ 2), New Point(B2.Left + B2.Width \ 2, B2.Bottom - 1), New Point(B2.Right - 1, B2.Top + B2.Height \ 2)}
+                    Assert.Equal(Enumerable.Repeat(Color.Black.ToArgb, 4), From P In Punti Select Immagine.GetPixel(P.X, P.Y).ToArgb)
+                End Using
+                Assert.Empty(Risposte.Messaggi)
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function Testo(ByVal Valore As Object) As String
+        Return If(IsDBNull(Valore) OrElse Valore Is Nothing, "", Valore.ToString)
+    End Function
+
     ''' <summary>A cell deleted in the view is emptied there, and the total that read it drops it.</summary>
     <Fact>
     Public Sub CellaEliminata_VistaETotale()

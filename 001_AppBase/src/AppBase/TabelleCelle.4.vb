@@ -120,6 +120,10 @@ Partial Public Class TabelleCelle
             Case MultiplePageForm.Operation.DELETE_RECORD
                 prvVistaTab.PopTempCellValue(DelRiga, DelCol)
                 prvVistaTab.AggiornaValoreCella(DelRiga, DelCol)
+            Case MultiplePageForm.Operation.NEW_RECORD
+                ' A new cell shows its own borders, not those of the cell shown before.
+                MostraBordo()
+                Exit Sub
             Case Else
                 Exit Sub
         End Select

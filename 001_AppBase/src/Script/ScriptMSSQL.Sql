@@ -986,7 +986,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleRigheCol (
 	TipoContenuto smallint NULL,
 	IndiceOrdinamento int NULL,
 	AppCambioRidDec char(1) NULL,
-	Bordo smallint NULL,
+	Bordo int NULL,
 	Allineamento smallint NULL,
 	CONSTRAINT PK_TabelleRigheCol PRIMARY KEY (Codice, Tipo, Posizione)
 )
@@ -999,7 +999,7 @@ CREATE TABLE [<Database Name>].dbo.TabelleCelle (
 	CodStile int NULL,
 	NumeroDecimali int NULL,
 	AppCambioRidDec char(1) NULL,
-	Bordo smallint NULL,
+	Bordo int NULL,
 	Allineamento smallint NULL,
 	CONSTRAINT PK_TabelleCelle PRIMARY KEY (Codice, PosRiga, PosCol)
 )
