@@ -92,7 +92,7 @@ Public Class PannelloCelleTests
     Public Sub QuattroBordi_SalvatiRiapertiEDisegnati()
         CelleTests.Tabella(915)
         Dim Lati() As String = {"BordoLatoUp", "BordoLatoSx", "BordoLatoDw", "BordoLatoDx"}
-        Dim Caselle As Func(Of Control, String) = Function(f) String.Join(",", From Lato In Lati Select Testo(CType(Schermo.Controllo(f, Lato), DorleMex.XtraEditors.BaseEdit).EditValue))
+        Dim Caselle As Func(Of Control, String) = Function(f) String.Join(",", From Lato In Lati Select Convert.ToString(CType(Schermo.Controllo(f, Lato), DorleMex.XtraEditors.BaseEdit).EditValue))
         Using Risposte As New Schermo
             Dim Elenco As AppBase.TabelleTesta = Nothing
             Dim Celle As AppBase.TabelleCelle = CelleTests.ApriCelle(Archivio.Accedi(), 915, Elenco)
@@ -131,10 +131,6 @@ Public Class PannelloCelleTests
             End Try
         End Using
     End Sub
-
-    Private Shared Function Testo(ByVal Valore As Object) As String
-        Return If(IsDBNull(Valore) OrElse Valore Is Nothing, "", Valore.ToString)
-    End Function
 
     ''' <summary>A cell deleted in the view is emptied there, and the total that read it drops it.</summary>
     <Fact>
