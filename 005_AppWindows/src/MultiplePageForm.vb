@@ -509,6 +509,7 @@ Public Class MultiplePageForm
                 ' row is edited are saved with it. An error keeps the form in edit mode. Only the
                 ' checks of this save count, as in SinglePageForm.
                 Me.ValidatingError = False
+                Dim Salvata As DataRow = Me.prvLevelTable(Me.prvLevel).GetCurrentRow
                 Try
                     Cursor = Cursors.WaitCursor
                     For Level = 0 To Me.prvLevelTable.Length - 1
@@ -530,6 +531,16 @@ Public Class MultiplePageForm
                     RaiseEvent RowValidatingError(Me.CurrValidatingError)
                     Me.ValidatingError = False
                     Return
+                End If
+
+                ' A saved new row moves to its sorted place while the level's binding stays on the
+                ' last position: the list focuses the row where it shows it, and every level
+                ' follows the list, as after a click on it.
+                If Me.prvDataEntryStatus = Operation.NEW_RECORD Then
+                    For Riga As Integer = 0 To Me.ListGrid.FocusedView.RowCount - 1
+                        If Me.ListGrid.FocusedView.GetDataRow(Riga) Is Salvata Then Me.ListGrid.FocusedView.FocusedRowHandle = Riga
+                    Next
+                    Me.ListGrid.InvokeRowChanged()
                 End If
 
                 RaiseEvent AfterUpdate()

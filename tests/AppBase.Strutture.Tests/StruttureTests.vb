@@ -1,4 +1,4 @@
-Imports StruttureTeste = AppBase.StruttureTeste
+﻿Imports StruttureTeste = AppBase.StruttureTeste
 Imports StruttureRighe = AppBase.StruttureRighe
 
 <Collection("Programma")>
@@ -153,7 +153,47 @@ Public Class StruttureTests
             Scrivi(r, "SDescrizione", "Clienti Italia")
             Clicca(r, "Conferma")
             Assert.Equal({"01 001 Clienti Italia", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto = '001' ORDER BY Conto"))
+
+            ' A new sub-account confirmed: the next Modifica changes the row the list shows focused.
+            Clicca(r, "Inserisci")
+            Scrivi(r, "SSottoConto", "002")
+            Scrivi(r, "SDescrizione", "Clienti esteri")
+            Clicca(r, "Conferma")
+            Dim Mostrato As String = r.ListGrid.ChildView.GetRowCellValue(r.ListGrid.ChildView.FocusedRowHandle, "SottoConto") & " " & CType(Campo(r, "SSottoConto"), Control).Text
+            Clicca(r, "Modifica")
+            Scrivi(r, "SDescrizione", CType(Campo(r, "SDescrizione"), Control).Text & " MOD")
+            Clicca(r, "Conferma")
+            Assert.Equal("002 002", Mostrato)
+            Assert.Equal({"01 001 Clienti Italia", "01 002 Clienti esteri MOD", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto > '000' ORDER BY Conto, SottoConto"))
             Assert.Empty(Inattesi)
+            Assert.Empty(Eccezioni)
+        Finally
+            r.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' With "Usa i valori del conto corrente" unticked a new sub-account and a new account start
+    ''' empty, and what is typed is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub NuoviSenzaValoriDelContoCorrente()
+        Dim r As StruttureRighe = ApriRighe()
+        Try
+            CType(Campo(r, "UsaPredef"), MenuItem).PerformClick()
+            Rispondi(DialogResult.Yes)
+            Clicca(r, "Inserisci")
+            Assert.False(CType(Campo(r, "SDescrizione"), DorleMex.XtraEditors.ButtonEdit).Properties.Buttons(1).Enabled)
+            Scrivi(r, "SSottoConto", "001")
+            Scrivi(r, "SDescrizione", "Clienti")
+            Clicca(r, "Conferma")
+            Rispondi(DialogResult.No)
+            Clicca(r, "Inserisci")
+            Assert.Equal("", CType(Campo(r, "Conto"), Control).Text)
+            Scrivi(r, "Conto", "02")
+            Scrivi(r, "Descrizione", "Cassa")
+            Clicca(r, "Conferma")
+            Assert.Equal({"01 001 Clienti", "02 000 Cassa"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE Conto > '01' OR SottoConto > '000' ORDER BY Conto"))
             Assert.Empty(Eccezioni)
         Finally
             r.Close()

@@ -26,7 +26,7 @@ Partial Public Class StruttureRighe
             Descrizione.Properties.Buttons(0).Enabled = True
             ' The second description button (exceptions) is enabled only while the account is
             ' marked "F" for consolidation.
-            Visible = StruttConti.item("VediInConsolid") = "F"
+            Visible = StruttConti.item("VediInConsolid").ToString = "F"
             If Visible Then
                 Descrizione.Properties.Buttons(1).Enabled = True
             Else
@@ -52,7 +52,7 @@ Partial Public Class StruttureRighe
             SDescrizione.Properties.Buttons(0).Enabled = True
             ' Same rule as for accounts: exception descriptions are available only for
             ' sub-accounts marked "F".
-            Visible = StruttSottoConti.item("VediInConsolid") = "F"
+            Visible = StruttSottoConti.item("VediInConsolid").ToString = "F"
             If Visible Then
                 SDescrizione.Properties.Buttons(1).Enabled = True
             Else
