@@ -80,8 +80,9 @@ Public Class DocumentiTests
         Dim Db782 As String = Programma.Database(Programma.AltraAzienda)
         Rettificato.Crea(Prg, Db782, 41, Programma.AltraAzienda)
         Programma.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = 1, Tipo = 1 WHERE Codice = 782")
-        Programma.Esegui(Db782, "DELETE FROM Nota WHERE Codice = 951", "DELETE FROM NotaCapitoli WHERE NotaID = 951",
+        Programma.Esegui(Db782, "DELETE FROM Nota WHERE Codice IN (951, 952)", "DELETE FROM NotaCapitoli WHERE NotaID = 951",
                    "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (951, 'Nota integrativa', 41, '\Documenti\A782\Note\Nota951.rtf', 1, 1, 1)",
+                   "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (952, 'Seconda nota', 41, '\Documenti\A782\Note\Nota952.rtf', 1, 1, 1)",
                    "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (951, '1', 'Premessa')",
                    "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (951, '2', 'Criteri')")
         Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi < Inizio Sezione : Premessa >\par La societa opera nel commercio.\par < Inizio Sezione : Criteri >\par Criteri di valutazione.\par}")
@@ -106,6 +107,14 @@ Public Class DocumentiTests
         Assert.Contains("Fine generazione", Messaggio.ToString)
         ' The company's template, then the note with its chapter headings taken off.
         Assert.Equal("Beta Srl|La societa opera nel commercio.|Criteri di valutazione.", Testo(Documento))
+
+        ' The second note of the balance, chosen in the row's Nota column, is the one written.
+        Scrivi("\Documenti\A782\Note\Nota952.rtf", "{\rtf1\ansi Seconda nota.\par}")
+        Righe.Select("Selezione = True")(0)("NotaID") = 952
+        Messaggio = RispondiAlMessaggio(DialogResult.OK)
+        CType(Membro(f, "Avanti"), Button).PerformClick()
+        Attendi()
+        Assert.Equal("Beta Srl|Seconda nota.", Testo(Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Seconda nota (952).Docx")))
         f.Close()
         Main.Close()
     End Sub
@@ -125,7 +134,8 @@ Public Class DocumentiTests
                    "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (9510, 1, 1, 1, -1, 'T', 0), (9510, 1, 2, 1, -1, 'T', 0), (9510, 2, 1, 1, -1, 'T', 0), (9510, 2, 2, 1, -1, 'T', 0)",
                    "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9510, 1, 1, 1, 'Voce'), (9510, 1, 2, 1, 'Importo')",
                    "INSERT INTO TabelleRigheCol (Codice, Tipo, Posizione, Dimensione, Bordo) VALUES (9510, 'C', 1, 4, 0)")
-        Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi Tabella\par < Tabella Bilancio : TAB1 >\par}")
+        ' The tag opens the note's text.
+        Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi < Tabella Bilancio : TAB1 >\par Tabella\par}")
         Scrivi("\Documenti\A782\Nota.Dotx", "{\rtf1\ansi Beta Srl\par}")
         Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Nota integrativa (951).Docx")
         If File.Exists(Documento) Then File.Delete(Documento)

@@ -319,6 +319,14 @@ Public Class StampaWord
                     TestBilanci.WhereString = "Codice = " & DatiSel(i).Item("BilancioID")
                     TestBilanci.GetTable()
                     RowNote = GetInfoNota(EnvLocalTmp.Conn, CInt(DatiSel(i).Item("BilancioID")))
+                    ' The note in the row's Nota column: the balance's first one, or the one picked.
+                    If Not IsDBNull(DatiSel(i).Item("NotaID")) Then
+                        Dim NotaScelta As New AppDBBaseClass.Nota(EnvLocalTmp.Conn, "Nota")
+                        NotaScelta.WhereString = "Codice = ?"
+                        NotaScelta.Param(0) = DatiSel(i).Item("NotaID")
+                        NotaScelta.GetTable()
+                        RowNote = NotaScelta.GetCurrentRow
+                    End If
                     ' The template path comes from the note's NomeFile under AppEnv.Path. If it
                     ' fails to load, the document is skipped but still counted in the progress.
                     dest = New ToWord(AppEnv.Path & RowNote.Item("NomeFile"))

@@ -52,10 +52,10 @@ Partial Public Class ToWord
                     WW.Documents.Add(DotName, 0)
                     WW.ActiveDocument.SaveAs(DocName, Word.WdSaveFormat.wdFormatDocument)
                 End If
-                ' The loop goes on only while FindTag returns a positive position. Zero or below
-                ' ends the scan, and the rest of the text is pasted whole after the loop.
+                ' The loop goes on while FindTag finds a tag, also at position 0. -1 ends the
+                ' scan, and the rest of the text is pasted whole after the loop.
                 i = FindTag(iPrec)
-                While (i > 0)
+                While (i > -1)
 
                     ' The selection runs from the end of the previous tag to the start of this
                     ' one, so the tag text itself is never copied. Example: previous tag ending at
@@ -282,7 +282,7 @@ Partial Public Class ToWord
             iPrec = 0
             i = FindTag(iPrec)
 
-            While (i > 0)
+            While (i > -1)
                 rtfDocument.SelectionStart = iPrec
                 rtfDocument.SelectionLength = i - iPrec
 

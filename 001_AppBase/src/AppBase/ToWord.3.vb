@@ -56,7 +56,7 @@ Partial Public Class ToWord
                 End If
 
                 CurrentPos = FindTag(LastPos)
-                Do While CurrentPos > 0
+                Do While CurrentPos > -1
                     '* imposta la selezione sull'rtf
                     rtfDocument.SelectionStart = LastPos
                     rtfDocument.SelectionLength = CurrentPos - LastPos
@@ -207,8 +207,8 @@ Partial Public Class ToWord
                 LastPos = 0
                 CurrentPos = FindTag(LastPos)
                 ' Each pass writes the text from LastPos up to the tag at CurrentPos and then acts
-                ' on that tag. The loop stops as soon as FindTag returns zero or less.
-                Do While CurrentPos > 0
+                ' on that tag. The loop stops as soon as FindTag returns -1.
+                Do While CurrentPos > -1
                     '* imposta la selezione sull'rtf
                     rtfDocument.SelectionStart = LastPos
                     rtfDocument.SelectionLength = CurrentPos - LastPos
