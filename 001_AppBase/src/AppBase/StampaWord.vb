@@ -318,9 +318,10 @@ Public Class StampaWord
                     TestBilanci = New BilanciTeste(EnvLocalTmp.Conn, "BilanciTeste", AppEnv.EnvPeriodi.PeriodoID)
                     TestBilanci.WhereString = "Codice = " & DatiSel(i).Item("BilancioID")
                     TestBilanci.GetTable()
-                    RowNote = GetInfoNota(EnvLocalTmp.Conn, CInt(DatiSel(i).Item("BilancioID")))
                     ' The note in the row's Nota column: the balance's first one, or the one picked.
-                    If Not IsDBNull(DatiSel(i).Item("NotaID")) Then
+                    If IsDBNull(DatiSel(i).Item("NotaID")) Then
+                        RowNote = GetInfoNota(EnvLocalTmp.Conn, CInt(DatiSel(i).Item("BilancioID")))
+                    Else
                         Dim NotaScelta As New AppDBBaseClass.Nota(EnvLocalTmp.Conn, "Nota")
                         NotaScelta.WhereString = "Codice = ?"
                         NotaScelta.Param(0) = DatiSel(i).Item("NotaID")
