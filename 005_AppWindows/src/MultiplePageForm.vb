@@ -533,15 +533,21 @@ Public Class MultiplePageForm
                     Return
                 End If
 
-                ' A saved new row moves to its sorted place while the level's binding stays on the
-                ' last position: the list focuses the row where it shows it, and every level
-                ' follows the list, as after a click on it.
-                If Me.prvDataEntryStatus = Operation.NEW_RECORD Then
-                    For Riga As Integer = 0 To Me.ListGrid.FocusedView.RowCount - 1
-                        If Me.ListGrid.FocusedView.GetDataRow(Riga) Is Salvata Then Me.ListGrid.FocusedView.FocusedRowHandle = Riga
-                    Next
-                    Me.ListGrid.InvokeRowChanged()
+                ' A saved row moves to its sorted place while the level's binding stays on the last
+                ' position, and a row added in a Modifica (Rettifiche' Inserisci riga) is not
+                ' focused: the list focuses the saved row where it shows it, under its master row
+                ' when it was inserted from that row, and every level follows the list, as after a
+                ' click on it.
+                Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = Me.ListGrid.FocusedView
+                If Me.prvLevel > Vista.DetailLevel Then
+                    Vista.SetMasterRowExpanded(Vista.FocusedRowHandle, True)
+                    Vista = CType(Vista.GetDetailView(Vista.FocusedRowHandle, 0), DevExpress.XtraGrid.Views.Grid.GridView)
+                    Vista.Focus()
                 End If
+                For Riga As Integer = 0 To Vista.RowCount - 1
+                    If Vista.GetDataRow(Riga) Is Salvata Then Vista.FocusedRowHandle = Riga
+                Next
+                Me.ListGrid.InvokeRowChanged()
 
                 RaiseEvent AfterUpdate()
 

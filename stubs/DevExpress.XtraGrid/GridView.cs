@@ -717,17 +717,14 @@ namespace DevExpress.XtraGrid.Views.Grid {
 
 		internal bool AllowUserEdit { get { return HasBehavior(EditableFlag) || HasBehavior(BehaviorOptionsFlags.AllowEnterEditor); } }
 
-		/// <summary>Opens the editor of the focused cell.</summary>
-		public void ShowEditor() { ShowEditorCore(false); }
-
-		internal void ShowEditorCore(bool byUser) {
+		/// <summary>Opens the editor of the focused cell; a read-only item's editor keeps the cell's value (PostEditor).</summary>
+		public void ShowEditor() {
 			EnsureRows();
 			if(activeEditor != null) return;
 			GridColumn column = focusedColumn;
 			if(column == null && columns.Shown.Count > 0) column = columns.Shown[0];
 			if(focusedHandle < 0 || focusedHandle >= dataRows.Count || column == null) return;
 			RepositoryItem item = GetCellEdit(focusedHandle, column) ?? EditorBridge.DefaultItem;
-			if(byUser && EditorBridge.IsReadOnly(item)) return;
 			BaseEdit editor = EditorBridge.CreateEditor(item);
 			if(editor == null) return;
 			EditorBridge.SetValue(editor, GetRowCellValue(focusedHandle, column));
@@ -764,6 +761,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
 		/// writes it; False when the value is refused and the editor stays open.
 		/// </summary>
 		bool PostEditor() {
+			if(EditorBridge.IsReadOnly(activeItem)) return true;
 			object value = EditorBridge.GetValue(activeEditor);
 			ValidatingEditorEventArgs ve = new ValidatingEditorEventArgs(value);
 			if(ValidatingEditor != null) ValidatingEditor(this, ve);
@@ -873,6 +871,16 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			GridControl.RaiseViewRegistered(detail);
 			if(host != null) host.InvalidateRow(rowHandle);
 			if(MasterRowExpanded != null) MasterRowExpanded(this, new CustomMasterRowEventArgs(rowHandle, 0));
+		}
+
+		/// <summary>The detail view shown under a master row, or Nothing when the row is not expanded.</summary>
+		public BaseView GetDetailView(int rowHandle, int relationIndex) {
+			return GetMasterRowExpanded(rowHandle) ? expandedDetail : null;
+		}
+
+		/// <summary>Gives this view the keyboard focus of its grid.</summary>
+		public void Focus() {
+			if(GridControl != null) GridControl.OnViewEntered(this);
 		}
 
 		/// <summary>Hides the detail view of the expanded master row, if any.</summary>

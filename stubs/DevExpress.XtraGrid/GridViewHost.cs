@@ -468,7 +468,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
 				return;
 			}
 			// a first click focuses the cell, a click on the focused cell opens its editor
-			if(clickOnFocusedCell) view.ShowEditorCore(true);
+			if(clickOnFocusedCell) view.ShowEditor();
 		}
 
 		void OnDoubleClick(object sender, EventArgs e) {
@@ -499,7 +499,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
 				if(key == Keys.Subtract || key == Keys.Left) { view.SetGroupExpanded(vr.Group, false); return true; }
 			}
 			if((key == Keys.Enter || key == Keys.F2) && keyData == key && view.AllowUserEdit) {
-				view.ShowEditorCore(true);
+				view.ShowEditor();
 				return true;
 			}
 			return false;

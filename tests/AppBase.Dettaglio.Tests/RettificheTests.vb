@@ -67,6 +67,17 @@ Public Class RettificheTests
 
         Assert.Equal({"10 001 A 50.00 0.00", "20 001 P 0.00 50.00"},
                      Programma.Righe(Db, "SELECT Conto, Sottoconto, TipoConto, CAST(Dare AS DECIMAL(19,2)), CAST(Avere AS DECIMAL(19,2)) FROM RettificheRighe WHERE BilancioID = 4 AND Numero = 1 ORDER BY Codice"))
+
+        ' A row added on a row focused in the rows list: once confirmed the list shows it focused.
+        f.ListGrid.MasterView.SetMasterRowExpanded(0, True)
+        Dim Vista As DevExpress.XtraGrid.Views.Grid.GridView = f.ListGrid.MasterView.GetDetailView(0, 0)
+        Vista.FocusedRowHandle = 0
+        Focus(f.ListGrid, 1)
+        Premi(f, "CmdToolBar", Membro(f, "Inserisci"))
+        ScegliSottoconto(0, 1)
+        Premi(f, "ConfToolBar", Membro(f, "btnRettifiche"))
+        Premi(f, "ConfToolBar", Membro(f, "Conferma"))
+        Assert.Equal("10 002", Vista.GetRowCellValue(Vista.FocusedRowHandle, "Conto") & " " & Vista.GetRowCellValue(Vista.FocusedRowHandle, "Sottoconto"))
         f.Close()
         Main.Close()
     End Sub

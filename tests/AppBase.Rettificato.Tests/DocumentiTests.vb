@@ -108,9 +108,20 @@ Public Class DocumentiTests
         ' The company's template, then the note with its chapter headings taken off.
         Assert.Equal("Beta Srl|La societa opera nel commercio.|Criteri di valutazione.", Testo(Documento))
 
-        ' The second note of the balance, chosen in the row's Nota column, is the one written.
+        ' Clicks on the row's Selezione clear and tick it; the second note of the balance, picked
+        ' with the button of the row's Nota cell (opened by F2), is the one written.
         Scrivi("\Documenti\A782\Note\Nota952.rtf", "{\rtf1\ansi Seconda nota.\par}")
-        Righe.Select("Selezione = True")(0)("NotaID") = 952
+        Dim Griglia As AppComponents.AppGrid = Membro(f, "AppGrid1")
+        Dim Riga As Integer = Enumerable.Range(0, Griglia.GridView2.RowCount).Single(Function(i) Griglia.GridView2.GetDataRow(i)("CodAzienda") = "A782")
+        ClicCella(Griglia, 0, Riga, "Selezione")
+        Assert.Empty(Righe.Select("Selezione = True"))
+        ClicCella(Griglia, 0, Riga, "Selezione")
+        Griglia.GridView2.FocusedRowHandle = Riga
+        Griglia.GridView2.FocusedColumn = Griglia.GridView2.Columns("NotaDesc")
+        GetType(DataGridView).GetMethod("ProcessDataGridViewKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Vista(Griglia, 0), {New KeyEventArgs(Keys.F2)})
+        QuandoAperta(Of AppWindows.ZoomForm)(Sub(z) DoppioClicRiga(z.ZoomGrid.MasterView, "Codice", 952))
+        PremiPulsante(Griglia.GridView2.ActiveEditor)
+        Assert.Equal({"A782 952 Seconda nota"}, Righe.Select("Selezione = True").Select(Function(r) r("CodAzienda") & " " & r("NotaID") & " " & r("NotaDesc")).ToArray)
         Messaggio = RispondiAlMessaggio(DialogResult.OK)
         CType(Membro(f, "Avanti"), Button).PerformClick()
         Attendi()

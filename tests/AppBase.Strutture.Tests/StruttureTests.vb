@@ -113,6 +113,7 @@ Public Class StruttureTests
 
             ' The account deleted with its sub-account.
             r.ListGrid.GridView2.FocusedRowHandle = 1
+            r.ActiveControl = Campo(Campo(r.ListGrid.GridView2, "host"), "grid")
             Application.DoEvents()
             Rispondi(DialogResult.Yes)
             Clicca(r, "Elimina")
@@ -128,7 +129,8 @@ Public Class StruttureTests
 
     ''' <summary>
     ''' Annulla of a new sub-account leaves the editors on the sub-account focused in the list, and
-    ''' a Modifica after it changes that one, not the last sub-account of the structure.
+    ''' a Modifica after it changes that one, not the last sub-account of the structure; so does a
+    ''' Modifica after a new sub-account, inserted from a sub-account or from its account row.
     ''' </summary>
     <Fact>
     Public Sub SottocontoAnnullatoPoiModificato()
@@ -164,7 +166,24 @@ Public Class StruttureTests
             Scrivi(r, "SDescrizione", CType(Campo(r, "SDescrizione"), Control).Text & " MOD")
             Clicca(r, "Conferma")
             Assert.Equal("002 002", Mostrato)
-            Assert.Equal({"01 001 Clienti Italia", "01 002 Clienti esteri MOD", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto > '000' ORDER BY Conto, SottoConto"))
+
+            ' The same from the collapsed account row, answering Yes: the list shows the new
+            ' sub-account focused under it.
+            r.ListGrid.GridView2.SetMasterRowExpanded(0, False)
+            r.ListGrid.GridView2.FocusedRowHandle = 0
+            r.ActiveControl = Campo(Campo(r.ListGrid.GridView2, "host"), "grid")
+            Application.DoEvents()
+            Rispondi(DialogResult.Yes)
+            Clicca(r, "Inserisci")
+            Scrivi(r, "SSottoConto", "003")
+            Scrivi(r, "SDescrizione", "Clienti altri")
+            Clicca(r, "Conferma")
+            Mostrato = r.ListGrid.FocusedView.GetRowCellValue(r.ListGrid.FocusedView.FocusedRowHandle, "SottoConto") & " " & CType(Campo(r, "SSottoConto"), Control).Text
+            Clicca(r, "Modifica")
+            Scrivi(r, "SDescrizione", CType(Campo(r, "SDescrizione"), Control).Text & " MOD")
+            Clicca(r, "Conferma")
+            Assert.Equal("003 003", Mostrato)
+            Assert.Equal({"01 001 Clienti Italia", "01 002 Clienti esteri MOD", "01 003 Clienti altri MOD", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto > '000' ORDER BY Conto, SottoConto"))
             Assert.Empty(Inattesi)
             Assert.Empty(Eccezioni)
         Finally

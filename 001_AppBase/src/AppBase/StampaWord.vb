@@ -46,7 +46,7 @@ Public Class StampaWord
         prvParametriImportazione.AddColumnNota()
         prvParametriImportazione.AddColumns()
         AppGrid1.DataSource = prvParametriImportazione.GetDataTable
-        AppGrid1.GridView2.BehaviorOptions = AppGrid1.GridView2.BehaviorOptions Or BehaviorOptionsFlags.AutoTabChangeMaster
+        AppGrid1.GridView2.BehaviorOptions = AppGrid1.GridView2.BehaviorOptions Or BehaviorOptionsFlags.AutoTabChangeMaster Or CType(16, BehaviorOptionsFlags)
         prvStrutture = New AppDBBaseClass.StruttureTeste(AppEnv.EnvConnGlobal.Conn, "StruttureTeste")
         prvStrutture.GetTable()
         While Not prvStrutture.NoMoreRows
