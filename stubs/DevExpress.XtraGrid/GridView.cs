@@ -577,6 +577,8 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			pd.SetValue(item, value);
 			if(item is IEditableObject) pendingEditItem = item;
 			if(CellValueChanged != null) CellValueChanged(this, new CellValueChangedEventArgs(rowHandle, column, value));
+			// the editor open on the cell (a button editor whose picker wrote the value) shows it
+			if(activeEditor != null && rowHandle == editorHandle && column == editorColumn) EditorBridge.SetValue(activeEditor, value);
 			if(host != null) host.InvalidateRow(rowHandle);
 		}
 
