@@ -157,15 +157,7 @@ Public Class StruttureTests
             Assert.Equal({"01 001 Clienti Italia", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto = '001' ORDER BY Conto"))
 
             ' A new sub-account confirmed: the next Modifica changes the row the list shows focused.
-            Clicca(r, "Inserisci")
-            Scrivi(r, "SSottoConto", "002")
-            Scrivi(r, "SDescrizione", "Clienti esteri")
-            Clicca(r, "Conferma")
-            Dim Mostrato As String = r.ListGrid.ChildView.GetRowCellValue(r.ListGrid.ChildView.FocusedRowHandle, "SottoConto") & " " & CType(Campo(r, "SSottoConto"), Control).Text
-            Clicca(r, "Modifica")
-            Scrivi(r, "SDescrizione", CType(Campo(r, "SDescrizione"), Control).Text & " MOD")
-            Clicca(r, "Conferma")
-            Assert.Equal("002 002", Mostrato)
+            Assert.Equal("002 002", NuovoSottocontoPoiModificato(r, "002", "Clienti esteri"))
 
             ' The same from the collapsed account row, answering Yes: the list shows the new
             ' sub-account focused under it.
@@ -174,15 +166,7 @@ Public Class StruttureTests
             r.ActiveControl = Campo(Campo(r.ListGrid.GridView2, "host"), "grid")
             Application.DoEvents()
             Rispondi(DialogResult.Yes)
-            Clicca(r, "Inserisci")
-            Scrivi(r, "SSottoConto", "003")
-            Scrivi(r, "SDescrizione", "Clienti altri")
-            Clicca(r, "Conferma")
-            Mostrato = r.ListGrid.FocusedView.GetRowCellValue(r.ListGrid.FocusedView.FocusedRowHandle, "SottoConto") & " " & CType(Campo(r, "SSottoConto"), Control).Text
-            Clicca(r, "Modifica")
-            Scrivi(r, "SDescrizione", CType(Campo(r, "SDescrizione"), Control).Text & " MOD")
-            Clicca(r, "Conferma")
-            Assert.Equal("003 003", Mostrato)
+            Assert.Equal("003 003", NuovoSottocontoPoiModificato(r, "003", "Clienti altri"))
             Assert.Equal({"01 001 Clienti Italia", "01 002 Clienti esteri MOD", "01 003 Clienti altri MOD", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto > '000' ORDER BY Conto, SottoConto"))
             Assert.Empty(Inattesi)
             Assert.Empty(Eccezioni)
@@ -190,6 +174,23 @@ Public Class StruttureTests
             r.Close()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Inserisci and Conferma of a sub-account, then Modifica appending " MOD" to the description
+    ''' the editors show, and Conferma: gives the sub-account the list focused after the first
+    ''' Conferma and the one the editors showed.
+    ''' </summary>
+    Private Function NuovoSottocontoPoiModificato(ByVal r As StruttureRighe, ByVal Sottoconto As String, ByVal Descrizione As String) As String
+        Clicca(r, "Inserisci")
+        Scrivi(r, "SSottoConto", Sottoconto)
+        Scrivi(r, "SDescrizione", Descrizione)
+        Clicca(r, "Conferma")
+        Dim Mostrato As String = r.ListGrid.FocusedView.GetRowCellValue(r.ListGrid.FocusedView.FocusedRowHandle, "SottoConto") & " " & CType(Campo(r, "SSottoConto"), Control).Text
+        Clicca(r, "Modifica")
+        Scrivi(r, "SDescrizione", CType(Campo(r, "SDescrizione"), Control).Text & " MOD")
+        Clicca(r, "Conferma")
+        Return Mostrato
+    End Function
 
     ''' <summary>
     ''' With "Usa i valori del conto corrente" unticked a new sub-account and a new account start
