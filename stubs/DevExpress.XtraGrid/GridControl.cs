@@ -112,6 +112,9 @@ namespace DevExpress.XtraGrid {
 		internal void OnViewEntered(GridView view) {
 			BaseView prev = KeyboardFocusView;
 			if(prev == view) return;
+			// a detail view stands under its master row: the parent views focus the rows it stands under
+			for(GridView d = view, p = view.ParentView; p != null && p.GetDetailView(p.ExpandedRowHandle, 0) == d; d = p, p = p.ParentView)
+				p.FocusedRowHandle = p.ExpandedRowHandle;
 			focusView = view;
 			if(KeyboardFocusViewChanged != null) KeyboardFocusViewChanged(this, new ViewFocusEventArgs(view, prev));
 		}

@@ -880,6 +880,9 @@ namespace DevExpress.XtraGrid.Views.Grid {
 			return GetMasterRowExpanded(rowHandle) ? expandedDetail : null;
 		}
 
+		/// <summary>The handle of the row whose detail view is shown, or InvalidRowHandle.</summary>
+		internal int ExpandedRowHandle { get { return expandedItem == null ? InvalidRowHandle : HandleOfItem(expandedItem); } }
+
 		/// <summary>Gives this view the keyboard focus of its grid.</summary>
 		public void Focus() {
 			if(GridControl != null) GridControl.OnViewEntered(this);

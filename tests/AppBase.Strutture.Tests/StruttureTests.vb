@@ -135,7 +135,7 @@ Public Class StruttureTests
     <Fact>
     Public Sub SottocontoAnnullatoPoiModificato()
         Programma.Esegui(Programma.Catalogo, _
-                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '01', '001', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F'), (1, '05', '000', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F'), (1, '05', '001', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '01', '001', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F'), (1, '05', '000', 'C', 'P', 0, 'F', 'F', '+', 0, -1, -1, 'F'), (1, '05', '001', 'C', 'P', 0, 'F', 'F', '+', 0, -1, -1, 'F')", _
                  "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '01', '001', 1, 'Clienti'), (1, '05', '000', 1, 'Banche'), (1, '05', '001', 1, 'Banca uno')")
         Dim r As StruttureRighe = ApriRighe()
         Try
@@ -168,6 +168,20 @@ Public Class StruttureTests
             Rispondi(DialogResult.Yes)
             Assert.Equal("003 003", NuovoSottocontoPoiModificato(r, "003", "Clienti altri"))
             Assert.Equal({"01 001 Clienti Italia", "01 002 Clienti esteri MOD", "01 003 Clienti altri MOD", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto > '000' ORDER BY Conto, SottoConto"))
+
+            ' A sub-account of the expanded account 01 clicked while account 05 (of another Tipo
+            ' conto) is focused: it stands under 01, and its Modifica is saved.
+            r.ListGrid.GridView2.FocusedRowHandle = 1
+            r.ActiveControl = Campo(Campo(r.ListGrid.GridView2, "host"), "grid")
+            Application.DoEvents()
+            r.ListGrid.ChildView.FocusedRowHandle = 1
+            r.ActiveControl = Campo(Campo(r.ListGrid.ChildView, "host"), "grid")
+            Application.DoEvents()
+            Clicca(r, "Modifica")
+            Scrivi(r, "SDescrizione", "Clienti esteri")
+            Clicca(r, "Conferma")
+            Assert.Equal("01 002", r.ListGrid.GridView2.GetRowCellValue(r.ListGrid.GridView2.FocusedRowHandle, "Conto") & " " & r.ListGrid.ChildView.GetRowCellValue(r.ListGrid.ChildView.FocusedRowHandle, "SottoConto"))
+            Assert.Equal({"01 002 Clienti esteri"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto = '002'"))
             Assert.Empty(Inattesi)
             Assert.Empty(Eccezioni)
         Finally
