@@ -112,9 +112,7 @@ Public Class StruttureTests
                                    "UNION ALL SELECT Codice, Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto = '001'"))
 
             ' The account deleted with its sub-account.
-            r.ListGrid.GridView2.FocusedRowHandle = 1
-            r.ActiveControl = Campo(Campo(r.ListGrid.GridView2, "host"), "grid")
-            Application.DoEvents()
+            ClicRiga(r, r.ListGrid.GridView2, 1)
             Rispondi(DialogResult.Yes)
             Clicca(r, "Elimina")
             Assert.Equal({"01 000"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, Sottoconto FROM StruttureRighe"))
@@ -142,9 +140,7 @@ Public Class StruttureTests
             r.ListGrid.GridView2.FocusedRowHandle = 0
             r.ListGrid.GridView2.SetMasterRowExpanded(0, True)
             Application.DoEvents()
-            r.ListGrid.ChildView.FocusedRowHandle = 0
-            r.ActiveControl = Campo(Campo(r.ListGrid.ChildView, "host"), "grid")
-            Application.DoEvents()
+            ClicRiga(r, r.ListGrid.ChildView, 0)
             Clicca(r, "Inserisci")
             Scrivi(r, "SSottoConto", "002")
             Scrivi(r, "SDescrizione", "Da annullare")
@@ -162,21 +158,15 @@ Public Class StruttureTests
             ' The same from the collapsed account row, answering Yes: the list shows the new
             ' sub-account focused under it.
             r.ListGrid.GridView2.SetMasterRowExpanded(0, False)
-            r.ListGrid.GridView2.FocusedRowHandle = 0
-            r.ActiveControl = Campo(Campo(r.ListGrid.GridView2, "host"), "grid")
-            Application.DoEvents()
+            ClicRiga(r, r.ListGrid.GridView2, 0)
             Rispondi(DialogResult.Yes)
             Assert.Equal("003 003", NuovoSottocontoPoiModificato(r, "003", "Clienti altri"))
             Assert.Equal({"01 001 Clienti Italia", "01 002 Clienti esteri MOD", "01 003 Clienti altri MOD", "05 001 Banca uno"}, Programma.Righe(Programma.Catalogo, "SELECT Conto, SottoConto, Descrizione FROM StruttureRigheTrad WHERE SottoConto > '000' ORDER BY Conto, SottoConto"))
 
             ' A sub-account of the expanded account 01 clicked while account 05 (of another Tipo
             ' conto) is focused: it stands under 01, and its Modifica is saved.
-            r.ListGrid.GridView2.FocusedRowHandle = 1
-            r.ActiveControl = Campo(Campo(r.ListGrid.GridView2, "host"), "grid")
-            Application.DoEvents()
-            r.ListGrid.ChildView.FocusedRowHandle = 1
-            r.ActiveControl = Campo(Campo(r.ListGrid.ChildView, "host"), "grid")
-            Application.DoEvents()
+            ClicRiga(r, r.ListGrid.GridView2, 1)
+            ClicRiga(r, r.ListGrid.ChildView, 1)
             Clicca(r, "Modifica")
             Scrivi(r, "SDescrizione", "Clienti esteri")
             Clicca(r, "Conferma")
@@ -187,6 +177,15 @@ Public Class StruttureTests
         Finally
             r.Close()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A click on a row of a view of the list: the row is focused and the view takes the keyboard.
+    ''' </summary>
+    Private Sub ClicRiga(ByVal r As StruttureRighe, ByVal Vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal Riga As Integer)
+        Vista.FocusedRowHandle = Riga
+        r.ActiveControl = Campo(Campo(Vista, "host"), "grid")
+        Application.DoEvents()
     End Sub
 
     ''' <summary>
