@@ -72,6 +72,8 @@ namespace ";
             {
                 option.AppendFormat("<option value=\"{0}\">{0}</option>\r\n", reader.GetSqlValue(0).ToString());
             }
+            reader.Close();
+            conn.Close();
             return option.ToString();
         }
         private string CreateClass(string tabnm)
@@ -111,6 +113,8 @@ namespace ";
                 cls.Append("		}\r\n\r\n");
                 opt++;
             }
+            reader.Close();
+            conn.Close();
             cls.Append("	}\r\n");
             return cls.ToString();
         }
