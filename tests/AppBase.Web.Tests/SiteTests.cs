@@ -277,6 +277,34 @@ namespace AppBase.Web.Tests
         }
 
         /// <summary>
+        /// A department's name with a markup character, as the OA import writes it, shows as typed in the
+        /// department lists, the paths and its member's welcome line.
+        /// </summary>
+        [Fact]
+        public void DepartmentNameWithMarkupCharacterShowsAsTyped()
+        {
+            using (var oa = new Browser(site))
+            using (var admin = Browser.SignedIn(site, "admin", "admin"))
+            {
+                string name = Unique("研发<B组"), shown = name.Replace("<", "&lt;");
+                Assert.Equal("true", oa.Soap("service/LoadOaData.asmx", "WriteDepartment", "nm", name, "id", Unique("OA-"), "source", Unique("OA-")));
+                int dept = DepartmentId(admin, 0, shown);
+                Assert.True(dept > 0);
+                Assert.Contains("<option value=\"" + dept + "\">" + shown + "</option>", admin.Get("galvanix/Department.aspx").Text);
+                Assert.Contains("dpid=" + dept + "\">" + shown + "</a>", admin.Get("galvanix/Department.aspx?dpid=" + dept).Text);
+                Assert.Contains("dpid=" + dept + "\">" + shown + "</a>", admin.Get("galvanix/Member.aspx?dpid=" + dept).Text);
+
+                string account = Unique("dn");
+                AddMember(admin, dept, account, "pw4", "1");
+                using (var m = Browser.SignedIn(site, account, "pw4"))
+                {
+                    Assert.Contains("<option value=\"" + dept + "\">" + shown + "</option>", m.Get("galvanix/Department.aspx").Text);
+                    Assert.Contains("，" + shown + "）", m.Get("galvanix/Content.aspx").Text);
+                }
+            }
+        }
+
+        /// <summary>
         /// An account typed with characters the login strips is saved as the login looks it up, and signs in.
         /// </summary>
         [Fact]

@@ -98,7 +98,7 @@ namespace AppBase.Galvanix
                 shift = string.Empty;
                 for (int j = 1; j < i.Depth; j++) shift += "├─";
 
-                dep += string.Format("<option value=\"{0}\">{1}</option>", i.Id, (i.Depth == 1 ? "" : shift) + i.Name) + GetDeptOption(i.Id);
+                dep += string.Format("<option value=\"{0}\">{1}</option>", i.Id, (i.Depth == 1 ? "" : shift) + System.Web.HttpUtility.HtmlEncode(i.Name)) + GetDeptOption(i.Id);
             }
             return dep;
         }
@@ -117,7 +117,7 @@ namespace AppBase.Galvanix
                 shift = string.Empty;
                 for (int j = 1; j < i.Depth; j++) shift += "├─";
 
-                dep += string.Format("<option value=\"{0}\">{1}</option>", i.Id, (i.Depth == 1 ? "" : shift) + i.Name) + GetDeptOption(i.Id);
+                dep += string.Format("<option value=\"{0}\">{1}</option>", i.Id, (i.Depth == 1 ? "" : shift) + System.Web.HttpUtility.HtmlEncode(i.Name)) + GetDeptOption(i.Id);
             }
             return dep;
         }
@@ -162,10 +162,10 @@ namespace AppBase.Galvanix
             {
                 foreach (var d in ExecDepartment.Select().In(SqlLogic.And, "Id", deptinfo.AllParentId.Split(',')).OrderBy(Inter.Data.SqlQuery.SortType.Ascending, "Id"))
                 {
-                    path += (string.IsNullOrEmpty(path) ? string.Empty : gap) + string.Format(temp, d.Id, d.Name);
+                    path += (string.IsNullOrEmpty(path) ? string.Empty : gap) + string.Format(temp, d.Id, System.Web.HttpUtility.HtmlEncode(d.Name));
                 }
             }
-            path += (string.IsNullOrEmpty(path) ? string.Empty : gap) + string.Format(temp, this.deptinfo.Id, this.deptinfo.Name);
+            path += (string.IsNullOrEmpty(path) ? string.Empty : gap) + string.Format(temp, this.deptinfo.Id, System.Web.HttpUtility.HtmlEncode(this.deptinfo.Name));
             return path;
         }
 

@@ -186,9 +186,9 @@ namespace AppBase.Galvanix
                 en.In(SqlLogic.Or, "Id", deptinfo.AllParentId.Split(new char[] { ',' }));
                 en.OrderBy(SortType.Asc, "Id");
                 foreach (DepartmentInfo model in en)
-                    path += (string.IsNullOrEmpty(path) ? string.Empty : gap) + string.Format(temp, model.Id, model.Name);
+                    path += (string.IsNullOrEmpty(path) ? string.Empty : gap) + string.Format(temp, model.Id, HttpUtility.HtmlEncode(model.Name));
             }
-            path += (string.IsNullOrEmpty(path) ? string.Empty : gap) + string.Format(temp, deptinfo.Id, deptinfo.Name);
+            path += (string.IsNullOrEmpty(path) ? string.Empty : gap) + string.Format(temp, deptinfo.Id, HttpUtility.HtmlEncode(deptinfo.Name));
             return path;
         }
 
