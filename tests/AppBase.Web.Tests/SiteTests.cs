@@ -234,6 +234,25 @@ namespace AppBase.Web.Tests
             }
         }
 
+        /// <summary>A member without the feedback menu who posts the feedback form is refused and nothing is written.</summary>
+        [Fact]
+        public void FeedBackPostedWithoutItsMenuIsNotWritten()
+        {
+            using (var admin = Browser.SignedIn(site, "admin", "admin"))
+            {
+                string account = Unique("fb"), title = Unique("无权");
+                AddMember(admin, AddDepartment(admin, 0, Unique("部门")), account, "pw5");
+                using (var m = Browser.SignedIn(site, account, "pw5"))
+                    Assert.Equal(site.BaseUrl + "err.htm", m.Post("galvanix/FeedBack.aspx", "act", "true", "title", title, "content", "打印机无法使用").Location);
+                using (var c = site.Open())
+                {
+                    var cmd = new System.Data.SqlClient.SqlCommand("SELECT COUNT(*) FROM [FeedBack] WHERE [Title] = @t", c);
+                    cmd.Parameters.AddWithValue("@t", title);
+                    Assert.Equal(0, Convert.ToInt32(cmd.ExecuteScalar()));
+                }
+            }
+        }
+
         [Fact]
         public void LoadOaDataImportsADepartmentAndAMemberWhoSignsIn()
         {

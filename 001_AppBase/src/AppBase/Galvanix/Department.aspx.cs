@@ -22,8 +22,8 @@ namespace AppBase.Galvanix
 
         protected override void OnInit(EventArgs e)
         {
-            Option(); Delete();
             base.OnInit(e);
+            Option(); Delete();
         }
         protected int deptid { get { return Request.GetInt("did", 0); } }
         int id { get { return Request.GetInt("id"); } }

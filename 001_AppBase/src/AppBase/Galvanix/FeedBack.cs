@@ -34,8 +34,8 @@ namespace AppBase.Galvanix
 
         protected override void OnInit(System.EventArgs e)
         {
-            Option();
             base.OnInit(e);
+            Option();
         }
 
         #region 工作选项
@@ -63,7 +63,7 @@ namespace AppBase.Galvanix
             }
             else
             {
-                if (dic.BackCount == 0)
+                if (dic.BackCount == 0 && dic.Mid == member.Id)
                     ExecFeedBack.Update("Title,Content", title, content).Where(SqlLogic.AndAlso, SqlComparison.Equal, "Id", id).Realize();
             }
             Sucess = true;

@@ -36,8 +36,8 @@ namespace AppBase.Galvanix
         /// </summary>
         protected override void OnInit(EventArgs e)
         {
-            Insert();
             base.OnInit(e);
+            Insert();
         }
         
         /// <summary>

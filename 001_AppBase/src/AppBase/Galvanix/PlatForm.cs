@@ -30,8 +30,8 @@ namespace AppBase.Galvanix
 
         protected override void OnInit(EventArgs e)
         {
-            Insert();
             base.OnInit(e);
+            Insert();
         }
 
         private void Insert()

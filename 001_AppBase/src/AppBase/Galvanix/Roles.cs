@@ -30,10 +30,10 @@ namespace AppBase.Galvanix
 
         protected override void OnInit(EventArgs e)
         {
+            base.OnInit(e);
             Option();
             RolesMember();
             Delete();
-            base.OnInit(e);
         }
 
         private int id

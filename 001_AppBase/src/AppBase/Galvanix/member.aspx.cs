@@ -26,9 +26,9 @@ namespace AppBase.Galvanix
         }
         protected override void OnInit(EventArgs e)
         {
+            base.OnInit(e);
             Option();
             Delete();
-            base.OnInit(e);
         }
 
         private int id { get { return Request.GetInt("id"); } }
