@@ -40,9 +40,9 @@ namespace APPBASE.Models
             }
             catch (Exception ex)
             {
-                // The exception ends here. The caller gets no signal of whether the insert
-                // happened.
+                // The exception is passed on so the caller knows the insert did not happen.
                 string lcXCPT = ex.Message;
+                throw;
             }
         }
         ////
@@ -77,6 +77,7 @@ namespace APPBASE.Models
             catch (Exception ex)
             {
                 string lcXCPT = ex.Message;
+                throw;
             }
         }
         //
