@@ -35,11 +35,15 @@ namespace APPBASE.Models
         {
             using (var db = new DBMAINContext())
             {
-                // The projection sets no members, so every returned item keeps all properties
-                // null.
+                // The projection copies each column of the record into the list item.
                 var q = from tb in db.Cfg_infos
                         select new Cfg_ListVM
                         {
+                            RSEQNO = tb.RSEQNO,
+                            RUID = tb.RUID,
+                            DTA_STS = tb.DTA_STS,
+                            ID_WP = tb.ID_WP,
+                            ID_SSP = tb.ID_SSP
                         };
                 // The list is materialized before the context is disposed; an empty table gives an
                 // empty list.
@@ -58,7 +62,11 @@ namespace APPBASE.Models
                         where tb.RUID == id
                         select new Cfg_DetailVM
                         {
-
+                            RSEQNO = tb.RSEQNO,
+                            RUID = tb.RUID,
+                            DTA_STS = tb.DTA_STS,
+                            ID_WP = tb.ID_WP,
+                            ID_SSP = tb.ID_SSP
                         };
                 // Returns null when no record matches and throws when more than one matches.
                 return s.SingleOrDefault();
