@@ -50,13 +50,8 @@ namespace AppBase.Service
         public string GetCustomerIP()
         {
 
-            //如果使用代理，获取真实IP 
-            string ip = "";
-            if (System.Web.HttpContext.Current.Request.ServerVariables["HTTP_VIA"] != null
-                && System.Web.HttpContext.Current.Request.ServerVariables["HTTP_X_FORWARDED_FOR"] != null)
-                ip = System.Web.HttpContext.Current.Request.ServerVariables["HTTP_X_FORWARDED_FOR"].ToString();
-            else
-                ip = System.Web.HttpContext.Current.Request.ServerVariables["REMOTE_ADDR"].ToString();
+            //使用连接的实际来源地址，不采用客户端可自行设置的代理请求头
+            string ip = System.Web.HttpContext.Current.Request.ServerVariables["REMOTE_ADDR"].ToString();
             return ip;
 
         }
