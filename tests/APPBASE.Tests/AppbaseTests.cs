@@ -206,5 +206,57 @@ namespace APPBASE.Tests
             Assert.Contains("Masa Pajak          : 4", shown);
             Assert.Contains("Jakarta, 10/05/2025", shown);
         }
+
+        [Fact]
+        public void Slip_NextOnTheLastSlipKeepsItForThePreview()
+        {
+            string name = NewName("WP");
+            new SspCRUD().Create(new Ssp_DetailVM { NAMA_WP = name, NPWP = "011122233344000" });
+            string shown = null;
+            string reports = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "Reports");
+            bool madeReports = !Directory.Exists(reports);
+            Directory.CreateDirectory(reports);
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports", "SSP_form.rpt"), Path.Combine(reports, "SSP_form.rpt"), true);
+            try
+            {
+                using (frmSsp_detail slip = new frmSsp_detail { IS_NEW = true })
+                {
+                    slip.Show();
+                    Click(slip, "cmdLast");
+                    Click(slip, "cmdNext");
+                    WhenShown<frmPrintPreview>(preview => shown = preview.crystalReportViewer1.Controls[0].Text);
+                    Click(slip, "cmdPrintPreview");
+                }
+            }
+            finally
+            {
+                if (madeReports) Directory.Delete(reports, true);
+                else File.Delete(Path.Combine(reports, "SSP_form.rpt"));
+            }
+            Assert.Contains("Nama WP             : " + name, shown);
+        }
+
+        [Fact]
+        public void Slip_PrintWithoutItsReportFileSaysWhy()
+        {
+            string shown = null;
+            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 100 };
+            timer.Tick += (s, e) =>
+            {
+                Form box = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.GetType().Name == "MessageBoxForm");
+                if (box == null) return;
+                timer.Stop();
+                shown = (string)box.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(box);
+                box.Close();
+            };
+            using (frmSsp_detail slip = new frmSsp_detail { IS_NEW = true })
+            {
+                slip.Show();
+                timer.Start();
+                Click(slip, "cmdPrint");
+                timer.Dispose();
+            }
+            Assert.Contains("SSP_form.rpt", shown);
+        }
     }
 }

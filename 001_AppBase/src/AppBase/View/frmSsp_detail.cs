@@ -269,7 +269,7 @@ namespace APPBASE.View
             }
             catch (Exception e)
             {
-                e.Message.ToString();
+                MessageBox.Show(e.Message);
             }
 
 
@@ -310,7 +310,7 @@ namespace APPBASE.View
             }
             catch (Exception e)
             {
-                e.Message.ToString();
+                MessageBox.Show(e.Message);
             }
 
 
@@ -462,9 +462,10 @@ namespace APPBASE.View
         public override void Next()
         {
             // Past the last record the lookup gives null, and the form keeps its current record.
-            this.oVM = this.oDS.getData(this.RSEQNO + 1);
-            if (this.oVM != null)
+            Ssp_DetailVM oNext = this.oDS.getData(this.RSEQNO + 1);
+            if (oNext != null)
             {
+                this.oVM = oNext;
                 this.RSEQNO = oVM.RSEQNO;
                 this.RUID = oVM.RUID;
                 this.oVM_wp = this.oDS_wp.getData(oVM.WP_RUID);
