@@ -195,8 +195,8 @@ namespace DorleMex.XtraBars.ViewInfo {
 				r.Width = r.Height = DrawParameters.SubMenuArrowWidth;
 				ArrowRect = r;
 				r.Width = r.Height = DrawParameters.SubMenuRealArrowWidth;
-				r.X += (r.Height - DrawParameters.SubMenuRealArrowWidth) / 2;
-				r.Y += (r.Height - DrawParameters.SubMenuRealArrowWidth) / 2;
+				r.X += (ArrowRect.Width - DrawParameters.SubMenuRealArrowWidth) / 2;
+				r.Y += (ArrowRect.Height - DrawParameters.SubMenuRealArrowWidth) / 2;
 				RealArrowRect = r;
 			}
 			if(!ShortCutRect.IsEmpty) { 
