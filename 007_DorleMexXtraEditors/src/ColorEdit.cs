@@ -33,9 +33,12 @@ namespace DorleMex.XtraEditors {
 					catch {}
 				}
 				else {
-					// The cast to int is not guarded here, so the value must already be an
-					// integer.
-					editValue = Color.FromArgb((int)editValue);
+					try {
+						// A value that is not an integer is left as it is instead of failing the
+						// property change.
+						editValue = Color.FromArgb((int)editValue);
+					}
+					catch {}
 				}
 			}
 			if(e.IsExists("CustomColors") && Popup != null) Popup.RefreshCustomColors();
@@ -63,7 +66,7 @@ namespace DorleMex.XtraEditors {
 				if(Properties.isIntValue) {
 					if(!value.Equals(Color.FromArgb((int)this.EditValue))) EditValueCore = value;
 				} else {
-					if(value != (Color)EditValue) EditValueCore = value;
+					if(!value.Equals(EditValue)) EditValueCore = value;
 				}
 			}
 		}

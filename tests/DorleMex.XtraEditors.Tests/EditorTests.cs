@@ -178,6 +178,14 @@ namespace DorleMex.XtraEditors.Tests {
 			edit.ClickAt(Center(down));
 			Assert.Equal(7m, edit.EditValue);
 		}
+
+		[Fact]
+		public void ColorEdit_ColorIsSetOnAnEmptyEditor() {
+			ColorEdit edit = new ColorEdit();
+			edit.EditValue = null;
+			edit.Color = Color.Red;
+			Assert.Equal(Color.Red, edit.EditValue);
+		}
 	}
 	static class EditorTestsData {
 		internal static DataTable Rows() {
