@@ -33,6 +33,17 @@ namespace DorleMex.XtraEditors.Tests {
 	class TestLookUpEdit : LookUpEdit {
 		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
 	}
+	class TestCalcEdit : CalcEdit {
+		/// <summary>Types the keys on the calculator; Escape is the C key.</summary>
+		public void Press(string keys) {
+			ProducePopup();
+			foreach(char c in keys) {
+				if(c == (char)27) Popup.RaiseKeyDown(new KeyEventArgs(Keys.Escape));
+				else Popup.RaiseKeyPress(new KeyPressEventArgs(c));
+				Popup.RaiseKeyUp(new KeyEventArgs(Keys.None));
+			}
+		}
+	}
 
 	public class EditorTests {
 		static Point Center(Rectangle r) { return new Point(r.X + r.Width / 2, r.Y + r.Height / 2); }
@@ -176,6 +187,21 @@ namespace DorleMex.XtraEditors.Tests {
 			edit.ClickAt(Center(up));
 			Assert.Equal(12m, edit.EditValue);
 			edit.ClickAt(Center(down));
+			Assert.Equal(7m, edit.EditValue);
+		}
+
+		[Fact]
+		public void CalcEdit_ResultIsShownWithASingleDigitPrecision() {
+			TestCalcEdit edit = new TestCalcEdit();
+			edit.Properties.Precision = 5;
+			edit.Press("1/8=");
+			Assert.Equal(0.125m, edit.EditValue);
+		}
+
+		[Fact]
+		public void CalcEdit_ClearDropsThePendingOperator() {
+			TestCalcEdit edit = new TestCalcEdit();
+			edit.Press("5*\u001b7=");
 			Assert.Equal(7m, edit.EditValue);
 		}
 

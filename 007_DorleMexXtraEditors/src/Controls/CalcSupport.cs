@@ -158,9 +158,9 @@ namespace DorleMex.XtraEditors.Controls {
 		}
 
 		protected string toString(double val) {
-			// Builds a format such as "{0,-10:G}" from Precision, left-aligning the value in a
-			// field that wide; Trim then drops the padding.
-			string s = "{0,-" + string.Format("{0,2:G}", Properties.Precision) + ":G}";
+			// Builds a format such as "{0:G10}" from Precision, rounding the value to that many
+			// significant digits; Trim then drops any surrounding spaces.
+			string s = "{0:G" + Properties.Precision.ToString() + "}";
 			string ret = string.Format(s, val);
 			return ret.Trim();
 		}
@@ -513,6 +513,7 @@ namespace DorleMex.XtraEditors.Controls {
 					break;
 				case ButtonType.Clear:
 					status = Status.First;
+					keyOperator = ButtonType.Equal;
 					operand = "0";
 					result = 0.0;
 					SetDisplayText(result, true);
