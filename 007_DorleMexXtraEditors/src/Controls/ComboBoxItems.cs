@@ -14,7 +14,7 @@ namespace DorleMex.XtraEditors.Controls {
 			for(int i = 0; i < Count; i++) {
 				// Exact, case-sensitive match; items with a null Description never match, and the
 				// first match wins.
-				if(this[i].Description != null && (this[i].Description as string).Equals(description)) return i;
+				if(this[i].Description is string && (this[i].Description as string).Equals(description)) return i;
 			}
 			return -1;
 		}
