@@ -240,6 +240,8 @@ namespace DorleMex.XtraEditors.Controls {
 			DrawTodayFrame(g);
 			rr.Location = new Point(dateRects.daysRect.Left, dateRects.daysRect.Top - daysIndent);
 			gg.DrawImageUnscaled(image, rr.Location);
+			g.Dispose();
+			image.Dispose();
 		}
 		
 		protected void DrawWeekDays(Graphics g, Point fromWhere, StringFormat sf) {
