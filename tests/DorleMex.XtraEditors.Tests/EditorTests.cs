@@ -33,6 +33,9 @@ namespace DorleMex.XtraEditors.Tests {
 	class TestLookUpEdit : LookUpEdit {
 		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
 	}
+	class TestDateEdit : DateEdit {
+		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
+	}
 	class TestCalcEdit : CalcEdit {
 		/// <summary>Types the keys on the calculator; Escape is the C key.</summary>
 		public void Press(string keys) {
@@ -190,6 +193,13 @@ namespace DorleMex.XtraEditors.Tests {
 			Assert.Equal(7m, edit.EditValue);
 		}
 
+		static void Pump() {
+			for(int i = 0; i < 15; i++) {
+				Application.DoEvents();
+				System.Threading.Thread.Sleep(20);
+			}
+		}
+
 		[Fact]
 		public void CalcEdit_ResultIsShownWithASingleDigitPrecision() {
 			TestCalcEdit edit = new TestCalcEdit();
@@ -211,6 +221,28 @@ namespace DorleMex.XtraEditors.Tests {
 			edit.EditValue = null;
 			edit.Color = Color.Red;
 			Assert.Equal(Color.Red, edit.EditValue);
+		}
+
+		[Fact]
+		public void DateEdit_EscapeClosesTheOpenCalendar() {
+			Form form = new Form();
+			TestDateEdit edit = new TestDateEdit();
+			edit.EditValue = new DateTime(2024, 3, 5);
+			form.Controls.Add(edit);
+			try {
+				form.Show();
+				Pump();
+				edit.Focus();
+				Assert.True(edit.DoPopup());
+				Pump();
+				edit.Press(Keys.Escape);
+				Pump();
+				Assert.False(edit.IsPopupOpen);
+			}
+			finally {
+				form.Close();
+				form.Dispose();
+			}
 		}
 	}
 	static class EditorTestsData {

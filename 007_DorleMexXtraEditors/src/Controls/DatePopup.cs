@@ -173,8 +173,8 @@ namespace DorleMex.XtraEditors.Controls {
 			}
 		}
 		public override void RaiseKeyDown(KeyEventArgs e) {
-			// Calls the base handler directly, which skips the navigation in the override below.
-			base.OnKeyDown(e);
+			// Runs the key navigation in the override below.
+			OnKeyDown(e);
 		}
 		protected override void OnKeyDown(KeyEventArgs e) {
 			e.Handled = true;
