@@ -627,6 +627,7 @@ namespace DorleMex.XtraEditors.Controls {
 		/// Initializes a new instance of the EditorButton class.
 		/// </summary>
 		EditorButton(EditorButton b) {
+			InitializeComponent();
 			Assign(b);
 		}
 		/// <summary>
@@ -653,8 +654,8 @@ namespace DorleMex.XtraEditors.Controls {
 			this.kind = b.kind;
 			this.isLeft = b.isLeft;
 			this.glyphAlignment = b.glyphAlignment;
-			this.borderStyle = b.borderStyle;
-			this.realBorderStyle = b.realBorderStyle;
+			this.borderStyle.Value = b.borderStyle.Value;
+			this.realBorderStyle.Value = b.realBorderStyle.Value;
 			this.state = b.state;
 			// The field is read directly. Reading the property would give Keys.None for a disabled
 			// source and would lose its shortcut.
@@ -956,7 +957,7 @@ namespace DorleMex.XtraEditors.Controls {
 			return b != null && 
 				Bounds == b.Bounds &&
 				BorderStyle == b.BorderStyle &&
-				realBorderStyle == b.realBorderStyle &&
+				realBorderStyle.Value == b.realBorderStyle.Value &&
 				Caption == b.Caption &&
 				Enabled == b.Enabled &&
 				foreColor == b.ForeColor &&
