@@ -33,6 +33,9 @@ namespace DorleMex.XtraEditors.Tests {
 	class TestLookUpEdit : LookUpEdit {
 		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
 	}
+	class TestListLookUpEdit : LookUpEdit {
+		public ScrollBar Bar { get { foreach(Control c in Popup.Controls) if(c is ScrollBar) return (ScrollBar)c; return null; } }
+	}
 	class TestDateEdit : DateEdit {
 		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
 	}
@@ -238,6 +241,38 @@ namespace DorleMex.XtraEditors.Tests {
 				edit.Press(Keys.Escape);
 				Pump();
 				Assert.False(edit.IsPopupOpen);
+			}
+			finally {
+				form.Close();
+				form.Dispose();
+			}
+		}
+
+		[Fact]
+		public void LookUpEdit_ValueBelowTheListScrollsItIntoView() {
+			DataTable t = new DataTable("Righe");
+			t.Columns.Add("Id", typeof(int));
+			t.Columns.Add("Nome", typeof(string));
+			for(int i = 0; i < 30; i++) t.Rows.Add(i, "Riga " + i);
+			TestListLookUpEdit edit = new TestListLookUpEdit();
+			edit.Properties.LookUpData.DataSource = t;
+			edit.Properties.LookUpData.KeyField = "Id";
+			edit.Properties.LookUpData.DisplayField = "Nome";
+			edit.Properties.PopulateColumns();
+			edit.EditValue = 0;
+			Form form = new Form();
+			form.Controls.Add(edit);
+			try {
+				form.Show();
+				Pump();
+				edit.Focus();
+				Assert.True(edit.DoPopup());
+				Pump();
+				ScrollBar bar = edit.Bar;
+				Assert.True(bar.Visible);
+				int row = bar.LargeChange;
+				edit.EditValue = row;
+				Assert.InRange(row, bar.Value, bar.Value + bar.LargeChange - 1);
 			}
 			finally {
 				form.Close();

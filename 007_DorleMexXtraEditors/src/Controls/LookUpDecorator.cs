@@ -482,7 +482,7 @@ namespace DorleMex.XtraEditors.Controls {
 				if(viewInfo.BarPosition < TopVisibleRow) 
 					vScrollBar.Value = viewInfo.BarPosition;
 				// Scrolls so the bar is the last visible row, capped by the last valid top row.
-				if(viewInfo.BarPosition > TopVisibleRow + Table.VisibleRowCount)
+				if(viewInfo.BarPosition >= TopVisibleRow + Table.VisibleRowCount)
 					vScrollBar.Value = Math.Min(viewInfo.BarPosition - Table.VisibleRowCount + 1, 
 						Properties.RecordCount - Table.VisibleRowCount + 1); 
 			}
