@@ -227,6 +227,16 @@ namespace DorleMex.XtraEditors.Tests {
 		}
 
 		[Fact]
+		public void MaskBox_ClearedTextEmptiesEveryPlace() {
+			MaskBox box = new MaskBox();
+			box.MaskData.MaskType = MaskType.Simple;
+			box.MaskData.EditMask = "000";
+			box.EditValue = "123";
+			box.Clear();
+			Assert.Equal("___", box.Text);
+		}
+
+		[Fact]
 		public void DateEdit_EscapeClosesTheOpenCalendar() {
 			Form form = new Form();
 			TestDateEdit edit = new TestDateEdit();

@@ -223,13 +223,14 @@ namespace DorleMex.XtraEditors.Controls {
 			SetItems(s, MaskData.SaveLiteral);
 		}
 		/// <summary>
-		/// When no character is accepted, lastChar is null and trailing items keep their old
-		/// values.
+		/// When no character is accepted, lastChar is null and every item is cleared.
 		/// </summary>
 		public void SetItems(string s, bool setLiteral) {
 			MaskedChar lastChar = InnerSetItems(s, 0, setLiteral);
 			if(lastChar != null)
 				ClearExtraChars(lastChar.Index + 1);
+			else
+				ClearExtraChars(0);
 			AcceptChanges();
 		}
 		void ClearExtraChars(int index) {
