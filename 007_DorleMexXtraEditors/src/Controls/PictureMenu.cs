@@ -136,7 +136,7 @@ namespace DorleMex.XtraEditors.Controls {
 				try {
 					// Any failure from loading the file, including a format GDI+ cannot read, is
 					// reported as a wrong picture format.
-					PasteImage(Image.FromFile(openfile.FileName));
+					using(Image loaded = Image.FromFile(openfile.FileName)) PasteImage(new Bitmap(loaded));
 				} catch {
 					MessageBox.Show("Wrong picture format", "Open error", MessageBoxButtons.OK, MessageBoxIcon.Error);
 				}
