@@ -311,6 +311,7 @@ namespace DorleMex.XtraEditors.Controls {
 								   new XtraMenuItem(cmText[5], new EventHandler(onSmallDec)),
 								   new XtraMenuItem(cmText[6], new EventHandler(onSmallInc))
 							   });
+			this.ContextMenu = this.contextMenu;
 			this.Font = new Font(this.Font, FontStyle.Bold);
 			this.BackColor = ControlPaint.LightLight(SystemColors.ScrollBar);
 			SystemChanges();
