@@ -208,10 +208,9 @@ namespace DorleMex.XtraEditors {
 				return (DateTime)EditValue;
 			}
 			set { 
-				// A new value goes through its string form and is parsed back, so it keeps only
-				// what that round trip preserves.
+				// A new value is stored as given.
 				if(!(EditValue is DateTime) || value != (DateTime)EditValue)
-					EditValueCore = ConvertDisplayTextToEditValue(value.ToString());
+					EditValueCore = value;
 			}
 		}
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(false)]

@@ -93,5 +93,13 @@ namespace DorleMex.XtraEditors.Tests {
 				form.Dispose();
 			}
 		}
+
+		[Fact]
+		public void DateEdit_DateTimeKeepsTheAssignedDateUnderAFormatString() {
+			DateEdit date = new DateEdit();
+			date.Properties.FormatString = "dd.MM.yyyy";
+			date.DateTime = new DateTime(2024, 3, 5);
+			Assert.Equal(new DateTime(2024, 3, 5), date.EditValue);
+		}
 	}
 }
