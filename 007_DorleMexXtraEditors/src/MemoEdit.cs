@@ -74,9 +74,10 @@ namespace DorleMex.XtraEditors {
 			// Replaces the selection with CR LF. The caret moves 2 characters, one per character
 			// of the pair.
 			if(e.KeyCode == Keys.Enter && Properties.AcceptsReturn){
+				int caret = SelectionStart;
 				Text = Text.Substring(0, SelectionStart) +
 					"\r\n" + Text.Substring(SelectionStart + SelectionLength);
-				SelectionStart += 2;
+				SelectionStart = caret + 2;
 				SelectionLength = 0;
 				ScrollToCaret();
 				e.Handled = true;
