@@ -197,7 +197,7 @@ namespace DorleMex.XtraEditors.Persistent {
 				}
 			}
 		}
-		[ DefaultValue(CheckAlignStyles.RightText) ]
+		[ DefaultValue(CheckAlignStyles.NoText) ]
 		public CheckAlignStyles CheckAlign { 
 			get { return checkAlign; }
 			set {
