@@ -153,7 +153,7 @@ namespace DorleMex.XtraEditors.Persistent {
 				MessageCenter.RaiseChanged(this, "IsFloatValue");
 			}
 		}
-		[DefaultValue(false)]
+		[DefaultValue(true)]
 		public bool UseCtrlIncrement {
 			get { return useCtrlIncrement; }
 			set {
