@@ -221,7 +221,7 @@ namespace DorleMex.XtraEditors.Persistent {
 			for(int i = 0; i < Buttons.Count; i++) SetButtonBorderStyle(i);
 		}
 		private Borders buttonsBorderStyle;
-		[DefaultValue(BorderStyles.Default)]
+		[DefaultValue(BorderStyles.HotFlat)]
 		public BorderStyles ButtonsBorderStyle {
 			get { return buttonsBorderStyle.Value; }
 			set { 
