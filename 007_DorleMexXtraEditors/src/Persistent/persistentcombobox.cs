@@ -60,7 +60,7 @@ namespace DorleMex.XtraEditors.Persistent {
 				MessageCenter.RaiseChanged(this, "ImmediatePopup");
 			}
 		}
-		[DefaultValue(false)]
+		[DefaultValue(true)]
 		public virtual bool UseCtrlScroll {
 			get { return useCtrlScroll; }
 			set {
