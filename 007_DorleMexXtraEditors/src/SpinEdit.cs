@@ -122,7 +122,9 @@ namespace DorleMex.XtraEditors {
 		}
 		protected override void OnKeyDown(System.Windows.Forms.KeyEventArgs e) {
 			base.OnKeyDown(e);
-			if(CtrlIncrement(e) >= 0) {
+			int delta = CtrlIncrement(e);
+			if(delta >= 0) {
+				EditValueCore = ChangeValue(delta == 0 ? -Properties.Increment : Properties.Increment, DEditValue);
 				e.Handled = true;
 			}
 		}

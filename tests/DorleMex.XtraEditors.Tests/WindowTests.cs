@@ -8,6 +8,10 @@ using DorleMex.XtraEditors.Controls;
 using Xunit;
 
 namespace DorleMex.XtraEditors.Tests {
+	class KeySpinEdit : SpinEdit {
+		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
+	}
+
 	public class WindowTests {
 		static void Pump() {
 			for(int i = 0; i < 15; i++) {
@@ -100,6 +104,17 @@ namespace DorleMex.XtraEditors.Tests {
 			date.Properties.FormatString = "dd.MM.yyyy";
 			date.DateTime = new DateTime(2024, 3, 5);
 			Assert.Equal(new DateTime(2024, 3, 5), date.EditValue);
+		}
+
+		[Fact]
+		public void SpinEdit_ArrowKeysStepTheValue() {
+			KeySpinEdit spin = new KeySpinEdit();
+			spin.EditValue = 5m;
+			spin.Press(Keys.Up);
+			Assert.Equal(6m, spin.EditValue);
+			spin.Press(Keys.Down);
+			spin.Press(Keys.Down);
+			Assert.Equal(4m, spin.EditValue);
 		}
 	}
 }
