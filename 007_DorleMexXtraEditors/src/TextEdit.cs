@@ -248,7 +248,7 @@ namespace DorleMex.XtraEditors {
 		protected virtual void EditorMouseLeave(object sender, EventArgs e) {  
 			// MouseLeave is raised only when the pointer has left the whole control, not just
 			// passed from the box onto its border.
-			if(!this.Bounds.Contains(Control.MousePosition)) 
+			if(!this.ClientRectangle.Contains(this.PointToClient(Control.MousePosition))) 
 				this.OnMouseLeave(e);
 		}
 		protected virtual void EditorClick(object sender, EventArgs e) { 

@@ -11,7 +11,6 @@ namespace DorleMex.XtraEditors.Tests {
 	class KeySpinEdit : SpinEdit {
 		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
 	}
-
 	public class WindowTests {
 		static void Pump() {
 			for(int i = 0; i < 15; i++) {
