@@ -115,5 +115,13 @@ namespace DorleMex.XtraEditors.Tests {
 			spin.Press(Keys.Down);
 			Assert.Equal(4m, spin.EditValue);
 		}
+
+		[Fact]
+		public void ProgressBar_PercentTitleOfAnEmptyRangeIsLaidOut() {
+			DorleMex.XtraEditors.ProgressBar bar = new DorleMex.XtraEditors.ProgressBar();
+			bar.Properties.ShowTitle = true;
+			bar.Properties.Maximum = 0;
+			Assert.Equal(0, bar.Position);
+		}
 	}
 }

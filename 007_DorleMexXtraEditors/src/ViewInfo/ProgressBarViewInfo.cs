@@ -117,7 +117,7 @@ namespace DorleMex.XtraEditors.ViewInfo {
 			ProgressText = string.Empty;
 			if(p.ShowTitle) {
 				if(p.PercentView) {
-					float pos = (float)(Position - p.Minimum)/(float)(p.Maximum -p.Minimum);
+					float pos = p.Maximum != p.Minimum ? (float)(Position - p.Minimum)/(float)(p.Maximum -p.Minimum) : 0f;
 					// Minimum 0, Maximum 200 and position 50 give "25%".
 					int percent = Convert.ToInt32(pos*100); 
 					ProgressText = percent.ToString() + "%"; 
