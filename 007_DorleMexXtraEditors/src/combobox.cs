@@ -206,7 +206,7 @@ namespace DorleMex.XtraEditors {
 		/// </summary>
 		protected virtual bool ProcessComboBoxKey(char charCode) {
 			if (Properties.ReadOnly) return false;
-			char code = (char)(charCode & 0xFF);
+			char code = charCode;
 			string newText = null;
 			ComboBoxItem item = null;
 			int selStart = -1;

@@ -123,5 +123,13 @@ namespace DorleMex.XtraEditors.Tests {
 			bar.Properties.Maximum = 0;
 			Assert.Equal(0, bar.Position);
 		}
+
+		[Fact]
+		public void ComboBox_TypedCyrillicLetterFindsItsItem() {
+			DorleMex.XtraEditors.ComboBox combo = new DorleMex.XtraEditors.ComboBox();
+			combo.Properties.Items.Add(new ComboBoxItem("Дом"));
+			combo.SendKey(new KeyPressEventArgs('Д'));
+			Assert.Equal("Дом", combo.Text);
+		}
 	}
 }
