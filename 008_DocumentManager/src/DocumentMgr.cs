@@ -622,6 +622,7 @@ namespace DocumentManager
                     ParagraphProperties parProps = document.BeginUpdateParagraphs(wdCell.Range);
                     //Check for cell horizontal alignment
                     htmlTable += " align=\"" + parProps.Alignment.ToString() + "\"";
+                    document.EndUpdateParagraphs(parProps);
                     
                     // An empty background colour leaves out the bgcolor attribute.
                     if (!wdCell.BackgroundColor.IsEmpty) htmlTable += " bgcolor=\"" + HexConverter(wdCell.BackgroundColor) + "\"";
@@ -721,6 +722,8 @@ namespace DocumentManager
                     startTag = startTag + "<ins>";
                     endTag = endTag + "</ins>";
                 }
+
+            document.EndUpdateCharacters(props);
         }
 
         /// <summary>
