@@ -18,6 +18,7 @@ namespace DorleMex.XtraEditors.Tests {
 		}
 	}
 	class TestSpinEdit : SpinEdit {
+		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
 		public Rectangle ButtonBounds(int i) { return ((ButtonEditViewInfo)viewInfo).Buttons[i].Bounds; }
 		public void ClickAt(Point p) {
 			OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0));
@@ -196,13 +197,6 @@ namespace DorleMex.XtraEditors.Tests {
 			Assert.Equal(7m, edit.EditValue);
 		}
 
-		static void Pump() {
-			for(int i = 0; i < 15; i++) {
-				Application.DoEvents();
-				System.Threading.Thread.Sleep(20);
-			}
-		}
-
 		[Fact]
 		public void CalcEdit_ResultIsShownWithASingleDigitPrecision() {
 			TestCalcEdit edit = new TestCalcEdit();
@@ -236,20 +230,24 @@ namespace DorleMex.XtraEditors.Tests {
 			Assert.Equal("___", box.Text);
 		}
 
+		static void ShowWithPopup(Form form, PopupBase edit) {
+			form.Controls.Add(edit);
+			form.Show();
+			WindowTests.Pump();
+			edit.Focus();
+			Assert.True(edit.DoPopup());
+			WindowTests.Pump();
+		}
+
 		[Fact]
 		public void DateEdit_EscapeClosesTheOpenCalendar() {
 			Form form = new Form();
 			TestDateEdit edit = new TestDateEdit();
 			edit.EditValue = new DateTime(2024, 3, 5);
-			form.Controls.Add(edit);
 			try {
-				form.Show();
-				Pump();
-				edit.Focus();
-				Assert.True(edit.DoPopup());
-				Pump();
+				ShowWithPopup(form, edit);
 				edit.Press(Keys.Escape);
-				Pump();
+				WindowTests.Pump();
 				Assert.False(edit.IsPopupOpen);
 			}
 			finally {
@@ -271,13 +269,8 @@ namespace DorleMex.XtraEditors.Tests {
 			edit.Properties.PopulateColumns();
 			edit.EditValue = 0;
 			Form form = new Form();
-			form.Controls.Add(edit);
 			try {
-				form.Show();
-				Pump();
-				edit.Focus();
-				Assert.True(edit.DoPopup());
-				Pump();
+				ShowWithPopup(form, edit);
 				ScrollBar bar = edit.Bar;
 				Assert.True(bar.Visible);
 				int row = bar.LargeChange;

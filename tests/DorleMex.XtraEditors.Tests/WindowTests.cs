@@ -8,11 +8,8 @@ using DorleMex.XtraEditors.Controls;
 using Xunit;
 
 namespace DorleMex.XtraEditors.Tests {
-	class KeySpinEdit : SpinEdit {
-		public void Press(Keys key) { OnKeyDown(new KeyEventArgs(key)); }
-	}
 	public class WindowTests {
-		static void Pump() {
+		internal static void Pump() {
 			for(int i = 0; i < 15; i++) {
 				Application.DoEvents();
 				Thread.Sleep(20);
@@ -107,7 +104,7 @@ namespace DorleMex.XtraEditors.Tests {
 
 		[Fact]
 		public void SpinEdit_ArrowKeysStepTheValue() {
-			KeySpinEdit spin = new KeySpinEdit();
+			TestSpinEdit spin = new TestSpinEdit();
 			spin.EditValue = 5m;
 			spin.Press(Keys.Up);
 			Assert.Equal(6m, spin.EditValue);
