@@ -53,6 +53,24 @@ namespace APPBASE.Tests
             return Find<DataGridView>(list, "gridList");
         }
 
+        /// <summary>The code reads Reports\SSP_form.rpt beside the program that runs, here the test runner.</summary>
+        private static void WithReportFile(Action act)
+        {
+            string reports = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "Reports");
+            bool madeReports = !Directory.Exists(reports);
+            Directory.CreateDirectory(reports);
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports", "SSP_form.rpt"), Path.Combine(reports, "SSP_form.rpt"), true);
+            try
+            {
+                act();
+            }
+            finally
+            {
+                if (madeReports) Directory.Delete(reports, true);
+                else File.Delete(Path.Combine(reports, "SSP_form.rpt"));
+            }
+        }
+
         private static string NewName(string prefix)
         {
             return prefix + " " + Guid.NewGuid().ToString("N").Substring(0, 10);
@@ -177,12 +195,7 @@ namespace APPBASE.Tests
                 TANGGAL = new DateTime(2025, 5, 10), TEMPAT = "Jakarta", CURRENCY_RUID = "IDR"
             });
             string shown = null;
-            // The code reads Reports\SSP_form.rpt beside the program that runs, here the test runner.
-            string reports = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "Reports");
-            bool madeReports = !Directory.Exists(reports);
-            Directory.CreateDirectory(reports);
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports", "SSP_form.rpt"), Path.Combine(reports, "SSP_form.rpt"), true);
-            try
+            WithReportFile(() =>
             {
                 using (frmSsp_list list = new frmSsp_list())
                 {
@@ -195,12 +208,7 @@ namespace APPBASE.Tests
                     });
                     Click(list, "cmdDetail");
                 }
-            }
-            finally
-            {
-                if (madeReports) Directory.Delete(reports, true);
-                else File.Delete(Path.Combine(reports, "SSP_form.rpt"));
-            }
+            });
             Assert.Contains("Nama WP             : " + name, shown);
             Assert.Contains("Terbilang           : dua ratus lima puluh ribu", shown);
             Assert.Contains("Masa Pajak          : 4", shown);
@@ -213,11 +221,7 @@ namespace APPBASE.Tests
             string name = NewName("WP");
             new SspCRUD().Create(new Ssp_DetailVM { NAMA_WP = name, NPWP = "011122233344000" });
             string shown = null;
-            string reports = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "Reports");
-            bool madeReports = !Directory.Exists(reports);
-            Directory.CreateDirectory(reports);
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports", "SSP_form.rpt"), Path.Combine(reports, "SSP_form.rpt"), true);
-            try
+            WithReportFile(() =>
             {
                 using (frmSsp_detail slip = new frmSsp_detail { IS_NEW = true })
                 {
@@ -227,12 +231,7 @@ namespace APPBASE.Tests
                     WhenShown<frmPrintPreview>(preview => shown = preview.crystalReportViewer1.Controls[0].Text);
                     Click(slip, "cmdPrintPreview");
                 }
-            }
-            finally
-            {
-                if (madeReports) Directory.Delete(reports, true);
-                else File.Delete(Path.Combine(reports, "SSP_form.rpt"));
-            }
+            });
             Assert.Contains("Nama WP             : " + name, shown);
         }
 
