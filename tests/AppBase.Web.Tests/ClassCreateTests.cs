@@ -44,18 +44,29 @@ namespace AppBase.Web.Tests
         }
 
         /// <summary>
-        /// The class made from a table is saved as TableInfo.cs in the folder typed on the page.
+        /// The class made from a table is saved as TableInfo.cs in the folder typed on the page, inside the site's folder.
         /// </summary>
         [Fact]
         public void ClassCreateSavesTheClassInTheFolderTyped()
         {
-            string folder = Path.Combine(Path.GetTempPath(), "classcreate-" + Guid.NewGuid().ToString("N"), "Model");
+            string folder = "classcreate-" + Guid.NewGuid().ToString("N");
             using (var admin = Browser.SignedIn(site, "admin", "admin"))
             {
-                admin.Post("galvanix/ClassCreate.aspx", "act", "true", "nms", "AppBase.Model", "tabnm", "Member", "path", folder);
-                Assert.Contains("public class MemberInfo", File.ReadAllText(Path.Combine(folder, "MemberInfo.cs")));
+                string page = admin.Post("galvanix/ClassCreate.aspx", "act", "true", "nms", "AppBase.Model", "tabnm", "Member", "path", folder + "/Model").Text;
+                string file = Regex.Match(page, "路径：(.*?)　").Groups[1].Value;
+                Assert.EndsWith(Path.Combine(folder, "Model", "MemberInfo.cs"), file);
+                Assert.Contains("public class MemberInfo", File.ReadAllText(file));
             }
-            Directory.Delete(Path.GetDirectoryName(folder), true);
+        }
+
+        /// <summary>A folder typed outside the site's folder is not written.</summary>
+        [Fact]
+        public void ClassCreateWritesNothingOutsideTheSiteFolder()
+        {
+            string folder = Path.Combine(Path.GetTempPath(), "classcreate-" + Guid.NewGuid().ToString("N"));
+            using (var admin = Browser.SignedIn(site, "admin", "admin"))
+                Assert.Contains("文件没有保存", admin.Post("galvanix/ClassCreate.aspx", "act", "true", "nms", "AppBase.Model", "tabnm", "Member", "path", folder).Text);
+            Assert.False(Directory.Exists(folder));
         }
     }
 }

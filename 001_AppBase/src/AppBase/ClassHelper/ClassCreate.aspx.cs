@@ -49,8 +49,10 @@ namespace ";
             {
                 try
                 {
-                    if (!Directory.Exists(savepath)) Directory.CreateDirectory(savepath);
-                    string filepath = Path.Combine(savepath, tabnm + "Info.cs");
+                    string folder = Path.GetFullPath(Path.Combine(Request.PhysicalApplicationPath, savepath));
+                    if (!(folder + Path.DirectorySeparatorChar).StartsWith(Request.PhysicalApplicationPath, StringComparison.Ordinal)) throw new UnauthorizedAccessException();
+                    if (!Directory.Exists(folder)) Directory.CreateDirectory(folder);
+                    string filepath = Path.Combine(folder, Path.GetFileName(tabnm + "Info.cs"));
                     File.WriteAllText(filepath, file.ToString());
                     FileSavePath = "文件已经被保存，路径：" + filepath + "　请打开项目文件，添加现有项目。";
                 }
