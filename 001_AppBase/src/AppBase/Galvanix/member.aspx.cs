@@ -265,8 +265,8 @@ namespace AppBase.Galvanix
                 html += string.Format(
                     temp,
                     model.Id,
-                    (model.Depth == 1 ? "" : str + "├─") + model.Name,
-                    model.Description,
+                    (model.Depth == 1 ? "" : str + "├─") + HttpUtility.HtmlEncode(model.Name),
+                    HttpUtility.HtmlEncode(model.Description),
                     string.Format(depttemp, model.Id))
                     + GetMemberList(temp, membtemp, model.Id, str)
                     + GetMemberList(temp, depttemp, membtemp, model.Id);
@@ -287,8 +287,8 @@ namespace AppBase.Galvanix
                 html += string.Format(
                     temp,
                     model.Id,
-                    (model.Depth == 1 ? "" : str + "├─") + model.Name,
-                    model.Description,
+                    (model.Depth == 1 ? "" : str + "├─") + HttpUtility.HtmlEncode(model.Name),
+                    HttpUtility.HtmlEncode(model.Description),
                     string.Format(depttemp, model.Id))
                     + GetMemberList(temp, membtemp, model.Id, str)
                     + GetMemberList(temp, depttemp, membtemp, model.Id);
@@ -302,7 +302,7 @@ namespace AppBase.Galvanix
             DataQuery<MemberInfo> memblist = ExecMember.Select();
             memblist.Where(SqlLogic.And, SqlComparison.Equal, "Department", dept);
             foreach (MemberInfo model in memblist)
-                html += string.Format(temp, model.Id, s + "　　├─<b>" + model.Name + "</b> / " + model.Account, model.Mobile,
+                html += string.Format(temp, model.Id, s + "　　├─<b>" + HttpUtility.HtmlEncode(model.Name) + "</b> / " + HttpUtility.HtmlEncode(model.Account), HttpUtility.HtmlEncode(model.Mobile),
                     string.Format(membtemp, model.Id));
             return html;
         }
