@@ -15,18 +15,17 @@ Public Class AnagraficaTests
     <Fact>
     Public Sub Aziende_CampiLasciatiVuoti()
         Programma.Esegui(Programma.Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (961, '961', 'Alfa S.p.A.')", _
-                         "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (962, '962', 'Beta S.p.A.')", _
-                         "INSERT INTO UtentiAziende (UserID, AziendaID) VALUES (7, 961)", "INSERT INTO UtentiAziende (UserID, AziendaID) VALUES (7, 962)")
+                         "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (962, '962', 'Beta S.p.A.')")
         Try
             Programma.InProprioProcesso(GetType(AnagraficaTests), "CampiVuoti")
         Finally
-            Programma.Esegui(Programma.Catalogo, "DELETE FROM UtentiAziende WHERE AziendaID IN (961, 962)", "DELETE FROM Aziende WHERE Codice IN (961, 962)")
+            Programma.Esegui(Programma.Catalogo, "DELETE FROM Aziende WHERE Codice IN (961, 962)")
         End Try
     End Sub
 
     Public Shared Sub CampiVuoti()
         Using Risposte As New Schermo
-            Dim Env As AppEnv = Programma.Accedi("rossi", "segreta")
+            Dim Env As AppEnv = Programma.Accedi("admin", "admin")
             Dim Principale As New Principale
             Env.ApplContainer = Principale
             Principale.AppEnv = Env

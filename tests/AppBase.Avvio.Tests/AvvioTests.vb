@@ -100,7 +100,7 @@ Public Class AvvioTests
 
     Public Shared Sub NuovaAzienda()
         Using Risposte As New Schermo
-            Dim Env As AppEnv = Programma.Accedi("rossi", "segreta")
+            Dim Env As AppEnv = Programma.Accedi("admin", "admin")
             Dim Principale As Principale = FinestraPrincipale(Env)
             Try
                 Principale.Comando(8)
@@ -111,6 +111,7 @@ Public Class AvvioTests
                 Env.NumeroDBGestiti = 1
                 Principale.Comando(8)
                 Anagrafica = Principale.Figlia("Aziende")
+                Assert.True(DirectCast(Schermo.Controllo(Anagrafica, "CmdToolBar"), ToolBar).Buttons(0).Enabled)
                 Schermo.Premi(Anagrafica, "CmdToolBar", 0)
                 Assert.Equal("951", Schermo.Testo(Anagrafica, "txtCodAzienda"))
                 Schermo.Testo(Anagrafica, "txtRagioneSociale") = "Prova S.p.A."
@@ -120,7 +121,7 @@ Public Class AvvioTests
                 Assert.True(CInt(Programma.Valore("Merger951", "SELECT COUNT(*) FROM RettificheTipi")) > 0)
                 Assert.True(Directory.Exists(Path.Combine(Path.Combine(Programma.Cartella, "Documenti"), "951")))
 
-                ' The main window offers the new company (given to this user) and choosing it opens its database.
+                ' The main window offers the new company and choosing it opens its database.
                 Principale.Azienda.EditValue = 951
                 Schermo.Convalida(Principale.Azienda)
                 Assert.Equal(951, Env.EnvAziende.AziendaCorrente)
@@ -136,6 +137,26 @@ Public Class AvvioTests
                 Assert.Equal(0, CInt(Programma.Valore("", "SELECT COUNT(*) FROM INFORMATION_SCHEMA.SCHEMATA WHERE SCHEMA_NAME = 'Merger952'")))
             Finally
                 Principale.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A user of the Users group gets the companies window with its commands off.
+    ''' </summary>
+    <Fact>
+    Public Sub Aziende_ComandiSpentiPerGliUtenti()
+        Programma.Esegui(Programma.Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale) VALUES (963, '963', 'Gamma S.p.A.')")
+        Using Risposte As New Schermo
+            Dim Principale As Principale = FinestraPrincipale(Programma.Accedi("rossi", "segreta"))
+            Try
+                Principale.Comando(8)
+                For Each Pulsante As ToolBarButton In DirectCast(Schermo.Controllo(Principale.Figlia("Aziende"), "CmdToolBar"), ToolBar).Buttons
+                    Assert.False(Pulsante.Enabled)
+                Next
+            Finally
+                Principale.Close()
+                Programma.Esegui(Programma.Catalogo, "DELETE FROM Aziende WHERE Codice = 963")
             End Try
         End Using
     End Sub

@@ -20,7 +20,6 @@ Public Class Programma
         Esegui(Catalogo, "UPDATE Contatori SET Valore = 950 WHERE ID = 4", _
              "INSERT INTO Utenti (UserID, UserName, Password, EntitaLocale) VALUES (7, 'rossi', 'segreta', 'T')", _
              "INSERT INTO Utenti_ACL (CodApp, UserId, GruppoID, Area) VALUES (27, 7, 1, 'F')", _
-             "INSERT INTO UtentiAziende (UserID, AziendaID) VALUES (7, 951)", _
              "UPDATE Contatori SET Valore = 7 WHERE ID = 12")
     End Sub
 

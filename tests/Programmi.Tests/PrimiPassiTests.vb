@@ -2,7 +2,7 @@ Imports System.IO.Compression
 
 ''' <summary>
 ''' Bilancio.NET from its own build folder, with the folders and templates the build puts there:
-''' the backup of the archives, and a company made by a user of the Users group (behind the
+''' the backup of the archives, and a company made by a user of the Power_Users group (behind the
 ''' licence check) whose note Generazione Documenti writes into the company's Word template.
 ''' </summary>
 <Collection("Programma")>
@@ -48,7 +48,7 @@ Public Class PrimiPassiTests
     End Sub
 
     ''' <summary>
-    ''' A user of the Users group makes the company 973 in Anagrafica Società: its database and its
+    ''' A user of the Power_Users group makes the company 973 in Anagrafica Società: its database and its
     ''' Documenti folder with the Word templates. Generazione Documenti then writes the note of the
     ''' company's default balance into the template.
     ''' </summary>
@@ -57,7 +57,7 @@ Public Class PrimiPassiTests
         Programma.Dati("", "DROP DATABASE IF EXISTS [Merger973]")
         Programma.Dati(Programma.Catalogo, "UPDATE Contatori SET Valore = 972 WHERE ID = 4",
                        "INSERT INTO Utenti (UserID, UserName, Password, EntitaLocale) VALUES (8, 'bianchi', 'bianchi', 'T')",
-                       "INSERT INTO Utenti_ACL (CodApp, UserId, GruppoID, Area) VALUES (27, 8, 1, 'F')",
+                       "INSERT INTO Utenti_ACL (CodApp, UserId, GruppoID, Area) VALUES (27, 8, 2, 'F')",
                        "INSERT INTO UtentiConfigurazioni (CodApp, UserID, HoldingID, AziendaID, PeriodoA, MeseA, EsercizioA, PeriodoB, MeseB, EsercizioB, PeriodoC, MeseC, EsercizioC, PeriodoD, PeriodoE) VALUES (27, 8, -1, -1, 501, 12, 2023, -1, -1, -1, -1, -1, -1, -1, -1)")
         Try
             Programma.Esegui("Bilancio", "NotaUE.NET.exe", GetType(PrimiPassiTests), "NuovaSocieta")

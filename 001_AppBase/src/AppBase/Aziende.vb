@@ -96,7 +96,7 @@ Public Class Aziende : Inherits AppWindows.SinglePageForm
         Me.ListGrid.MasterView.Columns("RagioneSociale").SortIndex = 1
         Me.ListGrid.MasterView.Columns("RagioneSociale").SortOrder = DevExpress.XtraGrid.ColumnSortOrder.Ascending
 
-        If AppEnv.EnvUser.UserGroup = UserGroup.Administrators Or AppEnv.EnvUser.UserGroup = UserGroup.Power_Users Then
+        If Not (AppEnv.EnvUser.UserGroup = UserGroup.Administrators Or AppEnv.EnvUser.UserGroup = UserGroup.Power_Users) Then
             Me.DisableCommandBar()
         End If
 
