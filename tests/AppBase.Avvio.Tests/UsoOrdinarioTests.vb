@@ -103,6 +103,26 @@ Public Class UsoOrdinarioTests
     End Sub
 
     ''' <summary>
+    ''' A user's historical-rate headers are those of the companies given to him, the user passed as a
+    ''' parameter of the query.
+    ''' </summary>
+    <Fact>
+    Public Sub CambioStorico_TestateDelleAziendeDellUtente()
+        DatiCambioStorico("INSERT INTO CambioStoricoTeste (Codice, AziendaID, StrutturaBilancioID, PrimaDivisaID, SecondaDivisaID) VALUES (1, 958, 958, 'EUR', 'USD')", _
+                          "INSERT INTO UtentiAziende (UserID, AziendaID) VALUES (7, 958)")
+        Try
+            Dim Testate As New AppBase.DECambioStorico(Programma.Accedi("rossi", "segreta").EnvConnGlobal.Conn, "CambioStorico", "7")
+            Testate.GetTable()
+            Assert.Contains("UserID = ?", Testate.FromString)
+            Assert.Equal("958 Storico S.p.A.", Testate("CodAzienda") & " " & Testate("RagioneSociale"))
+            Assert.Equal(1, Testate.RecordCount)
+        Finally
+            Programma.Esegui(Programma.Catalogo, "DELETE FROM UtentiAziende WHERE AziendaID = 958")
+            TogliCambioStorico()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The detail of a historical-rate header with no row yet, shown on its amounts' panel, as
     ''' Cambio Storico's Dettaglio opens it.
     ''' </summary>

@@ -24,9 +24,10 @@ Public Class DECambioStorico
 
     Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String, ByVal UserID As String)
         Me.New(DataAdapterConn, Name)
-        MyBase.FromString = "Aziende INNER JOIN (SELECT AziendaID FROM UtentiAziende WHERE UtentiAziende.UserID = " & UserID & ") UA ON Aziende.Codice = UA.AziendaID" & _
+        MyBase.FromString = "Aziende INNER JOIN (SELECT AziendaID FROM UtentiAziende WHERE UtentiAziende.UserID = ?) UA ON Aziende.Codice = UA.AziendaID" & _
               " INNER JOIN CambioStoricoTeste CS ON Aziende.Codice = CS.AziendaID"
         Me.FieldsNameList = "Aziende.Codice AS CodiceAzienda,Aziende.CodAzienda,Aziende.RagioneSociale,CS.Codice,CS.AziendaID,CS.StrutturaBilancioID,CS.PrimaDivisaID,CS.SecondaDivisaID"
+        Me.Param(0) = UserID
 
     End Sub
 #End Region
