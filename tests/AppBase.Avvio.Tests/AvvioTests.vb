@@ -244,4 +244,29 @@ Public Class AvvioTests
             End Try
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Attributi: Dettaglio on one table attribute and then on another opens the values of each.
+    ''' </summary>
+    <Fact>
+    Public Sub Attributi_ValoriDiDueAttributi()
+        Programma.Esegui(Programma.Catalogo, "INSERT INTO Attributi (Codice, CodInterno, Descrizione, Tipo) VALUES (1, 'C', 'Colore', 20)", _
+                         "INSERT INTO Attributi (Codice, CodInterno, Descrizione, Tipo) VALUES (2, 'T', 'Taglia', 20)")
+        Using Risposte As New Schermo
+            Dim Principale As Principale = FinestraPrincipale(Programma.Accedi("admin", "admin"))
+            Try
+                Principale.Comando(100)
+                Dim Attributi As Object = Principale.Figlia("Attributi")
+                For Riga As Integer = 0 To 1
+                    Attributi.ListGrid.GridView2.FocusedRowHandle = Riga
+                    Application.DoEvents()
+                    Schermo.Premi(Attributi, "CmdToolBar", DirectCast(Schermo.Controllo(Attributi, "CmdToolBar"), ToolBar).Buttons.Count - 1)
+                Next
+                Assert.Equal({1, 2}, Principale.MdiChildren.OfType(Of AppBase.AttributiValori).Select(Function(f) f.CodiceAttributo).OrderBy(Function(c) c))
+            Finally
+                Principale.Close()
+                Programma.Esegui(Programma.Catalogo, "DELETE FROM Attributi")
+            End Try
+        End Using
+    End Sub
 End Class

@@ -71,10 +71,10 @@ Public Class Attributi
 
     Private Sub Attributi_CustomButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles MyBase.CustomButtonClick
         If e.Button Is btnDettaglio Then
-            ' Static keeps a single values window across clicks; a new one is built only if none
-            ' exists or the previous one was disposed.
+            ' Static keeps the last values window across clicks; a new one is built only if none
+            ' exists, the previous one was disposed or it shows another attribute.
             Static AddrForm As AttributiValori
-            If AddrForm Is Nothing OrElse AddrForm.IsDisposed Then
+            If AddrForm Is Nothing OrElse AddrForm.IsDisposed OrElse AddrForm.CodiceAttributo <> CInt(intAttributi("Codice")) Then
                 ' La finestra non è presente
                 AddrForm = New AttributiValori()
                 AddrForm.MdiParent = Me.ParentForm
