@@ -281,4 +281,20 @@ Public Class EditorTests
         Assert.Equal("CRED 873 10", Scelta("CodInterno") & " " & Scelta("CodAzienda") & " " & Scelta("BilancioID"))
     End Sub
 
+    ''' <summary>
+    ''' The editor's colour popup: the left button pressed between two cells and released on a preset
+    ''' cell picks that cell's colour.
+    ''' </summary>
+    <Fact>
+    Public Sub Colore_RilasciatoSuUnaCella()
+        Using Tavolozza As New ColorPopup
+            Dim Cella As Rectangle = Voce(Of CustomColorItem())(Tavolozza, "customColors")(17).Rect
+            For Each Evento As String In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(Evento, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tavolozza, _
+                    {New MouseEventArgs(MouseButtons.Left, 1, Cella.X + If(Evento = "OnMouseDown", -2, 2), Cella.Y + 2, 0)})
+            Next
+            Assert.Equal(Color.Red.ToArgb, Voce(Of Color)(Tavolozza, "Color").ToArgb)
+        End Using
+    End Sub
+
 End Class

@@ -209,9 +209,9 @@ Namespace AppBase
 
             If Not editable Then
                 If (e.Button And MouseButtons.Left) <> 0 Then
-                    ' The picked colour is read from FocusedCell as the press and drag left it,
-                    ' before focus is moved to the cell under the release point.
-                    Me.Color = FocusedCell.Color
+                    ' The picked colour is the one of the cell under the release point, which
+                    ' then takes the focus.
+                    Me.Color = ci.Color
                     FocusedCell = ci
                     OnEnterValue()
                 End If
