@@ -129,13 +129,14 @@ Public Class FormuleTests
 
     ''' <summary>
     ''' When rows or columns are inserted or deleted the formulas follow them: references move
-    ''' unless fixed with $, a reference to a deleted row becomes #ErrRif, and the cells that
-    ''' CELLATRC reads in another table move with that table's columns.
+    ''' unless fixed with $ (arguments and quoted text stay), a reference to a deleted row becomes
+    ''' #ErrRif, and the cells that CELLATRC reads in another table move with that table's columns.
     ''' </summary>
     <Fact>
     Public Sub Formule_RimappateConRigheEColonne()
         Dim Analizzatore As New AppBase.AnalizzatoreTabelle(Archivio.Accedi())
         Assert.Equal("A3+$B4+C$3", Analizzatore.ReplicaFormula("A1+$B2+C$3", 2))
+        Assert.Equal("ARROTONDA(A3;2)+'a'", Analizzatore.ReplicaFormula("ARROTONDA(A1;2)+'a'", 2))
         Assert.Equal("#ErrRif+A4", Analizzatore.ReplicaFormula("A2+A5", -1, 2, 0, 999999, False))
         Assert.Equal("CELLATRC('T1';3;3)*2", Analizzatore.AggiornaFormula("CELLATRC('T1';3;4)*2", 0, 999999, -1, 2))
         Assert.Equal("CELLATRC('T1';5;4)", Analizzatore.AggiornaFormula("CELLATRC('T1';3;4)", 2, 2, 0, 999999))

@@ -634,6 +634,11 @@ Public Class AnalizzatoreTabelle
             Do While tk.token_type <> Analizzatore.TokenType.EMPTY
                 If tk.token_type = Analizzatore.TokenType.SINGLECELL Then
                     ris &= CellRifAdd(tk.token_item, OffsetRiga, 0)
+                ElseIf tk.token_type = Analizzatore.TokenType.CHARACTERS Then
+                    ris &= "'" & tk.token_item & "'"
+                ElseIf tk.token_type = Analizzatore.TokenType.SEPARATOR And tk.token_item = "" Then
+                    ris &= ";"
+                    c_Expr = Right(c_Expr, Len(c_Expr) - 1)
                 Else
                     ris &= tk.token_item
                 End If
