@@ -75,7 +75,8 @@ Public Class AggregazioneTests
 
     ''' <summary>
     ''' A company table whose head differs from the aggregated one (here in the number of rows) is
-    ''' recorded as incompatible and left out of the sum.
+    ''' recorded as incompatible and left out of the sum; without that company's rule a new check
+    ''' passes.
     ''' </summary>
     <Fact>
     Public Sub AggregaTabelle_TabellaIncompatibileEsclusa()
@@ -91,6 +92,8 @@ Public Class AggregazioneTests
             Assert.Equal(1, Aggr.Incompatibilita.Count)
             Assert.Equal(100D, Valore(1, 1, "Valore1"))
             Assert.Empty(Risposte.Messaggi)
+            Aggr.RegoleAggregazione = Aggr.RegoleAggregazione.Where(Function(r) r("CodAzienda") = 961).ToArray()
+            Assert.True(Aggr.VerificaStrutturaTabelle())
         End Using
     End Sub
 End Class

@@ -27,7 +27,7 @@ Public Class AggregatoreTabelle
   Private Stato As StatiAggregatore
   ''' <summary>
   ''' Connections are keyed by company code, and headers by "company_balance" such as "12_305". Each
-  ''' database is therefore opened once per instance, and each balance is read once.
+  ''' database is therefore opened once per instance, and each balance is read once per check.
   ''' </summary>
   Private ConnDBLoc As New Hashtable
   Private TesteBil As New Hashtable
@@ -104,6 +104,9 @@ Public Class AggregatoreTabelle
   Public Function VerificaStrutturaTabelle() As Boolean
     Dim Campi() As String = New String() {"NumRighe", "NumColonne", "RiduzioneCifre", "TraduzioneDefault"}
     Dim CampiTabTestaOrig() As String = New String(4) {}
+    prvIncompatibilita.Clear()
+    TesteBil.Clear()
+    TesteTabelle.Clear()
     LeggiTesteTabelleBilAggr(prvBilancioAggregato("Codice"), prvElencoTabelleDaAggregare)
     For Each RegolaAgg As DataRow In prvRegoleAggregazione
       Dim CodAzienda As Integer = RegolaAgg("CodAzienda")
