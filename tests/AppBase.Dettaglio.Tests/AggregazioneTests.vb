@@ -78,6 +78,13 @@ Public Class AggregazioneTests
         Assert.Throws(Of ParametriBilanciNonValidiException)(Sub() Aggr.AggregaBilanci(True, True, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda, False))
     End Sub
 
+    <Fact>
+    Public Sub VerificaConti_RifiutaUnaSocietaConAltriDecimali()
+        Dim Env As AppEnv = Prepara("EUR")
+        Programma.Esegui(Programma.Database(Programma.AltraAzienda), "UPDATE BilanciTeste SET DecimaliContoPD = 2 WHERE Codice = 22")
+        Assert.Throws(Of ParametriBilanciNonValidiException)(Sub() Aggregatore(Env, 20).VerificaContiBilanci())
+    End Sub
+
     ''' <summary>
     ''' The detail of an aggregated balance's account: the contribution of each company's balance,
     ''' as the detail screen's Dettaglio button shows it.

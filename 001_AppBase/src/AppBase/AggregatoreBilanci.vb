@@ -275,7 +275,7 @@ Public Class AggregatoreBilanci
 
         ' Verification only. AggregaConti is False, so no target amount is touched and nothing is
         ' saved. Parameters are checked for the first column alone.
-        Return Me.AggregaEVerifica(True, False, False, False, BilanciTeste.ColonneBilancio.Prima, BilanciTeste.ColonneBilancio.Seconda, False)
+        Return Me.AggregaEVerifica(True, False, True, False, BilanciTeste.ColonneBilancio.Prima, BilanciTeste.ColonneBilancio.Seconda, False)
 
     End Function
 
