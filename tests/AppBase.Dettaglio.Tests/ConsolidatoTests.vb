@@ -24,9 +24,9 @@ Public Class ConsolidatoTests
         Next
         Sql.Add("UPDATE BilanciFormule SET Formula = 'CONTO(''10'')+CONTO(''15'')+CONTO(''16'')+CONTO(''17'')' WHERE BilancioID = 32 AND Conto = '91'")
         Sql.Add("UPDATE BilanciFormule SET Formula = 'CONTO(''50'')+CONTO(''55'')+CONTO(''56'')+CONTO(''57'')-CONTO(''40'')-CONTO(''45'')-CONTO(''46'')' WHERE BilancioID = 32 AND (Conto = '93' OR Conto = '94')")
-        ' The aggregated amounts, not rounded.
+        ' The aggregated amounts, not rounded, and an old result on the loss line.
         For Each Importo As String() In {New String() {"10", "001", "100.40"}, New String() {"10", "002", "200.40"}, New String() {"20", "001", "180.30"}, New String() {"30", "001", "100.00"},
-                                          New String() {"30", "002", "20.50"}, New String() {"40", "001", "60.60"}, New String() {"50", "001", "81.20"}}
+                                          New String() {"30", "002", "20.50"}, New String() {"30", "003", "7"}, New String() {"40", "001", "60.60"}, New String() {"50", "001", "81.20"}}
             Sql.Add("UPDATE BilanciRighe SET Importo = " & Importo(2) & " WHERE BilancioID = 32 AND Conto = '" & Importo(0) & "' AND Sottoconto = '" & Importo(1) & "'")
         Next
         Programma.Esegui(Db, Sql.ToArray)
@@ -60,6 +60,7 @@ Public Class ConsolidatoTests
         Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 32, "57", "001"))
         Assert.Equal("21.00 0.00", Bilancio.Importi(Db, 32, "93", "000"))
         Assert.Equal("21.00 0.00", Bilancio.Importi(Db, 32, "30", "002"))
+        Assert.Equal("121.00 0.00", Bilancio.Importi(Db, 32, "30", "000"))
         ' Assets 300 against 301: the aggregate's debit rounding row of the balance sheet takes 1.
         Assert.Equal("1.00 0.00", Bilancio.Importi(Db, 32, "17", "001"))
         Assert.Equal("301.00 0.00", Bilancio.Importi(Db, 32, "91", "000"))

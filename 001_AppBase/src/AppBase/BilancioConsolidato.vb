@@ -199,17 +199,19 @@ Public Class BilancioConsolidato
         ''-----------------------------------------------------
         CampoTotali(0) = ParametriRigheBilancio(ParametriRigheBilancio.IndiceParametro.Utile_PN, 0)
         CampoTotali(1) = ParametriRigheBilancio(ParametriRigheBilancio.IndiceParametro.Utile_PN, 1)
-        ' Importo of both the profit and the loss lines is cleared here. The year's result is
-        ' written to one of them further down.
+        ' Importo and AppImporto of both the profit and the loss lines are cleared here. The
+        ' year's result is written to one of them further down.
         RigheSottoConti.SeekRow(CampoTotali)
         If Not RigheSottoConti.GetCurrentRow Is Nothing Then
             RigheSottoConti("Importo") = 0
+            RigheSottoConti("AppImporto") = 0
         End If
         CampoTotali(0) = ParametriRigheBilancio(ParametriRigheBilancio.IndiceParametro.Perdita_PN, 0)
         CampoTotali(1) = ParametriRigheBilancio(ParametriRigheBilancio.IndiceParametro.Perdita_PN, 1)
         RigheSottoConti.SeekRow(CampoTotali)
         If Not RigheSottoConti.GetCurrentRow Is Nothing Then
             RigheSottoConti("Importo") = 0
+            RigheSottoConti("AppImporto") = 0
         End If
 
         ''----------------------------------------------------------------------------
