@@ -70,4 +70,19 @@ Public Class GeneraBilancioTests
             Assert.Equal(IIf(Somma = "T", "100.00 0.00", "0.00 0.00"), Bilancio.Importi(Db, 9, "10", "001"))
         Next
     End Sub
+
+    ''' <summary>An entry of another origin for the same companies stays as it was entered, however often the figures are generated.</summary>
+    <Fact>
+    Public Sub GeneraPD_PosteIntercompany_VoceDiAltraOrigineResta()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Bilancio.Crea(Db, 9, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET Intercompany = 'T' WHERE Codice = 9",
+                   "UPDATE Trascodifica SET CodSocietaPoste = 772 WHERE CodiceBilancio = 9 AND ContoDatiBil = 'C101'",
+                   "INSERT INTO Intercompany (BilancioID, Conto, Sottoconto, AziendaSrcID, AziendaDestID, TipoIntercompany, Origine, Importo) VALUES (9, '10', '001', 771, 772, 0, 0, 40)")
+        Genera(Env, 9)
+        Genera(Env, 9)
+
+        Assert.Equal({"40.00 0"}, Programma.Righe(Db, "SELECT CAST(Importo AS DECIMAL(19,2)), Origine FROM Intercompany WHERE BilancioID = 9"))
+    End Sub
 End Class

@@ -80,8 +80,7 @@ Public Class BilancioSocietà
 
         Dim Intercompany As AppDbBaseClass.Intercompany
         Intercompany = New AppDbBaseClass.Intercompany(AppEnv.EnvConnLocal.Conn, "Intercompany")
-        ' Loaded after the delete, so only rows that are still present can be matched and added
-        ' to.
+        ' Loaded after the delete, so only rows that are still present can be matched.
         Intercompany.WhereString = "TipoIntercompany = 0 AND BilancioID=" & Me.BilancioID.ToString
         Intercompany.GetTable()
 
@@ -149,10 +148,11 @@ Public Class BilancioSocietà
                                     Intercompany.Item("RettificaImporto") = 0
 
                                     Intercompany.Insert()
-                                Else
+                                ElseIf Intercompany.GetCurrentRow().RowState = System.Data.DataRowState.Added Then
                                     ' A later row for the same account and company pair is added
-                                    ' to the one already loaded. For example, 200 plus 50 gives
-                                    ' 250.
+                                    ' to the one inserted above. For example, 200 plus 50 gives
+                                    ' 250. A row of another origin, kept by the delete, is left
+                                    ' as it is.
                                     Intercompany.Item("Importo") += RighePosteInter.GetValue(j)("ImportoPosteInter")
                                 End If
                             End If
