@@ -1,7 +1,7 @@
 ''' <summary>
-''' Ordinary input on the screens of Impostazioni and Modifica that once ended the program: a new
-''' style and its font, a historical-rate header, its detail with no row closed alone or with
-''' the main window.
+''' Ordinary input on the screens of Impostazioni and Modifica that once ended the program or was
+''' lost: a new style and its font, a historical-rate header, a detail row on a new period, the
+''' detail with no row closed alone or with the main window.
 ''' </summary>
 <Collection("Programma")>
 Public Class UsoOrdinarioTests
@@ -156,6 +156,32 @@ Public Class UsoOrdinarioTests
             Finally
                 Principale.Close()
                 TogliCambioStorico()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A detail row for a month with no period yet, saved after answering Yes to creating the
+    ''' period, is stored on the new period.
+    ''' </summary>
+    <Fact>
+    Public Sub CambioStorico_RigaSuUnPeriodoNuovo()
+        Using Risposte As New Schermo
+            Dim Principale As Principale = FinestraPrincipale()
+            Try
+                Programma.Esegui(Programma.Catalogo, "INSERT INTO CambioStoricoMasterRow (Codice, Conto, Sottoconto) VALUES (1, '10', '001')",
+                                 "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (958, '10', '001', 1, 'Crediti')")
+                Dim Dettaglio As Form = DettaglioSenzaRighe(Principale)
+                Schermo.Premi(Dettaglio, "CmdToolBar", 0)
+                Schermo.Scegli(Dettaglio, "luAnno", CShort(2028))
+                Schermo.Scegli(Dettaglio, "luMese", 5)
+                Schermo.Testo(Dettaglio, "txtImporto") = "100"
+                Schermo.Premi(Dettaglio, "ConfToolBar", 0)
+                Assert.Equal("5 2028", Join(Programma.Righe(Programma.Catalogo, "SELECT P.Mese, P.Esercizio FROM CambioStoricoRighe R INNER JOIN Periodi P ON R.PeriodoID = P.Codice"), "|"))
+            Finally
+                Principale.Close()
+                TogliCambioStorico()
+                Programma.Esegui(Programma.Catalogo, "DELETE FROM CambioStoricoMasterRow", "DELETE FROM CambioStoricoRighe", "DELETE FROM StruttureRigheTrad WHERE Codice = 958", "DELETE FROM Periodi WHERE Esercizio = 2028")
             End Try
         End Using
     End Sub

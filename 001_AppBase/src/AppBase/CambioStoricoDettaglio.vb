@@ -119,6 +119,8 @@ Public Class CambioStoricoDettaglio
                     Periodo.Item("DataFine") = New Date(Me.CambioStoricoRighe("Esercizio"), Me.CambioStoricoRighe("Mese"), LastDayOfMonth(Me.CambioStoricoRighe("Mese") - 1))
                     Periodo.Insert()
                     Periodo.Update()
+                    Me.CambioStoricoRighe("PeriodoID") = PeriodoID
+                    Me.CambioStoricoRighe("DataFine") = Me.CambioStoricoRighe("Esercizio").ToString & Me.CambioStoricoRighe("Mese").ToString.PadLeft(2, "0"c)
                 Else
                     Cancel = True
                 End If
