@@ -256,6 +256,16 @@ Public Class StruttureTests
     End Sub
 
     ''' <summary>
+    ''' DESelezionaConto's short constructors list the accounts of a structure whatever their type.
+    ''' </summary>
+    <Fact>
+    Public Sub ContiDellaStrutturaSenzaFiltroDiTipo()
+        Dim c As New DESelezionaConto(Prg.Env.EnvConnGlobal.Conn, "Conti", True, 1, 1, DESelezionaConto.TipoConto.Conto)
+        c.GetTable()
+        Assert.Equal(1, c.RecordCount)
+    End Sub
+
+    ''' <summary>
     ''' The squaring parameter of an account is chosen among those of its category and saved;
     ''' Stampe, Parametri delle voci di conto prints the lines of the structure that carry one, and
     ''' Formule delle voci di conto their formulas.

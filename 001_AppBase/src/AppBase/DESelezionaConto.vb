@@ -21,11 +21,11 @@ Public Class DESelezionaConto
     End Enum
 
     Sub New(ByRef DataAdapterConn As AppDbConnection, ByVal Name As String, ByVal CodiceBilancio As Integer, ByVal CodTraduzione As Integer, ByVal TipoConto As TipoConto)
-        Me.new(DataAdapterConn, Name, False, CodiceBilancio, CodTraduzione, TipoConto, "")
+        Me.new(DataAdapterConn, Name, False, CodiceBilancio, CodTraduzione, TipoConto, Nothing)
 
     End Sub
     Sub New(ByRef DataAdapterConn As AppDbConnection, ByVal Name As String, ByVal Struttura As Boolean, ByVal Codice As Integer, ByVal CodTraduzione As Integer, ByVal TipoConto As TipoConto)
-        Me.new(DataAdapterConn, Name, Struttura, Codice, CodTraduzione, TipoConto, "")
+        Me.new(DataAdapterConn, Name, Struttura, Codice, CodTraduzione, TipoConto, Nothing)
 
     End Sub
 
