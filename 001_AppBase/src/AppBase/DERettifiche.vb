@@ -96,6 +96,7 @@ Namespace AppBase
             ' Only whether the flag is null is checked later, so a repeat save updates this row
             ' instead of inserting it again.
             Row(i)("ThereIsTrad") = prvCodTraduzione
+            Row(i)("CodTraduzione") = prvCodTraduzione
           End If
         Else
           ' A blank description removes the stored translation rather than saving an empty one.
