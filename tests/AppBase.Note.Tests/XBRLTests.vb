@@ -165,6 +165,30 @@ Public Class XBRLTests
     End Sub
 
     ''' <summary>
+    ''' A text that opens with its table tag gets the table, its cells' apostrophes and ampersands kept as written.
+    ''' </summary>
+    <Fact>
+    Public Sub Valorizza_TestoCheApreConUnaTabella()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Dim Codice As Integer
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), "{\rtf1\ansi <CRITERI>< Tabella_HTML : TABA ></CRITERI>\par}")
+        Ambiente.Esegui(Ambiente.Azienda, "DELETE FROM TabelleCelle WHERE Codice = 9100", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (9100, 'TABA', 10, 'Costi', 1, 1, 1, 1, 0, 1, 1)", _
+            "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (9100, 1, 1, 1, -1, 'T', 0)", _
+            "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9100, 1, 1, 1, 'Costo d''acquisto & altro')")
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.Yes, DialogResult.OK)
+            Clicca(Righe, "Valorizza")
+            Righe.Close()
+        End Using
+
+        Assert.Contains(">Costo d'acquisto &amp; altro</p></td>", Ambiente.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")(0))
+    End Sub
+
+    ''' <summary>
     ''' The HTML of a note is written in the company's documents of the period, with the texts of its rows.
     ''' </summary>
     <Fact>

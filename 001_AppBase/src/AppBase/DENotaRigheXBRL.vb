@@ -285,7 +285,7 @@ Namespace AppBase
             'ricerca tag iniziale tabella
             posTabella = msg.IndexOf("<table")
 
-            If posTabella > 0 Then
+            If posTabella >= 0 Then
                 ret = msg.Substring(0, posTabella)
                 ret = convertChar2Html(ret)
 
@@ -336,7 +336,7 @@ Namespace AppBase
             'ricerca tag iniziale tabella
             posTabella = msg.IndexOf("< Tabella_HTML : ")
 
-            If posTabella > 0 Then
+            If posTabella >= 0 Then
                 tagIniziale = msg.Substring(0, posTabella)
                 posTabDES = posTabella + "< Tabella_HTML : ".Length
                 posTabDEE = msg.IndexOf(">", posTabDES)
