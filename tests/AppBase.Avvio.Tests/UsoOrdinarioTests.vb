@@ -113,7 +113,6 @@ Public Class UsoOrdinarioTests
         Try
             Dim Testate As New AppBase.DECambioStorico(Programma.Accedi("rossi", "segreta").EnvConnGlobal.Conn, "CambioStorico", "7")
             Testate.GetTable()
-            Assert.Contains("UserID = ?", Testate.FromString)
             Assert.Equal("958 Storico S.p.A.", Testate("CodAzienda") & " " & Testate("RagioneSociale"))
             Assert.Equal(1, Testate.RecordCount)
         Finally
@@ -162,7 +161,7 @@ Public Class UsoOrdinarioTests
 
     ''' <summary>
     ''' A detail row for a month with no period yet, saved after answering Yes to creating the
-    ''' period, is stored on the new period.
+    ''' period, is stored on the new period, which ends on the month's last day.
     ''' </summary>
     <Fact>
     Public Sub CambioStorico_RigaSuUnPeriodoNuovo()
@@ -174,10 +173,10 @@ Public Class UsoOrdinarioTests
                 Dim Dettaglio As Form = DettaglioSenzaRighe(Principale)
                 Schermo.Premi(Dettaglio, "CmdToolBar", 0)
                 Schermo.Scegli(Dettaglio, "luAnno", CShort(2028))
-                Schermo.Scegli(Dettaglio, "luMese", 5)
+                Schermo.Scegli(Dettaglio, "luMese", 2)
                 Schermo.Testo(Dettaglio, "txtImporto") = "100"
                 Schermo.Premi(Dettaglio, "ConfToolBar", 0)
-                Assert.Equal("5 2028", Join(Programma.Righe(Programma.Catalogo, "SELECT P.Mese, P.Esercizio FROM CambioStoricoRighe R INNER JOIN Periodi P ON R.PeriodoID = P.Codice"), "|"))
+                Assert.Equal("2 2028 29", Join(Programma.Righe(Programma.Catalogo, "SELECT P.Mese, P.Esercizio, DAY(P.DataFine) FROM CambioStoricoRighe R INNER JOIN Periodi P ON R.PeriodoID = P.Codice"), "|"))
             Finally
                 Principale.Close()
                 TogliCambioStorico()

@@ -116,7 +116,7 @@ Public Class CambioStoricoDettaglio
                     Periodo.Item("Esercizio") = Me.CambioStoricoRighe("Esercizio")
                     ' LastDayOfMonth takes a zero-based month, hence Mese - 1. For example, Mese 4
                     ' reads index 3, which is 30.
-                    Periodo.Item("DataFine") = New Date(Me.CambioStoricoRighe("Esercizio"), Me.CambioStoricoRighe("Mese"), LastDayOfMonth(Me.CambioStoricoRighe("Mese") - 1))
+                    Periodo.Item("DataFine") = New Date(Me.CambioStoricoRighe("Esercizio"), Me.CambioStoricoRighe("Mese"), LastDayOfMonth(Me.CambioStoricoRighe("Mese") - 1, Me.CambioStoricoRighe("Esercizio")))
                     Periodo.Insert()
                     Periodo.Update()
                     Me.CambioStoricoRighe("PeriodoID") = PeriodoID
@@ -142,8 +142,9 @@ Public Class CambioStoricoDettaglio
     ''' <summary>
     ''' Month must be 0 to 11; any other value throws IndexOutOfRangeException.
     ''' </summary>
-    Private Function LastDayOfMonth(ByVal Month As Integer) As Byte
+    Private Function LastDayOfMonth(ByVal Month As Integer, ByVal Year As Integer) As Byte
         Dim DayMonth As Byte() = New Byte(11) {31, 28, 31, 30, 31, 30, 31, 31, 30, 31, 30, 31}
+        If Month = 1 AndAlso Date.IsLeapYear(Year) Then Return 29
         Return DayMonth(Month)
     End Function
 
