@@ -147,18 +147,7 @@ Public Class XBRLTests
     ''' </summary>
     <Fact>
     Public Sub Valorizza_CelleDallaTabellaETestiDallaNota()
-        Dim Env As AppEnv = Amb.NuovoAppEnv()
-        Dim Codice As Integer
-        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), _
-            "{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Premessa.\par <CRITERI>Valutazione al costo.</CRITERI>\par}")
-        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
-            Codice = Finestra.NuovaNota("Nota XBRL 2024")
-            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
-            Attendi()
-            Rispondi(DialogResult.Yes, DialogResult.OK)
-            Clicca(Righe, "Valorizza")
-            Righe.Close()
-        End Using
+        Dim Codice As Integer = NotaValorizzata("{\rtf1\ansi\deff0{\fonttbl{\f0 Arial;}}\f0\fs20 Premessa.\par <CRITERI>Valutazione al costo.</CRITERI>\par}")
 
         Assert.Equal({"PROSP Prospetto valorizzato.", "TERRENI 1500", "FABBRICATI 2300"}, Ambiente.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID IN ('PROSP', 'TERRENI', 'FABBRICATI') ORDER BY ID"))
         Assert.Contains("Valutazione al costo.", Ambiente.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")(0))
@@ -169,21 +158,11 @@ Public Class XBRLTests
     ''' </summary>
     <Fact>
     Public Sub Valorizza_TestoCheApreConUnaTabella()
-        Dim Env As AppEnv = Amb.NuovoAppEnv()
-        Dim Codice As Integer
-        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), "{\rtf1\ansi <CRITERI>< Tabella_HTML : TABA ></CRITERI>\par}")
         Ambiente.Esegui(Ambiente.Azienda, "DELETE FROM TabelleCelle WHERE Codice = 9100", _
             "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (9100, 'TABA', 10, 'Costi', 1, 1, 1, 1, 0, 1, 1)", _
             "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (9100, 1, 1, 1, -1, 'T', 0)", _
             "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9100, 1, 1, 1, 'Costo d''acquisto & altro')")
-        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
-            Codice = Finestra.NuovaNota("Nota XBRL 2024")
-            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
-            Attendi()
-            Rispondi(DialogResult.Yes, DialogResult.OK)
-            Clicca(Righe, "Valorizza")
-            Righe.Close()
-        End Using
+        Dim Codice As Integer = NotaValorizzata("{\rtf1\ansi <CRITERI>< Tabella_HTML : TABA ></CRITERI>\par}")
 
         Assert.Contains(">Costo d'acquisto &amp; altro</p></td>", Ambiente.Righe(Ambiente.Azienda, "SELECT Contenuto FROM XBRLNotaRighe WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")(0))
     End Sub
@@ -239,6 +218,22 @@ Public Class XBRLTests
 
         Assert.Equal("Nessuna tabella  collegata al prospetto.", Messaggio)
     End Sub
+
+    ''' <summary>
+    ''' A new XBRL note of balance 11, with Testo as the linked balance note's text, filled by
+    ''' Valorizza; its code.
+    ''' </summary>
+    Private Function NotaValorizzata(ByVal Testo As String) As Integer
+        File.WriteAllText(Path.Combine(Amb.Cartella, "Strutture Base", "Nota", "NT1", "BN700.rtf"), Testo)
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Amb.NuovoAppEnv())
+            NotaValorizzata = Finestra.NuovaNota("Nota XBRL 2024")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.Yes, DialogResult.OK)
+            Clicca(Righe, "Valorizza")
+            Righe.Close()
+        End Using
+    End Function
 
     ''' <summary>
     ''' The handle of the grid row of the taxonomy item TassonomiaID.
