@@ -256,6 +256,36 @@ Public Class StruttureTests
     End Sub
 
     ''' <summary>
+    ''' The lines read with all their translations: a description changed in English stays an
+    ''' English translation, beside the structure's own.
+    ''' </summary>
+    <Fact>
+    Public Sub DescrizioneDiUnaTraduzioneCambiata()
+        Programma.Esegui(Programma.Catalogo, "INSERT INTO StruttureRigheTrad (Codice, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (1, '01', '000', 2, 'Receivables')")
+        Dim t As New DEStruttureRighe(Prg.Env.EnvConnGlobal.Conn, "Conti")
+        t.GetTable()
+        t.GetDefaultView.Table.Select("CodTraduzione = 2")(0)("Descrizione") = "Trade receivables"
+        t.Update()
+        Assert.Equal({"1 Crediti", "2 Trade receivables"}, Programma.Righe(Programma.Catalogo, "SELECT CodTraduzione, Descrizione FROM StruttureRigheTrad ORDER BY CodTraduzione"))
+    End Sub
+
+    ''' <summary>
+    ''' A line with no description in the structure's language is given one, then changed again
+    ''' before the lines are read anew: the second change is saved too.
+    ''' </summary>
+    <Fact>
+    Public Sub DescrizioneNuovaCambiataDueVolte()
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM StruttureRigheTrad")
+        Dim t As New DEStruttureRighe(Prg.Env.EnvConnGlobal.Conn, "Conti", 1)
+        t.GetTable()
+        For Each Testo As String In {"Crediti", "Crediti verso clienti"}
+            t.GetDefaultView.Table.Rows(0)("Descrizione") = Testo
+            t.Update()
+        Next
+        Assert.Equal({"1 Crediti verso clienti"}, Programma.Righe(Programma.Catalogo, "SELECT CodTraduzione, Descrizione FROM StruttureRigheTrad"))
+    End Sub
+
+    ''' <summary>
     ''' DESelezionaConto's short constructors list the accounts of a structure whatever their type.
     ''' </summary>
     <Fact>

@@ -150,13 +150,13 @@ Public Class DEStruttureRighe
             wStruttureRigheTrad.Param(0) = wRows(i).Item("Codice")
             wStruttureRigheTrad.Param(1) = wRows(i).Item("Conto")
             wStruttureRigheTrad.Param(2) = wRows(i).Item("SottoConto")
-            wStruttureRigheTrad.Param(3) = prvCodTraduzione
+            wStruttureRigheTrad.Param(3) = IIf(wRows(i).Item("ThereIsTrad") Is DBNull.Value, prvCodTraduzione, wRows(i).Item("CodTraduzione", DataRowVersion.Original))
             wStruttureRigheTrad.Param(4) = wRows(i).Item("Descrizione")
             wStruttureRigheTrad.Param(5) = wRows(i).Item("Codice", DataRowVersion.Original)
             wStruttureRigheTrad.Param(6) = wRows(i).Item("Conto", DataRowVersion.Original)
             wStruttureRigheTrad.Param(7) = wRows(i).Item("SottoConto", DataRowVersion.Original)
-            ' The new values carry prvCodTraduzione while the match uses the CodTraduzione the row
-            ' was loaded with.
+            ' A new translation is written with prvCodTraduzione; an existing one keeps the
+            ' CodTraduzione the row was loaded with, which the match uses too.
             wStruttureRigheTrad.Param(8) = wRows(i).Item("CodTraduzione", DataRowVersion.Original)
             ' ThereIsTrad is null only when the join found no translation row. No row and a
             ' non-blank text inserts; an existing row with blank text is deleted; an existing row
@@ -168,6 +168,7 @@ Public Class DEStruttureRighe
                     wStruttureRigheTrad.ExecDirectCommand(AvaiableOperationType.DB_INSERT)
                     ' ATTENZIONE NON VIENE FATTA LA LETTURA A CAMPI DOPO!!!!
                     wRows(i).Item("ThereIsTrad") = prvCodTraduzione
+                    wRows(i).Item("CodTraduzione") = prvCodTraduzione
                 End If
             Else
                 If wRows(i).Item("Descrizione").ToString.Trim(" ") = "" Then
