@@ -99,4 +99,21 @@ Public Class TabelleTests
             End Try
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The cells of an old table carried into a new one by their labels: a numeric cell takes the
+    ''' values of the old cell with the same label, wherever it stands.
+    ''' </summary>
+    <Fact>
+    Public Sub CelleDellaVecchiaTabellaPerEtichetta()
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM TabelleCelle WHERE Codice IN (7101, 7102)", "DELETE FROM TabelleCelleContNum WHERE Codice IN (7101, 7102)", "DELETE FROM TabelleCelleEtichette WHERE Codice IN (7101, 7102)", _
+            "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (7101, 1, 1, 3, -1, 'T', 0), (7102, 2, 1, 3, -1, 'T', 0)", _
+            "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (7101, 1, 1, 10, 20), (7102, 2, 1, 0, 0)", _
+            "INSERT INTO TabelleCelleEtichette (Codice, PosRiga, PosCol, Etichetta) VALUES (7101, 1, 1, 'Crediti'), (7102, 2, 1, 'Crediti')")
+        Using Risposte As New Schermo
+            Dim Env As AppEnv = Archivio.Accedi()
+            Call New AppBase.DETabelleTesta(Env, "TabelleTesta").AggiornaCelleTabellaByEtichette(7101, 7102)
+        End Using
+        Assert.Equal({"2 1 10.00 20.00"}, Archivio.Righe(Archivio.Azienda, "SELECT PosRiga, PosCol, CAST(Valore1 AS DECIMAL(19,2)), CAST(Valore2 AS DECIMAL(19,2)) FROM TabelleCelleContNum WHERE Codice = 7102"))
+    End Sub
 End Class

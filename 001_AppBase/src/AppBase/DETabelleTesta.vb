@@ -291,7 +291,7 @@ Public Class DETabelleTesta
         Dim CelleArray() As DataRow
         Dim CellaArray() As DataRow
         For Each Etichette In EtichetteTabOrigine.GetDataTable.Rows
-            EtichetteArray = EtichetteTabDest.SelectRow("Etichetta = " & Etichette.Item("Etichetta"))
+            EtichetteArray = EtichetteTabDest.SelectRow("Etichetta = '" & Replace(Etichette.Item("Etichetta"), "'", "''") & "'")
             If EtichetteArray.Length > 0 Then
                 CelleArray = CelleTabOrigine.SelectRow("PosRiga=" & Etichette.Item("PosRiga") & " AND PosCol=" & Etichette.Item("PosCol"))
                 If CelleArray.Length > 0 Then
