@@ -110,4 +110,27 @@ Public Class TassonomieTests
         Assert.Empty(Inattesi)
         Assert.Empty(Eccezioni)
     End Sub
+
+    ''' <summary>
+    ''' The lines of a non-standard schedule, each with its own translation found by the line's
+    ''' ID: a description changed is saved, one cleared is deleted, and a line added or deleted
+    ''' takes its translation along.
+    ''' </summary>
+    <Fact>
+    Public Sub DescrizioniDelleRigheNonStandard()
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM XBRLTassonomieRigheNI", _
+                 "INSERT INTO XBRLTassonomieRigheNI (Codice, ID, TassonomiaID, TipoContenuto) VALUES (3, 7, 'DatiAnagraficiSede', 'S'), (3, 8, 'DatiAnagraficiCapitale', 'S')", _
+                 "INSERT INTO XBRLTassonomieRigheTrad (Codice, TassonomiaID, CodTraduzione, Descrizione, ID) VALUES (3, 'DatiAnagraficiSede', 1, 'Sede', 7), (3, 'DatiAnagraficiCapitale', 1, 'Capitale', 8)")
+        Dim t As New DETassonomieRighe_NI(Prg.Env.EnvConnGlobal.Conn, "RigheNI", 3, 1)
+        t.GetTable()
+        Dim Righe As DataTable = t.GetDefaultView.Table
+        Righe.Rows(0)("Descrizione") = "Sede legale"
+        Righe.Rows(1)("Descrizione") = ""
+        t.Update()
+        Assert.Equal({"7 DatiAnagraficiSede Sede legale"}, Programma.Righe(Programma.Catalogo, "SELECT ID, TassonomiaID, Descrizione FROM XBRLTassonomieRigheTrad"))
+        Righe.Rows(0).Delete()
+        Righe.Rows.Add(3, 9, "DatiAnagraficiPartitaIva", Nothing, Nothing, "Partita IVA", "S")
+        t.Update()
+        Assert.Equal({"9 DatiAnagraficiPartitaIva Partita IVA"}, Programma.Righe(Programma.Catalogo, "SELECT ID, TassonomiaID, Descrizione FROM XBRLTassonomieRigheTrad"))
+    End Sub
 End Class

@@ -180,11 +180,13 @@ Public Class DETassonomieRighe_NI
             TassonomieTraduzioni.Param(2) = prvCodTraduzione
             TassonomieTraduzioni.Param(3) = RowsSelected(nCount)("Descrizione")
 
-            ' The original keys are bound after the new values (Param 4 to 6), so the translation
-            ' row is found even when its key was edited.
-            TassonomieTraduzioni.Param(4) = RowsSelected(nCount)("Codice", DataRowVersion.Original) 'Codice Originale
-            TassonomieTraduzioni.Param(5) = RowsSelected(nCount)("TassonomiaID", DataRowVersion.Original) 'Codice Originale
-            TassonomieTraduzioni.Param(6) = prvCodTraduzione
+            ' The original keys are bound after the new values and ID (Param 5 to 8), so the
+            ' translation row is found even when its key was edited.
+            TassonomieTraduzioni.Param(4) = RowsSelected(nCount)("ID", DataRowVersion.Original) 'Codice Originale
+            TassonomieTraduzioni.Param(5) = RowsSelected(nCount)("Codice", DataRowVersion.Original) 'Codice Originale
+            TassonomieTraduzioni.Param(6) = RowsSelected(nCount)("TassonomiaID", DataRowVersion.Original) 'Codice Originale
+            TassonomieTraduzioni.Param(7) = prvCodTraduzione
+            TassonomieTraduzioni.Param(8) = RowsSelected(nCount)("ID", DataRowVersion.Original) 'Codice Originale
 
             If RowsSelected(nCount)("ThereIsTrad") Is DBNull.Value Then
                 If RowsSelected(nCount)("Descrizione").ToString.Trim(" ") <> "" Then
@@ -193,6 +195,8 @@ Public Class DETassonomieRighe_NI
                 End If
             Else
                 If RowsSelected(nCount)("Descrizione").ToString.Trim(" ") = "" Then
+                    ' The delete matches Codice, TassonomiaID, CodTraduzione and ID, so ID takes Param 3.
+                    TassonomieTraduzioni.Param(3) = RowsSelected(nCount)("ID", DataRowVersion.Original) 'Codice Originale
                     TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
                     RowsSelected(nCount)("ThereIsTrad") = System.DBNull.Value
                 Else
@@ -208,6 +212,7 @@ Public Class DETassonomieRighe_NI
             TassonomieTraduzioni.Param(0) = RowsSelected(nCount)("Codice", DataRowVersion.Original) 'Codice Originale
             TassonomieTraduzioni.Param(1) = RowsSelected(nCount)("TassonomiaID", DataRowVersion.Original) 'Codice Originale
             TassonomieTraduzioni.Param(2) = prvCodTraduzione
+            TassonomieTraduzioni.Param(3) = RowsSelected(nCount)("ID", DataRowVersion.Original) 'Codice Originale
             TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
             RowsSelected(nCount).AcceptChanges()
         Next
@@ -220,6 +225,7 @@ Public Class DETassonomieRighe_NI
                 TassonomieTraduzioni.Param(1) = RowsSelected(nCount)("TassonomiaID")
                 TassonomieTraduzioni.Param(2) = prvCodTraduzione
                 TassonomieTraduzioni.Param(3) = RowsSelected(nCount)("Descrizione")
+                TassonomieTraduzioni.Param(4) = RowsSelected(nCount)("ID")
                 TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
 
                 RowsSelected(nCount)("ThereIsTrad") = prvCodTraduzione
