@@ -157,6 +157,24 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' Elimina of the only mapping of the transcoding, confirmed, deletes it.
+    ''' </summary>
+    <Fact>
+    Public Sub TrascodificaUnicaVoceEliminata()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Archivio.Esegui(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T')")
+        Dim Messaggi As New Risposte(DialogResult.Yes)
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
+            Clicca(f, "btnTrascodifica")
+            Dim t As Trascodifica = Finestra(Of Trascodifica)()
+            Clicca(t, "Elimina")
+            t.Close()
+        End Using
+        Messaggi.Stop()
+        Assert.Equal(0, CInt(Archivio.Valore(Societa, "SELECT COUNT(*) FROM Trascodifica")))
+    End Sub
+
+    ''' <summary>
     ''' Genera calculates the balance from its imported data through the transcoding: each
     ''' sub-account takes the signed sum of the accounts mapped on it (the accounts' rows take their
     ''' formulas, none here); the balance's detail then opens on the figures.

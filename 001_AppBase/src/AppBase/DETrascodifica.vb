@@ -51,12 +51,13 @@ Public Class DETrascodifica
         Dim row As DataRow = MyBase.GetCurrentRow
 
         ' A missing statement entry stores the account in DatiAssenti and flags both the
-        ' sub-account and the account. Otherwise all three are cleared.
+        ' sub-account and the account. Otherwise all three are cleared. With no current row, as
+        ' after the last row is deleted, only the pending changes are written.
         If Not row Is Nothing AndAlso Not EsisteDatoBilancio(row.Item("ContoDatiBil"), row.Item("CapoConto") = "T") Then
             row("DatiAssenti") = row.Item("Conto")
             prvSottoConti.ImpostaDatoAssente(row.Item("Conto"), row.Item("SottoConto"))
             prvConti.ImpostaDatoAssente(row.Item("Conto"))
-        Else
+        ElseIf Not row Is Nothing Then
             row("DatiAssenti") = ""
             prvSottoConti.AnnullaDatoAssente(row.Item("Conto"), row.Item("SottoConto"))
             prvConti.AnnullaDatoAssente(row.Item("Conto"))
