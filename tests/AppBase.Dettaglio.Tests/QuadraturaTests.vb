@@ -69,4 +69,22 @@ Public Class QuadraturaTests
         Assert.Equal("301.00 330.00", Bilancio.Importi(Db, 8, "91", "000"))
         Assert.Equal("301.00 330.00", Bilancio.Importi(Db, 8, "92", "000"))
     End Sub
+
+    ''' <summary>
+    ''' A manual amount on an account makes the totals recomputed in the first currency, on that
+    ''' currency's decimals even when the second currency keeps fewer.
+    ''' </summary>
+    <Fact>
+    Public Sub GeneraSD_VariazioneContoTotaliCoiDecimaliDellaPrimaDivisa()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Bilancio.Crea(Db, 10, TipoArrotondamento.Su_Conto, 2, "EUR")
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET DecimaliContoSD = 0, DecimaliSottocontoSD = 0 WHERE Codice = 10")
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        GeneraBilancioTests.Genera(Env, 10)
+        Programma.Esegui(Db, "UPDATE BilanciRighe SET RettificaImporto = 181.25 WHERE BilancioID = 10 AND Conto = '20' AND Sottoconto = '000'")
+
+        Quadratura(Env, 10).GeneraSD()
+
+        Assert.Equal("300.80 300.00", Bilancio.Importi(Db, 10, "91", "000"))
+    End Sub
 End Class

@@ -303,7 +303,7 @@ Public Class Quadratura
 					RigheConti.SeekRow(AppKey)
 					If RigheConti.GetCurrentRow() IsNot Nothing Then
 						If Not (RigheConti("RettificaImporto") IsNot DBNull.Value AndAlso RigheConti("RettificaImporto") <> 0) Then
-							RigheConti("Importo") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, CDec(Risultato), CInt(IIf(RigheConti("Decimali") Is DBNull.Value OrElse RigheConti("Decimali") < 0, CifreDecimaliCSD, RigheConti("Decimali"))))
+							RigheConti("Importo") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, CDec(Risultato), CInt(IIf(RigheConti("Decimali") Is DBNull.Value OrElse RigheConti("Decimali") < 0, CifreDecimaliCPD, RigheConti("Decimali"))))
 						End If
 					End If
 					rsFormule.GetNextRow()
