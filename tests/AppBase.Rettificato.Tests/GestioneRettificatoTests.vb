@@ -121,6 +121,30 @@ Public Class GestioneRettificatoTests
         Main.Close()
     End Sub
     <Fact>
+    Public Sub Dettaglio_PercentualiConIDecimaliScelti()
+        Rettificato.Crea(Prg, Db, 19)
+        ' Costs as a percentage of revenues.
+        Programma.Esegui(Db, "INSERT INTO BilanciFormule (BilancioID, Conto, SottoConto, Tipo, Formula) VALUES (19, '40', '000', 2, 'CONTO(''40'')/CONTO(''50'')*100')")
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Prg.NuovoAppEnv(Programma.Azienda), Main, 19)
+        Rettificato.Genera(f)
+
+        QuandoAperta(Of DettaglioRettificato)(Sub(d)
+                                                   QuandoAperta(Of ParametriPercentuale)(Sub(p)
+                                                                                              p.Decimali = 1
+                                                                                              CType(Membro(p, "btnOK"), Button).PerformClick()
+                                                                                          End Sub)
+                                                   Premi(d, "CmdToolBar", Membro(d, "btnPercentuale"))
+                                                   d.Close()
+                                               End Sub)
+        Premi(f, "CmdToolBar", Membro(f, "btnDettaglio"))
+
+        ' 60.25 / 80.75 * 100 on the one decimal chosen in the dialog, not the balance's two.
+        Assert.Equal({"74.60"}, Programma.Righe(Db, "SELECT CAST(Percentuale AS DECIMAL(19,2)) FROM BilanciRigheRettificate WHERE BilancioID = 19 AND Conto = '40' AND Sottoconto = '000'"))
+        f.Close()
+        Main.Close()
+    End Sub
+    <Fact>
     Public Sub Stampe_ReportDelBilancioTrascodificatoConLeRettifiche()
         Rettificato.Crea(Prg, Db, 16)
         Dim Main As Form = FinestraPrincipale()

@@ -353,7 +353,7 @@ Public Class DettaglioRettificato
             P.TipoImporto = DivisaPercRif
             ' The percentage is computed only when the parameters dialog is confirmed with OK.
             If P.ShowDialog = DialogResult.OK Then
-                Dim Percentuale As New BilancioPercentuale(BilancioID, AppObject.CategoriaBilancio.BILANCIO_RETTIFICATO, DivisaPercRif, CifreDecimaliP, AppEnv)
+                Dim Percentuale As New BilancioPercentuale(BilancioID, AppObject.CategoriaBilancio.BILANCIO_RETTIFICATO, P.TipoImporto, P.Decimali, AppEnv)
                 Percentuale.RigheContiRett = RigheConti
                 Percentuale.CalcolaPercentuale()
             End If
