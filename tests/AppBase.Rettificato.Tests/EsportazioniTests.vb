@@ -48,6 +48,24 @@ Public Class EsportazioniTests
     End Sub
 
     <Fact>
+    Public Sub Esporta_RigaSenzaTraduzioneConIlSuoImporto()
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Generato(Main, 20)
+        Programma.Esegui(Db, "DELETE FROM BilanciTraduzioni WHERE BilancioID = 20 AND Conto = '10' AND SottoConto = '001'")
+        Dim Testo As String = Nuovo(Prg, "Rettificato20.txt")
+
+        Esporta(f, "MIEsporta", Testo, 1)
+
+        ' The sub-account with no description for the balance's language is still exported.
+        Dim Riga As String = File.ReadAllLines(Testo)(1)
+        Assert.Equal("10     001 ", Riga.Substring(21, 11))
+        Assert.Matches("^ +110[.,]40000$", Riga.Substring(Riga.Length - 41, 20))
+        Assert.Equal(Bilancio.Righe.GetLength(0), File.ReadAllLines(Testo).Length)
+        f.Close()
+        Main.Close()
+    End Sub
+
+    <Fact>
     Public Sub EsportaDettaglioRettifiche_ImportoRettificheERettificato()
         Dim Main As Form = FinestraPrincipale()
         Dim f As GestioneRettificato = Generato(Main, 22)
@@ -65,6 +83,25 @@ Public Class EsportazioniTests
         Assert.Equal("10 001  Crediti verso clienti 100.4 10 0 110.4", RigaExcel(Trascodifica, "Crediti verso clienti"))
         Assert.Equal("10 001 C101 Dato C101 100.4 0 0 0", RigaExcel(Trascodifica, "Dato C101"))
         Assert.Equal("10 001 n° 1 Fattura da ricevere 0 10 0 0", RigaExcel(Trascodifica, "Fattura da ricevere"))
+        f.Close()
+        Main.Close()
+    End Sub
+    <Fact>
+    Public Sub EsportaDettaglioRettifiche_FormulaArrotondataCoiDecimaliDelSuoConto()
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Generato(Main, 29)
+        ' An adjustment with cents; the total of the assets, a formula row, keeps no decimals.
+        Programma.Esegui(Db, "UPDATE RettificheRighe SET Dare = 10.4 WHERE BilancioID = 29 AND Dare <> 0",
+                   "UPDATE BilanciRighe SET Decimali = 0 WHERE BilancioID = 29 AND Conto = '91'")
+        Dim Dettaglio As String = Nuovo(Prg, "Dettaglio29.xls"), Trascodifica As String = Nuovo(Prg, "Trascodifica29.xls")
+
+        QuandoAperta(Of ExpDettRettParam)(Sub(p) CType(Membro(p, "Button1"), Button).PerformClick())
+        Esporta(f, "MIExpBillRett", Dettaglio)
+        Esporta(f, "MIExpBillRettTras", Trascodifica)
+
+        ' Rettifiche Dare of the total: 10.4 rounded to no decimals.
+        Assert.Equal("91 000 Totale attività 300.8 10 0 310.8", RigaExcel(Dettaglio, "Totale attività"))
+        Assert.Equal("91 000  Totale attività 300.8 10 0 310.8", RigaExcel(Trascodifica, "Totale attività"))
         f.Close()
         Main.Close()
     End Sub

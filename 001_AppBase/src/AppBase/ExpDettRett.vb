@@ -249,7 +249,7 @@ Public Class ExpDettRett
             rows = TempTable.Select("Conto='" & Conto & "' AND Sottoconto='" & Sottoconto & "'")
             If rows.Length > 0 Then
                 Dim rr() As DataRow
-                rr = wRigaConto.Select("Conto='" & r("Conto") & "' AND Sottoconto='" & r("Sottoconto") & "'")
+                rr = tempRigheConti.GetDataTable.Select("Conto='" & Conto & "' AND Sottoconto='" & Sottoconto & "'")
 
                 If rr.Length > 0 Then
                     ' Uses the row's own Decimali when it is set and not negative, otherwise the

@@ -368,7 +368,7 @@ Public Class ExpDettRettTrasc
 
                 wDataTable = tempRigheConti.GetDataTable()
 
-                RowsConto = wDataTable.Select("Conto='" & wRigaBilancio("Conto") & "' AND Sottoconto='" & wRigaBilancio("Sottoconto") & "'")
+                RowsConto = wDataTable.Select("Conto='" & wConto & "' AND Sottoconto='" & wSottoConto & "'")
                 If RowsConto.Length > 0 Then
                     ' If the account row has a null or negative Decimali, the export-wide decimals
                     ' from the constructor are used.
