@@ -96,6 +96,27 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' Leaving the holding on a balance with no scope (Ambito null, taken as the company's own)
+    ''' makes it the default when no other balance of its structure and type is.
+    ''' </summary>
+    <Fact>
+    Public Sub IlBilancioSenzaAmbitoDiventaPredefinito()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "F")
+        Archivio.Esegui(Societa, "UPDATE BilanciTeste SET Ambito = NULL WHERE Codice = 100")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
+            Seleziona(f, 100)
+            Menu(f, "MIModifica")
+            Scrivi(f.LookUpEditHolding, f.LookUpEditHolding.EditValue)
+            Scrivi(Campo(f, "ButtonEditDesc"), "Bilancio 2025")
+            Conferma(f)
+        End Using
+        Messaggi.Stop()
+
+        Assert.Equal("T", Archivio.Valore(Societa, "SELECT Predefinito FROM BilanciTeste WHERE Codice=100"))
+    End Sub
+
+    ''' <summary>
     ''' Dati Bilancio imports a file through a layout of balance data: the rows go under a new data
     ''' set of the balance; Elimina removes the data set with its rows.
     ''' </summary>

@@ -301,8 +301,8 @@ Partial Public Class GestioneBilancioForm
                     End If
 
                     ' The second-currency figures are recomputed through Quadratura only when
-                    ' Ambito is 0. Any other scope stops after valorisation.
-                    If prvTesteBilancio.Item("Ambito") = 0 Then
+                    ' Ambito is 0 or null. Any other scope stops after valorisation.
+                    If prvTesteBilancio.Item("Ambito") Is DBNull.Value OrElse prvTesteBilancio.Item("Ambito") = 0 Then
 
                         RigheParam = New ParametriRigheBilancio(AppEnv.EnvConnLocal.Conn, "BilanciRighe_Paramatro", prvTesteBilancio.Item("Codice"))
                         SottoConti = New DEBilanciSottoconti(AppEnv.EnvConnLocal.Conn, "SottoConti", prvTesteBilancio.Item("Codice"), prvTesteBilancio.Item("CodTradDef"))
@@ -429,11 +429,11 @@ Partial Public Class GestioneBilancioForm
     ''' <summary>
     ''' This runs on every validation of the holding lookup and overwrites whatever chkPredefinito
     ''' held. The flag becomes T only when no other default statement exists with the same
-    ''' CodStruttura and Tipo in the same scope. It is recomputed only for Ambito 0.
+    ''' CodStruttura and Tipo in the same scope. It is recomputed only for Ambito 0 or null.
     ''' </summary>
     Private Sub LookUpEditHolding_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles LookUpEditHolding.Validated
 
-        If prvTesteBilancio.Item("Ambito") = 0 Then
+        If prvTesteBilancio.Item("Ambito") Is DBNull.Value OrElse prvTesteBilancio.Item("Ambito") = 0 Then
             Dim drs() As DataRow
 
             If prvTesteBilancio.Item("PerConsolidare") Is DBNull.Value OrElse prvTesteBilancio.Item("PerConsolidare") = "F" Then
