@@ -521,6 +521,33 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' An intercompany adjustment exported to XML with all the balance's information comes back
+    ''' with its source and destination companies.
+    ''' </summary>
+    <Fact>
+    Public Sub RettificaIntercompanyReimportata()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Archivio.Esegui(Societa, "INSERT INTO RettificheTeste (BilancioID, Numero, Tipo, Descrizione, EffettoSuPN, EffettoSuU, Abilita) VALUES (100, 2, 100, 'Elisione crediti verso Società Due', 0, 0, 'T')", _
+                 "INSERT INTO RettificheRighe (Codice, BilancioID, Numero, Conto, Sottoconto, TipoConto, Dare, Avere, Escludi, CodAziendaDa, CodAziendaA) VALUES (900, 100, 2, '10', '002', 'S', 0, 50, 'F', 901, 902)")
+        Dim Xml As String = Path.Combine(Arc.Cartella, "Rettifiche.xml")
+        Try
+            Dim Messaggi As New Risposte(DialogResult.Yes, DialogResult.OK, DialogResult.OK)
+            Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
+                RispondiFile(Xml, 3)
+                Menu(f, "MIEsporta")
+                Menu(f, "MIImportaBil")
+                RispondiFile(Xml)
+                Clicca(f, "btnNuovo")
+            End Using
+            Messaggi.Stop()
+
+            Assert.Equal("901 902", Archivio.Righe(Societa, "SELECT CodAziendaDa, CodAziendaA FROM RettificheRighe WHERE BilancioID <> 100"))
+        Finally
+            Archivio.Esegui(Societa, "DELETE FROM RettificheRighe", "DELETE FROM RettificheTeste", "DELETE FROM Aziende")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Stampe, Trascodifica dati di bilancio: the viewer gets the report file of the program's
     ''' Report folder with each mapping and the amount of its account in the imported data.
     ''' </summary>

@@ -644,7 +644,7 @@ Public Class ImportaEsportaBilanci
                 'Sigla azienda a
                 If Not IsDBNull(RigaBilancio("SiglaAziendaA")) Then
                     If CodiciAziende.Contains(RigaBilancio("SiglaAziendaA")) Then
-                        RigaBilancio("CodAziendaDa") = CodiciAziende(RigaBilancio("SiglaAziendaA"))
+                        RigaBilancio("CodAziendaA") = CodiciAziende(RigaBilancio("SiglaAziendaA"))
                     Else
                         Throw New InvalidInputDataException("'Sigla azienda A'", RigaBilancio("SiglaAziendaA"))
                     End If
