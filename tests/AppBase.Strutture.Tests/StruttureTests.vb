@@ -509,4 +509,21 @@ Public Class StruttureTests
         Assert.Empty(Eccezioni)
     End Sub
 
+    ''' <summary>
+    ''' Two structures exported to XML and imported where each one's code is the other's: each
+    ''' replaces the structure of its name with its own lines.
+    ''' </summary>
+    <Fact>
+    Public Sub StruttureImportateConCodiciScambiati()
+        Programma.Esegui(Programma.Catalogo, _
+                 "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, TipoCE, CodTradDef, TabellaGlobale, EntitaLocale, TipoStruttura) VALUES (2, 'CEE', 'Bilancio CEE', 0, 1, 'T', 'T', 0)", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (2, '02', '000', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')")
+        Dim NomeFile As String = Path.Combine(Prg.Cartella, "Strutture.xml")
+        Call New ImpExpStrutture(Prg.Env).EsportaXML(NomeFile)
+        Programma.Esegui(Programma.Catalogo, "UPDATE StruttureTeste SET Codice = 3 WHERE Codice = 1", "UPDATE StruttureTeste SET Codice = 1 WHERE Codice = 2", "UPDATE StruttureTeste SET Codice = 2 WHERE Codice = 3")
+
+        Call New ImpExpStrutture(Prg.Env).ImportaXML(NomeFile)
+        Assert.Equal({"1 CEE 02", "2 BASE 01"}, Programma.Righe(Programma.Catalogo, "SELECT t.Codice, t.CodStruttura, r.Conto FROM StruttureTeste t INNER JOIN StruttureRighe r ON r.Codice = t.Codice ORDER BY t.Codice"))
+    End Sub
+
 End Class

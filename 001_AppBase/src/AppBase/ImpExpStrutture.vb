@@ -17,7 +17,7 @@ Public Class ImpExpStrutture
         Public Sub New(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal Name As String)
             MyBase.New(DataAdapterConn, Name)
             Me.FromString = "StruttureTeste ST INNER JOIN Traduzioni TR ON ST.CodTradDef=TR.Codice"
-            MyBase.FieldsNameList = "ST.Codice AS Codice,CodStruttura,DescStruttura,TipoCE,CodTradDef,StruttCompatibile,ST.TabellaGlobale AS TabellaGlobale,EntitaLocale,TR.Sigla"
+            MyBase.FieldsNameList = "ST.Codice AS Codice,CodStruttura,DescStruttura,TipoCE,CodTradDef,StruttCompatibile,ST.TabellaGlobale AS TabellaGlobale,ST.EntitaLocale AS EntitaLocale,TR.Sigla"
             _StruttureTeste = New AppDBBaseClass.StruttureTeste(DataAdapterConn, "StruttureTeste")
             _StruttureTeste.FieldsNameList = "Codice,CodStruttura,DescStruttura,TipoCE,CodTradDef,StruttCompatibile,TabellaGlobale,EntitaLocale"
             _StruttureTeste.ParameterType = AppDb.AppDbTable.ParameterTypeAvaiable.INTERNAL
@@ -196,6 +196,14 @@ Public Class ImpExpStrutture
         MyContatore = New AppDBBaseClass.Contatore(MyEnv.EnvConnGlobal.Conn, "ContatoreStrutture")
         ' The counter is loaded once before the loop, which draws new codes from it.
         MyContatore.GetCounter(2)
+        ' The codes read from the file are made negative first, so a code given below to an
+        ' earlier layout (from the counter or from a replaced layout) is never taken for a later
+        ' layout's code in the file.
+        For Each Tabella As DataTable In expds.Tables
+            For Each Riga As DataRow In Tabella.Rows
+                Riga("Codice") = -Riga("Codice")
+            Next
+        Next
         For Each CERow As DataRow In _StruttureTesteTab.GetDataTable.Rows
             ' Reset for each header, so a skip decided for one layout does not carry over to the
             ' next.
@@ -281,8 +289,8 @@ Public Class ImpExpStrutture
                 ' through its Sigla.
                 CERow("CodTradDef") = CodiciTraduzioni(CERow("Sigla"))
                 CERow("EntitaLocale") = "F"
-                ' Child rows still carry the code from the file, so they are found through
-                ' CodiceAnother, as CERow already holds the new code.
+                ' Child rows still carry the (negated) code from the file, so they are found
+                ' through CodiceAnother, as CERow already holds the new code.
                 For Each RigaSingola As DataRow In _StruttureRigheTab.SelectRow("Codice=" & CodiceAnother.ToString)         'aggiorna le righe della struttura
                     RigaSingola("Codice") = NuovoCodice
                     ' Styles are matched by name. A style missing in the target leaves the row
