@@ -21,4 +21,25 @@ Partial Public Class StruttureTests
         Assert.Empty(Eccezioni)
     End Sub
 
+    ''' <summary>
+    ''' A style stored without a text colour (shown black by the list) opens the font dialog of its
+    ''' font button on black.
+    ''' </summary>
+    <Fact>
+    Public Sub FontDiUnoStileSenzaColore()
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM Stili WHERE Codice > 0", _
+                 "INSERT INTO Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor) VALUES (1, 'Nota', 'Microsoft Sans Serif', 8.25, 'F', 'F', 'F', 'F', NULL, NULL)")
+        Invoca(Principale, "F7")
+        Dim s As AppBase.Stili = Figlia(Of AppBase.Stili)(Principale)
+        Dim Colore As Color = Color.White
+        AlProssimo("DialogForm", Sub(d As Form)
+                                     Colore = CType(Campo(s, "FontDialog1"), FontDialog).Color
+                                     d.DialogResult = DialogResult.Cancel
+                                 End Sub)
+        Invoca(s, "Font_ButtonClick", s, New DorleMex.XtraEditors.Controls.ButtonClickEventArgs(0, 0, 0))
+        Assert.Equal(Color.Black.ToArgb, Colore.ToArgb)
+        s.Close()
+        Assert.Empty(Eccezioni)
+    End Sub
+
 End Class

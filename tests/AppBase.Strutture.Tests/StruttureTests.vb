@@ -482,6 +482,37 @@ Public Class StruttureTests
     End Sub
 
     ''' <summary>
+    ''' A squaring parameter held by a sub-account cannot be chosen for another sub-account of the
+    ''' same account; a sub-account keeps its own.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametroGiaUsatoDaUnAltroSottoconto()
+        Programma.Esegui(Programma.Catalogo, "DELETE FROM ParametriVociConto", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (2, 10, 'Stato patrimoniale', NULL, NULL, NULL)", _
+                 "INSERT INTO ParametriVociConto (Tipo, CodiceDb, Descrizione, Categoria, UsaInConto, UsaInSottoconto) VALUES (1, 101, 'Totale crediti', 10, 'T', 'T')", _
+                 "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (1, '01', '001', 'C', 'A', 101, 'F', 'F', '+', 0, -1, -1, 'F'), (1, '01', '002', 'C', 'A', 0, 'F', 'F', '+', 0, -1, -1, 'F')")
+        Dim r As StruttureRighe = ApriRighe()
+        Dim Testi As New List(Of String)
+        r.ListGrid.GridView2.SetMasterRowExpanded(0, True)
+        For Each Riga As Integer In {1, 0}
+            ClicRiga(r, r.ListGrid.ChildView, Riga)
+            Clicca(r, "Modifica")
+            Scrivi(r, "SCategoria", 10)
+            Invoca(r, "SCategoria_CloseUp", r, Nothing)
+            Scrivi(r, "SQuadratura", 101)
+            Dim Chiusura As New System.ComponentModel.CancelEventArgs
+            If Riga = 1 Then RispondiInOrdine(Testi, DialogResult.OK)
+            Invoca(r, "SQuadratura_QueryCloseUp", r, Chiusura)
+            Attendi(300)
+            Assert.Equal(Riga = 1, Chiusura.Cancel)
+            Clicca(r, "Annulla")
+        Next
+        Assert.Equal({"Il parametro di quadratura Totale crediti è già assegnato a 01 001."}, Testi.ToArray)
+        r.Close()
+        Assert.Empty(Eccezioni)
+    End Sub
+
+    ''' <summary>
     ''' A user of the Users group sees on the Strutture screen only the structure given to him in
     ''' Utenti › Strutture; the administrator sees every structure.
     ''' </summary>

@@ -83,8 +83,8 @@ Public Class Stili
         StileFont = StileFont Or System.Drawing.FontStyle.Strikeout
       End If
       ' The stored colour must be three comma-separated integers "r,g,b", since each part goes
-      ' through CInt.
-      FontColor = Split(prvStili("ForeColor"), ",")
+      ' through CInt; a null colour is black, as RowChanged shows it.
+      FontColor = Split(IIf(IsDBNull(prvStili("ForeColor")), "0,0,0", prvStili("ForeColor")), ",")
       Dim FontSel As System.Drawing.Font
       FontSel = New System.Drawing.Font(prvStili("NomeFont").ToString, prvStili("SizeFont"), StileFont)
       FontDialog1.Font = FontSel

@@ -56,9 +56,9 @@ Partial Public Class StruttureRighe
                 Exit Sub
             Else
                 Dim m1 As DEStruttureRighe = StruttSottoConti
-                ' Counts only sub-account rows whose Conto and Sottoconto both differ from the
-                ' edited row, and any account row holding the parameter blocks the choice.
-                MyWhere = "Parametro=" & SQuadratura.EditValue & " AND Conto<>'" & Conto.EditValue & "' AND Sottoconto<>'" & SottoConto.EditValue & "'"
+                ' Counts every sub-account row but the edited one, and any account row holding
+                ' the parameter blocks the choice.
+                MyWhere = "Parametro=" & SQuadratura.EditValue & " AND (Conto<>'" & SConto.EditValue & "' OR Sottoconto<>'" & SSottoConto.EditValue & "')"
                 MyRows = m1.SelectRow(MyWhere)
                 If MyRows.Length > 0 Then
                     MsgBox(AppEnv.ReplaceSTR(ResourceMgr.GetObject("ErrorMsg_5"), New String() {Me.SQuadratura.Text, MyRows(0).Item("Conto") & " " & MyRows(0).Item("SottoConto")}), MsgBoxStyle.Information)
