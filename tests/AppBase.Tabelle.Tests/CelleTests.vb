@@ -348,6 +348,55 @@ Public Class CelleTests
         End Using
     End Sub
     ''' <summary>
+    ''' A double click on the window deletes the focused row only after the same question as the
+    ''' menu's Elimina riga.
+    ''' </summary>
+    <Fact>
+    Public Sub DoppioClicSullaFinestra_ChiedeConfermaPrimaDiEliminare()
+        Tabella(916)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 916, Elenco)
+            Try
+                Vista(Celle).FocusedRowHandle = 2
+                Application.DoEvents()
+                GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Celle, New Object() {EventArgs.Empty})
+                Application.DoEvents()
+                Assert.Equal("Sei sicuro di voler eliminare la riga corrente?", Risposte.Messaggi.Single)
+                Assert.Equal(3, CInt(Archivio.Valore(Archivio.Azienda, "SELECT NumRighe FROM TabelleTesta WHERE Codice = 916")))
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
+    ''' The column of a cell typed as letters gives its position as the view's headings count
+    ''' them: A is 1, Z 26, AA 27, AB 28, BA 53.
+    ''' </summary>
+    <Fact>
+    Public Sub ColonnaInLettere_PosizioneDellaColonna()
+        Tabella(917)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 917, Elenco)
+            Try
+                Schermo.Premi(Celle, "CmdToolBar", "Modifica")
+                Dim Posizioni As New List(Of Integer)
+                For Each Lettere As String In {"A", "Z", "AA", "AB", "BA"}
+                    Schermo.Scegli(Celle, "DescCol", Lettere)
+                    Posizioni.Add(Schermo.Campo(Celle, "prvCelle").Item("PosCol"))
+                Next
+                Assert.Equal({1, 26, 27, 28, 53}, Posizioni.ToArray)
+                Schermo.Premi(Celle, "ConfToolBar", "Annulla")
+                Assert.Empty(Risposte.Messaggi)
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
     ''' A stored merge of A2:A3 is drawn by the view over its cells: the text of A2 is painted inside
     ''' the two cells, not in the band of the column headings above them.
     ''' </summary>

@@ -228,14 +228,13 @@ End_Label:
                 e.Cancel = True
                 Exit For
             Else
-                ' Letters are weighted from the left, so the first letter is the lowest digit. "B"
-                ' gives 1 and "AB" gives 0 + 1*26 = 26, and PosCol stores the sum plus one, here 2
-                ' and 27.
-                ValCol = ValCol + (Asc(Char.ToUpper(str.Chars(k))) - 65) * (26 ^ k)
+                ' Letters are read as the view's column headings count them, the first letter
+                ' the highest digit and A worth 1: "B" gives 2, "AA" 1*26 + 1 = 27 and "AB" 28.
+                ValCol = ValCol * 26 + (Asc(Char.ToUpper(str.Chars(k))) - 64)
             End If
         Next
 
-        prvCelle.Item("PosCol") = ValCol + 1
+        prvCelle.Item("PosCol") = ValCol
 
     End Sub
 

@@ -188,7 +188,7 @@ Partial Public Class TabelleCelle
     End Sub
 
     Private Sub TabelleCelle_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
-        EliminaRighe(prvPosRiga + 1, 1)
+        If MsgBox("Sei sicuro di voler eliminare la riga corrente?", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then EliminaRighe(prvPosRiga + 1, 1)
     End Sub
 
     ''' <summary>
