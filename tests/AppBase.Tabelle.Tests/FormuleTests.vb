@@ -111,6 +111,20 @@ Public Class FormuleTests
     End Sub
 
     ''' <summary>
+    ''' A style stored without a text colour, which the styles screen shows black, does not stop a
+    ''' table from opening.
+    ''' </summary>
+    <Fact>
+    Public Sub Valori_ConUnoStileSenzaColore()
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM Stili WHERE Codice = 9", _
+            "INSERT INTO Stili (Codice, Nome, NomeFont, SizeFont, Grassetto, Corsivo, Sottolineato, Barrato, BackColor, ForeColor) VALUES (9, 'Nota', 'Microsoft Sans Serif', 8.25, 'F', 'F', 'F', 'F', NULL, NULL)")
+        Tabella(934)
+        Cella(934, 1, 1, 3, 10)
+        Dim Celle As ImpExpData.DETabellaCelle = Nothing
+        Assert.Equal(10D, CDec(Calcola(Archivio.Accedi(), 934, Celle).GetTable.Rows(0)(0)))
+    End Sub
+
+    ''' <summary>
     ''' What a formula gives decides the content type of the cell written with it: a number, a text,
     ''' nothing (an account not in the balance), or not a formula at all.
     ''' </summary>

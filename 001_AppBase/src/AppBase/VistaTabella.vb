@@ -1322,8 +1322,8 @@ Public Class VistaTabella
                 If StyleTable("Barrato") = "T" Then MyStyleFont = MyStyleFont Or FontStyle.Strikeout
                 TmpStyle.Font = New Font(StyleTable("NomeFont").ToString, StyleTable("SizeFont"), MyStyleFont)
                 ' Colours are stored as "R,G,B" text with each part 0 to 255, so "255,0,0" is red.
-                ' A null BackColor becomes 0,0,0.
-                StrArray = Split(StyleTable("ForeColor"), ",")
+                ' A null ForeColor or BackColor becomes 0,0,0.
+                StrArray = Split(IIf(IsDBNull(StyleTable("ForeColor")), "0,0,0", StyleTable("ForeColor")), ",")
                 TmpStyle.ForeColor = Color.FromArgb(StrArray(0), StrArray(1), StrArray(2))
                 TmpStyle.ForeColorBrush = New SolidBrush(TmpStyle.ForeColor)
                 StrArray = Split(IIf(IsDBNull(StyleTable("BackColor")), "0,0,0", StyleTable("BackColor")), ",")
