@@ -489,7 +489,7 @@ Public Class BilancioRettificato
                         ' RettificaImporto, so values set from balance variations are not
                         ' overwritten by their formulas.
                         If Not (Not RigheConti.Item("RettificaImporto") Is DBNull.Value AndAlso RigheConti.Item("RettificaImporto") <> 0) Then
-                            RigheConti.Item("Importo") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, RisultatoFormula, IIf(RigheConti.Item("Decimali") Is DBNull.Value OrElse RigheConti.Item("Decimali") < 0, CifreDecimaliCSD, RigheConti.Item("Decimali")))
+                            RigheConti.Item("Importo") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, RisultatoFormula, IIf(RigheConti.Item("Decimali") Is DBNull.Value OrElse RigheConti.Item("Decimali") < 0, CifreDecimaliCPD, RigheConti.Item("Decimali")))
                         End If
                     End If
                     FormuleBilancio.GetNextRow()
