@@ -129,6 +129,39 @@ Public Class DocumentiTests
         f.Close()
         Main.Close()
     End Sub
+
+    ''' <summary>A company whose default balance has no note is passed over; the other company's note is still written.</summary>
+    <Fact>
+    Public Sub GenerazioneDocumenti_BilancioSenzaNotaSaltato()
+        Dim Db782 As String = Programma.Database(Programma.AltraAzienda)
+        Rettificato.Crea(Prg, Db782, 41, Programma.AltraAzienda)
+        Programma.Esegui(Db782, "DELETE FROM Nota WHERE Codice IN (951, 952)",
+                   "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (951, 'Nota integrativa', 41, '\Documenti\A782\Note\Nota951.rtf', 1, 1, 1)")
+        Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi Nota.\par}")
+        Scrivi("\Documenti\A782\Nota.Dotx", "{\rtf1\ansi Beta Srl\par}")
+        Bilancio.Crea(Db, 35, TipoArrotondamento.Su_Conto, 2, "EUR")
+        Programma.Esegui(Db, "UPDATE BilanciTeste SET Predefinito = 'F'", "UPDATE BilanciTeste SET Predefinito = 'T' WHERE Codice = 35")
+        Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Nota integrativa (951).Docx")
+        If File.Exists(Documento) Then File.Delete(Documento)
+        Programma.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = 1, Tipo = 1 WHERE Codice IN (781, 782)")
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As New StampaWord
+        Try
+            f.MdiParent = Main
+            f.AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+            f.Show()
+            Attendi()
+            Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
+            CType(Membro(f, "Avanti"), Button).PerformClick()
+            Attendi()
+            Assert.Contains("Fine generazione", Messaggio.ToString)
+            Assert.Equal("Beta Srl|Nota.", Testo(Documento))
+        Finally
+            Programma.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = NULL, Tipo = NULL WHERE Codice = 781")
+            f.Close()
+            Main.Close()
+        End Try
+    End Sub
     ''' <summary>
     ''' A table of the balance in the note (Tabella Bilancio) keeps in the .docx the width of its column A
     ''' (4 cm, as Righe/Colonne stores it); column B takes the rest of the 16 cm between the margins.

@@ -328,10 +328,11 @@ Public Class StampaWord
                         NotaScelta.GetTable()
                         RowNote = NotaScelta.GetCurrentRow
                     End If
-                    ' The template path comes from the note's NomeFile under AppEnv.Path. If it
-                    ' fails to load, the document is skipped but still counted in the progress.
-                    dest = New ToWord(AppEnv.Path & RowNote.Item("NomeFile"))
-                    If Not dest.DocumentError Then
+                    ' The template path comes from the note's NomeFile under AppEnv.Path. If the
+                    ' statement has no note, or the file fails to load, the document is skipped but
+                    ' still counted in the progress.
+                    If RowNote IsNot Nothing Then dest = New ToWord(AppEnv.Path & RowNote.Item("NomeFile"))
+                    If RowNote IsNot Nothing AndAlso Not dest.DocumentError Then
                         SezioniSelezionate = New DESelezionaSezioni(EnvLocalTmp.Conn, "SelezionaSezioni", RowNote.Item("Codice"))
                         SezioniSelezionate.GetTable()
                         Dim Aziende As New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "Aziende")
