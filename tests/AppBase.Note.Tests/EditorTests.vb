@@ -282,6 +282,41 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
+    ''' The same picker with a second company (whose database holds only balance heads) expanded after
+    ''' the first: the first company's table, chosen once its balances are listed again, still comes.
+    ''' </summary>
+    <Fact>
+    Public Sub TabellaGenerica_SceltaDopoUnAltraSocieta()
+        Dim Scelta As DataRow = Nothing
+        Ambiente.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
+        Ambiente.Esegui("", "CREATE DATABASE Merger874")
+        Try
+            Ambiente.Esegui("Merger874", "CREATE TABLE BilanciTeste (Codice int NOT NULL, DescBilancio nvarchar(255) NULL, Periodo int NULL, CodStruttura int NULL, Tipo int NULL)")
+            Ambiente.Esegui(Ambiente.Catalogo, "INSERT INTO Aziende (Codice, CodAzienda, RagioneSociale, TabellaGlobale) VALUES (874, 'NT2', 'Note Test Due', 'T')")
+            Using Tabelle As New SelezionaTabelleNota
+                Tabelle.AppEnv = Amb.NuovoAppEnv()
+                Tabelle.CodiceStruttura = -1
+                AddHandler Tabelle.SelectedRow, Sub(ByRef Row As DataRow, ByRef SrcConn As EnvConn, ByVal OrientamentoStampa As Boolean, ByVal AutoFitWindow As Boolean) Scelta = Row
+                AllaProssima("SelezionaTabelleNota", Sub(f)
+                                                         Dim Griglia As AppComponents.AppGrid = Campo(Of AppComponents.AppGrid)(f, "AppGrid1")
+                                                         For Each Riga As Integer In {0, 1, 0}
+                                                             Griglia.GridView2.SetMasterRowExpanded(Riga, True)
+                                                         Next
+                                                         Griglia.ChildView("AziendePeriodi").SetMasterRowExpanded(0, True)
+                                                         Griglia.ChildView("PeriodiBilanci").SetMasterRowExpanded(0, True)
+                                                         DoppioClic(Griglia, 3)
+                                                     End Sub)
+                Tabelle.ShowDialog()
+                Assert.Equal("Bilancio 2024", Tabelle.Descrizione_Bilancio)
+            End Using
+        Finally
+            Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM Aziende WHERE Codice = 874")
+            Ambiente.Esegui("", "DROP DATABASE Merger874")
+        End Try
+        Assert.Equal("CRED 873", Scelta("CodInterno") & " " & Scelta("CodAzienda"))
+    End Sub
+
+    ''' <summary>
     ''' The editor's colour popup: the left button pressed between two cells and released on a preset
     ''' cell picks that cell's colour.
     ''' </summary>

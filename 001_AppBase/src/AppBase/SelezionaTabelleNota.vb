@@ -342,9 +342,9 @@ Partial Public Class SelezionaTabelleNota
         Dim GV As GridView = CType(sender, GridView)
         Dim r As DataRow = GV.GetDataRow(GV.FocusedRowHandle)
         If r IsNot Nothing Then
-            ' The statement must be in prvTesteBilanciTemp, which holds only the company loaded
-            ' last. Index (0) raises an error when no row matches.
-            Descrizione_Bilancio = prvTesteBilanciTemp.SelectRow("Codice = '" & r("BilancioID") & "'")(0)("DescBilancio")
+            ' The statement is looked up by its code and company among those of every company
+            ' expanded so far.
+            Descrizione_Bilancio = prvTesteBilanci.SelectRow("Codice = '" & r("BilancioID") & "' AND CodAzienda = " & r("CodAzienda"))(0)("DescBilancio")
             Dim new_periodo As DataRow = prvPeriodiTmp.SelectRow("Codice = '" & r("Periodo") & "'")(0)
             Descrizione_Periodo = new_periodo("Mese").ToString & "/" & new_periodo("Esercizio").ToString
             ' Casting CheckState to Boolean gives False only for Unchecked; Indeterminate counts
