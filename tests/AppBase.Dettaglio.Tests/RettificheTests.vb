@@ -82,6 +82,21 @@ Public Class RettificheTests
         Main.Close()
     End Sub
 
+    ''' <summary>The account picker of a balance, limited to two parameters, lists the balance's accounts that carry them.</summary>
+    <Fact>
+    Public Sub SelezionaConto_ContiDelBilancioConIParametri()
+        Bilancio.Crea(Programma.Database(Programma.Azienda), 14, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Using s As New SelezionaConto
+            s.AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+            s.BilancioID = 14
+            s.CodiceTraduzione = 1
+            s.SwitchParametro = "19,20"
+            s.Show()
+            Attendi()
+            Assert.Equal({"15 000", "25 000"}, CType(Membro(s, "RigheConti"), DESelezionaConto).GetDataTable.Rows.Cast(Of DataRow).Select(Function(r) r("Conto") & " " & r("Sottoconto")).ToArray)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' An adjustment copied from a balance of another company: the balance is picked among the
     ''' companies' balances, the adjustment among that balance's ones, and it comes in under a new

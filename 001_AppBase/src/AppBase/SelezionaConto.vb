@@ -96,8 +96,8 @@ Public Class SelezionaConto
                 RigheConti = New DESelezionaConto(AppEnv.EnvConnLocal.Conn, "Conti", False, BilancioID, CodiceTraduzione, DESelezionaConto.TipoConto.Conto, TipoContoParametro)
                 RigheSottoConti = New DESelezionaConto(AppEnv.EnvConnLocal.Conn, "SottoConti", False, BilancioID, CodiceTraduzione, DESelezionaConto.TipoConto.SottoConto, TipoContoParametro)
             Else
-                RigheConti = New DESelezionaConto(AppEnv.EnvConnGlobal.Conn, "Conti", False, BilancioID, CodiceTraduzione, SwitchParametro, DESelezionaConto.TipoConto.Conto)
-                RigheSottoConti = New DESelezionaConto(AppEnv.EnvConnGlobal.Conn, "SottoConti", False, BilancioID, CodiceTraduzione, SwitchParametro, DESelezionaConto.TipoConto.SottoConto)
+                RigheConti = New DESelezionaConto(AppEnv.EnvConnLocal.Conn, "Conti", False, BilancioID, CodiceTraduzione, SwitchParametro, DESelezionaConto.TipoConto.Conto)
+                RigheSottoConti = New DESelezionaConto(AppEnv.EnvConnLocal.Conn, "SottoConti", False, BilancioID, CodiceTraduzione, SwitchParametro, DESelezionaConto.TipoConto.SottoConto)
             End If
         End If
 
