@@ -202,6 +202,23 @@ Public Class NotaTests
         Assert.Equal("Il bilancio chiude in utile." & vbLf & "< Tabella : CRED >", Testo.Text.TrimEnd(ControlChars.Lf))
     End Sub
 
+    ''' <summary>A note is exported while two structures of the global database share one code.</summary>
+    <Fact>
+    Public Sub NotaEsportata_DueStruttureConLoStessoCodice()
+        Dim FileNota As String = Path.Combine(Amb.Cartella, "Nota700S.xml")
+        File.Delete(FileNota)
+        NotaEsistente()
+        Ambiente.Esegui(Ambiente.Catalogo, "INSERT INTO StruttureTeste (Codice, CodStruttura, DescStruttura, CodTradDef, TabellaGlobale) VALUES (3, 'S1', 'Copia', 1, 'T')")
+        Try
+            Using Finestra As Nota = ApriNote(Amb.NuovoAppEnv())
+                Finestra.Esporta(FileNota)
+            End Using
+        Finally
+            Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM StruttureTeste WHERE Codice = 3")
+        End Try
+        Assert.True(File.Exists(FileNota))
+    End Sub
+
     ''' <summary>
     ''' Strutture › Note standard: a standard note of structure 1 made in the global database, its text typed in
     ''' the editor; a new note of balance 10 chosen with it gets that text.

@@ -63,7 +63,7 @@ Public Class ImportaEsportaNota
         StruttureTeste.GetTable()
         Dim Riga As DataRow
         For Each Riga In StruttureTeste.GetDataTable.Rows
-            If Not CodiciStruttureTeste.Contains(Riga("Codice")) Then
+            If Not CodiciStruttureTeste.Contains(Riga("CodStruttura")) Then
                 CodiciStruttureTeste.Add(Riga("CodStruttura"), Riga("Codice"))
             End If
         Next
