@@ -96,7 +96,7 @@ Public Class ImportaEsportaBilanci
         TabStruttureTeste.GetTable()
 
         For Each Riga As DataRow In TabStruttureTeste.GetDataTable.Rows
-            If Not CodiciStruttureTeste.Contains(Riga("Codice")) Then
+            If Not CodiciStruttureTeste.Contains(Riga("CodStruttura")) Then
                 CodiciStruttureTeste.Add(Riga("CodStruttura"), Riga("Codice"))
             End If
         Next
