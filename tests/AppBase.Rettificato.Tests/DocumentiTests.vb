@@ -26,6 +26,21 @@ Public Class DocumentiTests
         Return Text.RegularExpressions.Regex.Replace(Xml, "<[^>]*>", "").Trim("|"c)
     End Function
 
+    ''' <summary>
+    ''' Generazione Documenti as F25 opens it, run with Avanti on the rows it selects; the message
+    ''' that ends it is returned.
+    ''' </summary>
+    Private Function Genera(ByVal f As StampaWord, ByVal Main As Form) As String
+        f.MdiParent = Main
+        f.AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        f.Show()
+        Attendi()
+        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
+        CType(Membro(f, "Avanti"), Button).PerformClick()
+        Attendi()
+        Return Messaggio.ToString
+    End Function
+
     ''' <summary>A file of the program's folder, written as RTF (the Word templates of the companies, the notes).</summary>
     Private Sub Scrivi(ByVal Nome As String, ByVal Rtf As String)
         Dim File As String = Path.Combine(Prg.Cartella, Nome.TrimStart("\"c).Replace("\"c, Path.DirectorySeparatorChar))
@@ -147,14 +162,7 @@ Public Class DocumentiTests
         Dim Main As Form = FinestraPrincipale()
         Dim f As New StampaWord
         Try
-            f.MdiParent = Main
-            f.AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
-            f.Show()
-            Attendi()
-            Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
-            CType(Membro(f, "Avanti"), Button).PerformClick()
-            Attendi()
-            Assert.Contains("Fine generazione", Messaggio.ToString)
+            Assert.Contains("Fine generazione", Genera(f, Main))
             Assert.Equal("Beta Srl|Nota.", Testo(Documento))
         Finally
             Programma.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = NULL, Tipo = NULL WHERE Codice = 781")
@@ -185,15 +193,7 @@ Public Class DocumentiTests
         If File.Exists(Documento) Then File.Delete(Documento)
         Dim Main As Form = FinestraPrincipale()
         Dim f As New StampaWord
-        f.MdiParent = Main
-        f.AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
-        f.Show()
-        Attendi()
-        Dim Messaggio As Text.StringBuilder = RispondiAlMessaggio(DialogResult.OK)
-        CType(Membro(f, "Avanti"), Button).PerformClick()
-        Attendi()
-
-        Assert.Contains("Fine generazione", Messaggio.ToString)
+        Assert.Contains("Fine generazione", Genera(f, Main))
         Dim Xml As String
         Using Zip As ZipArchive = ZipFile.OpenRead(Documento)
             Using Lettore As New StreamReader(Zip.GetEntry("word/document.xml").Open)
