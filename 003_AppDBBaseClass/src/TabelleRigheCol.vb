@@ -44,8 +44,9 @@ Public Class TabelleRigheCol
     Public Property WhereString() As String
         Get
             ' Drops the 13-character "Tipo='R' And " or "Tipo='C' And " prefix that the setter
-            ' adds.
-            Return MyBase.WhereString.Substring(13)
+            ' adds; the constructor's bare "Tipo='R'" gives "". Tutto adds no prefix.
+            If prvTipo = TabelleRigheCol.Tipo.Tutto Then Return MyBase.WhereString
+            Return Mid(MyBase.WhereString, 14)
         End Get
 
         Set(ByVal Value As String)

@@ -17,6 +17,14 @@ Public Class TableClassTests
         Assert.Equal("SELECT * FROM TabelleRigheCol WHERE Tipo='C'", Build(Colonne, AppDbTable.AvaiableOperationType.DB_SELECT).CommandText)
     End Sub
 
+    <Fact>
+    Public Sub RowAndColumnFilterReadsBackWithoutTheType()
+        Assert.Equal("", New AppDBBaseClass.TabelleRigheCol(Conn, "Righe", AppDBBaseClass.TabelleRigheCol.Tipo.Riga).WhereString)
+        Dim Tutte As New AppDBBaseClass.TabelleRigheCol(Conn, "Tutte", AppDBBaseClass.TabelleRigheCol.Tipo.Tutto)
+        Tutte.WhereString = "Codice=5 And Tipo='R'"
+        Assert.Equal("Codice=5 And Tipo='R'", Tutte.WhereString)
+    End Sub
+
     ''' <summary>
     ''' TabelleCelleUnione fills the where markers of its cell table by integer index.
     ''' </summary>
