@@ -132,17 +132,17 @@ Public Class Tracciati
     End Function
 
     ''' <summary>
-    ''' Relies on Teste.WhereString already being "Codice=? AND Sequenza=?", so it must follow a
-    ''' two-key head load.
+    ''' Loads the rows and parameters of one sequence by Codice and Sequenza, whatever filter
+    ''' loaded the head.
     ''' </summary>
     Private Function GetStructureRP(ByVal codice As Integer, ByVal sequenza As Integer)
         'TracciatoRighe
-        Righe.WhereString = Teste.WhereString
+        Righe.WhereString = "Codice=? AND Sequenza=?"
         Righe.Param(0) = codice
         Righe.Param(1) = sequenza
         Righe.GetTable()
         'TracciatoParametri
-        Parametri.WhereString = Teste.WhereString
+        Parametri.WhereString = "Codice=? AND Sequenza=?"
         Parametri.Param(0) = codice
         Parametri.Param(1) = sequenza
         Parametri.GetTable()
