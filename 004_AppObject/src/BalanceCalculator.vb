@@ -6,8 +6,10 @@ Public Class BalanceCalculator
         ' When the flag is False the total stays 0.
         If ApplicaRegolaSuCapoConto Then
             ' Quotes are doubled so the prefix stays a literal in the filter. For example, prefix
-            ' "01" sums every row whose CodConto starts with "01".
-            TotaleFiltrato = Dati.Compute("SUM(" & CampoImporto & ")", "CodConto LIKE '" & Replace(CapoConto, "'", "''") & "%'")
+            ' "01" sums every row whose CodConto starts with "01". With no such row the sum is
+            ' DBNull and the total stays 0.
+            Dim Somma As Object = Dati.Compute("SUM(" & CampoImporto & ")", "CodConto LIKE '" & Replace(CapoConto, "'", "''") & "%'")
+            If Not IsDBNull(Somma) Then TotaleFiltrato = Somma
         Else
 
         End If

@@ -83,4 +83,14 @@ Public Class AnalizzatoreTests
         Assert.Equal(2D, CDec(Calcola("1+1")))
         Assert.Equal(Analizzatore.ErrorType.NO_ERROR, Formule.Errore)
     End Sub
+
+    <Fact>
+    Public Sub TotaleCapoConto_ZeroSenzaConti()
+        Dim Dati As New DataTable
+        Dati.Columns.Add("CodConto", GetType(String))
+        Dati.Columns.Add("Importo", GetType(Decimal))
+        Dati.Rows.Add("0101", 5D)
+        Assert.Equal(5D, BalanceCalculator.TotaleCapoConto(Dati, "Importo", "01", True))
+        Assert.Equal(0D, BalanceCalculator.TotaleCapoConto(Dati, "Importo", "02", True))
+    End Sub
 End Class
