@@ -205,4 +205,40 @@ Public Class DocumentiTests
         f.Close()
         Main.Close()
     End Sub
+
+    ''' <summary>
+    ''' A joined area of a note's table (columns 3 to 5 of six) holding column 4, hidden in print: once
+    ''' column 4 is gone the area spans columns 3 and 5 and column 6 keeps a cell of its own.
+    ''' </summary>
+    <Fact>
+    Public Sub GenerazioneDocumenti_UnioneConColonnaNascosta()
+        Dim Db782 As String = Programma.Database(Programma.AltraAzienda)
+        Rettificato.Crea(Prg, Db782, 41, Programma.AltraAzienda)
+        Programma.Esegui(Programma.Catalogo, "UPDATE Aziende SET StrutturaID = 1, Tipo = 1 WHERE Codice = 782")
+        Programma.Esegui(Db782, "DELETE FROM Nota WHERE Codice = 951", "DELETE FROM NotaCapitoli WHERE NotaID = 951",
+                   "INSERT INTO Nota (Codice, Descrizione, CodEntitaColl, NomeFile, Tipo, TipoBilRif, DivisaTabRif) VALUES (951, 'Nota integrativa', 41, '\Documenti\A782\Note\Nota951.rtf', 1, 1, 1)",
+                   "DELETE FROM TabelleTesta WHERE Codice = 9511", "DELETE FROM TabelleCelle WHERE Codice = 9511", "DELETE FROM TabelleRigheCol WHERE Codice = 9511", "DELETE FROM TabelleCelleUnione WHERE Codice = 9511",
+                   "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault, TipoBilRif) VALUES (9511, 'TAB2', 41, 'Unione', 2, 1, 1, 6, 0, 1, 1)",
+                   "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (9511, 1, 1, 1, -1, 'T', 0), (9511, 1, 2, 1, -1, 'T', 0), (9511, 1, 3, 1, -1, 'T', 0), (9511, 1, 4, 1, -1, 'T', 0), (9511, 1, 5, 1, -1, 'T', 0), (9511, 1, 6, 1, -1, 'T', 0)",
+                   "INSERT INTO TabelleRigheCol (Codice, Tipo, Posizione, TipoVisibilita, Bordo) VALUES (9511, 'C', 4, 2, 0)",
+                   "INSERT INTO TabelleCelleUnione (Codice, PosRiga, PosCol, Larghezza, Lunghezza) VALUES (9511, 1, 3, 3, 1)")
+        Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi < Tabella Bilancio : TAB2 >\par}")
+        Scrivi("\Documenti\A782\Nota.Dotx", "{\rtf1\ansi Beta Srl\par}")
+        Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Nota integrativa (951).Docx")
+        If File.Exists(Documento) Then File.Delete(Documento)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As New StampaWord
+        Assert.Contains("Fine generazione", Genera(f, Main))
+        Dim Xml As String
+        Using Zip As ZipArchive = ZipFile.OpenRead(Documento)
+            Using Lettore As New StreamReader(Zip.GetEntry("word/document.xml").Open)
+                Xml = Lettore.ReadToEnd
+            End Using
+        End Using
+        ' Four cells: columns 1 and 2, the area of two, column 6.
+        Assert.Equal(4, Text.RegularExpressions.Regex.Matches(Xml, "<w:tc>").Count)
+        Assert.Equal({"2"}, Text.RegularExpressions.Regex.Matches(Xml, "<w:gridSpan w:val=""(\d+)""").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToArray)
+        f.Close()
+        Main.Close()
+    End Sub
 End Class

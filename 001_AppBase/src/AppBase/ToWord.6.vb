@@ -38,15 +38,15 @@ Partial Public Class ToWord
         HideColSx = _HideColSx
     End Function
     ''' <summary>
-    ''' Counts the columns hidden in print from PosCol to NumCol - 1, and returns 0 when that range
-    ''' is empty.
+    ''' Counts the columns hidden in print among the NumCol columns from PosCol, i.e. from PosCol to
+    ''' PosCol + NumCol - 1.
     ''' </summary>
     Private Function HideColDx(ByVal PosCol As Integer, ByVal NumCol As Integer, ByVal VistaTabella As VistaTabella) As Integer
         Dim i As Integer
         Dim _HideColDx As Integer = 0
 
 
-        For i = PosCol To NumCol - 1
+        For i = PosCol To PosCol + NumCol - 1
             If VistaTabella.LeggiTipoVisibilita(AppDBBaseClass.TabelleRigheCol.Tipo.Colonna, i) = DETabelleRigheCol.TipoVisibilita.NonInStampa Then
                 _HideColDx = _HideColDx + 1
             End If
