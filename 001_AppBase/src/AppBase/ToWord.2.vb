@@ -530,9 +530,11 @@ Partial Public Class ToWord
 
         Catch ex As Exception
 
-            ' A failure of Quit itself is swallowed so that the error message below is still
-            ' shown.
-            Try : WW.Application.Quit() : Catch : End Try
+            ' Word is quit only when this method started it; a reused Word keeps its documents. A
+            ' failure of Quit itself is swallowed so that the error message below is still shown.
+            If IsWobjNew Then
+                Try : WW.Application.Quit() : Catch : End Try
+            End If
 
             MsgBox("Si sono verificati degli errori durante la generazione del documento." & vbLf & ex.Message, MsgBoxStyle.Critical)
 
