@@ -244,8 +244,28 @@ Public Class TracciatiTests
         Assert.Equal("CodConto 2 10|Descrizione 3 10|Importo 4 1", Archivio.Righe(Archivio.Catalogo, "SELECT R.NomeCampoInt, R.CampoExtDa, R.TipoCampoInt FROM Tracciati_Righe R JOIN Tracciati_Teste T ON T.Codice = R.Codice WHERE T.Descrizione = 'Saldi ritoccati' ORDER BY R.NomeCampoInt"))
     End Sub
 
+    ''' <summary>
+    ''' Two fields of an expandable layout saved together, one changed in the list and the one on
+    ''' screen edited; the definition gives the one on screen a source name and the other none: each
+    ''' gets the source name its own definition gives.
+    ''' </summary>
+    <Fact>
+    Public Sub CampiEspansiSalvatiInsieme()
+        Archivio.Esegui(Archivio.Catalogo, "INSERT INTO TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (901, 'A', 'Con nome', 10, 'F', 'F', 'T', '7')", _
+                        "INSERT INTO TracciatiDefCampi (Codice, Nome, Descrizione, Tipo, Necessario, Chiave, ValoriNull, NomeCampoExt) VALUES (901, 'B', 'Senza nome', 10, 'F', 'F', 'T', NULL)")
+        Using Righe As New TracciatiRighe(Env.EnvLanguage) With {.AppEnv = Env, .CodiceDefinizione = 901, .CodiceTracciato = 800, .Sequenza = 1, .EspandiTracciato = True}
+            Righe.Show()
+            Application.DoEvents()
+            Righe.ListGrid.GridView2.GetDataRow(1)("CampoExtDa") = 2
+            Clicca(Righe, "Modifica")
+            Scrivi(Campo(Righe, "CampoExtDa"), 1)
+            Conferma(Righe)
+        End Using
+        Assert.Equal("A 07|B 8", Archivio.Righe(Archivio.Catalogo, "SELECT NomeCampoInt, NomeCampoExt FROM Tracciati_Righe WHERE Codice = 800 ORDER BY NomeCampoInt"))
+    End Sub
+
     ''' <summary>The layouts and structure tables the tests made go, with their fields and parameters.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM TabelleTesta WHERE Tipo = -2 AND CodInterno = 'CRED'", "DELETE FROM Tracciati_Righe WHERE Codice < 900", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice < 900", "DELETE FROM Tracciati_Teste WHERE Codice < 900")
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM TracciatiDefCampi WHERE Codice = 901", "DELETE FROM TabelleTesta WHERE Tipo = -2 AND CodInterno = 'CRED'", "DELETE FROM Tracciati_Righe WHERE Codice < 900", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice < 900", "DELETE FROM Tracciati_Teste WHERE Codice < 900")
     End Sub
 End Class

@@ -268,7 +268,7 @@ Public Class TracciatiRighe
                 If IsDBNull(Rows(I).Item("Codice")) Then
                     Rows(I).Item("Codice") = CodiceTracciato
                     Rows(I).Item("Sequenza") = Sequenza
-                    If EspandiTracciato And IsDBNull(prvDef("NomeCampoExtDef")) Then
+                    If EspandiTracciato And IsDBNull(Rows(I).Item("NomeCampoExtDef")) Then
                         ' The new source field name is one above the highest of NomeCampoExt and
                         ' NomeCampoExtDef. With 7 and 5 it becomes "8".
                         Rows(I).Item("NomeCampoExt") = CStr(CInt(TrovaMax(prvDef.GetDataTable.Select("NOT NomeCampoExt IS NULL"))) + 1)
