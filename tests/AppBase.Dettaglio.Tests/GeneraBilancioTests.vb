@@ -71,6 +71,21 @@ Public Class GeneraBilancioTests
         Next
     End Sub
 
+    ''' <summary>A mapping deleted and not yet saved is left out of the totals by sub-account.</summary>
+    <Fact>
+    Public Sub CalcolaTotali_TrascodificaEliminataNonSalvata()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Bilancio.Crea(Db, 9, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Dim Trascodifica As New TrascodificaValorizzata(Env.EnvConnLocal.Conn, "Trascodifica", 9)
+        Trascodifica.GetTable()
+        Trascodifica.SelectRow("ContoDatiBil = 'C102'")(0).Delete()
+
+        Dim Totali As DataTable = Trascodifica.CalcolaTotali(Env.EnvConnGlobal.Conn)
+        Assert.Equal({"10 001 100.40", "20 001 180.30", "30 001 100.00", "30 002 20.50", "40 001 60.25", "50 001 80.75"}, _
+                     Array.ConvertAll(Totali.Select(), Function(r) r("Conto") & " " & r("SottoConto") & " " & CDec(r("Importo")).ToString("0.00", Globalization.CultureInfo.InvariantCulture)))
+    End Sub
+
     ''' <summary>An entry of another origin for the same companies stays as it was entered, however often the figures are generated.</summary>
     <Fact>
     Public Sub GeneraPD_PosteIntercompany_VoceDiAltraOrigineResta()

@@ -377,7 +377,7 @@ Public Class TrascodificaValorizzata
             conta = conta + 1
             ' A result row is closed when the Conto/SottoConto pair changes or the rows run out.
             ' This depends on the view's sort order.
-            If conta >= prvOrdinePerConto.Table.Rows.Count OrElse (prvOrdinePerConto(conta).Item("SottoConto") <> TmpSottoConto Or prvOrdinePerConto(conta).Item("Conto") <> TmpConto) Then
+            If conta >= prvOrdinePerConto.Count OrElse (prvOrdinePerConto(conta).Item("SottoConto") <> TmpSottoConto Or prvOrdinePerConto(conta).Item("Conto") <> TmpConto) Then
                 Rows = prvResult.NewRow()
 
                 Rows.Item("Conto") = TmpConto
@@ -387,7 +387,7 @@ Public Class TrascodificaValorizzata
                 Rows.Item("NumeroPosteInter") = NumeroPosteInter
                 prvResult.Rows.Add(Rows)
 
-                If conta < prvOrdinePerConto.Table.Rows.Count Then
+                If conta < prvOrdinePerConto.Count Then
                     TmpConto = prvOrdinePerConto(conta).Item("Conto")
                     TmpSottoConto = prvOrdinePerConto(conta).Item("SottoConto")
                     Totale = 0
@@ -395,7 +395,7 @@ Public Class TrascodificaValorizzata
                     NumeroPosteInter = 0
                 End If
             End If
-        Loop While conta < prvOrdinePerConto.Table.Rows.Count
+        Loop While conta < prvOrdinePerConto.Count
 
         Return prvResult
     End Function
@@ -469,7 +469,7 @@ Public Class TrascodificaValorizzata
             End If
 
             conta = conta + 1
-            If conta >= prvOrdinePerConto.Table.Rows.Count OrElse (prvOrdinePerConto(conta).Item("SottoConto") <> TmpSottoConto Or prvOrdinePerConto(conta).Item("Conto") <> TmpConto) Then
+            If conta >= prvOrdinePerConto.Count OrElse (prvOrdinePerConto(conta).Item("SottoConto") <> TmpSottoConto Or prvOrdinePerConto(conta).Item("Conto") <> TmpConto) Then
                 Rows = prvResult.NewRow()
 
                 Rows.Item("Conto") = TmpConto
@@ -479,7 +479,7 @@ Public Class TrascodificaValorizzata
                 Rows.Item("NumeroPosteInter") = NumeroPosteInter
                 prvResult.Rows.Add(Rows)
 
-                If conta < prvOrdinePerConto.Table.Rows.Count Then
+                If conta < prvOrdinePerConto.Count Then
                     TmpConto = prvOrdinePerConto(conta).Item("Conto")
                     TmpSottoConto = prvOrdinePerConto(conta).Item("SottoConto")
                     Totale = 0
@@ -487,7 +487,7 @@ Public Class TrascodificaValorizzata
                     NumeroPosteInter = 0
                 End If
             End If
-        Loop While conta < prvOrdinePerConto.Table.Rows.Count
+        Loop While conta < prvOrdinePerConto.Count
 
         Return prvResult
     End Function
