@@ -70,6 +70,27 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
+    ''' Tabella after the picker of Tabella Bilancio was closed with no choice puts in a plain table tag.
+    ''' </summary>
+    <Fact>
+    Public Sub Tabella_DopoTabellaBilancioAnnullata()
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Ambiente.Esegui(Ambiente.Azienda, "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne) VALUES (9101, 'CRED', 10, 'Crediti', 2, 1, 2, 2)")
+        Using Note As Nota = ApriNote(Env)
+            Clicca(Note, "Testo")
+            Dim Editor As frmNota = Application.OpenForms.OfType(Of frmNota).Single
+            Editor.rtPad.Select(Editor.rtPad.TextLength, 0)
+            AllaProssima("SelezionaTabella", Sub(f) f.Close())
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "TabellaBilSoc"))
+            AllaProssima("SelezionaTabella", Sub(f) DoppioClic(Voce(Of AppComponents.AppGrid)(f, "ZoomGrid")))
+            Clicca(Voce(Of DorleMex.XtraBars.BarItem)(Editor, "Tabella"))
+            Assert.EndsWith("< Tabella : CRED >", Editor.rtPad.Text.TrimEnd(ControlChars.Lf))
+            Rispondi(DialogResult.No)
+            Editor.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' A section added in the sections window of the editor takes the next free number and appears in the
     ''' editor's list of sections.
     ''' </summary>

@@ -938,6 +938,7 @@ Public Class frmNota
         currZoom.ZoomGrid.ColumnCaptionList = "CodInterno;Codice"
         currZoom.ZoomGrid.ColumnWidthList = "70,200"
         currZoom.ShowDialog()
+        Insert_TabBilSoc = False
     End Sub
     Private Sub TabellaNota_ItemClick(ByVal sender As System.Object, ByVal e As DorleMex.XtraBars.ItemClickEventArgs) Handles TabellaNota.ItemClick
         SelTabelleNota = New SelezionaTabelleNota
