@@ -189,6 +189,25 @@ Public Class XBRLTests
     End Sub
 
     ''' <summary>
+    ''' The HTML of a note holds the table of its schedule, which is among the tables of the note's balance.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaHTML_ConLaTabellaDelProspetto()
+        Dim Codice As Integer
+        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Amb.NuovoAppEnv())
+            Codice = Finestra.NuovaNota("Nota XBRL 2024")
+            Ambiente.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '1500' WHERE NotaID = " & Codice & " AND TassonomiaID = 'TERRENI'")
+            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
+            Attendi()
+            Rispondi(DialogResult.OK)
+            Clicca(Righe, "HTML")
+            Righe.Close()
+        End Using
+
+        Assert.Contains(Format(1500, "#,##0"), File.ReadAllText(Path.Combine(Amb.Cartella, "Documenti", "NT1", "2024 12", "Nota XBRL 2024 (" & Codice & ").html")))
+    End Sub
+
+    ''' <summary>
     ''' A schedule row with no linked table (LinkTabella NULL, as a copied note leaves it) opens the schedule
     ''' on its cells, and its HTML button answers that no table is linked.
     ''' </summary>
@@ -217,6 +236,27 @@ Public Class XBRLTests
         End Using
 
         Assert.Equal("Nessuna tabella  collegata al prospetto.", Messaggio)
+    End Sub
+
+    ''' <summary>
+    ''' A company name with an ampersand comes out of the XBRL instance as it was written.
+    ''' </summary>
+    <Fact>
+    Public Sub IstanzaXBRL_DenominazioneConEcommerciale()
+        Dim Tassonomia As New DataTable
+        Tassonomia.Columns.Add("TassonomiaID")
+        Tassonomia.Columns.Add("TipoContenuto")
+        Tassonomia.Rows.Add("itcc-ci_DatiAnagraficiDenominazione", "A")
+        Dim Anagrafica As New DataTable
+        Anagrafica.Columns.Add("itcc-ci_DatiAnagraficiDenominazione")
+        Dim Istanza As New xbrl With {.TassonomiaBilancio = "itcc-ci", .ns_itcc_bilancio = "http://www.infocamere.it/itnn/fr/itcc/ci/2018-11-04", .TassonomiaBilancioTipo = "itcc-ci-t", .ns_itcc_bilancio_tipo = "http://t", _
+            .TassonomiaUnit = "iso4217", .ns_unit = "http://u", .UnitId = "EUR", .TassonomieRighe = Tassonomia, .RigheConti_A = New DataTable, .RigheConti_B = New DataTable, .DatiAnagrafici = Anagrafica.Rows.Add("Alfa & Beta Spa")}
+        Dim NomeFile As String = Path.Combine(Amb.Cartella, "Anagrafica.xbrl")
+        Istanza.createXBRL(NomeFile)
+
+        Dim Xml As New System.Xml.XmlDocument
+        Xml.Load(NomeFile)
+        Assert.Equal("Alfa & Beta Spa", Xml.DocumentElement.LastChild.InnerText)
     End Sub
 
     ''' <summary>

@@ -377,7 +377,7 @@ Public Class frmNotaXBRLRighe
             Dim path As String = Me.AppEnv.Path + "\Documenti" + "\" + tabAziende.Item("CodAzienda") + "\" _
                     + Me.AppEnv.EnvPeriodi.Esercizio.ToString() + " " + Me.AppEnv.EnvPeriodi.Mese.ToString().PadLeft(2, "0"c)
             Dim fileName As String = Me.TitoloNota & " (" & Me.CodNota.ToString() & ")"
-            Dim codentita As Integer = CodNotaColl
+            Dim codentita As Integer = CodEntitaColl
             If UsaTabXBRLNotaColl Then
                 Dim tab As New AppDBBaseClass.Nota(AppEnv.EnvConnLocal.Conn, "NotaBilancio")
                 tab.WhereString = "Codice = " & CodNotaColl.ToString

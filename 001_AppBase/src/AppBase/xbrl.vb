@@ -119,7 +119,6 @@ Public Class xbrl
                             elem.AppendChild(GetVoceBilancio(TassonomiaBilancio, elemName, i_period_A, UnitId, Decimali, DatiAnagrafici(col.ColumnName)))
                         Else
                             Dim valueAlfa As String = DatiAnagrafici(col.ColumnName)
-                            valueAlfa = valueAlfa.Replace("&", "&amp;")
                             elem.AppendChild(GetVoceAnagrafica(TassonomiaBilancio, elemName, i_period_A, valueAlfa))
                         End If
                     End If
