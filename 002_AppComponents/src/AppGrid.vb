@@ -129,6 +129,10 @@ Public Class AppGrid
             If Me.ListDataGrid.DataSource.GetType Is GetType(DataTable) Then
                ts.MappingName = Me.ListDataGrid.DataSource.TableName
             End If
+            ' Detached first, so a second source leaves each handler attached once.
+            RemoveHandler Me.GridView2.InvalidRowException, AddressOf wInvalidRowException
+            RemoveHandler Me.GridView2.FocusedRowChanged, AddressOf CheckRowType
+            RemoveHandler Me.GridView2.ShowGridMenu, AddressOf ViewShowGridMenu
             AddHandler Me.GridView2.InvalidRowException, AddressOf wInvalidRowException
             AddHandler Me.GridView2.FocusedRowChanged, AddressOf CheckRowType
             AddHandler Me.GridView2.ShowGridMenu, AddressOf ViewShowGridMenu
