@@ -69,6 +69,9 @@ Public Class TextFileViewer
                     Return
                 End Try
                 prvFileName = Value
+                ' A new file replaces the rows and the width of the one shown before.
+                prvRowString.Clear()
+                MaxStringLength = 0
 
                 While (prvFile.Peek() > -1)
                     line = prvFile.ReadLine()
