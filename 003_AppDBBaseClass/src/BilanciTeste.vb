@@ -235,15 +235,15 @@ Public Class BilanciTeste
             Comm.Connection = DestinazioneConn
 
             With Comm
-                ' INSERT ... SELECT with no column list maps values by position. This list
-                ' must therefore follow the column order of BilanciTeste, and the same holds
-                ' for the three inserts below. The header is inserted first, then its detail
-                ' rows under the new Codice.
-                .CommandText = "INSERT INTO BilanciTeste SELECT " & Codice & " AS Codice, DescBilancio, CodStruttura, TipoCE, CodTradDef, Tipo, " _
+                ' Each INSERT ... SELECT maps values by position: the header and row inserts
+                ' name their columns, as the tables have more than the copy carries; the two
+                ' below list them all in table order. The header is inserted first, then its
+                ' detail rows under the new Codice.
+                .CommandText = "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, TipoCE, CodTradDef, Tipo, Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, CodSecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, DivisaPercRif, DecimaliPerc, Intercompany, SommaIntercompany, Predefinito, Origine, CodHolding, Ambito, PerConsolidare) SELECT " & Codice & " AS Codice, DescBilancio, CodStruttura, TipoCE, CodTradDef, Tipo, " _
                 & Periodo & " AS Periodo, CodPrimaDivisa, ArrotondaPD, DecimaliContoPD, DecimaliSottocontoPD, CodSecondaDivisa, ArrotondaSD, DecimaliContoSD, DecimaliSottocontoSD, DivisaPercRif, DecimaliPerc, Intercompany, SommaIntercompany, '" & Replace(Predefinito, "'", "''") _
                 & "' AS  Predefinito, Origine, CodHolding, Ambito, PerConsolidare FROM BilanciTeste WHERE Codice = " & BilancioID.ToString
                 .ExecuteNonQuery()
-                .CommandText = "INSERT INTO BilanciRighe SELECT " & Codice.ToString & " AS BilancioID,Conto,Sottoconto,NaturaConto,TipoConto,Parametro,Importo,ImportoSD,Cambio,Decimali,DecimaliSD,Percentuale,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,ColonnaStampa,GruppoStampa,VediInConsolid FROM BilanciRighe WHERE BilancioID = " & BilancioID.ToString
+                .CommandText = "INSERT INTO BilanciRighe (BilancioID,Conto,Sottoconto,NaturaConto,TipoConto,Parametro,Importo,ImportoSD,Cambio,Decimali,DecimaliSD,Percentuale,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,ColonnaStampa,GruppoStampa,VediInConsolid) SELECT " & Codice.ToString & " AS BilancioID,Conto,Sottoconto,NaturaConto,TipoConto,Parametro,Importo,ImportoSD,Cambio,Decimali,DecimaliSD,Percentuale,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,ColonnaStampa,GruppoStampa,VediInConsolid FROM BilanciRighe WHERE BilancioID = " & BilancioID.ToString
                 .ExecuteNonQuery()
                 .CommandText = "INSERT INTO BilanciFormule SELECT " & Codice.ToString & " AS BilancioID, Conto, SottoConto, Tipo, Formula FROM BilanciFormule WHERE BilancioID = " & BilancioID.ToString
                 .ExecuteNonQuery()

@@ -44,6 +44,18 @@ Public Class TableClassTests
     End Sub
 
     <Fact>
+    Public Sub CopyBilancio_WithinOneDatabaseCopiesHeaderAndRows()
+        TestDatabase.Exec(Db.Company, "INSERT INTO BilanciTeste (Codice, DescBilancio, Tipo, Periodo, Predefinito) VALUES (11, 'Consuntivo', 1, 3, 'T')")
+        TestDatabase.Exec(Db.Company, "INSERT INTO BilanciRighe (BilancioID, Conto, Sottoconto, Importo) VALUES (11, '10', '01', 42)")
+
+        Dim Teste As New AppDBBaseClass.BilanciTeste(Db.Company, "BilanciTeste")
+        Teste.CopyBilancio(1, Db.Company, 1, Db.Company, 11, 12, 4, "F")
+
+        Assert.Equal("Consuntivo", TestDatabase.Scalar(Db.Company, "SELECT DescBilancio FROM BilanciTeste WHERE Codice = 12"))
+        Assert.Equal(42D, CDec(TestDatabase.Scalar(Db.Company, "SELECT Importo FROM BilanciRighe WHERE BilancioID = 12")))
+    End Sub
+
+    <Fact>
     Public Sub CopiaTabellaInfo_CopiesRowsFromAnotherDatabaseUnderTheNewCode()
         TestDatabase.Exec(Db.Globale, "INSERT INTO TabelleCelleEtichette (Codice, PosRiga, PosCol, Etichetta) VALUES (45, 1, 1, 'Attivo')")
         TestDatabase.Exec(Db.Globale, "INSERT INTO TabelleCelleEtichette (Codice, PosRiga, PosCol, Etichetta) VALUES (45, 1, 2, 'Passivo')")
