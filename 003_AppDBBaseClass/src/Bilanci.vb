@@ -43,8 +43,9 @@ Public Class BilanciPerCapogruppoTeste
             .Parameters(0).Value = PeriodoID
             ' DISTINCT is needed because the subquery yields one row per adjusted line.
             ' Without it, a balance with 120 adjusted lines would come back 120 times.
-            ' Rettificato is 0 when the balance has any row in BilanciRigheRettificate and
-            ' NULL when it has none; this query never yields 1.
+            ' Rettificato is 0 when the balance has any row in BilanciRigheRettificate, the
+            ' Tipo of its copy in BilanciTesteCapoGruppo (1, consolidated) when it has one, and
+            ' NULL when it has neither; a balance with both comes once for each.
             .CommandText = "SELECT DISTINCT BilanciTeste.Codice, BilanciTeste.DescBilancio, " & _
                            "BilanciTeste.CodStruttura, BilanciTeste.TipoCE, " & _
                            "BilanciTeste.CodTradDef, BilanciTeste.Periodo, " & _
@@ -58,7 +59,8 @@ Public Class BilanciPerCapogruppoTeste
                            "BilanciRigheRettificate.Tipo AS Rettificato " & _
                            "FROM BilanciTeste LEFT OUTER JOIN " & _
                            "(SELECT BilanciRigheRettificate.BilancioID, " & _
-                           "0 AS Tipo FROM BilanciRigheRettificate) BilanciRigheRettificate ON " & _
+                           "0 AS Tipo FROM BilanciRigheRettificate " & _
+                           "UNION SELECT Codice, Tipo FROM BilanciTesteCapoGruppo) BilanciRigheRettificate ON " & _
                            "BilanciTeste.Codice = BilanciRigheRettificate.BilancioID LEFT OUTER JOIN " & _
                            "Divise DivisePD ON BilanciTeste.CodPrimaDivisa = DivisePD.Codice LEFT OUTER JOIN " & _
                            "Divise DiviseSD ON BilanciTeste.CodSecondaDivisa = DiviseSD.Codice LEFT OUTER JOIN " & _

@@ -56,6 +56,24 @@ Public Class TableClassTests
     End Sub
 
     <Fact>
+    Public Sub BilanciPerCapogruppoTeste_DeleteRemovesTheConsolidatedCopy()
+        TestDatabase.Exec(Db.Company, "INSERT INTO BilanciTeste (Codice, DescBilancio, CodStruttura, Periodo) VALUES (21, 'Gruppo', 5, 8)")
+        TestDatabase.Exec(Db.Company, "INSERT INTO StruttureRighe (Codice, Conto, Sottoconto) VALUES (5, '10', '01')")
+        TestDatabase.Exec(Db.Company, "INSERT INTO BilanciRigheRettificate (BilancioID, Conto, Sottoconto) VALUES (21, '10', '01')")
+
+        Dim Teste As New AppDBBaseClass.BilanciPerCapogruppoTeste(Db.Company, "Teste", 8)
+        Teste.GetTable()
+        Teste.AddRowBilRett(Db.Company, Db.Company, AppDBBaseClass.BilanciPerCapogruppoTeste.TipiRettificato.Consolidato)
+        Assert.Equal(1, TestDatabase.Scalar(Db.Company, "SELECT COUNT(*) FROM BilanciRigheCapoGruppo WHERE BilancioID = 21"))
+        ' The balance comes once with its adjusted rows (Rettificato 0), then with its consolidated copy.
+        Teste.GetNextRow()
+        Teste.Delete()
+
+        Assert.Equal(0, TestDatabase.Scalar(Db.Company, "SELECT COUNT(*) FROM BilanciTesteCapoGruppo WHERE Codice = 21"))
+        Assert.Equal(0, TestDatabase.Scalar(Db.Company, "SELECT COUNT(*) FROM BilanciRigheCapoGruppo WHERE BilancioID = 21"))
+    End Sub
+
+    <Fact>
     Public Sub CopiaTabellaInfo_CopiesRowsFromAnotherDatabaseUnderTheNewCode()
         TestDatabase.Exec(Db.Globale, "INSERT INTO TabelleCelleEtichette (Codice, PosRiga, PosCol, Etichetta) VALUES (45, 1, 1, 'Attivo')")
         TestDatabase.Exec(Db.Globale, "INSERT INTO TabelleCelleEtichette (Codice, PosRiga, PosCol, Etichetta) VALUES (45, 1, 2, 'Passivo')")
