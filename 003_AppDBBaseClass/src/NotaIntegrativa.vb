@@ -50,9 +50,9 @@ Public Class NotaCapitoli
 	End Function
 	Public Overrides Function GetTable()
 		MyBase.GetTable()
-		' Set after loading, so adding a row with an existing chapter number raises a
-		' ConstraintException.
-		MyBase.GetIntDataTable().Columns("Capitolo").Unique = True
+		' Set after loading, so adding a row with an existing chapter number of its note raises
+		' a ConstraintException; chapters of different notes may share a number.
+		MyBase.GetIntDataTable().PrimaryKey = New DataColumn() {MyBase.GetIntDataTable().Columns("NotaID"), MyBase.GetIntDataTable().Columns("Capitolo")}
 	End Function
 End Class
 Public Class NoteDiBilancio

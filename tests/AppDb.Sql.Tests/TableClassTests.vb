@@ -74,6 +74,18 @@ Public Class TableClassTests
     End Sub
 
     <Fact>
+    Public Sub NotaCapitoli_LoadsTheChaptersOfEveryNote()
+        TestDatabase.Exec(Db.Company, "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (31, '1', 'Premessa')")
+        TestDatabase.Exec(Db.Company, "INSERT INTO NotaCapitoli (NotaID, Capitolo, Descrizione) VALUES (32, '1', 'Criteri')")
+
+        Dim Capitoli As New AppDBBaseClass.NotaCapitoli(Db.Company, "Capitoli")
+        Capitoli.GetTable()
+        Assert.Equal(2, Capitoli.GetDataTable.Rows.Count)
+        ' A chapter number repeated within one note is still refused.
+        Assert.Throws(Of ConstraintException)(Sub() Capitoli.GetDataTable.Rows.Add(31, "1", "Altra"))
+    End Sub
+
+    <Fact>
     Public Sub CopiaTabellaInfo_CopiesRowsFromAnotherDatabaseUnderTheNewCode()
         TestDatabase.Exec(Db.Globale, "INSERT INTO TabelleCelleEtichette (Codice, PosRiga, PosCol, Etichetta) VALUES (45, 1, 1, 'Attivo')")
         TestDatabase.Exec(Db.Globale, "INSERT INTO TabelleCelleEtichette (Codice, PosRiga, PosCol, Etichetta) VALUES (45, 1, 2, 'Passivo')")
