@@ -315,6 +315,31 @@ Public Class CelleTests
         End Using
     End Sub
     ''' <summary>
+    ''' Checking the box Evidenzia Formule highlights the formulas (mode 1); unchecking it again
+    ''' highlights nothing (mode 0).
+    ''' </summary>
+    <Fact>
+    Public Sub EvidenziaFormule_CasellaSpuntataEvidenzia()
+        Tabella(918)
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 918, Elenco)
+            Try
+                Dim Casella As DorleMex.XtraEditors.CheckEdit = Schermo.Campo(Celle, "chkEvidenziaFormule")
+                Dim Modi As New List(Of Integer)
+                For Each Stato As CheckState In {CheckState.Checked, CheckState.Unchecked}
+                    Casella.CheckState = Stato
+                    GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Casella, New Object() {EventArgs.Empty})
+                    Modi.Add(CInt(Schermo.Campo(Celle, "EvidenziaFormule")))
+                Next
+                Assert.Equal({1, 0}, Modi.ToArray)
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
     ''' A row inserted below the focused one moves the rows after it and the references of the
     ''' formulas to them; deleting the row again puts them back.
     ''' </summary>

@@ -176,7 +176,7 @@ Partial Public Class TabelleCelle
     End Sub
 
     Private Sub chkEvidenziaFormule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkEvidenziaFormule.Click
-        EvidenziaFormule = IIf(chkEvidenziaFormule.CheckState = System.Windows.Forms.CheckState.Checked, False, True)
+        EvidenziaFormule = IIf(chkEvidenziaFormule.CheckState = System.Windows.Forms.CheckState.Checked, 1, 0)
 
         prvVistaTabView.InvalidateRows()
     End Sub
