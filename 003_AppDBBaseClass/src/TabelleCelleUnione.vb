@@ -151,7 +151,7 @@ Public Class TabelleCelleUnione
             Case DataRowAction.Commit
                 If DRow.HasVersion(DataRowVersion.Original) Then
                     ' The region is found from the values the row had before the change.
-                    CellRegion.RemoveAt(CellRegion.IndexOf(New Rectangle(DRow("PosCol", DataRowVersion.Original), DRow("PosRiga", DataRowVersion.Original), DRow("Larghezza", DataRowVersion.Original), DRow("Lunghezza", DataRowVersion.Original))))
+                    CellRegion.Remove(New Rectangle(DRow("PosCol", DataRowVersion.Original), DRow("PosRiga", DataRowVersion.Original), DRow("Larghezza", DataRowVersion.Original), DRow("Lunghezza", DataRowVersion.Original)))
                     If Intersect(DRow) = False Then
                         CellRegion.Add(New Rectangle(DRow("PosCol"), DRow("PosRiga"), DRow("Larghezza"), DRow("Lunghezza")))
                     End If

@@ -164,6 +164,33 @@ Public Class CelleTests
         End Using
     End Sub
     ''' <summary>
+    ''' A stored merge A2:A3 made one row taller in the window of the merged cells is saved as
+    ''' A2:A4.
+    ''' </summary>
+    <Fact>
+    Public Sub CelleUnite_RegioneAllungata()
+        Tabella(907)
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM TabelleCelle WHERE Codice = 907 AND PosCol = 1 AND PosRiga > 2", _
+          "INSERT INTO TabelleCelleUnione (Codice, PosRiga, PosCol, Larghezza, Lunghezza) VALUES (907, 2, 1, 1, 2)")
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 907, Elenco)
+            Try
+                Schermo.Premi(Celle, "CmdToolBar", "Celle unite")
+                Dim Unione As Form = Application.OpenForms("TabelleCelleUnione")
+                Schermo.Premi(Unione, "CmdToolBar", 1)
+                Schermo.Testo(Unione, "Lunghezza") = "3"
+                Schermo.Premi(Unione, "ConfToolBar", 0)
+                Unione.Close()
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal(3, CInt(Archivio.Valore(Archivio.Azienda, "SELECT Lunghezza FROM TabelleCelleUnione WHERE Codice = 907")))
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
     ''' The properties of a column set in its window (Colonne) are stored and the view takes them:
     ''' a right-aligned column.
     ''' </summary>
