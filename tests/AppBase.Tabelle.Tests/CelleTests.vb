@@ -164,6 +164,34 @@ Public Class CelleTests
         End Using
     End Sub
     ''' <summary>
+    ''' A stored merge A2:A3 moved in the window of the merged cells to column C, by its letter, is
+    ''' saved there: C2:C3.
+    ''' </summary>
+    <Fact>
+    Public Sub CelleUnite_ColonnaModificata()
+        Tabella(919)
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM TabelleCelle WHERE Codice = 919 AND PosRiga = 3 AND PosCol = 1", _
+          "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (919, 2, 3, 1, -1, 'T', 0)", _
+          "INSERT INTO TabelleCelleUnione (Codice, PosRiga, PosCol, Larghezza, Lunghezza) VALUES (919, 2, 1, 1, 2)")
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 919, Elenco)
+            Try
+                Schermo.Premi(Celle, "CmdToolBar", "Celle unite")
+                Dim Unione As Form = Application.OpenForms("TabelleCelleUnione")
+                Schermo.Premi(Unione, "CmdToolBar", 1)
+                Schermo.Testo(Unione, "DescPosCol") = "C"
+                Schermo.Premi(Unione, "ConfToolBar", 0)
+                Unione.Close()
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal(3, CInt(Archivio.Valore(Archivio.Azienda, "SELECT PosCol FROM TabelleCelleUnione WHERE Codice = 919 AND PosRiga = 2")))
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+    ''' <summary>
     ''' A stored merge A2:A3 made one row taller in the window of the merged cells is saved as
     ''' A2:A4.
     ''' </summary>

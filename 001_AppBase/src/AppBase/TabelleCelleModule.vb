@@ -117,7 +117,7 @@ Public Class DETabelleCelleUnione
             With GetCurrentRow()
                 ' Applies the same PosCol rule as the RowChanged handler, so a row being validated
                 ' gets a position even when no change event recomputed it.
-                If .Item("PosCol") Is DBNull.Value Or .HasVersion(DataRowVersion.Original) AndAlso .Item("PosCol") <> .Item("PosCol", DataRowVersion.Original) Then
+                If .Item("PosCol") Is DBNull.Value Or .HasVersion(DataRowVersion.Original) AndAlso .Item("DescCol") <> .Item("DescCol", DataRowVersion.Original) Then
                     .Item("PosCol") = CalcNumberFromColLabel(.Item("DescCol"))
                 End If
             End With
@@ -131,10 +131,10 @@ Public Class DETabelleCelleUnione
             ' block later ones.
             IsChanging = True
             Try
-                ' If PosCol is empty or differs from its loaded value, it is recomputed from the
-                ' DescCol label. Otherwise DescCol and Cella are derived from PosCol, for example
-                ' PosCol 2 and PosRiga 3 give "B" and "B3".
-                If e.Row.Item("PosCol") Is DBNull.Value Or e.Row.HasVersion(DataRowVersion.Original) AndAlso e.Row.Item("PosCol") <> e.Row.Item("PosCol", DataRowVersion.Original) Then
+                ' If PosCol is empty or the DescCol label differs from its loaded value, PosCol is
+                ' recomputed from the label. Otherwise DescCol and Cella are derived from PosCol,
+                ' for example PosCol 2 and PosRiga 3 give "B" and "B3".
+                If e.Row.Item("PosCol") Is DBNull.Value Or e.Row.HasVersion(DataRowVersion.Original) AndAlso e.Row.Item("DescCol") <> e.Row.Item("DescCol", DataRowVersion.Original) Then
                     e.Row.Item("PosCol") = CalcNumberFromColLabel(e.Row.Item("DescCol"))
                 Else
                     e.Row.Item("DescCol") = CalcColLabelFromNumber(e.Row.Item("PosCol"))
