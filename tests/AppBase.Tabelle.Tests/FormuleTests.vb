@@ -111,6 +111,25 @@ Public Class FormuleTests
     End Sub
 
     ''' <summary>
+    ''' An amount formula that fails in the second currency (it reads a cell without a second-currency
+    ''' value) shows #Error, and the formula calculated after it still takes the first currency.
+    ''' </summary>
+    <Fact>
+    Public Sub SecondaDivisaInErrore_FormuleSeguentiInPrimaDivisa()
+        Tabella(935)
+        Cella(935, 1, 1, 3, 10)
+        Cella(935, 1, 2, 3, 0, "A1*2")
+        Cella(935, 2, 1, 3, 5)
+        Cella(935, 2, 2, 3, 0, "A2")
+        Archivio.Esegui(Archivio.Azienda, "UPDATE TabelleCelleContNum SET Valore2 = NULL WHERE Codice = 935 AND PosRiga = 1 AND PosCol = 1", _
+            "UPDATE TabelleCelleContNum SET Valore2 = 7 WHERE Codice = 935 AND PosRiga = 2 AND PosCol = 1")
+        Dim Celle As ImpExpData.DETabellaCelle = Nothing
+        Dim Vista As AppBase.VistaTabella = Calcola(Archivio.Accedi(), 935, Celle)
+        Assert.Equal("#Error", Vista.GetTable.Rows(0)(1))
+        Assert.Equal(5D, CDec(Riga(Celle, 2, 2)("PValore1")))
+    End Sub
+
+    ''' <summary>
     ''' A style stored without a text colour, which the styles screen shows black, does not stop a
     ''' table from opening.
     ''' </summary>

@@ -182,8 +182,8 @@ Public Class VistaCella
 
                 If Not (IsDBNull(Cella("Formula")) OrElse Cella("Formula") = "") Then
                     ' The same formula is evaluated a second time in second-currency mode. The
-                    ' mode is set back to PRIMA_DIVISA afterwards so later evaluations use the
-                    ' first currency.
+                    ' mode is set back to PRIMA_DIVISA afterwards, also when it fails, so later
+                    ' evaluations use the first currency.
                     prvAnaliz.TipoImporto = AppObject.Analizzatore.TipiImporto.SECONDA_DIVISA
                     strFormula = Cella("Formula")
                     prvAnaliz.CurrCell = Cella
@@ -191,6 +191,7 @@ Public Class VistaCella
                         objVal = prvAnaliz.Analizza(strFormula)
                     Catch Err As Exception
                         objVal = Nothing
+                        prvAnaliz.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
                         Throw Err
                     End Try
                     Cella("PValore2") = IIf(IsNothing(objVal), DBNull.Value, objVal)
@@ -312,6 +313,7 @@ Public Class VistaCella
             ' Any failure while evaluating the control formula is reported as 4, replacing earlier
             ' results.
             Consistency_Check = 4
+            prvAnaliz.TipoImporto = AppObject.Analizzatore.TipiImporto.PRIMA_DIVISA
         End Try
 
         Return Consistency_Check
