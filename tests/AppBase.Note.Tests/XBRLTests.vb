@@ -172,20 +172,7 @@ Public Class XBRLTests
     ''' </summary>
     <Fact>
     Public Sub NotaHTML_ScrittaNeiDocumenti()
-        Dim Env As AppEnv = Amb.NuovoAppEnv()
-        Dim Codice As Integer
-        Using Finestra As frmNotaXBRL = ApriNoteXBRL(Env)
-            Codice = Finestra.NuovaNota("Nota XBRL 2024")
-            Ambiente.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '<b>Criteri costanti</b>' WHERE NotaID = " & Codice & " AND TassonomiaID = 'CRITERI'")
-            Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
-            Attendi()
-            Rispondi(DialogResult.OK)
-            Clicca(Righe, "HTML")
-            Righe.Close()
-        End Using
-
-        Dim Documento As String = Path.Combine(Amb.Cartella, "Documenti", "NT1", "2024 12", "Nota XBRL 2024 (" & Codice & ").html")
-        Assert.Contains("font-weight:bold"">Criteri costanti<", File.ReadAllText(Documento))
+        Assert.Contains("font-weight:bold"">Criteri costanti<", NotaHTML("CRITERI", "<b>Criteri costanti</b>"))
     End Sub
 
     ''' <summary>
@@ -193,19 +180,26 @@ Public Class XBRLTests
     ''' </summary>
     <Fact>
     Public Sub NotaHTML_ConLaTabellaDelProspetto()
+        Assert.Contains(Format(1500, "#,##0"), NotaHTML("TERRENI", "1500"))
+    End Sub
+
+    ''' <summary>
+    ''' A new note with that content in its row of that taxonomy item, taken to HTML with the button of its
+    ''' rows: the file written in the company's documents of the period.
+    ''' </summary>
+    Private Function NotaHTML(ByVal TassonomiaID As String, ByVal Contenuto As String) As String
         Dim Codice As Integer
         Using Finestra As frmNotaXBRL = ApriNoteXBRL(Amb.NuovoAppEnv())
             Codice = Finestra.NuovaNota("Nota XBRL 2024")
-            Ambiente.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '1500' WHERE NotaID = " & Codice & " AND TassonomiaID = 'TERRENI'")
+            Ambiente.Esegui(Ambiente.Azienda, "UPDATE XBRLNotaRighe SET Contenuto = '" & Contenuto & "' WHERE NotaID = " & Codice & " AND TassonomiaID = '" & TassonomiaID & "'")
             Dim Righe As frmNotaXBRLRighe = Finestra.ApriRighe()
             Attendi()
             Rispondi(DialogResult.OK)
             Clicca(Righe, "HTML")
             Righe.Close()
         End Using
-
-        Assert.Contains(Format(1500, "#,##0"), File.ReadAllText(Path.Combine(Amb.Cartella, "Documenti", "NT1", "2024 12", "Nota XBRL 2024 (" & Codice & ").html")))
-    End Sub
+        Return File.ReadAllText(Path.Combine(Amb.Cartella, "Documenti", "NT1", "2024 12", "Nota XBRL 2024 (" & Codice & ").html"))
+    End Function
 
     ''' <summary>
     ''' A schedule row with no linked table (LinkTabella NULL, as a copied note leaves it) opens the schedule

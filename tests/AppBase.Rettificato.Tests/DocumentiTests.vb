@@ -41,6 +41,29 @@ Public Class DocumentiTests
         Return Messaggio.ToString
     End Function
 
+    ''' <summary>
+    ''' Note 951 of company 782 written with that text, and Generazione Documenti run: the XML of the
+    ''' .docx it makes.
+    ''' </summary>
+    Private Function DocumentoDellaNota951(ByVal Rtf As String) As String
+        Scrivi("\Documenti\A782\Note\Nota951.rtf", Rtf)
+        Scrivi("\Documenti\A782\Nota.Dotx", "{\rtf1\ansi Beta Srl\par}")
+        Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Nota integrativa (951).Docx")
+        If File.Exists(Documento) Then File.Delete(Documento)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As New StampaWord
+        Assert.Contains("Fine generazione", Genera(f, Main))
+        Dim Xml As String
+        Using Zip As ZipArchive = ZipFile.OpenRead(Documento)
+            Using Lettore As New StreamReader(Zip.GetEntry("word/document.xml").Open)
+                Xml = Lettore.ReadToEnd
+            End Using
+        End Using
+        f.Close()
+        Main.Close()
+        Return Xml
+    End Function
+
     ''' <summary>A file of the program's folder, written as RTF (the Word templates of the companies, the notes).</summary>
     Private Sub Scrivi(ByVal Nome As String, ByVal Rtf As String)
         Dim File As String = Path.Combine(Prg.Cartella, Nome.TrimStart("\"c).Replace("\"c, Path.DirectorySeparatorChar))
@@ -187,23 +210,9 @@ Public Class DocumentiTests
                    "INSERT INTO TabelleCelleContTesto (Codice, PosRiga, PosCol, CodTraduzione, Contenuto) VALUES (9510, 1, 1, 1, 'Voce'), (9510, 1, 2, 1, 'Importo')",
                    "INSERT INTO TabelleRigheCol (Codice, Tipo, Posizione, Dimensione, Bordo) VALUES (9510, 'C', 1, 4, 0)")
         ' The tag opens the note's text.
-        Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi < Tabella Bilancio : TAB1 >\par Tabella\par}")
-        Scrivi("\Documenti\A782\Nota.Dotx", "{\rtf1\ansi Beta Srl\par}")
-        Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Nota integrativa (951).Docx")
-        If File.Exists(Documento) Then File.Delete(Documento)
-        Dim Main As Form = FinestraPrincipale()
-        Dim f As New StampaWord
-        Assert.Contains("Fine generazione", Genera(f, Main))
-        Dim Xml As String
-        Using Zip As ZipArchive = ZipFile.OpenRead(Documento)
-            Using Lettore As New StreamReader(Zip.GetEntry("word/document.xml").Open)
-                Xml = Lettore.ReadToEnd
-            End Using
-        End Using
+        Dim Xml As String = DocumentoDellaNota951("{\rtf1\ansi < Tabella Bilancio : TAB1 >\par Tabella\par}")
         ' 4 cm and 12 cm in twips.
         Assert.Equal({"2268", "6803"}, Text.RegularExpressions.Regex.Matches(Xml, "<w:gridCol w:w=""(\d+)""").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToArray)
-        f.Close()
-        Main.Close()
     End Sub
 
     ''' <summary>
@@ -222,23 +231,9 @@ Public Class DocumentiTests
                    "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (9511, 1, 1, 1, -1, 'T', 0), (9511, 1, 2, 1, -1, 'T', 0), (9511, 1, 3, 1, -1, 'T', 0), (9511, 1, 4, 1, -1, 'T', 0), (9511, 1, 5, 1, -1, 'T', 0), (9511, 1, 6, 1, -1, 'T', 0)",
                    "INSERT INTO TabelleRigheCol (Codice, Tipo, Posizione, TipoVisibilita, Bordo) VALUES (9511, 'C', 4, 2, 0)",
                    "INSERT INTO TabelleCelleUnione (Codice, PosRiga, PosCol, Larghezza, Lunghezza) VALUES (9511, 1, 3, 3, 1)")
-        Scrivi("\Documenti\A782\Note\Nota951.rtf", "{\rtf1\ansi < Tabella Bilancio : TAB2 >\par}")
-        Scrivi("\Documenti\A782\Nota.Dotx", "{\rtf1\ansi Beta Srl\par}")
-        Dim Documento As String = Path.Combine(Prg.Cartella, "Documenti", "A782", "2023 12", "Nota integrativa (951).Docx")
-        If File.Exists(Documento) Then File.Delete(Documento)
-        Dim Main As Form = FinestraPrincipale()
-        Dim f As New StampaWord
-        Assert.Contains("Fine generazione", Genera(f, Main))
-        Dim Xml As String
-        Using Zip As ZipArchive = ZipFile.OpenRead(Documento)
-            Using Lettore As New StreamReader(Zip.GetEntry("word/document.xml").Open)
-                Xml = Lettore.ReadToEnd
-            End Using
-        End Using
+        Dim Xml As String = DocumentoDellaNota951("{\rtf1\ansi < Tabella Bilancio : TAB2 >\par}")
         ' Four cells: columns 1 and 2, the area of two, column 6.
         Assert.Equal(4, Text.RegularExpressions.Regex.Matches(Xml, "<w:tc>").Count)
         Assert.Equal({"2"}, Text.RegularExpressions.Regex.Matches(Xml, "<w:gridSpan w:val=""(\d+)""").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToArray)
-        f.Close()
-        Main.Close()
     End Sub
 End Class

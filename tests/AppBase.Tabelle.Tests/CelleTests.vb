@@ -173,23 +173,8 @@ Public Class CelleTests
         Archivio.Esegui(Archivio.Azienda, "DELETE FROM TabelleCelle WHERE Codice = 919 AND PosRiga = 3 AND PosCol = 1", _
           "INSERT INTO TabelleCelle (Codice, PosRiga, PosCol, TipoContenuto, NumeroDecimali, AppCambioRidDec, Bordo) VALUES (919, 2, 3, 1, -1, 'T', 0)", _
           "INSERT INTO TabelleCelleUnione (Codice, PosRiga, PosCol, Larghezza, Lunghezza) VALUES (919, 2, 1, 1, 2)")
-        Using Risposte As New Schermo
-            Dim Elenco As AppBase.TabelleTesta = Nothing
-            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 919, Elenco)
-            Try
-                Schermo.Premi(Celle, "CmdToolBar", "Celle unite")
-                Dim Unione As Form = Application.OpenForms("TabelleCelleUnione")
-                Schermo.Premi(Unione, "CmdToolBar", 1)
-                Schermo.Testo(Unione, "DescPosCol") = "C"
-                Schermo.Premi(Unione, "ConfToolBar", 0)
-                Unione.Close()
-                Assert.Empty(Risposte.Messaggi)
-                Assert.Equal(3, CInt(Archivio.Valore(Archivio.Azienda, "SELECT PosCol FROM TabelleCelleUnione WHERE Codice = 919 AND PosRiga = 2")))
-            Finally
-                Celle.Close()
-                Elenco.Close()
-            End Try
-        End Using
+        ModificaCelleUnite(919, "DescPosCol", "C")
+        Assert.Equal(3, CInt(Archivio.Valore(Archivio.Azienda, "SELECT PosCol FROM TabelleCelleUnione WHERE Codice = 919 AND PosRiga = 2")))
     End Sub
     ''' <summary>
     ''' A stored merge A2:A3 made one row taller in the window of the merged cells is saved as
@@ -200,18 +185,25 @@ Public Class CelleTests
         Tabella(907)
         Archivio.Esegui(Archivio.Azienda, "DELETE FROM TabelleCelle WHERE Codice = 907 AND PosCol = 1 AND PosRiga > 2", _
           "INSERT INTO TabelleCelleUnione (Codice, PosRiga, PosCol, Larghezza, Lunghezza) VALUES (907, 2, 1, 1, 2)")
+        ModificaCelleUnite(907, "Lunghezza", "3")
+        Assert.Equal(3, CInt(Archivio.Valore(Archivio.Azienda, "SELECT Lunghezza FROM TabelleCelleUnione WHERE Codice = 907")))
+    End Sub
+    ''' <summary>
+    ''' In the window of the merged cells of the table, the first stored merge takes the value in
+    ''' that field and is confirmed with no message.
+    ''' </summary>
+    Private Sub ModificaCelleUnite(ByVal Codice As Integer, ByVal Campo As String, ByVal Valore As String)
         Using Risposte As New Schermo
             Dim Elenco As AppBase.TabelleTesta = Nothing
-            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 907, Elenco)
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), Codice, Elenco)
             Try
                 Schermo.Premi(Celle, "CmdToolBar", "Celle unite")
                 Dim Unione As Form = Application.OpenForms("TabelleCelleUnione")
                 Schermo.Premi(Unione, "CmdToolBar", 1)
-                Schermo.Testo(Unione, "Lunghezza") = "3"
+                Schermo.Testo(Unione, Campo) = Valore
                 Schermo.Premi(Unione, "ConfToolBar", 0)
                 Unione.Close()
                 Assert.Empty(Risposte.Messaggi)
-                Assert.Equal(3, CInt(Archivio.Valore(Archivio.Azienda, "SELECT Lunghezza FROM TabelleCelleUnione WHERE Codice = 907")))
             Finally
                 Celle.Close()
                 Elenco.Close()
