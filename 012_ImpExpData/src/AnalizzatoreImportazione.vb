@@ -192,7 +192,7 @@ Public Class AnalizzatoreImportazione
             OldRiga = CType(DatiToScrivere.Item(CShort(CurrCell.Item("PosCol") + i + Serve)), DataRow)
             Do While (Not OldRiga Is Nothing) AndAlso Not IsDBNull(OldRiga.Item("Formula")) AndAlso OldRiga.Item("Formula") <> ""
               Serve += 1
-              OldRiga = CType(DatiToScrivere.Item(CurrCell.Item("PosCol") + i + Serve), DataRow)
+              OldRiga = CType(DatiToScrivere.Item(CShort(CurrCell.Item("PosCol") + i + Serve)), DataRow)
             Loop
             If Not IsDBNull(Righe(k1).Item(OldColonna.ColumnName)) Then
               OldRiga = OttieniNuovaRiga(CShort(CurrCell.Item("PosCol") + i + Serve), CInt(-CurrCell.Item("PosRiga") + k), DatiToScrivere)

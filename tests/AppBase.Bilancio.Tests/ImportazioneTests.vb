@@ -153,4 +153,34 @@ Public Class ImportazioneTests
             Archivio.Esegui(Globale, "DELETE FROM Tracciati_Righe WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Righe_Parametri WHERE Codice IN (904, 905)", "DELETE FROM Tracciati_Teste WHERE Codice IN (904, 905)")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' IMPDATI() on A1 of a variable table, with formulas on B1 and C1: a record's first field goes
+    ''' to A1, its second past both formula cells to D1.
+    ''' </summary>
+    <Fact>
+    Public Sub ImpdatiSaltaLeCelleConFormula()
+        Dim Celle As New DataTable
+        Celle.Columns.Add("Codice", GetType(Integer))
+        Celle.Columns.Add("PosRiga", GetType(Integer))
+        Celle.Columns.Add("PosCol", GetType(Short))
+        For Each Colonna As String In Split("Formula FormulaControllo TipoContenuto Contenuto CodTraduzione Valore1 Valore2 AppCambioRidDec NumeroDecimali Bordo")
+            Celle.Columns.Add(Colonna)
+        Next
+        Dim RigheDefault As New DataTable
+        RigheDefault.Columns.Add("Codice", GetType(Integer))
+        RigheDefault.Columns.Add("Posizione", GetType(Integer))
+        Dim Dati As New DataTable
+        Dati.Columns.Add("RigaID")
+        Dati.Columns.Add("Col_1")
+        Dati.Columns.Add("Col_2", GetType(Decimal))
+        Dati.Rows.Add("1", "Cassa", 10D)
+        Dim Impdati As DataRow = Celle.Rows.Add(7, 1, 1, "IMPDATI()")
+        Celle.Rows.Add(7, 1, 2, "A1*2")
+        Celle.Rows.Add(7, 1, 3, "B1+1")
+
+        Call New ImpExpData.AnalizzatoreImportazione(Env, Celle, RigheDefault, Dati).Analizza(Impdati)
+
+        Assert.Equal({"1 Cassa", "2 A1*2", "3 B1+1", "4 10"}, Celle.Select("PosRiga=1", "PosCol").Select(Function(r) r("PosCol") & " " & r("Contenuto") & r("Formula") & r("Valore1")).ToArray)
+    End Sub
 End Class
