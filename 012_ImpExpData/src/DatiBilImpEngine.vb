@@ -216,7 +216,8 @@ Public Class DatiBilImpEngine
                             Dim StopOp As Boolean
                             StopOp = False
                             RaiseEvent BeforeUpdate(StopOp, ExtSrc.PercentDone, DatiBiImp.GetCurrentRow)
-                            DatiBiImp.Insert()
+                            ' A handler sets the flag to leave this row out.
+                            If Not StopOp Then DatiBiImp.Insert()
                         Catch exc As AppDb.AppDbViolatedIndex
                             Me.HandleError(3, "[DataImpEngine] - Valore duplicato indice sulla tabella", CInt(ExtSrc.FilePos), InfoDati.CodDefinizione)
                         Catch exc As Exception

@@ -264,9 +264,10 @@ Public Class DatiEsterniImpEngine
                             AppoggioDati.Item("Testo") = LeggiValoreFile(Colonna, DettTracciato.StructureRowOrd(RowIndex))
                         End If
                         ' Handlers see the row before it is inserted, together with the progress
-                        ' of the file read.
+                        ' of the file read, and set Cancel to leave it out.
+                        Cancel = False
                         RaiseEvent BeforeUpdate(Cancel, ExtSrc.PercentDone, AppoggioDati.GetCurrentRow)
-                        AppoggioDati.Insert()
+                        If Not Cancel Then AppoggioDati.Insert()
                     Next RowIndex
                 Catch VI As AppDbViolatedIndex
                     HandleError(3, "[DataImpEngine] - Valore duplicato indice sulla tabella", ExtSrc.FilePos, InfoDati.CodDefinizione)

@@ -311,8 +311,10 @@ Public Class TableImpEngine
                             Else
                                 DATabReport("Testo") = LeggiValoreFile(CurrFld, DettTracciato.StructureRowOrd(Irow))
                             End If
+                            ' A handler sets the flag to leave this row out.
+                            AlreadyGot = False
                             RaiseEvent BeforeUpdate(AlreadyGot, ExtSrc.PercentDone, DATabReport.GetCurrentRow)
-                            DATabReport.Insert()
+                            If Not AlreadyGot Then DATabReport.Insert()
                             PrevNumRig = DATabReport("CodInterno")
                         End If
                     Next
@@ -389,9 +391,10 @@ Public Class TableImpEngine
                 Next
                 If Not SaltaRiga Then
                     ' The handler receives the row before it is added, so changes it makes to
-                    ' the row are stored.
+                    ' the row are stored; setting Cancel leaves the row out.
+                    Cancel = False
                     RaiseEvent BeforeUpdate(Cancel, ExtSrc.PercentDone, ImpDataRow)
-                    ImpDataTable.Rows.Add(ImpDataRow)
+                    If Not Cancel Then ImpDataTable.Rows.Add(ImpDataRow)
                 End If
 
                 .FetchLine()

@@ -154,6 +154,63 @@ Public Class ImportazioneTests
         End Try
     End Sub
 
+    ''' <summary>A BeforeUpdate handler of the import engines that leaves out the rows with an amount of 13.</summary>
+    Private Shared Sub Annulla13(ByRef Cancel As Boolean, ByVal PercentDone As Long, ByRef CurrentRow As DataRow)
+        If Array.IndexOf(CurrentRow.ItemArray, 13D) >= 0 Then Cancel = True
+    End Sub
+
+    ''' <summary>
+    ''' The import engines leave out each row whose BeforeUpdate handler sets Cancel, and only that
+    ''' row: balance data (DatiBilImpEngine), and through one layout of a fixed table external data
+    ''' (DatiEsterniImpEngine) and the table's data (TableImpEngine).
+    ''' </summary>
+    <Fact>
+    Public Sub RigheAnnullateDaBeforeUpdate()
+        Archivio.Esegui(Archivio.Catalogo, _
+                 "INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TipoFlusso, SeparatoreCampo, SeparatoreDecimali, SeparatoreMigliaia, NonImportareRigaSeErrore, TabellaLocale) " & _
+                 "VALUES (906, 1, 'Tabella fissa', 'TabelleFisse', 0, ';', ',', '.', 'F', 'F')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (906, 1, '1', 1, NULL, 'CodLocDB', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (906, 1, '2', 2, NULL, 'CodTabella', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (906, 1, '3', 3, NULL, 'PosRiga', 10, 'T')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (906, 1, '4', 4, NULL, 'Descrizione', 10, 'F')", _
+                 "INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (906, 1, '5', 5, NULL, 'Valore', 1, 'F')")
+        File.WriteAllLines(Path.Combine(Arc.Cartella, "Saldi13.csv"), {"EXT901;C01;Clienti;13", "EXT901;F01;Fornitori;-9"})
+        File.WriteAllLines(Path.Combine(Arc.Cartella, "Tabella13.csv"), {"EXT901;TAB1;1;Entro;13", "EXT901;TAB1;2;Oltre;7"})
+        Try
+            Dim Saldi As New ImpExpData.DatiBilImpEngine({Archivio.TracciatoGruppo}, "Saldi13.csv", Arc.Cartella, Env)
+            AddHandler Saldi.TrovatiDati, Sub(ByRef Info As ImpExpData.InfoTrovatiDatiEventArgs)
+                                              Info.CodDefinizione = 77
+                                              Info.DatiBilancioEsistenti = New DataTable
+                                              Info.DatiBilancioEsistenti.Columns.Add("CodConto")
+                                          End Sub
+            AddHandler Saldi.BeforeUpdate, AddressOf Annulla13
+            Saldi.LoadStructure()
+            Saldi.ExecImport()
+            Dim Esterni As New ImpExpData.DatiEsterniImpEngine({906}, "Tabella13.csv", Arc.Cartella, Env)
+            AddHandler Esterni.TrovatiDati, Sub(ByRef Info As ImpExpData.InfoTrovatiDatiEsterniEventArgs) Info.CodDefinizione = 78
+            AddHandler Esterni.BeforeUpdate, AddressOf Annulla13
+            Esterni.LoadStructure()
+            Esterni.ExecImport()
+            Dim Tabelle As New DataTable
+            Tabelle.Columns.Add("CodInterno")
+            Tabelle.Columns.Add("CodEsterno")
+            Tabelle.Columns.Add("TracciatoID", GetType(Integer))
+            Tabelle.Rows.Add("CRED", "TAB1", 906)
+            Dim Tabella As New ImpExpData.TableImpEngine(Tabelle.Select(), Nothing, "Tabella13.csv", Arc.Cartella, Env)
+            AddHandler Tabella.TrovataTabella, Sub(ByRef Info As ImpExpData.InfoTrovataTabellaEventArgs) Info.CodDefinizione = 79
+            AddHandler Tabella.BeforeUpdate, AddressOf Annulla13
+            Tabella.LoadStructure()
+            Tabella.ExecImport()
+
+            Dim Societa As String = Archivio.Db(Archivio.Azienda)
+            Assert.Equal("F01 -9.00000", Archivio.Righe(Societa, "SELECT CodConto, Importo FROM DatiBilancio WHERE CodDefinizione=77"))
+            Assert.Equal("1 Descrizione  Entro|2 Descrizione  Oltre|2 Valore 7.00000 ", Archivio.Righe(Societa, "SELECT PosRiga, Colonna, Valore, Testo FROM DatiEsterni WHERE CodDefinizione=78 ORDER BY PosRiga, Colonna"))
+            Assert.Equal("TAB1_2_1 Oltre 7.00000", Archivio.Righe(Societa, "SELECT Codice, Descrizione, Valore FROM DatiExtra WHERE CodDefinizione=79"))
+        Finally
+            Archivio.Esegui(Archivio.Catalogo, "DELETE FROM Tracciati_Righe WHERE Codice = 906", "DELETE FROM Tracciati_Teste WHERE Codice = 906")
+        End Try
+    End Sub
+
     ''' <summary>
     ''' IMPDATI() on A1 of a variable table, with formulas on B1 and C1: a record's first field goes
     ''' to A1, its second past both formula cells to D1.
