@@ -71,6 +71,8 @@ Public Class DataToExcel
         End If
         ' The header and footer take values from the first sorted row. An empty table has no
         ' row 0.
+        PrepareSection(RHead, destWbk.Worksheets(1), Nothing)
+        PrepareSection(RFoot, destWbk.Worksheets(1), Nothing)
         RenderSection(RHead, destWbk.Worksheets(1), CurrDataView(0), -1)
         PrepareSection(RDet, destWbk.Worksheets(1), CurrDataView(rowIdx))
         ' Resetting the group values to empty strings makes the first row with non-empty group

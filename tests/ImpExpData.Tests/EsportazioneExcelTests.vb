@@ -84,7 +84,9 @@ Public Class EsportazioneExcelTests
     End Sub
     ''' <summary>
     ''' A template whose Desc sheet names a group field: each group opens with its Head section and
-    ''' closes with its Foot section, whose SOMMACOL cell sums that group's detail rows.
+    ''' closes with its Foot section, whose SOMMACOL cell sums that group's detail rows; the whole
+    ''' export opens with the Head section and closes with the Foot section, their fields taking the
+    ''' first record's values.
     ''' </summary>
     <Fact>
     Public Sub DataToExcelPerGruppi()
@@ -92,6 +94,8 @@ Public Class EsportazioneExcelTests
         Dim Riga As IRow = Modello.CreateSheet("Desc").CreateRow(0)
         Riga.CreateCell(0).SetCellValue("Group:")
         Riga.CreateCell(1).SetCellValue("Conto")
+        Modello.CreateSheet("Head").CreateRow(0).CreateCell(0).SetCellValue("@_ContoEsterno")
+        Modello.CreateSheet("Foot").CreateRow(0).CreateCell(0).SetCellValue("@_Descrizione")
         Modello.CreateSheet("ContoHead").CreateRow(0).CreateCell(0).SetCellValue("@_Conto")
         Riga = Modello.CreateSheet("Detail").CreateRow(0)
         Riga.CreateCell(0).SetCellValue("@_Descrizione")
@@ -116,6 +120,6 @@ Public Class EsportazioneExcelTests
         For r As Integer = 0 To Foglio.LastRowNum
             Righe.Add(String.Join(" ", Foglio.GetRow(r).Cells.Select(Function(c) Testo(c)).ToArray))
         Next
-        Assert.Equal(New Object() {"100", "Cassa 1500.5", "Cassa valuta 3", "Totale SOMMA(B2:B3)", "200", "Banca -20", "Totale SOMMA(B6:B6)"}, Righe.ToArray)
+        Assert.Equal(New Object() {"E01", "100", "Cassa 1500.5", "Cassa valuta 3", "Totale SOMMA(B3:B4)", "200", "Banca -20", "Totale SOMMA(B7:B7)", "Cassa"}, Righe.ToArray)
     End Sub
 End Class
