@@ -148,7 +148,7 @@ Public Class ExtSrcTxt
     End Function
 
     ''' <summary>
-    ''' Reads up to the next line that is not empty and not a lone Ctrl+Z, then splits it.
+    ''' Reads up to the next line that is not blank and not a lone Ctrl+Z, then splits it.
     ''' Returns the Peek code of the last line read, or -1 at end of file.
     ''' </summary>
     Public Function GetLine() As Integer Implements IExtSrcManager.GetLine
@@ -206,7 +206,7 @@ Public Class ExtSrcTxt
                     mEOF = True
                     mPercentDone = 100
                 End If
-            Loop While (mCurrentLine = "" Or mCurrentLine = CHAR_EOF) And Not mEOF
+            Loop While (mCurrentLine.Trim = "" Or mCurrentLine = CHAR_EOF) And Not mEOF
         Catch ex As Exception
             Throw
         End Try
@@ -234,7 +234,7 @@ Public Class ExtSrcTxt
                     mEOF = True
                     mPercentDone = 100
                 End If
-            Loop While (mCurrentLine = "" Or mCurrentLine = CHAR_EOF) And Not mEOF
+            Loop While (mCurrentLine.Trim = "" Or mCurrentLine = CHAR_EOF) And Not mEOF
         Catch ex As Exception
             Throw
         End Try

@@ -84,4 +84,24 @@ Public Class ImportazioneTracciatiTests
         Assert.Equal("1 B100 Fornitori 1234.00000|3 B300 Ratei 75.00000", Importati(72))
         Assert.Equal(New Object() {2}, Errori.ToArray)
     End Sub
+
+    ''' <summary>
+    ''' A line of spaces between records is skipped like an empty one, when the executor reads the
+    ''' file (GetLine) as when the engines do (FetchLine).
+    ''' </summary>
+    <Fact>
+    Public Sub RigaDiSoliSpazi()
+        Tracciato(903, 0, 73, _
+                  New Object() {"Riga", 1, "NULL", "CodInterno", 1, "T"}, _
+                  New Object() {"Saldo", 2, "NULL", "Importo", 1, "F"})
+        Dim Esecutore As FlatMapExecutor = Importa(903, "Spazi.csv", "1;mille", "   ", "2;5")
+
+        Assert.Equal(New Object() {2}, Errori.ToArray)
+        Assert.Equal(2, Esecutore.RecordCount)
+        Dim Sorgente As New ExtSrcTxt("Spazi.csv", Arc.Cartella, ExtSrcTxt.TypeIE.Separator, ExtSrcTxt.Direction.Import)
+        Sorgente.FetchLine()
+        Sorgente.FetchLine()
+        Sorgente.Dispose()
+        Assert.Equal("2;5", Sorgente.CurrentLine)
+    End Sub
 End Class
