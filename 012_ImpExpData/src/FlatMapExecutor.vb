@@ -83,7 +83,9 @@ Public Class FlatMapExecutor
     End Function
 
     ''' <summary>
-    ''' The counters restart on each Execute, but the layout is loaded only once per code.
+    ''' The counters restart on each Execute, but the layout is loaded only once per code. A file
+    ''' that an earlier Execute read to its end is opened again, as FileName and FilePath name it
+    ''' now, with the same separators or field positions.
     ''' </summary>
     Private Sub InitProcedure()
 
@@ -92,6 +94,13 @@ Public Class FlatMapExecutor
 
         If Not prvStructureIsLoaded Then
             LoadStructure()
+        ElseIf ExtSrcObj.EOF Then
+            Dim Letto As ExtSrcTxt = CType(ExtSrcObj, ExtSrcTxt)
+            Letto.Dispose()
+            ExtSrcObj = New ExtSrcTxt(FileName, FilePath, prvTipoFlusso, prvDirection)
+            CType(ExtSrcObj, ExtSrcTxt).FieldSeparator = Letto.FieldSeparator
+            CType(ExtSrcObj, ExtSrcTxt).StringDelimiter = Letto.StringDelimiter
+            CType(ExtSrcObj, ExtSrcTxt).FieldFromTo = Letto.FieldFromTo
         End If
 
         prvStructureRow.MoveToFirst()

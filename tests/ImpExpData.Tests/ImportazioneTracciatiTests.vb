@@ -104,4 +104,21 @@ Public Class ImportazioneTracciatiTests
         Sorgente.Dispose()
         Assert.Equal("2;5", Sorgente.CurrentLine)
     End Sub
+
+    ''' <summary>
+    ''' Execute run again on the same layout, FileName naming another file: that file is imported too.
+    ''' </summary>
+    <Fact>
+    Public Sub SecondaEsecuzioneSuAltroFile()
+        Tracciato(904, 0, 74, _
+                  New Object() {"Riga", 1, "NULL", "CodInterno", 1, "T"}, _
+                  New Object() {"Saldo", 2, "NULL", "Importo", 1, "F"})
+        Dim Esecutore As FlatMapExecutor = Importa(904, "Primo.csv", "1;5")
+        File.WriteAllLines(Path.Combine(Arc.Cartella, "Secondo.csv"), {"2;7"})
+        Esecutore.FileName = "Secondo.csv"
+        Esecutore.Execute()
+
+        Assert.Equal("1   5.00000|2   7.00000", Importati(74))
+        Assert.Equal(1, Esecutore.RecordCount)
+    End Sub
 End Class
