@@ -114,4 +114,20 @@ Public Class AggregazioneTests
         f.Close()
         Main.Close()
     End Sub
+
+    ''' <summary>
+    ''' The detail read again for an account that no company's balance has: each rule shows 0, not
+    ''' the amount of the account read before.
+    ''' </summary>
+    <Fact>
+    Public Sub DettaglioAggregato_AltroContoSenzaRighe()
+        Dim Env As AppEnv = Prepara("EUR")
+        Dim Dettaglio As New DettaglioAggregato(Env, 20)
+        Dettaglio.Conto = "10"
+        Dettaglio.Sottoconto = "000"
+        Dettaglio.SetDettaglio(False, False)
+        Dettaglio.Conto = "99"
+        Dettaglio.SetDettaglio(False, False)
+        Assert.Equal({0D, 0D}, Dettaglio.GetDataTable.Select().Select(Function(r) CDec(r("Importo"))))
+    End Sub
 End Class

@@ -133,6 +133,9 @@ Namespace AppBase
                 RegoleAggregazione.Item("CodiceAzienda") = RowsAzienda(0)("CodAzienda")
                 RegoleAggregazione.Item("DescAzienda") = RowsAzienda(0)("RagioneSociale")
 
+                ' A rule's amount and exclusion are those of this account, not of one read before.
+                RegoleAggregazione.Item("Importo") = 0
+                RegoleAggregazione.Item("Escluso") = False
                 Bilancio.Param(0) = RegoleAggregazione.Item("CodBilancio")
                 Bilancio.GetTable(True)
                 If Bilancio.GetDataTable.Rows.Count > 0 Then
@@ -156,8 +159,8 @@ Namespace AppBase
 
                     RigheBilanci.GetTable()
 
-                    ' Only the current row is read. With no account row, Importo keeps its default
-                    ' of 0 and the rule is not marked excluded.
+                    ' Only the current row is read. With no account row, Importo stays 0 and the
+                    ' rule is not marked excluded.
                     If Not RigheBilanci.NoMoreRows Then
                         ' Verifico che sia il caso di non escludere la riga
                         Dim Verifica As Boolean = VerificaConto(Val(RegoleAggregazione.Item("TipoFiltro") & ""), RegoleAggregazione.Item("Filtro") & "")
