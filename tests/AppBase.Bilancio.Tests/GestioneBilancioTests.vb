@@ -196,6 +196,36 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' The missing-data flags of an account and its sub-accounts stay while a mapping on them still
+    ''' lacks its data (C01 is found, X99 on 10 001 and X98 on 10 002 are not): a found mapping
+    ''' saved keeps them, and deleting X99 clears only the flag of 10 001.
+    ''' </summary>
+    <Fact>
+    Public Sub TrascodificaDatiAssentiDiAltreVoci()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Arc.DatiBilancio(Archivio.Azienda, 100, 500, New Object() {"C01", "Clienti Italia", 1500.5D})
+        Archivio.Esegui(Societa, "INSERT INTO Trascodifica (CodiceBilancio, ContoDatiBil, Conto, SottoConto, CapoConto, Segno, Regola, AppRegolaSuSottoConto) " & _
+                 "VALUES (100, 'C01', '10', '001', 'F', 1, 0, 'T'), (100, 'X99', '10', '001', 'F', 1, 0, 'T'), (100, 'X98', '10', '002', 'F', 1, 0, 'T')")
+        Dim Conn As AppDbConnection = Env.EnvConnLocal.Conn
+        Dim Conti As New TrasRigheBilancio(Conn, "TrasConti", True, False, 100, 1)
+        Dim SottoConti As New TrasRigheBilancio(Conn, "TrasSottoConti", False, True, 100, 1)
+        Dim Piano As New DEPianoConti(Conn, "PianoConti", 100)
+        Conti.GetTable()
+        SottoConti.GetTable()
+        Piano.GetTable()
+        Dim t As New DETrascodifica(Conn, "Trascodifica", 100, Piano, Nothing, Conti, SottoConti)
+        t.GetTable()
+        Dim Flag As Func(Of DataRow(), String) = Function(Righe) String.Join(",", Righe.Select(Function(r) r("DatiAssenti") & ""))
+        t.SeekRow(New Object() {100, "C01", "10", "001"})
+        t.Item("Segno") = -1
+        t.Update()
+        Assert.Equal("10 10,10", Flag(Conti.GetDataTable.Select("Conto='10'")) & " " & Flag(SottoConti.GetDataTable.Select("Conto='10'", "Sottoconto")))
+        t.SeekRow(New Object() {100, "X99", "10", "001"})
+        t.Delete()
+        Assert.Equal("10 ,10", Flag(Conti.GetDataTable.Select("Conto='10'")) & " " & Flag(SottoConti.GetDataTable.Select("Conto='10'", "Sottoconto")))
+    End Sub
+
+    ''' <summary>
     ''' Genera calculates the balance from its imported data through the transcoding: each
     ''' sub-account takes the signed sum of the accounts mapped on it (the accounts' rows take their
     ''' formulas, none here); the balance's detail then opens on the figures.

@@ -51,16 +51,21 @@ Public Class DETrascodifica
         Dim row As DataRow = MyBase.GetCurrentRow
 
         ' A missing statement entry stores the account in DatiAssenti and flags both the
-        ' sub-account and the account. Otherwise all three are cleared. With no current row, as
-        ' after the last row is deleted, only the pending changes are written.
+        ' sub-account and the account. Otherwise the row's flag is cleared, and the sub-account's
+        ' and the account's once no other mapping of theirs still lacks its data. With no current
+        ' row, as after the last row is deleted, only the pending changes are written.
         If Not row Is Nothing AndAlso Not EsisteDatoBilancio(row.Item("ContoDatiBil"), row.Item("CapoConto") = "T") Then
             row("DatiAssenti") = row.Item("Conto")
             prvSottoConti.ImpostaDatoAssente(row.Item("Conto"), row.Item("SottoConto"))
             prvConti.ImpostaDatoAssente(row.Item("Conto"))
         ElseIf Not row Is Nothing Then
-            row("DatiAssenti") = ""
-            prvSottoConti.AnnullaDatoAssente(row.Item("Conto"), row.Item("SottoConto"))
-            prvConti.AnnullaDatoAssente(row.Item("Conto"))
+            row("DatiAssenti") = System.DBNull.Value
+            If MyBase.GetIntDataTable.Compute("COUNT(DatiAssenti)", "Conto='" & row.Item("Conto") & "' And SottoConto='" & row.Item("SottoConto") & "' And Not DatiAssenti Is Null") = 0 Then
+                prvSottoConti.AnnullaDatoAssente(row.Item("Conto"), row.Item("SottoConto"))
+            End If
+            If MyBase.GetIntDataTable.Compute("COUNT(DatiAssenti)", "Conto='" & row.Item("Conto") & "' And Not DatiAssenti Is Null") = 0 Then
+                prvConti.AnnullaDatoAssente(row.Item("Conto"))
+            End If
         End If
         MyBase.Update()
     End Function
@@ -91,7 +96,7 @@ Public Class DETrascodifica
                         prvSottoConti.AnnullaDatoAssente(row.Item("Conto"), row.Item("SottoConto"))
                         ' The same rule applies at account level: the flag is cleared only for its
                         ' last missing entry.
-                        If prvConti.ContaDatiAssenti(row.Item("Conto")) <= 1 Then
+                        If MyBase.GetIntDataTable.Compute("COUNT(DatiAssenti)", "Conto='" & row.Item("Conto") & "' And Not DatiAssenti Is Null") <= 1 Then
                             prvConti.AnnullaDatoAssente(row.Item("Conto"))
                         End If
                     End If
