@@ -1,5 +1,7 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
+using System.Linq;
 using System.Net;
 using System.Security.Cryptography;
 using System.Text;
@@ -320,6 +322,31 @@ namespace AppBase.Web.Tests
                     Assert.Contains("<option value=\"" + dept + "\">" + shown + "</option>", m.Get("galvanix/Department.aspx").Text);
                     Assert.Contains("，" + shown + "）", m.Get("galvanix/Content.aspx").Text);
                 }
+            }
+        }
+
+        /// <summary>
+        /// A department's members shown with all its sub-departments' (a handler of the site's own pages
+        /// reads DepartMentMembersPageData), and those of the sub-departments at depth 3: a department
+        /// elsewhere adds none.
+        /// </summary>
+        [Fact]
+        public void MembersOfAllSubDepartments()
+        {
+            File.WriteAllText(Path.Combine(site.dir, "galvanix", "ajax", "AllMembers.ashx"), "<%@ WebHandler Language=\"C#\" Class=\"AllMembers\" %>\n" +
+                "public class AllMembers : System.Web.IHttpHandler { public bool IsReusable { get { return false; } }\n" +
+                "  public void ProcessRequest(System.Web.HttpContext c) { int d = int.Parse(c.Request[\"d\"]);\n" +
+                "    foreach (var m in new AppBase.DataPage.DepartMentMembersPageData(d, 0, 1, 0, 0, true).list) c.Response.Write(m.Id + \",\");\n" +
+                "    c.Response.Write(\"|\");\n" +
+                "    foreach (var m in new AppBase.DataPage.DepartMentMembersPageData(d, 0, 1, 0, 0, 3).list) c.Response.Write(m.Id + \",\"); } }");
+            using (var admin = Browser.SignedIn(site, "admin", "admin"))
+            {
+                int a = AddDepartment(admin, 0, Unique("局")), b = AddDepartment(admin, a, Unique("处")), c = AddDepartment(admin, b, Unique("科"));
+                int[] mine = { AddMember(admin, a, Unique("ma"), "pw6"), AddMember(admin, b, Unique("mb"), "pw6"), AddMember(admin, c, Unique("mc"), "pw6"),
+                    AddMember(admin, AddDepartment(admin, 0, Unique("局")), Unique("mx"), "pw6") };
+                string[] lists = admin.Get("galvanix/ajax/AllMembers.ashx?d=" + a).Text.Split('|');
+                Assert.Equal(new[] { mine[0], mine[1], mine[2] }, lists[0].Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries).Select(int.Parse).Where(mine.Contains));
+                Assert.Equal(new[] { mine[2] }, lists[1].Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries).Select(int.Parse).Where(mine.Contains));
             }
         }
 

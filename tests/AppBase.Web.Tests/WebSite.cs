@@ -23,7 +23,7 @@ namespace AppBase.Web.Tests
         static readonly string DataSource = "127.0.0.1" + (string.IsNullOrEmpty(Environment.GetEnvironmentVariable("SQLSERVER_PORT")) ? "" : "," + Environment.GetEnvironmentVariable("SQLSERVER_PORT"));
         static readonly string Server = "Data Source=" + DataSource + ";User ID=sa;Password=sa;Pooling=false";
 
-        readonly string dir;
+        internal readonly string dir;
         readonly Process host;
         readonly string catalog;
 

@@ -77,7 +77,7 @@ namespace AppBase.DataPage
             {
                 if (query == null)
                 {
-                    DepartMentPageData dept = new DepartMentPageData(DeptId, 1, 0, 0, false);
+                    DepartMentPageData dept = new DepartMentPageData(DeptId, 1, 0, 0, true);
                     query = ExecData.Select();
 
                     if (showall)

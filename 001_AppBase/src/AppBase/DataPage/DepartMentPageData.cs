@@ -79,7 +79,7 @@ namespace AppBase.DataPage
                     }
                     if (IsAll)
                     {
-                        query.Like(SqlLogic.Or, "AllParentId", DeptId);
+                        query.Like(SqlLogic.And, "AllParentId", DeptId);
                         query.Or(SqlComparison.Equal, "Id", DeptId);
                     }
                     query.OrderBy(SortType.Asc, "Odr","Id");
