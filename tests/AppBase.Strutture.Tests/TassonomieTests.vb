@@ -133,4 +133,23 @@ Public Class TassonomieTests
         t.Update()
         Assert.Equal({"9 DatiAnagraficiPartitaIva Partita IVA"}, Programma.Righe(Programma.Catalogo, "SELECT ID, TassonomiaID, Descrizione FROM XBRLTassonomieRigheTrad"))
     End Sub
+
+    ''' <summary>
+    ''' A taxonomy line with no translation in the language gets one when a description is typed
+    ''' for it, as a line added with a description does (with the ID 0 of every standard line's
+    ''' translation); a second description typed before the lines are read again replaces it.
+    ''' </summary>
+    <Fact>
+    Public Sub DescrizioneDiUnaRigaSenzaTraduzione()
+        Dim t As New DETassonomieRighe(Prg.Env.EnvConnGlobal.Conn, "Righe", 4, 2, 1)
+        t.GetTable()
+        Dim Righe As DataTable = t.GetDefaultView.Table
+        Righe.Rows(0)("Descrizione") = "Denominazione"
+        Righe.Rows.Add(4, "DatiAnagraficiSede", 2, "Sede", 2)
+        t.Update()
+        Righe.Rows(0)("Descrizione") = "Ragione sociale"
+        Righe.Rows(1)("Descrizione") = "Sede legale"
+        t.Update()
+        Assert.Equal({"0 DatiAnagraficiDenominazione Ragione sociale", "0 DatiAnagraficiSede Sede legale"}, Programma.Righe(Programma.Catalogo, "SELECT ID, TassonomiaID, Descrizione FROM XBRLTassonomieRigheTrad ORDER BY TassonomiaID"))
+    End Sub
 End Class

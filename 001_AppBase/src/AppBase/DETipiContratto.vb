@@ -75,10 +75,14 @@ Public Class DETassonomieRighe
             If RowsSelected(nCount)("ThereIsTrad") Is DBNull.Value Then
                 ' Trim(" ") strips only spaces, so text made only of tabs counts as non-blank.
                 If RowsSelected(nCount)("Descrizione").ToString.Trim(" ") <> "" Then
+                    ' A line without a translation has no ID yet: its translation takes 0, as an
+                    ' added line's does.
+                    TassonomieTraduzioni.Param(4) = 0
                     TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
-                    ' This keeps ThereIsTrad in step with the database, so a later save of the
-                    ' same row updates the translation instead of inserting it again.
+                    ' This keeps ThereIsTrad and ID in step with the database, so a later save of
+                    ' the same row updates the translation instead of inserting it again.
                     RowsSelected(nCount)("ThereIsTrad") = prvCodTraduzione
+                    RowsSelected(nCount)("ID") = 0
                 End If
             Else
                 If RowsSelected(nCount)("Descrizione").ToString.Trim(" ") = "" Then
@@ -117,6 +121,7 @@ Public Class DETassonomieRighe
                 TassonomieTraduzioni.ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_INSERT)
 
                 RowsSelected(nCount)("ThereIsTrad") = prvCodTraduzione
+                RowsSelected(nCount)("ID") = 0
             End If
 
             RowsSelected(nCount).AcceptChanges()
