@@ -168,6 +168,25 @@ Public Class XBRLTests
     End Sub
 
     ''' <summary>
+    ''' Two schedules valued in turn: the first takes its column offset 2 from the structure, the second has
+    ''' none there and takes its cell's value with the offset 1.
+    ''' </summary>
+    <Fact>
+    Public Sub Valorizza_SecondoProspettoSenzaOffset()
+        Ambiente.Esegui(Ambiente.Catalogo, "DELETE FROM TabelleTassonomieNI WHERE CodTassonomia = 99", _
+            "INSERT INTO TabelleTassonomieNI (Codice, CodTassonomia, ID, TassonomiaID, CodStruttura, ColonnaOffset) VALUES (9301, 99, 1, 'P1', 2, 2)")
+        Ambiente.Esegui(Ambiente.Azienda, _
+            "INSERT INTO XBRLNotaRighe (NotaID, CodTassonomia, ID, TassonomiaID, Colonna, TipoTassonomia, LinkTabella) VALUES (800, 99, 1, 'P1', 0, 'Prospetto', 'T1'), (800, 99, 2, 'P2', 0, 'Prospetto', 'T2'), (800, 99, 3, 'C1', 1, 'Cella', NULL), (800, 99, 4, 'C2', 1, 'Cella', NULL)", _
+            "INSERT INTO XBRLTabelleCelle (NotaID, CodTassonomia, ID, TassonomiaID, CodInterno, PosRiga, PosCol) VALUES (800, 99, 3, 'C1', 'T1', 1, 3), (800, 99, 4, 'C2', 'T2', 1, 2)", _
+            "INSERT INTO TabelleTesta (Codice, CodInterno, CodEntitaColl, Descrizione, Tipo, Natura, NumRighe, NumColonne, RiduzioneCifre, TraduzioneDefault) VALUES (9301, 'T1', 11, 'T1', 1, 6, 1, 3, 0, 1), (9302, 'T2', 11, 'T2', 1, 6, 1, 2, 0, 1)", _
+            "INSERT INTO TabelleCelleContNum (Codice, PosRiga, PosCol, Valore1, Valore2) VALUES (9301, 1, 3, 10, 0), (9302, 1, 2, 20, 0)")
+        Dim Env As AppEnv = Amb.NuovoAppEnv()
+        Call New DENotaRigheXBRL(Env.EnvConnGlobal.Conn, Env.EnvConnLocal.Conn, "Righe", 800, 99, 1).ValorizzaProspetto(Env, 800, 99, 11, Analizzatore.TipiImporto.PRIMA_DIVISA, 2)
+
+        Assert.Equal({"C1 10", "C2 20"}, Ambiente.Righe(Ambiente.Azienda, "SELECT TassonomiaID, Contenuto FROM XBRLNotaRighe WHERE NotaID = 800 AND TipoTassonomia = 'Cella' ORDER BY ID"))
+    End Sub
+
+    ''' <summary>
     ''' The HTML of a note is written in the company's documents of the period, with the texts of its rows.
     ''' </summary>
     <Fact>

@@ -97,7 +97,6 @@ Namespace AppBase
             formato = "0.####"
 
             colName = "Valore1"
-            ColOffVal = 1
 
             If DivisaTabRif = Analizzatore.TipiImporto.SECONDA_DIVISA Then
                 colName = "Valore2"
@@ -124,6 +123,7 @@ Namespace AppBase
 
                 If CodTabella > 0 Then
 
+                    ColOffVal = 1
                     sql = "SELECT ColonnaOffset FROM TabelleTassonomieNI WHERE CodStruttura = " & CodStrutturaBil & " AND CodTassonomia = " & CodTassonomia & " AND ID = " & XBRLRigheProspetto("ID") & " AND TassonomiaID = '" & XBRLRigheProspetto("TassonomiaID") & "'"
                     Cmd1.CommandText = sql
                     Cmd1Res = Cmd1.ExecuteScalar()
