@@ -82,10 +82,14 @@ Public Class RettificheTests
         Main.Close()
     End Sub
 
-    ''' <summary>The account picker of a balance, limited to two parameters, lists the balance's accounts that carry them.</summary>
+    ''' <summary>
+    ''' The account picker of a balance, limited to two parameters, lists the balance's accounts that carry them,
+    ''' not an account whose sub-account carries one in another balance.
+    ''' </summary>
     <Fact>
     Public Sub SelezionaConto_ContiDelBilancioConIParametri()
         Bilancio.Crea(Programma.Database(Programma.Azienda), 14, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Programma.Esegui(Programma.Database(Programma.Azienda), "DELETE FROM BilanciRighe WHERE BilancioID = 13", "INSERT INTO BilanciRighe (BilancioID, Conto, Sottoconto, Parametro) VALUES (13, '10', '001', 19)")
         Using s As New SelezionaConto
             s.AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
             s.BilancioID = 14

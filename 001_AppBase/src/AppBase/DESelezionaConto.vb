@@ -103,13 +103,13 @@ Public Class DESelezionaConto
             MyBase.FieldsNameList = "BR.BilancioID AS BilancioID,BR.Conto AS Conto,BR.Sottoconto AS Sottoconto,BT.Descrizione AS Descrizione,CodTraduzione,TipoConto,Parametro,Importo,Cambio,ImportoSD,Decimali,DecimaliSD,Escludi,Rettifiche,Somma,CodStile,ContoEsterno,ColonnaStampa,GruppoStampa,Formula,BT.BilancioID AS ThereIsTrad,BF.BilancioID AS ThereIsFor"
             MyBase.KeyFieldsList = "Conto,Sottoconto"
 
-            ' With a parameter list, a Conto header is kept when some row with that Conto carries
-            ' one of the listed parameters. A SottoConto row is kept only if it carries one
-            ' itself.
+            ' With a parameter list, a Conto header is kept when some row of the same balance with
+            ' that Conto carries one of the listed parameters. A SottoConto row is kept only if it
+            ' carries one itself.
             If Not SwitchParametro = "" Then
 
                 If TipoConto = TipoConto.Conto Then
-                    MyBase.WhereString = "BR.BilancioID=?  AND (BR.Conto IN (SELECT Conto FROM BilanciRighe WHERE " & FilroSwitch(SwitchParametro) & ")) AND (BR.SottoConto = '000')"
+                    MyBase.WhereString = "BR.BilancioID=?  AND (BR.Conto IN (SELECT Conto FROM BilanciRighe WHERE BilancioID = BR.BilancioID AND (" & FilroSwitch(SwitchParametro) & "))) AND (BR.SottoConto = '000')"
                 ElseIf TipoConto = TipoConto.SottoConto Then
                     ' The OR list is wrapped in parentheses so it cannot bind with the surrounding
                     ' ANDs.
@@ -143,7 +143,7 @@ Public Class DESelezionaConto
             If Not SwitchParametro = "" Then
 
                 If TipoConto = TipoConto.Conto Then
-                    MyBase.WhereString = "BR.Codice=?  AND (BR.Conto IN (SELECT Conto FROM StruttureRighe WHERE " & FilroSwitch(SwitchParametro) & ")) AND (BR.SottoConto = '000')"
+                    MyBase.WhereString = "BR.Codice=?  AND (BR.Conto IN (SELECT Conto FROM StruttureRighe WHERE Codice = BR.Codice AND (" & FilroSwitch(SwitchParametro) & "))) AND (BR.SottoConto = '000')"
                 ElseIf TipoConto = TipoConto.SottoConto Then
                     MyBase.WhereString = "BR.Codice=?  AND (" & FilroSwitch(SwitchParametro) & ") AND BR.SottoConto <> '000'"
                 Else
