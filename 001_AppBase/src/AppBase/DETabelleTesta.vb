@@ -122,11 +122,13 @@ Public Class DETabelleTesta
                 ' It is not in CellaStr, so the Update below does not write it.
                 CopiaCella(CodiceTabella, CodiceStrTabella, RigaCellaOrig("PosRiga"), RigaCellaOrig("PosCol"), RigaCellaOrig("TipoContenuto"))
             End If
+            ' The layout is saved before AggiornaFormule, whose holding overrides read the cells
+            ' anew and save them, so these rows never write over the overrides afterwards.
+            CellaStr.Update()
             ' Runs for every reference cell, new or existing, so local formulas are always
             ' replaced.
             AggiornaFormule(CodiceTabella, CodiceStrTabella, RigaCellaOrig("PosRiga"), RigaCellaOrig("PosCol"), CodiceStrBilancio)
         Next
-        CellaStr.Update()
 
         ' Row and column settings are replaced wholesale after the cells.
         AggiornaRC(CodiceTabella, CodiceStrTabella)
