@@ -69,6 +69,9 @@ Public Class AggregazioneTests
     Public Sub Aggrega_RifiutaUnaSocietaInAltraDivisa()
         Dim Env As AppEnv = Prepara("USD")
         Dim Aggr As AggregatoreBilanci = Aggregatore(Env, 20)
+        ' The first column alone agrees; that check does not let the second column through.
+        Assert.True(Aggr.VerificaParametriBilanci(True, False, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda))
+        Assert.Throws(Of ParametriBilanciNonValidiException)(Sub() Aggr.AggregaBilanci(True, True, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda, False))
 
         Assert.False(Aggr.VerificaParametriBilanci(True, True, AppDBBaseClass.BilanciTeste.ColonneBilancio.Prima, AppDBBaseClass.BilanciTeste.ColonneBilancio.Seconda))
         Dim Info As InfoIncompatibilita = Aggr.Incompatibilita(0)

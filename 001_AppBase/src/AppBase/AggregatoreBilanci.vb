@@ -130,6 +130,11 @@ Public Class AggregatoreBilanci
     Private prvCodAppl As Integer
     Private Stato As StatiAggregatore
     ''' <summary>
+    ''' The columns and destinations that Stato was verified for, joined as in
+    ''' VerificaParametriBilanci.
+    ''' </summary>
+    Private ColonneVerificate As String
+    ''' <summary>
     ''' Keyed by company code and never cleared, so connections live as long as this object.
     ''' TesteBil keys are "company_balance" strings.
     ''' </summary>
@@ -171,15 +176,17 @@ Public Class AggregatoreBilanci
         Dim S1() As String = {"CodPrimaDivisa", "ArrotondaPD", "DecimaliContoPD", "DecimaliSottocontoPD"}
         Dim S2() As String = {"CodSecondaDivisa", "ArrotondaSD", "DecimaliContoSD", "DecimaliSottocontoSD"}
         Dim CamposDest(7) As String
+        Dim Colonne As String = AggregaPrimaColonna & "_" & AggregaSecondaColonna & "_" & DestPrimaColonna & "_" & DestSecondaColonna
 
         Dim TBD_BilOrig As BilanciTeste
 
         Me.prvIncompatibilita.Clear()
         Me.TesteBil.Clear()
 
-        ' Incompatibilita and TesteBil are cleared before this early return. On an already
-        ' verified aggregator both come back empty, while ConnDBLoc keeps its connections.
-        If Me.Stato > StatiAggregatore.ParametriDaVerificare Then Return True
+        ' Incompatibilita and TesteBil are cleared before this early return. On an aggregator
+        ' already verified for the same columns and destinations both come back empty, while
+        ' ConnDBLoc keeps its connections.
+        If Me.Stato > StatiAggregatore.ParametriDaVerificare AndAlso Colonne = Me.ColonneVerificate Then Return True
 
         ' Prepara l'elenco di campi da confrontare
         If AggregaPrimaColonna = True Then
@@ -266,6 +273,7 @@ Public Class AggregatoreBilanci
 
         If Me.prvIncompatibilita.Count = 0 Then
             Me.Stato = StatiAggregatore.CompatibilitaVerificata
+            Me.ColonneVerificate = Colonne
             Return True
         End If
 
@@ -309,12 +317,11 @@ Public Class AggregatoreBilanci
 
         AggregaEVerifica = New ContiAnomaliCollection
 
-        ' Stato drops back to ParametriDaVerificare whenever a parameter setter changes a value.
-        ' This forces a new check here before any amount is written.
-        If Me.Stato < StatiAggregatore.CompatibilitaVerificata Then
-            If Me.VerificaParametriBilanci(AggregaPrimaColonna, AggregaSecondaColonna, DestPrimaColonna, DestSecondaColonna) = False Then
-                Throw New ParametriBilanciNonValidiException
-            End If
+        ' Stato drops back to ParametriDaVerificare whenever a parameter setter changes a value,
+        ' and a verification holds only for its own columns and destinations, so the check runs
+        ' again here in either case before any amount is written.
+        If Me.VerificaParametriBilanci(AggregaPrimaColonna, AggregaSecondaColonna, DestPrimaColonna, DestSecondaColonna) = False Then
+            Throw New ParametriBilanciNonValidiException
         End If
 
         If Me.prvCodAzienda = -1 Then
