@@ -144,6 +144,25 @@ Public Class FormuleTests
     End Sub
 
     ''' <summary>
+    ''' STAMPABILANCIO with an empty list of account types and the internal code of a print layout
+    ''' of the balance's structure turns its row into one row per balance line of any type, the
+    ''' layout's column holding the line's amount; with one parameter it selects no layout and gives
+    ''' nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub StampaBilancio_SenzaTipiDiConto()
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM StampaTemplateTeste WHERE Codice = 936", "DELETE FROM StampaTemplateColonne WHERE Codice = 936", _
+            "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, TipoConto, StileStruttura) VALUES (936, 'L936', 5, 'X', 'F')", _
+            "INSERT INTO StampaTemplateColonne (Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, Divisa, Periodo) VALUES (936, '_@', '_@', 1, 1, 'F', 1, 'A')")
+        Tabella(936)
+        Cella(936, 1, 1, 1, "", "STAMPABILANCIO('';'L936')")
+        Dim Celle As ImpExpData.DETabellaCelle = Nothing
+        Dim Vista As AppBase.VistaTabella = Calcola(Archivio.Accedi(), 936, Celle)
+        Assert.Equal({1000D, 250.5D}, {CDec(Riga(Celle, 1, 2)("PValore1")), CDec(Riga(Celle, 2, 2)("PValore1"))})
+        Assert.Equal(TipoFormula.Null, Vista.DetTipoFormula("STAMPABILANCIO('A')"))
+    End Sub
+
+    ''' <summary>
     ''' What a formula gives decides the content type of the cell written with it: a number, a text,
     ''' nothing (an account not in the balance), or not a formula at all.
     ''' </summary>

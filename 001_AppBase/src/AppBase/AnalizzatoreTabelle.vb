@@ -110,6 +110,9 @@ Public Class AnalizzatoreTabelle
                             prvErrore = Analizzatore.ErrorType.OBJECT_NOT_FOUND
                             Return Nothing
                         End If
+                    Case Else
+                        prvErrore = Analizzatore.ErrorType.OBJECT_NOT_FOUND
+                        Return Nothing
                 End Select
                 ' Clearing the formula stops a later evaluation of this cell from expanding the
                 ' lines a second time.
@@ -117,13 +120,17 @@ Public Class AnalizzatoreTabelle
                 Dim CodBil As Integer
                 Dim SottocontoFilter As String, LineeFilter As String, PostFix As String
                 Dim j As Integer
-                LineeFilter = "("
-                For j = 0 To idStrut.Length - 1
-                    LineeFilter &= "TipoConto='" & idStrut(j) & "' OR "
-                Next
-                ' This drops the trailing "OR ". Types A and B give "(TipoConto='A' OR
-                ' TipoConto='B' )".
-                LineeFilter = LineeFilter.Substring(0, LineeFilter.Length - 3) & ")" 'elimina l'ultimo OR nella costruzione filtro
+                ' An empty first parameter gives no types and no filter: every line is taken.
+                LineeFilter = ""
+                If Not idStrut Is Nothing Then
+                    LineeFilter = "("
+                    For j = 0 To idStrut.Length - 1
+                        LineeFilter &= "TipoConto='" & idStrut(j) & "' OR "
+                    Next
+                    ' This drops the trailing "OR ". Types A and B give "(TipoConto='A' OR
+                    ' TipoConto='B' )".
+                    LineeFilter = LineeFilter.Substring(0, LineeFilter.Length - 3) & ")" 'elimina l'ultimo OR nella costruzione filtro
+                End If
                 'FILTRO LINEE
                 SottocontoFilter = ""
                 ' Each fragment ends in " AND ", so the where string at the end can append its
