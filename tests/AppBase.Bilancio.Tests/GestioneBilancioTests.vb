@@ -551,6 +551,20 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' The company's XBRL master data, made twice by the same reader, is again one row with one
+    ''' column per taxonomy item.
+    ''' </summary>
+    <Fact>
+    Public Sub AnagraficaXBRL_CreataDueVolte()
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM XBRLTassonomieRighe WHERE Codice = 3", _
+                 "INSERT INTO XBRLTassonomieRighe (Codice, TassonomiaID, TipoDati, AnagraficaAssociata) VALUES (3, 'Denominazione', 2, 'RagioneSociale')")
+        Dim Anagrafica As Object = Activator.CreateInstance(GetType(ImportaEsportaBilanci).Assembly.GetType("AppBase.ImpExpAnagraficaXBRL"), Env.EnvConnGlobal.Conn, "IE_AnagraficaXBRL", Archivio.Azienda)
+        Anagrafica.CreateTableAnagraficaXBRL(True)
+        Dim Tabella As DataTable = Anagrafica.CreateTableAnagraficaXBRL(True)
+        Assert.Equal("1 1 Società Uno", Tabella.Columns.Count & " " & Tabella.Rows.Count & " " & Tabella.Rows(0)("Denominazione"))
+    End Sub
+
+    ''' <summary>
     ''' An intercompany adjustment exported to XML with all the balance's information comes back
     ''' with its source and destination companies.
     ''' </summary>

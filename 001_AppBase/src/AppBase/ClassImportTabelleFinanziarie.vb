@@ -139,12 +139,13 @@ Namespace AppBase
         ''' <summary>
         ''' Builds a one-row table with one String column per taxonomy row, each defaulting to the
         ''' mapped company field. With taxonomy rows (A, "RagioneSociale") and (B, empty) the result
-        ''' has columns A and B, A holding the company name and B holding "". The columns go into a
-        ''' field that is never cleared, so a second call on the same instance, or a repeated
-        ''' TassonomiaID, fails with a duplicate column name.
+        ''' has columns A and B, A holding the company name and B holding "". The table is reset
+        ''' first, so a second call on the same instance builds it again; a repeated TassonomiaID
+        ''' fails with a duplicate column name.
         ''' </summary>
         Public Function CreateTableAnagraficaXBRL(ByVal ClearTable As Boolean) As System.Data.DataTable
             MyBase.GetTable(ClearTable)
+            _AnagraficaXBRL.Reset()
             ' Restricts the company lookup to the one code given to the constructor, so there is a
             ' single current row to read values from.
             _Aziende.WhereString = "Codice = " & _CodiceAzienda
