@@ -163,6 +163,35 @@ Public Class FormuleTests
     End Sub
 
     ''' <summary>
+    ''' IMPDATIESTERNI, as a variable table is generated from the balance's external data, writes a
+    ''' data row's columns into its own row from its cell on, past the formula cells beside it.
+    ''' </summary>
+    <Fact>
+    Public Sub DatiEsterni_OltreLeCelleConFormula()
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM Attributi WHERE Codice IN (937, 938)", "INSERT INTO Attributi (Codice, CodInterno, Tipo) VALUES (937, 'IMPA', 1), (938, 'IMPB', 1)")
+        Archivio.Esegui(Archivio.Azienda, "DELETE FROM DatiEsterni WHERE CodDefinizione = 937", "DELETE FROM BilanciDatiEsterni WHERE DatiEsterniID = 937", _
+            "INSERT INTO BilanciDatiEsterni (BilancioID, DatiEsterniID) VALUES (1, 937)", _
+            "INSERT INTO DatiEsterni (CodDefinizione, CodTabella, PosRiga, Colonna, Valore) VALUES (937, 'PERS', 1, 'IMPA', 10), (937, 'PERS', 1, 'IMPB', 20)")
+        Tabella(937)
+        Cella(937, 1, 1, 3, 0, "IMPDATIESTERNI('PERS';'IMPA,IMPB';'';9;'')")
+        Cella(937, 1, 2, 3, 0, "A1*2")
+        Cella(937, 1, 3, 3, 0, "A1*3")
+        Dim Env As AppEnv = Archivio.Accedi()
+        Dim Celle As New ImpExpData.DETabellaCelle(Env.EnvConnLocal.Conn, "TabelleCelle", 1)
+        Celle.WhereString = "TC.Codice=?"
+        Celle.Param(0) = 937
+        Celle.GetTable()
+        Dim Righe As New ImpExpData.DETabelleRigheCol(Env.EnvConnLocal.Conn, "Righe", AppDBBaseClass.TabelleRigheCol.Tipo.Riga)
+        Righe.WhereString = "Codice=?"
+        Righe.Param(0) = 937
+        Righe.GetTable()
+        Dim Analizzatore As New AppBase.AnalizzatoreDatiEsterni(Env, Celle.GetDataTable, Righe.GetDataTable)
+        Analizzatore.Parameter("BilanciTeste.Codice") = 1
+        Analizzatore.Analizza(Riga(Celle, 1, 1))
+        Assert.Equal("10 A1*2 A1*3 20", Riga(Celle, 1, 1)("Valore1") & " " & Riga(Celle, 1, 2)("Formula") & " " & Riga(Celle, 1, 3)("Formula") & " " & Riga(Celle, 1, 4)("Valore1"))
+    End Sub
+
+    ''' <summary>
     ''' What a formula gives decides the content type of the cell written with it: a number, a text,
     ''' nothing (an account not in the balance), or not a formula at all.
     ''' </summary>

@@ -201,7 +201,7 @@ Public Class AnalizzatoreDatiEsterni
                         NewCell = CType(DatiEsterniCellColl(CShort(CurrCell("PosCol") + ColIndex + ColPos)), DataRow)
                         Do While Not NewCell Is Nothing AndAlso Not IsDBNull(NewCell("Formula")) AndAlso NewCell("Formula") <> ""
                             ColPos += 1
-                            NewCell = CType(DatiEsterniCellColl(CurrCell("PosCol") + ColIndex + ColPos), DataRow)
+                            NewCell = CType(DatiEsterniCellColl(CShort(CurrCell("PosCol") + ColIndex + ColPos)), DataRow)
                         Loop
                         If Not IsDBNull(TBDS.Item(j).Item(CELL_COL.ColumnName)) Then
                             RigaCorrente = OttieniNuovaRiga(CShort(CurrCell("PosCol") + ColIndex + ColPos), -CurrCell("PosRiga") + RowOffSet, DatiEsterniCellColl)
@@ -407,7 +407,7 @@ Public Class AnalizzatoreDatiEsterni
                         NewCell = CType(DatiEsterniCellColl(CShort(CurrCell("PosCol") + ColIndex + ColPos)), DataRow)
                         Do While Not NewCell Is Nothing AndAlso Not IsDBNull(NewCell("Formula")) AndAlso NewCell("Formula") <> ""
                             ColPos += 1
-                            NewCell = CType(DatiEsterniCellColl(CurrCell("PosCol") + ColIndex + ColPos), DataRow)
+                            NewCell = CType(DatiEsterniCellColl(CShort(CurrCell("PosCol") + ColIndex + ColPos)), DataRow)
                         Loop
 
                         If Not IsDBNull(DS.Item(j).Item(CELL_COL.ColumnName)) Then
