@@ -146,14 +146,15 @@ Public Class FormuleTests
     ''' <summary>
     ''' STAMPABILANCIO with an empty list of account types and the internal code of a print layout
     ''' of the balance's structure turns its row into one row per balance line of any type, the
-    ''' layout's column holding the line's amount; with one parameter it selects no layout and gives
-    ''' nothing.
+    ''' layout's column of the current period holding the line's amount beside the columns (and an
+    ''' account's column) of other periods, here without a balance; with one parameter it selects no
+    ''' layout and gives nothing.
     ''' </summary>
     <Fact>
     Public Sub StampaBilancio_SenzaTipiDiConto()
         Archivio.Esegui(Archivio.Catalogo, "DELETE FROM StampaTemplateTeste WHERE Codice = 936", "DELETE FROM StampaTemplateColonne WHERE Codice = 936", _
             "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, TipoConto, StileStruttura) VALUES (936, 'L936', 5, 'X', 'F')", _
-            "INSERT INTO StampaTemplateColonne (Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, Divisa, Periodo) VALUES (936, '_@', '_@', 1, 1, 'F', 1, 'A')")
+            "INSERT INTO StampaTemplateColonne (Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, Divisa, Periodo) VALUES (936, '_@', '_@', 1, 1, 'F', 1, 'A'), (936, '_@', '_@', 2, 1, 'F', 1, 'B'), (936, '100', '000', 3, 1, 'F', 1, 'C')")
         Tabella(936)
         Cella(936, 1, 1, 1, "", "STAMPABILANCIO('';'L936')")
         Dim Celle As ImpExpData.DETabellaCelle = Nothing

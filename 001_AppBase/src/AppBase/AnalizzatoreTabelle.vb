@@ -190,10 +190,11 @@ Public Class AnalizzatoreTabelle
                         CodBil = TrovaCodBil(row.Item("Periodo"), IIf(IsDBNull(row.Item("TipoBilancio")), DefaultParameters.Item("BilanciTeste.Tipo"), row.Item("TipoBilancio")), idprec, DefaultParameters.Item("BilanciTeste.CodHolding"), DefaultParameters.Item("BilanciTeste.Ambito"), DefaultParameters.Item("BilanciTeste.PerConsolidare"))
                         CodBilPerPeriodo.Add(row.Item("Periodo") & "_" & iprec.ToString, CodBil)
                         ' The filter can hold two placeholders, one inside the subquery and one on
-                        ' BR.BilancioID. Both take the same balance code.
+                        ' BR.BilancioID. Both take the same balance code. The lines are added to
+                        ' those of the balances already read, which the earlier views show.
                         prvBilRighe.Param(0) = CodBil
                         prvBilRighe.Param(1) = CodBil
-                        prvBilRighe.GetTable()
+                        prvBilRighe.GetTable(False)
                         If LineeFilter.Length > 0 Then
                             Dim dv As New DataView(prvBilRighe.GetDataTable, LineeFilter & " AND BilancioID=" & CodBil.ToString, "BilancioID,Conto,Sottoconto", DataViewRowState.CurrentRows)
                             ' Only the first view built for a balance code is kept.
@@ -292,7 +293,7 @@ Public Class AnalizzatoreTabelle
                                 CodBil = TrovaCodBil(drCol.Item("Periodo"), IIf(IsDBNull(drCol.Item("TipoBilancio")), DefaultParameters.Item("BilanciTeste.Tipo"), drCol.Item("TipoBilancio")), idprec, DefaultParameters.Item("BilanciTeste.CodHolding"), DefaultParameters.Item("BilanciTeste.Ambito"), DefaultParameters.Item("BilanciTeste.PerConsolidare"))
                                 CodBilPerPeriodo.Add(drCol.Item("Periodo") & "_" & iprec.ToString, CodBil)
                                 prvBilRighe.Param(0) = CodBil
-                                prvBilRighe.GetTable()
+                                prvBilRighe.GetTable(False)
                             End If
                             drNew = OttieniNuovaRiga(CurrCell.Item("PosCol") + drCol.Item("Posizione"), -CurrCell.Item("PosRiga") + riga, htc)
                             Select Case CInt(IIf(IsDBNull(drCol.Item("Divisa")), DefaultParameters.Item("StampaBilancio.Divisa"), drCol.Item("Divisa"))) - 1
