@@ -804,7 +804,7 @@ Public Class SinglePageForm
         Dim Button As New ToolBarButton
 
         Button.Style = ToolBarButtonStyle.DropDownButton
-        Button.DropDownMenu = Me.ContextMenu
+        Button.DropDownMenu = DropDownMenu
         Button.Text = Text
         If Not Image Is Nothing Then
             Me.ImageList1.Images.Add(Image)

@@ -124,4 +124,11 @@ Public Class SinglePageFormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DropDownButtonOpensTheMenuItIsGiven()
+        Using f As New AttributiForm(Db.Conn), Menu As New ContextMenu
+            Assert.Same(Menu, f.AddDropDownButton("Stampe", Nothing, Menu).DropDownMenu)
+        End Using
+    End Sub
+
 End Class
