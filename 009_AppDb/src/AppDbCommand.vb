@@ -28,6 +28,8 @@ Partial Public Class AppDbCommand
 				prvCommandObj = New System.Data.OleDb.OleDbCommand()
 			Case ProviderSupported.MSSQL, ProviderSupported.MSDE
 				prvCommandObj = New System.Data.SqlClient.SqlCommand()
+			Case ProviderSupported.ODBC
+				prvCommandObj = New OdbcCommand()
 		End Select
 
 		prvParameterCollectionObj = New AppDbDataParameterCollection()

@@ -170,6 +170,8 @@ Public Class AppDbDataAdapter
 			' MSSQL and MSDE share SqlDataAdapter.
 			Case ProviderSupported.MSSQL, ProviderSupported.MSDE
 				prvDataAdapterObj = New System.Data.SqlClient.SqlDataAdapter()
+			Case ProviderSupported.ODBC
+				prvDataAdapterObj = New OdbcDataAdapter()
 		End Select
 
 	End Sub
@@ -191,6 +193,8 @@ Public Class AppDbDataAdapter
 				Return CType(prvDataAdapterObj, OleDbDataAdapter).Fill(dataSet, srcTable)
 			Case ProviderSupported.MSSQL, ProviderSupported.MSDE
 				Return CType(prvDataAdapterObj, SqlDataAdapter).Fill(dataSet, srcTable)
+			Case ProviderSupported.ODBC
+				Return CType(prvDataAdapterObj, OdbcDataAdapter).Fill(dataSet, srcTable)
 		End Select
 	End Function
 

@@ -26,6 +26,8 @@ Public Class AppDbDataParameter
 				prvParameterObj = New System.Data.OleDb.OleDbParameter()
 			Case ProviderSupported.MSSQL, ProviderSupported.MSDE
 				prvParameterObj = New System.Data.SqlClient.SqlParameter()
+			Case ProviderSupported.ODBC
+				prvParameterObj = New OdbcParameter()
 		End Select
 	End Sub
 

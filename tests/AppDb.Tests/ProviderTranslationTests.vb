@@ -34,4 +34,19 @@ Public Class ProviderTranslationTests
         Assert.Equal("UPDATE T SET a=?,b=? WHERE id=?", Cmd.CommandText)
     End Sub
 
+    ''' <summary>
+    ''' ODBC takes the ? markers as they are written, in a table's commands as in a command alone.
+    ''' </summary>
+    <Fact>
+    Public Sub OdbcCommandsKeepTheMarkers()
+        Dim T As AppDbTable = Table(ProviderSupported.ODBC, "Righe")
+        T.WhereString = "ID=?"
+        T.Param(0) = 3
+        Assert.Equal("SELECT * FROM Righe WHERE ID=?", Build(T, AppDbTable.AvaiableOperationType.DB_SELECT).CommandText)
+        Dim Cmd As New SentCommand(ProviderSupported.ODBC)
+        Cmd.Parameters.Add(New AppDbDataParameter(ProviderSupported.ODBC))
+        Cmd.CommandText = "DELETE FROM T WHERE id=?"
+        Assert.Equal("DELETE FROM T WHERE id=?", Cmd.SentText)
+    End Sub
+
 End Class
