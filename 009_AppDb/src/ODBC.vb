@@ -398,12 +398,10 @@ Partial Public Class AppDbDataParameterCollection
 			Next
 		End Get
 		Set(ByVal Value As AppDbDataParameter)
-			Dim Param As AppDbDataParameter
-			For Each Param In prvCollectionObj
-				If Param.ParameterName = parameterName Then
-					Param = Value
-				End If
-			Next
+			Dim I As Integer = IndexOf(parameterName)
+			If I > -1 Then
+				Item(I) = Value
+			End If
 		End Set
 	End Property
 
@@ -416,6 +414,9 @@ Partial Public Class AppDbDataParameterCollection
 		Set(ByVal Value As AppDbDataParameter)
 			prvCollectionObj.Remove(index + 1)
 			prvCollectionObj.Add(Value, , , index)
+			If Not fthCommandObj Is Nothing Then
+				fthCommandObj.Parameters(index) = Value.getIntObj()
+			End If
 		End Set
 	End Property
 
@@ -448,6 +449,9 @@ Partial Public Class AppDbDataParameterCollection
 			' nothing.
 			If Param.ParameterName = parameterName Then
 				prvCollectionObj.Remove(I + 1)
+				If Not fthCommandObj Is Nothing Then
+					fthCommandObj.Parameters.RemoveAt(I)
+				End If
 				Exit Sub
 			End If
 			I += 1

@@ -49,4 +49,22 @@ Public Class ProviderTranslationTests
         Assert.Equal("DELETE FROM T WHERE id=?", Cmd.SentText)
     End Sub
 
+    ''' <summary>
+    ''' A parameter set by name takes the place of the old one in the text sent, and a removed one
+    ''' leaves it.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametersSetByNameOrRemovedChangeTheTextSent()
+        Dim Cmd As New SentCommand(ProviderSupported.MSSQL)
+        Cmd.Parameters.Add(CType(Cmd.CreateParameter("@a"), AppDbDataParameter))
+        Cmd.Parameters.Add(CType(Cmd.CreateParameter("@b"), AppDbDataParameter))
+        Cmd.Parameters("@a") = CType(Cmd.CreateParameter("@c"), AppDbDataParameter)
+        Cmd.CommandText = "SELECT ?,?"
+        Assert.Equal("SELECT @c,@b", Cmd.SentText)
+        Assert.Equal("@c", Cmd.Parameters(0).ParameterName)
+        Cmd.Parameters.RemoveAt("@c")
+        Cmd.CommandText = "SELECT ?"
+        Assert.Equal("SELECT @b", Cmd.SentText)
+    End Sub
+
 End Class
