@@ -357,7 +357,7 @@ Public Class AppDbTable
 
     Public Property Param(ByVal index As Integer) As Object
         Get
-            Return prvParam(index).Value
+            Return prvParam(index)
         End Get
         Set(ByVal Value As Object)
             Dim ParameterName As String
@@ -384,7 +384,7 @@ Public Class AppDbTable
 
     Public Property Param(ByVal index As Integer, ByVal ParamType As DbType, ByVal Size As Integer) As Object
         Get
-            Return prvParam(index).Value
+            Return prvParam(index)
         End Get
         Set(ByVal Value As Object)
             Dim ParameterName As String
@@ -408,7 +408,7 @@ Public Class AppDbTable
 
     Public Property Param(ByVal index As Integer, ByVal ParamType As DbType, ByVal Precision As Integer, ByVal Scale As Integer) As Object
         Get
-            Return prvParam(index).Value
+            Return prvParam(index)
         End Get
         Set(ByVal Value As Object)
             Dim ParameterName As String
@@ -433,7 +433,7 @@ Public Class AppDbTable
     Public Property Param(ByVal index As Integer, ByVal ParamType As DbType) As Object
         ' read the parameter value
         Get
-            Return prvParam(index).Value
+            Return prvParam(index)
         End Get
         Set(ByVal Value As Object)
             ' Delegates with Size 0.

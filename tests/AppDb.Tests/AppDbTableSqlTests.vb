@@ -93,6 +93,7 @@ Public Class AppDbTableSqlTests
         Assert.Equal("UPDATE Righe SET ID=?,Descrizione=? WHERE ID=?", Upd.CommandText)
         Assert.Equal("@_param0,@_param1,@_param2", Names(Upd))
         Assert.Equal("Cassa", Upd.Parameters(1).Value)
+        Assert.Equal("Cassa", T.Param(1))
     End Sub
 
 End Class
