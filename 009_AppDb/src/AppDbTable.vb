@@ -930,10 +930,11 @@ Public Class AppDbTable
         Dim j As Integer
         Dim where As String
         Dim rows As DataRow() = externaldatatable.Select("", "", DataViewRowState.ModifiedCurrent)
-        ' The adapter's update command is borrowed for the batch. Its parameters are saved here
-        ' and put back in the Finally block, even when a statement fails.
+        ' The adapter's update command is borrowed for the batch. Its parameters and text are saved
+        ' here and put back in the Finally block, even when a statement fails.
         Dim MultCmd As AppDbCommand = CurrDbAdapter.UpdateCommand
         Dim SavedParams As New ArrayList
+        Dim SavedText As String = MultCmd.CommandText
         Dim Values As New ArrayList
         Dim MultParam As AppDbDataParameter
 
@@ -986,6 +987,7 @@ Public Class AppDbTable
             For p As Integer = 0 To SavedParams.Count - 1
                 MultCmd.Parameters.Add(CType(SavedParams.Item(p), AppDbDataParameter))
             Next
+            MultCmd.CommandText = SavedText
         End Try
     End Function
 

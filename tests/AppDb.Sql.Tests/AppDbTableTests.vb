@@ -71,6 +71,33 @@ Public Class AppDbTableTests
         Assert.Equal(New String() {"1 Euro (EUR) 1.0000 True", "3 Dollaro 1.0800 False", "4 Franco svizzero 0.9412 False"}, Rows.ToArray())
     End Sub
 
+    ''' <summary>
+    ''' UpdateMult sends its batch through the table's update command and leaves it as it was for
+    ''' the next Update.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdateAfterUpdateMultSavesWithTheTablesOwnStatement()
+        Db.Exec("CREATE TABLE Sedi (ID int NOT NULL PRIMARY KEY, Nome varchar(20) NOT NULL)")
+        Db.Exec("INSERT INTO Sedi (ID, Nome) VALUES (1, 'Roma')")
+        Db.Exec("INSERT INTO Sedi (ID, Nome) VALUES (2, 'Milano')")
+        Dim Tbl As New AppDbTable(Db.Conn, "Sedi")
+        Tbl.KeyFieldsList = "ID"
+        Tbl.OrderFieldsList = "ID"
+        Tbl.GetTable()
+        Tbl.BuildCommands()
+        Dim Righe As New DataTable
+        Righe.Columns.Add("ID", GetType(Integer))
+        Righe.Columns.Add("Nome", GetType(String))
+        Righe.Rows.Add(2, "Milano").AcceptChanges()
+        Righe.Rows(0)("Nome") = "Napoli"
+        Tbl.UpdateMult(Righe, 5)
+        Tbl("Nome") = "Torino"
+        Tbl.Update()
+
+        Assert.Equal("Torino", Db.Scalar("SELECT Nome FROM Sedi WHERE ID = 1"))
+        Assert.Equal("Napoli", Db.Scalar("SELECT Nome FROM Sedi WHERE ID = 2"))
+    End Sub
+
     <Fact>
     Public Sub RolledBackTransactionLeavesTheTableAsItWas()
         Db.Exec("CREATE TABLE Contatori (ID int NOT NULL PRIMARY KEY, Valore int NOT NULL)")
