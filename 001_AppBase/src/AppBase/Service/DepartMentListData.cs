@@ -37,7 +37,7 @@ namespace AppBase.Service
                 return _ExecDepartment;
             }
         }
-        //G1-OA-0001 服务访问限制
+        //服务访问限制
         string CustomerIP = string.Empty;
         public DepartMentListData()
         {
@@ -61,7 +61,7 @@ namespace AppBase.Service
         {
             Dictionary<int, string> dic = new Dictionary<int, string>();
             StringBuilder dataStr = new StringBuilder();
-            //G1-OA-0001 服务访问
+            //服务访问
             if (!ServiceConfig.Instance.isip(CustomerIP))
             {
                 return string.Empty;
