@@ -93,7 +93,7 @@ namespace AppBase.Galvanix
             {
                 MemberInfo minfo = new MemberInfo();
                 minfo.Account = account;
-                minfo.PassKey = Encryptor.Md5Hash(Encryptor.Md5Hash(passkey, Encryptor.Md5Option.Bit32) + slat, Encryptor.Md5Option.Bit32).ToString();
+                minfo.PassKey = Encryptor.Md5Hash(Encryptor.Md5Hash(passkey, Encryptor.Md5Option.Bit32) + slat, Encryptor.Md5Option.Bit32);
                 minfo.Salt = slat;
                 minfo.Name = string.IsNullOrEmpty(name) ? "匿名人" : name;
                 minfo.Email = email;
@@ -129,7 +129,7 @@ namespace AppBase.Galvanix
                     return;
                 if (Request.PostBoolean("ChangePassword"))
                     exr = ExecMember.Update("PassKey,Department,Rolse,MgmtMenu,Email,Name,Mobile",
-                        Encryptor.Md5Hash(Encryptor.Md5Hash(passkey, Encryptor.Md5Option.Bit32) + tId.Salt, Encryptor.Md5Option.Bit32).ToString(),
+                        Encryptor.Md5Hash(Encryptor.Md5Hash(passkey, Encryptor.Md5Option.Bit32) + tId.Salt, Encryptor.Md5Option.Bit32),
                         department, roles, mgmtmenu, email, name, mobile)
                         .Where(SqlLogic.And, SqlComparison.Equal, "Id", id);
                 else
