@@ -93,7 +93,7 @@ namespace ";
             SqlCommand command;
             string sql = "select * from information_schema.columns where table_name = @tabnm";
             command = new SqlCommand(sql, conn);
-            command.Parameters.AddWithValue("@tabnm", (object)tabnm ?? string.Empty);
+            command.Parameters.AddWithValue("@tabnm", tabnm ?? string.Empty);
             SqlDataReader reader = command.ExecuteReader();
             int opt = 0;
             while (reader.Read())
