@@ -29,7 +29,6 @@ namespace AppBase.Galvanix
         {
             string Acc = Request.GetString("acc").Replace("%2B", "+");
             string Pwd = Request.GetString("pwd").Replace("%2B", "+");
-            bool S = false;
             if (!string.IsNullOrEmpty(Acc) && !string.IsNullOrEmpty(Pwd))
             {
                 string acc = Encryptor.HashPassword(Acc, Encryptor.HashType.MD5);
@@ -37,7 +36,7 @@ namespace AppBase.Galvanix
                 if (SystemLogin(acc, pwd))
                     Response.Redirect(SignonConfig.Instance.sysmgmt.workpath);
             }
-            State = S;
+            State = false;
         }
 
         private string GetValue()
