@@ -40,11 +40,11 @@ namespace AppBase.DataPage
             this.deptid = deptid;
             this.pi = pi; this.ps = ps; this.rc = rc;
         }
-        public DepartMentMembersPageData(int deptid, int menu, int pi, int ps, int rc, bool b)
+        public DepartMentMembersPageData(int deptid, int menu, int pi, int ps, int rc, bool showall)
         {
             this.deptid = deptid; this.menuid = menu;
             this.pi = pi; this.ps = ps; this.rc = rc;
-            this._showall = b;
+            this._showall = showall;
         }
         public DepartMentMembersPageData(int deptid, int menu, int pi, int ps, int rc, int depth)
         {
