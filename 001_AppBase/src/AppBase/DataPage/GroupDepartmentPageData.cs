@@ -9,7 +9,7 @@ namespace AppBase.DataPage
     /// </summary>
     public class GroupDepartmentPageData : Inter.UI.DataList<DeparttmentGroupToDeptInfo>
     {
-		int mid;
+		int gid;
         int pi;
         int ps;
         int rc;
@@ -17,14 +17,14 @@ namespace AppBase.DataPage
 
         public GroupDepartmentPageData(int gid, int pi, int ps, int rc)
         {
-            this.mid = gid;
+            this.gid = gid;
             this.pi = pi;
             this.ps = ps;
             this.rc = rc;
         }
 		public override int Mid
 		{
-			get { return mid; }
+			get { return gid; }
 		}
         protected override int PageIndex
         {
