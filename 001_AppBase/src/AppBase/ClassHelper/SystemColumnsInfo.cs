@@ -66,18 +66,18 @@ namespace AppBase.ClassHelper
             }
         }
 
-        private string _Xusertype;
+        private string _Type;
         [Column("DATA_TYPE", DbType = SqlDbType.NVarChar
             , AllowNull = false)]
         public string Type
         {
             get
             {
-                return _Xusertype;
+                return _Type;
             }
             set
             {
-                _Xusertype = value;
+                _Type = value;
             }
         }
 
