@@ -124,12 +124,12 @@ namespace AppBase.Galvanix
                 exr.Realize();
                 if ((int)exr.Result > 1)
                     return;
-                MemberInfo tId = ExecMember.Select().Where(SqlLogic.And, SqlComparison.Equal, "Id", id).FirstOrDefault();
-                if (tId == null)
+                MemberInfo minfo = ExecMember.Select().Where(SqlLogic.And, SqlComparison.Equal, "Id", id).FirstOrDefault();
+                if (minfo == null)
                     return;
                 if (Request.PostBoolean("ChangePassword"))
                     exr = ExecMember.Update("PassKey,Department,Rolse,MgmtMenu,Email,Name,Mobile",
-                        Encryptor.Md5Hash(Encryptor.Md5Hash(passkey, Encryptor.Md5Option.Bit32) + tId.Salt, Encryptor.Md5Option.Bit32),
+                        Encryptor.Md5Hash(Encryptor.Md5Hash(passkey, Encryptor.Md5Option.Bit32) + minfo.Salt, Encryptor.Md5Option.Bit32),
                         department, roles, mgmtmenu, email, name, mobile)
                         .Where(SqlLogic.And, SqlComparison.Equal, "Id", id);
                 else
