@@ -317,10 +317,10 @@ namespace AppBase.Galvanix
         /// </summary>
         private void Delete()
         {
-            int DelOption = Request.GetInt("memberid", 0);
-            if (DelOption > 0)
+            int memberid = Request.GetInt("memberid", 0);
+            if (memberid > 0)
             {
-                ExecuteResult exeresult = ExecMember.Remove().Where(SqlLogic.And, SqlComparison.Equal, "Id", DelOption).And(SqlComparison.NotEqual, "id", member.Id);
+                ExecuteResult exeresult = ExecMember.Remove().Where(SqlLogic.And, SqlComparison.Equal, "Id", memberid).And(SqlComparison.NotEqual, "id", member.Id);
                 exeresult.Realize();
                 if ((int)exeresult.Result > 0)
                     Del = "t";
