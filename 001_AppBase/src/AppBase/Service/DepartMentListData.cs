@@ -51,8 +51,7 @@ namespace AppBase.Service
         {
 
             //使用连接的实际来源地址，不采用客户端可自行设置的代理请求头
-            string ip = System.Web.HttpContext.Current.Request.ServerVariables["REMOTE_ADDR"].ToString();
-            return ip;
+            return System.Web.HttpContext.Current.Request.ServerVariables["REMOTE_ADDR"].ToString();
 
         }
 
