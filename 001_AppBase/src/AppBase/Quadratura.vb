@@ -303,7 +303,7 @@ Public Class Quadratura
 					RigheConti.SeekRow(AppKey)
 					If RigheConti.GetCurrentRow() IsNot Nothing Then
 						If Not (RigheConti("RettificaImporto") IsNot DBNull.Value AndAlso RigheConti("RettificaImporto") <> 0) Then
-							RigheConti("Importo") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, CDec(Risultato), CInt(IIf(RigheConti("Decimali") Is DBNull.Value OrElse RigheConti("Decimali") < 0, CifreDecimaliCPD, RigheConti("Decimali"))))
+							RigheConti("Importo") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, Risultato, CInt(IIf(RigheConti("Decimali") Is DBNull.Value OrElse RigheConti("Decimali") < 0, CifreDecimaliCPD, RigheConti("Decimali"))))
 						End If
 					End If
 					rsFormule.GetNextRow()
@@ -479,7 +479,7 @@ Public Class Quadratura
 			Risultato = SetRisultato(Analizzatore.Risultato, Analizzatore.Errore)
 			RigheConti.SeekRow(AppKey)
 			If RigheConti.GetCurrentRow() IsNot Nothing Then
-				RigheConti("ImportoSD") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, CDec(Risultato), CInt(IIf(RigheConti("DecimaliSD") Is DBNull.Value OrElse RigheConti("DecimaliSD") < 0, CifreDecimaliCSD, RigheConti("DecimaliSD"))))
+				RigheConti("ImportoSD") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, Risultato, CInt(IIf(RigheConti("DecimaliSD") Is DBNull.Value OrElse RigheConti("DecimaliSD") < 0, CifreDecimaliCSD, RigheConti("DecimaliSD"))))
 			End If
 			rsFormule.GetNextRow()
 		Loop
@@ -552,7 +552,7 @@ Public Class Quadratura
 						Risultato = SetRisultato(Analizzatore.Risultato, Analizzatore.Errore)
 						RigheConti.SeekRow(AppKey)
 						If RigheConti.GetCurrentRow() IsNot Nothing Then
-							RigheConti("ImportoSD") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, CDec(Risultato), CInt(IIf(RigheConti("DecimaliSD") Is DBNull.Value OrElse RigheConti("DecimaliSD") < 0, CifreDecimaliCSD, RigheConti("DecimaliSD"))))
+							RigheConti("ImportoSD") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, Risultato, CInt(IIf(RigheConti("DecimaliSD") Is DBNull.Value OrElse RigheConti("DecimaliSD") < 0, CifreDecimaliCSD, RigheConti("DecimaliSD"))))
 						End If
 						rsFormule.GetNextRow()
 					Loop
@@ -598,7 +598,7 @@ Public Class Quadratura
 			Risultato = SetRisultato(Analizzatore.Risultato, Analizzatore.Errore)
 			RigheConti.SeekRow(AppKey)
 			If RigheConti.GetCurrentRow() IsNot Nothing Then
-				RigheConti("ImportoSD") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, CDec(Risultato), CInt(IIf(RigheConti("DecimaliSD") Is DBNull.Value OrElse RigheConti("DecimaliSD") < 0, CifreDecimaliCSD, RigheConti("DecimaliSD"))))
+				RigheConti("ImportoSD") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, Risultato, CInt(IIf(RigheConti("DecimaliSD") Is DBNull.Value OrElse RigheConti("DecimaliSD") < 0, CifreDecimaliCSD, RigheConti("DecimaliSD"))))
 			End If
 			rsFormule.GetNextRow()
 		Loop
@@ -655,7 +655,7 @@ Public Class Quadratura
 						Risultato = SetRisultato(Analizzatore.Risultato, Analizzatore.Errore)
 						RigheConti.SeekRow(AppKey)
 						If RigheConti.GetCurrentRow() IsNot Nothing Then
-							RigheConti("ImportoSD") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, CDec(Risultato), CInt(IIf(RigheConti("DecimaliSD") Is DBNull.Value OrElse RigheConti("DecimaliSD") < 0, CifreDecimaliCSD, RigheConti("DecimaliSD"))))
+							RigheConti("ImportoSD") = ArrotondaBilanci.Arrotonda(AppEnv.EnvCriterioArrotondamento, Risultato, CInt(IIf(RigheConti("DecimaliSD") Is DBNull.Value OrElse RigheConti("DecimaliSD") < 0, CifreDecimaliCSD, RigheConti("DecimaliSD"))))
 						End If
 						rsFormule.GetNextRow()
 					Loop
