@@ -69,7 +69,7 @@ Public Class Stili
   Private Sub Font_ButtonClick(ByVal sender As Object, ByVal e As DorleMex.XtraEditors.Controls.ButtonClickEventArgs) Handles NomeFont.ButtonClick
     Dim StileFont As System.Drawing.FontStyle
     Dim FontColor(2) As String
-    If CType(e, DorleMex.XtraEditors.Controls.ButtonPressedEventArgs).Button = 0 Then
+    If e.Button = 0 Then
       If prvStili("Grassetto") = "T" Then
         StileFont = StileFont Or System.Drawing.FontStyle.Bold
       End If
