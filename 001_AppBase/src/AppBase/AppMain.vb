@@ -279,12 +279,12 @@ Public Class AppMain
     ''' </summary>
     Private Function MdiChildrenIsLoaded(ByVal MdiChildrenName As String, ByVal MdiChildrenActivete As Boolean) As Boolean
         Dim i As Integer
-        Dim tmpFormCielTx() As Form = Me.MdiChildren
+        Dim ChildForms() As Form = Me.MdiChildren
 
-        For i = 0 To tmpFormCielTx.Length - 1
-            If tmpFormCielTx(i).Name = MdiChildrenName Then
+        For i = 0 To ChildForms.Length - 1
+            If ChildForms(i).Name = MdiChildrenName Then
                 If MdiChildrenActivete Then
-                    CType(tmpFormCielTx(i), Form).Activate()
+                    ChildForms(i).Activate()
                 End If
                 Return True
             End If
