@@ -131,7 +131,7 @@ Public Class FormulaSintassi
         Me.prvBindingManager = New AppDb.AppBindingManager(Me.BindingContext, Me.SintassiFormula)
         Me.prvBindingManager.BindToComponent(Me.ZoomGrid)
 
-        Me.ZoomGridView = CType(Me.ZoomGrid.GridView2, GridView)
+        Me.ZoomGridView = Me.ZoomGrid.GridView2
         Me.ZoomGridView.Columns.Item("Codice").VisibleIndex = -1
 
         Dim mainGridView As GridView = CType(Me.ZoomGrid.MainView, GridView)
@@ -141,7 +141,7 @@ Public Class FormulaSintassi
         Me.prvBindingManager1 = New AppDb.AppBindingManager(Me.BindingContext, Me.ParamFormula)
         Me.prvBindingManager1.BindToComponent(Me.AppGrid1)
 
-        Me.AppGridView = CType(Me.AppGrid1.GridView2, GridView)
+        Me.AppGridView = Me.AppGrid1.GridView2
         ' Focused and selected cells are drawn with the plain row style, so the parameter grid
         ' shows no selection highlight.
         Me.AppGridView.ViewStyles.Item("FocusedCell") = Me.AppGridView.ViewStyles.Item("Row")
