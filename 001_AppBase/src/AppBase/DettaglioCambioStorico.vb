@@ -86,11 +86,11 @@ Public Class DettaglioCambioStorico
         ' The year is followed by the month padded to two digits, so the strings compare as text
         ' in month order. For example, "…09" sorts before "…10", but an unpadded "…9" would sort
         ' after it.
-        PeriodoControllo = CType(AppEnv.EnvPeriodi.Esercizio.ToString & _
-        (AppEnv.EnvPeriodi.Mese.ToString).PadLeft(2, "0"c), String)
+        PeriodoControllo = AppEnv.EnvPeriodi.Esercizio.ToString & _
+        (AppEnv.EnvPeriodi.Mese.ToString).PadLeft(2, "0"c)
         CambioStoricoRighe = New DECambioStoricoRighe(AppEnv.EnvConnGlobal.Conn, "CambioStoricoRighe")
         CambioStoricoRighe.WhereString = "CSR.Codice = ?"
-        CambioStoricoRighe.Param(0) = CType(CambioStoricoID, Object)
+        CambioStoricoRighe.Param(0) = CambioStoricoID
         CambioStoricoRighe.GetTable()
 
         CambioStoricoMasterRow.MoveToFirst()
