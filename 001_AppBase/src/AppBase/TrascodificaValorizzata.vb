@@ -564,7 +564,7 @@ Public Class TrascodificaValorizzata
 
 
     ''' <summary>
-    ''' Cancella i record dove il conto non è presente nel bilancio. (Bug 2006 del 23/2/2012)
+    ''' Cancella i record dove il conto non è presente nel bilancio.
     ''' </summary>
     ''' <param name="conn">Connessione attiva</param>
     ''' <param name="codiceBilancio">Codice bilancio</param>
