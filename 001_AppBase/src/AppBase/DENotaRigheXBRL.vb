@@ -317,7 +317,7 @@ Namespace AppBase
 
             If Not TabelleTeste.NoMoreRows Then
                 ReDim celle(TabelleTeste("NumRighe") - 1, TabelleTeste("NumColonne") - 1)
-                TabelleTeste("Tipo") = CType(-1, TabelleTeste.TipoTabella)
+                TabelleTeste("Tipo") = TabelleTeste.TipoTabella.STRUTTURA_NOTA
                 ToWord.TabelleToWord3(AppEnv, AppEnv.EnvConnLocal.Conn, TabelleTeste, Nothing, DocuMgr, "F"c, "", celle)
                 tableHTML = "border=""1"" cellspacing=""0"" cellpadding=""4"""
                 tableHTML = DocuMgr.Table2CleanHTML(0, tableHTML, False, True)
@@ -579,7 +579,7 @@ Namespace AppBase
                                 msgSezione = "<h3>" + r3(0)("Descrizione") + "</h3><br/>"
                             End If
 
-                            TabelleTeste("Tipo") = CType(-1, TabelleTeste.TipoTabella)
+                            TabelleTeste("Tipo") = TabelleTeste.TipoTabella.STRUTTURA_NOTA
                             ToWord.TabelleToWord3(AppEnv, ConnTabelle, TabelleTeste, Nothing, SezioneDocuMgr, FormatoPredefinito, "", celle)
                             table = SezioneDocuMgr.GetHtmlText()
                             If Not table = "" Then
@@ -696,7 +696,7 @@ Namespace AppBase
                     XBRLTabelleCelle.GetNextRow()
                 End While
 
-                TabelleTeste("Tipo") = CType(-1, TabelleTeste.TipoTabella)
+                TabelleTeste("Tipo") = TabelleTeste.TipoTabella.STRUTTURA_NOTA
                 ToWord.TabelleToWord3(AppEnv, AppEnv.EnvConnLocal.Conn, TabelleTeste, Nothing, DocuMgrLocal, FormatoPredefinito, "", celle)
                 tabellaHTML = DocuMgrLocal.GetHtmlText()
             End If

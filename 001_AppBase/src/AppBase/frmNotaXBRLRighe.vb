@@ -492,7 +492,7 @@ Public Class frmNotaXBRLRighe
         ' The upper bounds are the counts minus one, so a 3-row, 4-column table gives
         ' Tabella(2,3).
         ReDim Tabella(table.Item("NumRighe") - 1, table.Item("NumColonne") - 1)
-        table.Item("Tipo") = CType(-1, AppDBBaseClass.TabelleTeste.TipoTabella)
+        table.Item("Tipo") = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_NOTA
         ToWord.TabelleToWord3(AppEnv, Me.AppEnv.EnvConnLocal.Conn, table, Nothing, doc, "F"c, "", Tabella)
 
         Dim options As String = "border=""1"" cellspacing=""0"" cellpadding=""4"""
