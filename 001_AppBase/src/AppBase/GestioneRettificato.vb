@@ -253,7 +253,7 @@ Public Class GestioneRettificato
         Me.ListGrid.RepositoryItemCheckEdit1.Properties.ValueUnchecked = "F"
         Me.ListGrid.RepositoryItemCheckEdit1.Properties.ValueGrayed = DBNull.Value
         Me.ListGrid.RepositoryItemCheckEdit1.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
-        Me.ListGrid.RepositoryItemCheckEdit1.Properties.NullStyle = CType(0, DorleMex.XtraEditors.Controls.StyleIndeterminate)
+        Me.ListGrid.RepositoryItemCheckEdit1.Properties.NullStyle = DorleMex.XtraEditors.Controls.StyleIndeterminate.Unchecked
 
         Me.ListGrid.GridView2.Columns("Predefinito").ColumnEdit = Me.ListGrid.RepositoryItemCheckEdit1
 

@@ -246,7 +246,7 @@ Public Class SelezionaBackupDB
         AppGrid1.RepositoryItemCheckEdit1.Properties.ValueUnchecked = False
         AppGrid1.RepositoryItemCheckEdit1.Properties.AllowGrayed = False
         AppGrid1.RepositoryItemCheckEdit1.Properties.CheckStyle = DorleMex.XtraEditors.Controls.CheckStyles.Standard
-        AppGrid1.RepositoryItemCheckEdit1.Properties.NullStyle = CType(0, DorleMex.XtraEditors.Controls.StyleIndeterminate)
+        AppGrid1.RepositoryItemCheckEdit1.Properties.NullStyle = DorleMex.XtraEditors.Controls.StyleIndeterminate.Unchecked
         AppGrid1.GridView2.Columns.Item("Selezione").ColumnEdit = AppGrid1.RepositoryItemCheckEdit1
         AppGrid1.ColumnWidthList = "80,200,40"
     End Sub
