@@ -247,7 +247,7 @@ Public Class AggregatoreTabelle
           'TipoContenuto coerente?
           If CellaOrig(0)("TipoContenuto") = CellaDest("TipoContenuto") Then
             ' Type 2 cells add both values as they are, with no factor and no digit reduction.
-            If CellaDest("TipoContenuto") = 2 Then
+            If CellaDest("TipoContenuto") = DETabellaCelle.TipiContenuto.Numero Then
               CellaDest("Valore1") += IIf(IsDBNull(CellaOrig(0)("Valore1")), 0, CellaOrig(0)("Valore1"))
               CellaDest("Valore2") += IIf(IsDBNull(CellaOrig(0)("Valore2")), 0, CellaOrig(0)("Valore2"))
             Else

@@ -303,7 +303,7 @@ Public Class DETabelleTesta
                         If CellaArray(0).Item("TipoContenuto") = CelleArray(0).Item("TipoContenuto") Then
                             ' Only types 2 and 3 have their numeric values carried over. Other
                             ' types of existing cells are not touched.
-                            If CellaArray(0).Item("TipoContenuto") = 3 Or CellaArray(0).Item("TipoContenuto") = 2 Then
+                            If CellaArray(0).Item("TipoContenuto") = DETabellaCelle.TipiContenuto.Formula Or CellaArray(0).Item("TipoContenuto") = DETabellaCelle.TipiContenuto.Numero Then
                                 Dim NumAdo() As DataRow = CNumOld.SelectRow("PosRiga=" & Etichette.Item("PosRiga") & " AND PosCol=" & Etichette.Item("PosCol"))
                                 ' When the old cell has no numeric row, the destination keeps its
                                 ' values.
@@ -332,7 +332,7 @@ Public Class DETabelleTesta
                         CmdSql.ExecuteNonQuery()
                         ' The content is copied from the old table in the same local database,
                         ' with the position remapped to the destination label's position.
-                        If CelleArray(0).Item("TipoContenuto") = 1 Then
+                        If CelleArray(0).Item("TipoContenuto") = DETabellaCelle.TipiContenuto.Testo Then
                             CmdSql.CommandText = "INSERT INTO TabelleCelleContTesto " & _
                                                  "SELECT " & CodiceTabella & "," & EtichetteArray(0).Item("PosRiga") & "," & EtichetteArray(0).Item("PosCol") & ", " & _
                                                  "CodTraduzione, " & "Contenuto " & _

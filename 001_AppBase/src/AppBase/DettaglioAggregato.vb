@@ -237,9 +237,9 @@ Namespace AppBase
                         If ContenutoCella.GetDataTable.Rows.Count > 0 Then
                             ' Type 2 takes Valore1 without scaling, and type 3 takes Valore2
                             ' multiplied by Fattore. Any other type leaves Importo at 0.
-                            If TipoContenuto = 2 Then
+                            If TipoContenuto = DETabellaCelle.TipiContenuto.Numero Then
                                 RegoleAggregazione.Item("Importo") = IIf(ContenutoCella.Item("Valore1") Is DBNull.Value, 0, ContenutoCella.Item("Valore1"))
-                            ElseIf TipoContenuto = 3 Then
+                            ElseIf TipoContenuto = DETabellaCelle.TipiContenuto.Formula Then
                                 If IsDBNull(ContenutoCella.Item("Valore2")) Then
                                     RegoleAggregazione.Item("Importo") = 0
                                 Else
