@@ -318,9 +318,9 @@ Partial Public Class ToWord
                             Select Case TipoNota
                                 Case AppDBBaseClass.Nota.TipoNota.Locale
                                     ' Same prefix parsing as in the Word path.
-                                    TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.NOTA)
+                                    TabelleToDocMgr(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.NOTA)
                                 Case AppDBBaseClass.Nota.TipoNota.XBRL
-                                    TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO)
+                                    TabelleToDocMgr(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO)
                             End Select
 
                         Case TipoTag.TabeBilancio
@@ -330,9 +330,9 @@ Partial Public Class ToWord
                                 Case AppDBBaseClass.Nota.TipoNota.Locale
 
                                     If TestaBilancioColl.Item("Ambito") = 0 Then 'Impianto di base
-                                        TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO)
+                                        TabelleToDocMgr(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO)
                                     Else
-                                        TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO_CONSOLIDATO)
+                                        TabelleToDocMgr(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO_CONSOLIDATO)
                                     End If
                             End Select
 
@@ -372,7 +372,7 @@ Partial Public Class ToWord
                                             If TestaBilancioCollOther.GetDataTable.Rows.Count > 0 Then
                                                 Dim DataRow As DataRow = TestaBilancioCollOther.GetDataTable.Rows(0)
 
-                                                TabelleToWord1(EnvConn.Conn, GetTabParm(strSubFCodBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, DataRow)
+                                                TabelleToDocMgr(EnvConn.Conn, GetTabParm(strSubFCodBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.BILANCIO, DataRow)
                                             End If
                                         End If
                                     End If
@@ -419,7 +419,7 @@ Partial Public Class ToWord
                                         If TestaBilancioCollOther.GetDataTable.Rows.Count > 0 Then
                                             Dim DataRow As DataRow = TestaBilancioCollOther.GetDataTable.Rows(0)
 
-                                            TabelleToWord1(EnvConn.Conn, GetTabParm(strCodFormatoBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.NOTA, DataRow)
+                                            TabelleToDocMgr(EnvConn.Conn, GetTabParm(strCodFormatoBilancio), AppDBBaseClass.TabelleTeste.TipoTabella.NOTA, DataRow)
                                         End If
                                     End If
                             End Select

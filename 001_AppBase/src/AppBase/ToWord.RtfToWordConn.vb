@@ -241,11 +241,11 @@ Partial Public Class ToWord
                                 Select Case TipoNota
                                     Case AppDBBaseClass.Nota.TipoNota.Locale
                                         '******** Scrittura delle tabelle generiche con tabelle tratte da bilancio facendo riferimento alla società
-                                        TabelleToWord1(Conn, _
+                                        TabelleToDocMgr(Conn, _
                                                       GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), 1)
                                     Case AppDBBaseClass.Nota.TipoNota.Layout
                                         '******* Scrittura delle tabelle normali
-                                        TabelleToWord1(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), -3)
+                                        TabelleToDocMgr(GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella : ") + 1, Len(CurrentTag) - Len("< Tabella : ") - 1))), -3)
                                 End Select
                             ' The spec is cut the same way after the "< Tabella Bilancio : "
                             ' prefix. Only Locale notes produce a table. Mode 2 is used when the
@@ -255,10 +255,10 @@ Partial Public Class ToWord
                                     Case AppDBBaseClass.Nota.TipoNota.Locale
                                         If TestaBilancioColl("Ambito") = AppDBBaseClass.BilanciTeste.TipoAmbito.AmbitoIndividuale Then
                                             '******** Scrittura delle tabelle generiche con tabelle tratte da bilancio facendo riferimento al bilancio corrente
-                                            TabelleToWord1(Conn, _
+                                            TabelleToDocMgr(Conn, _
                                                        GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), 2)
                                         Else
-                                            TabelleToWord1(Conn, _
+                                            TabelleToDocMgr(Conn, _
                                                      GetTabParm(Trim(Mid(CurrentTag, Len("< Tabella Bilancio : ") + 1, Len(CurrentTag) - Len("< Tabella Bilancio : ") - 1))), 5)
 
                                         End If
@@ -302,7 +302,7 @@ Partial Public Class ToWord
                                                 Bilancio.GetTable()
                                                 If Bilancio.GetDataTable.Rows.Count > 0 Then
                                                     '******* Scrittura delle tabelle generiche con tabelle tratte da bilancio facendo riferimento alla società
-                                                    TabelleToWord1(env.Conn, _
+                                                    TabelleToDocMgr(env.Conn, _
                                                                GetTabParm(sTabella), 2, Bilancio.GetDataTable.Rows(0))
                                                 End If
                                             End If
@@ -347,7 +347,7 @@ Partial Public Class ToWord
                                             Bilancio.GetTable()
                                             If Bilancio.GetDataTable.Rows.Count > 0 Then
                                                 '******* Scrittura delle tabelle generiche con tabelle tratte da bilancio facendo riferimento alla società
-                                                TabelleToWord1(env.Conn, _
+                                                TabelleToDocMgr(env.Conn, _
                                                            GetTabParm(sTabella), 1, Bilancio.GetDataTable.Rows(0))
                                             End If
                                         End If

@@ -91,15 +91,15 @@ Partial Public Class ToWord
         WordApp.Selection.EndKey(Unit:=Word.WdUnits.wdStory)
     End Sub
 
-    Private Sub TabelleToWord1(ByVal CodTab() As String, ByVal TipoTab As Integer)
+    Private Sub TabelleToDocMgr(ByVal CodTab() As String, ByVal TipoTab As Integer)
         ' Passing Nothing means the TestaBilancioColl field supplies the entity and the
         ' translation code.
-        TabelleToWord1(AppEnv.EnvConnLocal.Conn, CodTab, TipoTab, Nothing)
+        TabelleToDocMgr(AppEnv.EnvConnLocal.Conn, CodTab, TipoTab, Nothing)
     End Sub
-    Private Sub TabelleToWord1(ByVal Conn As AppDb.AppDbConnection, ByVal CodTab() As String, ByVal TipoTab As Integer)
-        TabelleToWord1(Conn, CodTab, TipoTab, Nothing)
+    Private Sub TabelleToDocMgr(ByVal Conn As AppDb.AppDbConnection, ByVal CodTab() As String, ByVal TipoTab As Integer)
+        TabelleToDocMgr(Conn, CodTab, TipoTab, Nothing)
     End Sub
-    Private Sub TabelleToWord1(ByVal Conn As AppDb.AppDbConnection, ByVal CodTabParm() As String, ByVal TipoTab As Integer, ByVal TestaBilancioTabColl As DataRow)
+    Private Sub TabelleToDocMgr(ByVal Conn As AppDb.AppDbConnection, ByVal CodTabParm() As String, ByVal TipoTab As Integer, ByVal TestaBilancioTabColl As DataRow)
         Dim CellaCollTab As DETabellaCelle
         Dim TesteTab As AppDBBaseClass.TabelleTeste
         Dim AutoFit As Boolean
