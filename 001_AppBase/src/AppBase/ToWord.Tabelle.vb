@@ -61,7 +61,7 @@ Partial Public Class ToWord
         Dim winversion As Integer = 0
         Dim RigaFinale As String
         Dim RigaFinaleComp As String
-        Dim b8192 As Integer
+        Dim InfoCellaBordo As Integer
         Dim delimiters() As Char = {"."c}
 
         Dim params As String()
@@ -333,8 +333,8 @@ Partial Public Class ToWord
                     ' stays only if cell (0, Col) has bit 1024, and the left border only if cell
                     ' (Row, 0) has bit 8192.
                     If Row = 1 Then
-                        b8192 = VM.LeggiInfoCella(0, Col)
-                        If Not ((b8192 And 1024) = 1024) Then
+                        InfoCellaBordo = VM.LeggiInfoCella(0, Col)
+                        If Not ((InfoCellaBordo And 1024) = 1024) Then
                             Shadparms.LineStyle = LineaNessuna
                         Else
                         End If
@@ -342,8 +342,8 @@ Partial Public Class ToWord
                     End If
 
                     If Col = 1 Then
-                        b8192 = VM.LeggiInfoCella(Row, 0)
-                        If Not ((b8192 And 8192) = 8192) Then
+                        InfoCellaBordo = VM.LeggiInfoCella(Row, 0)
+                        If Not ((InfoCellaBordo And 8192) = 8192) Then
                             Countparms.LineStyle = LineaNessuna
                         Else
                         End If
