@@ -20,7 +20,7 @@ Partial Public Class TabelleCelle
     ''' Larghezza, Height = Lunghezza.
     ''' </summary>
     Private Sub prvCelleUnione_DataChanged(ByRef Row As DataRow, ByVal Riga As Integer, ByVal Col As Integer) Handles prvCelleUnione.DataChanged
-        Dim zx As Rectangle
+        Dim RegioneUnione As Rectangle
 
         Dim Rows() As DataRow = prvCelle.GetDataTable.Select("PosRiga=" & Riga.ToString & " And PosCol=" & Col.ToString)
 
@@ -34,8 +34,8 @@ Partial Public Class TabelleCelle
                 Rows(0).Item("Lunghezza") = Row.Item("Lunghezza")
 
                 Dim CellRegion As ArrayList = prvVistaTab.GetIntCelleUnioneTab.GetCellRegion
-                zx = New Rectangle(Row.Item("PosCol"), Row.Item("PosRiga"), Row.Item("Larghezza"), Row.Item("Lunghezza"))
-                CellRegion.Add(zx)
+                RegioneUnione = New Rectangle(Row.Item("PosCol"), Row.Item("PosRiga"), Row.Item("Larghezza"), Row.Item("Lunghezza"))
+                CellRegion.Add(RegioneUnione)
                 ' AcceptChanges leaves the row unchanged, so these display fields are not seen as
                 ' pending edits.
                 Rows(0).AcceptChanges()
@@ -46,12 +46,12 @@ Partial Public Class TabelleCelle
 
                 Dim CellRegion As ArrayList = prvVistaTab.GetIntCelleUnioneTab.GetCellRegion
                 Dim tmpVistaTab As ArrayList = prvVistaTab.GetIntCelleUnioneTab.GetCellRegion
-                zx = New Rectangle(Rows(0).Item("PosCol"), Rows(0).Item("PosRiga"), Rows(0).Item("Larghezza"), Rows(0).Item("Lunghezza"))
+                RegioneUnione = New Rectangle(Rows(0).Item("PosCol"), Rows(0).Item("PosRiga"), Rows(0).Item("Larghezza"), Rows(0).Item("Lunghezza"))
                 ' IndexOf finds the stored region because Rectangle compares by value. The
                 ' rectangle is rebuilt from the row's current PosCol, PosRiga, Larghezza and
                 ' Lunghezza, so it must match the merge exactly. If it is absent, IndexOf gives -1
                 ' and RemoveAt throws.
-                CellRegion.RemoveAt(tmpVistaTab.IndexOf(zx))
+                CellRegion.RemoveAt(tmpVistaTab.IndexOf(RegioneUnione))
 
                 Rows(0).Item("ThereIsUnion") = DBNull.Value
 
