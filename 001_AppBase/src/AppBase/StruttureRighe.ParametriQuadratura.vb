@@ -17,11 +17,10 @@ Partial Public Class StruttureRighe
         If (Not IsDBNull(Quadratura)) AndAlso (Quadratura.EditValue <> 0) Then
             Dim MyRows As DataRow()
             Dim MyWhere As String
-            Dim m As DEStruttureRighe = StruttConti
             ' The current account's own row is excluded, so keeping the parameter it already has
             ' passes. Any sub-account holding the parameter still blocks it below.
             MyWhere = "Parametro=" & Quadratura.EditValue & " AND Conto<>'" & Conto.EditValue & "'"
-            MyRows = m.SelectRow(MyWhere)
+            MyRows = StruttConti.SelectRow(MyWhere)
             If MyRows.Length > 0 Then
                 ' ErrorMsg_5 gets the parameter text first and then the row already using it. For
                 ' a sub-account that is "Conto Sottoconto" joined by a space.
@@ -31,9 +30,8 @@ Partial Public Class StruttureRighe
                 e.Cancel = True
                 Exit Sub
             Else
-                Dim m1 As DEStruttureRighe = StruttSottoConti
                 MyWhere = "Parametro=" & Quadratura.EditValue
-                MyRows = m1.SelectRow(MyWhere)
+                MyRows = StruttSottoConti.SelectRow(MyWhere)
                 If MyRows.Length > 0 Then
                     MsgBox(AppEnv.ReplaceSTR(ResourceMgr.GetObject("ErrorMsg_5"), New String() {Me.Quadratura.Text, MyRows(0).Item("Conto") & " " & MyRows(0).Item("SottoConto")}), MsgBoxStyle.Information)
                     e.Cancel = True
@@ -47,19 +45,17 @@ Partial Public Class StruttureRighe
         If (Not IsDBNull(SQuadratura)) AndAlso (SQuadratura.EditValue <> 0) Then
             Dim MyRows As DataRow()
             Dim MyWhere As String
-            Dim m As DEStruttureRighe = StruttConti
             MyWhere = "Parametro=" & SQuadratura.EditValue
-            MyRows = m.SelectRow(MyWhere)
+            MyRows = StruttConti.SelectRow(MyWhere)
             If MyRows.Length > 0 Then
                 MsgBox(AppEnv.ReplaceSTR(ResourceMgr.GetObject("ErrorMsg_5"), New String() {Me.SQuadratura.Text, MyRows(0).Item("Conto")}), MsgBoxStyle.Information)
                 e.Cancel = True
                 Exit Sub
             Else
-                Dim m1 As DEStruttureRighe = StruttSottoConti
                 ' Counts every sub-account row but the edited one, and any account row holding
                 ' the parameter blocks the choice.
                 MyWhere = "Parametro=" & SQuadratura.EditValue & " AND (Conto<>'" & SConto.EditValue & "' OR Sottoconto<>'" & SSottoConto.EditValue & "')"
-                MyRows = m1.SelectRow(MyWhere)
+                MyRows = StruttSottoConti.SelectRow(MyWhere)
                 If MyRows.Length > 0 Then
                     MsgBox(AppEnv.ReplaceSTR(ResourceMgr.GetObject("ErrorMsg_5"), New String() {Me.SQuadratura.Text, MyRows(0).Item("Conto") & " " & MyRows(0).Item("SottoConto")}), MsgBoxStyle.Information)
                     e.Cancel = True
