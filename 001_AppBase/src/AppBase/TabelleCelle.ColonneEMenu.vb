@@ -47,7 +47,6 @@ Partial Public Class TabelleCelle
         ' restored once the transaction ends.
         Dim RigaCorrente As Integer = prvVistaTabView.FocusedRowHandle
         Dim ColonnaCorrente As DevExpress.XtraGrid.Columns.GridColumn = prvVistaTabView.FocusedColumn
-        Dim PosRigaCorrente As Integer = prvPosRiga
 
         ' Layout stays suspended while the temporary table is swapped and the columns are removed,
         ' so the grid does not repaint in a half-built state.

@@ -246,7 +246,6 @@ Partial Public Class TabelleCelle
         Dim MemoFocusedColumn As DevExpress.XtraGrid.Columns.GridColumn
         MemoFocusedRowHandle = prvVistaTabView.FocusedRowHandle
         MemoFocusedColumn = prvVistaTabView.FocusedColumn
-        Dim Riga As Integer = prvPosRiga
 
         prvVistaTabView.GridControl.SuspendLayout()
 
@@ -319,7 +318,6 @@ Partial Public Class TabelleCelle
         Dim MemoFocusedColumn As DevExpress.XtraGrid.Columns.GridColumn
         MemoFocusedRowHandle = prvVistaTabView.FocusedRowHandle
         MemoFocusedColumn = prvVistaTabView.FocusedColumn
-        Dim Riga As Integer = prvPosCol
         prvVistaTabView.GridControl.SuspendLayout()
 
         ' Inserting columns changes the table's schema, so a new DataTable is built and rebound
@@ -385,7 +383,6 @@ Partial Public Class TabelleCelle
         Dim MemoFocusedColumn As DevExpress.XtraGrid.Columns.GridColumn
         MemoFocusedRowHandle = prvVistaTabView.FocusedRowHandle
         MemoFocusedColumn = prvVistaTabView.FocusedColumn
-        Dim Riga As Integer = prvPosRiga
         prvVistaTabView.GridControl.SuspendLayout()
         prvVistaTab.prvTempTab.BeginLoadData()
         prvVistaTab.EliminaRighe(Posizione, NumeroRighe)
