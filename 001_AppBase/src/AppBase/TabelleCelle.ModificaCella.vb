@@ -73,7 +73,6 @@ Partial Public Class TabelleCelle
         '********************************************************
 
         Dim Esiste As Boolean = True
-        Dim TipoFormula As AppObject.TipoFormula
         ' str must not be empty, since Chars(0) throws on an empty string; the hidden-editor
         ' handler only calls this with a non-empty value. The first character picks the meaning: a
         ' quote forces text, "=" marks a formula, "£" a number, and anything else is typed by

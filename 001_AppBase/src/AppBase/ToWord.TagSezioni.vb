@@ -101,7 +101,6 @@ Partial Public Class ToWord
     Dim i As Integer
     Dim IndStart, IndEnd As Integer
     Dim Indice As Integer
-    Dim IndTmp As Integer
     IndStart = -1
     IndEnd = -1
     Indice = -1
