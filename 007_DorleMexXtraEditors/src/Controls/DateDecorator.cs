@@ -145,7 +145,7 @@ namespace DorleMex.XtraEditors.Controls {
 			firstDay = DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek;
 			for(; now.DayOfWeek != this.firstDay; now = now.AddDays(1));
 			for (index = 0; index < 7; index++) {
-				IFormattable fn = (IFormattable)now;
+				IFormattable fn = now;
 				weekDays[index] = fn.ToString(("dddd"), Properties.DefaultFormat).Substring(0, 1).ToUpper();
 				now = now.AddDays(1);
 			}
@@ -191,7 +191,7 @@ namespace DorleMex.XtraEditors.Controls {
 			g.DrawImage(leftArrow, dateRects.yearRect_left, rr, GraphicsUnit.Pixel);
 			g.DrawImage(rightArrow, dateRects.yearRect_right, rr, GraphicsUnit.Pixel);
 			
-			string s = ((IFormattable)firstVisibleDate.AddMonths(1)).ToString("MMMM", Properties.DefaultFormat);
+			string s = firstVisibleDate.AddMonths(1).ToString("MMMM", Properties.DefaultFormat);
 			string y = firstVisibleDate.AddMonths(1).Year.ToString();
 			g.DrawString(y, Properties.Style.Font, Properties.Style.ForeBrush, dateRects.yearRect, sf);
 			

@@ -133,7 +133,7 @@ namespace DorleMex.XtraEditors.Controls {
 			}
 			int leftSidePos = viewInfo.HeaderRect.Left;
 			for(int i = 0; i < Table.Columns.Count; i++) { 
-				LookUpColumnInfo column = Table.Columns[i] as LookUpColumnInfo;
+				LookUpColumnInfo column = Table.Columns[i];
 				// Header buttons are laid out from each column Width in turn, not from LeftSide.
 				buttonRect = new Rectangle(leftSidePos, viewInfo.HeaderRect.Top, column.Width, viewInfo.HeaderRect.Height);
 				DrawButton(g, buttonRect, column.Caption, bs, strFmt, i == Table.SearchInfo.columnIndex);
@@ -184,7 +184,7 @@ namespace DorleMex.XtraEditors.Controls {
 				if(selected) fore = viewInfo.DrawBar ? SystemBrushes.ActiveCaptionText : SystemBrushes.ActiveCaption;
 				else fore = Properties.Style.ForeBrush;
 				for(int j = 0; j < Table.Columns.Count; j++) {
-					LookUpColumnInfo column = Table.Columns[j] as LookUpColumnInfo;
+					LookUpColumnInfo column = Table.Columns[j];
 					// selectedIndex runs with j over the cells of the row and is reset for each
 					// row.
 					cell = row.Cells[selectedIndex] as string;
@@ -270,7 +270,7 @@ namespace DorleMex.XtraEditors.Controls {
 			if(viewInfo.BarPosition < TopVisibleRow || 
 				viewInfo.BarPosition > TopVisibleRow + Table.VisibleRowCount - 1) return;
 			Rectangle bounds = GetBarRectByIndex(viewInfo.BarPosition - TopVisibleRow);
-			LookUpColumnInfo column = Table.Columns[Table.SearchInfo.columnIndex] as LookUpColumnInfo;
+			LookUpColumnInfo column = Table.Columns[Table.SearchInfo.columnIndex];
 			Rectangle columnRect = new Rectangle(column.LeftSide, bounds.Top, column.Width, bounds.Height);
 			Invalidate(columnRect);
 		}
@@ -384,7 +384,7 @@ namespace DorleMex.XtraEditors.Controls {
 			if(byUnits == 0) return;
 			if(index < 0 || index > Table.Columns.Count - 2) return;
 			LookUpColumnInfo info = sizeInfo.InfoBefore[index] as LookUpColumnInfo;
-			LookUpColumnInfo column = Table.Columns[index] as LookUpColumnInfo;
+			LookUpColumnInfo column = Table.Columns[index];
 			column.Width = info.Width + byUnits;
 			ResizeColumns(index + 1, -byUnits);
 		}
@@ -402,7 +402,7 @@ namespace DorleMex.XtraEditors.Controls {
 			// throw.
 			int negative = byUnits/Math.Abs(byUnits);
 			for(int i = fromIndex; i < Table.Columns.Count && rest != 0; i++) { 
-				column = Table.Columns[i] as LookUpColumnInfo;
+				column = Table.Columns[i];
 				info = sizeInfo.InfoBefore[i] as LookUpColumnInfo;
 				if(column.Width + negative >= MinColumnWidth) { 
 					if(after) column.Width += negative;
@@ -432,7 +432,7 @@ namespace DorleMex.XtraEditors.Controls {
 			if(quot == 0) PoorResize(fromIndex, rest, false);
 			else{ //there is enough space
 				for(i = fromIndex; i < Table.Columns.Count; i++) {
-					column = Table.Columns[i] as LookUpColumnInfo;
+					column = Table.Columns[i];
 					info = sizeInfo.InfoBefore[i] as LookUpColumnInfo;
 					// A column that would fall under the minimum is pinned at it, and the
 					// shortfall is added back to rest for the other columns.
@@ -452,7 +452,7 @@ namespace DorleMex.XtraEditors.Controls {
 			UpdateLeftSides();
 			// Repaints from the left edge of the column before fromIndex, since its right border
 			// has moved too.
-			info = Table.Columns[Math.Max(0, fromIndex - 1)] as LookUpColumnInfo;
+			info = Table.Columns[Math.Max(0, fromIndex - 1)];
 			Rectangle rect = new Rectangle(info.LeftSide, viewInfo.HeaderRect.Top, 
 				viewInfo.TableRect.Right - info.LeftSide, 
 				viewInfo.TableRect.Bottom - viewInfo.HeaderRect.Top);
@@ -469,7 +469,7 @@ namespace DorleMex.XtraEditors.Controls {
 			// The last column fills what is left of TableRect, but never less than 5 pixels. This
 			// is skipped while FirstTime is set, so the widths from the first layout are kept.
 			if(Table.Columns.Count > 0 && !sizeInfo.FirstTime) { 
-				LookUpColumnInfo last = Table.Columns[Table.Columns.Count - 1] as LookUpColumnInfo;
+				LookUpColumnInfo last = Table.Columns[Table.Columns.Count - 1];
 				last.Width = Math.Max(5, viewInfo.TableRect.Right - last.LeftSide);
 			}
 		}

@@ -605,7 +605,7 @@ namespace DorleMex.XtraEditors.Controls {
             return false;
         }
         protected virtual void OnEnterValue(int rowIndex, int cellIndex) {
-            IList list = Properties.DataSource as IList;
+            IList list = Properties.DataSource;
             // Without a list source or a valid row, the popup takes the cancel path.
             if(list == null || rowIndex < 0 || rowIndex >= list.Count) { OnExit(); return; }
             editor.EditValueCore = LookUpDataAdapter.GetValueByIndex(Properties,
@@ -646,7 +646,7 @@ namespace DorleMex.XtraEditors.Controls {
         }
         protected virtual void OnExit() {
             if(viewInfo == null) return;
-            IList list = Properties.DataSource as IList;
+            IList list = Properties.DataSource;
             // An invalid restore index clears the value to DBNull.
             if(list == null || oldValueIndex < 0 || oldValueIndex >= list.Count) {
                 editor.EditValueCore = DBNull.Value;

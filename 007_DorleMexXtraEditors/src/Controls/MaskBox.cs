@@ -170,7 +170,7 @@ namespace DorleMex.XtraEditors.Controls {
 		}
 		bool IsNeededKey(Keys keyData) {
 			// When the parent is not a TextEdit, no key counts as needed.
-			TextEdit obj = (TextEdit)(Parent as TextEdit);
+			TextEdit obj = Parent as TextEdit;
 			if (obj != null && obj.IsNeededKey(new KeyEventArgs(keyData)))
 				return true;
 			return false;
@@ -462,7 +462,7 @@ namespace DorleMex.XtraEditors.Controls {
 				// empty. For a mask "9-9", typing "-" while on the first slot moves the caret to
 				// the second.
 				if(SelectedMaskChar is ManagedChar && SelectedMaskChar.IsEmpty) {
-					MaskedChar manChar = (MaskedChar)MaskManager[SelectedMaskChar.Index + 1];
+					MaskedChar manChar = MaskManager[SelectedMaskChar.Index + 1];
 					if(manChar is LiteralChar && manChar.EditValue == s) {
 						MoveToRight();
 						return charHandled;

@@ -124,7 +124,7 @@ namespace DorleMex.XtraEditors.Controls {
 		}
 		protected P.PersistentPopup Properties {
 			get {
-				if(editor != null) return editor.Properties as P.PersistentPopup;
+				if(editor != null) return editor.Properties;
 				return null;
 			}
 		}

@@ -718,9 +718,9 @@ namespace DorleMex.XtraEditors.Controls {
 			if((e.State & DrawItemState.Disabled) != 0) {
 				b=SystemBrushes.ControlDark as SolidBrush;
 				if((e.State & DrawItemState.Selected) != 0) gr.FillRectangle(SystemBrushes.ControlDarkDark, e.Bounds);
-				if(image != null) ControlPaint.DrawImageDisabled(gr, (Image)image, 4, imageTop, Color.Black);
+				if(image != null) ControlPaint.DrawImageDisabled(gr, image, 4, imageTop, Color.Black);
 			}
-			else if(image != null) gr.DrawImageUnscaled((Image)image, 4, imageTop);
+			else if(image != null) gr.DrawImageUnscaled(image, 4, imageTop);
 			gr.DrawString(mi.Text, e.Font, b, x, y, sf);
 		}
 	}

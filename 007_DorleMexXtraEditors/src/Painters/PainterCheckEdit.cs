@@ -95,7 +95,7 @@ namespace DorleMex.XtraEditors.Painters {
 
 			// The caption is drawn only when the text area starts right of x = 0.
 			if(viewInfo.TextRect.X > 0)
-				vi.Style.DrawString(g, ((viewInfo.Persistent as PersistentCheckEdit).Caption as string), viewInfo.TextRect, viewInfo.ForeBrush);
+				vi.Style.DrawString(g, (viewInfo.Persistent as PersistentCheckEdit).Caption, viewInfo.TextRect, viewInfo.ForeBrush);
 			return r;
 		}
 	}

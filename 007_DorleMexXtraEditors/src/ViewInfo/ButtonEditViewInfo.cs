@@ -150,7 +150,7 @@ namespace DorleMex.XtraEditors.ViewInfo {
 					// being assigned from.
 					Buttons = new EditorButton[vi.Buttons.Length];
 					for(int i = 0; i < vi.Buttons.Length; i++) {
-						if(vi.Buttons[i] != null) Buttons[i] = vi.Buttons[i].Clone() as EditorButton;
+						if(vi.Buttons[i] != null) Buttons[i] = vi.Buttons[i].Clone();
 						else Buttons[i] = null;
 					}
 				}
