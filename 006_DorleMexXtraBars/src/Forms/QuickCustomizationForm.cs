@@ -40,9 +40,9 @@ namespace DorleMex.XtraBars.Forms {
 				// the owner rectangle's right and bottom edges.
 				if(this.shadows.Count < 3) { this.shadows.Add(new Shadow(false, shadowSize, this)); this.shadows.Add(new Shadow(true, shadowSize, this)); }
 				Rectangle r = new Rectangle(formBar.OwnerRectangle.Right, formBar.OwnerRectangle.Top + shadowSize, shadowSize, formBar.OwnerRectangle.Height);
-				((CustomTopForm)(this.shadows[2] as Shadow)).RealBounds = r;
+				(this.shadows[2] as Shadow).RealBounds = r;
 				r = new Rectangle(formBar.OwnerRectangle.X + shadowSize, formBar.OwnerRectangle.Bottom, formBar.OwnerRectangle.Width - shadowSize, shadowSize);
-				((CustomTopForm)(this.shadows[3] as Shadow)).RealBounds = r;
+				(this.shadows[3] as Shadow).RealBounds = r;
 				Shadow.UpdateShadows(this.shadows, formBar.OwnerRectangle, shadowSize);
 			}
 		}
