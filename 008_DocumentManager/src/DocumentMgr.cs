@@ -338,7 +338,7 @@ namespace DocumentManager
         //set column layout geometry
         public void SetColumnLayout(float columnSpacing, int columnCount)
         {
-            Section section = (Section)document.Sections[0];
+            Section section = document.Sections[0];
             // The columns share the width of the first section's page evenly, with columnSpacing
             // between neighbouring columns.
             SectionColumnCollection cols = section.Columns.CreateUniformColumns(section.Page, columnSpacing, columnCount);
@@ -768,12 +768,12 @@ namespace DocumentManager
         {
             // The image is stretched to exactly this size, with no aspect-ratio correction. Both
             // dimensions must be positive for the Bitmap to be created.
-            int destWidth = (int)(size.Width);
-            int destHeight = (int)(size.Height);
+            int destWidth = size.Width;
+            int destHeight = size.Height;
 
 
             System.Drawing.Bitmap b = new System.Drawing.Bitmap(destWidth, destHeight);
-            System.Drawing.Graphics g = System.Drawing.Graphics.FromImage((Image)b);
+            System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(b);
 
             // High-quality bicubic interpolation keeps scaled images smooth when they are reduced
             // or enlarged.
