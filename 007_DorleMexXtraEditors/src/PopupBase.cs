@@ -132,8 +132,7 @@ namespace DorleMex.XtraEditors {
 		/// Every open and close goes through here, so subclasses can hook SwitchPopupActivityCore.
 		/// </summary>
 		protected bool SwitchPopupActivity(bool mode) {
-			bool res = this.SwitchPopupActivityCore(mode);
-			return res;
+			return this.SwitchPopupActivityCore(mode);
 		}
 
 

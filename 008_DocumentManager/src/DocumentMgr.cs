@@ -272,8 +272,7 @@ namespace DocumentManager
         public void InsertPageBreak()
         {
             // Character 12 is appended as a page break at the end of the document.
-            string txt = new String((char)12, 1);
-            document.AppendText(txt);
+            document.AppendText(new String((char)12, 1));
         }
 
         //insert a column break
@@ -281,8 +280,7 @@ namespace DocumentManager
         {
             // Character 14 is appended as a column break. It has a visible effect only in a
             // section with more than one column.
-            string txt = new String((char)14, 1);
-            document.AppendText(txt);
+            document.AppendText(new String((char)14, 1));
         }
 
         //insert an image into the document
@@ -324,8 +322,7 @@ namespace DocumentManager
         {
             // Obtains all images in the entire document.
             // The resulting collection might include floating and in-line images.
-            DocumentImageCollection allImages = document.GetImages(document.Range);
-            return allImages;
+            return document.GetImages(document.Range);
         }
 
         //insert text into a table cell of an existing table

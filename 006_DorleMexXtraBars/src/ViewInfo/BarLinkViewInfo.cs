@@ -306,8 +306,7 @@ namespace DorleMex.XtraBars.ViewInfo {
 		}
 		protected virtual Size CalcCaptionSize(Graphics g, string caption) {
 			int maxCaptionWidth = 0;
-			Size res = BarUtils.CalcTextSize(g, caption, ItemLink.Font, maxCaptionWidth, LinkCaptionStringFormat).ToSize();
-			return res;
+			return BarUtils.CalcTextSize(g, caption, ItemLink.Font, maxCaptionWidth, LinkCaptionStringFormat).ToSize();
 		}
 		protected virtual Size CalcCaptionSize(Graphics g) {
 			string caption = ItemLink.DisplayCaption;

@@ -161,8 +161,7 @@ namespace DorleMex.XtraEditors.Controls {
 			// Builds a format such as "{0:G10}" from Precision, rounding the value to that many
 			// significant digits; Trim then drops any surrounding spaces.
 			string s = "{0:G" + Properties.Precision.ToString() + "}";
-			string ret = string.Format(s, val);
-			return ret.Trim();
+			return string.Format(s, val).Trim();
 		}
 
 		protected double toDouble(string val) {

@@ -706,8 +706,7 @@ namespace DorleMex.XtraEditors.Controls {
 			}
 			// The glyph is centred in the given rect. With integer division an odd leftover pixel
 			// falls to the right or bottom.
-			Rectangle r = new Rectangle(new Point(arrowRect.X + (arrowRect.Width - glyphSize.Width) / 2, arrowRect.Y + (arrowRect.Height - glyphSize.Height) / 2), glyphSize);
-			return r;
+			return new Rectangle(new Point(arrowRect.X + (arrowRect.Width - glyphSize.Width) / 2, arrowRect.Y + (arrowRect.Height - glyphSize.Height) / 2), glyphSize);
 		}
 		protected void DrawArrow(Graphics g, Brush fBrush, Rectangle rect, ButtonPredefines arrow) {
 			rect = CalcArrowRect(rect, arrow);

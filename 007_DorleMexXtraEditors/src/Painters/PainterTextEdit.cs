@@ -69,8 +69,7 @@ namespace DorleMex.XtraEditors.Painters  {
 				}
 			}
 			// Buttons are painted before the text area.
-			Rectangle r = base.PaintForeground (g, vi);
-			return r;
+			return base.PaintForeground (g, vi);
 		}
 	}
 }

@@ -117,8 +117,7 @@ namespace DorleMex.XtraEditors.Persistent {
 				IFormattable fm = val as IFormattable;
 				if(format == null) format = DefaultFormat;
 				if(formatString == null || formatString == "") formatString = DefaultFormatString;
-				string ret = fm.ToString(formatString, format);
-				return ret;
+				return fm.ToString(formatString, format);
 			}
 			return val.ToString();
 		}

@@ -423,8 +423,7 @@ namespace DorleMex.XtraEditors.Persistent {
 			}
 		}
 		protected override BaseEditViewInfo CreateViewInfoCore() {
-			PopupViewInfo info = new PopupViewInfo(this);
-			return info;
+			return new PopupViewInfo(this);
 		}
 		protected override void SyncStyleController() {
 			if(Style == null || StyleController == null) return;
