@@ -29,12 +29,12 @@ namespace DorleMex.XtraBars.Controls {
 			ControlForm.TabBar.InitTabPages();
 			r = ContentRect;
 			Rectangle rTab = r;
-			int kk = ControlForm.TabBar.ViewInfo.CalcSize(new ObjectElCalcSizeArgs(g)).Height;
-			if(kk > 0) {
+			int tabHeight = ControlForm.TabBar.ViewInfo.CalcSize(new ObjectElCalcSizeArgs(g)).Height;
+			if(tabHeight > 0) {
 				// The tabs take the bottom of the content, clamped so they never start above its
 				// top. For example, content at Y=20 with height 100 and tabs 24 high puts the tabs
 				// at Y=96 and leaves 76 for the content.
-				rTab.Y = r.Bottom - kk;
+				rTab.Y = r.Bottom - tabHeight;
 				if(rTab.Y < r.Y) rTab.Y = r.Y;
 				rTab.Height = r.Bottom - rTab.Y;
 				ControlForm.TabBar.BeginUpdate();
