@@ -44,7 +44,7 @@ namespace DorleMex.XtraEditors {
 		/// <summary>
 		/// ReadOnly as it was before the popup opened, put back when the popup closes.
 		/// </summary>
-		bool sreadOnly = false;
+		bool savedReadOnly = false;
 		public LookUpEdit(PersistentLookUpEdit p) : base(p) {
 		}
 		protected override void InitializeComponent() {
@@ -56,7 +56,7 @@ namespace DorleMex.XtraEditors {
 			this.lockEmptyLookUpBoxText = 0;
 			if(Properties != null) {
 				Properties.LookUpData.ListFields.MessageCenter.Changed += new PropertiesChangedEventHandler(ListFieldsChanged);
-				sreadOnly = Properties.ReadOnly;
+				savedReadOnly = Properties.ReadOnly;
 			}
 		}
 		protected override void Dispose(bool disposing) {
@@ -470,11 +470,11 @@ namespace DorleMex.XtraEditors {
 			bool res = base.SwitchPopupActivityCore(mode);
 			// Opening the popup makes the editor read-only; closing restores the saved setting.
 			if (res) {
-				sreadOnly = Properties.ReadOnly;
+				savedReadOnly = Properties.ReadOnly;
 				Properties.ReadOnly = true;
 			}
 			else
-				Properties.ReadOnly = sreadOnly;
+				Properties.ReadOnly = savedReadOnly;
 			return res;
 		}
 		protected override string GetSimpleDisplayText() {
