@@ -318,7 +318,7 @@ Namespace AppBase
             If Not TabelleTeste.NoMoreRows Then
                 ReDim celle(TabelleTeste("NumRighe") - 1, TabelleTeste("NumColonne") - 1)
                 TabelleTeste("Tipo") = TabelleTeste.TipoTabella.STRUTTURA_NOTA
-                ToWord.TabelleToWord3(AppEnv, AppEnv.EnvConnLocal.Conn, TabelleTeste, Nothing, DocuMgr, "F"c, "", celle)
+                ToWord.TabellaToDocMgr(AppEnv, AppEnv.EnvConnLocal.Conn, TabelleTeste, Nothing, DocuMgr, "F"c, "", celle)
                 tableHTML = "border=""1"" cellspacing=""0"" cellpadding=""4"""
                 tableHTML = DocuMgr.Table2CleanHTML(0, tableHTML, False, True)
 
@@ -580,7 +580,7 @@ Namespace AppBase
                             End If
 
                             TabelleTeste("Tipo") = TabelleTeste.TipoTabella.STRUTTURA_NOTA
-                            ToWord.TabelleToWord3(AppEnv, ConnTabelle, TabelleTeste, Nothing, SezioneDocuMgr, FormatoPredefinito, "", celle)
+                            ToWord.TabellaToDocMgr(AppEnv, ConnTabelle, TabelleTeste, Nothing, SezioneDocuMgr, FormatoPredefinito, "", celle)
                             table = SezioneDocuMgr.GetHtmlText()
                             If Not table = "" Then
                                 msg = msg & msgSezione & table
@@ -697,7 +697,7 @@ Namespace AppBase
                 End While
 
                 TabelleTeste("Tipo") = TabelleTeste.TipoTabella.STRUTTURA_NOTA
-                ToWord.TabelleToWord3(AppEnv, AppEnv.EnvConnLocal.Conn, TabelleTeste, Nothing, DocuMgrLocal, FormatoPredefinito, "", celle)
+                ToWord.TabellaToDocMgr(AppEnv, AppEnv.EnvConnLocal.Conn, TabelleTeste, Nothing, DocuMgrLocal, FormatoPredefinito, "", celle)
                 tabellaHTML = DocuMgrLocal.GetHtmlText()
             End If
 
@@ -734,7 +734,7 @@ Namespace AppBase
                 BilancioTesta.WhereString = "Codice=?"
                 BilancioTesta.Param(0) = BilancioId
                 BilancioTesta.GetTable()
-                ToWord.TabelleToWord3(AppEnv, AppEnv.EnvConnLocal.Conn, TabelleTeste, BilancioTesta.GetCurrentRow(), DocuMgrLocal, FormatoPredefinito, "", celle)
+                ToWord.TabellaToDocMgr(AppEnv, AppEnv.EnvConnLocal.Conn, TabelleTeste, BilancioTesta.GetCurrentRow(), DocuMgrLocal, FormatoPredefinito, "", celle)
                 tabellaHTML = DocuMgrLocal.GetHtmlText()
             End If
             Return tabellaHTML

@@ -493,7 +493,7 @@ Public Class frmNotaXBRLRighe
         ' Tabella(2,3).
         ReDim Tabella(table.Item("NumRighe") - 1, table.Item("NumColonne") - 1)
         table.Item("Tipo") = AppDBBaseClass.TabelleTeste.TipoTabella.STRUTTURA_NOTA
-        ToWord.TabelleToWord3(AppEnv, Me.AppEnv.EnvConnLocal.Conn, table, Nothing, doc, "F"c, "", Tabella)
+        ToWord.TabellaToDocMgr(AppEnv, Me.AppEnv.EnvConnLocal.Conn, table, Nothing, doc, "F"c, "", Tabella)
 
         Dim options As String = "border=""1"" cellspacing=""0"" cellpadding=""4"""
         Dim testo As String = doc.Table2CleanHTML(0, options, False, True)

@@ -13,7 +13,7 @@ Partial Public Class ToWord
     ''' when the header has no rows. CellValue must be at least rowsNo x colsNo; a Nothing entry
     ''' falls back to the computed cell content.
     ''' </summary>
-    Public Shared Sub TabelleToWord3(ByVal AppEnv As AppObject.AppEnv, _
+    Public Shared Sub TabellaToDocMgr(ByVal AppEnv As AppObject.AppEnv, _
                                     ByVal conn As AppDb.AppDbConnection, _
                                     ByVal prvTesteTab As AppDBBaseClass.TabelleTeste, _
                                     ByVal _TestaBilancioColl As DataRow, _
