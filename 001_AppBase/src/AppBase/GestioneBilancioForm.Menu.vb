@@ -319,9 +319,9 @@ Partial Public Class GestioneBilancioForm
         fileDialog.RestoreDirectory = True
         If fileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
 
-        Dim Att_Att As New xbrl()
-        Att_Att.SecondaDivisa = MessageBox.Show("Esportare il bilancio nella seconda divisa?", "Esportazione XBRL", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes
-        Att_Att.NotaIntegrtiva = MessageBox.Show("Esportare la nota integrativa?", "Esportazione XBRL", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes
+        Dim IstanzaXBRL As New xbrl()
+        IstanzaXBRL.SecondaDivisa = MessageBox.Show("Esportare il bilancio nella seconda divisa?", "Esportazione XBRL", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes
+        IstanzaXBRL.NotaIntegrtiva = MessageBox.Show("Esportare la nota integrativa?", "Esportazione XBRL", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes
 
         Dim RigheBil As New DEBilanciConti(AppEnv.EnvConnLocal.Conn, "Conti", prvTesteBilancio("Codice"), prvTesteBilancio("CodTradDef"), Nothing)
         RigheBil.GetTable()
@@ -344,14 +344,14 @@ Partial Public Class GestioneBilancioForm
 
         Dim currPeriodo As New AppDBBaseClass.Periodi(AppEnv.EnvConnGlobal.Conn, "periodi", CInt(prvTesteBilancio("Periodo")), 0)
         currPeriodo.GetTable()
-        Att_Att.period_A = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
-        Att_Att.AData_A = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
-        Att_Att.DaData_A = DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1).ToString("yyyy-MM-dd")
+        IstanzaXBRL.period_A = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
+        IstanzaXBRL.AData_A = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
+        IstanzaXBRL.DaData_A = DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1).ToString("yyyy-MM-dd")
         currPeriodo.Param(0) = AppEnv.EnvPeriodi.PeriodoID("B")
         currPeriodo.GetTable()
-        Att_Att.period_B = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
-        Att_Att.AData_B = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
-        Att_Att.DaData_B = DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1).ToString("yyyy-MM-dd")
+        IstanzaXBRL.period_B = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
+        IstanzaXBRL.AData_B = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
+        IstanzaXBRL.DaData_B = DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1).ToString("yyyy-MM-dd")
 
         Dim currAzienda As New AppDBBaseClass.Aziende(AppEnv.EnvConnGlobal.Conn, "AziendeXBRL")
         currAzienda.WhereString = "Codice = ?"
@@ -365,13 +365,13 @@ Partial Public Class GestioneBilancioForm
         currTassonomia.WhereString = "Codice = ?"
         currTassonomia.Param(0) = CodTassonomia
         currTassonomia.GetTable()
-        Att_Att.ns_itcc_bilancio = currTassonomia("NameSpace").ToString & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
-        Att_Att.ns_itcc_bilancio_tipo = currTassonomia("NameSpace").ToString & currTassonomia("Tipo").ToString & "/" & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
-        Att_Att.ns_unit = "http://www.xbrl.org/2003/" & currTassonomia("Unit").ToString
-        Att_Att.xsd_FileName = currTassonomia("NomeFileSchema")
-        Att_Att.TassonomiaBilancio = currTassonomia("Tassonomia")
-        Att_Att.TassonomiaBilancioTipo = currTassonomia("Tassonomia").ToString & "-" & currTassonomia("Tipo").ToString
-        Att_Att.TassonomiaUnit = currTassonomia("Unit")
+        IstanzaXBRL.ns_itcc_bilancio = currTassonomia("NameSpace").ToString & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
+        IstanzaXBRL.ns_itcc_bilancio_tipo = currTassonomia("NameSpace").ToString & currTassonomia("Tipo").ToString & "/" & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
+        IstanzaXBRL.ns_unit = "http://www.xbrl.org/2003/" & currTassonomia("Unit").ToString
+        IstanzaXBRL.xsd_FileName = currTassonomia("NomeFileSchema")
+        IstanzaXBRL.TassonomiaBilancio = currTassonomia("Tassonomia")
+        IstanzaXBRL.TassonomiaBilancioTipo = currTassonomia("Tassonomia").ToString & "-" & currTassonomia("Tipo").ToString
+        IstanzaXBRL.TassonomiaUnit = currTassonomia("Unit")
         currTassonomia.WhereString = "Versione = ? AND TipoDati = ?"
         currTassonomia.Param(0) = currTassonomia("Versione")
         currTassonomia.Param(1) = AppDBBaseClass.XBRLTassonomieTeste.TipoDati.Dati_Anagrafici
@@ -397,20 +397,20 @@ Partial Public Class GestioneBilancioForm
         currXBRLRigheNI.Param(1) = CodTassonomiaNI
         currXBRLRigheNI.GetTable()
 
-        Att_Att.RigheConti_A = RigheBil.GetDataTable
-        Att_Att.RigheConti_B = ConPrecRow.GetDataTable
-        Att_Att.TassonomieRighe = currTassonomieRighe.GetDataTable
-        Att_Att.AziendaId = currAzienda("Stato").ToString
-        Att_Att.DatiAnagrafici = currDatiAnagrafici.GetDatiAzienda(AppEnv.EnvAziende.AziendaCorrente)
-        Att_Att.TassonomieRigheNI = currTassonomieRigheNI.GetDataTable
-        Att_Att.RigheNI = currXBRLRigheNI.GetDataTable
+        IstanzaXBRL.RigheConti_A = RigheBil.GetDataTable
+        IstanzaXBRL.RigheConti_B = ConPrecRow.GetDataTable
+        IstanzaXBRL.TassonomieRighe = currTassonomieRighe.GetDataTable
+        IstanzaXBRL.AziendaId = currAzienda("Stato").ToString
+        IstanzaXBRL.DatiAnagrafici = currDatiAnagrafici.GetDatiAzienda(AppEnv.EnvAziende.AziendaCorrente)
+        IstanzaXBRL.TassonomieRigheNI = currTassonomieRigheNI.GetDataTable
+        IstanzaXBRL.RigheNI = currXBRLRigheNI.GetDataTable
 
         ' The unit is the symbol of the exported currency, "eur" when it has none.
-        Dim Simbolo As Object = prvDivise.SelectRow("Codice = '" & prvTesteBilancio(IIf(Att_Att.SecondaDivisa, "CodSecondaDivisa", "CodPrimaDivisa")) & "'")(0)("Simbolo")
-        Att_Att.UnitId = IIf(CStr(Simbolo & "") <> "", Simbolo & "", "eur")
-        Att_Att.Decimali = CInt(IIf(Att_Att.SecondaDivisa, prvTesteBilancio("DecimaliContoSD"), prvTesteBilancio("DecimaliContoPD")))
+        Dim Simbolo As Object = prvDivise.SelectRow("Codice = '" & prvTesteBilancio(IIf(IstanzaXBRL.SecondaDivisa, "CodSecondaDivisa", "CodPrimaDivisa")) & "'")(0)("Simbolo")
+        IstanzaXBRL.UnitId = IIf(CStr(Simbolo & "") <> "", Simbolo & "", "eur")
+        IstanzaXBRL.Decimali = CInt(IIf(IstanzaXBRL.SecondaDivisa, prvTesteBilancio("DecimaliContoSD"), prvTesteBilancio("DecimaliContoPD")))
 
-        Att_Att.createXBRL(fileDialog.FileName)
+        IstanzaXBRL.createXBRL(fileDialog.FileName)
     End Sub
 
     ''' <summary>

@@ -1078,7 +1078,7 @@ Public Class GestioneRettificato
         fileDialog.RestoreDirectory = True
 
         If fileDialog.ShowDialog() = DialogResult.OK Then
-            Dim Att_Att As New xbrl()
+            Dim IstanzaXBRL As New xbrl()
 
             If MessageBox.Show("Esportare il bilancio nella seconda divisa?", "Esportazione XBRL", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                 prvSecondaDivisa = True
@@ -1158,19 +1158,19 @@ Public Class GestioneRettificato
 
             ' The namespace is the taxonomy's NameSpace followed by its release date written as
             ' yyyy-MM-dd.
-            Att_Att.ns_itcc_bilancio = currTassonomia("NameSpace").ToString & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
-            Att_Att.ns_itcc_bilancio_tipo = currTassonomia("NameSpace").ToString & currTassonomia("Tipo").ToString & "/" & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
-            Att_Att.ns_unit = "http://www.xbrl.org/2003/" & currTassonomia("Unit").ToString
-            Att_Att.xsd_FileName = currTassonomia("NomeFileSchema")
-            Att_Att.TassonomiaBilancio = currTassonomia("Tassonomia")
-            Att_Att.TassonomiaBilancioTipo = currTassonomia("Tassonomia").ToString & "-" & currTassonomia("Tipo").ToString
-            Att_Att.TassonomiaUnit = currTassonomia("Unit")
+            IstanzaXBRL.ns_itcc_bilancio = currTassonomia("NameSpace").ToString & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
+            IstanzaXBRL.ns_itcc_bilancio_tipo = currTassonomia("NameSpace").ToString & currTassonomia("Tipo").ToString & "/" & DateValue(currTassonomia("DataRilascio")).ToString("yyyy-MM-dd")
+            IstanzaXBRL.ns_unit = "http://www.xbrl.org/2003/" & currTassonomia("Unit").ToString
+            IstanzaXBRL.xsd_FileName = currTassonomia("NomeFileSchema")
+            IstanzaXBRL.TassonomiaBilancio = currTassonomia("Tassonomia")
+            IstanzaXBRL.TassonomiaBilancioTipo = currTassonomia("Tassonomia").ToString & "-" & currTassonomia("Tipo").ToString
+            IstanzaXBRL.TassonomiaUnit = currTassonomia("Unit")
 
-            Att_Att.period_A = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
-            Att_Att.AData_A = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
+            IstanzaXBRL.period_A = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
+            IstanzaXBRL.AData_A = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
             ' The start date is one year before DataFine plus one day. A 31 December end gives 1
             ' January of the same year, and a 30 June end gives 1 July of the year before.
-            Att_Att.DaData_A = CDate(DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1)).ToString("yyyy-MM-dd")
+            IstanzaXBRL.DaData_A = CDate(DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1)).ToString("yyyy-MM-dd")
 
             ' The same Periodi object is reloaded for the previous period. Every read from
             ' currPeriodo after this line refers to period B, so all period A values must be taken
@@ -1178,9 +1178,9 @@ Public Class GestioneRettificato
             currPeriodo.Param(0) = AppEnv.EnvPeriodi.PeriodoID("B")
             currPeriodo.GetTable()
 
-            Att_Att.period_B = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
-            Att_Att.AData_B = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
-            Att_Att.DaData_B = CDate(DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1)).ToString("yyyy-MM-dd")
+            IstanzaXBRL.period_B = DateValue(currPeriodo("DataFine")).ToString("dd-MM-yyyy")
+            IstanzaXBRL.AData_B = DateValue(currPeriodo("DataFine")).ToString("yyyy-MM-dd")
+            IstanzaXBRL.DaData_B = CDate(DateValue(currPeriodo("DataFine")).AddYears(-1).AddDays(1)).ToString("yyyy-MM-dd")
 
             'Tassonomia
             currTassonomia.WhereString = "Versione = ? AND TipoDati = ?"
@@ -1222,15 +1222,15 @@ Public Class GestioneRettificato
             currXBRLRigheNI.GetTable()
 
             'Attributi per XBRL
-            Att_Att.RigheConti_A = RigheBill.GetDataTable
-            Att_Att.RigheConti_B = ConPrecRow.GetDataTable
-            Att_Att.TassonomieRighe = currTassonomieRighe.GetDataTable
-            Att_Att.AziendaId = currAzienda("Stato").ToString
-            Att_Att.SecondaDivisa = prvSecondaDivisa
-            Att_Att.DatiAnagrafici = currDatiAnagrafici.GetDatiAzienda(AppEnv.EnvAziende.AziendaCorrente)
-            Att_Att.NotaIntegrtiva = prvNotaIntegrativa
-            Att_Att.TassonomieRigheNI = currTassonomieRigheNI.GetDataTable
-            Att_Att.RigheNI = currXBRLRigheNI.GetDataTable
+            IstanzaXBRL.RigheConti_A = RigheBill.GetDataTable
+            IstanzaXBRL.RigheConti_B = ConPrecRow.GetDataTable
+            IstanzaXBRL.TassonomieRighe = currTassonomieRighe.GetDataTable
+            IstanzaXBRL.AziendaId = currAzienda("Stato").ToString
+            IstanzaXBRL.SecondaDivisa = prvSecondaDivisa
+            IstanzaXBRL.DatiAnagrafici = currDatiAnagrafici.GetDatiAzienda(AppEnv.EnvAziende.AziendaCorrente)
+            IstanzaXBRL.NotaIntegrtiva = prvNotaIntegrativa
+            IstanzaXBRL.TassonomieRigheNI = currTassonomieRigheNI.GetDataTable
+            IstanzaXBRL.RigheNI = currXBRLRigheNI.GetDataTable
 
 
             'Simbolo
@@ -1242,16 +1242,16 @@ Public Class GestioneRettificato
             ' Both a null and an empty symbol fall back to "eur". Appending "" turns DBNull into
             ' an empty string before the comparison.
             If CStr(Simbolo & "") <> "" Then
-                Att_Att.UnitId = CStr(Simbolo)
+                IstanzaXBRL.UnitId = CStr(Simbolo)
             Else
-                Att_Att.UnitId = "eur"
+                IstanzaXBRL.UnitId = "eur"
             End If
 
             'Decimali
-            Att_Att.Decimali = CInt(IIf(prvSecondaDivisa, prvTesteBilancio("DecimaliContoSD"), prvTesteBilancio("DecimaliContoPD")))
+            IstanzaXBRL.Decimali = CInt(IIf(prvSecondaDivisa, prvTesteBilancio("DecimaliContoSD"), prvTesteBilancio("DecimaliContoPD")))
 
             'Invio alla funzione che crea il file XBRL
-            Att_Att.createXBRL(fileDialog.FileName)
+            IstanzaXBRL.createXBRL(fileDialog.FileName)
         End If
 
     End Sub
