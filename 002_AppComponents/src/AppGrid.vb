@@ -694,7 +694,7 @@ Public Class AppGrid
    ''' are "R,G,B" with components 0 to 255.
    ''' </summary>
    Public Sub LoadStyles(ByRef StyleTab As AppDb.AppDbTable)
-      Dim rash As DorleMex.Utils.ViewStyle
+      Dim CurrStyle As DorleMex.Utils.ViewStyle
       Dim wFS As FontStyle = System.Drawing.FontStyle.Regular
       Dim wFont As Font
       Dim colorKey() As String
@@ -702,10 +702,10 @@ Public Class AppGrid
 
       StyleTab.MoveToFirst()
       While Not (StyleTab.NoMoreRows)
-         rash = New DorleMex.Utils.ViewStyle
+         CurrStyle = New DorleMex.Utils.ViewStyle
          ' Each attribute present ORs its own bit into Options, so only the attributes set in
          ' the table override the grid defaults.
-         rash.Options = CType(1, DorleMex.Utils.StyleOptions)
+         CurrStyle.Options = CType(1, DorleMex.Utils.StyleOptions)
 
          wFS = FontStyle.Regular
 
@@ -719,26 +719,26 @@ Public Class AppGrid
             ' SizeFont must be non-null whenever NomeFont is set.
             wFont = New Font(StyleTab.Item("NomeFont").ToString(), CType(StyleTab.Item("SizeFont"), Single), wFS, GraphicsUnit.Point)
 
-            rash.Font = wFont
-            rash.Options = rash.Options Or CType(16, DorleMex.Utils.StyleOptions)
+            CurrStyle.Font = wFont
+            CurrStyle.Options = CurrStyle.Options Or CType(16, DorleMex.Utils.StyleOptions)
          End If
 
          If Not StyleTab.Item("BackColor") Is DBNull.Value Then
             colorKey = Split(CType(StyleTab.Item("BackColor"), String), ",")
             ' Example: "255,0,0" gives red. Fewer than three parts fail on the index, and a
             ' value outside 0 to 255 makes FromArgb throw.
-            rash.BackColor = System.Drawing.Color.FromArgb(CInt(colorKey(0)), CInt(colorKey(1)), CInt(colorKey(2)))
-            rash.Options = rash.Options Or CType(2, DorleMex.Utils.StyleOptions)
+            CurrStyle.BackColor = System.Drawing.Color.FromArgb(CInt(colorKey(0)), CInt(colorKey(1)), CInt(colorKey(2)))
+            CurrStyle.Options = CurrStyle.Options Or CType(2, DorleMex.Utils.StyleOptions)
          End If
 
          If Not StyleTab.Item("ForeColor") Is DBNull.Value Then
             colorKey = Split(CType(StyleTab.Item("ForeColor"), String), ",")
-            rash.ForeColor = System.Drawing.Color.FromArgb(CInt(colorKey(0)), CInt(colorKey(1)), CInt(colorKey(2)))
-            rash.Options = rash.Options Or CType(32, DorleMex.Utils.StyleOptions)
+            CurrStyle.ForeColor = System.Drawing.Color.FromArgb(CInt(colorKey(0)), CInt(colorKey(1)), CInt(colorKey(2)))
+            CurrStyle.Options = CurrStyle.Options Or CType(32, DorleMex.Utils.StyleOptions)
          End If
 
          ' Codice is the key that RowCellStyle and ViewCalcRowHeight look up.
-         Me.ListDataGrid.Styles.Add(StyleTab.Item("Codice").ToString(), rash)
+         Me.ListDataGrid.Styles.Add(StyleTab.Item("Codice").ToString(), CurrStyle)
          StyleTab.GetNextRow()
       End While
    End Sub
@@ -773,13 +773,13 @@ Public Class AppGrid
    End Sub
    Private Sub ViewCalcRowHeight(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.RowHeightEventArgs)
       Dim view As DevExpress.XtraGrid.Views.Grid.GridView = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
-      Dim rashf As Font
+      Dim StyleFont As Font
       ' Every data row must contain the style column (default "CodStile"). Rows whose style is
       ' not loaded keep the default height.
       Dim styleName As String = view.GetDataRow(e.RowHandle)(Me.prvStyleColumnName).ToString
       If Me.ListDataGrid.Styles.Contains(styleName) Then
-         rashf = Me.ListDataGrid.Styles(styleName).Font
-         e.RowHeight = rashf.GetHeight
+         StyleFont = Me.ListDataGrid.Styles(styleName).Font
+         e.RowHeight = StyleFont.GetHeight
       End If
    End Sub
 
