@@ -705,7 +705,7 @@ Public Class AppGrid
          CurrStyle = New DorleMex.Utils.ViewStyle
          ' Each attribute present ORs its own bit into Options, so only the attributes set in
          ' the table override the grid defaults.
-         CurrStyle.Options = CType(1, DorleMex.Utils.StyleOptions)
+         CurrStyle.Options = DorleMex.Utils.StyleOptions.StyleEnabled
 
          wFS = FontStyle.Regular
 
@@ -720,7 +720,7 @@ Public Class AppGrid
             wFont = New Font(StyleTab.Item("NomeFont").ToString(), CType(StyleTab.Item("SizeFont"), Single), wFS, GraphicsUnit.Point)
 
             CurrStyle.Font = wFont
-            CurrStyle.Options = CurrStyle.Options Or CType(16, DorleMex.Utils.StyleOptions)
+            CurrStyle.Options = CurrStyle.Options Or DorleMex.Utils.StyleOptions.UseFont
          End If
 
          If Not StyleTab.Item("BackColor") Is DBNull.Value Then
@@ -728,13 +728,13 @@ Public Class AppGrid
             ' Example: "255,0,0" gives red. Fewer than three parts fail on the index, and a
             ' value outside 0 to 255 makes FromArgb throw.
             CurrStyle.BackColor = System.Drawing.Color.FromArgb(CInt(colorKey(0)), CInt(colorKey(1)), CInt(colorKey(2)))
-            CurrStyle.Options = CurrStyle.Options Or CType(2, DorleMex.Utils.StyleOptions)
+            CurrStyle.Options = CurrStyle.Options Or DorleMex.Utils.StyleOptions.UseBackColor
          End If
 
          If Not StyleTab.Item("ForeColor") Is DBNull.Value Then
             colorKey = Split(CType(StyleTab.Item("ForeColor"), String), ",")
             CurrStyle.ForeColor = System.Drawing.Color.FromArgb(CInt(colorKey(0)), CInt(colorKey(1)), CInt(colorKey(2)))
-            CurrStyle.Options = CurrStyle.Options Or CType(32, DorleMex.Utils.StyleOptions)
+            CurrStyle.Options = CurrStyle.Options Or DorleMex.Utils.StyleOptions.UseForeColor
          End If
 
          ' Codice is the key that RowCellStyle and ViewCalcRowHeight look up.
@@ -808,7 +808,7 @@ Public Class AppGrid
          Dim ghinfo As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo = view.CalcHitInfo(New System.Drawing.Point(e.X, e.Y))
          ' Only a hit of this type moves the filter to a new column. The column is stored by
          ' AbsoluteIndex, and the typed text is cleared.
-         If ghinfo.HitTest = CType(7, DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitTest) Then
+         If ghinfo.HitTest = DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitTest.Column Then
             CurrColumnPos = ghinfo.Column.AbsoluteIndex
             SearchCol.Text = "Filtro : " & ghinfo.Column.Caption
             SearchEdit.Text = ""
@@ -829,7 +829,7 @@ Public Class AppGrid
          Dim CurrFilterInfo As ColumnFilterInfo
          ' String columns use a prefix match with single quotes doubled. Example: "O'Br"
          ' becomes FieldName Like 'O''Br%'.
-         CurrFilterInfo = New ColumnFilterInfo(CType(1, ColumnFilterType), Nothing, View.Columns.Item(CurrColumnPos).FieldName & " Like '" & Replace(Parameter, "'", "''") & "%'")
+         CurrFilterInfo = New ColumnFilterInfo(ColumnFilterType.Custom, Nothing, View.Columns.Item(CurrColumnPos).FieldName & " Like '" & Replace(Parameter, "'", "''") & "%'")
          View.Columns.Item(CurrColumnPos).FilterInfo = CurrFilterInfo
       ElseIf View.Columns.Item(CurrColumnPos).ColumnType.Name = "Int16" Or View.Columns.Item(CurrColumnPos).ColumnType.Name = "Int32" Or View.Columns.Item(CurrColumnPos).ColumnType.Name = "Decimal" Then
          Dim CurrFilterInfo As ColumnFilterInfo
@@ -842,7 +842,7 @@ Public Class AppGrid
             If CustomIsNumber Then
                CustomIsNumber = IsNumeric(Parameter.Substring(2))
                If CustomIsNumber Then
-                  CurrFilterInfo = New ColumnFilterInfo(CType(1, ColumnFilterType), Nothing, View.Columns.Item(CurrColumnPos).FieldName & Parameter)
+                  CurrFilterInfo = New ColumnFilterInfo(ColumnFilterType.Custom, Nothing, View.Columns.Item(CurrColumnPos).FieldName & Parameter)
                   View.Columns.Item(CurrColumnPos).FilterInfo = CurrFilterInfo
                End If
             Else
@@ -850,7 +850,7 @@ Public Class AppGrid
                If CustomIsNumber Then
                   CustomIsNumber = IsNumeric(Parameter.Substring(1))
                   If CustomIsNumber Then
-                     CurrFilterInfo = New ColumnFilterInfo(CType(1, ColumnFilterType), Nothing, View.Columns.Item(CurrColumnPos).FieldName & Parameter)
+                     CurrFilterInfo = New ColumnFilterInfo(ColumnFilterType.Custom, Nothing, View.Columns.Item(CurrColumnPos).FieldName & Parameter)
                      View.Columns.Item(CurrColumnPos).FilterInfo = CurrFilterInfo
                   End If
                Else
@@ -858,7 +858,7 @@ Public Class AppGrid
                   ' types other than String, Int16, Int32 and Decimal are not filtered.
                   CustomIsNumber = IsNumeric(Parameter)
                   If CustomIsNumber Then
-                     CurrFilterInfo = New ColumnFilterInfo(CType(1, ColumnFilterType), Nothing, View.Columns.Item(CurrColumnPos).FieldName & "=" & Parameter)
+                     CurrFilterInfo = New ColumnFilterInfo(ColumnFilterType.Custom, Nothing, View.Columns.Item(CurrColumnPos).FieldName & "=" & Parameter)
                      View.Columns.Item(CurrColumnPos).FilterInfo = CurrFilterInfo
                   End If
                End If
@@ -876,11 +876,11 @@ Public Class AppGrid
          CurrColumn = View.Columns.Item(ColumnName)
          If CurrColumn.ColumnType.Name = "String" Then
             Dim CurrFilterInfo As DevExpress.XtraGrid.Columns.ColumnFilterInfo
-            CurrFilterInfo = New ColumnFilterInfo(CType(1, ColumnFilterType), Nothing, CurrColumn.FieldName & " Like '" & Replace(Parameter, "'", "''") & "%'")
+            CurrFilterInfo = New ColumnFilterInfo(ColumnFilterType.Custom, Nothing, CurrColumn.FieldName & " Like '" & Replace(Parameter, "'", "''") & "%'")
             CurrColumn.FilterInfo = CurrFilterInfo
          ElseIf CurrColumn.ColumnType.Name = "Int16" Or CurrColumn.ColumnType.Name = "Int32" Then
             Dim CurrFilterInfo As ColumnFilterInfo
-            CurrFilterInfo = New ColumnFilterInfo(CType(1, ColumnFilterType), Nothing, CurrColumn.FieldName & "=" & Parameter)
+            CurrFilterInfo = New ColumnFilterInfo(ColumnFilterType.Custom, Nothing, CurrColumn.FieldName & "=" & Parameter)
             CurrColumn.FilterInfo = CurrFilterInfo
          End If
       End If
