@@ -23,34 +23,26 @@ Public Class AppDbDataReader
 
     Public ReadOnly Property Depth() As Integer Implements IDataReader.Depth
 			get
-				Dim dep as integer
-				dep = prvDataReaderObj.Depth
-				return dep
+				Return prvDataReaderObj.Depth
 			End get
     End Property
 
 
     Public ReadOnly Property IsClosed() As Boolean Implements IDataReader.IsClosed
 	    get
-			dim rv as boolean
-			rv = prvDataReaderObj.IsClosed
-			return rv
+			Return prvDataReaderObj.IsClosed
 	    End get
     End Property
 
     Public ReadOnly Property RecordsAffected() As Integer Implements IDataReader.RecordsAffected
 	    get
-			dim rv as integer
-			rv = prvDataReaderObj.RecordsAffected
-			return rv
+			Return prvDataReaderObj.RecordsAffected
 	    End get
     End Property
 
     Public ReadOnly Property FieldCount() As Integer Implements IDataRecord.FieldCount
 	    get
-			dim rv as integer
-			rv = prvDataReaderObj.FieldCount
-			return rv
+			Return prvDataReaderObj.FieldCount
 	    End get
 	End Property
 
