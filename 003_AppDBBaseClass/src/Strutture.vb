@@ -48,7 +48,7 @@ Public Class StruttureRighe
     End Function
 
 
-    Public Property getadapt() As IDbDataAdapter
+    Public Property DataAdapter() As IDbDataAdapter
         Get
             Return MyBase.GetIntDataAdapter()
         End Get
@@ -126,7 +126,7 @@ Public Class StruttureRigheTrad
     End Function
 
 
-    Public Property getadapt() As IDbDataAdapter
+    Public Property DataAdapter() As IDbDataAdapter
         Get
             Return MyBase.GetIntDataAdapter()
         End Get
