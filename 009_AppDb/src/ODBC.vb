@@ -329,7 +329,7 @@ Public Class AppBindingManager
 		ValidatingError = prvValidationError
 	End Sub
 
-	Public Sub removeh(ByRef Component As IAppBindingManagerManageable)
+	Public Sub RemoveRowChangedHandler(ByRef Component As IAppBindingManagerManageable)
 		' Only RowChanged is detached; the RowValidating handler stays attached.
 		RemoveHandler Component.RowChanged, AddressOf Me.CheckDetailSync
 	End Sub
