@@ -176,7 +176,7 @@ Public Class AppDbTable
             prvUpdateFields.Item(index) = Value
             ' the ArrayList capacity is not sufficient for the new index value will automatically increased.
             ' Force the UpdateCmd.CommandText reconstruction for the next use.
-            SQlStrBuildState.Set(2, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_UPDATE, False)
         End Set
     End Property
 
@@ -193,7 +193,7 @@ Public Class AppDbTable
                 prvUpdateFields.Add(AStr(i))
             Next
             ' Force the UpdateCmd.CommandText reconstruction for the next use.
-            SQlStrBuildState.Set(2, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_UPDATE, False)
         End Set
     End Property
 
@@ -213,7 +213,7 @@ Public Class AppDbTable
             prvInsertFields.Item(index) = Value
             ' the ArrayList capacity is not sufficient for the new index value will automatically increased.
             ' Force the InsertCmd.CommandText reconstruction for the next use.
-            SQlStrBuildState.Set(1, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_INSERT, False)
         End Set
     End Property
 
@@ -227,7 +227,7 @@ Public Class AppDbTable
                 prvInsertFields.Add(AStr(i))
             Next
             ' Force the InsertCmd.CommandText reconstruction for the next use.
-            SQlStrBuildState.Set(1, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_INSERT, False)
         End Set
     End Property
 
@@ -247,8 +247,8 @@ Public Class AppDbTable
             prvKeyFields.Item(index) = Value
             ' the ArrayList capacity is not sufficient for the new index value will automatically increased.
             ' Force the InsertCmd.CommandText and UpdateCmd.CommandText reconstruction for the next use.
-            SQlStrBuildState.Set(1, False)
-            SQlStrBuildState.Set(2, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_INSERT, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_UPDATE, False)
         End Set
     End Property
 
@@ -267,8 +267,8 @@ Public Class AppDbTable
                 prvKeyFields.Add(AStr(i))
             Next
             ' Force the DeleteCmd and UpdateCmd commands reconstruction for the next use.
-            SQlStrBuildState.Set(4, False)
-            SQlStrBuildState.Set(2, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_DELETE, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_UPDATE, False)
         End Set
     End Property
 
@@ -294,7 +294,7 @@ Public Class AppDbTable
             prvOrderFields.Item(index) = Value
             ' the ArrayList capacity is not sufficient for the new index value will automatically increased.
             ' Force the SelectCmd.CommandText reconstruction for the next use.
-            SQlStrBuildState.Set(0, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_SELECT, False)
         End Set
     End Property
 
@@ -309,7 +309,7 @@ Public Class AppDbTable
             Dim AStr() As String
 
             prvOrderFields.Clear()
-            SQlStrBuildState.Set(0, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_SELECT, False)
             If Value <> "" Then
                 AStr = Split(Value, ",")
                 For i As Integer = AStr.GetLowerBound(0) To AStr.GetUpperBound(0)
@@ -333,8 +333,8 @@ Public Class AppDbTable
             DeleteCmd.Parameters.Clear()
             UpdateCmd.Parameters.Clear()
             prvParam.Clear()
-            SQlStrBuildState.Set(4, False)
-            SQlStrBuildState.Set(2, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_DELETE, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_UPDATE, False)
         End Set
     End Property
 
@@ -350,8 +350,8 @@ Public Class AppDbTable
             DeleteCmd.Parameters.Clear()
             UpdateCmd.Parameters.Clear()
             prvParam.Clear()
-            SQlStrBuildState.Set(4, False)
-            SQlStrBuildState.Set(2, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_DELETE, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_UPDATE, False)
         End Set
     End Property
 
@@ -459,10 +459,10 @@ Public Class AppDbTable
             UpdateCmd.CommandText = ""
             DeleteCmd.CommandText = ""
             ' force the reconstruction of all the commands for the next usage
-            SQlStrBuildState.Set(4, False)
-            SQlStrBuildState.Set(2, False)
-            SQlStrBuildState.Set(1, False)
-            SQlStrBuildState.Set(0, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_DELETE, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_UPDATE, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_INSERT, False)
+            SQlStrBuildState.Set(AvaiableOperationType.DB_SELECT, False)
         End Set
     End Property
 
@@ -695,7 +695,7 @@ Public Class AppDbTable
             ' text in SelectCmd and clears every build bit.
             BuildDataTable()
         End If
-        If Not SQlStrBuildState.Get(0) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_SELECT) Then
             BuildSQlStr(AvaiableOperationType.DB_SELECT)
         End If
         ' With ClearTable False the loaded rows stay. Fill refreshes rows that match on a primary
@@ -832,13 +832,13 @@ Public Class AppDbTable
         If Not BuildState Then
             BuildDataTable()
         End If
-        If Not SQlStrBuildState.Get(1) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_INSERT) Then
             BuildSQlStr(AvaiableOperationType.DB_INSERT, FromString)
         End If
-        If Not SQlStrBuildState.Get(2) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_UPDATE) Then
             BuildSQlStr(AvaiableOperationType.DB_UPDATE, FromString)
         End If
-        If Not SQlStrBuildState.Get(4) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_DELETE) Then
             BuildSQlStr(AvaiableOperationType.DB_DELETE, FromString)
         End If
         CurrDbAdapter.Update(CurrTable)
@@ -1002,13 +1002,13 @@ Public Class AppDbTable
         If Not BuildState Then
             BuildDataTable()
         End If
-        If Not SQlStrBuildState.Get(4) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_DELETE) Then
             BuildSQlStr(AvaiableOperationType.DB_DELETE)
         End If
-        If Not SQlStrBuildState.Get(1) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_INSERT) Then
             BuildSQlStr(AvaiableOperationType.DB_INSERT)
         End If
-        If Not SQlStrBuildState.Get(2) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_UPDATE) Then
             BuildSQlStr(AvaiableOperationType.DB_UPDATE)
         End If
         row(0) = CurrRow
@@ -1074,13 +1074,13 @@ Public Class AppDbTable
 
     Public Function BuildCommands()
         ' rebuild the commands in order to use the correct number of parameters
-        If Not SQlStrBuildState.Get(4) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_DELETE) Then
             BuildSQlStr(AvaiableOperationType.DB_DELETE)
         End If
-        If Not SQlStrBuildState.Get(1) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_INSERT) Then
             BuildSQlStr(AvaiableOperationType.DB_INSERT)
         End If
-        If Not SQlStrBuildState.Get(2) Then
+        If Not SQlStrBuildState.Get(AvaiableOperationType.DB_UPDATE) Then
             BuildSQlStr(AvaiableOperationType.DB_UPDATE)
         End If
     End Function
@@ -1097,19 +1097,19 @@ Public Class AppDbTable
         End If
         Select Case CommandType
             Case AvaiableOperationType.DB_DELETE
-                If Not SQlStrBuildState.Get(4) Then
+                If Not SQlStrBuildState.Get(AvaiableOperationType.DB_DELETE) Then
                     BuildSQlStr(AvaiableOperationType.DB_DELETE)
                 End If
                 ' execute the current command
                 ExecDirectCommand = CurrDbAdapter.DeleteCommand.ExecuteNonQuery
             Case AvaiableOperationType.DB_INSERT
-                If Not SQlStrBuildState.Get(1) Then
+                If Not SQlStrBuildState.Get(AvaiableOperationType.DB_INSERT) Then
                     BuildSQlStr(AvaiableOperationType.DB_INSERT)
                 End If
                 ' execute the current command
                 ExecDirectCommand = CurrDbAdapter.InsertCommand.ExecuteNonQuery
             Case AvaiableOperationType.DB_UPDATE
-                If Not SQlStrBuildState.Get(2) Then
+                If Not SQlStrBuildState.Get(AvaiableOperationType.DB_UPDATE) Then
                     BuildSQlStr(AvaiableOperationType.DB_UPDATE)
                 End If
                 ' execute the current command
@@ -1178,7 +1178,7 @@ Public Class AppDbTable
         Dim IntAcceptChangesDuringFill As Boolean
         Dim IntSelectCommand As AppDbCommand
         ' if is necessary the select string is constructed
-        If Not SourceTable.SQlStrBuildState.Get(0) Then
+        If Not SourceTable.SQlStrBuildState.Get(AvaiableOperationType.DB_SELECT) Then
             SourceTable.BuildSQlStr(AvaiableOperationType.DB_SELECT)
         End If
         ' if is necessary the datatable structure is extracted from source database 
