@@ -1999,7 +1999,7 @@ Public Class Analizzatore
                     ' end up in one DataTable. With no linked record the table is empty and the
                     ' sum is 0.
                     For Each CurrRow As DataRow In Me.prvBilanciDatiEsterni.GetDataTable.Rows
-                        SQLCmdText = CreaSQLTabellaTemp1(CodDefinizione, Me.prvDatiEsterniPerBilancio.LeggiElencoColonne(OggettoDatiEsterni.CodiceBilancio), CurrRow("DatiEsterniID"))
+                        SQLCmdText = CreaSQLTabellaTempPerDefinizione(CodDefinizione, Me.prvDatiEsterniPerBilancio.LeggiElencoColonne(OggettoDatiEsterni.CodiceBilancio), CurrRow("DatiEsterniID"))
                         myTempData.FromString = SQLCmdText
                         myTempData.GetTable(False)
                     Next
@@ -2377,7 +2377,7 @@ Public Class Analizzatore
     ''' Like CreaSQLTabellaTemp, but each subquery is limited to one external-data record
     ''' (CodDefinizione) instead of every record linked to the bilancio.
     ''' </summary>
-    Private Function CreaSQLTabellaTemp1(ByVal CodiceTabella As String, ByRef Campi As String, ByVal CodDefinizione As Integer) As String
+    Private Function CreaSQLTabellaTempPerDefinizione(ByVal CodiceTabella As String, ByRef Campi As String, ByVal CodDefinizione As Integer) As String
         Dim SQLCmdText As String = "", CurrentDataRow As DataRow, CampiList() As String, CampiSelect As String
         Dim Campo As String, I As Integer
         CampiList = Campi.Split(New Char() {","c})
