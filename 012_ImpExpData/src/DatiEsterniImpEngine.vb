@@ -171,7 +171,7 @@ Public Class DatiEsterniImpEngine
 
                     ' The same line is parsed again for each layout, using the type, separator or
                     ' positions set just above.
-                    .ParseLine1()
+                    .ParseLineQuoted()
                     'Memorizza le righe della tabella ExtSrc (PosRiga, Colonna, DaPos, AlPos, Tipo)
                     '(ossia le rige del tracciato file che sono marcate come PosRiga valida)
                     dtStruttura = ObjDettTrac.StructureRowDT
@@ -276,7 +276,7 @@ Public Class DatiEsterniImpEngine
                 End Try
 
                 .FetchLine()
-                .ParseLine1()
+                .ParseLineQuoted()
             Loop
 
         End With

@@ -214,7 +214,7 @@ Public Class ExtSrcTxt
     End Function
 
     ''' <summary>
-    ''' Reads the next line without splitting it. Use ParseLine or ParseLine1 afterwards. Unlike
+    ''' Reads the next line without splitting it. Use ParseLine or ParseLineQuoted afterwards. Unlike
     ''' GetLine, every line read counts toward progress.
     ''' </summary>
     Public Function FetchLine() As Integer
@@ -276,7 +276,7 @@ Public Class ExtSrcTxt
     ''' <summary>
     ''' Same as ParseLine, but rejoins separated fields that were quoted with StringDelimiter.
     ''' </summary>
-    Public Function ParseLine1() As Object
+    Public Function ParseLineQuoted() As Object
         Dim FT As String()
         Dim c As Integer
         If mCurrentLine.Trim <> "" Then
