@@ -51,7 +51,7 @@ Public Class AnalizzatoreImportazione
     Dim i, j, k As Integer
     Dim Continua As Boolean = False
     Dim NumRighe As Integer
-    Dim OldRiga, ppc As DataRow
+    Dim OldRiga, dr As DataRow
     Dim k1 As Integer
     Dim Righe As DataView
     Dim RigheDaCancellare() As DataRow
@@ -137,23 +137,23 @@ Public Class AnalizzatoreImportazione
         RigheDaCancellare = CellDataTable.Select("PosRiga=" & CurrCell.Item("PosRiga"), "PosCol")
         'modifico la posrig per espandere in tutto il foglio...
         RigheDaEstendere = CellDataTable.Select("PosRiga>" & CurrCell.Item("PosRiga"))
-        For Each ppc In RigheDaEstendere
-          ppc.Item("PosRiga") = -ppc.Item("PosRiga")
+        For Each dr In RigheDaEstendere
+          dr.Item("PosRiga") = -dr.Item("PosRiga")
         Next
         'faccio la stessa cosa anche per le linee della riga di default...
         RigheDefaultDaEstendere = prvRigheDefault.Select("Posizione>" & CurrCell.Item("PosRiga"))
-        For Each ppc In RigheDefaultDaEstendere
-          ppc.Item("Posizione") = -ppc.Item("Posizione")
+        For Each dr In RigheDefaultDaEstendere
+          dr.Item("Posizione") = -dr.Item("Posizione")
         Next
         ReDim CelleDaCopiare(RigheDaCancellare.GetLength(0) - 1)
         For k1 = 0 To RigheDaCancellare.GetUpperBound(0)
-          ppc = RigheDaCancellare(k1)
+          dr = RigheDaCancellare(k1)
           OldRiga = CellDataTable.NewRow
-          OldRiga.ItemArray = ppc.ItemArray
+          OldRiga.ItemArray = dr.ItemArray
           ' The copy keeps the negated row number; below, the target row is always recomputed from
           ' -CurrCell("PosRiga") + k.
-          OldRiga.Item("PosRiga") = -ppc.Item("PosRiga")
-          ppc.Delete()
+          OldRiga.Item("PosRiga") = -dr.Item("PosRiga")
+          dr.Delete()
           CelleDaCopiare(k1) = OldRiga
         Next
         ' After this negation, -CurrCell("PosRiga") is the original row number.
@@ -169,14 +169,14 @@ Public Class AnalizzatoreImportazione
             prvRigheDefault.Rows.Add(OldRiga)
           End If
           DatiToScrivere = New Hashtable
-          For Each ppc In CelleDaCopiare
+          For Each dr In CelleDaCopiare
             CellaLetta = CellDataTable.NewRow
-            CellaLetta.ItemArray = ppc.ItemArray
+            CellaLetta.ItemArray = dr.ItemArray
             If Not IsDBNull(CellaLetta.Item("Formula")) AndAlso CellaLetta.Item("Formula") <> "" Then
-              CellaLetta.Item("Formula") = Me.ReplicaFormula(ppc.Item("Formula"), k)
+              CellaLetta.Item("Formula") = Me.ReplicaFormula(dr.Item("Formula"), k)
             End If
             If Not IsDBNull(CellaLetta.Item("FormulaControllo")) AndAlso CellaLetta.Item("FormulaControllo") <> "" Then
-              CellaLetta.Item("FormulaControllo") = Me.ReplicaFormula(ppc.Item("FormulaControllo"), k)
+              CellaLetta.Item("FormulaControllo") = Me.ReplicaFormula(dr.Item("FormulaControllo"), k)
             End If
             CellaLetta.Item("PosRiga") = -CurrCell.Item("PosRiga") + k
             ' Keyed by column: two template cells in the same column would make Add throw.
@@ -209,8 +209,8 @@ Public Class AnalizzatoreImportazione
               End If
             End If
           Next
-          For Each ppc In DatiToScrivere.Values
-            CellDataTable.Rows.Add(ppc)
+          For Each dr In DatiToScrivere.Values
+            CellDataTable.Rows.Add(dr)
           Next
           k += 1
         Next
@@ -219,20 +219,20 @@ Public Class AnalizzatoreImportazione
         'alla tabella indice...
         'reinserisco anche le righe che erano state spostate temporaneamente (e la riga di default separatamente...)
         k -= 1
-        For Each ppc In RigheDaEstendere
-          ppc.Item("PosRiga") = -ppc.Item("PosRiga") + k
+        For Each dr In RigheDaEstendere
+          dr.Item("PosRiga") = -dr.Item("PosRiga") + k
         Next
-        For Each ppc In RigheDefaultDaEstendere
-          ppc.Item("Posizione") = -ppc.Item("Posizione") + k
+        For Each dr In RigheDefaultDaEstendere
+          dr.Item("Posizione") = -dr.Item("Posizione") + k
         Next
         CustomFunction = k
-        For Each ppc In CellDataTable.Rows
+        For Each dr In CellDataTable.Rows
           ' Deleted rows are skipped because reading their Item throws.
-          If (Not ppc.RowState = DataRowState.Deleted And Not ppc.RowState = DataRowState.Detached) AndAlso Not IsDBNull(ppc.Item("Formula")) AndAlso ppc.Item("Formula") <> "" Then
-            ppc.Item("Formula") = Me.ReplicaFormula(ppc.Item("Formula"), k, Riga + 1, CInt(ppc.Item("PosRiga")), True)
+          If (Not dr.RowState = DataRowState.Deleted And Not dr.RowState = DataRowState.Detached) AndAlso Not IsDBNull(dr.Item("Formula")) AndAlso dr.Item("Formula") <> "" Then
+            dr.Item("Formula") = Me.ReplicaFormula(dr.Item("Formula"), k, Riga + 1, CInt(dr.Item("PosRiga")), True)
           End If
-          If (Not ppc.RowState = DataRowState.Deleted And Not ppc.RowState = DataRowState.Detached) AndAlso Not IsDBNull(ppc.Item("FormulaControllo")) AndAlso ppc.Item("FormulaControllo") <> "" Then
-            ppc.Item("FormulaControllo") = Me.ReplicaFormula(ppc.Item("FormulaControllo"), k, Riga + 1, CInt(ppc.Item("PosRiga")), True)
+          If (Not dr.RowState = DataRowState.Deleted And Not dr.RowState = DataRowState.Detached) AndAlso Not IsDBNull(dr.Item("FormulaControllo")) AndAlso dr.Item("FormulaControllo") <> "" Then
+            dr.Item("FormulaControllo") = Me.ReplicaFormula(dr.Item("FormulaControllo"), k, Riga + 1, CInt(dr.Item("PosRiga")), True)
           End If
         Next
     End Select
@@ -243,17 +243,17 @@ Public Class AnalizzatoreImportazione
 	''' </summary>
 	Private Function CostruisciOrdineColonne(ByRef ElencoCampi() As String) As String
     Dim primavolta As Boolean = True
-    Dim ppc As String
+    Dim Ordine As String
 
     For i As Integer = 0 To ElencoCampi.GetUpperBound(0)
       If ElencoCampi(i).EndsWith("C") Then
-        ppc += "col_" & ElencoCampi(i) & ","
+        Ordine += "col_" & ElencoCampi(i) & ","
       Else
-        ppc += "col_" & ElencoCampi(i) & " DESC,"
+        Ordine += "col_" & ElencoCampi(i) & " DESC,"
       End If
     Next i
-    ppc = ppc.TrimEnd(","c)
-    Return ppc
+    Ordine = Ordine.TrimEnd(","c)
+    Return Ordine
   End Function
 	''' <summary>
 	''' CellRowPos -1 makes every reference move by OffsetRiga, as needed for a copy placed
@@ -321,19 +321,19 @@ Public Class AnalizzatoreImportazione
 	''' the templates have none. It is added to the table later with the rest of the row.
 	''' </summary>
 	Private Function OttieniNuovaRiga(ByVal PosizioneCol As Short, ByVal PosizioneRiga As Integer, ByRef Riga As Hashtable) As DataRow
-    Dim ppc As DataRow
+    Dim Cella As DataRow
     If Not Riga.Contains(PosizioneCol) Then
-      ppc = CellDataTable.NewRow()
-      ppc.Item("Codice") = CurrCell.Item("Codice")
-      ppc.Item("PosRiga") = PosizioneRiga
-      ppc.Item("PosCol") = PosizioneCol
-      ppc.Item("AppCambioRidDec") = "F"
-      ppc.Item("NumeroDecimali") = CInt(-1)
-      ppc.Item("Bordo") = 0
-      Riga.Add(ppc.Item("PosCol"), ppc)
+      Cella = CellDataTable.NewRow()
+      Cella.Item("Codice") = CurrCell.Item("Codice")
+      Cella.Item("PosRiga") = PosizioneRiga
+      Cella.Item("PosCol") = PosizioneCol
+      Cella.Item("AppCambioRidDec") = "F"
+      Cella.Item("NumeroDecimali") = CInt(-1)
+      Cella.Item("Bordo") = 0
+      Riga.Add(Cella.Item("PosCol"), Cella)
     Else
-      ppc = CType(Riga.Item(PosizioneCol), DataRow)
+      Cella = CType(Riga.Item(PosizioneCol), DataRow)
     End If
-    Return ppc
+    Return Cella
   End Function
 End Class
