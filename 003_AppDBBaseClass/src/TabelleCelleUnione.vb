@@ -53,7 +53,7 @@ Public Class TabelleCelleUnione
     ''' While ActivateValidating is False, validation is skipped and passes.
     ''' </summary>
     Public Overrides Function Validating()
-        Dim hh As Boolean
+        Dim RegioneOccupata As Boolean
         Dim Ok As Boolean
 
         If Not ActivateValidating Then
@@ -86,7 +86,7 @@ Public Class TabelleCelleUnione
 
                 ' Set when the top-left cell is missing or another cell lies inside the region.
                 If Not Ok Or prvCelle.RecordCount > 1 Then
-                    hh = True
+                    RegioneOccupata = True
                 End If
             End If
 
@@ -95,7 +95,7 @@ Public Class TabelleCelleUnione
                 Return False
             End If
 
-            If hh Then
+            If RegioneOccupata Then
                 ErrorCode = 3  'Cella non vuota
                 Return False
             End If
