@@ -152,7 +152,7 @@ Public Class EnvUser
         UtentiConf.GetTable()
 
         If UtentiConf.RecordCount > 0 Then
-            If CodApp = 9 Then
+            If CodApp = EnvCodApp.APP_CONSOLIDATO Then
                 prvEnvHolding.SetHolding(UtentiConf("HoldingID"))
             End If
 
@@ -160,11 +160,11 @@ Public Class EnvUser
 
             ' Period slots 0 to 4 correspond to columns PeriodoA to PeriodoE, the same mapping
             ' SetUserConfig writes back.
-            prvEnvPeriodi.SetPeriodo(0, UtentiConf("PeriodoA"))
-            prvEnvPeriodi.SetPeriodo(1, UtentiConf("PeriodoB"))
-            prvEnvPeriodi.SetPeriodo(2, UtentiConf("PeriodoC"))
-            prvEnvPeriodi.SetPeriodo(3, UtentiConf("PeriodoD"))
-            prvEnvPeriodi.SetPeriodo(4, UtentiConf("PeriodoE"))
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoA, UtentiConf("PeriodoA"))
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoB, UtentiConf("PeriodoB"))
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoC, UtentiConf("PeriodoC"))
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoD, UtentiConf("PeriodoD"))
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoE, UtentiConf("PeriodoE"))
 
             prvMese(0) = UtentiConf("MeseA")
             prvEsercizio(0) = UtentiConf("EsercizioA")
@@ -177,16 +177,16 @@ Public Class EnvUser
         Else
             ' With no saved record, every choice is set to -1 rather than keeping values from an
             ' earlier user.
-            If CodApp = 9 Then
+            If CodApp = EnvCodApp.APP_CONSOLIDATO Then
                 prvEnvHolding.SetHolding(-1)
             End If
             prvEnvAziende.SetAzienda(-1)
 
-            prvEnvPeriodi.SetPeriodo(0, -1)
-            prvEnvPeriodi.SetPeriodo(1, -1)
-            prvEnvPeriodi.SetPeriodo(2, -1)
-            prvEnvPeriodi.SetPeriodo(3, -1)
-            prvEnvPeriodi.SetPeriodo(4, -1)
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoA, -1)
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoB, -1)
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoC, -1)
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoD, -1)
+            prvEnvPeriodi.SetPeriodo(EnvPeriodo.PeriodoE, -1)
 
             prvMese(0) = -1
             prvEsercizio(0) = -1
@@ -227,17 +227,17 @@ Public Class EnvUser
         UtentiConf.GetTable()
 
         If UtentiConf.RecordCount > 0 Then
-            If CodApp = 9 Then
+            If CodApp = EnvCodApp.APP_CONSOLIDATO Then
                 UtentiConf("HoldingID") = prvEnvHolding.HoldingCorrente
             End If
 
             UtentiConf("AziendaID") = prvEnvAziende.AziendaCorrente
 
-            UtentiConf("PeriodoA") = prvEnvPeriodi.Periodo(0)
-            UtentiConf("PeriodoB") = prvEnvPeriodi.Periodo(1)
-            UtentiConf("PeriodoC") = prvEnvPeriodi.Periodo(2)
-            UtentiConf("PeriodoD") = prvEnvPeriodi.Periodo(3)
-            UtentiConf("PeriodoE") = prvEnvPeriodi.Periodo(4)
+            UtentiConf("PeriodoA") = prvEnvPeriodi.Periodo(EnvPeriodo.PeriodoA)
+            UtentiConf("PeriodoB") = prvEnvPeriodi.Periodo(EnvPeriodo.PeriodoB)
+            UtentiConf("PeriodoC") = prvEnvPeriodi.Periodo(EnvPeriodo.PeriodoC)
+            UtentiConf("PeriodoD") = prvEnvPeriodi.Periodo(EnvPeriodo.PeriodoD)
+            UtentiConf("PeriodoE") = prvEnvPeriodi.Periodo(EnvPeriodo.PeriodoE)
 
             ' Months and years are written from the period object, not from this class's
             ' MeseConfig or EsercizioConfig values.
