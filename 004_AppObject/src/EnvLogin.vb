@@ -15,7 +15,7 @@ Public Class EnvLogin
 
     Public Sub New()
         ' -1 marks "no user": before any login and after a failed one.
-        prvLoginState = -1
+        prvLoginState = EnvLoginState.AppClose
         prvUserMenu = -1
         prvUserGroup = -1
         prvUserArea = False
@@ -72,7 +72,7 @@ Public Class EnvLogin
         ' UserName and Password must be set before calling.
         prvLoginState = prvUser.GetUserID(prvUserName, prvPassword)
 
-        If prvLoginState = -1 Then
+        If prvLoginState = EnvLoginState.AppClose Then
             ' Clears the results of any earlier successful login so a failed attempt leaves no
             ' access behind.
             prvUserMenu = -1
