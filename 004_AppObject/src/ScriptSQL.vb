@@ -327,15 +327,15 @@ Public Class ScriptSQL
 					Log.WriteLog("Data Provider: SQL Standard", EventLogEntryType.Information)
 					CommandTag = ""
 				Case "<START_DATAPROVIDER_MSDE>"
-					prvProviderSupported = 3
+					prvProviderSupported = ProviderSupported.MSDE
 					Log.WriteLog("Data Provider: MSDE", EventLogEntryType.Information)
 					CommandTag = ""
 				Case "<START_DATAPROVIDER_MSSQL>"
-					prvProviderSupported = 2
+					prvProviderSupported = ProviderSupported.MSSQL
 					Log.WriteLog("Data Provider: MSSQL", EventLogEntryType.Information)
 					CommandTag = ""
 				Case "<START_DATAPROVIDER_OLEDB>"
-					prvProviderSupported = 1
+					prvProviderSupported = ProviderSupported.OLEDB
 					Log.WriteLog("Data Provider: OLEDB", EventLogEntryType.Information)
 					CommandTag = ""
 				Case "<END_DATAPROVIDER>"
@@ -355,15 +355,15 @@ Public Class ScriptSQL
 						Log.WriteLog("Data Provider: SQL Standard", EventLogEntryType.Information)
 						CommandTag = ""
 					Case "<START_DATAPROVIDER_MSDE>"
-						prvProviderSupported = 3
+						prvProviderSupported = ProviderSupported.MSDE
 						Log.WriteLog("Data Provider: MSDE", EventLogEntryType.Information)
 						CommandTag = ""
 					Case "<START_DATAPROVIDER_MSSQL>"
-						prvProviderSupported = 2
+						prvProviderSupported = ProviderSupported.MSSQL
 						Log.WriteLog("Data Provider: MSSQL", EventLogEntryType.Information)
 						CommandTag = ""
 					Case "<START_DATAPROVIDER_OLEDB>"
-						prvProviderSupported = 1
+						prvProviderSupported = ProviderSupported.OLEDB
 						Log.WriteLog("Data Provider: OLEDB", EventLogEntryType.Information)
 						CommandTag = ""
 					Case "<END_DATAPROVIDER>"
