@@ -113,7 +113,7 @@ namespace APPBASE.View
             this.cmdLookup_WP.TabIndex = 8;
             this.cmdLookup_WP.Text = "    Pilih WP";
             this.cmdLookup_WP.UseVisualStyleBackColor = true;
-            this.cmdLookup_WP.Click += new System.EventHandler(this.button1_Click);
+            this.cmdLookup_WP.Click += new System.EventHandler(this.cmdLookup_WP_Click);
             // 
             // cmdLookup_AKUN
             // 
@@ -126,7 +126,7 @@ namespace APPBASE.View
             this.cmdLookup_AKUN.TabIndex = 9;
             this.cmdLookup_AKUN.Text = "    Pilih Akun";
             this.cmdLookup_AKUN.UseVisualStyleBackColor = true;
-            this.cmdLookup_AKUN.Click += new System.EventHandler(this.button2_Click);
+            this.cmdLookup_AKUN.Click += new System.EventHandler(this.cmdLookup_AKUN_Click);
             // 
             // label2
             // 

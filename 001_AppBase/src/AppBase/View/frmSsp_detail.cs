@@ -102,12 +102,12 @@ namespace APPBASE.View
             KETERANGAN.Text = oVM_akun.KETERANGAN;
         }
 
-        private void button1_Click(object sender, EventArgs e)
+        private void cmdLookup_WP_Click(object sender, EventArgs e)
         {
             ViewWP();
         }
 
-        private void button2_Click(object sender, EventArgs e)
+        private void cmdLookup_AKUN_Click(object sender, EventArgs e)
         {
             ViewAkun();
         }

@@ -80,7 +80,7 @@ namespace APPBASE.View
             this.ID_WP.Size = new System.Drawing.Size(64, 20);
             this.ID_WP.TabIndex = 5;
             this.ID_WP.Visible = false;
-            this.ID_WP.TextChanged += new System.EventHandler(this.textBox1_TextChanged);
+            this.ID_WP.TextChanged += new System.EventHandler(this.ID_WP_TextChanged);
             // 
             // label1
             // 

@@ -17,7 +17,7 @@ namespace APPBASE.View
             InitializeComponent();
         }
 
-        private void textBox1_TextChanged(object sender, EventArgs e)
+        private void ID_WP_TextChanged(object sender, EventArgs e)
         {
 
         }
