@@ -345,11 +345,11 @@ namespace APPBASE.View
                 // The combo lists the months in order, so a zero-based index is stored as a
                 // 1-based month: "Maret" at index 2 is saved as 3. With nothing selected the month
                 // is left unset.
-                oVM.MASAPAJAK = (Int32?)MASAPAJAK.SelectedIndex + 1;
+                oVM.MASAPAJAK = MASAPAJAK.SelectedIndex + 1;
             }
             oVM.TAHUNPAJAK = hlpConvertionAndFormating.ConvertStringToInt(TAHUNPAJAK.Text);
             oVM.TANGGAL = TANGGAL.Value;
-            oVM.TANDATANGAN = (String)TANDATANGAN.Text;
+            oVM.TANDATANGAN = TANDATANGAN.Text;
             oVM.TEMPAT = TEMPAT.Text;
             oVM.KETETAPAN = KETETAPAN.Text;
             oVM.CURRENCY_RUID = CURRENCY_RUID.Text;
