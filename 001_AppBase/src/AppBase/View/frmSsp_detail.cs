@@ -232,39 +232,39 @@ namespace APPBASE.View
             try
             {
                 // ssp
-                ReportDocument report2 = new ReportDocument();
+                ReportDocument report = new ReportDocument();
 
-                string reportPath1 = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + @"\Reports\SSP_form.rpt";
+                string reportPath = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + @"\Reports\SSP_form.rpt";
                 // When run from the IDE, the executable sits in bin\Debug or bin\Release.
                 // Stripping that segment makes the path point to the Reports folder beside the
                 // project. For example, ...\APPBASE\bin\Debug\Reports\SSP_form.rpt becomes
                 // ...\APPBASE\Reports\SSP_form.rpt. A deployed path without those segments is used
                 // unchanged.
-                reportPath1 = reportPath1.Replace(@"bin\Debug\", "");
-                reportPath1 = reportPath1.Replace(@"bin\Release\", "");
+                reportPath = reportPath.Replace(@"bin\Debug\", "");
+                reportPath = reportPath.Replace(@"bin\Release\", "");
 
-                report2.Load(reportPath1);
+                report.Load(reportPath);
 
-                Ssp_ReportVM oVM2 = new Ssp_ReportVM();
+                Ssp_ReportVM oReportVM = new Ssp_ReportVM();
                 // The map is declared on every print, just before use, so Map below always has a
                 // configuration. The slip printed is this.oVM, meaning the last record loaded or
                 // saved, not unsaved edits on screen.
                 AutoMapper.Mapper.CreateMap<Ssp_DetailVM, Ssp_ReportVM>();
-                oVM2 = AutoMapper.Mapper.Map<Ssp_DetailVM, Ssp_ReportVM>(this.oVM);
+                oReportVM = AutoMapper.Mapper.Map<Ssp_DetailVM, Ssp_ReportVM>(this.oVM);
 
                 // The report is bound to a list holding a single item, so each run yields exactly
                 // one slip.
                 List<Ssp_ReportVM> pages = new List<Ssp_ReportVM>();
-                pages.Add(oVM2);
+                pages.Add(oReportVM);
 
                 BindingSource bindingSource = new BindingSource();
                 bindingSource.DataSource = pages;
 
-                report2.SetDataSource(bindingSource);
-                report2.Refresh();
+                report.SetDataSource(bindingSource);
+                report.Refresh();
 
                 // This prints one collated copy, from page 1 to page 1 only.
-                report2.PrintToPrinter(1, true, 1, 1);
+                report.PrintToPrinter(1, true, 1, 1);
 
             }
             catch (Exception e)
@@ -281,29 +281,29 @@ namespace APPBASE.View
             try
             {
                 // ssp
-                ReportDocument report2 = new ReportDocument();
+                ReportDocument report = new ReportDocument();
 
-                string reportPath1 = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + @"\Reports\SSP_form.rpt";
-                reportPath1 = reportPath1.Replace(@"bin\Debug\", "");
-                reportPath1 = reportPath1.Replace(@"bin\Release\", "");
+                string reportPath = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + @"\Reports\SSP_form.rpt";
+                reportPath = reportPath.Replace(@"bin\Debug\", "");
+                reportPath = reportPath.Replace(@"bin\Release\", "");
 
-                report2.Load(reportPath1);
+                report.Load(reportPath);
 
-                Ssp_ReportVM oVM2 = new Ssp_ReportVM();
+                Ssp_ReportVM oReportVM = new Ssp_ReportVM();
                 AutoMapper.Mapper.CreateMap<Ssp_DetailVM, Ssp_ReportVM>();
-                oVM2 = AutoMapper.Mapper.Map<Ssp_DetailVM, Ssp_ReportVM>(this.oVM);
+                oReportVM = AutoMapper.Mapper.Map<Ssp_DetailVM, Ssp_ReportVM>(this.oVM);
 
                 List<Ssp_ReportVM> pages = new List<Ssp_ReportVM>();
-                pages.Add(oVM2);
+                pages.Add(oReportVM);
 
                 BindingSource bindingSource = new BindingSource();
                 bindingSource.DataSource = pages;
 
                 // PrintPreview builds the same data source as Print, so both show the same slip.
-                report2.SetDataSource(bindingSource);
+                report.SetDataSource(bindingSource);
 
                 frmPrintPreview frm = new frmPrintPreview();
-                frm.crystalReportViewer1.ReportSource = report2;
+                frm.crystalReportViewer1.ReportSource = report;
                 frm.crystalReportViewer1.Refresh();
                 frm.ShowDialog();
 
