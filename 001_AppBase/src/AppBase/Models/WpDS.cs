@@ -13,10 +13,10 @@ namespace APPBASE.Models {
         /// it.
         /// </summary>
         public List<Wp_ListVM> getDatalist(string id = null) {
-            using (DBMAINContext dBMAINContext = new DBMAINContext()) {
+            using (DBMAINContext db = new DBMAINContext()) {
                 // The projection, the filter and the sort compose into one database query; nothing
                 // runs until ToList.
-                IQueryable<Wp_ListVM> query = dBMAINContext.Wp_infos.Select((Wp_info tb) => new Wp_ListVM {
+                IQueryable<Wp_ListVM> query = db.Wp_infos.Select((Wp_info tb) => new Wp_ListVM {
                     RSEQNO = tb.RSEQNO,
                     RUID = tb.RUID,
                     DTA_STS = tb.DTA_STS,
@@ -44,8 +44,8 @@ namespace APPBASE.Models {
         /// row shares the same RUID, so RUID is expected to be unique.
         /// </summary>
         public Wp_DetailVM getData(string id = null) {
-            using (DBMAINContext dBMAINContext = new DBMAINContext()) {
-                return (from tb in dBMAINContext.Wp_infos
+            using (DBMAINContext db = new DBMAINContext()) {
+                return (from tb in db.Wp_infos
                               where tb.RUID == id
                               select new Wp_DetailVM {
                                   RSEQNO = tb.RSEQNO,
@@ -75,8 +75,8 @@ namespace APPBASE.Models {
         /// in step if the search rules change.
         /// </summary>
         public List<Wp_ListgridVM> getDatalistgrid(string id = null) {
-            using (DBMAINContext dBMAINContext = new DBMAINContext()) {
-                IQueryable<Wp_ListgridVM> query = dBMAINContext.Wp_infos.Select((Wp_info tb) => new Wp_ListgridVM {
+            using (DBMAINContext db = new DBMAINContext()) {
+                IQueryable<Wp_ListgridVM> query = db.Wp_infos.Select((Wp_info tb) => new Wp_ListgridVM {
                     RSEQNO = tb.RSEQNO,
                     RUID = tb.RUID,
                     DTA_STS = tb.DTA_STS,
@@ -100,10 +100,10 @@ namespace APPBASE.Models {
         /// compile. Callers must pass a typed string or int? value.
         /// </summary>
         public Wp_DetailVM getData(int? id = null) {
-            using (DBMAINContext dBMAINContext = new DBMAINContext()) {
+            using (DBMAINContext db = new DBMAINContext()) {
                 // A null id compares RSEQNO with null and is expected to find no row, so the
                 // result is null.
-                return (from tb in dBMAINContext.Wp_infos
+                return (from tb in db.Wp_infos
                               where tb.RSEQNO == id
                               select new Wp_DetailVM {
                                   RSEQNO = tb.RSEQNO,
@@ -133,8 +133,8 @@ namespace APPBASE.Models {
         /// applied to the projection and still runs in the database.
         /// </summary>
         public Wp_DetailVM getData_first() {
-            using (DBMAINContext dBMAINContext = new DBMAINContext()) {
-                return (from tb in dBMAINContext.Wp_infos
+            using (DBMAINContext db = new DBMAINContext()) {
+                return (from tb in db.Wp_infos
                               select new Wp_DetailVM {
                                   RSEQNO = tb.RSEQNO,
                                   RUID = tb.RUID,
@@ -163,8 +163,8 @@ namespace APPBASE.Models {
         /// shows first. Returns null when the table is empty.
         /// </summary>
         public Wp_DetailVM getData_last() {
-            using (DBMAINContext dBMAINContext = new DBMAINContext()) {
-                return (from tb in dBMAINContext.Wp_infos
+            using (DBMAINContext db = new DBMAINContext()) {
+                return (from tb in db.Wp_infos
                               select new Wp_DetailVM {
                                   RSEQNO = tb.RSEQNO,
                                   RUID = tb.RUID,
