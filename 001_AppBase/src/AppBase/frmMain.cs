@@ -14,17 +14,17 @@ namespace APPBASE
 
         private void kodeAkunDanSetoranToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            using (frmAkun_list frmAkun_list = new frmAkun_list())
+            using (frmAkun_list frm = new frmAkun_list())
             {
-                frmAkun_list.ShowDialog();
+                frm.ShowDialog();
             }
         }
 
         private void sSPToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            using (frmSsp_list frmSsp_list = new frmSsp_list())
+            using (frmSsp_list frm = new frmSsp_list())
             {
-                frmSsp_list.ShowDialog();
+                frm.ShowDialog();
             }
         }
 
@@ -35,9 +35,9 @@ namespace APPBASE
 
         private void wajibPajakToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            using (frmWp_list frmWp_list = new frmWp_list())
+            using (frmWp_list frm = new frmWp_list())
             {
-                frmWp_list.ShowDialog();
+                frm.ShowDialog();
             }            
         }
     }
