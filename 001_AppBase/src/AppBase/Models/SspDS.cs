@@ -24,11 +24,10 @@ namespace APPBASE.Models {
         /// </summary>
         public List<Ssp_ListVM> getDatalist() {    
             using (DBMAINContext db = new DBMAINContext()) {
-                DbSet<Ssp_info> _tb = db.Ssp_infos;
                 // The projection is written inside the query, so only these columns are selected
                 // in SQL. Only properties that Entity Framework can translate may be used here;
                 // calling a method on tb would fail at run time.
-                var _tbs = _tb.Select(tb => new Ssp_ListVM {
+                var _tbs = db.Ssp_infos.Select(tb => new Ssp_ListVM {
                  RSEQNO = tb.RSEQNO, 					
                  RUID = tb.RUID, 					
                  DTA_STS = tb.DTA_STS, 					
@@ -81,11 +80,10 @@ namespace APPBASE.Models {
         
         public Ssp_DetailVM getData(string id = null) {    
             using (DBMAINContext db = new DBMAINContext()) {
-                DbSet<Ssp_info> _tb = db.Ssp_infos;
                 // This overload takes a string and matches on RUID. The int? overload below
                 // matches on RSEQNO. A call with a literal null has to be cast to pick one of the
                 // two overloads, because both parameters accept null.
-                var _tbs = _tb.Where(tb => tb.RUID == id).Select(tb => new Ssp_DetailVM {
+                var _tbs = db.Ssp_infos.Where(tb => tb.RUID == id).Select(tb => new Ssp_DetailVM {
                  RSEQNO = tb.RSEQNO, 					
                  RUID = tb.RUID, 					
                  DTA_STS = tb.DTA_STS, 					
@@ -140,8 +138,7 @@ namespace APPBASE.Models {
         /// </summary>
         public List<Ssp_ListgridVM> getDatalistgrid(string id = null) {    
             using (DBMAINContext db = new DBMAINContext()) {
-                DbSet<Ssp_info> _tb = db.Ssp_infos;
-                var _tbs = _tb.Select(tb => new Ssp_ListgridVM {
+                var _tbs = db.Ssp_infos.Select(tb => new Ssp_ListgridVM {
                  RSEQNO = tb.RSEQNO, 					
                  RUID = tb.RUID, 					
                  DTA_STS = tb.DTA_STS, 					
@@ -237,8 +234,7 @@ namespace APPBASE.Models {
         /// </summary>
         public Ssp_DetailVM getData_first() {    
             using (DBMAINContext db = new DBMAINContext()) {
-                DbSet<Ssp_info> _tb = db.Ssp_infos;
-                var _tbs = _tb.Select(tb => new Ssp_DetailVM {
+                var _tbs = db.Ssp_infos.Select(tb => new Ssp_DetailVM {
                  RSEQNO = tb.RSEQNO, 					
                  RUID = tb.RUID, 					
                  DTA_STS = tb.DTA_STS, 					
@@ -294,8 +290,7 @@ namespace APPBASE.Models {
         /// </summary>
         public Ssp_DetailVM getData_last() {    
             using (DBMAINContext db = new DBMAINContext()) {
-                DbSet<Ssp_info> _tb = db.Ssp_infos;
-                var _tbs = _tb.Select(tb => new Ssp_DetailVM {
+                var _tbs = db.Ssp_infos.Select(tb => new Ssp_DetailVM {
                  RSEQNO = tb.RSEQNO, 					
                  RUID = tb.RUID, 					
                  DTA_STS = tb.DTA_STS, 					
