@@ -50,8 +50,7 @@ namespace APPBASE.View
 
         public override void View()
         {
-            List<Akun_ListVM> vm = oDS.getDatalist(txtFilter.Text);
-            gridList.DataSource = vm;
+            gridList.DataSource = oDS.getDatalist(txtFilter.Text);
 
             // Indexes 2 and 8 refer to Akun_ListVM property positions, so adding or moving a
             // property before them hides the wrong column.

@@ -50,8 +50,7 @@ namespace APPBASE.View
 
         public override void View()
         {
-            List<Ssp_ListgridVM> vm = oDS.getDatalistgrid(txtFilter.Text);
-            gridList.DataSource = vm;
+            gridList.DataSource = oDS.getDatalistgrid(txtFilter.Text);
 
             // Ssp_ListgridVM positions 2 and 3: DTA_STS and SEARCH_VALUE.
             gridList.Columns[2].Visible = false;

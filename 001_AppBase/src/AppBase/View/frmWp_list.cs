@@ -50,8 +50,7 @@ namespace APPBASE.View
 
         public override void View()
         {
-            List<Wp_ListgridVM> vm = oDS.getDatalistgrid(txtFilter.Text);
-            gridList.DataSource = vm;
+            gridList.DataSource = oDS.getDatalistgrid(txtFilter.Text);
 
             gridList.Columns[2].Visible = false;
             gridList.Columns[3].Visible = false;
