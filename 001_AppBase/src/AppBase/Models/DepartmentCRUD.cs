@@ -42,7 +42,7 @@ namespace APPBASE.Models
             }
             catch (Exception exc)
             {
-                var query = exc.Message;
+                var lcXCPT = exc.Message;
             }
         }
         /***********************************************************************************
@@ -73,7 +73,7 @@ namespace APPBASE.Models
             }
             catch (Exception exc)
             {
-                var query = exc.Message;
+                var lcXCPT = exc.Message;
             }
         }
 
@@ -93,7 +93,7 @@ namespace APPBASE.Models
             }
             catch (Exception exc)
             {
-                var query = exc.Message;
+                var lcXCPT = exc.Message;
             }
         }
     }
