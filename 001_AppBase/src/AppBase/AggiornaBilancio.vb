@@ -371,7 +371,7 @@ Public Class AggiornaBilancio
         SQLStr = SQLStr & "WHERE BilancioID = " & prvCodiceBilancio.ToString() _
             & " AND " _
             & "(Conto + SottoConto) " _
-            & "IN (SELECT Conto + SottoConto FROM BilanciRigheTemp WHERE StatoAggiornamento = " & AggiornaBilancio.StatoAggiornamento.Cancellato & " OR StatoAggiornamento = " & AggiornaBilancio.StatoAggiornamento.Cancellato & ")"
+            & "IN (SELECT Conto + SottoConto FROM BilanciRigheTemp WHERE StatoAggiornamento = " & AggiornaBilancio.StatoAggiornamento.Cancellato & " OR StatoAggiornamento = " & AggiornaBilancio.StatoAggiornamento.CancellatoValorizzato & ")"
         NewCmd.CommandText = SQLStr
         NewCmd.ExecuteNonQuery()
         '-----------------------------------------------------------------
