@@ -47,13 +47,14 @@ Public Class TrasRigheBilancio
         End Get
     End Property
     Public Overrides Function GetTable() As Object
-        MyBase.GetTable()
+        Dim Result As Object = MyBase.GetTable()
         ' DatiAssenti comes from a joined expression, so it may load read-only. It is made
         ' writable so ImpostaDatoAssente and AnnullaDatoAssente can set it in memory. Only the
         ' flag-aware constructor selects it.
         If GetIntDataTable.Columns.Contains("DatiAssenti") Then
             GetIntDataTable.Columns("DatiAssenti").ReadOnly = False
         End If
+        Return Result
     End Function
 
     Public Sub ImpostaDatoAssente(ByRef Conto As String, ByRef SottoConto As String)
