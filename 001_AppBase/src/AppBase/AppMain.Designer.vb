@@ -86,6 +86,8 @@ Partial Class AppMain
         Me.BarDockControl3 = New DorleMex.XtraBars.BarDockControl()
         Me.BarDockControl4 = New DorleMex.XtraBars.BarDockControl()
         Me.PersistentRepository1 = New DorleMex.XtraEditors.Repository.PersistentRepository()
+        Me.components.Add(Me.BarManager1)
+        Me.components.Add(Me.PersistentRepository1)
         Me.RepositoryPeriodoA = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit()
         Me.RepositoryMeseA = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit()
         Me.RepositoryPeriodoB = New DorleMex.XtraEditors.Repository.RepositoryItemLookUpEdit()
@@ -178,7 +180,7 @@ Partial Class AppMain
         Me.BarManager1.Images = Me.ImageList1
         Me.BarManager1.Items.AddRange(New DorleMex.XtraBars.BarItem() {Me.BarSubItem1, Me.BarButtonItem6, Me.BarButtonItem15, Me.BarButtonItem16, Me.BarButtonItem17, Me.BarButtonItem18, Me.BarButtonItem19, Me.BarButtonItem20, Me.BarButtonItem21, Me.BarButtonItem22, Me.BarButtonItem23, Me.BarButtonItem1, Me.BarButtonItem2, Me.BarButtonItem4, Me.BarButtonItem8, Me.BarButtonItem5, Me.BarButtonItem13, Me.BarButtonItem3, Me.BarSubItem3, Me.Bilancio, Me.BarSubItem2, Me.BarSubItem4, Me.BarButtonItem7, Me.PeriodoA, Me.MeseA, Me.PeriodoB, Me.MeseB, Me.PeriodoC, Me.MeseC, Me.Holding, Me.Azienda, Me.NewBilancio, Me.BarButtonItem9, Me.BarButtonItem11, Me.BarButtonItem12, Me.Stili, Me.BarButtonItem10, Me.BarButtonItem14, Me.BarButtonItem104})
         Me.BarManager1.ItemsFont = New System.Drawing.Font("Microsoft Sans Serif", 11.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
-        Me.BarManager1.MaxItemId = 97
+        Me.BarManager1.MaxItemId = 105
         '
         'BarDockControl3
         '
