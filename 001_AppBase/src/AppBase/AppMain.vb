@@ -124,7 +124,7 @@ Public Class AppMain
             ' MenuBars or this line throws; the Hidden bit is cleared and the other option flags
             ' are kept.
             BarManager1.Bars(2).Options = BarManager1.Bars(2).Options And Not BarOptionFlags.Hidden
-            BarManager1.Bars(3).Options = BarManager1.Bars(2).Options And Not BarOptionFlags.Hidden
+            BarManager1.Bars(3).Options = BarManager1.Bars(3).Options And Not BarOptionFlags.Hidden
 
 
         Else
@@ -578,7 +578,7 @@ Public Class AppMain
     ''' </summary>
     ''' <remarks></remarks>
     Protected Overridable Sub F100()
-        Dim frmAttributi As Attributi
+        Static frmAttributi As Attributi
         If frmAttributi Is Nothing OrElse frmAttributi.IsDisposed Then
             frmAttributi = New Attributi
             frmAttributi.MdiParent = Me
