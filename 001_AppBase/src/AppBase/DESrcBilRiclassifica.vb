@@ -174,7 +174,7 @@ Namespace AppBase
 			"AND (SR.Codice IS NULL)"
 
 			DeleteCmd.CommandText = SQLString
-			DeleteCmd.ExecuteNonQuery()
+			Return DeleteCmd.ExecuteNonQuery()
 		End Function
 	End Class
 End Namespace
