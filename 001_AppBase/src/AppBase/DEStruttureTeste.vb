@@ -113,6 +113,7 @@ Public Class DEStruttureTeste
         Dim wCommand As AppDb.AppDbCommand = MyBase.GetIntDataAdapter.SelectCommand
         Dim wTable As New AppDb.AppDbTable(wCommand.Connection, "Struttura_Gen")
         With wTable
+          Try
             .UseIndexForUpdate = False
             .UseWhereForUpdate = True
             .ParameterType = 1
@@ -129,7 +130,9 @@ Public Class DEStruttureTeste
             .FromString = "StruttureRigheTradEcc"
             .Param(0) = Codice
             .ExecDirectCommand(AvaiableOperationType.DB_DELETE)
+          Finally
             .Dispose()
+          End Try
         End With
     End Sub
     Public Function GetDataTable() As DataTable
