@@ -26,7 +26,7 @@ Public Class DETabellaCelle
         ' PrevTipoCont and the ThereIs columns record what the database held at load. Update
         ' compares against them to choose insert, update or delete for each child table, and sets
         ' them again after each write.
-        FieldsNameList = "TC.Codice,TC.PosRiga,TC.PosCol,TC.TipoContenuto,TC.AppCambioRidDec,TCN.Valore1,TCN.Valore2,TCN.Valore1 AS PValore1,TCN.Valore2 AS PValore2,TCT.CodTraduzione,TCT.Contenuto,TCF.Formula AS Formula,TCFC.Formula AS FormulaControllo,TCFCM.Formula AS FormulaCambio,TC.TipoContenuto AS PrevTipoCont,TCT.Codice AS ThereIsTrad,TCN.Codice AS ThereIsNum,TCF.Codice AS ThereIsForm,TCFC.Codice AS ThereIsFormC,TCFCM.Formula AS ThereIsFormCa,TCU.Codice AS ThereIsUnion,TCU.Lunghezza,TCU.Larghezza,TC.NumeroDecimali,TC.Bordo,TC.Allineamento,TC.CodStile"
+        FieldsNameList = "TC.Codice,TC.PosRiga,TC.PosCol,TC.TipoContenuto,TC.AppCambioRidDec,TCN.Valore1,TCN.Valore2,TCN.Valore1 AS PValore1,TCN.Valore2 AS PValore2,TCT.CodTraduzione,TCT.Contenuto,TCF.Formula AS Formula,TCFC.Formula AS FormulaControllo,TCFCM.Formula AS FormulaCambio,TC.TipoContenuto AS PrevTipoCont,TCT.Codice AS ThereIsTrad,TCN.Codice AS ThereIsNum,TCF.Codice AS ThereIsForm,TCFC.Codice AS ThereIsFormC,TCFCM.Codice AS ThereIsFormCa,TCU.Codice AS ThereIsUnion,TCU.Lunghezza,TCU.Larghezza,TC.NumeroDecimali,TC.Bordo,TC.Allineamento,TC.CodStile"
 
         prvCodiceTraduzione = CodiceTraduzione
 
