@@ -121,10 +121,12 @@ Public Class FusioneDatiBilancio
 					End If
 				End If
 			Next Key
-			LastConto = CurrConto
-			LastSottoconto = CurrSottoconto
+			If TroveatoCorrente Then
+				LastConto = CurrConto
+				LastSottoconto = CurrSottoconto
 
-			DatiBilPos(CurrDataRow("BilancioID")) += 1
+				DatiBilPos(CurrDataRow("BilancioID")) += 1
+			End If
 
 		Catch ex As Exception
 
@@ -144,6 +146,8 @@ Public Class FusioneDatiBilancio
 			DatiBilPos(CInt(Key)) = 0
 		Next Key
 		CurrDataRow = Nothing
+		LastConto = Nothing
+		LastSottoconto = Nothing
 	End Sub
 
 	Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
