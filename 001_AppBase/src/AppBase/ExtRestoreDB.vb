@@ -63,12 +63,12 @@ Public Class BackUpInfo
                     ' Non-numeric text makes CInt throw.
                     ts = TimeSpan.FromSeconds(CInt(.Name.Substring(16, 5)))
                     ' Characters 10-11, 12-13 and 14-15 are passed as day, month and year.
-                    mRow("Data") = New DateTime(.Name.Substring(14, 2), .Name.Substring(12, 2), .Name.Substring(10, 2), ts.Hours, ts.Minutes, ts.Seconds)
+                    mRow("Data") = New DateTime(System.Globalization.CultureInfo.InvariantCulture.Calendar.ToFourDigitYear(CInt(.Name.Substring(14, 2))), .Name.Substring(12, 2), .Name.Substring(10, 2), ts.Hours, ts.Minutes, ts.Seconds)
                     ' CInt drops leading zeros, so "007" is looked up as Codice '7'.
                     Dim aryRows() As DataRow = dt.Select("Codice='" & CInt(.Name.Substring(6, 3)) & "'")
                     If aryRows.Length > 0 Then
                         mRow("Azienda") = aryRows(0)("RagioneSociale")
-                        mRow("CodAzienda") = aryRows(0)("RagioneSociale")
+                        mRow("CodAzienda") = aryRows(0)("Codice")
                     End If
                     mRow("DBName") = .Name.Substring(0, 9)
                     prvBackUpData.Rows.Add(mRow)
