@@ -351,6 +351,7 @@ Public Class FormulaSintassi
             Me.SelCon.CodiceTraduzione = Me.CodiceTraduzione
             Me.SelCon.Selezione = SelezionaConto.TipoSelezione.Tutti
             Me.SelCon.ShowDialog()
+            Me.SelCon.Dispose()
         Else
             Me.IsConto = IIf(Me.ParamFormula.Item("Parametro") = "Conto", True, False)
             Me.SelCon = New SelezionaConto
@@ -359,6 +360,7 @@ Public Class FormulaSintassi
             Me.SelCon.CodiceTraduzione = Me.CodiceTraduzione
             Me.SelCon.Selezione = SelezionaConto.TipoSelezione.Tutti
             Me.SelCon.ShowDialog()
+            Me.SelCon.Dispose()
         End If
     End Sub
 
@@ -413,7 +415,7 @@ Public Class FormulaSintassi
     Private Sub AppGridView_ValidatingEditor(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.ValidatingEditorEventArgs) Handles AppGridView.ValidatingEditor
         ' Free text is quoted so it becomes a string literal. Empty input stays empty.
         If Me.ParamFormula.Item("Parametro") = "Testo" Then
-            If e.Value <> "" Then
+            If e.Value <> "" AndAlso Not (CStr(e.Value).Length > 1 AndAlso CStr(e.Value).StartsWith("'") AndAlso CStr(e.Value).EndsWith("'")) Then
                 e.Value = "'" + e.Value + "'"
             End If
         End If
