@@ -163,7 +163,8 @@ Partial Public Class GestioneBilancioForm
             ' TOP 1 only tests whether the source has any adjusted rows. Their content is copied
             ' after the question below.
             DeleteC.CommandText = "SELECT TOP 1 BilancioID FROM BilanciRigheRettificate WHERE BilancioID = " & BilancioID.ToString
-            If Not (DeleteC.ExecuteScalar Is DBNull.Value) Then
+            Dim EsisteRettificato As Object = DeleteC.ExecuteScalar
+            If Not (EsisteRettificato Is Nothing OrElse EsisteRettificato Is DBNull.Value) Then
                 Quale = MsgBox(Msg07, MsgBoxStyle.YesNo + MsgBoxStyle.Question)
                 If Quale = MsgBoxResult.Yes Then
                     DeleteC.CommandText = "INSERT INTO BilanciRigheRettificate (BilancioID, Conto, Sottoconto" &
