@@ -160,8 +160,9 @@ Partial Public Class GestioneBilancioForm
         AL.Add(New AppObject.ValueDescriptionItem(AggiornaBilancio.StatoAggiornamento.Modificato, ResourceMgr.GetObject("StatoAggiornamento_Modificato")))
         AL.Add(New AppObject.ValueDescriptionItem(AggiornaBilancio.StatoAggiornamento.Invariato, ResourceMgr.GetObject("StatoAggiornamento_Invariato")))
         AL.Add(New AppObject.ValueDescriptionItem(AggiornaBilancio.StatoAggiornamento.Cancellato, ResourceMgr.GetObject("StatoAggiornamento_Cancellato")))
-        ' CancellatoInfo shares the Cancellato label, so the user sees both states as deleted.
+        ' CancellatoInfo and CancellatoValorizzato share the Cancellato label, so the user sees these states as deleted.
         AL.Add(New AppObject.ValueDescriptionItem(AggiornaBilancio.StatoAggiornamento.CancellatoInfo, ResourceMgr.GetObject("StatoAggiornamento_Cancellato")))
+        AL.Add(New AppObject.ValueDescriptionItem(AggiornaBilancio.StatoAggiornamento.CancellatoValorizzato, ResourceMgr.GetObject("StatoAggiornamento_Cancellato")))
         PR.ZoomGrid.LookUpEdit_Interno.Properties.LookUpData.DataSource = AL
         PR.ZoomGrid.LookUpEdit_Interno.Properties.PopulateColumns()
         PR.ZoomGrid.LookUpEdit_Interno.Properties.LookUpData.DisplayField = "Description"
