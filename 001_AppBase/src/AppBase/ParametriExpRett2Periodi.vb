@@ -81,7 +81,7 @@ Public Class ParametriExpRett2Periodi
             .Properties.LookUpData.DisplayField = "Description"
             .Properties.LookUpData.KeyField = "StoreValue"
             .Properties.LookUpData.ListFields.Item("StoreValue").Visible = False
-            .EditValue = CType(Me.CurrAppEnv.EnvPeriodi.Mese("B"), Short)
+            .EditValue = CType(Me.CurrAppEnv.EnvPeriodi.Mese("A"), Short)
         End With
 
         'quarta coppia anno mese
