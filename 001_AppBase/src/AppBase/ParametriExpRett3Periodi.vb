@@ -119,6 +119,7 @@ Public Class ParametriExpRett3Periodi
         SelBil.CloseAfterSelect = True
         SelBil.MdiParent = ParentForm
         SelBil.ShowDialog()
+        SelBil.Dispose()
     End Sub
 
 
