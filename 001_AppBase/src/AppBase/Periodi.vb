@@ -152,6 +152,7 @@ Namespace AppBase
                 currZoom.ZoomGrid.MasterView.Columns("Esercizio").Style.HAlignment = DorleMex.Utils.HorzAlignment.Near
 
                 currZoom.ShowDialog()
+                currZoom.Dispose()
 
             End If
 
