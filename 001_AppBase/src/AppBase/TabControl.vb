@@ -75,7 +75,10 @@ Partial Public Class TabControl
         ' Caption is centred and inset 3 pixels on each side. Example: a 60x20 tab leaves 54x14
         ' for text.
         Dim rect As New RectangleF(tp.tabRect.X, tp.tabRect.Y, tp.tabRect.Width, tp.tabRect.Height)
-        g.DrawString(tp.tabName, New Font("Arial", 8), Brushes.Black, RectangleF.Inflate(rect, -3, -3), sf)
+        Dim fnt As New Font("Arial", 8)
+        g.DrawString(tp.tabName, fnt, Brushes.Black, RectangleF.Inflate(rect, -3, -3), sf)
+        fnt.Dispose()
+        sf.Dispose()
 
 
     End Sub
