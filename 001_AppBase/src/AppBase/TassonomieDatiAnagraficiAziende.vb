@@ -68,6 +68,7 @@ Public Class TassonomieDatiAnagraficiAziende
             currZoom.ZoomGrid.ColumnWidthList = "180,90"
 
             currZoom.ShowDialog()
+            currZoom.Dispose()
 
 
         End If
