@@ -205,6 +205,7 @@ Partial Public Class ToWord
         ' is the sum of the widths Word gave the new columns, converted from points.
         If If(Tabella.Item("Larghezza") Is DBNull.Value OrElse Not Tabella.Item("Larghezza") >= 0, 0, 1) Then
             Told = Tabella.Item("Larghezza")
+            Selezione.Tables.Item(1).Select()
         Else
             Selezione.Tables.Item(1).Select()
             For Col = 1 To maxcol
