@@ -418,12 +418,12 @@ Partial Public Class ToWord
                             cb(3) = False
 
                             'All'angolo top left leggerei il bordo left e il bordo top
-                            cb(1) = TabCellAllineeDx(m.RowFrom, m.CellFrom)(1)
-                            cb(3) = TabCellAllineeDx(m.RowFrom, m.CellFrom)(3)
+                            cb(1) = TabCellAllineeDx(m.RowFrom, RigaColInfoCella.X - 1)(1)
+                            cb(3) = TabCellAllineeDx(m.RowFrom, RigaColInfoCella.X - 1)(3)
 
                             'Al corner bottom right leggerei il bordo right e il bordo bottom
-                            cb(0) = TabCellAllineeDx(m.RowTo, m.CellTo)(0)
-                            cb(2) = TabCellAllineeDx(m.RowTo, m.CellTo)(2)
+                            cb(0) = TabCellAllineeDx(m.RowTo, RigaColInfoCella.X + RigaColInfoCella.Width - 2)(0)
+                            cb(2) = TabCellAllineeDx(m.RowTo, RigaColInfoCella.X + RigaColInfoCella.Width - 2)(2)
                             ' The merged area takes its top and left border flags from its
                             ' top-left cell and its bottom and right flags from its bottom-right
                             ' cell.
