@@ -1573,6 +1573,8 @@ Public Class VistaTabella
             End If
         Next
 
+        RenderArea(1, 1, NumCol, NumRighe)
+
         PropTab = prvTestaTab
         PropTab.Item("NumRighe") += NumeroRighe
     End Sub
@@ -1608,7 +1610,32 @@ Public Class VistaTabella
         ReDim MappaInterna(0 To prvTestaTab.Item("NumRighe"), 0 To prvTestaTab.Item("NumColonne") + NumeroColonne)
         ReDim MappaStili(0 To prvTestaTab.Item("NumRighe"), 0 To prvTestaTab.Item("NumColonne") + NumeroColonne)
         ReDim ColWidth(0 To prvTestaTab.Item("NumColonne") + NumeroColonne)
+        ReDim ColAll(0 To prvTestaTab.Item("NumColonne") + NumeroColonne)
         ReDim BordiCol(0 To prvTestaTab.Item("NumColonne") + NumeroColonne + 1)
+
+        Dim tmpNumPrp As Integer = 0
+        Dim PropW As Decimal = 0
+        Dim NumPropW As Integer = 0
+        For j = 1 To NumCol
+            ColWidth(j) = -1
+            ColAll(j) = 0
+            If tmpNumPrp < prvTabelleCol.GetDataTable().Rows.Count AndAlso j = prvTabelleCol.GetDataTable().Rows(tmpNumPrp).Item("Posizione") Then
+                If Not IsDBNull(prvTabelleCol.GetDataTable().Rows(tmpNumPrp).Item("Dimensione")) Then
+                    ColWidth(j) = CInt(prvTabelleCol.GetDataTable().Rows(tmpNumPrp).Item("Dimensione"))
+                    PropW += ColWidth(j)
+                    NumPropW += 1
+                End If
+                ColAll(j) = IIf(IsDBNull(prvTabelleCol.GetDataTable().Rows(tmpNumPrp).Item("Allineamento")), 0, prvTabelleCol.GetDataTable().Rows(tmpNumPrp).Item("Allineamento"))
+                tmpNumPrp += 1
+            End If
+        Next j
+        If Not IsDBNull(prvTestaTab.Item("Larghezza")) AndAlso NumCol > NumPropW Then
+            For j = 1 To NumCol
+                If ColWidth(j) = -1 And prvTestaTab.Item("Larghezza") >= PropW Then
+                    ColWidth(j) = (prvTestaTab.Item("Larghezza") - PropW) / (NumCol - NumPropW)
+                End If
+            Next
+        End If
 
         For i = 1 To NumRighe
             For j = 1 To NumCol
@@ -1624,6 +1651,8 @@ Public Class VistaTabella
                 UpdateBitmapFromCell(Row)
             End If
         Next
+
+        RenderArea(1, 1, NumCol, NumRighe)
 
         PropTab = prvTestaTab
         PropTab.Item("NumColonne") += NumeroColonne
@@ -1681,6 +1710,8 @@ Public Class VistaTabella
                 UpdateBitmapFromCell(Row)
             End If
         Next
+
+        RenderArea(1, 1, NumCol, NumRighe)
 
         PropTab = prvTestaTab
         PropTab.Item("NumRighe") -= NumeroRighe
@@ -1748,6 +1779,8 @@ Public Class VistaTabella
                 UpdateBitmapFromCell(Row)
             End If
         Next
+
+        RenderArea(1, 1, NumCol, NumRighe)
 
         PropTab = prvTestaTab
         PropTab.Item("NumColonne") -= NumeroColonne
