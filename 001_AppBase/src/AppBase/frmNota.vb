@@ -303,7 +303,10 @@ Public Class frmNota
         Dim x As Integer = iFontColor.ImageIndex
         b = iFontColor.Images.Images(x)
         g = Graphics.FromImage(b)
-        g.FillRectangle(New SolidBrush(clr), New Rectangle(7, 7, 8, 8))
+        Using br As New SolidBrush(clr)
+            g.FillRectangle(br, New Rectangle(7, 7, 8, 8))
+        End Using
+        g.Dispose()
 
         If x = iFontColor.Images.Images.Count - 1 Then
             iFontColor.Images.Images.RemoveAt(x)
@@ -989,7 +992,7 @@ Public Class frmNota
             While Not TabBilanci.NoMoreRows
 
                 CodTassonomieNI_app = CStr(TabStruttureTeste.GetCodTassonomiaNI(AppEnv.EnvConnGlobal.Conn, TabBilanci.Item("CodStruttura")))
-                If Not CodTassonomieNI.Contains(CodTassonomieNI_app) Then
+                If Not ("," & CodTassonomieNI & ",").Contains("," & CodTassonomieNI_app & ",") Then
                     If CodTassonomieNI = "" Then
                         CodTassonomieNI = CodTassonomieNI + CodTassonomieNI_app
                     Else
