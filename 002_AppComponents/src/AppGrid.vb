@@ -174,6 +174,7 @@ Public Class AppGrid
             If Not prvUseChildDataSource Then
                'Devo verificare se l'estensione a livello della view master e' stata implementata
                'prima dell'impostazione del DataSource detail e annullare la strategia sostituitiva
+               RemoveHandler Me.GridView2.FocusedRowChanged, AddressOf CheckRowType
                AddHandler Me.GridView2.FocusedRowChanged, AddressOf CheckRowType
                AddHandler Me.GridView2.MasterRowCollapsed, AddressOf CheckRowTypeOnExpChanged
                AddHandler Me.GridView2.MasterRowExpanded, AddressOf CheckRowTypeOnExpChanged
@@ -776,7 +777,9 @@ Public Class AppGrid
       Dim StyleFont As Font
       ' Every data row must contain the style column (default "CodStile"). Rows whose style is
       ' not loaded keep the default height.
-      Dim styleName As String = view.GetDataRow(e.RowHandle)(Me.prvStyleColumnName).ToString
+      Dim row As DataRow = view.GetDataRow(e.RowHandle)
+      If row Is Nothing Then Return
+      Dim styleName As String = row(Me.prvStyleColumnName).ToString
       If Me.ListDataGrid.Styles.Contains(styleName) Then
          StyleFont = Me.ListDataGrid.Styles(styleName).Font
          e.RowHeight = StyleFont.GetHeight
