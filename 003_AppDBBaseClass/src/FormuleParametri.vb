@@ -22,7 +22,7 @@ Public Class FormuleParametri
         ' Modificare qui la lista dei campi. Es: CampiBalance.CodConto,CampiBalance.Descrizione
         MyBase.FieldsNameList = "FormuleParametri.CodParametro,FormulaParametri.Parametro,FormulaParametri.Tipo,FormuleParametri.Posizione"
         ' Modificare qui la lista dei campi chiave (come elencati nella clausola FROM). Es: CampiBalance.CodConto
-        MyBase.KeyFieldsList = "FormulaSintassi.Codice,CodiceParametro"
+        MyBase.KeyFieldsList = "FormulaSintassi.Codice,FormuleParametri.CodParametro"
         ' Parameters come back in their Posizione order.
         MyBase.OrderFieldsList = "FormulaSintassi.Codice,FormuleParametri.Posizione"
         '%% MODIFY END
