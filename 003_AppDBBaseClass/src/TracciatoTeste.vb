@@ -92,6 +92,7 @@ Public Class TracciatoTeste : Inherits AppDbLGTable
 
         Dim cmdTemp As AppDbCommand = GetIntDataAdapter().SelectCommand
         Dim tbTemp As AppDbTable = New AppDbTable(cmdTemp.Connection, "Struttura_Gen")
+        Try
         tbTemp.UseIndexForUpdate = False
         tbTemp.UseWhereForUpdate = True
         tbTemp.ParameterType = AppDbTable.ParameterTypeAvaiable.EXTERNAL
@@ -106,8 +107,10 @@ Public Class TracciatoTeste : Inherits AppDbLGTable
         tbTemp.Param(0) = Codice
         tbTemp.Param(1) = Sequenza
         tbTemp.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
-        'Distruggo la tabella temporanea 
-        tbTemp.Dispose()
+        Finally
+            'Distruggo la tabella temporanea 
+            tbTemp.Dispose()
+        End Try
 
     End Sub
 
