@@ -39,8 +39,11 @@ Public Class Trascodifica : Inherits AppDbTable
                           ",ContoDatiBil,Conto,SottoConto,CapoConto,Segno,Regola,AppRegolaSuSottoConto,CodSocietaPoste" & _
                           " FROM Trascodifica WHERE CodiceBilancio=" & CodiceBilancioSrc.ToString
 
-        cmd.ExecuteNonQuery()
-        cmd.Dispose()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            cmd.Dispose()
+        End Try
     End Sub
 
     Public Function GetDataTable() As DataTable
