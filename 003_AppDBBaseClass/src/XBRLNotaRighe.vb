@@ -62,7 +62,7 @@ Public Class XBRLNotaRighe
     ''' </summary>
     Public Shared Function CancellaContenuto(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal NotaID As Integer, ByVal CodTassonomia As Integer, ByVal ID As Integer, ByVal TassonomiaID As String) As Boolean
 
-        Dim mySqlCommand As New AppDbCommand(DataAdapterConn.ProviderType)
+        Using mySqlCommand As New AppDbCommand(DataAdapterConn.ProviderType)
         mySqlCommand.Connection = DataAdapterConn
 
         With mySqlCommand
@@ -79,6 +79,7 @@ Public Class XBRLNotaRighe
         Else
             Return False
         End If
+        End Using
 
     End Function
 
@@ -87,7 +88,7 @@ Public Class XBRLNotaRighe
     ''' </summary>
     Public Shared Function CancellaContenuto(ByRef DataAdapterConn As AppDb.AppDbConnection, ByVal NotaID As Integer, ByVal CodTassonomia As Integer, ByVal ID As Integer, ByVal TassonomiaID As String, ByVal Colonna As Integer) As Boolean
 
-        Dim mySqlCommand As New AppDbCommand(DataAdapterConn.ProviderType)
+        Using mySqlCommand As New AppDbCommand(DataAdapterConn.ProviderType)
         mySqlCommand.Connection = DataAdapterConn
 
         With mySqlCommand
@@ -102,6 +103,7 @@ Public Class XBRLNotaRighe
         Else
             Return False
         End If
+        End Using
 
     End Function
 
@@ -113,7 +115,7 @@ Public Class XBRLNotaRighe
         Dim maxCol, LinkProspetto As Object
         Dim SQL As String
 
-        Dim mySqlCmd = New AppDbCommand(DataAdapterConn.ProviderType)
+        Using mySqlCmd As New AppDbCommand(DataAdapterConn.ProviderType)
         mySqlCmd.Connection = DataAdapterConn
 
         SQL = "SELECT TassonomiaID FROM XBRLNotaRighe WHERE (NotaID = " & NotaID & _
@@ -165,6 +167,7 @@ Public Class XBRLNotaRighe
                 End If
             End If
         End If
+        End Using
 
     End Function
 End Class
