@@ -148,19 +148,22 @@ Public Class AppEnv
                     End Select
                 Loop
             Catch ex As SystemException
+                If File.Exists(Path & "\Settings.xml") Then MsgBox("Errore durante la lettura del file Settings.xml", Microsoft.VisualBasic.MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical)
             Finally
                 If Not (Xmlr Is Nothing) Then Xmlr.Close()
             End Try
         End If
 
         'Setta la versione della specifica
-        Dim strPath As String = "." & "\" & AppEnv.GetExecName(prvCodApp)
+        Dim strPath As String = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, AppEnv.GetExecName(prvCodApp))
         Dim asm As Reflection.Assembly
 
-        asm = System.Reflection.Assembly.ReflectionOnlyLoadFrom(strPath)
-        Dim asmName As Reflection.AssemblyName = asm.GetName()
+        If File.Exists(strPath) Then
+            asm = System.Reflection.Assembly.ReflectionOnlyLoadFrom(strPath)
+            Dim asmName As Reflection.AssemblyName = asm.GetName()
 
-        SaveSetting(AppEnv.GetAppName(prvCodApp), "Settings", "Versione", asmName.Version.ToString())
+            SaveSetting(AppEnv.GetAppName(prvCodApp), "Settings", "Versione", asmName.Version.ToString())
+        End If
     End Sub
 
     Public Property NumeroDBGestiti() As Integer
@@ -250,7 +253,7 @@ Public Class AppEnv
 
     Public ReadOnly Property SystemNumberFormat() As NumberFormatInfo
         Get
-            SystemNumberFormat = Thread.CurrentThread.CurrentUICulture.NumberFormat
+            SystemNumberFormat = Thread.CurrentThread.CurrentCulture.NumberFormat
         End Get
     End Property
 
@@ -415,7 +418,11 @@ Public Class AppEnv
     Public Function CheckVersion() As Boolean
         If prvVersionRequest & "" = "" Then Return True
 
-        Return prvVersion >= prvVersionRequest
+        Try
+            Return New System.Version(prvVersion).CompareTo(New System.Version(prvVersionRequest)) >= 0
+        Catch ex As SystemException
+            Return prvVersion >= prvVersionRequest
+        End Try
     End Function
 
     Public Function Arrotonda(ByRef CriterioArrotondamento As CriterioArrotondamento, ByVal Dato As Decimal) As Decimal
