@@ -165,9 +165,9 @@ Public Class EnvConn
 			strCnn = IIf(strCnn = "", "", strCnn & ";Integrated Security=SSPI;Trusted_Connection=YES")
 		Else
 			For i = LBound(Parameter, 1) + 1 To UBound(Parameter, 1)
-				If Parameter(i, 1) <> "" Then
-					' The argument replaces the last row's value only when the saved value is
-					' non-empty; an empty saved catalog omits the key.
+				If Parameter(i, 1) <> "" OrElse (i = UBound(Parameter) AndAlso InitialCatalog <> "") Then
+					' The argument replaces the last row's value, and is added even when no
+					' catalog is saved.
 					If i = UBound(Parameter) Then
 						strCnn = IIf(strCnn = "", "", strCnn & ";") & Parameter(i, 0) & "=" & InitialCatalog
 					Else
