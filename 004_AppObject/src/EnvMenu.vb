@@ -83,6 +83,11 @@ Public Class EnvMenu
             ExitMenu.MergeOrder = 13
             InfoItemMenu.MergeOrder = 22
 
+            AddHandler ConfigMenu.Click, AddressOf Me.MgrMenuItemClick
+            AddHandler CreaArgBaseMenu.Click, AddressOf Me.MgrMenuItemClick
+            AddHandler ExitMenu.Click, AddressOf Me.MgrMenuItemClick
+            AddHandler InfoItemMenu.Click, AddressOf Me.MgrMenuItemClick
+
             FileMenu.MenuItems.Add(ConfigMenu)
             FileMenu.MenuItems.Add(New MenuItem("-"))
             FileMenu.MenuItems.Add(CreaArgBaseMenu)
@@ -144,14 +149,20 @@ Public Class EnvMenu
             Else
                 ' Only leaf items raise MenuItemClick. Their MergeOrder carries ItemIndex so a
                 ' handler can tell them apart through sender.
-                NewMenuItem = New MenuItem(Rows(Cnt)("MenuCaption"))
-                NewMenuItem.MergeOrder = Rows(Cnt)("ItemIndex")
-                ' "T" puts a separator before the item.
-                If Rows(Cnt)("BeginGroup") = "T" Then
-                    srcMenuItem.MenuItems.Add(New MenuItem("-"))
+                If Rows(Cnt)("ItemType") = 0 Then
+                    srcMenuItem.Text = Rows(Cnt)("MenuCaption")
+                    srcMenuItem.MergeOrder = Rows(Cnt)("ItemIndex")
+                    AddHandler srcMenuItem.Click, AddressOf Me.MgrMenuItemClick
+                Else
+                    NewMenuItem = New MenuItem(Rows(Cnt)("MenuCaption"))
+                    NewMenuItem.MergeOrder = Rows(Cnt)("ItemIndex")
+                    ' "T" puts a separator before the item.
+                    If Rows(Cnt)("BeginGroup") = "T" Then
+                        srcMenuItem.MenuItems.Add(New MenuItem("-"))
+                    End If
+                    srcMenuItem.MenuItems.Add(NewMenuItem)
+                    AddHandler NewMenuItem.Click, AddressOf Me.MgrMenuItemClick
                 End If
-                srcMenuItem.MenuItems.Add(NewMenuItem)
-                AddHandler NewMenuItem.Click, AddressOf Me.MgrMenuItemClick
             End If
         Next
     End Sub
