@@ -116,7 +116,8 @@ Public Class EnvUser
             Or Periodo.ToUpper = "C" Then
                 prvEsercizio(Asc(Periodo.ToUpper) - 65) = Value
             Else
-                prvEsercizio(Asc(Periodo.ToUpper) - 65) = -1
+                ' Letters outside A to C have no slot; the getter returns -1 for them.
+                Exit Property
             End If
         End Set
     End Property
@@ -137,7 +138,8 @@ Public Class EnvUser
             Or Periodo.ToUpper = "C" Then
                 prvMese(Asc(Periodo.ToUpper) - 65) = Value
             Else
-                prvMese(Asc(Periodo.ToUpper) - 65) = -1
+                ' Letters outside A to C have no slot; the getter returns -1 for them.
+                Exit Property
             End If
         End Set
     End Property
@@ -198,6 +200,9 @@ Public Class EnvUser
             prvEsercizio(2) = -1
 
         End If
+
+        UtentiConf.Dispose()
+        UtentiConf = Nothing
     End Function
 
     ''' <summary>
