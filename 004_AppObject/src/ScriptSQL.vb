@@ -52,6 +52,7 @@ Public Class ScriptSQL
 		Dim SQL As String = ""
 		Try
 			prvProviderSupported = 0
+			prvSQLTransaction = False
 			prvExitOnError = False
 			prvErrorSQL = False
 			prvExitScript = False
@@ -165,6 +166,7 @@ Public Class ScriptSQL
 		Dim SQL As String = ""
 		Try
 			prvProviderSupported = 0
+			prvSQLTransaction = False
 			prvExitOnError = False
 			prvErrorSQL = False
 			prvExitScript = False
@@ -309,7 +311,7 @@ Public Class ScriptSQL
 				Log.WriteLog("Section Type: CONTINUE_ON_ERROR", EventLogEntryType.Information)
 			End If
 		ElseIf CommandTag.StartsWith("<START_TRANSACTION>") Then
-			prvSQLTransaction = True
+			If prvSectionName = SectionName Then prvSQLTransaction = True
 			CommandTag = ""
 		ElseIf CommandTag.StartsWith("<END_SECTION>") Then
 			' Here <END_SECTION> only ends the run when it closes the chosen section, and the
@@ -376,12 +378,14 @@ Public Class ScriptSQL
 
 	Private Function strReplace(ByVal strSource As String, ByVal strSearch As String, ByVal strValue As String) As String
 		Dim i As Integer = 0
+		If strSearch = "" Then Return strSource
 		' InStr is 1-based and ignores case. Subtracting 1 gives the 0-based index that Remove and
 		' Insert need. Every occurrence is replaced.
 		While InStr(i + 1, strSource, strSearch, CompareMethod.Text) > 0
-			i = InStr(strSource, strSearch, CompareMethod.Text) - 1
+			i = InStr(i + 1, strSource, strSearch, CompareMethod.Text) - 1
 			strSource = strSource.Remove(i, strSearch.Length)
 			strSource = strSource.Insert(i, strValue)
+			i = i + strValue.Length
 		End While
 		Return strSource
 	End Function
