@@ -114,9 +114,10 @@ Public Class TabManager
 		'Copia dal database centrale le tabelle entita nel
 		'database del repository aggiornando eventuali duplicati
 		prvCmdDel = New AppDb.AppDbCommand(prvLocConn.Conn.ProviderType)
+		Dim tabGlb As AppDb.AppDbLGTable = Nothing
+		Dim tabLoc As AppDb.AppDbLGTable = Nothing
+		Try
 		prvCmdDel.Connection = prvLocConn.Conn
-		Dim tabGlb As AppDb.AppDbLGTable
-		Dim tabLoc As AppDb.AppDbLGTable
 		tabGlb = New AppDb.AppDbLGTable(prvGlbConn.Conn, "Globale")
 		tabLoc = New AppDb.AppDbLGTable(prvLocConn.Conn, "Locale")
 		Select Case TableID
@@ -191,9 +192,12 @@ Public Class TabManager
 				tabLoc.FromString = "RettificheTipiTraduzioni"
 				tabLoc.AppendFrom (tabGlb)
 		End Select
-		tabGlb.Dispose()
-		tabGlb = Nothing
-		tabLoc.Dispose()
-		tabLoc = Nothing
+		Finally
+			If Not tabGlb Is Nothing Then tabGlb.Dispose()
+			tabGlb = Nothing
+			If Not tabLoc Is Nothing Then tabLoc.Dispose()
+			tabLoc = Nothing
+			prvCmdDel.Dispose()
+		End Try
 	End Sub
 End Class
