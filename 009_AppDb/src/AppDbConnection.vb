@@ -135,7 +135,9 @@ Public Class AppDbConnection
 	' Dispose the object
 	Public Sub Dispose() Implements System.Data.IDbConnection.Dispose
 		If Not _disposed Then
-			prvConnectionObj.Dispose()
+			If prvConnectionObj IsNot Nothing Then
+				prvConnectionObj.Dispose()
+			End If
 			prvConnectionObj = Nothing
 			_disposed = True
 		End If
