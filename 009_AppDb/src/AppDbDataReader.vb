@@ -17,7 +17,7 @@ Public Class AppDbDataReader
 	''' first forwarded call.
 	''' </summary>
 	Public Sub New(ByVal ProviderType As ProviderSupported, ByVal DataReaderObj As IDataReader)
-	ProviderType = prvProviderType
+	prvProviderType = ProviderType
 	prvDataReaderObj = DataReaderObj
     End Sub
 
