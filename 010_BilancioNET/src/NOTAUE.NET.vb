@@ -18,6 +18,7 @@ Public AppEnv As AppObject.AppEnv
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+            If AppEnv Is Nothing Then Exit Sub
         End Try
 
         ' Only the presence of Logo_Small.png in the program folder selects the white-label login.
