@@ -134,7 +134,6 @@ Public Class AppMainRend
     'F25
     'Generazione Documenti
     Protected Overrides Sub F25()
-        Dim frmStampaWord As AppBase.StampaWord
         If frmStampaWord Is Nothing OrElse frmStampaWord.IsDisposed Then
             frmStampaWord = New AppBase.StampaWord()
             frmStampaWord.MdiParent = Me
@@ -200,6 +199,7 @@ Public Class AppMainRend
     'Importazione Tabelle
     Protected Overrides Sub F1()
         ' A new modal instance is created on every call.
+        If frmImportazioneTababelle IsNot Nothing Then frmImportazioneTababelle.Dispose()
         frmImportazioneTababelle = New ImportazioneTabelleRend()
         frmImportazioneTababelle.AppEnv = AppEnv
         frmImportazioneTababelle.ShowDialog()
