@@ -18,6 +18,7 @@ Module StartUp
             AppEnv.GestioneXBRL = False
         Catch ex As Exception
             MsgBox(ex.ToString)
+            If AppEnv Is Nothing Then Exit Sub
         End Try
 
         Login = New LoginRend
