@@ -104,6 +104,7 @@ Public Class FlatMapExecutor
         End If
 
         prvStructureRow.MoveToFirst()
+        prvStructureParam.MoveToFirst()
 
     End Sub
 
@@ -343,14 +344,14 @@ Public Class FlatMapExecutor
                                prvStructureRow.Item("TipoCampoInt") = FieldType.FIXCHAR Then
 
                                 If prvTrimStringField Then
-                                    ValoreCampi(CampoExt) = Valore.Trim
+                                    ValoreCampi(CampoExt) = .Field(CampoExt)
                                     prvTableList.Item(CurrRow)(prvStructureRow.Item("NomeCampoInt")) = Valore.Trim
                                 Else
-                                    ValoreCampi(CampoExt) = Valore
+                                    ValoreCampi(CampoExt) = .Field(CampoExt)
                                     prvTableList.Item(CurrRow)(prvStructureRow.Item("NomeCampoInt")) = Valore
                                 End If
                             Else
-                                ValoreCampi(CampoExt) = Valore
+                                ValoreCampi(CampoExt) = .Field(CampoExt)
                                 Try
                                     prvTableList.Item(CurrRow)(prvStructureRow.Item("NomeCampoInt")) = Valore
                                 Catch exc As ArgumentException
@@ -374,6 +375,10 @@ Public Class FlatMapExecutor
                             ' Parameters are read in Sequenza order with a forward-only cursor,
                             ' which is reset for each line. They are assigned after the mapped
                             ' fields, so a parameter overwrites a mapped column of the same name.
+                            Do While Not prvStructureParam.NoMoreRows AndAlso prvStructureParam.Item("Sequenza") - 1 < SeqCorrente
+                                prvStructureParam.GetNextRow()
+                            Loop
+
                             Do While Not prvStructureParam.NoMoreRows AndAlso SeqCorrente = prvStructureParam.Item("Sequenza") - 1
 
                                 prvTableList.Item(CurrRow)(prvStructureParam.Item("NomeCampoInt")) = prvStructureParam.Item("Valore")
