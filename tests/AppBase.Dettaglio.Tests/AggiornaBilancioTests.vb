@@ -51,4 +51,34 @@ Public Class AggiornaBilancioTests
         Assert.Equal({"Crediti verso controllate"}, Programma.Righe(Db, "SELECT Descrizione FROM BilanciTraduzioni WHERE BilancioID = 27 AND Conto = '10' AND SottoConto = '003'"))
         Assert.Equal(Bilancio.Formule.GetLength(0), Programma.Righe(Db, "SELECT Conto FROM BilanciFormule WHERE BilancioID = 27").Length)
     End Sub
+
+    ''' <summary>
+    ''' A total dropped from the structure that still holds an amount stays deleted with an amount:
+    ''' its formula goes with it and does not mark the line as changed.
+    ''' </summary>
+    <Fact>
+    Public Sub AggiornaStruttura_TotaleToltoConImportoRestaCancellatoValorizzato()
+        Dim Db As String = Programma.Database(Programma.Azienda)
+        Bilancio.Crea(Db, 28, TipoArrotondamento.Su_Conto, 0, "EUR")
+        Programma.Esegui(Db, "UPDATE BilanciRighe SET Importo = 300 WHERE BilancioID = 28 AND Conto = '91'")
+        ' Structure 28: the balance's lines without the total 91 000, no translations, no formulas.
+        Dim Sql As New List(Of String) From {"DELETE FROM StruttureRighe WHERE Codice = 28", "DELETE FROM StruttureRigheTrad WHERE Codice = 28", "DELETE FROM StruttureRigheForm WHERE Codice = 28"}
+        For i As Integer = 0 To Bilancio.Righe.GetUpperBound(0)
+            If Bilancio.Righe(i, 0) = "91" Then Continue For
+            Sql.Add("INSERT INTO StruttureRighe (Codice, Conto, Sottoconto, NaturaConto, TipoConto, Parametro, Escludi, Rettifiche, Somma, CodStile, Decimali, DecimaliSD, VediInConsolid) VALUES (28, '" &
+                    Bilancio.Righe(i, 0) & "', '" & Bilancio.Righe(i, 1) & "', 'S', '" & Bilancio.Righe(i, 2) & "', " & Bilancio.Righe(i, 3) & ", 'F', 'F', '" & Bilancio.Righe(i, 4) & "', 0, -1, -1, 'F')")
+        Next
+        Programma.Esegui(Programma.Catalogo, Sql.ToArray)
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+
+        Dim Aggiorna As New AggiornaBilancio(28)
+        Aggiorna.AppEnv = Env
+        Aggiorna.SetTemplate(Env.EnvConnGlobal.Conn, Env.EnvConnLocal.Conn, "StruttureRighe", "Codice = 28")
+        Aggiorna.SetTemplateFormule(Env.EnvConnGlobal.Conn, Env.EnvConnLocal.Conn, "StruttureRigheForm", "Codice = 28", "StruttureRigheForm")
+        Aggiorna.SetTemplateTraduzioni(Env.EnvConnGlobal.Conn, Env.EnvConnLocal.Conn, "StruttureRigheTrad", "Codice = 28", "StruttureRigheTrad")
+        Aggiorna.PrepareUpdate()
+
+        Assert.Equal({"91 000 " & CInt(AggiornaBilancio.StatoAggiornamento.CancellatoValorizzato)},
+                     Programma.Righe(Db, "SELECT Conto, Sottoconto, StatoAggiornamento FROM BilanciRigheTemp WHERE Conto = '91'"))
+    End Sub
 End Class
