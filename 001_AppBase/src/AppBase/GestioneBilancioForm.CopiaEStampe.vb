@@ -269,7 +269,7 @@ Partial Public Class GestioneBilancioForm
 
             DeleteC.CommandText = "SELECT TOP 1 BilancioID FROM BilanciRigheRettificate WHERE BilancioID = " & BilancioID.ToString
 
-            If Not (DeleteC.ExecuteScalar Is DBNull.Value) Then
+            If Not (DeleteC.ExecuteScalar Is Nothing) Then
                 Dim BilancioRett As New BilanciRigheRettificate(EnvLocalTmp.Conn, "BilRettificato", False)
                 Dim BilancioRettRigheWd As BilanciRigheRettificate
 
