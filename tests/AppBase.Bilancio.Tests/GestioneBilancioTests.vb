@@ -510,6 +510,26 @@ Public Class GestioneBilancioTests
     End Sub
 
     ''' <summary>
+    ''' Copia bilancio of a balance of the working company with no adjustments and no adjusted
+    ''' balance asks nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub BilancioSenzaRettificatoCopiatoSenzaDomande()
+        Arc.Bilancio(Archivio.Azienda, 100, "Bilancio 2025", "T")
+        Dim Messaggi As New Risposte()
+        Using f As GestioneBilancioForm = Archivio.ApriBilancioSocieta(Env)
+            Menu(f, "MICopiaBilancio")
+            Dim Selettore As SelezionaBilancio = Finestra(Of SelezionaBilancio)()
+            Scegli(Selettore, Arc.RigaBilancio(Archivio.Azienda, 100))
+            Selettore.Close()
+            Assert.Equal(2, f.ListGrid.GridView2.RowCount)
+        End Using
+        Messaggi.Stop()
+
+        Assert.Empty(Messaggi.Testi)
+    End Sub
+
+    ''' <summary>
     ''' Esporta writes the balance lines to a fixed-width text file and to an Excel workbook, and
     ''' the whole balance to XML; a balance imported from that XML comes back under a new code
     ''' with its rows, transcoding and amounts.
