@@ -589,7 +589,7 @@ Public Class AppMain
         End If
     End Sub
     Protected Overridable Sub F99()
-        Dim frmAbautBox As AbautBox
+        Static frmAbautBox As AbautBox
         If frmAbautBox Is Nothing OrElse frmAbautBox.IsDisposed Then
             frmAbautBox = New AbautBox
             frmAbautBox.MdiParent = Me
