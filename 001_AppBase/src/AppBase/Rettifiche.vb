@@ -801,6 +801,7 @@ Public Class Rettifiche
 				Me.SelCon.TipoContoParametro = "O"
 			End If
 			Me.SelCon.ShowDialog()
+			Me.SelCon.Dispose()
 		End If
 	End Sub
 
@@ -832,6 +833,7 @@ Public Class Rettifiche
 		End If
 		Me.ModificaSottoconto = True
 		Me.SelCon.ShowDialog()
+		Me.SelCon.Dispose()
 	End Sub
 
 #End Region
