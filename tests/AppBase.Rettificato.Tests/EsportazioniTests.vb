@@ -149,6 +149,24 @@ Public Class EsportazioniTests
         Main.Close()
     End Sub
     <Fact>
+    Public Sub EsportaDuePeriodi_IlPrimoContoEconomicoPropostoSulPeriodoA()
+        ' Period A is December 2023, period B June 2022.
+        Programma.Esegui(Programma.Catalogo, "UPDATE Configurazione SET EsportazioneExtra = 'T' WHERE CodApp = 27")
+        Rettificato.Crea(Prg, Db, 33)
+        Dim Env As AppEnv = Prg.NuovoAppEnv(Programma.Azienda)
+        Env.EnvPeriodi.SetPeriodo(1, 6, 2022)
+        Dim Main As Form = FinestraPrincipale()
+        Dim f As GestioneRettificato = Rettificato.Apri(Env, Main, 33)
+
+        Clicca(Membro(f, "MenuItem9"))
+        Dim p As ParametriExpRett2Periodi = Application.OpenForms.OfType(Of ParametriExpRett2Periodi).Single
+
+        Assert.Equal("2023 12 2022 6", Join(New String() {"AnnoCE1", "MeseCE1", "AnnoCE2", "MeseCE2"}.Select(Function(Nome) CStr(CType(Membro(p, Nome), DorleMex.XtraEditors.BaseEdit).EditValue)).ToArray, " "))
+        p.Close()
+        f.Close()
+        Main.Close()
+    End Sub
+    <Fact>
     Public Sub EsportaXBRL_IstanzaConIFattiDelBilancioRettificato()
         ' Structure 2 with its balance taxonomy 60 and the master data taxonomy 61 of the same
         ' version; the receivables from customers are a fact of the taxonomy, and so is the
