@@ -39,6 +39,22 @@ Public Class AppGridTests
     End Sub
 
     ''' <summary>
+    ''' A grid given a detail source after its source raises RowChanged once per move.
+    ''' </summary>
+    <Fact>
+    Public Sub DetailSourceRaisesRowChangedOnce()
+        Using f As New GridForm
+            f.Grid.DataSource = GridForm.Conti().Table
+            f.Grid.DetailDataSource("Conti_Sottoconti") = New DataTable("Sottoconti")
+            Dim Volte As Integer = 0
+            AddHandler f.Grid.RowChanged, Sub(s As Object, ByRef r As DataRow) Volte += 1
+
+            f.Grid.MasterView.FocusedRowHandle = 2
+            Assert.Equal(1, Volte)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The grid and the binding manager share one position: moving either moves the other and the
     ''' table class's current row, and the grid raises RowChanged with the row.
     ''' </summary>
