@@ -531,6 +531,37 @@ Public Class CelleTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A row inserted above a cell with a bottom border moves the cell down, and the view still
+    ''' draws the border under it.
+    ''' </summary>
+    <Fact>
+    Public Sub RigaInseritaSopra_BordoCellaDisegnato()
+        Tabella(923)
+        Archivio.Esegui(Archivio.Azienda, "UPDATE TabelleCelle SET Bordo = 16388 WHERE Codice = 923 AND PosRiga = 2 AND PosCol = 1")
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = ApriCelle(Archivio.Accedi(), 923, Elenco)
+            Try
+                Vista(Celle).FocusedRowHandle = 0
+                Application.DoEvents()
+                DirectCast(Schermo.Campo(Celle, "MIInsertRowBelow"), MenuItem).PerformClick()
+                Vista(Celle).FocusedRowHandle = 4
+                Application.DoEvents()
+                Dim Griglia As DataGridView = Griglie(Schermo.Controllo(Celle, "VistaTabGrid")).Single
+                Dim A3 As Rectangle = Griglia.GetCellDisplayRectangle(0, 2, False)
+                Using Immagine As New Bitmap(Griglia.Width, Griglia.Height)
+                    Griglia.DrawToBitmap(Immagine, New Rectangle(0, 0, Griglia.Width, Griglia.Height))
+                    Assert.Equal(Color.Black.ToArgb, Immagine.GetPixel(A3.Left + A3.Width \ 2, A3.Bottom - 1).ToArgb)
+                End Using
+                Assert.Empty(Risposte.Messaggi)
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+
     Friend Shared Function Griglie(ByVal Contenitore As Control) As IEnumerable(Of DataGridView)
         Return Contenitore.Controls.OfType(Of DataGridView).Concat(Contenitore.Controls.Cast(Of Control).SelectMany(AddressOf Griglie))
     End Function
