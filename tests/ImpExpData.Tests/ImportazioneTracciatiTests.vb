@@ -34,6 +34,19 @@ Public Class ImportazioneTracciatiTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' A second sequence of the layout, into DatiBilancio again (the trailing # is dropped), with its
+    ''' own CodDefinizione parameter; Campi as for Tracciato.
+    ''' </summary>
+    Private Sub SecondaSequenza(ByVal Codice As Integer, ByVal CodDefinizione As Integer, ByVal ParamArray Campi()() As Object)
+        Arc.Esegui("INSERT INTO Tracciati_Teste (Codice, Sequenza, Descrizione, NomeTabella, TabellaLocale) VALUES (" & Codice & ", 2, 'Righe', 'DatiBilancio#', 'F')", _
+                   "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (" & Codice & ", 2, 'CodDefinizione', '" & CodDefinizione & "')")
+        For Each Campo() As Object In Campi
+            Arc.Esegui("INSERT INTO Tracciati_Righe (Codice, Sequenza, NomeCampoExt, CampoExtDa, CampoExtA, NomeCampoInt, TipoCampoInt, Chiave) VALUES (" & _
+                       Codice & ", 2, '" & Campo(0) & "', " & Campo(1) & ", " & Campo(2) & ", '" & Campo(3) & "', " & Campo(4) & ", '" & Campo(5) & "')")
+        Next
+    End Sub
+
     Private Function Importa(ByVal Codice As Integer, ByVal NomeFile As String, ByVal ParamArray Righe() As String) As FlatMapExecutor
         File.WriteAllLines(Path.Combine(Arc.Cartella, NomeFile), Righe)
         Dim Conn As AppDbConnection = Arc.Connessione()
@@ -120,5 +133,65 @@ Public Class ImportazioneTracciatiTests
 
         Assert.Equal("1   5.00000|2   7.00000", Importati(74))
         Assert.Equal(1, Esecutore.RecordCount)
+    End Sub
+
+    ''' <summary>
+    ''' A parameter set after LoadStructure, as the import screen sets CodDefinizione: the first line
+    ''' takes the layout's other parameters too.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametroDatoDopoIlCaricamento()
+        Tracciato(905, 0, 75, _
+                  New Object() {"Riga", 1, "NULL", "CodInterno", 1, "T"}, _
+                  New Object() {"Saldo", 2, "NULL", "Importo", 1, "F"})
+        Arc.Esegui("DELETE FROM DatiBilancio WHERE CodDefinizione=76", _
+                   "INSERT INTO Tracciati_Righe_Parametri (Codice, Sequenza, NomeCampoInt, Valore) VALUES (905, 1, 'CodConto', 'C1')")
+        File.WriteAllLines(Path.Combine(Arc.Cartella, "Definizione.csv"), {"1;5", "2;7"})
+        Dim Conn As AppDbConnection = Arc.Connessione()
+        Dim Esecutore As New FlatMapExecutor(FunctionsAvaible.IMPORT, Conn, Conn)
+        Esecutore.StructureCode = 905
+        Esecutore.FileName = "Definizione.csv"
+        Esecutore.FilePath = Arc.Cartella
+        Esecutore.LoadStructure()
+        Esecutore.Param(1, "CodDefinizione") = 76
+        Esecutore.Execute()
+        Conn.Close()
+
+        Assert.Equal("1 C1  5.00000|2 C1  7.00000", Importati(76))
+    End Sub
+
+    ''' <summary>
+    ''' Two sequences into the same table: a line whose first sequence repeats the previous line's
+    ''' still writes its second sequence with that sequence's parameters.
+    ''' </summary>
+    <Fact>
+    Public Sub SecondaSequenzaConLaPrimaInvariata()
+        Tracciato(906, 0, 77, _
+                  New Object() {"Riga", 1, "NULL", "CodInterno", 1, "T"}, _
+                  New Object() {"Conto", 2, "NULL", "CodConto", 10, "F"})
+        SecondaSequenza(906, 77, _
+                  New Object() {"Riga2", 3, "NULL", "CodInterno", 1, "T"}, _
+                  New Object() {"Saldo", 4, "NULL", "Importo", 1, "F"})
+        Importa(906, "Sequenze.csv", "1;A100;2;5", "1;A100;3;6")
+
+        Assert.Equal("1 A100  |2   5.00000|3   6.00000", Importati(77))
+    End Sub
+
+    ''' <summary>
+    ''' Fixed width, strings trimmed: a head sequence whose padded text repeats the previous line's is
+    ''' not written again, so it raises no duplicate error, and the lines' second sequences all go in.
+    ''' </summary>
+    <Fact>
+    Public Sub TestataAPosizioniFisseRipetuta()
+        Tracciato(907, 1, 78, _
+                  New Object() {"1", 1, 4, "CodInterno", 1, "T"}, _
+                  New Object() {"2", 5, 10, "CodConto", 10, "F"})
+        SecondaSequenza(907, 78, _
+                  New Object() {"3", 11, 14, "CodInterno", 1, "T"}, _
+                  New Object() {"4", 15, 20, "Importo", 1, "F"})
+        Importa(907, "Testate.txt", "0001A100  0002     5", "0001A100  0003     6")
+
+        Assert.Equal("1 A100  |2   5.00000|3   6.00000", Importati(78))
+        Assert.Empty(Errori)
     End Sub
 End Class
