@@ -64,6 +64,23 @@ Public Class AvvioTests
     End Sub
 
     ''' <summary>
+    ''' The program of version 1.10 logs in on a database that asks for version 1.9 or later.
+    ''' </summary>
+    <Fact>
+    Public Sub Accesso_VersioneSuccessivaAQuellaRichiesta()
+        SaveSetting(Programma.Applicazione, "Settings", "Versione", "1.10.0.0")
+        Programma.Esegui(Programma.Catalogo, "UPDATE Configurazione SET VersionePRG = '1.9.0.0' WHERE CodApp = 27")
+        Try
+            Using Risposte As New Schermo
+                Programma.Accedi("admin", "admin")
+                Assert.Empty(Risposte.Messaggi)
+            End Using
+        Finally
+            Programma.Esegui(Programma.Catalogo, "UPDATE Configurazione SET VersionePRG = NULL WHERE CodApp = 27")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Configurazione writes changed connection parameters to the Connessione settings.
     ''' </summary>
     <Fact>
