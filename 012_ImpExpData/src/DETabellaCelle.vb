@@ -40,7 +40,7 @@ Public Class DETabellaCelle
                             "TCN.Valore1 AS PValore1,TCN.Valore2 AS PValore2,TCT.CodTraduzione,TCT.Contenuto," & _
                             "TCF.Formula AS Formula,TCFC.Formula AS FormulaControllo,TCFCM.Formula AS FormulaCambio," & _
                             "TC.TipoContenuto AS PrevTipoCont,TCT.Codice AS ThereIsTrad,TCN.Codice AS ThereIsNum," & _
-                            "TCF.Codice AS ThereIsForm,TCFC.Codice AS ThereIsFormC,TCFCM.Formula AS ThereIsFormCa," & _
+                            "TCF.Codice AS ThereIsForm,TCFC.Codice AS ThereIsFormC,TCFCM.Codice AS ThereIsFormCa," & _
                             "TCU.Codice AS ThereIsUnion,TCU.Lunghezza,TCU.Larghezza,TC.NumeroDecimali,TC.Bordo,TC.Allineamento,TC.CodStile"
         prvCodiceTraduzione = CodiceTraduzione
 
