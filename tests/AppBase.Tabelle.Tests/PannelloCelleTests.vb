@@ -132,6 +132,31 @@ Public Class PannelloCelleTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An exchange formula typed on the panel for a cell whose stored exchange formula row has no
+    ''' text is saved in that row.
+    ''' </summary>
+    <Fact>
+    Public Sub FormulaCambio_SalvataSullaRigaSenzaTesto()
+        CelleTests.Tabella(922)
+        Archivio.Esegui(Archivio.Azienda, "INSERT INTO TabelleCelleForm (Codice, PosRiga, PosCol, TipoFormula, Formula) VALUES (922, 2, 2, 3, NULL)")
+        Using Risposte As New Schermo
+            Dim Elenco As AppBase.TabelleTesta = Nothing
+            Dim Celle As AppBase.TabelleCelle = CelleTests.ApriCelle(Archivio.Accedi(), 922, Elenco)
+            Try
+                Vai(Celle, 2)
+                Schermo.Premi(Celle, "CmdToolBar", 1)
+                Schermo.Testo(Celle, "FormulaCambio") = "B2*2"
+                Schermo.Premi(Celle, "ConfToolBar", 0)
+                Assert.Empty(Risposte.Messaggi)
+                Assert.Equal({"B2*2"}, Archivio.Righe(Archivio.Azienda, "SELECT Formula FROM TabelleCelleForm WHERE Codice = 922 AND TipoFormula = 3"))
+            Finally
+                Celle.Close()
+                Elenco.Close()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>A cell deleted in the view is emptied there, and the total that read it drops it.</summary>
     <Fact>
     Public Sub CellaEliminata_VistaETotale()
