@@ -276,6 +276,7 @@ Public Class DETassonomieTeste
         DeletingTable = New AppDb.AppDbTable(GetIntDataAdapter.SelectCommand.Connection, "Struttura_Gen")
 
         SyncLock DeletingTable
+          Try
             With DeletingTable
                 .UseIndexForUpdate = False
                 .UseWhereForUpdate = True
@@ -287,7 +288,9 @@ Public Class DETassonomieTeste
                 .ExecDirectCommand(AppDb.AppDbTable.AvaiableOperationType.DB_DELETE)
 
             End With
+          Finally
             DeletingTable.Dispose()
+          End Try
         End SyncLock
     End Sub
 
