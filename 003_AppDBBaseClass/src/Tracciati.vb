@@ -171,12 +171,15 @@ Public Class Tracciati
             tbTemp.FromString = "Tracciati_Teste"
             tbTemp.WhereString = "Codice=?"
             tbTemp.Param(0) = Codice
+            Try
             tbTemp.UseIndexForUpdate = False
             ' The DELETE is built from WhereString, so every head with that Codice goes,
             ' whatever its Sequenza.
             tbTemp.UseWhereForUpdate = True
             tbTemp.ExecDirectCommand(AppDbTable.AvaiableOperationType.DB_DELETE)
-            tbTemp.Dispose()
+            Finally
+                tbTemp.Dispose()
+            End Try
             tbTemp = Nothing
         End If
     End Function
