@@ -534,12 +534,15 @@ Public Class TrascodificaValorizzata
     Public Sub Copia(ByVal CodiceBilancioSrc As Integer, ByVal CodiceBilancioDest As Integer)
         Dim cmd As New AppDb.AppDbCommand(prvDataAdapterConn.ProviderType)
         cmd.Connection = prvDataAdapterConn
+        Try
         cmd.CommandText = "DELETE FROM Trascodifica WHERE CodiceBilancio=" & CodiceBilancioDest.ToString
         cmd.ExecuteNonQuery()
         cmd.CommandText = "INSERT INTO Trascodifica (CodiceBilancio,ContoDatiBil,Conto,SottoConto,CapoConto,Segno,Regola,AppRegolaSuSottoConto,CodSocietaPoste) SELECT " & _
                           CodiceBilancioDest.ToString & ",ContoDatiBil,Conto,SottoConto,CapoConto,Segno,Regola,AppRegolaSuSottoConto,CodSocietaPoste FROM Trascodifica WHERE CodiceBilancio=" & CodiceBilancioSrc.ToString
         cmd.ExecuteNonQuery()
-        cmd.Dispose()
+        Finally
+            cmd.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Same as Copia, but the source rows are read through SourceConn and written through this
