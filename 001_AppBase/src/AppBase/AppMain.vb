@@ -297,6 +297,7 @@ Public Class AppMain
     ''' This form opens modally, with a new instance on every call.
     ''' </summary>
     Protected Overridable Sub F1()
+        If frmImportazioneTababelle IsNot Nothing Then frmImportazioneTababelle.Dispose()
         frmImportazioneTababelle = New ImportazioneTabelle
         frmImportazioneTababelle.AppEnv = AppEnv
         frmImportazioneTababelle.ShowDialog()
