@@ -268,6 +268,7 @@ Public Class CambioStoricoDettaglio
                 SelCon.CodiceTraduzione = Me.CodTraduzione
                 SelCon.Selezione = SelezionaConto.TipoSelezione.Tutti
                 SelCon.ShowDialog()
+                SelCon.Dispose()
             End If
 
         End If
@@ -297,6 +298,7 @@ Public Class CambioStoricoDettaglio
                 SelCon.CodiceTraduzione = Me.CodTraduzione
                 SelCon.Selezione = SelezionaConto.TipoSelezione.Tutti
                 SelCon.ShowDialog()
+                SelCon.Dispose()
             End If
 
         End If
