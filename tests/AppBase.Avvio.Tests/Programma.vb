@@ -1,6 +1,6 @@
 ''' <summary>
-''' The program as the tests start it: its folder as the current directory (with the program file
-''' NotaUE.NET.exe, whose version AppEnv reads, and Logo.ico), the Connessione settings of
+''' The program as the tests start it: its folder as the current directory (with Logo.ico), the
+''' Connessione settings of
 ''' Bilancio.NET pointing at the SQL Server stand-in, and the global database made by the sections
 ''' of the program's ScriptMSSQL.Sql that Creazione Archivi Base runs. Companies made by the tests
 ''' get the codes from 951 on. The settings found before are put back at the end.

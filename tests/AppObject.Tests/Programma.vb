@@ -1,6 +1,5 @@
 ''' <summary>
-''' The program as the tests start it: its folder as the current directory (with the program file
-''' NotaUE.NET.exe, whose version AppEnv reads), the Connessione settings of Bilancio.NET pointing at
+''' The program as the tests start it: its folder as the current directory, the Connessione settings of Bilancio.NET pointing at
 ''' the SQL Server stand-in, and the global database and a company database Merger404 made by the
 ''' program's own script. The settings found before are put back at the end.
 ''' </summary>

@@ -1,7 +1,6 @@
 ''' <summary>
 ''' What the fixtures that start Bilancio.NET in the tests have in common: the program's folder
-''' Cartella (with the program file NotaUE.NET.exe, whose version AppEnv reads) as the current
-''' directory, the Connessione settings pointing at the global database Catalogo on the SQL Server
+''' Cartella as the current directory, the Connessione settings pointing at the global database Catalogo on the SQL Server
 ''' stand-in (at the port its setting SQLSERVER_PORT names), the databases made by the sections of
 ''' the program's own ScriptMSSQL.Sql, and the settings found before put back at the end.
 ''' </summary>
@@ -27,7 +26,6 @@ Public MustInherit Class ProgrammaInProva
         Next
         If Directory.Exists(Cartella) Then Directory.Delete(Cartella, True)
         Directory.CreateDirectory(Cartella)
-        File.Copy(GetType(ProgrammaInProva).Assembly.Location, Path.Combine(Cartella, AppEnv.GetExecName(EnvCodApp.APP_BILANCIO)), True)
         CartellaPrecedente = Environment.CurrentDirectory
         Environment.CurrentDirectory = Cartella
 
