@@ -45,7 +45,7 @@ namespace Microsoft.Office.Interop.Word
         wdUnderlineNone = 0
     }
 
-    /// <summary>Paragraph alignment; the callers pass 1 for right and 2 for centre as numbers.</summary>
+    /// <summary>Paragraph alignment; the callers pass 1 for centre and 2 for right as numbers.</summary>
     public enum WdParagraphAlignment
     {
         wdAlignParagraphLeft = 0

@@ -511,13 +511,13 @@ namespace Microsoft.Office.Interop.Word
                 change(p.Format);
         }
 
-        /// <summary>0 left, 1 right, 2 centre, 3 justified.</summary>
+        /// <summary>0 left, 1 centre, 2 right, 3 justified.</summary>
         public int Alignment
         {
             set
             {
-                RE.ParagraphAlignment a = value == 1 ? RE.ParagraphAlignment.Right
-                    : value == 2 ? RE.ParagraphAlignment.Center
+                RE.ParagraphAlignment a = value == 1 ? RE.ParagraphAlignment.Center
+                    : value == 2 ? RE.ParagraphAlignment.Right
                     : value == 3 ? RE.ParagraphAlignment.Justify : RE.ParagraphAlignment.Left;
                 Each(f => f.Alignment = a);
             }
