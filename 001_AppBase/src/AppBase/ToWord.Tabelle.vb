@@ -249,8 +249,8 @@ Partial Public Class ToWord
             End If
         Next Col
 
-        AllineaCentro = 2
-        AllineaDestra = 1
+        AllineaDestra = 2
+        AllineaCentro = 1
         AllineaSinistra = 0
         LineaNessuna = 0
         LineaSingola = 1
@@ -297,12 +297,12 @@ Partial Public Class ToWord
                     RighePadre.Cell(Row, Col).Select()
 
                     ' Bits 5 and 6 (mask 96) hold the horizontal alignment, e.g. Info = 64 gives 2
-                    ' for centre; 3 is right, anything else is left.
+                    ' for right; 3 is centre, anything else is left.
                     Select Case (Info And 96) / 32
                         Case 2
-                            paragparms.Alignment = AllineaCentro
-                        Case 3
                             paragparms.Alignment = AllineaDestra
+                        Case 3
+                            paragparms.Alignment = AllineaCentro
                         Case Else
                             paragparms.Alignment = AllineaSinistra
                     End Select
@@ -397,9 +397,9 @@ Partial Public Class ToWord
                         Case 1
                             Righeinser.ParagraphFormat.Alignment = AllineaSinistra
                         Case 2
-                            Righeinser.ParagraphFormat.Alignment = AllineaCentro
-                        Case 3
                             Righeinser.ParagraphFormat.Alignment = AllineaDestra
+                        Case 3
+                            Righeinser.ParagraphFormat.Alignment = AllineaCentro
                     End Select
                 End If
 
