@@ -102,6 +102,31 @@ Public Class MenuBilancioTests
     End Sub
 
     ''' <summary>
+    ''' The Riclassifica print of a reclassified balance whose default translation is 2 describes the
+    ''' source line and the account it goes to in that translation.
+    ''' </summary>
+    <Fact>
+    Public Sub StampaDellaRiclassifica_NellaTraduzionePredefinita()
+        Strutture()
+        Try
+            Dim Messaggi As New Risposte()
+            Dim Codice As Integer = Riclassificato(Apri(100))
+            Archivio.Esegui(Societa, "UPDATE BilanciTeste SET CodTradDef = 2 WHERE Codice = " & Codice, _
+                     "INSERT INTO BilanciTraduzioni (BilancioID, Conto, SottoConto, CodTraduzione, Descrizione) VALUES (100, '10', '002', 2, 'Other receivables'), (" & Codice & ", 'A', '001', 2, 'Receivables')")
+            Dim Viewer As frmReportView = Nothing
+            Using f As GestioneBilancioForm = Apri(Codice)
+                QuandoAperta(Of frmReportView)(Sub(r) Viewer = r, DialogResult.OK)
+                Menu(f, "MIRiclassifica")
+            End Using
+            Messaggi.Stop()
+            Dim Riga As DataRow = Viewer.rptTable.Select("Conto = '10' AND Sottoconto = '002'")(0)
+            Assert.Equal("Other receivables Receivables", Riga("Descrizione") & " " & Riga("DescrizioneDest"))
+        Finally
+            TogliStrutture()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Aggiorna riclassifica (the Riclassifica button's menu) gives the reclassified balance the
     ''' rules its reclassification has now, in place of those it was made with.
     ''' </summary>
