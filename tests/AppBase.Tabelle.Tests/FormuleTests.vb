@@ -164,6 +164,29 @@ Public Class FormuleTests
     End Sub
 
     ''' <summary>
+    ''' STAMPABILANCIO with an account type that none of the balance's lines has finds no line: its
+    ''' row goes with its cells, the table keeps one row fewer, the row above keeps its value, and no
+    ''' error is shown.
+    ''' </summary>
+    <Fact>
+    Public Sub StampaBilancio_NessunaRigaDelTipo()
+        Archivio.Esegui(Archivio.Catalogo, "DELETE FROM StampaTemplateTeste WHERE Codice = 939", "DELETE FROM StampaTemplateColonne WHERE Codice = 939", _
+            "INSERT INTO StampaTemplateTeste (Codice, CodInterno, CodStruttura, TipoConto, StileStruttura) VALUES (939, 'L939', 5, 'X', 'F')", _
+            "INSERT INTO StampaTemplateColonne (Codice, Conto, Sottoconto, Posizione, TipoContenuto, NoContenuto, Divisa, Periodo) VALUES (939, '_@', '_@', 1, 1, 'F', 1, 'A')")
+        Tabella(939)
+        Cella(939, 1, 1, 3, 7)
+        Cella(939, 2, 1, 1, "", "STAMPABILANCIO('Z';'L939')")
+        Using Risposte As New Schermo
+            Dim Celle As ImpExpData.DETabellaCelle = Nothing
+            Dim Vista As AppBase.VistaTabella = Calcola(Archivio.Accedi(), 939, Celle)
+            Assert.Equal(2, Vista.NumeroRighe)
+            Assert.Equal(1, Celle.GetDataTable.Rows.Count)
+            Assert.Equal(7D, CDec(Riga(Celle, 1, 1)("PValore1")))
+            Assert.Empty(Risposte.Messaggi)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' IMPDATIESTERNI, as a variable table is generated from the balance's external data, writes a
     ''' data row's columns into its own row from its cell on, past the formula cells beside it.
     ''' </summary>
