@@ -163,8 +163,7 @@ Partial Public Class GestioneBilancioForm
             ' TOP 1 only tests whether the source has any adjusted rows. Their content is copied
             ' after the question below.
             DeleteC.CommandText = "SELECT TOP 1 BilancioID FROM BilanciRigheRettificate WHERE BilancioID = " & BilancioID.ToString
-            Dim EsisteRettificato As Object = DeleteC.ExecuteScalar
-            If Not (EsisteRettificato Is Nothing OrElse EsisteRettificato Is DBNull.Value) Then
+            If Not (DeleteC.ExecuteScalar Is Nothing) Then
                 Quale = MsgBox(Msg07, MsgBoxStyle.YesNo + MsgBoxStyle.Question)
                 If Quale = MsgBoxResult.Yes Then
                     DeleteC.CommandText = "INSERT INTO BilanciRigheRettificate (BilancioID, Conto, Sottoconto" &
